@@ -1,0 +1,34 @@
+namespace QuickBooksInterop
+{
+	/// <summary>
+	/// QBXMLLib's 'CreditCardCharge' object.
+	///	<para>
+	///	Notes:
+	///	</para>
+	///	<list type="bullet">
+	///	<item>
+	///	<description>
+	///	For a complete COM reference, run ReadMe.html from:
+	///	<ms-help://MS.QBSDK.15.english/cypgsdk/htm/CreditCardChargeEdit.htm</ms-help>
+	///	</description>
+	///	</item>
+	///	</list>
+    /// </summary>
+	internal sealed class CreditCardChargeTransaction : CreditCardTransaction
+	{
+
+		/// <summary>
+		/// The element name is the only member defined here; every field comes from
+		/// CreditCardTransaction.
+		/// </summary>
+		internal override string ElementName()
+		{
+			return "CreditCardCharge";
+		}
+
+		public CreditCardChargeTransaction(object b, object @as) : base(@as)
+		{
+		}
+
+        } // QuickBooksInterop.CreditCardChargeTransaction
+} // QuickBooksInterop

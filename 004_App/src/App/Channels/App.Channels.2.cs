@@ -1,0 +1,1078 @@
+using System;
+using System.IO;
+using System.Xml.Serialization;
+using System.Data.Common;
+using System.Data.SqlClient;
+using System.Net;
+
+namespace App.Channels {
+    //*****************************
+    // CLASS: RecordCounterHandler
+    //*****************************
+    internal class RecordCounterHandler 
+        : IExecutable
+          , IBatchContext
+        {
+        public void Execute(OperationContext context) { 
+            DataRecord record = ReportFactory.w();
+
+            ValueHelper.vU(context.Rj(), record, false);
+
+            // Setting this flag makes the inner UpdateEntityCommand do the update itself on the
+            // second call, rather than wrapping itself in another RecordCounterHandler.
+            record.WO(FromRecordCounter, "true");
+            context.Gp(inner, record, this);
+
+            foreach (DataRecord d in records) {
+                // Records with an empty "success" value are skipped, so no output row or log line
+                // is made for them.
+                if (ValueHelper.vH(d.Ry("success")))
+                    continue;
+
+                context.Rm().Rj(null);
+                context.Rm().RL(d.Rf());
+
+                foreach (string s in d.RE())
+                    for (int i = 0; i < d.RK(s); i++)
+                        context.Rm().UA(s, d.Wf(s, i), i);
+
+                RequestBuilder builder = new RequestBuilder();
+                if (ValueHelper.Ch(d.Ry("success"), "true")) 
+                {
+                    // The affected-row count is set to 1 only for records the service reported as
+                    // successful.
+                    context.Rm().WO("@affectedrows", "1");
+                    builder.RB("status: true [id = ").RB(d.Ry("id")).RB("]").RB("\n");
+                } else if (ValueHelper.Ch(d.Ry("success"), "false")) 
+                {
+                    builder.RB("status: ")
+                        .RB(d.Ry("success"))
+                        .RB(" [").RB(d.Ry("errorstatuscode")).RB("] [")
+                        .RB(d.Ry("errorstatuselement")).RB("] ")
+                        .RB(d.Ry("errormessage")).RB(". ")
+                        .RB(d.Ry("errordescription")).RB("\n");
+                }
+
+                // A log line is written only when a logfile is set and verbosity is 3 or more. A
+                // failed write is swallowed so the remaining records are still emitted.
+                if (!ValueHelper.vH(context.xf("logfile")) && (ValueHelper.Cw(context.xf("verbosity"), 1) >= 3)) {
+                    try {
+                        ValueHelper.k(context, ValueHelper.UY(builder.ToString()), context.xf("logfile"), false, true);
+                    } catch (Exception) { }
+                }
+
+                context.Rx();
+            }
+        }
+        
+        
+        public string GetLabel() {
+            string buf = null;
+            
+            return buf;
+        }
+        
+        public void AddRecord(DataRecord record) {
+            records.Add(record);
+        }
+
+        IExecutable inner;
+		private static readonly string
+        FromRecordCounter = "FROMRECORDCOUNTER";
+        ItemList<DataRecord>
+            records = new ItemList<DataRecord> ();
+
+		//	 CLASS CONSTRUCTORS
+		//=================================
+        public RecordCounterHandler(IExecutable command) {
+            inner = command;
+        }
+        }
+        // END OF: RecordCounterHandler
+    
+    
+    
+    //*****************************
+	// CLASS: ReconnectAccessTokenCommand
+	//*****************************
+	internal class ReconnectAccessTokenCommand 
+            : XmlRequestBuilder
+             , IExecutable
+            {
+    	public void Execute(OperationContext p) {
+    		Context=p;
+    		ResponseCapture capture=new ResponseCapture (
+    				Context,
+    				Context.Rj());
+    		try {
+    			Reconnect(capture);
+    		} finally {
+    			capture.Complete();
+    		}
+    	}
+    	private void Reconnect(ResponseCapture capture) {
+    		string response="";
+    		
+    		Configure(true);
+    
+    		string reconnectUri="https://appcenter.intuit.com/api/v1/connection/reconnect";
+    
+    		response=Execute(
+    				capture,
+    				"GET",
+    				reconnectUri,
+    				new AttributeTable (),
+    				Context.xf("qbedition"),
+    				"",
+    				true);
+    		// 15552000 seconds is 180 days (180 × 86400). It is stored before the response is
+    		// parsed, so it is set even if parsing then fails.
+    		long expiresIn=15552000;//6 months
+    
+    		Context.Kp("expiresin",""+expiresIn);
+    
+    		ErrorResponse reader=new ErrorResponse ();
+    		try {
+    			reader.Ag(response);
+    
+    			reader.AX("/ReconnectResponse/OAuthToken");
+    			Context.Kp("oauthaccesstoken",reader.b());
+    
+    			reader.AX("/ReconnectResponse/OAuthTokenSecret");
+    			Context.Kp("oauthaccesstokensecret",reader.b());
+    
+    			// Only reached when both the token and the secret were read. Any failure above
+    			// moves to the error branch.
+    			Context.Rx();
+    		} catch (Exception) {
+    			string errorMessage="";
+    			// Both error paths are tried, and a message found under PlatformResponse overrides
+    			// one from ReconnectResponse. If neither yields text, the raw response is used as
+    			// the message.
+    			try {
+    				reader.AX("/ReconnectResponse/ErrorMessage/");
+    				errorMessage=reader.b();
+    			} catch (Exception) {
+    			}
+    			try {
+    				reader.AX("/PlatformResponse/ErrorMessage/");
+    				errorMessage=reader.b();
+    			} catch (Exception) {
+    			}
+    			if (ValueHelper.vH(errorMessage)) {
+    				errorMessage=response;
+    			}
+    			throw new OperationNotFoundException ("Invalid response or error detected when attempting to renew the Access Token: "+
+    					errorMessage);
+    		}
+    	}
+    	public string GetLabel() {
+    		string buf="";
+    
+    		return buf;
+    	}
+    }
+    // END OF: ReconnectAccessTokenCommand
+    
+	
+	
+    //*****************************
+	// CLASS: SendInvoiceCommand
+	//*****************************
+	internal class SendInvoiceCommand 
+            : XmlRequestBuilder
+             , IExecutable
+            {
+    	public void Execute(OperationContext p) {
+    		Context=p;
+    		
+    		Configure(true);
+    		
+    		ResponseCapture capture=new ResponseCapture (
+    				Context,
+    				Context.Rj());
+    		try {
+    			
+    			// The sandbox host is picked first, and a non-empty CustomBaseURL then replaces
+    			// it.
+    			string baseApiURI=ValueHelper.Cx(Context.xf("usesandbox"),false)?
+    					"https://sandbox-quickbooks.api.intuit.com":
+    					"https://quickbooks.api.intuit.com";
+    					
+    			baseApiURI = ValueHelper.vH( Context.xf("CustomBaseURL") ) ? baseApiURI : Context.xf("CustomBaseURL");
+    					
+    			baseApiURI+=ValueHelper.yZ(
+    					"/v3/company/{0}/invoice/{1}/send",
+    					Context.xf("realmid"),Context.xf("InvoiceId"));
+    					
+    			// The sendTo query parameter is added only when an email address is given. The
+    			// value is appended as is.
+    			if(!ValueHelper.vH(Context.xf("EmailAddress"))) {
+    				baseApiURI+="?sendTo="+Context.xf("EmailAddress");
+    			}
+    			
+    			String result=ExecuteWithContentType(           
+    					capture,
+    					"POST",
+    					baseApiURI,
+    					new AttributeTable(),
+    					Context.xf("qbedition"),
+    					"",
+    					true,
+    					"application/json"
+    			);
+    
+    			Context.Kp("status","Success");
+    			
+    			Context.Rx();
+    		} finally {
+    			capture.Complete();
+    		}
+    	}
+    	
+    	public string GetLabel() {
+            return "";
+    	}}
+    // END OF: SendInvoiceCommand	
+	
+	
+	
+    //*****************************
+	// CLASS: UpdateEntityCommand
+	//*****************************
+	internal class UpdateEntityCommand 
+            : XmlRequestBuilder
+             , IExecutable
+            {
+    	public void Execute(OperationContext context) {
+    		// The record counter sets FROMRECORDCOUNTER to true before calling back in, so this
+    		// branch runs the update, and the else branch below wraps it only once instead of
+    		// recursing.
+    		if(ValueHelper.Cx(context.xf("FROMRECORDCOUNTER"),false)) {
+    			this.Context=context;
+    			ResponseCapture capture=new ResponseCapture (
+    					context,
+    					context.Rj());
+    			batchOperation=ValueHelper.Ch(context.xf("isBatchOperation"),"true");
+    			try {
+    				// The query-then-batch path is taken only when isNormalUpdate and IsInsert are
+    				// both false and isDelete is empty. Every other combination updates a single
+    				// entity by id.
+    				if(!ValueHelper.Cx(
+    						context.xf("isNormalUpdate"),false) && !ValueHelper.Cx(
+    						context.xf("IsInsert"),false) && ValueHelper.vH(
+    						context.xf("isDelete"))) {
+    					QueryAndUpdate(capture,context,null,context.Rj());
+    				} else {
+    					UpdateEntity(capture);
+    				}
+    			} finally {
+    				capture.Complete();
+    			}
+    		} else {
+    		// Without the flag, this command is handed to RecordCounterHandler as its inner
+    		// command. The handler then calls Execute again with the flag set and logs a status
+    		// for each returned record.
+    		context.Kz(
+    				new RecordCounterHandler(this),
+    				context.Rj());
+    		}
+    	}
+    	public void UpdateEntity(ResponseCapture capture) {
+    		String result="";
+    
+    		Parameters=Context.Rj();
+    
+    		Configure(true);
+    
+    		AttributeTable qoParams=new AttributeTable ();
+    		
+    		// In this method usesandbox, when true, overrides CustomBaseURL. SendInvoiceCommand
+    		// and VoidInvoiceCommand do the reverse: CustomBaseURL wins over the sandbox host.
+    		String baseApiUri=ValueHelper.vH( Context.xf("CustomBaseURL") ) ? "https://quickbooks.api.intuit.com" : Context.xf("CustomBaseURL");
+    		
+    		if(!ValueHelper.vH(Context.xf("usesandbox")) && ValueHelper.Cx(Context.xf("usesandbox"),false)) {
+    			baseApiUri="https://sandbox-quickbooks.api.intuit.com";
+    		}
+    				
+    		String entityName=ValueHelper.wJ(
+    				Context.xf("entityname"),
+    				"EntityName is required for this operation.");
+    				
+    		String entityId=ValueHelper.wJ(
+    				Context.xf("id"),
+    				"Id is required for this operation.");
+    				
+    		String uri=baseApiUri+"/v3/company/"+
+    				ValueHelper.vi(Context.xf("realmid"))+"/"+
+    				entityName.ToLower()+"/"+
+    				ValueHelper.vf(entityId);
+    		// If the caller gives no minorversion, "8" is sent. The same table is reused for the
+    		// POST below.
+    		qoParams.M("minorversion",
+    				ValueHelper.Cv(Context.xf("minorversion"),"8"));
+    		try {
+    			result=Execute(capture,
+    					"GET",
+    					uri,
+    					qoParams,
+    					Context.xf("qbedition"),
+    					"",
+    					TokenRequired);
+    		} catch (Exception cx) {
+    			throw new OperationNotFoundException (ValueHelper.Uw(cx));
+    		}
+    		InvoiceResponseParser rdr=new InvoiceResponseParser (Context);
+    		rdr.Parse("/IntuitResponse",entityName,result);
+    		// The entity is read back first so the update body can be built from its current
+    		// fields. An empty read-back stops the operation here.
+    		if(rdr.GetEntities().Q() < 1) {
+    			throw new OperationNotFoundException ("Unable to locate a match for the specified "+entityName+" Id.");
+    		}
+    		
+    		string[] accountPropertiesAry={
+    				"Account","Customer","item",
+    				"Employee","Department","Class",
+    				"PaymentMethod"
+    		};
+    		
+    		// For these entity types, an inactive record is rejected unless the caller also sets
+    		// the property Active to "true" (see IsInactive).
+    		if(ValueHelper.Ci(accountPropertiesAry,entityName) && IsInactive(
+    				rdr.GetEntities(),entityName)) {
+    			throw ErrorMessages.CreateError ("400",
+    					"Inactive {0} can be updated when Active property set to true along with other properties.",
+    					new object[] { entityName });
+    		}
+    		
+    		uri=baseApiUri+"/v3/company/"+
+    				ValueHelper.vi(Context.xf("realmid"))+"/"+
+    				entityName.ToLower();
+    		
+    		String postData="";    		
+    		
+    		// If either deleteelement or lineid is empty, the whole entity is rebuilt from the
+    		// read-back. Only when both are given are the rows matching lineid/linekey removed
+    		// instead.
+    		if(ValueHelper.vH(Context.xf("deleteelement")) || ValueHelper.vH(Context.xf("lineid"))) {
+			    postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+BuildUpdateXml(rdr,null,false)+"</"+entityName+">\r\n";
+    			capture.Stream.wv("application/xml");
+    			Sender.gf("application/xml");
+    		} else {
+    			postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+RemoveMatchingRows(rdr,Context.xf("lineid"),Context.xf("linekey"))+"</"+entityName+">\r\n";
+    			capture.Stream.wv("application/xml");
+    			Sender.gf("application/xml");
+    		}
+    		// The capture still holds the GET response. It is cleared so the POST reply is parsed
+    		// on its own.
+    		capture.Reset();
+    		result=Execute(capture,
+    				"POST",
+    				uri,
+    				qoParams,
+    				Context.xf("qbedition"),
+    				postData,
+    				TokenRequired);
+    		QueryResponseParser qoRDR=new QueryResponseParser (Context);
+    		if(!ValueHelper.vH(Context.xf("pushonaggregate"))) {
+    			qoRDR.SetFilterElement(Context.xf("pushonaggregate"));
+    		}
+    		if(!ValueHelper.vH(Context.xf("linekey"))) {
+    			qoRDR.SetIdElement(Context.xf("linekey"));
+    		}
+    		qoRDR.BeginParse("/IntuitResponse",entityName,result);
+    	}
+    	public String QueryAndUpdate(ResponseCapture capture,OperationContext context,ItemList<DataRecord> records,DataRecord parameters) {
+    		Context=context;
+    		
+    		Parameters=parameters;
+    		String result="";
+    		
+    		ConfigureTransport(true,true);
+    		
+    		AttributeTable qoParams=new AttributeTable ();
+    		
+			String qbUri=ValueHelper.vH(Parameters.Ry("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : Parameters.Ry("CustomBaseURL");
+    		
+    		if(!ValueHelper.vH(Parameters.Ry("usesandbox")) && ValueHelper.Cx(Parameters.Ry("usesandbox"),false)) {
+    			qbUri="https://sandbox-quickbooks.api.intuit.com";
+    		}
+    				
+    		String entityName=ValueHelper.wJ(
+    				Parameters.Ry("entityname"),
+    				"EntityName is required for this operation.");
+    				
+    		
+    		requestUri=qbUri+"/v3/company/"+
+    				ValueHelper.vi(Parameters.Ry("realmid"))+"/query";
+    		
+			// The query text is passed to the service as the "query" parameter of the /query
+			// endpoint.
+			String qoQueryStr=ValueHelper.vB(Parameters.Ry("query"));
+
+    		qoParams.M("query",qoQueryStr);
+    		qoParams.M("minorversion",
+    				ValueHelper.Cv(Parameters.Ry("minorversion"),"8"));
+    				
+    		try {
+    			// In batch mode the query GET is skipped, and any error from it is ignored. The
+    			// URL and body then come from batchUrl and postDataBatch below.
+    			if(!batchOperation) {
+    				result=Execute(capture,
+    					"GET",
+    					requestUri,
+    					qoParams,
+    					Parameters.Ry("qbedition"),
+    					"",
+    					TokenRequired);
+    			}
+    		} catch (Exception cd) {
+    			if(!batchOperation) {
+    				throw new OperationNotFoundException (ValueHelper.Uw(cd));
+    			}
+    		}
+    		
+    		if(!batchOperation) {
+    		
+    		InvoiceResponseParser rdr=new InvoiceResponseParser (context);
+    		rdr.Parse("/IntuitResponse","QueryResponse",result);
+    		
+    		requestUri=qbUri+"/v3/company/"+
+    				ValueHelper.vi(Parameters.Ry("realmid"))+"/"+
+    				entityName.ToLower();
+    		
+    		postData="";
+    		
+    		// In non-batch mode each matched entity becomes one BatchItemRequest. When the counter
+    		// reaches size, the finished batch document is returned instead of being posted here.
+    		int size=rdr.GetEntities().Q();
+    		foreach(TreeNode entity in rdr.GetEntities()) {
+    			// Parameters becomes the record whose Id equals the entity's first child value. If
+    			// no record matches, the previous Parameters stay in effect for this entity.
+    			foreach(DataRecord record in records) {
+    			   if(ValueHelper.Ch(entity.ChildNodes.M(0).Value,record.Ry("Id"))) {
+    			   	Parameters=record;
+    			   	break;
+    			   }
+    			}
+    			// Ids of entities that are inactive (and not being set Active) are collected and
+    			// stored on the context as "inactiveids".
+    			if(IsInactive(entity.ChildNodes,entityName)) {
+    				inactiveIds.Add(Parameters.Ry("id"));
+    				AttributeFormatter.e(AttributeFormatter.cl(context),"inactiveids",inactiveIds);
+    			}
+    			if(ValueHelper.vH(Parameters.Ry("deleteelement")) || ValueHelper.vH(Parameters.Ry("lineid"))) {
+    				postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+BuildUpdateXml(null,entity.ChildNodes,true)+"</"+entityName+">\r\n";
+    			}
+    			else {
+    				postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+RemoveMatchingRows(rdr,Parameters.Ry("lineid"),Parameters.Ry("linekey"))+"</"+entityName+">\r\n";
+    			}
+    			++counter;
+    			if(counter==size) {
+    				AppendBatchItem(true);
+    				return batchRequest.ToString();
+    			} else {
+    				AppendBatchItem(false);
+    			}
+    		}
+    		// With no matching entities, an empty string is returned and nothing is posted.
+    		if(size==0) {
+    				return "";
+    		}
+    		
+    		} else {
+    			requestUri=Parameters.Ry("batchUrl");
+    			postData=Parameters.Ry("postDataBatch");
+    		}
+    		capture.Stream.wv("application/xml");
+    		Sender.gf("application/xml");
+    		capture.Reset();
+    		
+    		result=Execute(capture,
+    				"POST",
+    				requestUri,
+    				qoParams,
+    				Parameters.Ry("qbedition"),
+    				postData,
+    				TokenRequired);
+    		QueryResponseParser qoRDR=new QueryResponseParser (context);
+    		if(!ValueHelper.vH(Parameters.Ry("pushonaggregate"))) {
+    			qoRDR.SetFilterElement(Parameters.Ry("pushonaggregate"));
+    		}
+    		if(!ValueHelper.vH(Parameters.Ry("linekey"))) {
+    			qoRDR.SetIdElement(Parameters.Ry("linekey"));
+    		}
+    		// Batch replies are parsed from BatchItemResponse elements rather than from the entity
+    		// element.
+    		qoRDR.BeginParse("/IntuitResponse/BatchItemResponse",entityName,result);
+    		return "";
+    	}
+    	
+    	public string GetLabel() {
+            return "";
+    	}
+    		
+		/// <summary>
+		/// Returns 0 as the default timeout for this command.
+		/// </summary>
+		protected internal override int GetDefaultTimeout() {
+			return 0;
+		}
+		public string ProcessRequest(OperationContext context,ItemList<DataRecord> records,DataRecord parameters) {
+			var response=QueryAndUpdate(new ResponseCapture (context,parameters),context,records,parameters);
+			return response;
+		}
+		
+    	/// <summary>
+    	/// Every item gets bId "bid" plus the current counter; for example, counter 3 gives
+    	/// bId="bid3". Only the last item closes the IntuitBatchRequest root, so items must be
+    	/// appended in order and the last call must pass true.
+    	/// </summary>
+    	private void AppendBatchItem(bool f) {
+    		bool last=f;
+    		if(!last) {
+    			batchRequest.RB("<BatchItemRequest bId=\"bid").RB(ValueHelper.vg(counter)).RB("\" operation=\"update\">\n").RB(postData).RB("</BatchItemRequest>\n");
+    		}
+    		if(last) {
+    			batchRequest.RB("<BatchItemRequest bId=\"bid").RB(ValueHelper.vg(counter)).RB("\" operation=\"update\">\n").RB(postData).RB("</BatchItemRequest>\n");
+    			batchRequest.RB("</IntuitBatchRequest>");
+    		}
+    		// postData is cleared so the next entity starts from an empty body.
+    		postData="";
+    	}
+    	
+    	/// <summary>
+    	/// Returns true when the node list has Active=false and no property/propertyValue pair in
+    	/// Parameters sets Active to "true". Only the first Active node found is considered.
+    	/// </summary>
+    	private bool IsInactive(ColumnList<TreeNode> nodes,string entityName) {
+    		foreach(TreeNode node in nodes) {
+    			if(ValueHelper.Ch(node.Name,"Active") && ValueHelper.Ch(node.Value,"false")) {
+    				for(int i=0;i<Parameters.RK("property");i++) {
+    					string property=Parameters.Wf("property",i);
+    					string propertyValue=Parameters.Wf("propertyValue",i);
+    					if(ValueHelper.Ch(property,"Active") && ValueHelper.Ch(propertyValue,"true")) {
+    						return false;
+    					}
+    				}
+    				return true;
+    			}
+    		}
+    		return false;
+    	}
+    	/// <summary>
+    	/// These fields carry state across calls on the same instance. The counter and batchRequest
+    	/// are not reset, so bIds and the batch text keep growing if the instance is reused.
+    	/// </summary>
+    	bool batchOperation=false;
+    	string requestUri="";
+    	RequestBuilder batchRequest=new RequestBuilder ("<IntuitBatchRequest xmlns=\"http://schema.intuit.com/finance/v3\">\n");
+    	int counter=0;
+    	string postData="";
+    	ItemList<string>
+    	inactiveIds=new ItemList<string> ();
+		}
+    // END OF: UpdateEntityCommand
+    
+    
+    
+    //*****************************
+	// CLASS: UploadAttachmentCommand
+	//*****************************
+	internal class UploadAttachmentCommand 
+            : XmlRequestBuilder
+             , IExecutable
+             , IReportSink
+            {
+    	public void Execute(OperationContext p) {
+    		Context=p;
+    		Configure(true);
+    		String baseApiURI=ValueHelper.vH( Context.xf("CustomBaseURL") ) ? "https://quickbooks.api.intuit.com" : Context.xf("CustomBaseURL");
+    		
+    		if(!ValueHelper.vH(Context.xf("usesandbox")) && ValueHelper.Cx(Context.xf("usesandbox"),false)) {
+    			baseApiURI="https://sandbox-quickbooks.api.intuit.com";
+    		}
+    		
+    		// The content can come from a stream set on the context, a FilePath, or FileData.
+    		StreamTarget attachment=(StreamTarget)p.xz("stream:content");
+    		String realmId=Context.xf("realmid");
+    		String uploadUri=ValueHelper.yZ("{0}/v3/company/{1}/upload",baseApiURI,realmId);
+    		String filePath=Context.xf("FilePath");
+    		String fileName=Context.xf("FileName");
+    		
+    		// A stream needs a FileName, and without a stream a FilePath is required.
+    		if((attachment==null && ValueHelper.vH(filePath))||(attachment != null && ValueHelper.vH(fileName))) {
+    			throw new LoggingException ("500",
+    					"File must be set with either FilePath or (Content and Filename).");
+    		}
+    		
+    		byte[] fileContent=new byte[0];
+    		
+    		IConnection httpProcessor=(IConnection)p.xz("connection");
+    		// Precedence is FileData first, then FilePath, then the stream. When a path is used
+    		// without a FileName, the name is taken from the path.
+    		if(!ValueHelper.vH(Context.xf("FileData"))) {
+    			fileContent=ValueHelper.UU(Context.xf("FileData"));
+    		}
+    		else if(!ValueHelper.vH(filePath)) {
+    			httpProcessor.D(ConnectionSetting.V,"UploadAttachment");
+    			fileContent=ReportFileWriter.J(Context,filePath,2);
+    			if(ValueHelper.vH(fileName)) {
+					try {
+						fileName=ValueHelper.k(filePath);
+					} catch(IOException ioex) {
+						throw new LoggingException ("500", ValueHelper.Uw(ioex));
+					}
+    			}
+    		} else if(attachment != null) {
+    			fileContent=ValueHelper.l(attachment);
+    		}
+    		
+    		// An explicit ContentType wins; otherwise it is derived from the file name's
+    		// extension.
+    		String contentType=ValueHelper.Cv(Context.xf("ContentType"),ValueHelper.X(ValueHelper.N(fileName)));
+    		
+    		// When the connection property HTTPTestFile is set, the fixed boundary is used so the
+    		// request body is repeatable. Otherwise a new one is generated.
+    		String Boundary=ValueHelper.wa("{0}:N",ValueHelper.vH(httpProcessor.GetConnectionProperty("HTTPTestFile"))?
+    				ValueHelper.SC() : "WUlKV_AtI1-uGU0dtt-ebGl0zL9pZudYnaI8t2g");
+    				
+    		String Content_Type="multipart/form-data; boundary=" + Boundary;
+    		
+    		Aw qoQueryData=new Aw ();
+    		qoQueryData.F("/Attachable@xmlns","http://schema.intuit.com/finance/v3");
+    		qoQueryData.F("/Attachable/FileName",fileName);
+    		qoQueryData.F("/Attachable/Size",fileContent.Length+"");
+    		qoQueryData.F("/Attachable/","");
+    		
+    		if(!ValueHelper.vH(Context.xf("ContentType"))) {qoQueryData.F("/Attachable/ContentType",Context.xf("ContentType"));}
+    		if(!ValueHelper.vH(Context.xf("Category"))) {qoQueryData.F("/Attachable/Category",Context.xf("Category"));}
+    		if(!ValueHelper.vH(Context.xf("lat"))) {qoQueryData.F("/Attachable/Lat",Context.xf("lat"));}
+    		if(!ValueHelper.vH(Context.xf("long"))) {qoQueryData.F("/Attachable/Long",Context.xf("long"));}
+    		if(!ValueHelper.vH(p.xf("PlaceName"))) {qoQueryData.F("/Attachable/PlaceName",p.xf("PlaceName"));}
+    		if(!ValueHelper.vH(Context.xf("Note"))) {qoQueryData.F("/Attachable/Note",Context.xf("Note"));}
+    		if(!ValueHelper.vH(Context.xf("Tag"))) {qoQueryData.F("/Attachable/Tag",Context.xf("Tag"));}
+    		if(!ValueHelper.vH(Context.xf("AttachableRef_EntityRef_Value")) && !ValueHelper.vH(Context.xf("AttachableRef_EntityRef_Type"))) {
+    			qoQueryData.F("/Attachable/AttachableRef/EntityRef@type",Context.xf("AttachableRef_EntityRef_Type"));
+    			qoQueryData.F("/Attachable/AttachableRef/EntityRef",Context.xf("AttachableRef_EntityRef_Value"));
+    		}
+    		
+    		sR pref=new sR (); 
+    		pref.v("form-data");
+    		pref.g("file_metadata_0");
+    		pref.i("application/xml; charset=UTF-8");
+    		pref.l(ValueHelper.UY(qoQueryData.ToString()));
+    		pref.D(3);
+    
+    		sR filePart=new sR ();
+    		filePart.r("Content-Disposition: form-data; name=\"file_content_0\"; filename=\""+fileName+"\"; \r\nContent-Type: "+contentType);
+    		filePart.k(fileName);
+    		filePart.l(fileContent);
+    		filePart.D(-1);
+    
+    		// The file part is placed before the metadata part in the multipart body.
+    		sR[] spref= { 
+    		   filePart,
+    		   pref 
+    		};
+    
+    		sc strContentBuilder = sf.Q(spref,
+    			false,
+    			"multipart/form-data",Boundary);
+    			
+    		ResponseCapture users=new ResponseCapture (Context,Context.Rj());
+    		users.Stream.TS(uploadUri);
+    		users.Stream.wv( Content_Type );
+    		users.Parser.Y(strContentBuilder.s());
+    	
+    		// The Authorization header is signed over the same POST method and upload URI that the
+    		// request uses.
+    		if(TokenRequired) {
+    			String headerOAuth=UrlBuilder.r(Sender,
+    					"POST",
+    					uploadUri);
+    					
+    			users.Stream.N("Authorization",
+    					headerOAuth);
+    					
+    		}
+    		
+    		users.Stream.r("application/json");
+    		users.Parser.M();
+    		
+    		String result=users.GetText();
+    				
+    		RowWriter rdr=new RowWriter (p);
+    		rdr.Y(this);
+    		rdr.k(true);
+    		rdr.v(users.Parser.N());
+    		
+    		rdr.e(result,
+    				"/json/AttachableResponse/Attachable");
+    	}
+    	
+    	public string GetLabel() {
+            String buf=null;
+            
+            return buf;
+        }
+        
+        
+        /// <summary>
+        /// Copies the Attachable fields from the current row into a new output record, marks it
+        /// Success, and emits it.
+        /// </summary>
+        public void CopyAttachableFields(OperationContext context) {
+        	DataRecord record = context.Rd();
+        	record.RL(true);
+            foreach(string field in AttachableFields) {
+                record.WO(field, context.Rm().Ry(field));
+            }
+            record.WO("Result", "Success");
+            context.Rm().Rd(record.RO());
+            context.Rm().Rx(record.Rq());
+            context.Rx();
+            
+        }
+        
+        public void OnResponseEnd(ItemList<DataRecord> records) {
+        }
+        
+        static string[] AttachableFields = {
+            "Id",
+            "AttachableRef_EntityRef_Value",
+            "AttachableRef_EntityRef_Type",
+            "AttachableRef_IncludeOnSend",
+            "ContentType",
+            "Category",
+            "Lat", 
+            "Long",
+            "PlaceName",
+            "Note",
+            "Tag",
+            "FileAccessUri",
+            "FileName",
+            "Metadata_CreateTime",
+            "Metadata_LastUpdatedTime",
+            "Size",
+            "SyncToken",
+            "TempDownloadUri",            
+            "Sparse",
+            "Domain"
+        };
+		}
+    // END OF: UploadAttachmentCommand
+    
+    
+    
+    //*****************************
+	// CLASS: VoidInvoiceCommand
+	//*****************************
+	internal class VoidInvoiceCommand 
+            : XmlRequestBuilder
+             , IExecutable
+            {
+    	public void Execute(OperationContext p) {
+    		Context=p;
+    		ResponseCapture capture=new ResponseCapture (
+    				Context,
+    				Context.Rj());
+    		try {
+    			String baseApiURI=ValueHelper.Cx(Context.xf("usesandbox"),false)?
+    					"https://sandbox-quickbooks.api.intuit.com":
+    					"https://quickbooks.api.intuit.com";
+    					
+    			baseApiURI = ValueHelper.vH( Context.xf("CustomBaseURL") ) ? baseApiURI : Context.xf("CustomBaseURL");
+    					
+    			baseApiURI+="/v3/company/"+Context.xf("realmid")+"/invoice?operation=void";
+    					
+    			// The void request is a JSON body with SyncToken and Id, plus BillEmail only when
+    			// one is given.
+    			capture.Stream.wv("application/json");
+    			Configure(true);
+    			JsonWriter jsonHolder=new JsonWriter ();
+    			jsonHolder.F("JSON/SyncToken",
+    					Context.xf("SyncToken"),
+    					ColumnTypes<ColumnType>.ahp);
+    					
+    			jsonHolder.F("JSON/Id",
+    					Context.xf("InvoiceId"),
+    					ColumnTypes<ColumnType>.ahp);
+    					
+    			if(!ValueHelper.vH( Context.xf("BillEmail") )) {
+    				jsonHolder.F("JSON/BillEmail",
+    					Context.xf("BillEmail"),
+    					ColumnTypes<ColumnType>.ahp);
+    			}
+    			
+    			String result=ExecuteWithContentType(capture,
+    					"POST",
+    					baseApiURI,
+    					new AttributeTable (),
+    					Context.xf("qbedition"),
+    					jsonHolder.ToString(),
+    					true,
+    					"application/json"
+    			);
+    
+    			Context.Kp("status","Success");
+    			
+    			Context.Rx();
+    		} finally {
+    			capture.Complete();
+    		}
+    	}
+    	public string GetLabel() {
+    		String buf="";
+    
+    		return buf;
+    	}
+    }
+    // END OF: VoidInvoiceCommand
+    
+	
+    
+    //*****************************
+	// CLASS: InvoiceResponseParser
+	//*****************************
+	internal class InvoiceResponseParser 
+            : XmlRequestBuilder
+             , IResponseHandler
+            {
+		public InvoiceResponseParser (OperationContext context) {
+			this.Context=context;
+		}
+    	/// <summary>
+    	/// The handlers store the first exception instead of throwing. It is rethrown here after
+    	/// parsing, and a non-LoggingException is wrapped as an "xml" error.
+    	/// </summary>
+    	public void Parse(string p,string type,string result) {
+    		path=p;
+    		name=type;
+    		reader.s(this);
+    		reader.F(false);
+    		reader.P(true);
+    		reader.Ag(result);
+    		if(exception != null) {
+    			if(exception is LoggingException) {
+    				throw (LoggingException)exception;
+    			} else {
+    				throw new LoggingException ("xml",ValueHelper.Uw(exception));
+    			}
+    		}
+    	}
+    	ErrorResponse reader=new ErrorResponse ();
+    	ColumnList<TreeNode>
+    	nodes=new ColumnList<TreeNode> ();
+    	public void HandleCharacters(string text) {
+    		try {
+    			if(exception != null) return;
+    			// Text accumulates until an element ends, which resets currentText. It is assigned
+    			// to the deepest open node when at least one entity node exists.
+    			if(currentText != null) {
+    				currentText+=text;
+    				if(nodes.Q() > 0) {
+    					SetValue(nodes,path+"/"+name,ValueHelper.vl(
+    						currentText));
+    				}
+    			}
+    		} catch (Exception s) {
+    			exception=s;
+    		}
+    	}
+    	public void OnEvdefen(string text) {
+    		return;
+    	}
+    	public void OnDoctype(string text) {
+    		return;
+    	}
+    	public void OnEntityReference(int code,String text) {
+    		return;
+    	}
+    	public void OnAttributeList(string element,string[] attributes) {
+    		return;
+    	}
+    	public void OnWhitespace(string text) {
+    		return;
+    	}
+    	public void OnComment(string text) {
+    		return;
+    	}
+    	public void OnSkippedEntity(string text) {
+    		return;
+    	}
+    	public void OnNotation(string target,string data) {
+    		return;
+    	}
+    	public void OnUnparsedEntity(string entityName,string data) {
+    		return;
+    	}
+    	public void OnStartElement(string uri,string localName,string qualifiedName,bool isEmpty) {
+    		curPath=curPath+"/"+StripPrefix(qualifiedName);
+    		String refName=reader.Ab("refName"); 
+    		String refType=reader.Ab("refType"); 
+    		elementName=qualifiedName;
+    		// Only elements below path/name are kept. Prefix is the path below that point with "/"
+    		// replaced by "_"; for example, "/IntuitResponse/Invoice/Line/Amount" with
+    		// "/IntuitResponse/Invoice/" gives "Line_Amount".
+    		if(curPath.StartsWith(path+"/"+name+"/")) {
+    			TreeNode node=new TreeNode (elementName,"",refName,refType);
+    			node.IsRequired=IsKnownEntity(elementName);
+    			int prefixLength=(path+"/"+name+"/").Length;
+    			node.Prefix=ValueHelper.ke(StringUtil.h(curPath,prefixLength),"/","_");
+    			for(int ix=0;ix < reader.J();ix++) {
+    				TreeNode attribute=new TreeNode ();
+    				attribute.Name=reader.h(ix);
+    				attribute.Value=reader.Y(ix);
+    				node.Attributes.Add(attribute);
+    			}
+    			// Direct children of the entity go in the top-level list. Deeper elements are
+    			// placed under the last matching node.
+    			if((path+"/"+name+"/"+elementName).Equals(curPath)) {
+    				nodes.Add(node);
+    			} else {
+    				AddNode(nodes,path+"/"+name,node);
+    			}
+    		}
+    	    return;
+    	}
+    	public void OnEndElement(string uri,string localName,string qualifiedName,bool isEmpty) {
+    		if(curPath.Length > 0 && curPath.LastIndexOf("/")>-1) {
+    			curPath=StringUtil.v(curPath,0,curPath.LastIndexOf("/"));
+    		}
+    		// An ErrorDesc element inside /RestResponse/Error becomes a "500" error carrying its
+    		// text.
+    		if("/RestResponse/Error".Equals(curPath) && "ErrorDesc".Equals(qualifiedName)) {
+    			exception=new LoggingException ("500",currentText);
+    		}
+    		currentText="";
+    		return;
+    	}
+    	string curPath="";
+    	string name="";
+    	string path="";
+    	string elementName="";
+    	string currentText = "";
+		System.Exception exception = null;
+    	/// <summary>
+    	/// Compares the position of the last "/" to check depth. A child at the same depth as the
+    	/// last node becomes its sibling, and a deeper one descends into it.
+    	/// </summary>
+    	private void AddNode(ColumnList<TreeNode> list,string parentPath, TreeNode child) {
+    		if(list.Q()>0) {
+    			TreeNode last=list.w();
+    			if(curPath.LastIndexOf("/")==(parentPath+"/"+last.Name).LastIndexOf("/")) {
+    				list.Add(child);
+    			} else if(curPath.StartsWith(parentPath+"/"+last.Name)) {
+    				AddNode(last.ChildNodes,parentPath+"/"+last.Name,child);
+    			} else {
+    				list.Add(child);
+    			}
+    		} else {
+    			list.Add(child);
+    		}
+    	}
+    	/// <summary>
+    	/// Walks down through the last node of each level until its path equals curPath. The list
+    	/// must be non-empty at each level.
+    	/// </summary>
+    	private void SetValue(ColumnList<TreeNode> list,string parentPath, string data) {
+    		TreeNode last=list.w();
+    		parentPath=parentPath+"/"+last.Name;
+    		if(curPath.Equals(parentPath)) {
+    			last.Value = data;
+    		} else {
+    			SetValue(last.ChildNodes,parentPath,data);
+    		}
+    	}
+    	/// <summary>
+    	/// Drops a namespace prefix; for example, "ns:Item" becomes "Item".
+    	/// </summary>
+    	private string StripPrefix(string qualifiedName) {
+    		string localName;
+    		if(qualifiedName.IndexOf(":")!=-1)
+    			localName=StringUtil.h(qualifiedName,qualifiedName.IndexOf(":")+1);
+    		else
+    			localName=qualifiedName;
+    		return localName;
+    	}
+		public ColumnList<TreeNode> GetEntities() { return nodes; }
+    }
+    // END OF: InvoiceResponseParser
+    
+    
+    
+    internal sealed class Crc32
+    {
+        public static readonly uint[] CrcTable;
+        
+        /// <summary>
+        /// Builds the byte table for the reflected CRC-32 polynomial 0xEDB88320 (3988292384) used
+        /// by zip and PNG.
+        /// </summary>
+        static Crc32()
+        {
+            CrcTable = new uint[256];
+            for (uint num1 = 0; num1 < 256; num1++)
+            {
+                uint num2 = num1;
+                for (int i = 0; i < 8; i++)
+                {
+                    if ((num2 & 1) == 1)
+                    {
+                        num2 = 3988292384u ^ (num2 >> 1);
+                    }
+                    else
+                    {
+                        num2 = num2 >> 1;
+                    }
+                }
+                CrcTable[num1] = num2;
+            }
+        }
+        
+        /// <summary>
+        /// The register starts as all ones, and GetValue inverts it at the end. With these, the
+        /// bytes of "123456789" give 0xCBF43926.
+        /// </summary>
+        public void Reset()
+        {
+           crc = uint.MaxValue;
+        }
+        
+        /// <summary>
+        /// There is no bounds check of its own: offset + length must lie inside buf. A zero length
+        /// leaves the value unchanged.
+        /// </summary>
+        public void Update(byte[] buf, uint offset, uint length)
+        {
+            for (uint i = 0; i < length; i++)
+            {
+                crc = CrcTable[((byte)crc) ^ buf[offset + i]] ^ (crc >> 8);
+            } 
+           
+        }
+        
+        /// <summary>
+        /// Same as Update but takes int arguments. A negative length processes nothing.
+        /// </summary>
+        public void UpdateRange(byte[] buf, int offset, int length)
+        {
+            for (uint i = 0; i < length; i++)
+            {
+                this.crc = CrcTable[((byte)crc) ^ buf[offset + i]] ^ (crc >> 8);
+            } 
+           
+        }
+        
+        public uint GetValue()
+        {            
+            uint result = crc ^ uint.MaxValue;
+            return result;
+        }
+        
+        uint crc = uint.MaxValue;
+        
+        }
+
+}

@@ -1,0 +1,146 @@
+using System;
+using System.IO;
+using System.Text;
+using EvdeFen.Sql;
+
+namespace App.Channels {
+  internal class AttachmentDownloadOperation : XmlRequestBuilder, IExecutable, IReportSink {
+    private const int ToFolder = 0;
+    private const int ToStream = 1;
+    private const int ToBase64 = 2;
+
+    private string fileName = "";
+    private string downloadUri = "";
+    private string note = "";
+    public void Execute(OperationContext context) {
+      this.Context = context;
+
+      this.Configure(true);
+
+      // endpoint
+      string baseUrl = ValueHelper.vH(this.Context.xf("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.xf("CustomBaseURL");
+      if (!ValueHelper.vH(this.Context.xf("usesandbox"))) {
+        bool useSandbox;
+        useSandbox = ValueHelper.Cx(this.Context.xf("usesandbox"), false);
+        if (useSandbox) {
+          baseUrl = "https://sandbox-quickbooks.api.intuit.com";
+        }
+      }
+
+      bool signRequest = true;
+
+      string realmId, attachmentId;
+      realmId = this.Context.xf("realmid");
+      attachmentId = this.Context.xf("AttachmentId");
+
+      string downloadFolder;
+      downloadFolder = this.Context.xf("DownloadFolder");
+      baseUrl = baseUrl + "/v3/company/" + realmId;
+
+      StreamTarget stream = (StreamTarget)context.xz("stream:FileStream");
+      int target;
+      if (!ValueHelper.vH(downloadFolder)) {
+        target = ToFolder;
+        IConnection connection;
+        connection = (IConnection)context.xz("connection");
+        connection.D(ConnectionSetting.V, "DownloadAttachment");
+      } else if (stream != null) {
+        target = ToStream;
+      } else {
+        target = ToBase64;
+      }
+
+      DataRecord record = this.Context.Rj();
+      XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(this.Context, record);
+      string query;
+      query = ValueHelper.vi("SELECT * FROM Attachable WHERE Id = '" + (attachmentId ?? "").Replace("\\", "\\\\").Replace("'", "\\'") + "'").Replace("*", "%2A").Replace("%3d", "%3D");
+      string url;
+      url = baseUrl + "/query?query=" + query;
+
+      if (signRequest) {
+        string authorization;
+        authorization = UrlBuilder.r(this.Sender, "GET", url);
+        capture.Stream.N("Authorization", authorization);
+      }
+      capture.Stream.r("application/json");
+      capture.Stream.TS(url);
+      RowWriter writer = new RowWriter(context);
+      writer.Y(this);
+      writer.D(false);
+      writer.v(capture.Parser.N());
+      writer.X("json");
+      capture.Parser.d();
+
+      writer.e(capture.GetText(), "/json/QueryResponse/Attachable");
+
+      byte[] data = new byte[0];
+
+      if (ValueHelper.Ch(context.xf("operationname"), "qbippDownloadNote")) {
+        if (ValueHelper.vH(this.note)) {
+          throw new LoggingException("404", "Note not found in AttachmentId: " + attachmentId);
+        }
+        data = ValueHelper.UY(this.note);
+        fileName = attachmentId + "_Note.txt";
+
+        if (target == ToStream) {
+          try {
+            stream.xx(data);
+          } catch (System.IO.IOException ex) {
+            throw new OperationNotFoundException(ex);
+          }
+        }
+      } else {
+        if (ValueHelper.vH(downloadUri)) {
+          throw new LoggingException("404", "Attachments not found in AttachmentId: " + attachmentId);
+        }
+
+        capture = new XmlRequestBuilder.ResponseCapture(this.Context, record);
+        capture.Stream.TS(this.downloadUri);
+
+        if (target == ToStream) {
+          capture.Stream.cl(stream);
+        }
+        capture.Parser.d();
+        data = capture.GetBytes();
+      }
+
+      this.Context.Rm().RL(true);
+      this.Context.Rm().Rd(new AttributeTable());
+
+      if (target == ToFolder) {
+        string filePath = ValueHelper.h(downloadFolder, this.fileName);
+        if (!IsInsideFolder(downloadFolder, filePath)) {
+          throw new LoggingException("400", "Invalid file name in AttachmentId: " + attachmentId);
+        }
+        ReportFileWriter.N(this.Context, data, filePath, 2);
+      } else if (target == ToBase64) {
+        this.Context.Kp("Base64EncodedData", ValueHelper.Ug(data));
+      }
+
+      this.Context.Kp("FileName", this.fileName);
+      context.Rx();
+
+    }
+    private static bool IsInsideFolder(string folder, string path) {
+      string root = Path.GetFullPath(folder).TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar) + Path.DirectorySeparatorChar;
+      return Path.GetFullPath(path).StartsWith(root, StringComparison.OrdinalIgnoreCase);
+    }
+
+    public string GetBody() {
+      string body = null;
+
+      return body;
+    }
+
+    public void ReadAttachmentInfo(OperationContext context) {
+      DataRecord record = context.Rm();
+      this.fileName = record.Ry("FileName");
+      this.downloadUri = record.Ry("TempDownloadUri");
+      this.note = record.Ry("note");
+    }
+
+    public void OnRows(ItemList<DataRecord> rows) {
+      return;
+    }
+  }
+}

@@ -1,0 +1,145 @@
+using EvdeFen.Sql;
+using System;
+using System.Linq;
+
+namespace App.Channels {
+  // implements delete operation
+  internal class DeleteOperation : XmlRequestBuilder, IExecutable {
+    private bool isBatchOperation = false;
+    public void Execute(OperationContext context) {
+      bool fromRecordCounter;
+      fromRecordCounter = ValueHelper.Cx(context.xf("FROMRECORDCOUNTER"), false);
+      if (!fromRecordCounter) {
+        context.xH(new RecordCounterHandler(this));
+        return;
+      }
+
+      this.Context = context;
+      this.Parameters = context.Rd();
+      ValueHelper.vU(context.Rj(), this.Parameters, false);
+      XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(this.Context, this.Context.Rj());
+      this.isBatchOperation = ValueHelper.Ch(Parameters.Ry("isBatchOperation"), "true");
+      try {
+        DeleteEntity(capture, context, this.Parameters, false);
+      } finally {
+        capture.Parser.B();
+      }
+    }
+
+    public string DeleteEntity(XmlRequestBuilder.ResponseCapture capture, OperationContext context, DataRecord parameters, bool bodyOnly) {
+      this.Context = context;
+      this.Parameters = parameters;
+
+      string response = "";
+
+      if (bodyOnly) {
+        ConfigureTransport(true, true);
+      } else {
+        Configure(true);
+      }
+
+      AttributeTable query = new AttributeTable();
+
+      // endpoint
+      string baseUrl = ValueHelper.vH(this.Parameters.Ry("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Parameters.Ry("CustomBaseURL");
+      if (!ValueHelper.vH(this.Parameters.Ry("usesandbox"))) {
+        bool useSandbox;
+        useSandbox = ValueHelper.Cx(this.Parameters.Ry("usesandbox"), false);
+        if (useSandbox) {
+          baseUrl = "https://sandbox-quickbooks.api.intuit.com";
+        }
+      }
+
+      string entityName = ValueHelper.wJ(this.Parameters.Ry("entityname"), "EntityName is required for this operation.");
+      string id = ValueHelper.wJ(this.Parameters.Ry("id"), "Id is required for this operation.");
+
+      // build url
+      string url;
+      url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Ry("realmid")) + "/" + entityName.ToLower() + "/" + ValueHelper.vf(id);
+
+      query.M("minorversion", ValueHelper.Cv(this.Parameters.Ry("minorversion"), "8"));
+
+      string requestBody = "";
+      string syncToken = this.Parameters.Ry("synctoken");
+      if (ValueHelper.vH(syncToken) && !this.isBatchOperation) {
+        try {
+          // get entity from server first to include get sync token
+          string entityXml;
+          entityXml = this.Execute(capture, "GET", url, query, this.Parameters.Ry("qbedition"), "", this.TokenRequired);
+          InvoiceResponseParser entityParser = new InvoiceResponseParser(this.Context);
+          entityParser.Parse("/IntuitResponse", entityName, entityXml);
+          if (entityParser.GetEntities().Q() < 1) {
+            throw new OperationNotFoundException("Unable to locate a match for the specified " + entityName + " Id.");
+          }
+          int start = entityXml.IndexOf("<" + entityName + " ");
+          if (start == -1) {
+            start = entityXml.IndexOf("<" + entityName + ">");
+          }
+
+          start = StringUtil.h(entityXml, (start + 1)).IndexOf(">") + start + 2;
+          int end;
+          end = entityXml.IndexOf("</" + entityName + ">");
+          string content;
+          content = StringUtil.v(entityXml, start, end);
+          requestBody = "<" + entityName + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n" + content + "</" + entityName + ">\r\n";
+          if (bodyOnly) {
+            return requestBody;
+          }
+        } catch (Exception ex) {
+          if (bodyOnly) {
+            return ValueHelper.Uw(ex) + " ErrorBatchDelete";
+          }
+          throw new OperationNotFoundException(ValueHelper.Uw(ex));
+        }
+      } else if (!this.isBatchOperation) {
+        requestBody = "<" + entityName + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n" +
+          "  <Id>" + ValueHelper.vf(id) + "</Id>\r\n" +
+          "  <SyncToken>" + ValueHelper.vf(Parameters.Ry("synctoken")) + "</SyncToken>\r\n" +
+          "</" + entityName + ">\r\n";
+      }
+
+      query.M("operation", "delete");
+
+      url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Ry("realmid")) + "/" + entityName.ToLower();
+
+      capture.Stream.wv("application/xml");
+      Sender.gf("application/xml");
+
+      if (this.isBatchOperation) { // batch operation
+        url = this.Parameters.Ry("batchUrl");
+        requestBody = this.Parameters.Ry("postDataBatch");
+      }
+
+      capture.Reset();
+      response = this.Execute(capture, "POST", url, query, this.Parameters.Ry("qbedition"), requestBody, this.TokenRequired);
+
+      QueryResponseParser parser = new QueryResponseParser(this.Context);
+      if (this.isBatchOperation) { // batch operation
+        parser.BeginParse("/IntuitResponse/BatchItemResponse", entityName, response);
+      } else {
+        parser.BeginParse("/IntuitResponse", entityName, response);
+      }
+
+      return "";
+    }
+
+    public string DeleteOne(OperationContext context, DataRecord parameters) {
+      string body;
+      body = DeleteEntity(new XmlRequestBuilder.ResponseCapture(context, parameters), context, parameters, true);
+
+      return body;
+    }
+
+    public string GetBody() {
+      string body = "";
+
+      return body;
+    }
+
+    protected internal override int GetDefaultTimeout() {
+      int timeout = 0;
+
+      return timeout;
+    }
+  }
+}

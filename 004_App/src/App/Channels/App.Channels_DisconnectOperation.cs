@@ -1,0 +1,82 @@
+using System;
+using System.Linq;
+using EvdeFen.Sql;
+
+namespace App.Channels {
+  // implements revoketoken service method
+  internal class DisconnectOperation : XmlRequestBuilder, IExecutable {
+    public void Execute(OperationContext context) {
+      this.Context = context;
+
+      XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(Context, Context.Rj());
+      try {
+        try {
+          Disconnect(capture);
+        } catch (Exception ex) {
+          if (ValueHelper.Uw(ex).Contains("400")) { // For disconnect operation only
+            ILogger logger = ((IConnection)Context.xz("connection")).GetLogger();
+            if (logger != null) {
+              logger.LogException(2, "300", ex);
+            }
+            Context.Kp("success", "false");
+            Context.Rx();
+          } else {
+            throw new OperationNotFoundException(ValueHelper.Uw(ex));
+          }
+        }
+      } finally {
+        capture.Complete();
+      }
+    }
+
+    private void Disconnect(XmlRequestBuilder.ResponseCapture capture) {
+      string response = "";
+
+      Configure(true);
+
+      string appCenterUrl = "https://appcenter.intuit.com";
+
+      if (!ValueHelper.vH(this.Context.xf("secret_key"))) {
+        string url = null;
+        bool tokenRequired = true;
+
+        url = appCenterUrl + "/api/v1/connection/disconnect";
+        response = Execute(capture, "GET", url, new AttributeTable(), this.Context.xf("qbedition"), "", tokenRequired);
+
+        // parse response
+        ErrorResponse errorResponse = new ErrorResponse();
+        try {
+          errorResponse.Ag(response);
+          errorResponse.AX("/PlatformResponse/ErrorCode");
+          if (!"0".Equals(errorResponse.b())) {
+            errorResponse.AX("/PlatformResponse/ErrorMessage");
+            throw new OperationNotFoundException(errorResponse.b());
+          }
+        } catch (Exception ex) {
+          if (!ValueHelper.Uw(ex).Contains("OAuth Token rejected")) {
+            throw new OperationNotFoundException(ex);
+          }
+        }
+      } else {
+        // Oauth 2.0 API for revoke
+        string url = null;
+        url = "https://developer.api.intuit.com/v2/oauth2/tokens/revoke";
+
+        capture.Stream.ww("Basic " + ValueHelper.vz(this.Context.xf("client_id") + ":" + this.Context.xf("client_secret")));
+        capture.Stream.wv("application/json");
+        capture.Stream.TS(url);
+        capture.Parser.r("{ \"token\": \"" + Context.xf("token") + "\" }");
+        capture.Parser.M();
+      }
+
+      Context.Kp("success", "true");
+      Context.Rx();
+    }
+
+    public string GetBody() {
+      string body = "";
+
+      return body;
+    }
+  }
+}

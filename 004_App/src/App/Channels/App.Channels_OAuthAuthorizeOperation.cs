@@ -1,0 +1,98 @@
+using System;
+using System.Linq;
+using EvdeFen.Sql;
+
+namespace App.Channels {
+  // implements gettoken service method
+  internal class OAuthAuthorizeOperation : IExecutable {
+    public string GetBody() {
+      string body = null;
+
+      return body;
+    }
+
+    public void Execute(OperationContext context) {
+      if (ValueHelper.Sd()) {
+        ValueHelper.wL(context, null);
+      }
+
+      if (ValueHelper.vH(context.xf("client_id")) || ValueHelper.vH(context.xf("client_secret"))) {
+        throw new OperationNotFoundException("OAuth Client ID and OAuth Client Secret must be specified.");
+      }
+
+      QuickBooksOAuthContext oauth = new QuickBooksOAuthContext(context);
+      string authMode;
+      authMode = ValueHelper.Cv(context.xf("authmode"), "Web").ToUpper();
+
+      oauth.gz("QuickBooks Authorization Successful!");
+      oauth.HC("QuickBooks Authorization Failed!");
+
+      string responseBody, contentType;
+      try {
+        if (authMode.Equals("APP")) {
+          UrlBuilder.Ax(oauth, context, true, 1);
+        } else {
+          UrlBuilder.Ax(oauth, context, true, 0);
+        }
+      } catch (LoggingException) {
+        responseBody = oauth.wv();
+        contentType = oauth.wH();
+
+        if (!ValueHelper.vH(responseBody) && !ValueHelper.vH(contentType)) {
+          ThrowResponseError(context, responseBody, contentType);
+        }
+
+        throw;
+      }
+
+      context.Kp("expiresin", ValueHelper.vg(oauth.JE()));
+      context.Kp("oauthaccesstoken", oauth.g());
+      context.Kp("oauthrefreshtoken", oauth.JQ());
+
+      if (oauth.wr().ContainsKey("realmId")) {
+        string companyId = (string)oauth.wr().c("realmId");
+        if ("https://oauth.example/oauth/".Equals(oauth.l())) {
+          companyId = ValueHelper.Uv(companyId);
+        }
+        context.Kp("companyid", companyId);
+      } else {
+        if (!ValueHelper.vH(context.xf("companyid"))) {
+          context.Kp("companyid", context.xf("companyid"));
+        }
+      }
+
+      context.Rx();
+    }
+
+    private static void ThrowResponseError(OperationContext context, string responseBody, string contentType) {
+      bool parsed = true;
+      ItemList<DataRecord> records = null;
+
+      if (contentType.Contains("application/json")) {
+        RowWriter writer = new RowWriter(context);
+        writer.e(responseBody, "/json");
+        records = writer.s();
+      } else if (contentType.Contains("text/plain")) {
+        throw new LoggingException("", responseBody);
+      } else {
+        parsed = false;
+      }
+
+      if (parsed && records != null && records.Wd() > 0) {
+        DataRecord record = records.Kn(0);
+        string message = "";
+        if (record.Ry("error") != null) {
+          message += record.Ry("error");
+          if (record.Ry("error_description") != null) {
+            message += " => " + record.Ry("error_description");
+          }
+        }
+
+        if (!"".Equals(message)) {
+          throw new LoggingException("", message);
+        }
+      }
+
+    }
+  }
+}

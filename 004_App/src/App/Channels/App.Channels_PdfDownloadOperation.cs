@@ -1,0 +1,103 @@
+using EvdeFen.Sql;
+using System;
+using System.Text;
+
+namespace App.Channels {
+  // implements downloadpdf method
+  internal class PdfDownloadOperation : XmlRequestBuilder, IExecutable {
+    private const int ToFolder = 0;
+    private const int ToStream = 1;
+    private const int ToBase64 = 2;
+
+    public void Execute(OperationContext context) {
+      this.Context = context;
+
+      Configure(true);
+
+      StreamTarget stream = (StreamTarget)context.xz("stream:FileStream");
+
+      string txnId, txnType, filePath;
+      txnId = this.Context.xf("");
+      if (ValueHelper.vH(txnId)) {
+        throw new LoggingException("QBOnlineDownloadPDF", "TxnId must be set");
+      }
+      if (ValueHelper.vH(this.Context.xf("TxnType"))) {
+        throw new LoggingException("QBOnlineDownloadPDF", "TxnType must be set");
+      }
+      txnType = this.Context.xf("TxnType").ToLower();
+      if (!(txnType.Equals("invoice") || txnType.Equals("salesreceipt") ||
+        txnType.Equals("estimate"))) {
+        throw new LoggingException("QBOnlineDownloadPDF", "Invalid TxnType. Options are invoice, estimate or salesreceipt");
+      }
+
+      filePath = this.Context.xf("DownloadFolder") + "/" + txnType + txnId + ".pdf";
+
+      string baseUrl, realmId;
+      baseUrl = ValueHelper.vH(this.Context.xf("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.xf("CustomBaseURL");
+
+      if (!ValueHelper.vH(this.Context.xf("usesandbox"))) {
+        bool useSandbox;
+        useSandbox = ValueHelper.Cx(this.Context.xf("usesandbox"), false);
+        if (useSandbox) {
+          baseUrl = "https://sandbox-quickbooks.api.intuit.com";
+        }
+      }
+
+      bool signRequest = true;
+
+      realmId = this.Context.xf("realmid");
+
+      baseUrl = baseUrl + "/v3/company/" + realmId + "/";
+
+      int target;
+      if (!ValueHelper.vH(this.Context.xf("DownloadFolder"))) {
+        target = ToFolder;
+        IConnection connection;
+        connection = (IConnection)context.xz("connection");
+        connection.D(ConnectionSetting.V, "DownloadPDF");
+      } else if (stream != null) {
+        target = ToStream;
+      } else {
+        target = ToBase64;
+      }
+
+      DataRecord record = this.Context.Rj();
+      XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(this.Context, record);
+      string url;
+      url = baseUrl + txnType + "/" + txnId + "/pdf";
+
+      if (signRequest) {
+        string authorization;
+        authorization = UrlBuilder.r(this.Sender, "GET", url);
+        capture.Stream.N("Authorization", authorization);
+      }
+
+      capture.Stream.r("application/pdf");
+      capture.Stream.TS(url);
+
+      if (target == ToStream) {
+        capture.Stream.cl(stream);
+      }
+      capture.Parser.d();
+
+      this.Context.Rm().RL(true);
+      this.Context.Rm().Rd(new AttributeTable());
+
+      if (target == ToFolder) {
+        ReportFileWriter.N(this.Context, capture.GetBytes(), filePath, 2);
+        this.Context.Kp("pdffile", filePath);
+      } else if (target == ToBase64) {
+        this.Context.Kp("Base64EncodedData", ValueHelper.Ug(capture.GetBytes()));
+      }
+
+      this.Context.Kp("result", "Success");
+      context.Rx();
+    }
+
+    public string GetBody() {
+      string body = "";
+
+      return body;
+    }
+  }
+}

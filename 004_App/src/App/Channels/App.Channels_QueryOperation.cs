@@ -1,0 +1,140 @@
+using EvdeFen.Sql;
+using System;
+using System.Linq;
+
+namespace App.Channels {
+  internal class QueryOperation : XmlRequestBuilder, IExecutable {
+    public void Execute(OperationContext context) {
+      this.Context = context;
+
+      XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(Context, Context.Rj());
+      try {
+        RunQuery(capture);
+      } finally {
+        capture.Complete();
+      }
+    }
+
+    private void RunQuery(XmlRequestBuilder.ResponseCapture capture) {
+      Configure(true);
+
+      AttributeTable parameters = new AttributeTable();
+
+      string entityName = ValueHelper.wJ(this.Context.xf("entityname"), "EntityName is required for this operation.");
+
+      string format = "xml";
+
+      if (!ValueHelper.vH(this.Context.xf("format"))) {
+        format = this.Context.xf("format");
+      }
+
+      string rowXPath = "/IntuitResponse/QueryResponse/" + entityName;
+      if (format.Equals("json")) {
+        rowXPath = "/json/QueryResponse/" + entityName;
+      }
+
+      // endpoint
+      string url = "";
+      string query = "";
+
+      if (ValueHelper.Ch(entityName, "entitlement") || ValueHelper.Ch(entityName, "threshold")) {
+        format = "xml";
+
+        if (ValueHelper.Ch(entityName, "entitlement")) {
+          rowXPath = "/EntitlementsResponse/Entitlement";
+        } else {
+          rowXPath = "/EntitlementsResponse/Thresholds/threshold";
+        }
+
+        url = "https://qbo.sbfinance.intuit.com/manage/entitlements/v3/" + ValueHelper.vi(this.Context.xf("realmid"));
+        if (!ValueHelper.vH(this.Context.xf("usesandbox"))) {
+          bool useSandbox;
+          useSandbox = ValueHelper.Cx(this.Context.xf("usesandbox"), false);
+          if (useSandbox) {
+            throw new LoggingException("500", "Entitlements are only available to production accounts.");
+          }
+        }
+      } else {
+        url = ValueHelper.vH(this.Context.xf("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.xf("CustomBaseURL");
+        if (!ValueHelper.vH(this.Context.xf("usesandbox"))) {
+          bool useSandbox;
+          useSandbox = ValueHelper.Cx(this.Context.xf("usesandbox"), false);
+          if (useSandbox) {
+            url = "https://sandbox-quickbooks.api.intuit.com";
+          }
+        }
+
+        url = url + "/v3/company/" + ValueHelper.vi(this.Context.xf("realmid")) + "/query";
+        query = ValueHelper.vB(this.Context.xf("query"));
+
+        parameters.M("query", query);
+        string minorVersion = ValueHelper.Cv(this.Context.xf("minorversion"), "8");
+        parameters.M("minorversion", minorVersion);
+
+        if (ValueHelper.Ch(this.Context.xf("tablename"), "invoices")) {
+          parameters.M("include", "invoiceLink");
+        }
+      }
+
+      string xpath = rowXPath;
+      xpath = xpath + (!ValueHelper.vH(this.Context.xf("xpath")) ? this.Context.xf("xpath") : "");
+
+      AttributeTable pageAttributes = new AttributeTable();
+      AttributeTable aggregates = new AttributeTable();
+      if (query.ToLower().Contains("count%28")) {
+        if (format.Equals("json")) {
+          xpath = "/json/QueryResponse";
+          pageAttributes.M("/json/QueryResponse/totalCount", "count");
+        } else {
+          xpath = "/IntuitResponse/QueryResponse";
+          pageAttributes.M("/IntuitResponse/QueryResponse@totalCount", "count");
+        }
+      } else {
+        if (format.Equals("json")) {
+          pageAttributes.M("/json/QueryResponse/maxResults", "maxResults");
+          pageAttributes.M("/json/QueryResponse/startPosition", "startPosition");
+          if (StringUtil.N(entityName, "journalcode")) {
+            pageAttributes.M("/IntuitResponse/QueryResponse/JournalCode/domain", "domain");
+            pageAttributes.M("/IntuitResponse/QueryResponse/JournalCode/sparse", "sparse");
+          }
+        } else {
+          pageAttributes.M("/IntuitResponse/QueryResponse@maxResults", "maxResults");
+          pageAttributes.M("/IntuitResponse/QueryResponse@startPosition", "startPosition");
+          if (StringUtil.N(entityName, "journalcode")) {
+            pageAttributes.M("/IntuitResponse/QueryResponse/JournalCode@domain", "domain");
+            pageAttributes.M("/IntuitResponse/QueryResponse/JournalCode@sparse", "sparse");
+          }
+        }
+
+        for (int i = 0; i < this.Context.xE("aggregatename"); i++) {
+          aggregates.M(xpath + "/" + this.Context.KH("aggregatexpath", i), this.Context.KH("aggregatename", i));
+        }
+      }
+
+      xpath = ValueHelper.vH(this.Context.xf("xpath")) ? xpath : this.Context.xf("xpath");
+
+      PagedReportReader reader = new PagedReportReader(this.Context, xpath, rowXPath, entityName, capture, pageAttributes, aggregates, true, format);
+
+      this.ExecuteWithTimeout(capture, "GET", url, parameters, this.Context.xf("qbedition"), "", this.TokenRequired, format.Equals("json") ? "application/json" : "application/xml", 10000);
+
+      if (reader.GetError() != null) {
+        throw reader.GetError();
+      }
+
+      reader.Finish();
+
+      if (ValueHelper.Ch(this.Context.xf("tablename"), "AttachableRefs")) {
+        if (!reader.IsComplete() && reader.GetTotalCount() > 4096) {
+          IPageProvider pageProvider = (IPageProvider)this.Context.xz("PageProvider");
+          pageProvider.AK(ValueHelper.vg(ValueHelper.Cw(this.Context.xf("page"), 0) + ValueHelper.Cw(this.Context.xf("pagesize"), 0)));
+        }
+      }
+    }
+
+    public string GetBody() {
+      string body = "";
+
+      return body;
+    }
+  }
+}

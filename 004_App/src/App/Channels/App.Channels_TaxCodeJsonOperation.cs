@@ -1,0 +1,103 @@
+using EvdeFen.Sql;
+
+namespace App.Channels {
+  // creates a tax code through the tax service
+  internal class TaxCodeJsonOperation : XmlRequestBuilder, IExecutable {
+
+    public void Execute(OperationContext context) {
+      this.Context = context;
+      this.Parameters = context.Rd();
+      ValueHelper.vU(context.Rj(), this.Parameters, false);
+      XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(Context, this.Parameters);
+      try {
+        ProcessResponse(capture);
+      } finally {
+        capture.Complete();
+      }
+    }
+
+    private void ProcessResponse(XmlRequestBuilder.ResponseCapture capture) {
+      string response = SendRequest(capture);
+
+      RowWriter writer = new RowWriter(Context);
+      writer.k(true);
+      writer.e(response, "/json/");
+      writer.F();
+    }
+
+    private string SendRequest(XmlRequestBuilder.ResponseCapture capture) {
+      Configure(true);
+
+      AttributeTable query = new AttributeTable();
+
+      // endpoint
+      string baseUrl = ValueHelper.vH(this.Parameters.Ry("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Parameters.Ry("CustomBaseURL");
+      bool production;
+      production = ValueHelper.vH(this.Parameters.Ry("usesandbox")) || !ValueHelper.Cx(this.Parameters.Ry("usesandbox"), false);
+      if (!production) {
+        baseUrl = "https://sandbox-quickbooks.api.intuit.com";
+      }
+      capture.Stream.wv("application/json");
+
+      // build url
+      string url;
+      url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Ry("realmid")) + "/taxservice/taxcode";
+      query.M("minorversion", ValueHelper.Cv(this.Parameters.Ry("minorversion"), "8"));
+      string result;
+      result = ExecuteWithContentType(capture, "POST", url, query, this.Parameters.Ry("qbedition"), BuildBody(), true, "application/json");
+
+      return result;
+    }
+
+    private string BuildBody() {
+      string[] properties = new string[Parameters.RK("property")];
+      int index = 0;
+      while (index < properties.Length) {
+        properties[index] = Parameters.Wf("property", index);
+        index++;
+      }
+
+
+      if (ValueHelper.kH(properties, "taxratedetails", true)) {
+        if (ValueHelper.kH(properties, "RateValue", true) || ValueHelper.kH(properties, "TaxAgencyId", true) || ValueHelper.kH(properties, "TaxApplicableOn", true) || ValueHelper.kH(properties, "TaxRateName", true)) {
+          throw new LoggingException("400", "Either TaxRateDetails or (RateValue, TaxAgencyId, TaxApplicableOn, TaxRateName) is required to perform this Operation.");
+        }
+      }
+
+      TableSchema schema = AttributeFormatter.P(Context, this.Parameters.Ry("entityname") + "s");
+
+      JsonWriter writer = new JsonWriter();
+      index = 0;
+      while (index < properties.Length) {
+        ColumnInfo column;
+        column = schema.N(properties[index]);
+
+        int valueType;
+        if (ValueHelper.Cx(column.GetExtraInfo("other:aggregate"), false)) {
+          valueType = ColumnTypes<ColumnType>.x;
+        } else {
+          valueType = AttributeFormatter.Go(column.GetDataType(), ColumnTypes<ColumnType>.ahp);
+        }
+
+        if (!ValueHelper.vH(column.GetExtraInfo("other:parentarray"))) {
+          writer.F("JSON/" + column.GetExtraInfo("other:parentarray") + "[0]/" + column.GetExtraInfo("other:insertname"), this.Parameters.Wf("propertyvalue", index), valueType);
+        } else {
+          writer.F("JSON/" + column.GetExtraInfo("other:insertname"), this.Parameters.Wf("propertyvalue", index), valueType);
+        }
+
+        index++;
+      }
+
+      string result;
+      result = writer.ToString();
+
+      return result;
+    }
+
+    public string GetBody() {
+      string body = "";
+
+      return body;
+    }
+  }
+}

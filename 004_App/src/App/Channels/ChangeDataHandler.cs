@@ -1,0 +1,125 @@
+using System;
+namespace App.Channels {
+internal class ChangeDataHandler : QueryProcessorBase, IExecutable, IBatchContext {
+	private string nextPage;
+	public virtual void Run(OperationContext rs) {
+		Initialize(rs);
+		Parameters.WO("EntityName", EntityName);
+		isLineItem=ValueHelper.Ch(Parameters.Ry("objecttype"), "IPPLineItem");
+		SetLookBackTime();
+		Parameters.WO("format", "json");
+		Parameters.WO("getDeletedXPath", "/json/CDCResponse/QueryResponse/" + EntityName);
+		rs.Gp(new ChangedDataOperation(), Parameters, this);
+		while(!reported && !ValueHelper.vH(nextPage) && !ValueHelper.Ch(Parameters.Ry("lookBackTime"), nextPage)) {
+			Parameters.WO("lookBackTime", nextPage);
+			ResetIndexes();
+			rs.Gp(new ChangedDataOperation(), Parameters, this);
+		}
+		
+	}
+
+	public void RunForEntity(OperationContext rs, string objectName) {
+		queriedEntity=objectName;
+		Parameters.WO("EntityName", objectName);
+		SetLookBackTime();
+		Parameters.WO("format", "json");
+		Parameters.WO("getDeletedXPath", "/json/CDCResponse/QueryResponse/" + objectName);
+		rs.Gp(new ChangedDataOperation(), Parameters, this);
+		while(!reported && !ValueHelper.vH(nextPage) && !ValueHelper.Ch(Parameters.Ry("lookBackTime"), nextPage)) {
+			Parameters.WO("lookBackTime", nextPage);
+			ResetIndexes();
+			rs.Gp(new ChangedDataOperation(), Parameters, this);
+		}
+		
+	}
+
+	int activeColumn=-1;
+	int idColumn=-1;
+	bool reported=false;
+	string lookBackTime="2000-01-01";
+	ItemList<string> processedIds=new ItemList<string>();
+	bool isLineItem=false;
+	string queriedEntity="";
+	void ResetIndexes() {
+		activeColumn=-1;
+		idColumn=-1;
+	}
+
+	void SetLookBackTime() {
+		if (!ValueHelper.vH(Parameters.Ry("rows@next"))) {
+			Parameters.WO("lookBackTime", Parameters.Ry("rows@next"));
+		} else {
+			ParseCriteria(Parser.GetStatement().GetCriteria());
+			if (ValueHelper.Ch(lookBackTime, "2000-01-01")) {
+				lookBackTime=DateFormatter.w(lookBackTime).An("");
+			}
+			
+			Parameters.WO("lookBackTime", lookBackTime);
+		}
+		
+	}
+
+	public void ProcessRecord(DataRecord resultNodeList) {
+		if (activeColumn == -1) {
+			activeColumn=resultNodeList.RR("active");
+			idColumn=resultNodeList.RR("id");
+			nextPage=resultNodeList.Ry("rows@next");
+		}
+		
+		bool active=(activeColumn != -1 && !ValueHelper.Cx(resultNodeList.Ry(activeColumn), false));
+		bool deleted=ValueHelper.Ch(resultNodeList.Ry("status"), "Deleted");
+		if (active || deleted || isLineItem) {
+			string id=resultNodeList.Ry(idColumn);
+			if (isLineItem) {
+				string keyField=EntityName + "Id";
+				Request.Kp("deleteby", keyField);
+				Request.Kp(keyField, id);
+			}
+			
+			if (!processedIds.Contains(id)) {
+				reported=true;
+				processedIds.Add(id);
+				Request.Kp("EntityName", queriedEntity);
+				Request.Kp("DeletedTime", resultNodeList.Ry("metadata_lastupdatedtime"));
+				Request.Rx();
+			}
+			
+		}
+		
+	}
+
+	void ParseCriteria(EvdeFen.Sql.SqlExpression exp) {
+		if (exp is EvdeFen.Sql.SqlCondition) {
+			EvdeFen.Sql.SqlCondition condition=(EvdeFen.Sql.SqlCondition)exp;
+			if (condition.GetLogicOp() == EvdeFen.Sql.SqlLogicalOperator.And) {
+				ParseCriteria(condition.GetLeft());
+				ParseCriteria(condition.GetRight());
+			}
+			
+		} else if (exp is EvdeFen.Sql.SqlCriteria) {
+			EvdeFen.Sql.SqlCriteria criteria=(EvdeFen.Sql.SqlCriteria)exp;
+			EvdeFen.Sql.ComparisonType opType=criteria.GetOperator();
+			Bound leftPair=new Bound();
+			Bound rightPair=new Bound();
+			AttributeFormatter.E(criteria, (IBoundTarget)leftPair, (IBoundTarget)rightPair, QueryProcessorBase.GetTable(Request, Parser.GetStatement().GetTableName()), opType, null);
+			if (ValueHelper.Ch(leftPair.k, "MetaData_LastUpdatedTime")) {
+				if (opType == EvdeFen.Sql.ComparisonType.BIGGER_EQUAL) {
+					DateFormatter metaData=DateFormatter.w(rightPair.k);
+					metaData.a(-1);
+					lookBackTime=metaData.An("");
+				} else if (opType == EvdeFen.Sql.ComparisonType.BIGGER) {
+					lookBackTime=DateFormatter.w(rightPair.k).An("");
+				}
+				
+			}
+			
+		}
+		
+	}
+
+	public string GetDescription() {
+		string returnVar=null;
+		return returnVar;
+	}
+}
+}

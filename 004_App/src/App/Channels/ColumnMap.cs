@@ -1,0 +1,51 @@
+using System;
+namespace App.Channels {
+internal class ColumnMap {
+	public string[] ColumnNames;
+	public EvdeFen.Sql.ColumnInfo[] ColumnInfos;
+	public string[] LowerNames;
+	public int[] ColumnIndexes;
+	private static EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> BuildColumns(EvdeFen.Sql.SqlTable table, TableSchema tableDef) {
+		EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> returnVar = new EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn>();
+		for(int count=0 ; count < tableDef.D() ; count++){
+			returnVar.Add((EvdeFen.Sql.SqlColumn)new EvdeFen.Sql.SqlGeneralColumn(table, tableDef.F(count)));
+		}
+		return returnVar;
+	}
+	public ColumnMap(DataReader nativeTable, EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> queryColumns, EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> outputColumns, EvdeFen.Sql.SqlTable table, EvdeFen.Sql.IDataConnection dc) {
+		TableSchema tableDef=null;
+		if (table != null) {
+			tableDef=AttributeFormatter.a(dc, table.GetCatalog(), table.GetSchema(), table.GetName());
+		}
+		
+		if (outputColumns.Size() == 0 && tableDef != null) {
+			outputColumns=BuildColumns(table, tableDef);
+		}
+		
+		ColumnNames=new string[queryColumns.Size()];
+		ColumnInfos=new EvdeFen.Sql.ColumnInfo[outputColumns.Size()];
+		LowerNames=new string[outputColumns.Size()];
+		ColumnIndexes=new int[outputColumns.Size()];
+		for (int i=0; i < queryColumns.Size(); i++) {
+			ColumnNames[i]=queryColumns.Get(i).GetColumnName();
+			ColumnIndexes[i]=nativeTable.UK(ColumnNames[i].ToLower());
+			LowerNames[i]=outputColumns.Get(i).GetColumnName().ToLower();
+			if (tableDef != null) {
+				ColumnInfos[i]=tableDef.N(StripIndex(LowerNames[i]));
+			}
+		}
+		
+		
+	}
+
+	private string StripIndex(string s) {
+		string returnVar;
+		if (ValueHelper.kU(s, "#", true)) {
+			s=StringUtil.v(s, 0, s.IndexOf("#"));
+		}
+		
+		returnVar=s.ToLower();
+		return returnVar;
+	}
+}
+}

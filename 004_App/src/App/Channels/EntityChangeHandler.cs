@@ -1,0 +1,10 @@
+namespace App.Channels {
+internal class EntityChangeHandler : ChangeDataHandler {
+	public override void Run(OperationContext rs) {
+		Initialize(rs);
+		EvdeFen.Sql.SqlStatement query= Parser.GetStatement();
+		string queryByType=AttributeFormatter.Gx(query.GetCriteria(), "EntityName");
+		RunForEntity(rs, queryByType);
+	}
+}
+}

@@ -1,0 +1,395 @@
+using System;
+using System.Data;
+namespace App.Channels {
+internal class QueryProcessorBase {
+	protected internal int MaxItemIndex=1;
+
+	protected internal static AttributeTable SyncLock=new AttributeTable();
+	protected internal static int MaxPageSize=1000;
+	protected internal static OperationFactory Cache=new OperationFactory();
+	protected internal EvdeFen.Sql.SqlParser Parser=null;
+
+	protected internal ColumnList<DataRecord> Items=new ColumnList<DataRecord>();
+	protected internal IConnection Connection=null;
+	protected internal OperationContext Request=null;
+	protected internal DataRecord Parameters=null;
+	protected internal bool IncludeCustomFields=false;
+	protected internal bool SupportsCustomFields=false;
+	protected internal string EntityName="";
+	protected internal string ObjectType="";
+	protected internal string CollectionIdName="";
+	protected internal string LineKey="";
+	protected internal EvdeFen.Sql.TableInfo TableInfo=null;
+	protected internal EvdeFen.Sql.ColumnInfo[] KeyColumns=null;
+	protected internal EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> Columns=null;
+	internal ErrorHandler2 ErrorSink=null;
+	protected internal bool IsNested=false;
+	protected internal int BatchSize=0;
+	protected internal void Initialize(OperationContext outputRow) {
+		Request=outputRow;
+		Parameters=outputRow.Rd();
+		ValueHelper.vU(outputRow.Rj(), Parameters, false);
+		ValueHelper.K(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths, FaultPaths.ErrorMessagePaths, FaultPaths.ThrottleErrorCodes, "CONTAINS");
+		Connection=(IConnection)outputRow.xz("connection");
+		OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, Connection);
+		BatchSize=ValueHelper.Cw(Connection.GetConnectionProperty("batchsize"), 0);
+		if (BatchSize == 0 || BatchSize > 30) {
+			BatchSize=30;
+		}
+		
+		IncludeCustomFields=Connection.AE("IncludeCustomFields", false);
+		Parser=(EvdeFen.Sql.SqlParser)outputRow.xz("query");
+		if (Parser != null && Parser.GetStatementType() != EvdeFen.Sql.StatementType.EXEC) {
+			string t=Parser.GetStatement().GetTableName();
+			if (!ValueHelper.vH(t)) {
+				TableInfo=AttributeFormatter.Y(outputRow, t,true);
+				KeyColumns=AttributeFormatter.Q(outputRow,t);
+				for (int i=0; i < TableInfo.ListExtraInfoNames().Length; i++) {
+					Parameters.WO(ValueHelper.ke(TableInfo.ListExtraInfoNames()[i], "other:", ""), TableInfo.GetExtraInfo(TableInfo.ListExtraInfoNames()[i]));
+				}
+				
+				EntityName=(ValueHelper.vH(TableInfo.GetExtraInfo("other:entityname")) ? AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "EntityName") : TableInfo.GetExtraInfo("other:entityname"));
+				SupportsCustomFields=ValueHelper.Cx(Parameters.Ry("supportscustomfield"), false);
+				if (ValueHelper.vH(EntityName)) {
+					throw ErrorMessages.CreateError("500",  "The EntityName must be specified.");
+				}
+				
+				ObjectType=TableInfo.GetExtraInfo("other:objecttype");
+				LineKey=TableInfo.GetExtraInfo("other:linekey");
+				CollectionIdName=(!ValueHelper.vH(TableInfo.GetExtraInfo("other:collectionidname")) ? TableInfo.GetExtraInfo("other:collectionidname") : "LineId");
+				Parameters.WO("collectionidname", CollectionIdName);
+				if (ValueHelper.vH(LineKey) && ObjectType.Equals("LineItem")) {
+					throw ErrorMessages.CreateError("500",  "LineKey must be specified if the ObjectType is LineItem.");
+				}
+				
+			}
+			
+		}
+		
+	}
+
+	protected internal string BuildSelectList(OperationContext doq, IBatchContext inputRow, string selectedFields, string tableName) {
+		RequestBuilder line=new RequestBuilder();
+//////////////////////////////////////////////////////
+//// 1. compose query (select list)
+//////////////////////////////////////////////////////
+		string[] fields=ValueHelper.ye(selectedFields, ",");
+		ColumnList<string> arrayFields=new ColumnList<string>();
+		for (int j=0; j < fields.Length; j++) {
+			arrayFields.Add(fields[j].ToLower());
+		}
+		
+//// 1.1 header
+		EvdeFen.Sql.ColumnInfo[] columnInfoList=GetColumns2(doq, tableName);
+		foreach (EvdeFen.Sql.ColumnInfo info in columnInfoList) {
+			string cell="";
+			if (arrayFields.Contains(info.GetColumnName().ToLower()) || arrayFields.Contains("*")) {
+				cell=info.GetColumnName();
+				string dataSourceDataType=info.GetExtraInfo("other:datasourcedatatype");
+				if (dataSourceDataType.Equals("attr")) {
+					string prefix=StringUtil.v(cell, 0, cell.LastIndexOf("_"));
+					string body=StringUtil.v(cell, cell.LastIndexOf("_") + 1, cell.Length);
+					cell=prefix + "." + body;
+				} else if (info.GetColumnName().Equals(CollectionIdName) && !arrayFields.Contains(LineKey.ToLower())) {
+					arrayFields.Add(LineKey.ToLower());
+				} else if (info.GetColumnName().Equals(EntityName + "Id") && arrayFields.Contains("id")) {
+					cell="Id";
+				}
+				
+			}
+			
+			if (!cell.Equals("")) {
+				if (line.w() == 0) {
+					line.RB(cell);
+				} else {
+					line.RB("," + cell);
+				}
+				
+			}
+			
+		}
+		
+		
+		
+//// 1.2 supoort relational fields
+		if (!ValueHelper.vH(TableInfo.GetExtraInfo("other:aggregatecolumns"))) {
+			string[] offset=ValueHelper.ye(TableInfo.GetExtraInfo("other:aggregatecolumns"), ",");
+			string[] supportChildTable=ValueHelper.ye(TableInfo.GetExtraInfo("other:childtables"), ",");
+			for (int counter=0; counter < offset.Length; counter++) {
+				int index=line.ToString().IndexOf("," + offset[counter]);
+				if (index > -1) {
+					string childTable="";
+					childTable=BuildTableSelectList(doq, inputRow, supportChildTable[counter]);
+					line.F(index + 1, index + 1 + offset[counter].Length);
+					line.jV(index + 1, childTable);
+				}
+				
+			}
+			
+		}
+		
+		
+//// 2. return sql statement
+		string sql=line.ToString();
+		return sql;
+	}
+
+	protected internal string BuildTableSelectList(OperationContext doq, IBatchContext inputRow, string lineItemName) {
+		RequestBuilder line=new RequestBuilder();
+//////////////////////////////////////////////////////
+//// 1. compose query (select list)
+//////////////////////////////////////////////////////
+		EvdeFen.Sql.ColumnInfo[] columnInfoList=GetColumns2(doq, lineItemName);
+		foreach (EvdeFen.Sql.ColumnInfo info in columnInfoList) {
+//// 1.1 header
+			string cell="";
+			if (ValueHelper.Cx(info.GetExtraInfo("lineItemProperty"), false)) {
+				cell=info.GetColumnName();
+			}
+			
+			if (!cell.Equals("")) {
+				if (line.w() == 0) {
+					line.RB(cell);
+				} else {
+					line.RB("," + cell);
+				}
+				
+			}
+			
+		}
+		
+		
+		return line.ToString();
+	}
+
+	protected internal static EvdeFen.Sql.ColumnInfo[] GetColumns2(OperationContext queryRow, string objectName) {
+		EvdeFen.Sql.ColumnInfo[] returnVar;
+		returnVar=AttributeFormatter.Q(queryRow, objectName);
+		return returnVar;
+	}
+
+	protected internal static TableSchema GetTable(OperationContext outputRow, string objectName) {
+		TableSchema returnVar;
+		returnVar=AttributeFormatter.P(outputRow, objectName);
+		return returnVar;
+	}
+
+	protected internal static string FormatDate(string value) {
+		string returnVar;
+		returnVar=DateFormatter.a(value, false).An("yyyy-MM-dd");
+		return returnVar;
+	}
+
+	protected internal static string FormatDateTime(string value) {
+		string returnVar;
+		returnVar=DateFormatter.a(value, false).An("");
+		return returnVar;
+	}
+
+	public void ProcessCounts(bool batch) {
+		EvdeFen.Sql.SqlParser queryParser=(EvdeFen.Sql.SqlParser)Request.xz("query");
+		ItemList<string> crit=new ItemList<string>();
+		if (queryParser != null && queryParser.GetStatement() != null) {
+			crit=AttributeFormatter.Y("count", queryParser.GetStatement());
+		}
+		
+		for (int i=0; i < Items.Q(); i++) {
+			RunCountRequest(batch, Items.M(i), crit);
+		}
+		
+	}
+
+	public void RunCountRequest(bool batch, DataRecord reqNode, ItemList<string> crit) {
+		Request.Rm().RL(true);
+		Request.Rm().Rx(reqNode.Rq());
+		Request.Rm().Rd(reqNode.RO());
+		AttributeFormatter.t(crit, reqNode.Ry("count"), Request.Rm());
+		Request.Rx();
+		if (ErrorSink != null) {
+			ItemList<EvdeFen.Sql.ColumnInfo> pseudoColumns=new ItemList<EvdeFen.Sql.ColumnInfo>();
+			pseudoColumns.Add(new EvdeFen.Sql.ColumnInfo("ErrorStatusElement", "ErrorStatusElement"));
+			AttributeFormatter.a(pseudoColumns.Y(), ErrorSink, Items);
+		}
+		
+	}
+
+	internal void SetBatchColumns(OperationContext outputRow, string tableName, string key) {
+		if (AttributeFormatter.Gd(AttributeFormatter.cl(Request), "inactiveids") != null) {
+			AttributeFormatter.e(AttributeFormatter.cl(Request), "inactiveids", (object)null);
+		}
+		
+		TableSchema outputTableDefine=AttributeFormatter.P(outputRow, tableName);
+		ItemList<EvdeFen.Sql.ColumnInfo> pseudoColumns=new ItemList<EvdeFen.Sql.ColumnInfo>();
+		pseudoColumns.Add(new EvdeFen.Sql.ColumnInfo("BatchNumber", "BatchNumber"));
+		pseudoColumns.Add(new EvdeFen.Sql.ColumnInfo("ErrorStatusElement", "ErrorStatusElement"));
+		for (int i=0; i < outputTableDefine.D(); i++) {
+			EvdeFen.Sql.ColumnInfo column=outputTableDefine.w(i);
+			if (column.GetIsKey()) {
+				pseudoColumns.Add(column);
+			}
+			
+		}
+		
+		AttributeFormatter.a(pseudoColumns.Y(), ErrorSink, Items);
+	}
+
+//////////////////////////////////////////////////////////////////////
+/// IPP specific data handling
+/// created header rows in the same loop as line rows
+/////////////////////////////////////////////////////////////////////
+	protected internal DataRecord[] ParseRows(OperationContext doq, DataReader output, string resourceJSONPath, ColumnMap objectNameInfo) {
+		int itemCount=0;
+		SafeDictionary<string, DataRecord> groupByRowHash=new SafeDictionary<string, DataRecord>();
+		string prevTokenId="";
+		DataRecord outputRow=doq.Rd();
+		while(output.Uq()) {
+			string value=output.Uj(output.UK(resourceJSONPath));
+			if (ValueHelper.vH(prevTokenId)) {
+				prevTokenId=value;
+			}
+			
+			if (ValueHelper.Ch(value, prevTokenId)) {
+				itemCount++;
+			} else {
+				outputRow.WO("itemindexcount", ValueHelper.vg(itemCount + 1));
+				groupByRowHash.g(prevTokenId, outputRow);
+				outputRow=doq.Rd();
+				itemCount=1;
+				prevTokenId=value;
+				if (groupByRowHash.ContainsKey(value)) {
+					ValueHelper.vU(groupByRowHash.k(value), outputRow, false);
+					itemCount=ValueHelper.Cw(outputRow.Ry("itemindexcount"), 1);
+				}
+				
+			}
+			
+			string[] selectedFields=output.UH();
+			for (int j=0; j < selectedFields.Length; j++) {
+				string fieldName=selectedFields[j];
+				int colNum=output.UK(fieldName);
+				EvdeFen.Sql.ColumnInfo info=objectNameInfo.ColumnInfos[output.UK(fieldName)];
+				if (ValueHelper.Cx(info.GetExtraInfo("other:lineItemProperty"), false)) {
+					outputRow.WO(info.GetColumnName() + "#" + ValueHelper.vg(itemCount), output.Uj(colNum));
+				} else {
+					outputRow.WO(info.GetColumnName(), output.Uj(colNum));
+				}
+				
+			}
+			
+		}
+		groupByRowHash.g(prevTokenId, outputRow);
+		DataRecord[] returnCollection=new DataRecord[groupByRowHash.Q()];
+		int po=0;
+		KeyEnumerator keys=groupByRowHash.c();
+		while (keys.CK()) {
+			string key=(string)keys.Cy();
+			returnCollection[po]=groupByRowHash.k(key);
+			returnCollection[po].Rj("itemindexcount");
+			po++;
+		}
+		
+		return returnCollection;
+	}
+
+	protected internal void RegisterRowColumns(DataRecord outputRow) {
+		string[] names=outputRow.RE();
+		for (int i=0; i < names.Length; i++) {
+			string name=names[i];
+			for (int j=0; j < outputRow.RK(name); j++) {
+				string n;
+				if (outputRow.RK(name) > 1) {
+					n=name + "#" + ValueHelper.vg(j + 1);
+				} else {
+					n=name;
+				}
+				
+				if (IsNested) {
+					Columns.Add((EvdeFen.Sql.SqlColumn)new EvdeFen.Sql.SqlGeneralColumn(n, n));
+				}
+				
+				string value=outputRow.Ry(n);
+				if (!ValueHelper.vH(value)) {
+					n=n.ToLower();
+					try{
+						string[] indexes;
+						if (IsNested) {
+							indexes=ValueHelper.ye(n, "#");
+						} else {
+							int index=n.LastIndexOf("#");
+							if (index != -1) {
+								n=StringUtil.v(n, 0, index) + "_" + StringUtil.h(n, index + 1);
+							}
+							
+							indexes=ValueHelper.ye(n, "_");
+						}
+						
+						MaxItemIndex=Math.Max(MaxItemIndex, int.Parse(indexes[indexes.Length - 1]));
+					}catch(Exception e){}
+					Parameters.WO(n, value);
+				}
+				
+			}
+			
+		}
+		
+		
+	}
+
+//////////////////////////////////////////////////////////////////////
+	protected internal string GetKeyColumnName() {
+		string returnVar=null;
+		if (KeyColumns != null) {
+			foreach (EvdeFen.Sql.ColumnInfo info in KeyColumns) {
+				if (info.GetIsKey()) {
+					returnVar=info.GetColumnName();
+					break;
+				}
+				
+			}
+			
+		}
+		
+		return returnVar;
+	}
+
+	public sealed class TokenRequest : IAuthorizedRequest {
+		private readonly OperationContext context;
+		private readonly IExecutable operation;
+		private readonly DataRecord parameters;
+		private readonly IBatchContext batchContext;
+		private readonly EvdeFen.Sql.IDataConnection connection;
+
+		public TokenRequest(OperationContext context, IExecutable operation, DataRecord parameters, IBatchContext batchContext) {
+			this.context=context;
+			this.operation=operation;
+			this.parameters=parameters;
+			this.batchContext=batchContext;
+			this.connection=(EvdeFen.Sql.IDataConnection)context.xz("connection");
+		}
+
+		public void Execute() {
+			try{
+				TokenFetcher fetcher=new TokenFetcher(connection, this);
+				fetcher.yd();
+				ItemList<RateLimitException> errors=fetcher.Y();
+				if (errors.Wd() > 0) {
+					throw errors.Kn(errors.Wd() - 1);
+				}
+				
+			}catch(Exception e){
+				throw new LoggingException("500", ValueHelper.Uw(e));
+			}
+		}
+
+		public void PrepareRequest() {
+			parameters.WO("token", connection.GetConnectionProperty("oauthaccesstoken"));
+			context.Gp(operation, parameters, batchContext);
+		}
+
+		public ItemList<DataRecord> TakeResults() {
+			ItemList<DataRecord> returnVar=null;
+			return returnVar;
+		}
+	}
+}
+}

@@ -1,0 +1,6 @@
+namespace App.Channels {
+internal class Sentinel {
+public Sentinel() {
+}
+}
+}

@@ -1,0 +1,758 @@
+using System;
+using System.Collections;
+using CData.Sql;
+
+namespace App.Channels
+{
+	/// <summary>
+	/// Deletes rows one at a time, or when the DELETE selects from a subquery, sends them in batch
+	/// requests of up to BatchSize items and records one result row per input row with its
+	/// BatchNumber.
+	/// </summary>
+	internal class BatchRequestCommand : QueryProcessorBase, IExecutable, IBatchContext
+	{
+		private bool isSubqueryDelete = false;
+
+		private RequestBuilder batchXml = new RequestBuilder("<IntuitBatchRequest xmlns=\"http://schema.intuit.com/finance/v3\">\n");
+
+		private int nextBatchNumber = 1;
+
+		private int currentBatchNumber = 1;
+
+		private bool hasErrors = false;
+
+		private bool isLineItemDelete = false;
+
+		private string lineKeyColumn = "";
+
+		/// <summary>
+		/// Batch numbers that already have an error row; AddRowResult skips these so service
+		/// results do not reuse a number taken by a failed row.
+		/// </summary>
+		private SafeDictionary<int, bool> failedBatches;
+
+		private string keyColumnName;
+
+		public void Execute(OperationContext context)
+		{
+			Initialize(context);
+			if (ValueHelper.vH(Parameters.Ry("companyid")))
+			{
+				throw ErrorMessages.CreateError("500", "The CompanyID must be specified in order to communicate with QuickBooks Online.", new object[0]);
+			}
+			string text = "";
+			string text2 = (ValueHelper.Ch(Parameters.Ry("UseSandbox"), "true") ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/") + Parameters.Ry("realmId") + "/batch";
+			CData.Sql.SqlParser parser = (CData.Sql.SqlParser)context.xz("query");
+			string tableName = parser.GetStatement().GetTableName();
+			// A subquery delete reads the rows to delete from the selected table instead of taking
+			// a single Id from the WHERE clause.
+			isSubqueryDelete = parser.GetDelete().GetSelect() != null;
+			string text3 = (isSubqueryDelete ? parser.GetDelete().GetSelect().GetTableName() : "");
+			if (!ValueHelper.vH(LineKey))
+			{
+				lineKeyColumn = ValueHelper.ke(LineKey, "_", "");
+			}
+			if (isSubqueryDelete)
+			{
+				ErrorSink = Connection.Gz();
+				failedBatches = new SafeDictionary<int, bool>();
+				try
+				{
+					DataReader reader = ErrorSink.UC(CData.Sql.SqlTable.CreateBuilder(text3).Build());
+					string text4 = "";
+					int num = 1;
+					DataRecord baseParameters = context.Rd();
+					// Keeps a copy of the starting parameters so each row starts from the same
+					// base values and none carry over from the previous row.
+					ValueHelper.vU(Parameters, baseParameters, false);
+					while (reader.Uq())
+					{
+						Parameters.Rj(null);
+						ValueHelper.vU(baseParameters, Parameters, false);
+						string text5 = "";
+						string[] array = reader.UH();
+						foreach (string text6 in array)
+						{
+							text5 = reader.Uj(reader.UK(text6));
+							if (!ValueHelper.vH(text5))
+							{
+								Parameters.WO(text6, text5);
+							}
+						}
+						text = ResolveDeleteOperation(text);
+						if (ValueHelper.Ch(text, "qbippUpdateObject"))
+						{
+							Parameters.WO("isDelete", "true");
+							isLineItemDelete = true;
+							context.Gp(Cache.g(text), Parameters, this);
+							DataRecord dpf3 = context.Rd();
+							dpf3.WO(Parameters.Ry("entityname") + "id", Parameters.Ry("id"));
+							dpf3.WO(lineKeyColumn, Parameters.Ry(lineKeyColumn));
+							dpf3.WO("BatchNumber", ValueHelper.vg(nextBatchNumber++));
+							dpf3.WO("Success", "true");
+							dpf3.WO("ErrorStatusCode", null);
+							dpf3.WO("ErrorMessage", null);
+							dpf3.WO("ErrorDescription", null);
+							dpf3.WO("AffectedRows", "1");
+							Items.Add(dpf3);
+						}
+						else
+						{
+							string text7 = Parameters.Ry("synctoken");
+							if (!ValueHelper.vH(text7))
+							{
+								// With a SyncToken the delete body is built here; without one,
+								// DeleteOne builds it, and its result may be an error text instead
+								// of XML.
+								text4 = "<" + Parameters.Ry("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n  <Id>" + ValueHelper.vf(Parameters.Ry("id")) + "</Id>\r\n  <SyncToken>" + ValueHelper.vf(Parameters.Ry("synctoken")) + "</SyncToken>\r\n</" + Parameters.Ry("entityname") + ">\r\n";
+							}
+							else
+							{
+								text4 = new DeleteOperation().DeleteOne(context, Parameters);
+							}
+							// The error text is split on dots: the first part may hold the status
+							// code in square brackets, then the message, then the description.
+							// With fewer than three parts the whole text is kept as the message.
+							if (text4.Contains("ErrorBatchDelete"))
+							{
+								string[] array2 = ValueHelper.ye(text4, ".");
+								DataRecord dpf4 = context.Rd();
+								hasErrors = true;
+								if (array2.Length >= 3)
+								{
+									if (array2[0].Contains("[") || array2[0].Contains("]"))
+									{
+										dpf4.WO("ErrorStatusCode", ValueHelper.ye(ValueHelper.ye(array2[0], "[")[1], "]")[0]);
+									}
+									else
+									{
+										dpf4.WO("ErrorStatusCode", null);
+									}
+									dpf4.WO("ErrorMessage", array2[1]);
+									dpf4.WO("ErrorDescription", array2[2]);
+								}
+								else
+								{
+									dpf4.WO("ErrorStatusCode", null);
+									dpf4.WO("ErrorMessage", text4);
+									dpf4.WO("ErrorDescription", null);
+								}
+								dpf4.WO("Success", "false");
+								dpf4.WO("AffectedRows", "0");
+								// The error row takes the current row's position, so sorting by
+								// BatchNumber later puts it back among the successful rows.
+								dpf4.WO("BatchNumber", ValueHelper.vg(currentBatchNumber));
+								failedBatches.g(currentBatchNumber, true);
+								Items.Add(dpf4);
+							}
+							else if (num == BatchSize)
+							{
+								WriteBatchItem(text4, num, false);
+								WriteBatchItem(text4, num, true);
+								SendBatch(text2, context);
+								// The counter restarts at 1 for the next batch.
+								num = 1;
+								batchXml = null;
+								batchXml = new RequestBuilder("<IntuitBatchRequest xmlns=\"http://schema.intuit.com/finance/v3\">\n");
+							}
+							else
+							{
+								WriteBatchItem(text4, num, false);
+								num++;
+							}
+						}
+						// Counts every row read, including failed and line item rows, so error
+						// rows keep their place in input order.
+						currentBatchNumber++;
+					}
+					// Sends a partly filled batch that is left over. When num is 1 nothing was
+					// added after the last send, so nothing is sent.
+					if (num > 1 && num < BatchSize)
+					{
+						WriteBatchItem(text4, num, true);
+						SendBatch(text2, context);
+					}
+					// Result rows come back in a different order than error rows are added, so
+					// they are sorted by BatchNumber only when there are errors.
+					if (hasErrors)
+					{
+						Items.Sort(new BatchNumberComparer());
+					}
+					if (failedBatches != null)
+					{
+						failedBatches = null;
+					}
+					SetBatchColumns(context, tableName, text3);
+				}
+				catch (Exception ex)
+				{
+					// An exception is written to the console and not thrown again, so a failed
+					// batch delete gives back whatever rows it has collected so far.
+					Console.Out.WriteLine(ValueHelper.Uw(ex));
+				}
+			}
+			else
+			{
+				text = ResolveDeleteOperation(text);
+				if (ValueHelper.vH(text))
+				{
+					throw ErrorMessages.CreateError("500", "The ObjectType must be IPPTransaction, IPPEntity, or IPPLineItem", new object[0]);
+				}
+				Items.Clear();
+				// A direct delete takes the Id from the WHERE clause. If there is none, it uses
+				// the key column that ResolveDeleteOperation found.
+				string text8 = AttributeFormatter.Gx(parser.GetStatement().GetCriteria(), "Id");
+				if (ValueHelper.vH(text8) && !ValueHelper.vH(keyColumnName))
+				{
+					text8 = AttributeFormatter.Gx(parser.GetStatement().GetCriteria(), keyColumnName);
+				}
+				if (!ValueHelper.vH(text8))
+				{
+					Parameters.WO("Id", text8);
+				}
+				Parameters.WO("isDelete", "true");
+				context.Gp(Cache.g(text), Parameters, this);
+				// One delete gives a single result row with one affected row and the deleted key.
+				// A line item result holds the parent id and the line key instead of id.
+				context.Kp("@affectedrows", "1");
+				context.Rx();
+				if (ValueHelper.Ch(text, "qbippUpdateObject"))
+				{
+					context.Kp(Parameters.Ry("entityname") + "id", Parameters.Ry("id"));
+					context.Kp(lineKeyColumn, Parameters.Ry(lineKeyColumn));
+				}
+				else
+				{
+					context.Kp("id", Parameters.Ry("id"));
+				}
+				context.Rx();
+			}
+		}
+
+		/// <summary>
+		/// Transactions and entities map to a delete operation and need an Id. Line items map to an
+		/// update that removes the element named by linekey from the parent entity.
+		/// </summary>
+		private string ResolveDeleteOperation(string operationName)
+		{
+			// ObjectType must be one of these three; if it is something else, the name passed in
+			// is returned unchanged, which is empty here, and the caller rejects it.
+			if (ObjectType.Equals("IPPTransaction") || ObjectType.Equals("IPPEntity"))
+			{
+				operationName = "qbippDeleteObject";
+				string text = AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "id");
+				if (isSubqueryDelete)
+				{
+					text = Parameters.Ry("id");
+				}
+				else if (ValueHelper.vH(text))
+				{
+					keyColumnName = GetKeyColumnName();
+					if (!ValueHelper.vH(keyColumnName))
+					{
+						text = AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), keyColumnName);
+					}
+				}
+				// In a subquery delete this is checked for each row, so a row without an id stops
+				// the loop; the catch above only writes the exception out.
+				if (ValueHelper.vH(text))
+				{
+					throw ErrorMessages.CreateError("500", "Id must be specified to execute a delete.", new object[0]);
+				}
+			}
+			else if (ObjectType.Equals("IPPLineItem"))
+			{
+				operationName = "qbippUpdateObject";
+				string text2 = Parameters.Ry("entityname");
+				Parameters.WO("id", isSubqueryDelete ? Parameters.Ry(text2 + "id") : AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), text2 + "id"));
+				if (!isSubqueryDelete)
+				{
+					Parameters.WO("lineid", AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "lineid"));
+				}
+				Parameters.WO("deleteelement", Parameters.Ry("linekey"));
+			}
+			return operationName;
+		}
+
+		/// <summary>
+		/// Each item's bId is "bid" followed by its position in the batch, so numbers start again
+		/// at 1 in every batch. Closing only adds the end tag; the item passed in is ignored.
+		/// </summary>
+		private void WriteBatchItem(string itemXml, int itemNumber, bool closeBatch)
+		{
+			if (!closeBatch)
+			{
+				batchXml.RB("<BatchItemRequest bId=\"bid").RB(ValueHelper.vg(itemNumber)).RB("\" operation=\"delete\">\n")
+					.RB(itemXml)
+					.RB("</BatchItemRequest>\n");
+			}
+			if (closeBatch)
+			{
+				batchXml.RB("</IntuitBatchRequest>");
+			}
+		}
+
+		private void SendBatch(string batchUrl, OperationContext context)
+		{
+			Parameters.WO("postDataBatch", batchXml.ToString());
+			Parameters.WO("batchUrl", batchUrl);
+			Parameters.WO("isBatchOperation", "true");
+			batchXml = null;
+			new TokenRequest(context, new DeleteOperation(), Parameters, this).Execute();
+		}
+
+		public string GetFormatName()
+		{
+			string result = "";
+			return result;
+		}
+
+		/// <summary>
+		/// Called for each result the service returns. Only non-line-item subquery deletes are
+		/// recorded here, because line item rows are added directly in Execute.
+		/// </summary>
+		public void AddRowResult(DataRecord row)
+		{
+			if (isSubqueryDelete && !isLineItemDelete)
+			{
+				// Skips numbers already given to failed rows. For example, if row 2 failed, the
+				// results are numbered 1, 3, 4 and so on.
+				while (failedBatches.ContainsKey(nextBatchNumber) && failedBatches.k(nextBatchNumber))
+				{
+					nextBatchNumber++;
+				}
+				row.WO("BatchNumber", ValueHelper.vg(nextBatchNumber++));
+				row.WO("AffectedRows", "1");
+				Items.Add(row);
+			}
+		}
+	}
+
+	/// <summary>
+	/// Sorts result rows by BatchNumber in ascending numeric order, so 10 comes after 9 and not
+	/// after 1.
+	/// </summary>
+	internal sealed class BatchNumberComparer : IComparer
+	{
+		public int Compare(object left, object right)
+		{
+			try
+			{
+				int num = int.Parse(((DataRecord)left).Ry("BatchNumber"));
+				int num2 = int.Parse(((DataRecord)right).Ry("BatchNumber"));
+				if (num2 < num)
+				{
+					return 1;
+				}
+				if (num2 > num)
+				{
+					return -1;
+				}
+				return 0;
+			}
+			catch (LoggingException value)
+			{
+				Console.Out.WriteLine(ValueHelper.Uw(value));
+			}
+			// Only the listed exception is caught and treated as equal; a value that is not a
+			// number makes int.Parse throw FormatException, which is not caught here.
+			return 0;
+		}
+	}
+
+	internal class ScopedRequestCommand : QueryProcessorBase, IExecutable
+	{
+		public void Execute(OperationContext context)
+		{
+			Request = context;
+			string text = context.xf("operationname");
+			Parameters = context.Rd();
+			ValueHelper.kC(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
+			ValueHelper.vU(context.Rj(), Parameters, false);
+			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, (IConnection)context.xz("connection"));
+			// If no scope is given, the accounting scope is used.
+			if (ValueHelper.vH(Parameters.Ry("scope")))
+			{
+				Parameters.WO("scope", "com.intuit.quickbooks.accounting");
+			}
+			Items.Clear();
+			MarkClientSecretSensitive();
+			// The request is sent only when CustomBaseURL is empty.
+			if (ValueHelper.vH(Parameters.Ry("CustomBaseURL")))
+			{
+				((BatchSink)(object)context).Kz(Cache.g(text), Parameters);
+			}
+		}
+
+		/// <summary>
+		/// Adds client_secret to the comma-separated list of sensitive parameters. For example,
+		/// "code" becomes "code,client_secret", and an empty list becomes just "client_secret".
+		/// </summary>
+		private void MarkClientSecretSensitive()
+		{
+			string text = ValueHelper.Cv(Parameters.Ry("sensitiveurlparams"), "");
+			if (text.Length > 0)
+			{
+				text += ",";
+			}
+			text += "client_secret";
+			Parameters.WO("encodingsensitivepostdata", "true");
+			Parameters.WO("sensitiveurlparams", text);
+		}
+
+		public string GetFormatName()
+		{
+			string result = "";
+			return result;
+		}
+	}
+
+	internal class ReportCommand : QueryProcessorBase, IExecutable
+	{
+		private string tableName;
+
+		private TableSchema schema;
+
+		private string startDueDate = "";
+
+		private string endDueDate = "";
+
+		private string reportDate = "";
+
+		private bool useDateMacro;
+
+		private SafeDictionary<string, string> filterValues = new SafeDictionary<string, string>();
+
+		public void Execute(OperationContext context)
+		{
+			Parameters = context.Rd();
+			Request = context;
+			ValueHelper.kC(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
+			Connection = (IConnection)context.xz("connection");
+			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, Connection);
+			string text = "";
+			string text2 = "";
+			string text3 = "";
+			string text4 = "";
+			string text5 = "";
+			string text6 = "";
+			Parser = (CData.Sql.SqlParser)context.xz("query");
+			tableName = Parser.GetStatement().GetTableName();
+			TableInfo = AttributeFormatter.Y(context, tableName, true);
+			for (int i = 0; i < TableInfo.ListExtraInfoNames().Length; i++)
+			{
+				Parameters.WO(ValueHelper.ke(TableInfo.ListExtraInfoNames()[i], "other:", ""), TableInfo.GetExtraInfo(TableInfo.ListExtraInfoNames()[i]));
+			}
+			schema = GetTable(Request, tableName);
+			SqlExpression criteria = Parser.GetStatement().GetCriteria();
+			CollectFilters(criteria);
+			ApplyReportParameters(context, new string[44]
+			{
+				"Account",
+				"AccountType",
+				"AccountingMethod",
+				"AgingMethod",
+				"AgingPeriod",
+				"APPaid",
+				"ARPaid",
+				"BothAmount",
+				"Class",
+				"Cleared",
+				"Columns",
+				"CreateDateMacro",
+				"Customer",
+				"DateMacro",
+				"Department",
+				"DueDateMacro",
+				"Employee",
+				"EndCreateDate",
+				"EndDate",
+				"EndDueDate",
+				"EndModDate",
+				"GroupBy",
+				"Item",
+				"Locale",
+				"Memo",
+				"NumPeriods",
+				"Pastdue",
+				"PaymentMethod",
+				"Printed",
+				"ReportDate",
+				"ShipVia",
+				"SortBy",
+				"SortOrder",
+				"SourceAccount",
+				"SourceAccountType",
+				"StartCreateDate",
+				"StartDate",
+				"StartDueDate",
+				"StartModDate",
+				"SummarizeColumnsBy",
+				"Term",
+				"TransactionType",
+				"Vendor",
+				"JournalCode"
+			});
+			Parameters.WO("reporttype", (context.xf("reporttype") == null) ? TableInfo.GetExtraInfo("other:reporttype") : context.xf("reporttype"));
+			Parameters.WO("PushType", "rows");
+			// A DateMacro is used only when neither StartDate nor EndDate is filtered; in that
+			// case any StartDate or EndDate values are not sent.
+			if (!ValueHelper.vH(AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "datemacro")) && ValueHelper.vH(AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "startdate")) && ValueHelper.vH(AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "enddate")))
+			{
+				useDateMacro = true;
+			}
+			if (!ValueHelper.vH(text2))
+			{
+				Parameters.WO("EndCreateDate", DateFormatter.F(text2, false, true).An("yyyy-MM-dd"));
+			}
+			if (!ValueHelper.vH(text3) && !useDateMacro)
+			{
+				Parameters.WO("EndDate", DateFormatter.F(text3, false, true).An("yyyy-MM-dd"));
+			}
+			if (!ValueHelper.vH(endDueDate))
+			{
+				Parameters.WO("EndDueDate", DateFormatter.F(endDueDate, false, true).An("yyyy-MM-dd"));
+			}
+			if (!ValueHelper.vH(text6))
+			{
+				Parameters.WO("EndModDate", DateFormatter.F(text6, false, true).An("yyyy-MM-dd"));
+			}
+			if (!ValueHelper.vH(text))
+			{
+				Parameters.WO("StartCreateDate", DateFormatter.F(text, false, true).An("yyyy-MM-dd"));
+			}
+			if (!ValueHelper.vH(text4) && !useDateMacro)
+			{
+				Parameters.WO("StartDate", DateFormatter.F(text4, false, true).An("yyyy-MM-dd"));
+			}
+			if (!ValueHelper.vH(startDueDate))
+			{
+				Parameters.WO("StartDueDate", DateFormatter.F(startDueDate, false, true).An("yyyy-MM-dd"));
+			}
+			if (!ValueHelper.vH(text5))
+			{
+				Parameters.WO("StartModDate", DateFormatter.F(text5, false, true).An("yyyy-MM-dd"));
+			}
+			if (!ValueHelper.vH(reportDate))
+			{
+				Parameters.WO("ReportDate", DateFormatter.F(reportDate, false, true).An("yyyy-MM-dd"));
+			}
+			if (!ValueHelper.vH(context.xf("Indentation")))
+			{
+				Parameters.WO("Indentation", context.xf("Indentation"));
+			}
+			if (!ValueHelper.vH(TableInfo.GetExtraInfo("other:columns")))
+			{
+				Parameters.WO("columns", TableInfo.GetExtraInfo("other:columns"));
+			}
+			if (ValueHelper.Cx(Request.xf("usejson"), false))
+			{
+				Parameters.WO("useJson", "true");
+			}
+			if (ValueHelper.Cx(Request.xf("hasid"), false))
+			{
+				Parameters.WO("hasid", "true");
+			}
+			// A start date with no end date gets an end date of today.
+			if (!ValueHelper.vH(Parameters.Ry("startdate")) && ValueHelper.vH(Parameters.Ry("enddate")))
+			{
+				Parameters.WO("enddate", DateFormatter.Y().An("yyyy-MM-dd"));
+			}
+			((BatchSink)(object)context).Kz(new ReportRequestHandler(), Parameters);
+		}
+
+		/// <summary>
+		/// A WHERE filter value takes the place of the request value with the same name, compared
+		/// without regard to case.
+		/// </summary>
+		private void ApplyReportParameters(OperationContext context, string[] parameterNames)
+		{
+			string[] array = parameterNames;
+			foreach (string text in array)
+			{
+				string text2 = context.xf(text);
+				if (filterValues.ContainsKey(text.ToLower()))
+				{
+					text2 = filterValues.k(text.ToLower());
+				}
+				Parameters.WO(text, text2);
+			}
+		}
+
+		private void CollectFilters(SqlExpression expression)
+		{
+			if (expression is SqlCondition)
+			{
+				SqlCondition sqlCondition = (SqlCondition)expression;
+				CollectFilters(sqlCondition.GetLeft());
+				CollectFilters(sqlCondition.GetRight());
+				return;
+			}
+			if (expression is SqlCriteria)
+			{
+				SqlCriteria sqlCriteria = (SqlCriteria)expression;
+				ComparisonType @operator = sqlCriteria.GetOperator();
+				Bound column = new Bound();
+				Bound value = new Bound();
+				AttributeFormatter.E(sqlCriteria, column, value, schema, @operator, null);
+				if (!IsFilterColumn(column.k))
+				{
+					return;
+				}
+				// AccountType is the only column that allows not-equal; it is turned into the list
+				// of all other account types.
+				if (@operator == ComparisonType.EQUAL || (@operator == ComparisonType.NOT_EQUAL && ValueHelper.Ch(column.k, "AccountType")))
+				{
+					if (ValueHelper.Ch(column.k, "AccountType"))
+					{
+						filterValues.g(column.k.ToLower(), GetAccountTypeFilter(Request.xf(column.k), @operator));
+					}
+					else
+					{
+						filterValues.g(column.k.ToLower(), value.nO());
+					}
+				}
+				else if ((@operator == ComparisonType.BIGGER || @operator == ComparisonType.BIGGER_EQUAL) && ValueHelper.Ch(column.k, "duedate"))
+				{
+					// For DueDate and ReportDate only a flag is stored; the date itself goes into
+					// a field and is formatted in Execute.
+					filterValues.g("startduedate", "true");
+					startDueDate = value.k;
+				}
+				else if (@operator == ComparisonType.SMALLER_EQUAL || @operator == ComparisonType.SMALLER)
+				{
+					if (ValueHelper.Ch(column.k, "duedate"))
+					{
+						filterValues.g("endduedate", "true");
+						endDueDate = value.k;
+					}
+					else if (ValueHelper.Ch(column.k, "reportdate"))
+					{
+						filterValues.g("reportdate", "true");
+						reportDate = value.k;
+					}
+				}
+				else if (!Connection.AE("SupportEnhancedSQL", false))
+				{
+					throw ErrorMessages.CreateError("", "The {0} operator is not supported for the column {1} of {2} table.", new object[3]
+					{
+						sqlCriteria.GetOperatorAsString(),
+						column.k,
+						tableName
+					});
+				}
+			}
+		}
+
+		private bool IsFilterColumn(string columnName)
+		{
+			bool result = !ValueHelper.CO(schema.N(columnName).GetExtraInfo("other:isNotAFilter"), false);
+			return result;
+		}
+
+		private string GetAccountTypeFilter(string accountType, ComparisonType comparison)
+		{
+			if (comparison == ComparisonType.NOT_EQUAL)
+			{
+				string text = "Bank,OtherCurrentAsset,OtherAsset,FixedAsset,AccountsReceivable,AccountsPayable,CreditCard,OtherCurrentLiability,LongTermLiability,Equity,Income,CostOfGoodsSold,Expense,OtherIncome,OtherExpense,NonPosting";
+				// This is a substring check on the joined list, so a partial name also counts as a
+				// match.
+				if (!text.Contains(accountType))
+				{
+					return accountType;
+				}
+				// Removes the type together with its neighbouring comma. For example,
+				// Bank,OtherCurrentAsset,OtherAsset without Bank becomes
+				// OtherCurrentAsset,OtherAsset.
+				text = ((!text.StartsWith(accountType)) ? ValueHelper.ke(text, "," + accountType, "") : ValueHelper.ke(text, accountType + ",", ""));
+				text = ValueHelper.vi(text);
+				return text;
+			}
+			return accountType;
+		}
+
+		public string GetFormatName()
+		{
+			string result = null;
+			return result;
+		}
+	}
+
+	internal class PassThroughCommand : QueryProcessorBase, IExecutable
+	{
+		public void Execute(OperationContext context)
+		{
+			Request = context;
+			Parameters = context.Rd();
+			ValueHelper.kC(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
+			ValueHelper.vU(context.Rj(), Parameters, false);
+			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, (IConnection)context.xz("connection"));
+			string text = context.xf("operationname");
+			Items.Clear();
+			((BatchSink)(object)context).Kz(Cache.g(text), Parameters);
+		}
+
+		public string GetFormatName()
+		{
+			string result = "";
+			return result;
+		}
+	}
+
+	internal class InsertCommand : QueryProcessorBase, IExecutable, IBatchContext
+	{
+		public void Execute(OperationContext context)
+		{
+			Initialize(context);
+			// Without a CompanyID the insert fails before any statement is translated.
+			if (!ValueHelper.vH(Parameters.Ry("companyid")))
+			{
+				string tableName = Parser.GetStatement().GetTableName();
+				string operationName = BuildInsertOperation(context, Parser, tableName);
+				ErrorSink = Connection.Gz();
+				if (ValueHelper.vH(operationName))
+				{
+					throw ErrorMessages.CreateError("500", "The ObjectType must be IPPTransaction, IPPEntity, or IPPLineItem", new object[0]);
+				}
+				Parameters.WO("isInsert", "true");
+				Items.Clear();
+				context.Gp(Cache.g(operationName), Parameters, this);
+				ProcessCounts(false);
+				return;
+			}
+			throw ErrorMessages.CreateError("500", "The CompanyID must be specified in order to communicate with QuickBooks Online.", new object[0]);
+		}
+
+		private string BuildInsertOperation(OperationContext context, CData.Sql.SqlParser parser, string tableName)
+		{
+			SqlQueryTranslator translator = new SqlQueryTranslator();
+			translator.SetTableInfo(TableInfo);
+			translator.SetSchema(GetTable(context, tableName));
+			translator.SetCountryCode(Connection.GetConnectionProperty("CountryCode"));
+			// Every accepted ObjectType uses the JSON add operation; only entities also get a
+			// context for lookups.
+			string text = "qbippAddJsonObject";
+			if (ObjectType.Equals("IPPEntity"))
+			{
+				translator.SetContext(Connection.Gz());
+			}
+			translator.ExecuteStatement(parser, Parameters, context, false);
+			return text;
+		}
+
+		public string GetFormatName()
+		{
+			string result = "";
+			return result;
+		}
+
+		/// <summary>
+		/// Each returned row stands for one inserted record.
+		/// </summary>
+		public void AddRowResult(DataRecord row)
+		{
+			row.WO("@affectedrows", "1");
+			Items.Add(row);
+		}
+	}
+}

@@ -1,0 +1,482 @@
+using System;
+using EvdeFen.Sql;
+namespace App.Channels
+{
+	/// <summary>
+	/// Runs an UPDATE either for one record named in the WHERE clause or, when the UPDATE is fed by
+	/// a SELECT, for every source row, grouping rows into batch requests of BatchSize records each.
+	/// </summary>
+	internal class UpdateOperation : QueryProcessorBase, IExecutable, IBatchContext
+	{
+		/// <summary>
+		/// Declared here and assigned an empty dictionary for select-fed updates, but no shown code
+		/// reads it.
+		/// </summary>
+		private SafeDictionary<int, bool> lineFlags;
+		public void RunUpdate(OperationContext context)
+		{
+			Initialize(context);
+			// A blank or missing companyid stops the statement here, before any request is built.
+			bool @as = ValueHelper.vH(Parameters.Ry("companyid"));
+			if (@as)
+			{
+				throw ErrorMessages.CreateError("500", "The CompanyID must be specified in order to communicate with QuickBooks Online.");
+			}
+			tableName = base.Parser.GetStatement().GetTableName();
+			isSelectUpdate = base.Parser.GetUpdate().GetSelect() !=  null;
+			sourceTableName = (isSelectUpdate) ? base.Parser.GetUpdate().GetSelect().GetTableName() : "";
+			ErrorSink = Connection.Gz();
+			// The UseSandbox flag picks the sandbox host; realmId is then appended, so the final
+			// URL has the form ".../v3/company/{realmId}/batch".
+			batchUrl = (ValueHelper.Ch(Parameters.Ry("UseSandbox"), "true")) ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/";
+			batchUrl += Parameters.Ry("realmId") + "/batch";
+			requestedEntity = ValueHelper.wJ(Parameters.Ry("entityname"), "EntityName is required for this operation.");
+			// From here on @as is reused for each branch test, so its earlier meaning is gone.
+			@as = isSelectUpdate;
+			if (@as)
+			{
+				lineFlags = new SafeDictionary<int, bool>();
+				batchCounter = 1;
+				operationName = "qbippUpdateObject";
+				// Line items are handled apart because each source row may carry several line ids
+				// that must be tracked per parent entity.
+				@as = ValueHelper.Ch(ObjectType, "IPPLineItem");
+				if (@as)
+				{
+					LineKey = "LineId";
+					this.IsNested = true;
+					string keyColumn = "";
+					try
+					{
+						DataReader reader = ErrorSink.UC(SqlTable.CreateBuilder(sourceTableName).Build());
+						string targetTable = base.Parser.GetUpdate().GetTableName();
+						ColumnMap map = new ColumnMap(reader, base.Parser.GetUpdate().GetSelect().GetColumns(), base.Parser.GetUpdate().GetColumns(), SqlTable.CreateBuilder(targetTable).Build(), Connection);
+						// The key column is the first mapped column named EntityName + "id"; if
+						// none matches, keyColumn stays empty.
+						for (int index = 0; index < map.ColumnIndexes.Length; index++)
+						{
+							ColumnInfo column = map.ColumnInfos[index];
+							@as = ValueHelper.Ch(column.GetColumnName(), EntityName + "id");
+							if (@as)
+							{
+								keyColumn = map.ColumnNames[index];
+								break;
+							}
+						}
+						DataRecord[] rows = ParseRows(Request, reader, keyColumn, map);
+						idQuery = "Select * from " + requestedEntity.ToLower() + " Where Id IN (";
+						int count = 0;
+						foreach (DataRecord row in rows)
+						{
+							DataRecord batchRecord = context.Rd();
+							// Every line id in the row is added to lineIds so that the filter
+							// after the branches keeps those lines.
+							for (int index = 0; index < row.RK(LineKey); index++)
+							{
+								lineIds.Add(row.Wf(LineKey, index));
+							}
+							// Columns are reset for each row so the translator sees only that
+							// row's values.
+							base.Columns = new SqlCollection<SqlColumn>();
+							RegisterRowColumns(row);
+							Parameters.WO("id", row.Ry(EntityName + "id"));
+							Parameters.WO("isBatchOperation", "false");
+							// Each id is added with a leading comma; FlushBatch strips the first
+							// character before closing the IN list.
+							idList = idList + ",'" + Parameters.Ry("id") + "'";
+							count++;
+							translator = new SqlQueryTranslator(base.Columns, true);
+							PrepareRequest();
+							// Sized with "LineId" but the loop bound reads "Lineid"; both must
+							// give the same count or the loop fails.
+							string[] lineValues = new string[Parameters.RK("LineId")];
+							for (int index = 0; index < Parameters.RK("Lineid"); index++)
+							{
+								lineValues[index] = Parameters.Wf("LineId", index);
+							}
+							// Stores this entity's line ids under its id, so CollectResult can
+							// check whether a returned line was one that was asked for.
+							lineIdsById.g(Parameters.Ry("id"), lineValues);
+							ValueHelper.vU(Parameters, batchRecord, false);
+							batchRecords.Add(batchRecord);
+							// When count reaches BatchSize the batch is sent and counting starts
+							// over; rows left at the end go out in the final flush.
+							@as = count == BatchSize;
+							if (@as)
+							{
+								this.FlushBatch(context, false);
+								count = 0;
+							}
+						}
+						@as = count > 0;
+						if (@as)
+						{
+							this.FlushBatch(context, true);
+						}
+					}
+					catch (Exception ex)
+					{
+						// Errors in the batch loop are written to the console and not rethrown, so
+						// the statement can finish with only part of its rows sent.
+						@as = ValueHelper.Ch(ValueHelper.Uw(ex), "null");
+						if (!@as)
+						{
+							Console.Out.WriteLine(ValueHelper.Uw(ex));
+						}
+					}
+				}
+				else
+				{
+					try
+					{
+						DataReader reader = ErrorSink.UC(SqlTable.CreateBuilder(sourceTableName).Build());
+						// A snapshot of the starting parameters; every row starts again from it so
+						// values from one row never carry into the next.
+						DataRecord baseParameters = context.Rd();
+						ValueHelper.vU(Parameters, baseParameters, false);
+						idQuery = "Select * from " + requestedEntity.ToLower() + " Where Id IN (";
+						int count = 0;
+						while (reader.Uq())
+						{
+							DataRecord batchRecord = context.Rd();
+							// Passing null clears every parameter before the snapshot is copied
+							// back in.
+							Parameters.Rj(null);
+							ValueHelper.vU(baseParameters, Parameters, false);
+							string value = "";
+							foreach (string columnName in reader.UH())
+							{
+								value = reader.Uj(reader.UK(columnName));
+								// Blank source values are skipped, so they never overwrite the
+								// target field.
+								@as = ValueHelper.vH(value);
+								if (!@as)
+								{
+									Parameters.WO(columnName, value);
+									@as = ValueHelper.Ch(columnName, "Id");
+									if (@as)
+									{
+										idList = idList + ",'" + value + "'";
+										count++;
+									}
+								}
+							}
+							// idList accumulates across rows, so this check fails only when no row
+							// so far has had an Id.
+							@as = ValueHelper.vH(idList);
+							if (@as)
+							{
+								throw ErrorMessages.CreateError("500", "Id must be specified to execute an update.");
+							}
+							translator = new SqlQueryTranslator();
+							translator.SetTableInfo(TableInfo);
+							PrepareRequest();
+							ValueHelper.vU(Parameters, batchRecord, false);
+							batchRecords.Add(batchRecord);
+							@as = count == BatchSize;
+							if (@as)
+							{
+								this.FlushBatch(context, false);
+								count = 0;
+							}
+						}
+						@as = count > 0;
+						if (@as)
+						{
+							this.FlushBatch(context, true);
+						}
+					}
+					catch (Exception ex)
+					{
+						@as = ValueHelper.Ch(ValueHelper.Uw(ex), "null");
+						if (!@as)
+						{
+							Console.Out.WriteLine(ValueHelper.Uw(ex));
+						}
+					}
+				}
+			}
+			else
+			{
+				@as = ObjectType.Equals("IPPTransaction") || ObjectType.Equals("IPPEntity") || ObjectType.Equals("IPPLineItem");
+				if (@as)
+				{
+					operationName = "qbippUpdateObject";
+					// If the criteria have no "id", the table's key column is tried next, provided
+					// it has a name.
+					string id = AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), "id");
+					@as = ValueHelper.vH(id);
+					if (@as)
+					{
+						string keyColumn = this.GetKeyColumnName();
+						@as = ValueHelper.vH(keyColumn);
+						if (!@as)
+						{
+							id = AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), keyColumn);
+						}
+					}
+					string entityId = AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), EntityName + "id");
+					string collectionId = AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), CollectionIdName);
+					// A line item is addressed by "entityId|collectionId" only when both parts
+					// appear in the criteria.
+					@as = ObjectType.Equals("IPPLineItem") && !ValueHelper.vH(collectionId) && !ValueHelper.vH(entityId);
+					if (@as)
+					{
+						id = entityId + "|" + collectionId;
+						lineIds.Add(AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), LineKey));
+					}
+					Parameters.WO("id", id);
+					translator = new SqlQueryTranslator();
+					translator.SetTableInfo(TableInfo);
+					PrepareRequest();
+				}
+				// Results collected earlier are cleared so Items holds only this request's output.
+				Items.Clear();
+				Parameters.WO("isNormalUpdate", "true");
+				((BatchSink)(object)context).Gp(QueryProcessorBase.Cache.g(operationName), Parameters, (IBatchContext)this);
+			}
+			// When LineKey is set, lines whose key is blank or not in lineIds are removed; the
+			// first item, at index 0, is always kept.
+			@as = ValueHelper.vH(LineKey);
+			if (!@as)
+			{
+				LineKey = LineKey.ToLower();
+				for (int index = 0; index < Items.Q(); index++)
+				{
+					DataRecord item = Items.w(index);
+					@as = ValueHelper.vH(item.Ry(LineKey));
+					if (!@as)
+					{
+						@as = lineIds.Contains(item.Ry(LineKey));
+						if (!@as)
+						{
+							@as = index > 0;
+							if (@as)
+							{
+								Items.F(index);
+								// Stepping back one keeps the loop from skipping the item that
+								// moves into the removed slot.
+								index--;
+							}
+						}
+					}
+					else
+					{
+						@as = index > 0;
+						if (@as)
+						{
+							Items.F(index);
+							index--;
+						}
+					}
+				}
+			}
+			@as = isSelectUpdate;
+			if (@as)
+			{
+				SetBatchColumns(context, tableName, sourceTableName);
+			}
+			else
+			{
+				ProcessCounts(false);
+			}
+		}
+		/// <summary>
+		/// Shared request setup; callers must set operationName first, otherwise this throws once
+		/// the request is built.
+		/// </summary>
+		public void PrepareRequest()
+		{
+			// Leftover property values from an earlier row are removed before the translator fills
+			// in the new ones.
+			Parameters.Rj("propertyvalue");
+			Parameters.Rj("propertytype");
+			Parameters.Rj("property");
+			translator.SetSchema(QueryProcessorBase.GetTable(Request, tableName));
+			translator.SetCountryCode(Connection.GetConnectionProperty("CountryCode"));
+			translator.SetTableInfo(TableInfo);
+			translator.ExecuteStatement(base.Parser, Parameters, Request, isSelectUpdate);
+			string columns = BuildSelectList(Request, this, "*", tableName);
+			Parameters.WO("includecolumns", columns);
+			Parameters.WO("isUpdate", "true");
+			bool missing = ValueHelper.vH(operationName);
+			if (missing)
+			{
+				throw ErrorMessages.CreateError("500", "The ObjectType must be IPPTransaction, IPPEntity, or IPPLineItem");
+			}
+		}
+		public string GetEmptyValue()
+		{
+			string result = "";
+			return result;
+		}
+		/// <summary>
+		/// Called for each returned record; it decides which records become result rows.
+		/// </summary>
+		public void CollectResult(DataRecord record)
+		{
+			bool matches;
+			bool @as = isSelectUpdate;
+			if (@as)
+			{
+				@as = ValueHelper.vH(LineKey);
+				if (!@as)
+				{
+					// A line counts as a match only if its Lineid is among the ids recorded for
+					// its parent entity in RunUpdate.
+					matches = ValueHelper.Ci(lineIdsById.k(record.Ry(EntityName + "id")), record.Ry("Lineid"));
+					@as = ValueHelper.vH(record.Ry(LineKey)) || !matches;
+					if (!@as)
+					{
+						record.WO("Success", "true");
+						record.WO("AffectedRows", "1");
+						Items.Add(record);
+					}
+					else
+					{
+						@as = ValueHelper.vH(record.Ry(LineKey));
+						if (@as)
+						{
+							record.WO("AffectedRows", "1");
+							Items.Add(record);
+						}
+					}
+				}
+				else
+				{
+					// The "inactiveids" list on the request marks entities reported inactive;
+					// those get a failure row and are not passed through as successes.
+					@as = AttributeFormatter.Gd(AttributeFormatter.cl(Request), "inactiveids") !=  null;
+					if (@as)
+					{
+						ItemList<string> inactiveIds = (ItemList<string>)AttributeFormatter.Gd(AttributeFormatter.cl(Request), "inactiveids");
+						@as = ValueHelper.CG(inactiveIds, record.Ry("id"));
+						if (@as)
+						{
+							DataRecord failure = ReportFactory.w();
+							failure.WO("id", record.Ry("id"));
+							failure.WO("success", "false");
+							failure.WO("ErrorMessage", "Inactive entitiy cannot be updated.");
+							Items.Add(failure);
+						}
+						else
+						{
+							Items.Add(record);
+						}
+					}
+					else
+					{
+						Items.Add(record);
+					}
+				}
+			}
+			else
+			{
+				Items.Add(record);
+			}
+		}
+		private void SendBatch(string url, OperationContext context)
+		{
+			Parameters.WO("postDataBatch", batchPostData);
+			Parameters.WO("batchUrl", url);
+			Parameters.WO("isBatchOperation", "true");
+			QueryProcessorBase.TokenRequest request = new QueryProcessorBase.TokenRequest(context, new UpdateEntityCommand(), Parameters, this);
+			request.Execute();
+		}
+		/// <summary>
+		/// Maps the object type to the update operation and fills in the id parameters it needs;
+		/// other object types keep the name passed in.
+		/// </summary>
+		private string ResolveOperationName(string name)
+		{
+			bool matched = ObjectType.Equals("IPPTransaction") || ObjectType.Equals("IPPEntity");
+			if (matched)
+			{
+				name = "qbippUpdateObject";
+				string id = isSelectUpdate ? Parameters.Ry("id") : AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), "id");
+				matched = ValueHelper.vH(id);
+				if (matched)
+				{
+					throw ErrorMessages.CreateError("500", "Id must be specified to execute an update.");
+				}
+			}
+			else
+			{
+				matched = ObjectType.Equals("IPPLineItem");
+				if (matched)
+				{
+					name = "qbippUpdateObject";
+					string entity = Parameters.Ry("entityname");
+					Parameters.WO("id", isSelectUpdate ? Parameters.Ry(entity + "id") : AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), entity + "id"));
+					matched = isSelectUpdate;
+					if (!matched)
+					{
+						Parameters.WO("lineid", AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), "lineid"));
+					}
+					Parameters.WO("updateelement", Parameters.Ry("linekey"));
+				}
+			}
+			string result = name;
+			return result;
+		}
+		private void FlushBatch(OperationContext context, bool isLast)
+		{
+			// Removes the leading comma: ",'1','2'" becomes "'1','2'".
+			idList = StringUtil.v(idList, 1, idList.Length);
+			idQuery = idQuery + idList + ")";
+			// For these tables the lookup also asks for inactive records, so that updated rows
+			// whose Active flag is false are found as well.
+			string[] activeTables = new string[] {"Accounts", "Customers", "items", "Employees", "Departments", "Class", "PaymentMethods"};
+			bool flag = ValueHelper.Ci(activeTables, tableName);
+			if (flag)
+			{
+				idQuery += " AND Active IN (true, false)";
+			}
+			// Errors here, including a missing Id from ResolveOperationName, are ignored, and the
+			// batch is still built below.
+			try
+			{
+				Parameters.WO("query", idQuery);
+				Parameters.WO("isBatchOperation", "false");
+				operationName = ResolveOperationName(operationName);
+				Parameters.WO("operationName", operationName);
+			}
+			catch (Exception)
+			{
+			}
+			batchPostData = new UpdateEntityCommand().ProcessRequest(context, batchRecords, Parameters);
+			// An empty post body means there is nothing to send, so no request is made.
+			flag = ValueHelper.vH(batchPostData);
+			if (!flag)
+			{
+				SendBatch(batchUrl, context);
+			}
+			// After the last batch the query and records are left as they are, so later steps can
+			// still read them.
+			flag = isLast;
+			if (!flag)
+			{
+				idQuery = "Select * from " + requestedEntity.ToLower() + " Where Id IN (";
+				idList = "";
+				batchRecords.Clear();
+			}
+		}
+		private string operationName = "";
+		private SqlQueryTranslator translator = null;
+		private string tableName = "";
+		private bool isSelectUpdate = false;
+		private ItemList<string> lineIds = new ItemList<string>();
+		private RequestBuilder batchXml = new RequestBuilder("<IntuitBatchRequest xmlns=\"http://schema.intuit.com/finance/v3\">\n");
+		private int batchIndex = 1;
+		private bool batchStarted = false;
+		private string batchUrl = "";
+		private string sourceTableName = "";
+		private string batchPostData = "";
+		private string idQuery = "";
+		private string idList = "";
+		private string requestedEntity = "";
+		private int batchCounter = 1;
+		private ItemList<DataRecord> batchRecords = new ItemList<DataRecord>();
+		private SafeDictionary<string, string[]> lineIdsById = new SafeDictionary<string, string[]>();
+	}
+}

@@ -1,0 +1,774 @@
+using System;
+using System.Data.Common;
+using System.Data.SqlTypes;
+using System.IO;
+
+namespace App.Channels
+{
+  internal class ErrorMessages : ErrorBase {
+    private SafeDictionary<String,String> messages = null;
+
+    protected internal ErrorMessages() {
+      this.messages = new SafeDictionary<String,String>();
+    }
+
+    public static LoggingException CreateError(String code, String message, params Object[] args) {
+      LoggingException error = ErrorBuilder.F(Instance, code, message, args);
+      return error;
+    }
+
+    public String Localize(String language, String message) {
+      String result = message;
+      String localized, value;
+      bool skip = !language.Equals(ErrorBuilder.S);
+      if (!skip) {
+        localized = messages.k(message);
+        skip = ValueHelper.vH(localized);
+        if (!skip) {
+          result = localized;
+        }
+      }
+      value = result;
+      return value;
+    }
+    public static ErrorMessages Instance = new ErrorMessages();
+  }
+
+  internal class QueryResponseParser : XmlRequestBuilder, IResponseHandler {
+    internal ErrorResponse Reader = new ErrorResponse();
+    private ColumnList<TreeNode> fields = new ColumnList<TreeNode>();
+    private ColumnList<TreeNode> aggregateNodes = new ColumnList<TreeNode>();
+    private AttributeTable attributes = new AttributeTable();
+    private IRowValues lineItems = new IRowValues();
+    private String text = "";
+    private String rootPath = "";
+    private String rowElement = "";
+    private String currentPath = "";
+    private String aggregateName = "";
+    private String aggregatePath = "";
+    private String attrName = "";
+    private String attrType = "";
+    private String lineElement = "";
+    private String lineFilter = "";
+    private String idElement = "";
+    private String collectionIdName = "LineId";
+    private System.Exception error = null;
+    private int limit = -1;
+    private int rowCount = 0;
+    private int nextPage = 1;
+    private int startPosition = 1;
+    private int depth = 0;
+    private int aggregateDepth = 0;
+    private int nodeLevel = 0;
+    private int chunkSize = 500;
+    private int totalCount = 0;
+    private int maxResults = 0;
+    private bool rowPending = false;
+    private bool inAggregate = false;
+    private bool rowWritten = false;
+    private bool hideLineTotals = false;
+    private int attributeCount = 0;
+    private bool isBatch = false;
+    private String batchErrorMessage = "";
+    private String batchErrorDetail = "";
+    private bool hasBatchMessage = false;
+    private bool hasFaultMessage = false;
+    private bool hasFaultDetail = false;
+    private String faultMessage = "";
+    private String faultDetail = "";
+    private bool hasBatchDetail = false;
+    
+    public QueryResponseParser(OperationContext context) {
+      base.Context = context;
+      base.Context.Rm().RL(true);
+      base.Context.Rm().Rd(attributes);
+      bool skip = ValueHelper.vH(base.Context.xf("limit")) || this.limit != -1;
+      if (!skip) {
+        this.limit = ValueHelper.kM(base.Context.xf("limit"));
+      }
+      skip = ValueHelper.vH(base.Context.xf("chunksize"));
+      if (!skip) {
+        chunkSize = ValueHelper.kM(base.Context.xf("chunksize"));
+      }
+      skip = ValueHelper.vH(base.Context.xf("page"));
+      if (!skip) {
+        nextPage = ValueHelper.kM(base.Context.xf("page")) + chunkSize;
+        rowCount = ValueHelper.kM(base.Context.xf("page"));
+      }
+      skip = ValueHelper.vH(base.Context.xf("hidelinetotals"));
+      if (!skip) {
+        hideLineTotals = ValueHelper.Cx(base.Context.xf("hidelinetotals"), false);
+      }
+      collectionIdName = base.Context.xf("collectionidname");
+    }
+    
+    public void StartParsing(String root, String row) {
+      rootPath = root;
+      rowElement = row;
+      this.Reader.s(this);
+      this.Reader.F(false);
+      this.Reader.P(false);
+    }
+    
+    public void BeginParse(String root, String row, String xml) {
+      isBatch = ValueHelper.Cx(base.Context.Rj().Ry("isBatchOperation"), false);
+      this.StartParsing(root, row);
+      this.SetXmlInput(xml);
+      bool skip = !isBatch;
+      if (!skip) {
+        rowPending = false;
+      }
+      this.CheckPage();
+    }
+
+    public void SetXmlInput(String xml) {
+      this.Reader.Ag(xml);
+    }
+    
+    public void CheckPage() {
+      bool skip = !rowPending;
+      if (!skip) {
+        this.FlushRow();
+      }
+      skip = error == null;
+      if (!skip) {
+        skip = !(error is LoggingException);
+        if (!skip) {
+          throw (LoggingException)error;
+        }
+        throw new LoggingException("xml", ValueHelper.Uw(error));
+      }
+      skip = rowWritten || (rowCount >= this.limit && this.limit >= 1 || maxResults != chunkSize);
+      if (!skip) {
+        base.Context.Kp("nextpageoverride", String.Concat(nextPage));
+        skip = attributeCount >= attributes.s();
+        if (!skip) {
+          ValueHelper.g(attributes);
+          attributeCount = attributes.s();
+        }
+        base.Context.Rx();
+        base.Context.Rm().Rd(attributes);
+      }
+    }
+
+    public void AppendText(String value) {
+      try {
+        bool skip = error != null;
+        if (!skip) {
+          skip = text == null;
+          if (!skip) {
+            text += value;
+          }
+        }
+      }
+      catch (System.Exception ex) {
+        text = "";
+        error = ex;
+      }
+    }
+
+    public void OnStartElement(String name) {}
+
+    public void OnEndElement(String name) {}
+
+    public void OnProcessingError(int code, String message) {}
+
+    public void OnStartElementAttributes(String name, String[] attributeList) {}
+
+    public void OnEvdeFen(String data) {}
+
+    public void OnComment(String comment) {}
+
+    public void OnWhitespace(String whitespace) {}
+
+    public void OnProcessingInstruction(String target, String data) {}
+
+    public void OnEntityReference(String name, String value) {}
+
+    public void HandleElementStart(String namespaceUri, String name, String element, bool isEmpty) {
+      String code = this.Reader.Ab("code");
+      String errorElement = this.Reader.Ab("element");
+      bool skip = ValueHelper.vH(code);
+      if (!skip) {
+        fields.Add(new TreeNode("ErrorStatusCode", code, attrName, attrType));
+      }
+      skip = ValueHelper.vH(errorElement);
+      if (!skip) {
+        fields.Add(new TreeNode("ErrorStatusElement", errorElement, attrName, attrType));
+      }
+      currentPath = currentPath + "/" + this.StripPrefix(element);
+      text = "";
+      attrName = this.Reader.Ab("name");
+      attrType = this.Reader.Ab("type");
+      skip = !currentPath.Equals(rootPath + "/" + rowElement);
+      if (!skip) {
+        skip = !rowPending || isBatch;
+        if (!skip) {
+          this.FlushRow();
+          rowPending = false;
+        }
+      }
+      depth++;
+      skip = !element.Equals("QueryResponse");
+      if (!skip) {
+        try {
+          for (int i = 0; i < this.Reader.J(); i++) {
+            skip = !this.Reader.h(i).Equals("startPosition");
+            if (!skip) {
+              startPosition = ValueHelper.kM(this.Reader.Y(i));
+            }
+            else {
+              skip = !this.Reader.h(i).Equals("totalCount");
+              if (!skip) {
+                totalCount = ValueHelper.kM(this.Reader.Y(i));
+              }
+              else {
+                skip = !this.Reader.h(i).Equals("maxResults");
+                if (!skip) {
+                  maxResults = ValueHelper.kM(this.Reader.Y(i));
+                }
+              }
+            }
+          }
+          nextPage = startPosition + maxResults;
+        }
+        catch (System.Exception ex) {
+          error = ex;
+        }
+      }
+      skip = !inAggregate || currentPath.Equals(rootPath + "/" + rowElement) || currentPath.StartsWith(aggregatePath);
+      if (!skip) {
+        String xml = this.SerializeNodes(aggregateNodes, "  ");
+        skip = ValueHelper.vH(xml);
+        if (!skip) {
+          xml = "<" + aggregateName + "Aggregate>\r\n" + xml + "</" + aggregateName + "Aggregate>";
+        }
+        fields.Add(new TreeNode(aggregateName + "Aggregate", xml, attrName, attrType));
+        this.nodeLevel = 0;
+        aggregateNodes.Clear();
+        inAggregate = false;
+        aggregateName = "";
+      }
+      skip = ValueHelper.vH(lineElement) || !currentPath.StartsWith(rootPath + "/" + rowElement);
+      if (!skip) {
+        skip = !currentPath.Equals(rootPath + "/" + rowElement + "/" + lineElement);
+        if (!skip) {
+          lineItems.Add(new TreeNode(element));
+        }
+      }
+      else {
+        skip = (inAggregate && (!inAggregate || !currentPath.Equals(aggregatePath))) || !this.IsKnownEntity(element);
+        if (!skip) {
+          this.aggregateDepth = depth;
+          aggregateName = element;
+          aggregatePath = currentPath;
+          inAggregate = true;
+          this.PushNode("Row");
+        }
+        else {
+          skip = !inAggregate;
+          if (!skip) {
+            this.PushNode(element);
+          }
+        }
+      }
+    }
+
+    public void HandleElementEnd(String namespaceUri, String name, String element, bool isEmpty) {
+      bool hasLines;
+      int lineCount;
+      bool skip = !isBatch;
+      if (!skip) {
+        skip = !currentPath.Contains("/BatchItemResponse/Fault/Error/Message");
+        if (!skip) {
+          hasBatchMessage = true;
+          batchErrorMessage = text;
+        }
+        skip = !currentPath.Contains("/BatchItemResponse/Fault/Error/Detail");
+        if (!skip) {
+          hasBatchDetail = true;
+          batchErrorDetail = text;
+        }
+        skip = !ValueHelper.Ch(StringUtil.v(currentPath, 0, currentPath.LastIndexOf("/")), rootPath);
+        if (!skip) {
+          skip = !hasBatchMessage || !hasBatchDetail;
+          if (!skip) {
+            fields.Add(new TreeNode("Success", "false", attrName, attrType));
+            fields.Add(new TreeNode("ErrorMessage", batchErrorMessage, attrName, attrType));
+            fields.Add(new TreeNode("ErrorDescription", batchErrorDetail, attrName, attrType));
+          }
+          else {
+            fields.Add(new TreeNode("Success", "true", attrName, attrType));
+          }
+          hasBatchDetail = false;
+          hasBatchMessage = false;
+          try {
+            hasLines = lineItems.J() > 0;
+            skip = !hasLines;
+            if (!skip) {
+              lineCount = 0;
+              for (int i = 0; i < lineItems.J(); i++) {
+                TreeNode line = (TreeNode)lineItems.u(i);
+                for (int j = 0; j < line.ChildNodes.Q(); j++) {
+                  skip = !line.ChildNodes.w(j).Name.Equals(idElement);
+                  if (!skip) {
+                    lineCount++;
+                  }
+                }
+              }
+              fields.Add(new TreeNode("BatchNumberOfLineItems", ValueHelper.vg(lineCount), "", ""));
+              for (int i = 0; i < lineItems.J(); i++) {
+                for (int j = 0; j < fields.Q(); j++) {
+                  TreeNode field = fields.w(j);
+                  skip = (!field.Name.Equals("Id") || ValueHelper.vH(lineElement));
+                  if (!skip) {
+                    String id = field.Value;
+                    this.SetColumn(base.Context.xf("entityname") + "Id", id);
+                  }
+                  else {
+                    this.SetColumn(field.Name, field.Value);
+                  }
+                  skip = !field.Name.EndsWith("Ref");
+                  if (!skip) {
+                    skip = ValueHelper.vH(field.Type);
+                    if (!skip) {
+                      this.SetColumn(field.Name + "_Name", field.Type);
+                    }
+                    skip = ValueHelper.vH(field.Path);
+                    if (!skip) {
+                      this.SetColumn(field.Name + "_Type", field.Path);
+                    }
+                  }
+                }
+                TreeNode line = (TreeNode)lineItems.u(i);
+                for (int j = 0; j < line.ChildNodes.Q(); j++) {
+                  TreeNode child = line.ChildNodes.w(j);
+                  skip = !child.Name.Equals(idElement);
+                  if (!skip) {
+                    this.WriteValue(collectionIdName, child.Value, false);
+                    base.Context.Rx();
+                  }
+                }
+              }
+            }
+            else {
+              for (int j = 0; j < fields.Q(); j++) {
+                TreeNode field = fields.w(j);
+                skip = !field.Name.Equals("Id") || ValueHelper.vH(lineElement);
+                if (!skip) {
+                  String id = field.Value;
+                  this.SetColumn(base.Context.xf("entityname") + "Id", id);
+                }
+                else {
+                  this.SetColumn(field.Name, field.Value);
+                }
+                skip = !field.Name.EndsWith("Ref");
+                if (!skip) {
+                  skip = ValueHelper.vH(field.Type);
+                  if (!skip) {
+                    this.SetColumn(field.Name + "_Name", field.Type);
+                  }
+                  skip = ValueHelper.vH(field.Path);
+                  if (!skip) {
+                    this.SetColumn(field.Name + "_Type", field.Path);
+                  }
+                }
+              }
+              base.Context.Rx();
+            }
+            aggregateNodes.Clear();
+            lineItems.Clear();
+            fields.Clear();
+            rowWritten = true;
+          }
+          catch (LoggingException ex) {
+            error = ex;
+          }
+        }
+      }
+      else {
+        try {
+          skip = !currentPath.Contains("/Fault/Error/Message");
+          if (!skip) {
+            faultMessage = text;
+            hasFaultMessage = true;
+          }
+          skip = !currentPath.Contains("/Fault/Error/Detail");
+          if (!skip) {
+            faultDetail = text;
+            hasFaultDetail = true;
+          }
+          skip = !ValueHelper.Ch(StringUtil.v(currentPath, 0, currentPath.LastIndexOf("/")), rootPath);
+          if (!skip) {
+            skip = !hasFaultMessage || !hasFaultDetail;
+            if (!skip) {
+              fields.Add(new TreeNode("Success", "false", attrName, attrType));
+              fields.Add(new TreeNode("ErrorMessage", faultMessage, attrName, attrType));
+              fields.Add(new TreeNode("ErrorDescription", faultDetail, attrName, attrType));
+            }
+            else {
+              fields.Add(new TreeNode("Success", "true", attrName, attrType));
+            }
+            for (int j = 0; j < fields.Q(); j++) {
+              TreeNode field = fields.w(j);
+              this.SetColumn(field.Name, field.Value);
+            }
+            base.Context.Rx();
+          }
+        }
+        catch (LoggingException ex) {
+          error = ex;
+        }
+      }
+      currentPath = StringUtil.v(currentPath, 0, currentPath.LastIndexOf("/"));
+      depth--;
+      skip = !currentPath.Equals("/RestResponse/Error") || !element.Equals("ErrorDesc");
+      if (!skip) {
+        error = new LoggingException("500", text);
+      }
+      skip = !inAggregate;
+      if (!skip) {
+        skip = !element.Equals(aggregateName);
+        if (!skip) {
+          this.PopNode("Row");
+        }
+        else {
+          TreeNode node = aggregateNodes.w();
+          skip = this.nodeLevel == 0;
+          if (!skip) {
+            for (int j = 0; j < this.nodeLevel - 1; j++) {
+              node = node.ChildNodes.w();
+            }
+          }
+          node.Value = text;
+          skip = ValueHelper.vH(attrName);
+          if (!skip) {
+            node.Type = attrName;
+          }
+          skip = ValueHelper.vH(attrType);
+          if (!skip) {
+            node.Path = attrType;
+          }
+          this.PopNode(element);
+        }
+      }
+      else {
+        if (!ValueHelper.vH(lineElement))
+          skip = !currentPath.StartsWith(rootPath + "/" + rowElement + "/" + lineElement) && (!currentPath.Equals(rootPath + "/" + rowElement) || !lineElement.Equals(element));
+        else {
+          skip = true;
+        }
+        if (!skip) {
+          TreeNode lastLine = (TreeNode)lineItems.h();
+          lastLine.ChildNodes.Add(new TreeNode(this.QualifyName(element), text, attrName, attrType));
+        }
+        else {
+          skip = !currentPath.StartsWith(rootPath + "/" + rowElement);
+          if (!skip) {
+            fields.Add(new TreeNode(this.QualifyName(element), text, attrName, attrType));
+          }
+        }
+      }
+      skip = !currentPath.Equals(rootPath) || !element.Equals(rowElement) || !ValueHelper.vH(lineElement);
+      if (!skip) {
+        rowPending = true;
+      }
+      else {
+        skip = (ValueHelper.vH(lineElement) || !currentPath.StartsWith(rootPath) || !lineElement.Equals(element));
+        if (!skip) {
+          rowPending = true;
+        }
+      }
+      skip = !inAggregate || !(depth < this.aggregateDepth - 1);
+      if (!skip) {
+        String xml = this.SerializeNodes(aggregateNodes, "");
+        skip = ValueHelper.vH(xml);
+        if (!skip) {
+          xml = "<" + aggregateName + "Aggregate>\r\n" + xml + "</" + aggregateName + "Aggregate>";
+        }
+        fields.Add(new TreeNode(this.BuildColumnName(aggregateName + "Aggregate", currentPath + "/" + element), xml, attrName, attrType));
+        this.nodeLevel = 0;
+        aggregateNodes.Clear();
+        inAggregate = false;
+        aggregateName = "";
+      }
+      skip = (!currentPath.Equals(rootPath) || rowPending || (fields.Q() <= 0));
+      if (!skip) {
+        fields.Clear();
+      }
+      text = "";
+      attrName = "";
+      attrType = "";
+    }
+
+    private String QualifyName(String name) {
+      String result = this.BuildColumnName(name, "");
+      return result;
+    }
+
+    private String BuildColumnName(String name, String path) {
+      String result = this.StripPrefix(name);
+      String column;
+      bool skip = !path.Equals("");
+      if (!skip) {
+        path = currentPath;
+      }
+      skip = path.Length <= (rootPath + "/" + rowElement).Length;
+      if (!skip) {
+        result = ValueHelper.ke(StringUtil.h(path, (rootPath + "/" + rowElement).Length + 1), "/", "_") + "_" + result;
+      }
+      column = result;
+      return column;
+    }
+
+    private void SetColumn(String name, String value) {
+      this.WriteValue(name, value, true);
+    }
+
+    private void WriteValue(String name, String value, bool isColumn) {
+      try {
+        bool skip = error != null;
+        if (!skip) {
+          skip = inAggregate || name.EndsWith("Aggregate");
+          if (!skip) {
+            value = ValueHelper.vl(value);
+          }
+          base.Context.Kp(name, value);
+        }
+      } catch (System.Exception ex) {
+        error = ex;
+      }
+    }
+
+    private void FlushRow() {
+      try {
+        bool skip = error != null;
+        if (!skip) {
+          skip = ValueHelper.vH(lineElement);
+          if (!skip) {
+            rowCount++;
+            int lineNumber = 1;
+            for (int i = 0; i < lineItems.J(); i++) {
+              String id = "";
+              bool matches = true;
+              bool hasLineId = false;
+              String lineType = "Line";
+              TreeNode line = (TreeNode)lineItems.u(i);
+              for (int j = 0; j < fields.Q(); j++) {
+                TreeNode field = fields.w(j);
+                skip = !field.Name.Equals("Id");
+                if (!skip) {
+                  id = field.Value;
+                  this.SetColumn(base.Context.xf("entityname") + "Id", id);
+                }
+                SetColumn(field.Name, field.Value);
+                skip = !field.Name.EndsWith("Ref");
+                if (!skip) {
+                  skip = ValueHelper.vH(field.Type);
+                  if (!skip) {
+                    this.SetColumn(field.Name + "_Name", field.Type);
+                  }
+                  skip = ValueHelper.vH(field.Path);
+                  if (!skip) {
+                    this.SetColumn(field.Name + "_Type", field.Path);
+                  }
+                }
+              }
+              for (int j = 0; j < line.ChildNodes.Q(); j++) {
+                TreeNode child = line.ChildNodes.w(j);
+                skip = !child.Name.Equals(idElement);
+                if (!skip) {
+                  skip = ValueHelper.vH(lineFilter) || child.Value.Equals(lineFilter);
+                  if (!skip) {
+                    matches = false;
+                  }
+                  skip = !matches;
+                  if (!skip) {
+                    hasLineId = true;
+                    this.WriteValue(collectionIdName, child.Value, false);
+                  }
+                }
+                else {
+                  skip = !child.Name.EndsWith("DetailType") || ValueHelper.vH(child.Value);
+                  if (!skip) {
+                    lineType = child.Value;
+                    skip = !lineType.EndsWith("Detail");
+                    if (!skip) {
+                      lineType = StringUtil.v(lineType, 0, lineType.IndexOf("Detail"));
+                    }
+                  }
+                }
+                skip = !matches;
+                if (!skip) {
+                  this.SetColumn(child.Name, child.Value);
+                  skip = (!child.Name.EndsWith("Ref") && !child.Name.Equals("Line_DepositLineDetail_Entity"));
+                  if (!skip) {
+                    skip = ValueHelper.vH(child.Type);
+                    if (!skip) {
+                      this.SetColumn(child.Name + "_Name", child.Type);
+                    }
+                    skip = ValueHelper.vH(child.Path);
+                    if (!skip) {
+                      this.SetColumn(child.Name + "_Type", child.Path);
+                    }
+                  }
+                }
+              }
+              skip = rowCount > this.limit && this.limit >= 1 || !matches;
+              if (!skip) {
+                skip = hasLineId;
+                if (!skip) {
+                  this.WriteValue(collectionIdName, String.Concat(lineType, " ", lineNumber), false);
+                  this.WriteValue("Line_Id", String.Concat(lineType, " ", lineNumber++), false);
+                }
+                skip = !hasLineId && hideLineTotals;
+                if (!skip) {
+                  skip = rowCount >= this.limit && this.limit >= 1 || maxResults < chunkSize;
+                  if (!skip) {
+                    base.Context.Kp("rows@next", String.Concat(nextPage));
+                  }
+                  skip = attributeCount >= attributes.s();
+                  if (!skip) {
+                    ValueHelper.g(attributes);
+                    attributeCount = attributes.s();
+                  }
+                  base.Context.Rx();
+                  base.Context.Rm().Rd(attributes);
+                  rowWritten = true;
+                }
+                else {
+                  base.Context.Rm().Rq().Clear();
+                }
+              }
+              else {
+                base.Context.Rm().Rq().Clear();
+              }
+            }
+          }
+          else {
+            for (int j = 0; j < fields.Q(); j++) {
+              TreeNode field = fields.w(j);
+              SetColumn(field.Name, field.Value);
+              skip = !field.Name.EndsWith("Ref");
+              if (!skip) {
+                skip = ValueHelper.vH(field.Type);
+                if (!skip) {
+                  this.SetColumn(field.Name + "_Name", field.Type);
+                }
+                skip = ValueHelper.vH(field.Path);
+                if (!skip) {
+                  this.SetColumn(field.Name + "_Type", field.Path);
+                }
+              }
+            }
+            skip = rowCount > this.limit && this.limit >= 1;
+            if (!skip) {
+              rowCount++;
+              skip = rowCount >= this.limit && this.limit >= 1 || maxResults < chunkSize;
+              if (!skip) {
+                base.Context.Kp("rows@next", String.Concat(nextPage));
+              }
+              skip = attributeCount >= attributes.s();
+              if (!skip) {
+                ValueHelper.g(attributes);
+                attributeCount = attributes.s();
+              }
+              base.Context.Rx();
+              base.Context.Rm().Rd(attributes);
+              rowWritten = true;
+            }
+            else {
+              base.Context.Rm().Rq().Clear();
+            }
+          }
+        }
+      }
+      catch (System.Exception ex) {
+        error = ex;
+      }
+      lineItems.Clear();
+      fields.Clear();
+    }
+
+    private void PushNode(String name) {
+      TreeNode parent;
+      bool skip = this.nodeLevel != 0;
+      if (!skip) {
+        aggregateNodes.Add(new TreeNode(name));
+      }
+      else {
+        parent = aggregateNodes.w();
+        for (int i = 0; i < this.nodeLevel - 1; i++) {
+          parent = parent.ChildNodes.w();
+        }
+        parent.ChildNodes.Add(new TreeNode(name));
+      }
+      this.nodeLevel++;
+    }
+
+    private void PopNode(String name) {
+      this.nodeLevel--;
+    }
+
+    private String SerializeNodes(ColumnList<TreeNode> nodes, String indent) {
+      RequestBuilder builder = new RequestBuilder();
+      for (int i = 0; i < nodes.Q(); i++) {
+        TreeNode node = nodes.w(i);
+        bool skip = ValueHelper.vH(node.Name) || !node.Name.Equals("Row") || node.ChildNodes.Q() != 0;
+        if (!skip) {
+          break;
+        }
+        skip = ValueHelper.vH(node.Name);
+        if (!skip) {          
+          String tag = node.Name;
+          skip = ValueHelper.vH(node.Type);
+          if (!skip) {
+            tag = tag + " name=\"" + node.Type + "\"";
+          }
+          skip = ValueHelper.vH(node.Path);
+          if (!skip) {
+            tag = tag + " type=\"" + node.Path + "\"";
+          }
+          builder.RB(indent + "<" + tag + ">");
+        }
+        skip = ValueHelper.vH(node.Value);
+        if (!skip) {
+          builder.RB(node.Value);
+        }
+        else {
+          String inner = this.SerializeNodes(node.ChildNodes, indent + "  ");
+          skip = ValueHelper.vH(inner);
+          if (!skip) {
+            builder.RB("\r\n" + inner + indent);
+          }
+        }
+        skip = ValueHelper.vH(node.Name);
+        if (!skip) {
+          builder.RB("</" + node.Name + ">\r\n");
+        }
+      }
+      String result = builder.ToString();
+      return result;
+    }
+
+    private String StripPrefix(String name) {
+      String result;
+      bool skip = name.IndexOf(":") == -1;
+      if (!skip) {
+        result = StringUtil.h(name, name.IndexOf(":") + 1);
+      }
+      else {
+        result = name;
+      }
+      return result;
+    }
+
+    public void SetFilterElement(String element) {
+      lineElement = element;
+    }
+
+    public void SetIdElement(String element) {
+      idElement = element;
+    }
+  }
+}

@@ -1,0 +1,49 @@
+Partial Public Class InteropUserControl
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainer2 As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainer3 As System.Windows.Forms.SplitContainer
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents TestMenu1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EditMenuCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As ToolStripMenuItem
+    Friend WithEvents SelectAllRowsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents UnselectAToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem5 As ToolStripMenuItem
+    Friend WithEvents ChangeCurrentPeriodToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ChangeAndSaveCurrentPeriodToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As ToolStripMenuItem
+    Friend WithEvents EnableSummaryToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents DiableSumMenuItem12 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem8 As ToolStripMenuItem
+    Friend WithEvents ExpandAllifGroupedToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents CollapseAllifGroupedToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem7 As ToolStripMenuItem
+    Friend WithEvents SaveUserReportToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents LoadUserReportToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ManageUserReportsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ExportToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ExcelExportToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ExcelCopyToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem9 As ToolStripMenuItem
+    Friend WithEvents CSVExportAllRecordsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents CSVExportSelectedRecordsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem10 As ToolStripMenuItem
+    Friend WithEvents OpenExcelToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem11 As ToolStripMenuItem
+    Friend WithEvents DataDumpAllRecordsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStrip1 As ToolStrip
+    Friend WithEvents btnPrintToolStripButton As ToolStripButton
+    Friend WithEvents btnColumns As ToolStripButton
+    Friend WithEvents toolStripSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnSelectALL As ToolStripButton
+    Friend WithEvents btnUnSelectRows As ToolStripButton
+    Friend WithEvents btnSigma As ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+    Friend WithEvents btnExpandAll As ToolStripButton
+    Friend WithEvents btnCollapseAll As ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As ToolStripSeparator
+    Friend WithEvents btnSaveLayout As ToolStripButton
+    Friend WithEvents btnLoadLayout As ToolStripButton
+End Class

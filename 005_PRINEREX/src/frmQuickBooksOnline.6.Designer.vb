@@ -1,0 +1,66 @@
+Partial Class frmQuickBooksOnline
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents UltraTabSharedControlsPage2 As Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage
+    Friend WithEvents UltraTabPageControl6 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraPanel1 As Infragistics.Win.Misc.UltraPanel
+    Friend WithEvents UltraTabPageControl7 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraPanel2 As Infragistics.Win.Misc.UltraPanel
+    Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
+    Friend WithEvents UltraLabel1 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtCompanyID As System.Windows.Forms.TextBox
+    Friend WithEvents cmdEnterTestCompID As Infragistics.Win.FormattedLinkLabel.UltraFormattedLinkLabel
+    Friend WithEvents cmdAuthenticate2 As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents cmdWhereisCompanyID As Infragistics.Win.FormattedLinkLabel.UltraFormattedLinkLabel
+    Friend WithEvents txtBankAccount As System.Windows.Forms.TextBox
+    Friend WithEvents cmdSelectBankAccount As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents ListViewBankAccounts As System.Windows.Forms.ListView
+    Friend WithEvents cmdRefreshBankAccounts As Infragistics.Win.FormattedLinkLabel.UltraFormattedLinkLabel
+    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cmdSaveBankAccountID As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents txtBankID As System.Windows.Forms.TextBox
+    Friend WithEvents cmdReport As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents txtAmountTotal As System.Windows.Forms.TextBox
+    Friend WithEvents txtAmountCredit As System.Windows.Forms.TextBox
+    Friend WithEvents txtAmountDebit As System.Windows.Forms.TextBox
+    Friend WithEvents UltraGridExcelExporter1 As Infragistics.Win.UltraWinGrid.ExcelExport.UltraGridExcelExporter
+    Friend WithEvents chkHideProcessedTransactions As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkHideWithoutProfiles As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+
+    Friend WithEvents cmdCdataSampleMon As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents cmdTabTest As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents lblRefreshList2 As System.Windows.Forms.Label
+    Friend WithEvents lblRefreshList3 As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents cmdRefreshList4 As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents UltraButton3 As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents PictureBox3 As System.Windows.Forms.PictureBox
+    Friend WithEvents ugProfiles As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents cmdAddProfiles As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents UltraDesktopAlert1 As Infragistics.Win.Misc.UltraDesktopAlert
+    Friend WithEvents UltraLabel4 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents lblAddProfiles As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents UltraTabPageControl8 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents SplitContainer5 As System.Windows.Forms.SplitContainer
+    Friend WithEvents PictureBox4 As System.Windows.Forms.PictureBox
+    Friend WithEvents SplitContainer6 As System.Windows.Forms.SplitContainer
+    Friend WithEvents ToolStrip3 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripButton1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton3 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton4 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton5 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton7 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cmdExportToExcelTestTab As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents ugProfiles3 As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents UltraTabPageControl9 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents SplitContainer8 As System.Windows.Forms.SplitContainer
+    Friend WithEvents PictureBox5 As System.Windows.Forms.PictureBox
+    Friend WithEvents SplitContainer9 As System.Windows.Forms.SplitContainer
+    Friend WithEvents ToolStrip4 As System.Windows.Forms.ToolStrip
+    Friend WithEvents btnProfilesPrint As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton10 As System.Windows.Forms.ToolStripButton
+End Class

@@ -1,0 +1,51 @@
+Partial Class frmSecurity
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents UltraTabControl1 As Infragistics.Win.UltraWinTabControl.UltraTabControl
+    Friend WithEvents UltraTabSharedControlsPage1 As Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage
+    Friend WithEvents UltraTabPageControl1 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl2 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl3 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl4 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl5 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl6 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl7 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl8 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraGrid1 As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents cmdDeleteRole As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents cmdRenameRole As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents cmdAddRole As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents UltraTabControl2 As Infragistics.Win.UltraWinTabControl.UltraTabControl
+    Friend WithEvents UltraTabSharedControlsPage2 As Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage
+    Friend WithEvents UltraTabPageControl9 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl10 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl11 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl12 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl13 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl14 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraLabel1 As Infragistics.Win.Misc.UltraLabel
+    Friend WithEvents ddroles As Infragistics.Win.UltraWinEditors.UltraComboEditor
+    Friend WithEvents UltraTabPageControl15 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraButton4 As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents UltraGrid2 As Infragistics.Win.UltraWinGrid.UltraGrid
+    Friend WithEvents cmdDeleteUser As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents cmdAddUser As Infragistics.Win.Misc.UltraButton
+    Friend WithEvents chkAccountAccess As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkCorpTransfer As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkEnterABA As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkManualAdd As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkImportTransactions As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkFileCreation As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents UltraGroupBox2 As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents UltraGroupBox1 As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents chkManAddCredit As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkManAddDebit As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents curManAddCredits As Infragistics.Win.UltraWinEditors.UltraCurrencyEditor
+    Friend WithEvents curManAddDebit As Infragistics.Win.UltraWinEditors.UltraCurrencyEditor
+    Friend WithEvents curImportCredit As Infragistics.Win.UltraWinEditors.UltraCurrencyEditor
+    Friend WithEvents curImportDebit As Infragistics.Win.UltraWinEditors.UltraCurrencyEditor
+    Friend WithEvents chkImportCredit As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents chkImportDebit As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+    Friend WithEvents UltraGroupBox3 As Infragistics.Win.Misc.UltraGroupBox
+    Friend WithEvents chkManageProfiles As Infragistics.Win.UltraWinEditors.UltraCheckEditor
+End Class
