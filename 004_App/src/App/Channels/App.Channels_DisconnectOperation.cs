@@ -60,7 +60,7 @@ namespace App.Channels {
       } else {
         // Oauth 2.0 API for revoke
         string url = null;
-        url = "https://developer.api.intuit.com/v2/oauth2/tokens/revoke";
+        url = ValueHelper.vH(this.Context.xf("CustomBaseURL")) ? "https://developer.api.intuit.com/v2/oauth2/tokens/revoke" : this.Context.xf("CustomBaseURL") + "/oauth2/v1/tokens/revoke";
 
         capture.Stream.ww("Basic " + ValueHelper.vz(this.Context.xf("client_id") + ":" + this.Context.xf("client_secret")));
         capture.Stream.wv("application/json");

@@ -18,7 +18,7 @@ namespace App.Channels
       this.t("2.0");
       this.M(Settings.Ry("client_id"));
       this.o(Settings.Ry("client_secret"));
-      this.g("https://oauth.platform.intuit.com/oauth2/v1/tokens/bearer");
+      this.g(ValueHelper.vH(context.xf("CustomBaseURL")) ? "https://oauth.platform.intuit.com/oauth2/v1/tokens/bearer" : context.xf("CustomBaseURL") + "/oauth2/v1/tokens/bearer");
       this.gH(ValueHelper.Cv(Settings.Ry("grant_type"), "code"));
       this.Hp(ValueHelper.Cx(context.xf("iscdataapp"), false));
       String scope = Settings.Ry("scope");
@@ -34,7 +34,7 @@ namespace App.Channels
         this.i(Settings.Ry("auth_url"));
       }
       else {
-        this.i("https://appcenter.intuit.com/connect/oauth2");
+        this.i(ValueHelper.vH(context.xf("CustomBaseURL")) ? "https://appcenter.intuit.com/connect/oauth2" : context.xf("CustomBaseURL") + "/connect/oauth2");
       }
       isEmpty = ValueHelper.vH(Settings.Ry("callback_url"));
       if (!isEmpty) {
@@ -59,7 +59,7 @@ namespace App.Channels
       this.t("2.0");
       this.M(context.xf("client_id"));
       this.o(context.xf("client_secret"));
-      this.g("https://oauth.platform.intuit.com/oauth2/v1/tokens/bearer");
+      this.g(ValueHelper.vH(context.xf("CustomBaseURL")) ? "https://oauth.platform.intuit.com/oauth2/v1/tokens/bearer" : context.xf("CustomBaseURL") + "/oauth2/v1/tokens/bearer");
       this.gH(ValueHelper.Cv(context.xf("grant_type"), "code"));
       this.Hp(ValueHelper.Cx(context.xf("iscdataapp"), false));
       String scope = context.xf("scope");
@@ -75,7 +75,7 @@ namespace App.Channels
         this.i(context.xf("auth_url"));
       }
       else {
-        this.i("https://appcenter.intuit.com/connect/oauth2");
+        this.i(ValueHelper.vH(context.xf("CustomBaseURL")) ? "https://appcenter.intuit.com/connect/oauth2" : context.xf("CustomBaseURL") + "/connect/oauth2");
       }
       isEmpty = ValueHelper.vH(context.xf("callback_url"));
       if (!isEmpty) {

@@ -41,7 +41,7 @@ namespace App.Channels
 				throw ErrorMessages.CreateError("500", "The CompanyID must be specified in order to communicate with QuickBooks Online.", new object[0]);
 			}
 			string text = "";
-			string text2 = (ValueHelper.Ch(Parameters.Ry("UseSandbox"), "true") ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/") + Parameters.Ry("realmId") + "/batch";
+			string text2 = (!ValueHelper.vH(Parameters.Ry("CustomBaseURL")) ? Parameters.Ry("CustomBaseURL") + "/v3/company/" : ValueHelper.Ch(Parameters.Ry("UseSandbox"), "true") ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/") + Parameters.Ry("realmId") + "/batch";
 			CData.Sql.SqlParser parser = (CData.Sql.SqlParser)context.xz("query");
 			string tableName = parser.GetStatement().GetTableName();
 			// A subquery delete reads the rows to delete from the selected table instead of taking

@@ -809,7 +809,7 @@ namespace App.Channels {
 
     protected internal string ExecuteWithTimeout(ResponseCapture capture, string action, string resource, AttributeTable attributes, string payload, string options, bool flag, string contentType, int timeout) {
       capture.Stream.TH(timeout);
-      string response = Sender.x(capture, action, resource, attributes, payload, options, flag, contentType);
+      string response = Sender.SendRequest(capture, action, resource, attributes, payload, options, flag, contentType);
 			return response;
     }
 

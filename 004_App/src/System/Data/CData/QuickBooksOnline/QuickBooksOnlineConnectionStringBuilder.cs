@@ -96,6 +96,14 @@ namespace System.Data.CData.QuickBooksOnline {
 		}
 
 		/// <summary>
+		/// The string as the ConnectionString getter rebuilds it, so undocumented keys such as
+		/// CustomBaseURL are kept.
+		/// </summary>
+		public override string ToString() {
+			return ConnectionString;
+		}
+
+		/// <summary>
 		/// A boolean indicating whether to include deleted records with a standard SELECT query.
 		/// </summary>
 		[DisplayName("Archive Mode"), RefreshProperties(RefreshProperties.All), DefaultValue(false), Description("Boolean indicating whether to include deleted records with a standard SELECT query."), Category("")]
