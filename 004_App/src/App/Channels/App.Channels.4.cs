@@ -1,8 +1,8 @@
 using System;
-using EvdeFen.Sql;
+using CData.Sql;
 
 namespace App.Channels {
-    partial class CachingDataAccess : EvdeFen.Sql.ProxyIDataAccess
+    partial class CachingDataAccess : CData.Sql.ProxyIDataAccess
     {
         /// <summary>
         /// Runs the access filtering in place on the parsed query, then hands the same statement to

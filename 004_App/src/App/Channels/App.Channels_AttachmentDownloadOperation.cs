@@ -1,7 +1,7 @@
 using System;
 using System.IO;
 using System.Text;
-using EvdeFen.Sql;
+using CData.Sql;
 
 namespace App.Channels {
   internal class AttachmentDownloadOperation : XmlRequestBuilder, IExecutable, IReportSink {

@@ -1,6 +1,6 @@
 using System;
 using System.Linq;
-using EvdeFen.Sql;
+using CData.Sql;
 
 namespace App.Channels {
   // implements revoketoken service method

@@ -88,26 +88,26 @@ internal class ChangeDataHandler : QueryProcessorBase, IExecutable, IBatchContex
 		
 	}
 
-	void ParseCriteria(EvdeFen.Sql.SqlExpression exp) {
-		if (exp is EvdeFen.Sql.SqlCondition) {
-			EvdeFen.Sql.SqlCondition condition=(EvdeFen.Sql.SqlCondition)exp;
-			if (condition.GetLogicOp() == EvdeFen.Sql.SqlLogicalOperator.And) {
+	void ParseCriteria(CData.Sql.SqlExpression exp) {
+		if (exp is CData.Sql.SqlCondition) {
+			CData.Sql.SqlCondition condition=(CData.Sql.SqlCondition)exp;
+			if (condition.GetLogicOp() == CData.Sql.SqlLogicalOperator.And) {
 				ParseCriteria(condition.GetLeft());
 				ParseCriteria(condition.GetRight());
 			}
 			
-		} else if (exp is EvdeFen.Sql.SqlCriteria) {
-			EvdeFen.Sql.SqlCriteria criteria=(EvdeFen.Sql.SqlCriteria)exp;
-			EvdeFen.Sql.ComparisonType opType=criteria.GetOperator();
+		} else if (exp is CData.Sql.SqlCriteria) {
+			CData.Sql.SqlCriteria criteria=(CData.Sql.SqlCriteria)exp;
+			CData.Sql.ComparisonType opType=criteria.GetOperator();
 			Bound leftPair=new Bound();
 			Bound rightPair=new Bound();
 			AttributeFormatter.E(criteria, (IBoundTarget)leftPair, (IBoundTarget)rightPair, QueryProcessorBase.GetTable(Request, Parser.GetStatement().GetTableName()), opType, null);
 			if (ValueHelper.Ch(leftPair.k, "MetaData_LastUpdatedTime")) {
-				if (opType == EvdeFen.Sql.ComparisonType.BIGGER_EQUAL) {
+				if (opType == CData.Sql.ComparisonType.BIGGER_EQUAL) {
 					DateFormatter metaData=DateFormatter.w(rightPair.k);
 					metaData.a(-1);
 					lookBackTime=metaData.An("");
-				} else if (opType == EvdeFen.Sql.ComparisonType.BIGGER) {
+				} else if (opType == CData.Sql.ComparisonType.BIGGER) {
 					lookBackTime=DateFormatter.w(rightPair.k).An("");
 				}
 				

@@ -1,4 +1,4 @@
-using EvdeFen.Sql;
+using CData.Sql;
 using System;
 using System.Collections.Generic;
 
@@ -11,7 +11,7 @@ namespace App.Channels {
     /// </summary>
     internal sealed class ChangeResultSet : IResultSet {
 
-        private EvdeFen.Sql.MetaInfo[] columns;
+        private CData.Sql.MetaInfo[] columns;
         private SourceResultSet source;
         private bool includeUpdateProps;
         private bool pkOnly;

@@ -2,17 +2,17 @@ using System;
 namespace App.Channels {
 internal class ColumnMap {
 	public string[] ColumnNames;
-	public EvdeFen.Sql.ColumnInfo[] ColumnInfos;
+	public CData.Sql.ColumnInfo[] ColumnInfos;
 	public string[] LowerNames;
 	public int[] ColumnIndexes;
-	private static EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> BuildColumns(EvdeFen.Sql.SqlTable table, TableSchema tableDef) {
-		EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> returnVar = new EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn>();
+	private static CData.Sql.SqlCollection<CData.Sql.SqlColumn> BuildColumns(CData.Sql.SqlTable table, TableSchema tableDef) {
+		CData.Sql.SqlCollection<CData.Sql.SqlColumn> returnVar = new CData.Sql.SqlCollection<CData.Sql.SqlColumn>();
 		for(int count=0 ; count < tableDef.D() ; count++){
-			returnVar.Add((EvdeFen.Sql.SqlColumn)new EvdeFen.Sql.SqlGeneralColumn(table, tableDef.F(count)));
+			returnVar.Add((CData.Sql.SqlColumn)new CData.Sql.SqlGeneralColumn(table, tableDef.F(count)));
 		}
 		return returnVar;
 	}
-	public ColumnMap(DataReader nativeTable, EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> queryColumns, EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> outputColumns, EvdeFen.Sql.SqlTable table, EvdeFen.Sql.IDataConnection dc) {
+	public ColumnMap(DataReader nativeTable, CData.Sql.SqlCollection<CData.Sql.SqlColumn> queryColumns, CData.Sql.SqlCollection<CData.Sql.SqlColumn> outputColumns, CData.Sql.SqlTable table, CData.Sql.IDataConnection dc) {
 		TableSchema tableDef=null;
 		if (table != null) {
 			tableDef=AttributeFormatter.a(dc, table.GetCatalog(), table.GetSchema(), table.GetName());
@@ -23,7 +23,7 @@ internal class ColumnMap {
 		}
 		
 		ColumnNames=new string[queryColumns.Size()];
-		ColumnInfos=new EvdeFen.Sql.ColumnInfo[outputColumns.Size()];
+		ColumnInfos=new CData.Sql.ColumnInfo[outputColumns.Size()];
 		LowerNames=new string[outputColumns.Size()];
 		ColumnIndexes=new int[outputColumns.Size()];
 		for (int i=0; i < queryColumns.Size(); i++) {

@@ -1,4 +1,4 @@
-using EvdeFen.Sql;
+using CData.Sql;
 
 namespace App.Channels {
     /// <summary>

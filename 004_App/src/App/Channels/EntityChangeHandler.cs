@@ -2,7 +2,7 @@ namespace App.Channels {
 internal class EntityChangeHandler : ChangeDataHandler {
 	public override void Run(OperationContext rs) {
 		Initialize(rs);
-		EvdeFen.Sql.SqlStatement query= Parser.GetStatement();
+		CData.Sql.SqlStatement query= Parser.GetStatement();
 		string queryByType=AttributeFormatter.Gx(query.GetCriteria(), "EntityName");
 		RunForEntity(rs, queryByType);
 	}

@@ -7,7 +7,7 @@ internal class QueryProcessorBase {
 	protected internal static AttributeTable SyncLock=new AttributeTable();
 	protected internal static int MaxPageSize=1000;
 	protected internal static OperationFactory Cache=new OperationFactory();
-	protected internal EvdeFen.Sql.SqlParser Parser=null;
+	protected internal CData.Sql.SqlParser Parser=null;
 
 	protected internal ColumnList<DataRecord> Items=new ColumnList<DataRecord>();
 	protected internal IConnection Connection=null;
@@ -19,9 +19,9 @@ internal class QueryProcessorBase {
 	protected internal string ObjectType="";
 	protected internal string CollectionIdName="";
 	protected internal string LineKey="";
-	protected internal EvdeFen.Sql.TableInfo TableInfo=null;
-	protected internal EvdeFen.Sql.ColumnInfo[] KeyColumns=null;
-	protected internal EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlColumn> Columns=null;
+	protected internal CData.Sql.TableInfo TableInfo=null;
+	protected internal CData.Sql.ColumnInfo[] KeyColumns=null;
+	protected internal CData.Sql.SqlCollection<CData.Sql.SqlColumn> Columns=null;
 	internal ErrorHandler2 ErrorSink=null;
 	protected internal bool IsNested=false;
 	protected internal int BatchSize=0;
@@ -38,8 +38,8 @@ internal class QueryProcessorBase {
 		}
 		
 		IncludeCustomFields=Connection.AE("IncludeCustomFields", false);
-		Parser=(EvdeFen.Sql.SqlParser)outputRow.xz("query");
-		if (Parser != null && Parser.GetStatementType() != EvdeFen.Sql.StatementType.EXEC) {
+		Parser=(CData.Sql.SqlParser)outputRow.xz("query");
+		if (Parser != null && Parser.GetStatementType() != CData.Sql.StatementType.EXEC) {
 			string t=Parser.GetStatement().GetTableName();
 			if (!ValueHelper.vH(t)) {
 				TableInfo=AttributeFormatter.Y(outputRow, t,true);
@@ -80,8 +80,8 @@ internal class QueryProcessorBase {
 		}
 		
 //// 1.1 header
-		EvdeFen.Sql.ColumnInfo[] columnInfoList=GetColumns2(doq, tableName);
-		foreach (EvdeFen.Sql.ColumnInfo info in columnInfoList) {
+		CData.Sql.ColumnInfo[] columnInfoList=GetColumns2(doq, tableName);
+		foreach (CData.Sql.ColumnInfo info in columnInfoList) {
 			string cell="";
 			if (arrayFields.Contains(info.GetColumnName().ToLower()) || arrayFields.Contains("*")) {
 				cell=info.GetColumnName();
@@ -139,8 +139,8 @@ internal class QueryProcessorBase {
 //////////////////////////////////////////////////////
 //// 1. compose query (select list)
 //////////////////////////////////////////////////////
-		EvdeFen.Sql.ColumnInfo[] columnInfoList=GetColumns2(doq, lineItemName);
-		foreach (EvdeFen.Sql.ColumnInfo info in columnInfoList) {
+		CData.Sql.ColumnInfo[] columnInfoList=GetColumns2(doq, lineItemName);
+		foreach (CData.Sql.ColumnInfo info in columnInfoList) {
 //// 1.1 header
 			string cell="";
 			if (ValueHelper.Cx(info.GetExtraInfo("lineItemProperty"), false)) {
@@ -162,8 +162,8 @@ internal class QueryProcessorBase {
 		return line.ToString();
 	}
 
-	protected internal static EvdeFen.Sql.ColumnInfo[] GetColumns2(OperationContext queryRow, string objectName) {
-		EvdeFen.Sql.ColumnInfo[] returnVar;
+	protected internal static CData.Sql.ColumnInfo[] GetColumns2(OperationContext queryRow, string objectName) {
+		CData.Sql.ColumnInfo[] returnVar;
 		returnVar=AttributeFormatter.Q(queryRow, objectName);
 		return returnVar;
 	}
@@ -187,7 +187,7 @@ internal class QueryProcessorBase {
 	}
 
 	public void ProcessCounts(bool batch) {
-		EvdeFen.Sql.SqlParser queryParser=(EvdeFen.Sql.SqlParser)Request.xz("query");
+		CData.Sql.SqlParser queryParser=(CData.Sql.SqlParser)Request.xz("query");
 		ItemList<string> crit=new ItemList<string>();
 		if (queryParser != null && queryParser.GetStatement() != null) {
 			crit=AttributeFormatter.Y("count", queryParser.GetStatement());
@@ -206,8 +206,8 @@ internal class QueryProcessorBase {
 		AttributeFormatter.t(crit, reqNode.Ry("count"), Request.Rm());
 		Request.Rx();
 		if (ErrorSink != null) {
-			ItemList<EvdeFen.Sql.ColumnInfo> pseudoColumns=new ItemList<EvdeFen.Sql.ColumnInfo>();
-			pseudoColumns.Add(new EvdeFen.Sql.ColumnInfo("ErrorStatusElement", "ErrorStatusElement"));
+			ItemList<CData.Sql.ColumnInfo> pseudoColumns=new ItemList<CData.Sql.ColumnInfo>();
+			pseudoColumns.Add(new CData.Sql.ColumnInfo("ErrorStatusElement", "ErrorStatusElement"));
 			AttributeFormatter.a(pseudoColumns.Y(), ErrorSink, Items);
 		}
 		
@@ -219,11 +219,11 @@ internal class QueryProcessorBase {
 		}
 		
 		TableSchema outputTableDefine=AttributeFormatter.P(outputRow, tableName);
-		ItemList<EvdeFen.Sql.ColumnInfo> pseudoColumns=new ItemList<EvdeFen.Sql.ColumnInfo>();
-		pseudoColumns.Add(new EvdeFen.Sql.ColumnInfo("BatchNumber", "BatchNumber"));
-		pseudoColumns.Add(new EvdeFen.Sql.ColumnInfo("ErrorStatusElement", "ErrorStatusElement"));
+		ItemList<CData.Sql.ColumnInfo> pseudoColumns=new ItemList<CData.Sql.ColumnInfo>();
+		pseudoColumns.Add(new CData.Sql.ColumnInfo("BatchNumber", "BatchNumber"));
+		pseudoColumns.Add(new CData.Sql.ColumnInfo("ErrorStatusElement", "ErrorStatusElement"));
 		for (int i=0; i < outputTableDefine.D(); i++) {
-			EvdeFen.Sql.ColumnInfo column=outputTableDefine.w(i);
+			CData.Sql.ColumnInfo column=outputTableDefine.w(i);
 			if (column.GetIsKey()) {
 				pseudoColumns.Add(column);
 			}
@@ -267,7 +267,7 @@ internal class QueryProcessorBase {
 			for (int j=0; j < selectedFields.Length; j++) {
 				string fieldName=selectedFields[j];
 				int colNum=output.UK(fieldName);
-				EvdeFen.Sql.ColumnInfo info=objectNameInfo.ColumnInfos[output.UK(fieldName)];
+				CData.Sql.ColumnInfo info=objectNameInfo.ColumnInfos[output.UK(fieldName)];
 				if (ValueHelper.Cx(info.GetExtraInfo("other:lineItemProperty"), false)) {
 					outputRow.WO(info.GetColumnName() + "#" + ValueHelper.vg(itemCount), output.Uj(colNum));
 				} else {
@@ -304,7 +304,7 @@ internal class QueryProcessorBase {
 				}
 				
 				if (IsNested) {
-					Columns.Add((EvdeFen.Sql.SqlColumn)new EvdeFen.Sql.SqlGeneralColumn(n, n));
+					Columns.Add((CData.Sql.SqlColumn)new CData.Sql.SqlGeneralColumn(n, n));
 				}
 				
 				string value=outputRow.Ry(n);
@@ -339,7 +339,7 @@ internal class QueryProcessorBase {
 	protected internal string GetKeyColumnName() {
 		string returnVar=null;
 		if (KeyColumns != null) {
-			foreach (EvdeFen.Sql.ColumnInfo info in KeyColumns) {
+			foreach (CData.Sql.ColumnInfo info in KeyColumns) {
 				if (info.GetIsKey()) {
 					returnVar=info.GetColumnName();
 					break;
@@ -357,14 +357,14 @@ internal class QueryProcessorBase {
 		private readonly IExecutable operation;
 		private readonly DataRecord parameters;
 		private readonly IBatchContext batchContext;
-		private readonly EvdeFen.Sql.IDataConnection connection;
+		private readonly CData.Sql.IDataConnection connection;
 
 		public TokenRequest(OperationContext context, IExecutable operation, DataRecord parameters, IBatchContext batchContext) {
 			this.context=context;
 			this.operation=operation;
 			this.parameters=parameters;
 			this.batchContext=batchContext;
-			this.connection=(EvdeFen.Sql.IDataConnection)context.xz("connection");
+			this.connection=(CData.Sql.IDataConnection)context.xz("connection");
 		}
 
 		public void Execute() {

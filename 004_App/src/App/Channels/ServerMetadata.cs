@@ -1,5 +1,5 @@
 using System;
-using EvdeFen.Sql;
+using CData.Sql;
 using Exception = System.Exception;
 using Version = System.Version;
 
@@ -470,7 +470,7 @@ namespace App.Channels
                 // IN is supported only when its right side is a single value or a value list. Any
                 // other right side, such as a subquery, is recorded under Where with the criteria
                 // itself as the element.
-                if (EvdeFen.Sql.ComparisonType.IN == criteria.GetOperator())
+                if (CData.Sql.ComparisonType.IN == criteria.GetOperator())
                 {
                     SqlExpression inValues = criteria.GetRight();
 
@@ -487,8 +487,8 @@ namespace App.Channels
                 // Apart from IN, only EQUAL, LIKE and the custom operator "PREDICT TRUE" pass. Any
                 // other comparison makes the whole WHERE unsupported, but it is not recorded
                 // individually.
-                if (EvdeFen.Sql.ComparisonType.EQUAL != criteria.GetOperator() &&
-                    EvdeFen.Sql.ComparisonType.LIKE != criteria.GetOperator() && !"PREDICT TRUE".Equals(criteria.GetCustomOp()))
+                if (CData.Sql.ComparisonType.EQUAL != criteria.GetOperator() &&
+                    CData.Sql.ComparisonType.LIKE != criteria.GetOperator() && !"PREDICT TRUE".Equals(criteria.GetCustomOp()))
                 {
                     return false;
                 }

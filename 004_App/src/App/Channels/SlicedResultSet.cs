@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Threading;
-using EvdeFen.Sql;
+using CData.Sql;
 
 namespace App.Channels {
     /// <summary>

@@ -1,4 +1,4 @@
-using EvdeFen.Sql;
+using CData.Sql;
 using System;
 using System.Collections;
 using System.Collections.Generic;

@@ -1,5 +1,5 @@
 using System;
-using EvdeFen.Sql;
+using CData.Sql;
 namespace App.Channels
 {
 	/// <summary>

@@ -9,7 +9,7 @@ namespace App.Channels {
     /// Filters by level and module, formats the text, and passes it to a LogTarget. Every method is
     /// a no-op when no target is attached.
     /// </summary>
-    internal class ForwardingLogger : EvdeFen.Sql.ILogger {
+    internal class ForwardingLogger : CData.Sql.ILogger {
         
         protected internal LogTarget Target;
         
@@ -61,7 +61,7 @@ namespace App.Channels {
             }
         }
         
-        public virtual bool IsEnabled(int level, EvdeFen.Sql.ILogModule module) {
+        public virtual bool IsEnabled(int level, CData.Sql.ILogModule module) {
             // Higher numbers are more verbose; a level above MaxLevel is dropped.
             if (((level > this.MaxLevel) 
                         || (this.Target == null))) {
@@ -82,7 +82,7 @@ namespace App.Channels {
         /// Failures while formatting or writing are swallowed so logging never throws to the
         /// caller.
         /// </summary>
-        public virtual void Log(int level, EvdeFen.Sql.ILogModule module, string msg, params object[] args) {
+        public virtual void Log(int level, CData.Sql.ILogModule module, string msg, params object[] args) {
             bool hasModule;
             bool hasArgs;
             bool hasId;
@@ -127,7 +127,7 @@ namespace App.Channels {
         /// Hex dump written in chunks of up to 4096 bytes, 16 per line. Example: 10000 bytes gives
         /// three entries of 4096, 4096 and 1808 bytes.
         /// </summary>
-        public virtual void Log(int level, EvdeFen.Sql.ILogModule module, byte[] bt, int offset, int count) {
+        public virtual void Log(int level, CData.Sql.ILogModule module, byte[] bt, int offset, int count) {
             System.Text.StringBuilder sb;
             bool first;
             int pos;
@@ -176,7 +176,7 @@ namespace App.Channels {
             }
         }
         
-        public virtual void Log(int level, EvdeFen.Sql.ILogModule module, System.Exception ex) {
+        public virtual void Log(int level, CData.Sql.ILogModule module, System.Exception ex) {
             string exceptionname;
             // Level 0 skips the enabled check and goes to the message overload, which still
             // applies it.
