@@ -237,13 +237,9 @@ errorlabel:
                 commandbrd.CommandText = "Delete from tblACHCEV where (fldactive = True AND fldInternalStatus = 0 AND fldtaxformat = 0)"
                 commandbrd.ExecuteNonQuery()
             Case 2
-                Try
-                    command2.CommandType = CommandType.Text
-                    command2.CommandText = "Delete from tblACHCEV where (fldactive = 1 AND fldInternalStatus = 0 AND fldtaxformat = 0)"
-                    command2.ExecuteNonQuery()
-                Catch ex As Exception
-                    MessageBox.Show(ex.Message.ToString)
-                End Try
+                command2.CommandType = CommandType.Text
+                command2.CommandText = "Delete from tblACHCEV where (fldactive = 1 AND fldInternalStatus = 0 AND fldtaxformat = 0)"
+                command2.ExecuteNonQuery()
 
 
         End Select

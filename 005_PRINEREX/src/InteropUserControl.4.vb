@@ -25,12 +25,6 @@ Partial Public Class InteropUserControl
     Inherits System.Windows.Forms.UserControl
 
     ''' <summary>
-    ''' Shadows the base member. Reads and writes through this type reach only this property, while
-    ''' calls through a UserControl reference reach the base one.
-    ''' </summary>
-    Public Shadows Property Visible As Boolean
-
-    ''' <summary>
     ''' Opens a report as if the user had picked it and pressed Run. Cancel and e only stand in for
     ''' the click arguments.
     ''' </summary>

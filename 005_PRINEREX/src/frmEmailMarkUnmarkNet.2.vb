@@ -38,6 +38,40 @@ Partial Public Class frmEmailMarkUnmarkNet
     End Sub
 
     ''' <summary>
+    ''' Loads the records marked to email (Email_Status 1 or 2, strEmailSQL) into UltraGrid1, the
+    ''' same way EmailMarkUnmarkLoadNevers loads the never-send records.
+    ''' </summary>
+    Public Sub EmailMarkUnmarkLoadGrid()
+        Try
+            bolCellChanged = False
+            dsEmailMarkUnmark.Clear()
+            dsEmailMarkUnmark = New DataSet
+            Select Case intDatabase
+                Case 1 'BRD
+                    cmdEmailMarkUnmarkBRD.Connection = cnnhomebrd
+                    cmdEmailMarkUnmarkBRD.CommandText = strEmailSQL
+                    daEmailMarkUnmarkBRD.SelectCommand = cmdEmailMarkUnmarkBRD
+                    daEmailMarkUnmarkBRD.Fill(dsEmailMarkUnmark)
+                    cmdbuilderEmailMarkUnmarkBRD = New OleDb.OleDbCommandBuilder(daEmailMarkUnmarkBRD)
+                Case 2 'SQL
+                    cmdEmailMarkUnmark.Connection = cnnhome
+                    cmdEmailMarkUnmark.CommandText = strEmailSQL
+                    daEmailMarkUnmark.SelectCommand = cmdEmailMarkUnmark
+                    daEmailMarkUnmark.Fill(dsEmailMarkUnmark)
+                    cmdbuilderEmailMarkUnmark = New SqlClient.SqlCommandBuilder(daEmailMarkUnmark)
+            End Select
+            UltraGrid1.DataSource = dsEmailMarkUnmark
+            UltraGrid1.DataBind()
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "PRINEREX.frmEmailMarkUnmarkNet.EmailMarkUnmarkLoadGrid " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
+    Private Sub frmEmailMarkUnmarkNet_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        EmailMarkUnmarkLoadGrid()
+    End Sub
+
+    ''' <summary>
     ''' This depends on cmdShowNever_Click having stored a query first.
     ''' </summary>
     Private Sub btnShowNever_Click(sender As Object, e As EventArgs)

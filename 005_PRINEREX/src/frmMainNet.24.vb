@@ -19,7 +19,6 @@ Imports nsoftware.IPWorksZip
 Partial Public Class frmMainNET
     Inherits System.Windows.Forms.UserControl
 
-    Private Property frmSSHTransmit2a As frmSSHTransmit2
 #Region "Other forms interact with this form through events (allows direct control from outside this form)"
 #End Region
 

@@ -199,4 +199,184 @@ ErrorHandler:
         MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmManualMatchingNET.ClearLayouts " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
     End Sub
 
+    ''' <summary>
+    ''' Reloads both grids from the database and clears the selection totals.
+    ''' </summary>
+    Public Sub RefreshGrids()
+        On Error GoTo ErrorHandler
+        FillBankGrid()
+        FillGLGrid()
+        ResetTotals()
+        EnableButtons()
+        Exit Sub
+ErrorHandler:
+        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmManualMatchingNET.RefreshGrids " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
+    End Sub
+
+    ''' <summary>
+    ''' Match Bank to GL needs rows on both sides netting to zero; Match Bank and Match GL need two
+    ''' or more rows of their own side only, netting to zero; Force Match needs rows on both sides
+    ''' that do not net to zero.
+    ''' </summary>
+    Private Sub EnableButtons()
+        Dim intBank As Integer = ugBankGrid.Selected.Rows.Count
+        Dim intGL As Integer = ugGLGrid.Selected.Rows.Count
+        cmdMatchBanktoGL.Enabled = intBank > 0 And intGL > 0 And PVCurrencyDiff.Value = 0
+        cmdMatchBank.Enabled = intBank > 1 And intGL = 0 And PVCurrencyBank.Value = 0
+        cmdMatchGL.Enabled = intGL > 1 And intBank = 0 And PVCurrencyGL.Value = 0
+        cmdForceMatch.Enabled = intBank > 0 And intGL > 0 And PVCurrencyDiff.Value <> 0
+    End Sub
+
+    ''' <summary>
+    ''' The GL grid gets the bank grid's layout (see ugBankGrid_InitializeLayout), captioned
+    ''' "Unmatched GL".
+    ''' </summary>
+    Private Sub ugGLGrid_InitializeLayout(sender As Object, e As Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs) Handles ugGLGrid.InitializeLayout
+        Try
+            With ugGLGrid.DisplayLayout
+                .Override.AllowGroupBy = Infragistics.Win.DefaultableBoolean.False
+                .Override.GroupByColumnsHidden = Infragistics.Win.DefaultableBoolean.True
+                .GroupByBox.Hidden = True
+                .Override.AllowUpdate = Infragistics.Win.DefaultableBoolean.False
+                .Override.RowSelectors = Infragistics.Win.DefaultableBoolean.True
+                .Override.RowFilterMode = Infragistics.Win.UltraWinGrid.RowFilterMode.AllRowsInBand
+                .Override.ActiveRowAppearance.Reset()
+                .Override.AllowDelete = Infragistics.Win.DefaultableBoolean.False
+                .Override.AllowRowSummaries = Infragistics.Win.UltraWinGrid.AllowRowSummaries.True
+                If rsttblSystemPersistent.Fields("fldSysPersBoolean01").Value = False Then
+                    .Override.FilterUIProvider = Me.UltraGridFilterUIProvider1
+                Else
+                    .Override.FilterUIType = Infragistics.Win.UltraWinGrid.FilterUIType.FilterRow
+                    .Override.FilterOperandStyle = Infragistics.Win.UltraWinGrid.FilterOperandStyle.DropDownList
+                End If
+                .Override.AllowRowFiltering = Infragistics.Win.DefaultableBoolean.True
+                .Override.CellClickAction = If(intcustomcode = 2074, Infragistics.Win.UltraWinGrid.CellClickAction.Default, Infragistics.Win.UltraWinGrid.CellClickAction.RowSelect)
+                .CaptionVisible = Infragistics.Win.DefaultableBoolean.True
+                With .Bands(0)
+                    .Columns("Date").Format = "d"
+                    .Columns("Date").CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right
+                    .Columns("CheckNumber").Header.Caption = "Check"
+                    .Columns("CheckNumber").CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right
+                    .Columns("Amount").CellAppearance.TextHAlign = Infragistics.Win.HAlign.Right
+                    .Columns("Amount").Format = "c"
+                    .Columns("Description").Width = 150
+                    .Columns("Text1").Header.Caption = "Matching Field (Text1)"
+                    .Columns("Text5").Header.Caption = "Category"
+                    .Columns("sourceseq").Header.Caption = "Record Number"
+                    .Columns("dtperiod").Header.Caption = "Period"
+                    .Columns("SiteAN").Header.Caption = "Site A/N"
+                    .Columns("userdesc").Header.Caption = "Follow_up"
+                    For Each strColumn As String In New String() {"RecStmtCat", "recordtype", "Site", "SiteAN", "Text2", "Text3", "Text4", "Text5", "BAI", "bankorgl", "Audit", "MatchStatus", "Period", "PeriodMatch",
+                        "sourceseq", "amountreport", "recrunlog", "amountgross", "dtperiod", "Matchto", "Date2", "fldOrigin", "fldStatus", "ImportNo", "fldAbsoluteAmount",
+                        "Text26", "fldMasterBothNumber1", "fldLastModify_Date", "fldLastModify_UserName", "fldLastModify_Computername", "Text6", "Text7", "Text8", "Text9", "Text10"}
+                        Try : .Columns(strColumn).Hidden = True : Catch ex As Exception : End Try
+                    Next
+                    .Columns("Text5").Hidden = Not bolTypesOn_Off
+                    If bolSitesOn_Off Then
+                        .Columns("Site").Hidden = bolSiteAN_orNUM
+                        .Columns("SiteAN").Hidden = Not bolSiteAN_orNUM
+                    End If
+                    If bolExcludeUnmatchedFromRematching Then .Columns("Text26").Hidden = False
+                    .SortedColumns.Add("Date", False, False)
+                End With
+            End With
+            ugGLGrid.Text = "Unmatched GL"
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmManualMatchingNET.ugGLGrid_InitializeLayout " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Bank-only and GL-only matches run the Bank to GL match with its single-side flags set.
+    ''' </summary>
+    Private Sub cmdMatchBank_Click(sender As Object, e As EventArgs) Handles cmdMatchBank.Click
+        bolIsBankOnlyMatch = True
+        bolPassingBankOnlyGF = True
+        Try
+            cmdMatchBanktoGL_Click(sender, e)
+        Finally
+            bolIsBankOnlyMatch = False
+            bolPassingBankOnlyGF = False
+        End Try
+        EnableButtons()
+    End Sub
+
+    Private Sub cmdMatchGL_Click(sender As Object, e As EventArgs) Handles cmdMatchGL.Click
+        bolIsGLOnlyMatch = True
+        bolPassingGLOnlyGF = True
+        Try
+            cmdMatchBanktoGL_Click(sender, e)
+        Finally
+            bolIsGLOnlyMatch = False
+            bolPassingGLOnlyGF = False
+        End Try
+        EnableButtons()
+    End Sub
+
+    ''' <summary>
+    ''' Asks (frmForceMatch) whether rows that do not net to zero are matched with an offset record.
+    ''' </summary>
+    Private Sub cmdForceMatch_Click(sender As Object, e As EventArgs) Handles cmdForceMatch.Click
+        bolContinueForceMatch = False
+        frmForceMatch2.ShowDialog()
+        If bolContinueForceMatch Then cmdMatchBanktoGL_Click(sender, e)
+        bolContinueForceMatch = False
+        EnableButtons()
+    End Sub
+
+    Private Sub btnRefreshGrid_Click(sender As Object, e As EventArgs) Handles btnRefreshBankGrid.Click, btnRefreshGLGrid.Click
+        On Error GoTo ErrorHandler
+        If sender Is btnRefreshBankGrid Then FillBankGrid() Else FillGLGrid()
+        ResetTotals()
+        EnableButtons()
+        Exit Sub
+ErrorHandler:
+        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmManualMatchingNET.btnRefreshGrid_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
+    End Sub
+
+    Private Sub btnToolStripExcelGL_Click(sender As Object, e As EventArgs) Handles btnToolStripExcelGL.Click
+        Try
+            Dim strFile As String = If(boluseRemoteReportsDirectories, strRemoteReportsDirectory & "\Reports\", globalstrdefaultdirVB & "Reports\") & "Unmatched_GL_" & Format(System.DateTime.Today, "yyyyMMdd") & ".xlsx"
+            Me.UltraGridExcelExporter1.Export(Me.ugGLGrid, strFile)
+            Process.Start(strFile)
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmManualMatchingNET.btnToolStripExcelGL_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
+    Private Sub btnToolStripPrint_Click(sender As Object, e As EventArgs) Handles btnToolStripBankPrint.Click, btnToolStripGLPrint.Click
+        Try
+            UltraGridPrintDocument1.Grid = If(sender Is btnToolStripBankPrint, ugBankGrid, ugGLGrid)
+            UltraPrintPreviewDialog1.Document = UltraGridPrintDocument1
+            UltraPrintPreviewDialog1.ShowDialog(Me)
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmManualMatchingNET.btnToolStripPrint_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Writes a follow-up note (userdesc) on the selected rows of one grid, then reloads that grid.
+    ''' </summary>
+    Private Sub btnEditFollowUp_Click(sender As Object, e As EventArgs) Handles btnEditFollowUpBank.Click, btnEditFollowUpGL.Click
+        Try
+            Dim ug As Infragistics.Win.UltraWinGrid.UltraGrid = If(sender Is btnEditFollowUpBank, ugBankGrid, ugGLGrid)
+            If ug.Selected.Rows.Count = 0 Then
+                MessageBox.Show("Please first select record(s).")
+                Exit Sub
+            End If
+            Dim strNote As String = InputBox("Follow-up note for the " & ug.Selected.Rows.Count & " selected record(s):", "Follow-up", "" & ug.Selected.Rows(0).Cells("userdesc").Value)
+            If strNote = "" Then Exit Sub
+            Dim cmd As New SqlClient.SqlCommand("UPDATE tblmasterboth SET userdesc = @userdesc WHERE sourceseq = @sourceseq", cnnhome)
+            For i As Integer = 0 To ug.Selected.Rows.Count - 1
+                cmd.Parameters.Clear()
+                cmd.Parameters.AddWithValue("@userdesc", strNote)
+                cmd.Parameters.AddWithValue("@sourceseq", ug.Selected.Rows(i).Cells("sourceseq").Value)
+                cmd.ExecuteNonQuery()
+            Next
+            If ug Is ugBankGrid Then FillBankGrid() Else FillGLGrid()
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmManualMatchingNET.btnEditFollowUp_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
 End Class

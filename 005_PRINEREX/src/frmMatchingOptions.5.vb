@@ -403,4 +403,118 @@ Partial Public Class frmMatchingOptions
     End Sub
 #End Region
 
+#Region "Matching Options"
+    ''' <summary>
+    ''' The matching options of the first panels. Each is kept in tblPersistent2 in the column
+    ''' "fldMO_" followed by the control's name (check boxes and option buttons as True/False,
+    ''' the numeric and currency editors as their value, the text editors as their text).
+    ''' </summary>
+    Private Function MatchingOptionControls() As Control()
+        Return New Control() {chkChecktoCheck, chkVoidtoIssue, chkNonCheck, chkAlphaMatch, optAlpha, optNumeric, chkfuture1, chkfuture2, chkAmount2, chkDate,
+            chkTransactionType, chkSiteNumber, chkAmountDateInclude, chkLegacyAmountMatching, chkMaxDays, chkMinDays, numMaxDays, numMinDays, numMaxDays2, numMinDays2,
+            txtMaxNumofDaysAmount, txtMaxNumofDaysIncremental, ChkManytoMany, chkCreditCard, curMMTolerance, numMMEarliest2, numMMLatest2, chkMMLegacyText_MM_1,
+            chkMMRule_MM_Check_2, chkMMRule_MM_Date_3, chkMMRule_1M_GroupOnly_4, chkMMRule_MM_DateCat_5, chkMMRule_1M_UseText1_6, chkMMRule_MM_GroupOnly_7,
+            chkMMRule_MM_UseText1_8, chkMMRule_1M_DateCat_9, chkMMRule_1M_Date_10, CurEditorToleranceBank_GL, CurEditorToleranceBank_Bank, CurEditorToleranceGL_GL,
+            chkExcludeSelectUnmatchedFromRematching, chkExcludeCategorizedFromAmountOnly, chkExcludeCategorizedFromAmountOnlyNew, chkDisplay1PeriodOptionBank,
+            chkDisplay1PeriodOptionGL, chkSuppressMoreThan1PeriodWarning, chkTrackConditional}
+    End Function
+
+    ''' <summary>
+    ''' Fills the options from tblPersistent2 (a Null leaves the designer value) and loads the
+    ''' category rules, the category list and their view settings.
+    ''' </summary>
+    Private Sub frmMatchingOptions_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Try
+            ' The form's own tblPersistent3 and tblPersistent4 recordsets, which the saves write to.
+            For Each rst As ADODB.Recordset In New ADODB.Recordset() {rsttblPersistent3, rsttblPersistent4}
+                If rst.State <> 0 Then rst.Close()
+            Next
+            rsttblPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
+            rsttblPersistent4.Open("SELECT * FROM tblPersistent4", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
+            For Each ctl As Control In MatchingOptionControls()
+                Dim objValue As Object = rsttblPersistent2.Fields("fldMO_" & ctl.Name).Value
+                If objValue Is DBNull.Value Then Continue For
+                If TypeOf ctl Is CheckBox Then
+                    CType(ctl, CheckBox).Checked = objValue
+                ElseIf TypeOf ctl Is RadioButton Then
+                    CType(ctl, RadioButton).Checked = objValue
+                ElseIf ctl.Name.StartsWith("txt") Then
+                    ctl.Text = objValue
+                Else
+                    CObj(ctl).Value = objValue
+                End If
+            Next
+            chkRulesOnOff.Checked = rsttblPersistent2.Fields("fldPers2bool49").Value = True
+            chkCopyToDescriptionCatList.Checked = rsttblPersistent2.Fields("fldPers2Long18").Value = 1
+            chkViewConditional.Checked = rsttblPersistent3.Fields("fldPers3bool52").Value = True
+            chkViewTest2nd.Checked = rsttblPersistent3.Fields("fldPers3bool42").Value = True
+            chkViewTest3rd.Checked = rsttblPersistent3.Fields("fldPers3bool43").Value = True
+            chkViewTestCopy.Checked = rsttblPersistent3.Fields("fldPers3bool44").Value = True
+            chkSuppressCatRulesPrompt.Checked = rsttblPersistent4.Fields("fldPers4bool11").Value = True
+            LoadBankCCGrid()
+            LoadGLCCGrid()
+            LoadbankCCGridCatList()
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMatchingOptions.frmMatchingOptions_Load " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Writes the matching options to tblPersistent2. From its own button it then closes the form;
+    ''' called from the category save (bolSuppress1stPanelSaveMessagebox) it only saves, silently.
+    ''' </summary>
+    Private Sub cmdSaveandClose_Click(sender As Object, e As EventArgs) Handles cmdSaveandClose.Click
+        Try
+            For Each ctl As Control In MatchingOptionControls()
+                Dim objValue As Object
+                If TypeOf ctl Is CheckBox Then
+                    objValue = CType(ctl, CheckBox).Checked
+                ElseIf TypeOf ctl Is RadioButton Then
+                    objValue = CType(ctl, RadioButton).Checked
+                ElseIf ctl.Name.StartsWith("txt") Then
+                    objValue = ctl.Text
+                Else
+                    objValue = CObj(ctl).Value
+                End If
+                rsttblPersistent2.Fields("fldMO_" & ctl.Name).Value = If(objValue, DBNull.Value)
+            Next
+            rsttblPersistent2.Update()
+            bolExcludeUnmatchedFromRematching = chkExcludeSelectUnmatchedFromRematching.Checked
+            RaiseEvent frmMatchingOptions(0, "REFRESHP2", "")
+            If bolSuppress1stPanelSaveMessagebox = False Then MessageBox.Show("Matching options saved.", "Matching Options")
+            If sender Is cmdSaveandClose Then Me.Close()
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMatchingOptions.cmdSaveandClose_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Writes each category's name (tblCreditCardTypes.CardName) onto the rules of that record
+    ''' type (tblCreditCards.fldCatText05) and reloads the rule grids.
+    ''' </summary>
+    Private Sub cmdUpdateCategoriesinRules_LinkClicked()
+        Try
+            For Each drType As DataRow In dsCLBankCat.Tables(0).Rows
+                If drType.RowState = DataRowState.Deleted OrElse IsDBNull(drType("RecordType")) Then Continue For
+                Select Case intDatabase
+                    Case 1
+                        Dim cmd As New OleDb.OleDbCommand("UPDATE tblCreditCards SET fldCatText05 = ? WHERE RecordType = ?", cnnhomebrd)
+                        cmd.Parameters.AddWithValue("@CardName", drType("CardName") & "")
+                        cmd.Parameters.AddWithValue("@RecordType", drType("RecordType"))
+                        cmd.ExecuteNonQuery()
+                    Case 2
+                        Dim cmd As New SqlClient.SqlCommand("UPDATE tblCreditCards SET fldCatText05 = @CardName WHERE RecordType = @RecordType", cnnhome)
+                        cmd.Parameters.AddWithValue("@CardName", drType("CardName") & "")
+                        cmd.Parameters.AddWithValue("@RecordType", drType("RecordType"))
+                        cmd.ExecuteNonQuery()
+                End Select
+            Next
+            LoadBankCCGrid()
+            LoadGLCCGrid()
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMatchingOptions.cmdUpdateCategoriesinRules_LinkClicked " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+#End Region
+
 End Class

@@ -175,6 +175,46 @@ Partial Public Class frmRecurring
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Writes the session amounts edited in ugRecurring back to tblACHCEV: the debit and credit
+    ''' columns are joined into fldRecurringAmount (fldCEVCurrency2 less fldCEVCurrency3) and, with
+    ''' grouping on, into fldCEVCurrency1 (fldCEVCurrency4 less fldCEVCurrency5). Only rows whose
+    ''' values differ from dsRecurOriginal are written.
+    ''' </summary>
+    Public Sub RecurSaveRecords()
+        ugRecurring.UpdateData()
+        Dim intSaved As Integer = 0
+        For i As Integer = 0 To dsRecurRecords.Tables("Table").Rows.Count - 1
+            Dim dr As DataRow = dsRecurRecords.Tables("Table").Rows(i)
+            Dim drOld As DataRow = dsRecurOriginal.Tables("Table").Rows(i)
+            Dim decAmount As Decimal = RecurValue(dr, "fldCEVCurrency2") - RecurValue(dr, "fldCEVCurrency3")
+            Dim decAmount2 As Decimal = RecurValue(dr, "fldCEVCurrency1")
+            If grpGroupRecur.Visible Then decAmount2 = RecurValue(dr, "fldCEVCurrency4") - RecurValue(dr, "fldCEVCurrency5")
+            If decAmount = RecurValue(drOld, "fldRecurringAmount") And decAmount2 = RecurValue(drOld, "fldCEVCurrency1") And CBool(dr("fldActive")) = CBool(drOld("fldActive")) Then Continue For
+            Select Case intDatabase
+                Case 1
+                    Dim cmd As New OleDb.OleDbCommand("UPDATE tblACHCEV SET fldRecurringAmount = ?, fldCEVCurrency1 = ?, fldActive = ? WHERE sourceseq = ?", cnnhomebrd)
+                    cmd.Parameters.AddWithValue("@a", decAmount) : cmd.Parameters.AddWithValue("@b", decAmount2)
+                    cmd.Parameters.AddWithValue("@c", CBool(dr("fldActive"))) : cmd.Parameters.AddWithValue("@s", dr("sourceseq"))
+                    If cnnhomebrd.State = ConnectionState.Closed Then cnnhomebrd.Open()
+                    cmd.ExecuteNonQuery()
+                Case 2
+                    Dim cmd As New SqlClient.SqlCommand("UPDATE tblACHCEV SET fldRecurringAmount = @a, fldCEVCurrency1 = @b, fldActive = @c WHERE sourceseq = @s", cnnhome)
+                    cmd.Parameters.AddWithValue("@a", decAmount) : cmd.Parameters.AddWithValue("@b", decAmount2)
+                    cmd.Parameters.AddWithValue("@c", CBool(dr("fldActive"))) : cmd.Parameters.AddWithValue("@s", dr("sourceseq"))
+                    If cnnhome.State = ConnectionState.Closed Then cnnhome.Open()
+                    cmd.ExecuteNonQuery()
+            End Select
+            intSaved += 1
+        Next
+        MessageBox.Show(intSaved & " profile(s) saved.", "Recurring Amounts Saved")
+    End Sub
+
+    Private Function RecurValue(dr As DataRow, strColumn As String) As Decimal
+        If IsDBNull(dr(strColumn)) Then Return 0
+        Return CDec(dr(strColumn))
+    End Function
+
     Private Sub btnRecurReset_Click(sender As Object, e As EventArgs) Handles btnRecurReset.Click
         Try
 

@@ -277,5 +277,168 @@ Partial Public Class frmSSH2
 
     End Sub
 
+    ''' <summary>
+    ''' Loads the saved SFTP settings of tblPersistent3 into the wizard (the fields cmdSave_Click writes).
+    ''' </summary>
+    Private Sub frmSSH2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        On Error GoTo ErrorHandler
+        Dim rstPersistent3 As New ADODB.Recordset
+        rstPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
+        If Not (rstPersistent3.BOF And rstPersistent3.EOF) Then
+            txtServer.Text = rstPersistent3.Fields("fldPers3Text01").Value & ""
+            txtUser.Text = rstPersistent3.Fields("fldPers3Text02").Value & ""
+            txtFilePathCompany.Text = rstPersistent3.Fields("fldPers3Text03").Value & ""
+            txtPassword.Text = rstPersistent3.Fields("fldPers3Text04").Value & ""
+            txtpassword2nd.Text = rstPersistent3.Fields("fldPers3Text52").Value & ""
+            txtPublicKeyFromBank.Text = rstPersistent3.Fields("fldPers3Text05").Value & ""
+            txtfolder.Text = rstPersistent3.Fields("fldPers3Text06").Value & ""
+            txtRemoteDirectory.Text = txtfolder.Text
+            txtfilename.Text = rstPersistent3.Fields("fldPers3Text07").Value & ""
+            chkSSHLogFileCreate.Checked = rstPersistent3.Fields("fldPers3bool11").Value = True
+            chkSSHLogFileOpen.Checked = rstPersistent3.Fields("fldPers3bool12").Value = True
+            chkSSHBinary_ASCII.Checked = rstPersistent3.Fields("fldPers3bool18").Value = True
+            chkSSHSuppressTransmissionWindow.Checked = rstPersistent3.Fields("fldPers3bool34").Value = True
+            chkVerboseLogging.Checked = rstPersistent3.Fields("fldPers3bool17").Value = True
+            optRemoteFolderExact.Checked = rstPersistent3.Fields("fldPers3bool60").Value = True
+            optRemoteFolderLegacy.Checked = Not optRemoteFolderExact.Checked
+            Select Case Val(rstPersistent3.Fields("fldPers3Curr06").Value & "")
+                Case 1 : optAuthTypeCommonPasswordOnly.Checked = True
+                Case 2 : optAuthTypeCommonKey.Checked = True
+                Case 3 : optAuthTypeAdvanced.Checked = True
+            End Select
+            cbAuthType.SelectedIndex = Val(rstPersistent3.Fields("fldPers3Long01").Value & "")
+            If Val(rstPersistent3.Fields("fldPers3Long02").Value & "") > 0 Then NumUpDwnPortNumber.Value = rstPersistent3.Fields("fldPers3Long02").Value
+        End If
+        rstPersistent3.Close()
+        Exit Sub
+ErrorHandler:
+        MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmSSH2.frmSSH2_Load " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+    End Sub
+
+    ''' <summary>
+    ''' Logs on with the settings on the form, the way frmSSHTransmit2 logs on with the saved ones:
+    ''' cbAuthType's index is the authentication type (the common choices 1 and 2 stand for types
+    ''' 0 and 10), txtFilePathCompany the key file, txtPassword password 'A', txtpassword2nd key file
+    ''' password 'B', txtPublicKeyFromBank the server's host key. Then the remote folder is listed.
+    ''' </summary>
+    Private Sub cmdConnect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdConnect.Click
+        Try
+            Dim intAuthMethod As Integer = Math.Max(cbAuthType.SelectedIndex, 0)
+            If optAuthTypeCommonPasswordOnly.Checked Then intAuthMethod = 0
+            If optAuthTypeCommonKey.Checked Then intAuthMethod = 10
+            ' Per type: P password, K public key, M password and key, N none; the key store: E PEM, F PFX, A detected, P PPK.
+            Dim strMode As String = Mid("PKKMMMMNMMKMKMKMKM", intAuthMethod + 1, 1)
+            Dim strStore As String = Mid("-EFEEFF-EFAAPPAAPP", intAuthMethod + 1, 1)
+            Dim strKeyPassword As String = If(intAuthMethod = 8 Or intAuthMethod = 9 Or intAuthMethod >= 14, txtpassword2nd.Text, txtPassword.Text)
+            If bolActiveConnection Then sftp.SSHLogoff()
+            bolActiveConnection = False
+            txtSSHStatus.Text = ""
+            sftp.SSHUser = txtUser.Text
+            Select Case strMode
+                Case "P" : sftp.SSHAuthMode = nsoftware.IPWorksSSH.SFTPClientSSHAuthModes.amPassword
+                Case "K" : sftp.SSHAuthMode = nsoftware.IPWorksSSH.SFTPClientSSHAuthModes.amPublicKey
+                Case "M" : sftp.SSHAuthMode = nsoftware.IPWorksSSH.SFTPClientSSHAuthModes.amMultiFactor
+                Case Else : sftp.SSHAuthMode = nsoftware.IPWorksSSH.SFTPClientSSHAuthModes.amNone
+            End Select
+            If strMode <> "K" Then sftp.SSHPassword = txtPassword.Text
+            If strStore <> "-" Then
+                Dim ctStore As nsoftware.IPWorksSSH.CertStoreTypes = nsoftware.IPWorksSSH.CertStoreTypes.cstPEMKeyFile
+                If strStore = "F" Then ctStore = nsoftware.IPWorksSSH.CertStoreTypes.cstPFXFile
+                If strStore = "A" Then ctStore = nsoftware.IPWorksSSH.CertStoreTypes.cstAuto
+                If strStore = "P" Then ctStore = nsoftware.IPWorksSSH.CertStoreTypes.cstPPKFile
+                sftp.SSHCert = New nsoftware.IPWorksSSH.Certificate(ctStore, txtFilePathCompany.Text, strKeyPassword, "*")
+            End If
+            If intAuthMethod <> 0 And intAuthMethod <> 7 And Len(Trim(txtPublicKeyFromBank.Text)) > 0 Then
+                sftp.SSHAcceptServerHostKey = New nsoftware.IPWorksSSH.Certificate(nsoftware.IPWorksSSH.CertStoreTypes.cstSSHPublicKeyFile, txtPublicKeyFromBank.Text, strKeyPassword, "*")
+            End If
+            If chkSSHBinary_ASCII.Checked Then sftp.Config("TransferMode=1")
+            Me.Cursor = Cursors.WaitCursor
+            sftp.SSHLogon(txtServer.Text, CInt(NumUpDwnPortNumber.Value))
+            bolActiveConnection = True
+            If Len(Trim(txtfolder.Text)) > 0 Then sftp.ChangeRemotePath(txtfolder.Text)
+            Remote_Dir_Refresh()
+            Me.Cursor = Cursors.Default
+            cmdConnect2.Enabled = False
+            If Not bolSuppressTestConnectionText Then MessageBox.Show("Connected to " & txtServer.Text & ".", "Connection Succeeded")
+        Catch excError As Exception
+            Me.Cursor = Cursors.Default
+            MsgBox("The connection failed:" & vbNewLine & excError.Message & vbNewLine & vbNewLine & strSSHStatusHolding, MsgBoxStyle.Exclamation, "SFTP Connection")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Lists the current remote folder in lvwRemoteDir (folders first) and keeps the folders met in
+    ''' cboRemotePath.
+    ''' </summary>
+    Private Sub Remote_Dir_Refresh()
+        lblRemoteFolder.Text = sftp.RemotePath
+        If Not cboRemotePath.Items.Contains(sftp.RemotePath) Then cboRemotePath.Items.Add(sftp.RemotePath)
+        cboRemotePath.Text = sftp.RemotePath
+        sftp.ListDirectory()
+        lvwRemoteDir.Items.Clear()
+        For Each bolDirs As Boolean In New Boolean() {True, False}
+            For Each entry As nsoftware.IPWorksSSH.SFTPDirEntry In sftp.DirList
+                If entry.IsDir <> bolDirs Or entry.FileName = "." Or entry.FileName = ".." Then Continue For
+                Dim itm As ListViewItem = lvwRemoteDir.Items.Add(entry.FileName)
+                itm.SubItems.Add(If(entry.IsDir, "<DIR>", CStr(entry.FileSize)))
+                itm.SubItems.Add(entry.FileTime)
+                itm.Tag = entry.IsDir
+            Next
+        Next
+    End Sub
+
+    ''' <summary>Opens a remote folder double-clicked in the list.</summary>
+    Private Sub lvwRemoteDir_DoubleClick(sender As Object, e As EventArgs) Handles lvwRemoteDir.DoubleClick
+        Try
+            If lvwRemoteDir.SelectedItems.Count = 0 OrElse Not CBool(lvwRemoteDir.SelectedItems(0).Tag) Then Exit Sub
+            sftp.ChangeRemotePath(lvwRemoteDir.SelectedItems(0).Text)
+            Remote_Dir_Refresh()
+        Catch excError As Exception
+            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmSSH2.lvwRemoteDir_DoubleClick " & vbNewLine & Err.Description & vbNewLine & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
+    Private Sub cboRemotePath_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboRemotePath.SelectedIndexChanged
+        Try
+            If Not bolActiveConnection Or cboRemotePath.Text = sftp.RemotePath Then Exit Sub
+            sftp.ChangeRemotePath(cboRemotePath.Text)
+            Remote_Dir_Refresh()
+        Catch excError As Exception
+            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmSSH2.cboRemotePath_SelectedIndexChanged " & vbNewLine & Err.Description & vbNewLine & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
+    Private Sub cmdBrowse_Click(sender As Object, e As EventArgs) Handles cmdBrowse.Click
+        Dim dlg As New OpenFileDialog With {.Title = "Your private key file", .Filter = "Key files (*.pem;*.pfx;*.ppk;*.key)|*.pem;*.pfx;*.ppk;*.key|All files (*.*)|*.*"}
+        If dlg.ShowDialog() = DialogResult.OK Then txtFilePathCompany.Text = dlg.FileName
+    End Sub
+
+    Private Sub cmdBrowseforPUB_Click(sender As Object, e As EventArgs) Handles cmdBrowseforPUB.Click
+        Dim dlg As New OpenFileDialog With {.Title = "The server's public (host) key", .Filter = "Public keys (*.pub)|*.pub|All files (*.*)|*.*"}
+        If dlg.ShowDialog() = DialogResult.OK Then txtPublicKeyFromBank.Text = dlg.FileName
+    End Sub
+
+    ''' <summary>
+    ''' Without a stored host key the server's key is shown once and accepted only if the user agrees.
+    ''' </summary>
+    Private Sub sftp_OnSSHServerAuthentication(sender As Object, e As nsoftware.IPWorksSSH.SFTPClientSSHServerAuthenticationEventArgs) Handles sftp.OnSSHServerAuthentication
+        If e.Accept Then Exit Sub
+        If bolSuppressInteractiveMessage Then Exit Sub
+        e.Accept = MessageBox.Show("The server's host key fingerprint is " & e.Fingerprint & "." & vbNewLine & "Do you trust this server?", "Server Host Key", MessageBoxButtons.YesNo) = DialogResult.Yes
+    End Sub
+
+    Private Sub sftp_OnSSHStatus(sender As Object, e As nsoftware.IPWorksSSH.SFTPClientSSHStatusEventArgs) Handles sftp.OnSSHStatus
+        strSSHStatusHolding &= e.Message & vbCrLf
+        txtSSHStatus.AppendText(e.Message & vbCrLf)
+    End Sub
+
+    Private Sub frmSSH2_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        Try
+            If bolActiveConnection Then sftp.SSHLogoff()
+        Catch ex As Exception
+        End Try
+        bolActiveConnection = False
+    End Sub
+
     Public Delegate Sub frmSSH2eventhandler(ByVal lngsourceseqNET As Integer, ByVal stractionfromNET As String, ByVal strNETreportname As String)
 End Class

@@ -592,7 +592,7 @@ Public Class frmSSHTransmit2
 556:
                         Dim strtemp3 = Err.Description
 558:
-                        If InStr(LCase(strtemp3), "cannot resolve path", 1) Then
+                        If InStr(LCase(strtemp3), "cannot resolve path", CompareMethod.Text) Then
 560:
                             Err.Clear()
 562:
@@ -608,7 +608,7 @@ Public Class frmSSHTransmit2
 572:
                         Dim strtemp3 = Err.Description
 574:
-                        If InStr(LCase(strtemp3), "interactive", 1) Then
+                        If InStr(LCase(strtemp3), "interactive", CompareMethod.Text) Then
 576:
                             If bolVerboseLogging Then
 578:
@@ -1026,7 +1026,7 @@ Public Class frmSSHTransmit2
 972:
             Dim strtemp As String = Err.Description
 974:
-            If InStr(LCase(strtemp), "open remote file failed", 1) Then
+            If InStr(LCase(strtemp), "open remote file failed", CompareMethod.Text) Then
 976:
                 MsgBox("You are unable to upload/transmit the file." & vbCrLf & "Note: You have logged in successfully." & vbCrLf & vbCrLf & "Most likely:" & vbCrLf & "--A file already exists with this name on the server" & vbCrLf & "  (if so, find out how often the file is read/cleared), or" & vbCrLf & vbCrLf & "--You do not have the proper permissions to upload to this directory" & vbCrLf & "  (" & sftp.RemotePath & "), or " & vbCrLf & vbCrLf & "--If testing with TALLAVIK, use custom code 2105 for testing." & vbCrLf & vbCrLf & "Procedure: PRINEREX.SSHTransmit2.TransmitNow " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
 978:
