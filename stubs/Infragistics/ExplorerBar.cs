@@ -172,14 +172,15 @@ namespace Infragistics.Win.UltraWinExplorerBar
                     if (!i.Visible) continue;
                     var it = i;
                     bool textless = sel.Settings.Style == GroupStyle.ItemsWithoutTextSmall || sel.Settings.Style == GroupStyle.ItemsWithoutTextLarge;
-                    var link = new LinkLabel
+                    Image img = i.Settings.AppearancesSmall.Appearance.ResolveImage(ImageListSmall);
+                    var link = new Button
                     {
-                        Text = textless && i.Settings.AppearancesSmall.Appearance.Image != null ? "" : (i.Text ?? i.Key), AutoSize = true, Enabled = i.Enabled,
-                        LinkBehavior = LinkBehavior.HoverUnderline, Margin = new Padding(6 + i.Settings.Indent, 3, 3, 3),
-                        Image = i.Settings.AppearancesSmall.Appearance.ResolveImage(ImageListSmall), ImageAlign = ContentAlignment.MiddleLeft
+                        Text = textless && img != null ? "" : (i.Text ?? i.Key), AutoSize = true, Enabled = i.Enabled, FlatStyle = FlatStyle.Flat,
+                        ForeColor = SystemColors.HotTrack, Image = img, TextImageRelation = TextImageRelation.ImageBeforeText,
+                        ImageAlign = ContentAlignment.MiddleLeft, TextAlign = ContentAlignment.MiddleLeft, Margin = new Padding(3 + i.Settings.Indent, 1, 3, 1), Cursor = Cursors.Hand
                     };
-                    if (link.Image != null) { link.Padding = new Padding(link.Image.Width + 2, 0, 0, 0); link.AutoSize = true; }
-                    link.LinkClicked += (s, e) => PerformItemClick(it);
+                    link.FlatAppearance.BorderSize = 0;
+                    link.Click += (s, e) => PerformItemClick(it);
                     items.Controls.Add(link);
                 }
             }
