@@ -24,4 +24,5 @@ mono "$sqlserver" --port "$sql_port" --data "$data" & sql_pid=$!
 mono "$root/stubs/QuickBooksOnline/bin/Debug/QuickBooksOnline.exe" --port "$qbo_port" --data "$data/qbo-company.json" & qbo_pid=$!
 trap 'kill $sql_pid $qbo_pid 2>/dev/null' EXIT
 export SMO_SQLSERVERS=${SMO_SQLSERVERS:-127.0.0.1,$sql_port} OUTLOOK_OUTBOX=${OUTLOOK_OUTBOX:-$data/Outbox}
+export QBO_CUSTOMBASEURL=${QBO_CUSTOMBASEURL:-http://127.0.0.1:$qbo_port}
 mono "$root/005_PRINEREX/host/bin/Debug/PRINEREX.Host.exe" --account Sample --data "$data" --accounts "$data/accounts.brd"

@@ -2,7 +2,7 @@ namespace QuickBooksInterop {
 /// <summary>
 /// A flat set of search criteria. Strings default to "" and integers to 0, and Clone is shallow.
 /// </summary>
-internal sealed class AccountRecord : System.ICloneable {
+internal sealed partial class AccountRecord : System.ICloneable {
 private string dateTimeFrom= "";
 private string dateTimeTo= "";
 private int activeStatus= 0;

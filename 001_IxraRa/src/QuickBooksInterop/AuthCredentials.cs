@@ -2,7 +2,7 @@ using System;
 
 namespace QuickBooksInterop
 {
-	internal sealed class AuthCredentials : ICloneable
+	internal sealed partial class AuthCredentials : ICloneable
 	{
 		// private variables
 		string userName;

@@ -174,7 +174,7 @@ protected internal override string HandleSpecialField(RequestReader reader)
   if (reader.IsGet()) {
    return ((CreditMemoLine)Lines.GetItems()[index]).BuildXmlText();
   }
-  ((CreditMemoLine)Lines.GetItems()[index]).SetInventorySiteLocationRef(reader.GetValue());
+  ((CreditMemoLine)Lines.GetItems()[index]).SetInventorySiteLocationId(reader.GetValue());
  }
  else if (reader.IsField("LineItems.InventorySiteLocationName")) {
   int index  = reader.GetIndex();

@@ -298,7 +298,7 @@ protected internal override void ResetFields()
 /// </summary>
 public Customer2(object host, object owner): base(owner)
 {
- if (host is IQBHost) base.Listener = (IQBHost)host;
+ if (host is IConfigurable) base.Listener = (IConfigurable)host;
  // Fields must be built before the flags below are reset, and before any accessor is used.
  ResetFields();
  includeDeliveryMethodFlag = false;

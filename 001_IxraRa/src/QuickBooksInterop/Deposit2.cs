@@ -30,8 +30,8 @@ namespace QuickBooksInterop
 		public Deposit2(object session, object owner) : base(owner)
 		{
 			// A session of any other type leaves Listener unset.
-			if (session is QbTxnSession)
-				Listener = ((QbTxnSession)session);
+			if (session is IConfigurable)
+				Listener = ((IConfigurable)session);
 
 			ResetFields();
 		}

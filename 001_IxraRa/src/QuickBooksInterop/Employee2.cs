@@ -223,8 +223,8 @@ namespace QuickBooksInterop
         public Employee2(object session, object owner) : base(owner)
         {
             // A session of any other type leaves Listener unset.
-            if (session is QbListSession)
-                base.Listener = (QbListSession)session;
+            if (session is IConfigurable)
+                base.Listener = (IConfigurable)session;
 
             ResetFields();
         }

@@ -761,7 +761,7 @@ namespace QuickBooksInterop
             this.Children[this.ChildCount++] = this.markupRate;
             this.Children[this.ChildCount++] = this.markupRatePercent;
             this.Children[this.ChildCount++] = this.PriceLevel;
-            this.Children[this.ChildCount++] = this.elementName;
+            this.Children[this.ChildCount++] = this.OverrideItemAccount;
             this.Children[this.ChildCount++] = this.Other1;
             this.Children[this.ChildCount++] = this.Other2;
         }

@@ -3,7 +3,7 @@ namespace QuickBooksInterop {
 /// Base class for a line item. Children fixes the XML element order, and most setters refuse to
 /// edit lines that belong to a group.
 /// </summary>
-internal class ItemLine2 : AddModAggregate, System.ICloneable {
+internal partial class ItemLine2 : AddModAggregate, System.ICloneable {
 
 protected internal ListOrNameRefField Item;
 protected internal ListOrNameRefField InventorySiteRef;

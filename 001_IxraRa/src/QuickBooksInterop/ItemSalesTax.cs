@@ -3,7 +3,7 @@ namespace QuickBooksInterop {
 /// Wraps a single list reference. MemberwiseClone copies the reference field itself, so a clone
 /// shares the same itemRef.
 /// </summary>
-internal sealed class ItemSalesTax : System.ICloneable {
+internal sealed partial class ItemSalesTax : System.ICloneable {
 private ListOrNameRefField itemRef;
 internal ItemSalesTax() {
 // There is no parent, and both access levels are 0.

@@ -29,7 +29,7 @@ namespace QuickBooksInterop {
         public ListQuery(object ownerInstance, object rcoCollection)
             : base(rcoCollection)
         {
-            if (ownerInstance is IListConnectorEvents ieContext) Listener = (IListConnectorEvents)ownerInstance;
+            if (ownerInstance is IConfigurable ieContext) Listener = (IConfigurable)ownerInstance;
             ResetFields();
         }
 
@@ -402,7 +402,7 @@ namespace QuickBooksInterop {
         public override void HandleResponse(string response) {
             base.ResetRequestState();
 
-            if (response.IndexOf("<" + GetProductName() + ">",
+            if (response.IndexOf("<" + ((QuickBooksConnector)this).GetProductName() + ">",
                     StringComparison.Ordinal) != -1) {
                 response = ParseReturnedObject(response, 0);
             }
@@ -708,11 +708,11 @@ namespace QuickBooksInterop {
             // check for sign-in error
             if (!finalSessionTicket.Equals("")) {
                 EngineException exc =
-                    CheckResponseStatus(XmlParser, -1, "/" + GetProductName() + "/SignonMsgsRs/SignonTicketRs");
+                    CheckResponseStatus(XmlParser, -1, "/" + ((QuickBooksConnector)this).GetProductName() + "/SignonMsgsRs/SignonTicketRs");
                 if (exc != null) throw exc; // forward the exception
             }
             try {
-                XmlParser.SetXPath("/" + GetProductName() + "/" + GetProductName() + "MsgsRs");
+                XmlParser.SetXPath("/" + ((QuickBooksConnector)this).GetProductName() + "/" + ((QuickBooksConnector)this).GetProductName() + "MsgsRs");
             } catch (EngineException) {
                 throw new QbStatusException(901,
                     "Internal error in XML Parser (ParseForReturnedObject)");
@@ -785,7 +785,7 @@ namespace QuickBooksInterop {
 
         private void ParseResults(bool firstCheck) {
             this.results = new ItemList();
-            var prefix = "/" + GetProductName() + "/" + GetProductName() + "MsgsRs/";
+            var prefix = "/" + ((QuickBooksConnector)this).GetProductName() + "/" + ((QuickBooksConnector)this).GetProductName() + "MsgsRs/";
             // When the message set path is missing, the document is treated as a bare return
             // element. Only a root ending in "Ret" is stored, and nothing else is stored.
             if (!XmlParser.TryXPath(prefix)) {
@@ -826,8 +826,8 @@ namespace QuickBooksInterop {
                                 this.RaiseWarning(statCode, exc.GetMessageText());
                             else throw exc; // forward it to the caller
                         }
-                        insertOut = "<" + GetProductName() + "><" + GetProductName() + "MsgsRs>" + XmlParser.GetPrimaryText(curTag) + "</" + GetProductName()
-                            + "MsgsRs></" + GetProductName() + ">";
+                        insertOut = "<" + ((QuickBooksConnector)this).GetProductName() + "><" + ((QuickBooksConnector)this).GetProductName() + "MsgsRs>" + XmlParser.GetPrimaryText(curTag) + "</" + ((QuickBooksConnector)this).GetProductName()
+                            + "MsgsRs></" + ((QuickBooksConnector)this).GetProductName() + ">";
                     }
                     try {
                         this.results.Add(new ResponseItem(tag, insertOut));
@@ -844,7 +844,7 @@ namespace QuickBooksInterop {
             ResetRequestState();
             ResponseXml = response;
 
-            if (response.IndexOf("<" + GetProductName() + ">",
+            if (response.IndexOf("<" + ((QuickBooksConnector)this).GetProductName() + ">",
                     StringComparison.Ordinal) != -1) {
                 ParseForReturnedObject(response);
             } else if (!response.Equals(""))
@@ -881,7 +881,7 @@ namespace QuickBooksInterop {
     }
 
     /// <include file='InProcDocs/Lists.xml' path='docs/member[@name="RResponse"]/RResponse/*'/>
-    internal sealed class ResponseItem : ICloneable {
+    internal sealed partial class ResponseItem : ICloneable {
         #region ICloneable Members
 
         /// <exclude />

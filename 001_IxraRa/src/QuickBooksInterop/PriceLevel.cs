@@ -24,7 +24,7 @@ namespace QuickBooksInterop
       }
       public PriceLevel(object listener, object parent) : base(parent)
       {
-         if (listener is RequestContext) Listener = (RequestContext)listener;
+         if (listener is IConfigurable) Listener = (IConfigurable)listener;
          ResetFields();
       }
       protected internal override void ResetFields()

@@ -44,7 +44,7 @@ namespace QuickBooksInterop {
             Children[ChildCount++] = ServiceDate;
             Children[ChildCount++] = salesTaxCode;
             Children[ChildCount++] = IsTaxable;
-            Children[ChildCount++] = elementName;
+            Children[ChildCount++] = OverrideItemAccount;
             Children[ChildCount++] = Other1;
             Children[ChildCount++] = Other2;
             // LinkToTxn is added last, after the two Other fields, so it is emitted at the end of
@@ -141,14 +141,14 @@ namespace QuickBooksInterop {
         public override void CreateItem(string text) {
             // New entries take the assembly flag in force at the time they are added; BuildText
             // re-syncs them later.
-            this.Items.Add((object)new ItemGroupEntry(text, isAssembly));
+            this.Items.Add((object)new ItemLineInfo(text, isAssembly));
         }
 
         internal override string BuildText() {
             // Every entry is re-flagged from this list's current setting just before rendering, so
             // entries added before a later SetAssembly call still match the list's tag names.
             for (int i = 0; i < this.Items.Count; i++) {
-                ((ItemGroupEntry)this.Items[i]).SetAssembly(IsAssembly());
+                ((ItemLineInfo)this.Items[i]).SetAssembly(IsAssembly());
             }
             return base.BuildText();
         }

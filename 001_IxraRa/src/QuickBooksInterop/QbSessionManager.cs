@@ -5,7 +5,7 @@ using System.Text;
 
 namespace QuickBooksInterop
 {
-	internal sealed class QbSessionManager : ConnectionBase
+	internal sealed partial class QbSessionManager : ConnectionBase
 		{
 		public QbSessionManager()
 		{

@@ -708,7 +708,7 @@ namespace QuickBooksInterop
                 connectionUrl = GetItemValue ( names, values, "url" );
                 user = GetItemValue ( names, values, "user" );
                 password = GetItemValue ( names, values, "password" );
-                anv = GetItemInt ( names, values, "timeout" );
+                timeout = GetItemInt ( names, values, "timeout" );
                 delayAfterClose = GetItemInt ( names, values, "delayafterclose" );
                 userDs = D ( GetItemValue ( names, values, "userds" ), "true") == 0;
                 sessionTicket = GetItemValue ( names, values, "qboesessionticket" );
@@ -1048,6 +1048,10 @@ namespace QuickBooksInterop
         public String firewallUser = "";
 
         public String proxyAuthorization = "";
+
+        public int proxyAuthScheme = 0;
+
+        public int timeout = 0;
 
         public String proxyPassword = "";
 
@@ -2096,7 +2100,7 @@ namespace QuickBooksInterop
                     response = backend.SendQbRequest ( request, mode, applicationId, applicationName, companyFile, connectionMode, userDs, delayAfterClose, qbXmlVersion );
                 }
                 else {
-                    response = backend.SendRemoteRequest ( request, mode, connectionUrl, user, password, anv, applicationId, applicationName, companyFile, connectionMode, delayAfterClose, qbXmlVersion, sslCertificate, useLocalConnection );
+                    response = backend.SendRemoteRequest ( request, mode, connectionUrl, user, password, timeout, applicationId, applicationName, companyFile, connectionMode, delayAfterClose, qbXmlVersion, sslCertificate, useLocalConnection );
                 }
 
                 if ( IsQbpos() ) CheckQbposResponse ( response, mode );

@@ -52,7 +52,7 @@ namespace QuickBooksInterop {
 			Children[ChildCount++]=OverrideItemAccountRef;
 			Children[ChildCount++]=ReceivedQuantity;
 			Children[ChildCount++]=IsManuallyClosed;
-			Children[ChildCount++]=elementName;
+			Children[ChildCount++]=OverrideItemAccount;
 			Children[ChildCount++]=Other1;
 			Children[ChildCount++]=Other2;
 		}

@@ -5,7 +5,7 @@ namespace QuickBooksInterop
 {
 	// Line item of a sales transaction, with rate, price level, inventory
 	// site, service date and tax settings.
-	internal class SalesItemLine : ItemLine2
+	internal partial class SalesItemLine : ItemLine2
 	{
 		protected internal ListOrNameRefField PriceLevel;
 		
@@ -91,7 +91,7 @@ namespace QuickBooksInterop
 			this.Children[this.ChildCount++] = this.ServiceDate;
 			this.Children[this.ChildCount++] = this.SalesTaxCodeRef;
 			this.Children[this.ChildCount++] = this.IsTaxable;
-			this.Children[this.ChildCount++] = this.elementName;
+			this.Children[this.ChildCount++] = this.OverrideItemAccount;
 			this.Children[this.ChildCount++] = this.Other1;
 			this.Children[this.ChildCount++] = this.Other2;
 		}
@@ -275,7 +275,7 @@ namespace QuickBooksInterop
 	}
 	
 	// Specifies the Address component.
-	internal sealed class AddressBlock : QbField
+	internal sealed partial class AddressBlock : QbField
 	{
 		// The first address line.
 		private string addr1;
@@ -755,7 +755,7 @@ namespace QuickBooksInterop
 
 		// Returns null, to indicate that nothing needs to be done to this
 		// attribute.
-		public override string GetBlockName() {
+		public string GetBlockName() {
 			return null;
 		}
 
@@ -891,7 +891,7 @@ namespace QuickBooksInterop
 		}
 
 		// Gets or sets the Name and DefaultShipTo config values.
-		public override string ProcessConfigValue(string/*!*/ value) {
+		public string ProcessConfigValue(string/*!*/ value) {
 			RequestReader query = new RequestReader(value);
 
 			if (query.Matches("Name")) {

@@ -47,7 +47,7 @@ namespace QuickBooksInterop {
 		/// <summary>Returns true if connected to QuickBooks via the persistent connection.</summary>
 		/// <value>Returns true if connected to QuickBooks via the persistent connection.</value>
 		public bool IsConnected() {
-			return qbCOM.backend.GetTicket().Length > 0;
+			return qbCOM.backend.GetSessionTicket().Length > 0;
 		}
 		/// <summary>Gets the connection count.</summary>
 		/// <value>The connection count.</value>
@@ -83,6 +83,7 @@ namespace QuickBooksInterop {
 		/// <value>The allowed clients.</value>
 		public void SetAllowedClients(string newValue) {
 			allowedClients = newValue;
+			SetClientFilter(newValue);
 		}
 		/// <summary>Sets the local auth.</summary>
 		/// <value>The local auth.</value>
@@ -134,7 +135,7 @@ namespace QuickBooksInterop {
 		}
 		/// <summary>Start listener.</summary>
 		protected internal override void OnStart() {
-			if (qbCOM.backend.GetPersistentIdleTimeout() != 0) {
+			if (qbCOM.backend.GetPersistentTimeout() != 0) {
 				System.Threading.Thread t = new System.Threading.Thread(new System.Threading.ThreadStart(CheckIdleTimeout));
 				t.Start();
 			}
@@ -148,13 +149,13 @@ namespace QuickBooksInterop {
 				lock (listenLock) {
 					if (!listening) {
 						if (IsConnected()) {
-							qbCOM.backend.CloseConnection();
+							qbCOM.backend.CloseSession();
 							ThreadWaiter.PulseAll(listenLock);
 						}
 						return;
 					}
-					qbCOM.backend.UpdateIdleStatus();
-					qbCOM.backend.CheckStatus();
+					qbCOM.backend.CheckConnectionTimeout();
+					qbCOM.backend.CheckPersistentTimeout();
 					ThreadWaiter.PulseAll(listenLock);
 					System.Threading.Thread.Sleep(100);
 				}
@@ -215,7 +216,7 @@ namespace QuickBooksInterop {
 				qbCOM.Config("ParseResponse=False");
 			}
 			if (IsConnected() && useQBPOS) {
-				if (qbposPractice != qbCOM.backend.GetQbposPractice() || !(qbposVersion.Equals(qbCOM.backend.GetQbposVersion()))) {
+				if (qbposPractice != qbCOM.backend.IsPosPractice() || !(qbposVersion.Equals(qbCOM.backend.GetPosVersion()))) {
 					qbCOM.InitializeSession();
 					qbCOM.ResetRequestState();
 					qbCOM.Config("ParseResponse=False");
@@ -238,8 +239,8 @@ namespace QuickBooksInterop {
 			qbCOM.SetQbposMode(useQBPOS);
 			qbCOM.backend.SetDelayAfterOpen(delayAfterOpen);
 			if (useQBPOS) {
-				qbCOM.backend.SetQbposPractice(qbposPractice);
-				qbCOM.backend.SetQbposVersion(qbposVersion);
+				qbCOM.backend.SetPosPractice(qbposPractice);
+				qbCOM.backend.SetPosVersion(qbposVersion);
 			}
 			switch (interactionType) {
 				case 103:
@@ -268,7 +269,7 @@ namespace QuickBooksInterop {
 					}
 					break;
 				case 102:
-					if (!forceClose && qbCOM.backend.GetPersistentIdleTimeout() > 0)
+					if (!forceClose && qbCOM.backend.GetPersistentTimeout() > 0)
 						SetStatus("", "Persistent connection enabled, ignoring close connection request.");
 					else {
 						if (IsConnected())
@@ -753,7 +754,7 @@ namespace QuickBooksInterop {
 		/// <summary>Gets or sets a configuration setting.</summary>
 		/// <param name="config">Setting to get or set.</param>
 		/// <returns>String.</returns>
-		protected internal override string HandleSetting(RequestReader config) {
+		protected internal override string HandleSpecialField(RequestReader config) {
 			if (config.Is("DefaultAuthFlags") || config.Is("AuthFlags")) {
 				if (config.Func()) {
 					return qbAuthFlags.ToString();
@@ -788,27 +789,27 @@ namespace QuickBooksInterop {
 				}
 			} else if (config.Is("PersistentIdleTimeout")) {
 				if (config.Func()) {
-					return qbCOM.backend.GetPersistentIdleTimeout().ToString();
+					return qbCOM.backend.GetPersistentTimeout().ToString();
 				} else {
-					qbCOM.backend.SetPersistentIdleTimeout(config.Number());
+					qbCOM.backend.SetPersistentTimeout(config.Number());
 				}
 			} else if (config.Is("IdleTimeout")) {
 				if (config.Func()) {
-					return qbCOM.backend.GetIdleTimeout().ToString();
+					return qbCOM.backend.GetConnectionTimeout().ToString();
 				} else {
-					qbCOM.backend.SetIdleTimeout(config.Number());
+					qbCOM.backend.SetConnectionTimeout(config.Number());
 				}
 			} else if (config.Is("QBPOS")) {
 				if (config.Func()) {
-					return qbCOM.backend.GetQbpos().ToString();
+					return qbCOM.backend.IsPosEnabled().ToString();
 				} else {
-					qbCOM.backend.SetQbpos(config.Bool());
+					qbCOM.backend.SetPosEnabled(config.Bool());
 				}
 			} else if (config.Is("QBPOSVersion")) {
 				if (config.Func()) {
-					return qbCOM.backend.GetQbposVersion();
+					return qbCOM.backend.GetPosVersion();
 				} else {
-					qbCOM.backend.SetQbposVersion(config.String());
+					qbCOM.backend.SetPosVersion(config.String());
 				}
 			} else if (config.Is("QBPOSComputerName")) {
 				if (config.Func()) {
@@ -818,9 +819,9 @@ namespace QuickBooksInterop {
 				}
 			} else if (config.Is("QBPOSPractice")) {
 				if (config.Func()) {
-					return qbCOM.backend.GetQbposPractice().ToString();
+					return qbCOM.backend.IsPosPractice().ToString();
 				} else {
-					qbCOM.backend.SetQbposPractice(config.Bool());
+					qbCOM.backend.SetPosPractice(config.Bool());
 				}
 			} else if (config.Is("DelayAfterOpen")) {
 				if (config.Func()) {
@@ -863,7 +864,7 @@ namespace QuickBooksInterop {
 					enableCheckSum = config.Bool();
 				}
 			} else {
-				return base.HandleSetting(config);
+				return base.HandleSpecialField(config);
 			}
 			return "";
 		}

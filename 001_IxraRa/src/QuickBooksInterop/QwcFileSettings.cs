@@ -8,7 +8,7 @@ namespace QuickBooksInterop {
   /// makes CreateQwcFile throw. Integer codes default to 0: QBFS, pdpNotNeeded, umpOptional, and no
   /// scheduler.
   /// </summary>
-  internal sealed class QwcFileSettings: System.ICloneable {
+  internal sealed partial class QwcFileSettings: System.ICloneable {
     private string appDescription="";
     private string appDisplayName="";
     private string appId="";

@@ -39,7 +39,7 @@ SalesReceiptLines = new LineItemList2(this, "SalesReceiptLine", "SalesReceiptLin
 CreditCardTxnInfo = new CreditCardTxnInfoField(this, "CreditCardTxnInfo", "CreditCardTxnInfo", 1, 2, 2);
 // Template is created here even though the base class may already hold one. This assignment
 // replaces it before it is placed in Fields[7].
-Template = new ListOrNameRefField(this, "", "Template", "TemplateRef", 1, 1, 2);
+ExpenseLines = new ListOrNameRefField(this, "", "Template", "TemplateRef", 1, 1, 2);
 #endregion
 #region Version Validation
 // These calls attach version and inclusion settings to fields after they are built, so they must
@@ -47,7 +47,7 @@ Template = new ListOrNameRefField(this, "", "Template", "TemplateRef", 1, 1, 2);
 CreditCardTxnInfo.SetContactName("4.1");
 CreditCardTxnInfo.GetDefaultShipTo();
 CreditCardTxnInfo.SetNote("EXCLUDE");
-Template.SetContactName("3.0");
+ExpenseLines.SetContactName("3.0");
 #endregion
 #region Component Order Laying
 // Slots are assigned out of source order on purpose: the index, not the line order, fixes the
@@ -89,7 +89,7 @@ Fields[33] = CreditCardTxnInfo;
 Fields[37] = PrimaryLink;
 Fields[38] = SecondaryLink;
 Fields[39] = RateListener;
-Fields[7] = Template;
+Fields[7] = ExpenseLines;
 Fields[35] = ExchangeRateField;
 Fields[34] = Other;
 Fields[29] = IsToBeEmailed;
@@ -101,7 +101,7 @@ Fields[30] = IsTaxIncluded;
 /// error.
 /// </summary>
 internal SalesReceipt(object listener, object parent) : base(parent) {
-if (listener is SalesReceiptListener) Listener = (SalesReceiptListener)listener;
+if (listener is IConfigurable) Listener = (IConfigurable)listener;
 ResetFields();
 }
 internal string ModOpen() {
@@ -165,11 +165,11 @@ return GetProductName();
 } else if (reader.GetFieldName().StartsWith("CreditCardTxnInfo/CreditCardTxnInputInfo/" , System.StringComparison.Ordinal)) {
 if (!reader.IsGet())
 CreditCardTxnInfo.SetChildValue(StringUtil.SubstringFrom(reader.GetFieldName(), 41) , reader.GetValue());
-else return CreditCardTxnInfo.GetChildValue(StringUtil.SubstringFrom(reader.GetFieldName(), 41));
+else return CreditCardTxnInfo.SetFloatValue(StringUtil.SubstringFrom(reader.GetFieldName(), 41));
 } else if (reader.GetFieldName().StartsWith("CreditCardTxnInfo/CreditCardTxnResultInfo/" , System.StringComparison.Ordinal)) {
 if (!reader.IsGet())
 CreditCardTxnInfo.SetChildValue(StringUtil.SubstringFrom(reader.GetFieldName(), 42) , reader.GetValue());
-else return CreditCardTxnInfo.GetChildValue(StringUtil.SubstringFrom(reader.GetFieldName(), 42));
+else return CreditCardTxnInfo.SetFloatValue(StringUtil.SubstringFrom(reader.GetFieldName(), 42));
 } else if (reader.IsField("LineItems.InventorySiteId")) {
 // The index from the reader is used directly on the item list and each item is cast to
 // SalesReceiptLine. An out-of-range index or a different item type throws.

@@ -1363,7 +1363,7 @@ namespace QuickBooksInterop
 
 			// In normal mode paging needs either a session ID or a connection URL, because the
 			// iterator lives on the server session.
-			if (this._requestMode == REQUEST_MODE_NORMAL && this.backend.GetSessionId().Equals("") && this.connectionUrl.Equals(""))
+			if (this._requestMode == REQUEST_MODE_NORMAL && this.backend.GetSessionTicket().Equals("") && this.connectionUrl.Equals(""))
 			{
 				throw new QbStatusException(999, "You must open a persistant connection before calling this method.");
 			}

@@ -37,8 +37,8 @@ return "Charge";
 /// it affects.
 /// </summary>
 internal StatementCharge(object listener, object parent) : base(parent) {
-if (listener is StatementChargeListener)
-Listener = (StatementChargeListener) listener;
+if (listener is IConfigurable)
+Listener = (IConfigurable) listener;
 ResetFields();
 SetIncludeLineItems(false);
 }

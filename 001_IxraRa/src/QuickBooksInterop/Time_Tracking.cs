@@ -123,8 +123,8 @@ namespace QuickBooksInterop
 		public TimeTrackingEntry(Object b, Object aa) : base(aa)
 		{
 			ResetFields();
-			if (b is ParentContext2)
-				Listener = (ParentContext2)b;
+			if (b is IConfigurable)
+				Listener = (IConfigurable)b;
 		}
 
 
@@ -1444,7 +1444,7 @@ namespace QuickBooksInterop
 	/// <summary>
 	/// Specific field in a QuickBooks aggregate.
 	/// </summary>
-	internal abstract class QbField : StatusCodes
+	internal abstract partial class QbField : StatusCodes
 	{
 		//
 		// Field Declarations
@@ -1805,7 +1805,7 @@ namespace QuickBooksInterop
 	/// Base class for all string based field model classes. This class knows how
 	/// to perform basic operations on a any QuickBooks string based field .
 	/// </summary>
-	internal class StringField : QbField
+	internal partial class StringField : QbField
 	{
 		protected internal string Value;
 

@@ -989,7 +989,7 @@ namespace QuickBooksInterop {
     /// Lets QBType and Style be read or set by name. A read returns the current value, and a write
     /// returns an empty string.
     /// </summary>
-    protected internal override string ResolveField(RequestReader field)
+    protected internal override string HandleSpecialField(RequestReader field)
     {
       if (field.q("QBType"))
       {
@@ -1009,7 +1009,7 @@ namespace QuickBooksInterop {
       }
       else
       {
-        return base.ResolveField(field);
+        return base.HandleSpecialField(field);
       }
       return "";
     }

@@ -6,7 +6,7 @@ using System.Security.Cryptography.X509Certificates;
 
 namespace QuickBooksInterop
 {
-	internal class XmlRequestBase: CompositeField
+	internal partial class XmlRequestBase: CompositeField
 	{
 		protected internal string CachedValue = "";
 		protected internal string FallbackValue = "";
@@ -106,7 +106,7 @@ namespace QuickBooksInterop
 		}
 	}
 
-	internal class RequestListBase:QbField
+	internal partial class RequestListBase:QbField
 	{
 		protected internal ItemList Items = null;
 		internal string ListName;

@@ -932,7 +932,7 @@ namespace QuickBooksInterop
 			// The current value decides the request: none yet means add, an existing one means
 			// update; clearing a field that has no value does nothing.
 			string a=GetCustomField(s);
-			DataExtRequest c=new DataExtRequest(anb);
+			DataExtRequest c=new DataExtRequest(GetSyncRoot());
 			c.SetDebugTrace(base.GetDebugTrace());
 			c.Listener=Listener;
 			c.SetFieldName(s);

@@ -6,7 +6,7 @@ namespace QuickBooksInterop
 	/// Clone is shallow: the copy shares the same field objects, so a change through either one
 	/// shows in both.
 	/// </summary>
-	internal sealed class PurchaseInfo: ICloneable
+	internal sealed partial class PurchaseInfo: ICloneable
 	{
 
 		public Object Clone()

@@ -113,6 +113,27 @@ CREATE TABLE dbo.tblCreditCardLookup (
 GO
 CREATE TABLE dbo.tblCreditCards (
     sourceseq int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    [BankorGL] nvarchar(255) NULL,
+    [ActiveCC] bit NULL,
+    [TextBank] nvarchar(255) NULL,
+    [fldCatInt01] int NULL,
+    [fldCatInt02] int NULL,
+    [fldCatInt03] int NULL,
+    [fldCatInt04] int NULL,
+    [fldCatInt05] int NULL,
+    [fldCatInt06] int NULL,
+    [fldCatInt07] int NULL,
+    [fldCatInt08] int NULL,
+    [fldCatInt09] int NULL,
+    [fldCatInt10] int NULL,
+    [fldCatInt11] int NULL,
+    [fldCatInt12] int NULL,
+    [fldCatInt13] int NULL,
+    [fldCatInt14] int NULL,
+    [fldCatText01] nvarchar(255) NULL,
+    [fldCatText02] nvarchar(255) NULL,
+    [fldCatBool01] bit NULL,
+    [MerchantOffsetStartGL] nvarchar(255) NULL,
     [RecordType] int NULL,
     [fldCatText05] nvarchar(255) NULL
 )
@@ -590,7 +611,7 @@ CREATE TABLE dbo.tbllngperiod (
 GO
 CREATE TABLE dbo.tblMasterBoth (
     sourceseq int IDENTITY(1,1) NOT NULL PRIMARY KEY,
-    [ACH_Log] int NULL,
+    [ACH_Log] int NULL DEFAULT ((0)),
     [importno] int NULL,
     [col2] bit NOT NULL DEFAULT ((0)),
     [Audit] int NULL,
@@ -636,7 +657,7 @@ CREATE TABLE dbo.tblMasterBoth (
     [fldCreateRecord_UserName] nvarchar(255) NULL,
     [fldCreateRecord_Computername] nvarchar(255) NULL,
     [Descriptive_Date] nvarchar(255) NULL,
-    [PosPayLog] int NULL,
+    [PosPayLog] int NULL DEFAULT ((0)),
     [Text20] nvarchar(255) NULL,
     [Text8] nvarchar(255) NULL,
     [recordtype] int NULL,
@@ -908,6 +929,11 @@ CREATE TABLE dbo.tblPersistent3 (
     [fldPers3bool42] bit NOT NULL DEFAULT ((0)),
     [fldPers3bool43] bit NOT NULL DEFAULT ((0)),
     [fldPers3bool44] bit NOT NULL DEFAULT ((0))
+)
+GO
+CREATE TABLE dbo.tblPersistent4 (
+    sourceseq int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    [fldPers4bool11] bit NOT NULL DEFAULT ((0))
 )
 GO
 CREATE TABLE dbo.tblPosPayLog (

@@ -2,12 +2,13 @@
 -- periods, the administrator role and user, the period statement lines, and a few bank and G/L records.
 USE Sample
 GO
-INSERT INTO tblPersistent (Text1, text2, ForensicGL, CompanyName, BegPeriod, BegMonth, begbalance, fldOnSite, fldSiteAN_orNUM, DefaultReportDir, CustomCode)
-VALUES ('', '', 0, 'Sample Company', 1, '2026-01-31', 0, 0, 0, '', 0)
+INSERT INTO tblPersistent (Text1, text2, ForensicGL, CompanyName, BegPeriod, BegMonth, begbalance, fldOnSite, fldSiteAN_orNUM, DefaultReportDir, CustomCode, UFileNameGL)
+VALUES ('', '', 0, 'Sample Company', 1, '2026-01-31', 0, 0, 0, '', 0, '')
 INSERT INTO tblPersistent2 (fldPers2Long18, fldPers2Long1, fldPers2Long11) VALUES (0, 0, 0)
 INSERT INTO tblPersistent3 (fldPers3Long01, fldPers3Long02) VALUES (0, 0)
-INSERT INTO tblACH (fldImmediateDestination, fldDestination, fldImmediateOriginNumber, fldImmediateOriginName, fldEffectiveEntryDateOffset)
-VALUES ('', '', '', 'Sample Company', 1)
+INSERT INTO tblPersistent4 (fldPers4bool11) VALUES (0)
+INSERT INTO tblACH (fldImmediateDestination, fldDestination, fldImmediateOriginNumber, fldImmediateOriginName, fldEffectiveEntryDateOffset, ACH_PersonalorCorporate)
+VALUES ('', '', '', 'Sample Company', 1, 0)
 INSERT INTO tbllngperiod (fldlngperiod, fldmonth) VALUES (12, '2026-12-31')
 INSERT INTO tblAuditCounter (Audit) VALUES (0)
 INSERT INTO tblCounter2 (Audit) VALUES (0)

@@ -9,7 +9,7 @@ using System.Collections.Generic;
 /// </summary>
 public class AuthorizedUserEnumerator: IEnumerator<AuthorizedUser>, System.Collections.IEnumerator
 {
-  internal AuthorizedUserEnumerator(System.Collections.IEnumerator enumerator, QuickBooksInterop.WrapDelegate wrap)
+  internal AuthorizedUserEnumerator(System.Collections.IEnumerator enumerator, QuickBooksInterop.ObjectWrapper wrap)
   {
 	  m_Enumerator = enumerator;
 	  Wrap = wrap;
@@ -53,7 +53,7 @@ public class AuthorizedUserEnumerator: IEnumerator<AuthorizedUser>, System.Colle
 	  m_Enumerator = null;
   }
 
-  private QuickBooksInterop.WrapDelegate Wrap;
+  private QuickBooksInterop.ObjectWrapper Wrap;
   private System.Collections.IEnumerator m_Enumerator = null; 
 }
 }

@@ -101,7 +101,7 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
     public System.Collections.Generic.IEnumerator<AuthorizedUser> GetEnumerator()
     {
       // Wrapping happens per read of Current, not up front.
-      return new AuthorizedUserEnumerator(m_List.GetEnumerator(), new WrapDelegate(Wrap));
+      return new AuthorizedUserEnumerator(m_List.GetEnumerator(), new ObjectWrapper(Wrap));
     }
     public int Add(object value)
     {
@@ -184,10 +184,10 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
     /// </summary>
     private static object Wrap(object o)
     {
-      if(o is ZenviRio.AuthorizedUser)
+      if(o is IxraRa.ZenviRio.AuthorizedUser)
         return o;
       else
-        return new ZenviRio.AuthorizedUser((AuthCredentials)o);
+        return new IxraRa.ZenviRio.AuthorizedUser((AuthCredentials)o);
     }
 
     /// <summary>
@@ -198,7 +198,7 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
       if(o is AuthCredentials)
         return o;
       else
-      return ((ZenviRio.AuthorizedUser)o).Unwrap();
+      return ((IxraRa.ZenviRio.AuthorizedUser)o).Unwrap();
     }
 
     /// <summary>
@@ -321,7 +321,7 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
     IEnumerator IEnumerable.GetEnumerator()
     {
 	// The non-generic enumeration wraps with the same delegate as the typed enumerator.
-	return new WrappingEnumerator(this.m_List.GetEnumerator(), new WrapDelegate(Wrap));
+	return new WrappingEnumerator(this.m_List.GetEnumerator(), new ObjectWrapper(Wrap));
     }
 
     /// <summary>
@@ -333,7 +333,7 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
       ItemList coll = new ItemList();
       for(int i=0; i < Count; i++)
       {
-        coll.Add((ZenviRio.AuthorizedUser)((ZenviRio.AuthorizedUser)this[i]).Clone());
+        coll.Add((IxraRa.ZenviRio.AuthorizedUser)((IxraRa.ZenviRio.AuthorizedUser)this[i]).Clone());
       }
       return new AuthorizedUserList(coll, readOnly);
     }

@@ -93,14 +93,14 @@ namespace IxraRa.ZenviRio
         // The engine receives syncObj, the same object that InvokeEvent locks and waits on, so
         // both sides share one monitor.
         obj = new QuickBooksInterop.Customer2(this, syncObj);
-        obj.SetProductId("ZenviRio"); ((QuickBooksInterop.IEngineState)obj).SetBuildNumber("8741"); obj.SetAccountNumber("");
+        ((QuickBooksInterop.IEngineState)obj).SetProductCode("ZenviRio"); ((QuickBooksInterop.IEngineState)obj).SetBuildNumber("8741"); obj.SetAccountNumber("");
   obj.GetCustomField(""); obj.SetAltPhone(""); obj.SetBillingAddress(""); obj.SetCompanyName("");
   obj.HasXPath(""); obj.SetCreditLimit("0"); obj.SetCustomerName(""); obj.SetCustomerTypeId("");
   obj.SetCustomerTypeName(""); obj.SetEmail(""); obj.SetFax(""); obj.SetIsActive(true);
   obj.SetNotes(""); obj.FindFieldIndex(""); obj.AddDataExt(""); obj.SetPhone("");
   obj.SetConnectionString(""); ((QuickBooksInterop.XmlRequestBase2)obj).SetRequestMode(0); obj.SetResaleNumber(""); obj.SetSalesRepId("");
-  obj.SetSalesRepName(""); obj.SetShippingAddress(""); obj.SetTaxCodeId(""); obj.SetTaxCodeName("");
-  obj.SetTaxItemId(""); obj.SetTaxItemName(""); obj.SetTermsId(""); obj.SetTermsName("");}
+  obj.SetSalesRepName(""); obj.SetShippingAddress(""); obj.SetSalesTaxCodeId(""); obj.SetSalesTaxCodeName("");
+  obj.SetItemSalesTaxId(""); obj.SetItemSalesTaxName(""); obj.SetTermsId(""); obj.SetTermsName("");}
       catch (QuickBooksInterop.EngineException) {}
 
       // An explicit runtime key takes priority and is checked right away. If it is rejected, the
@@ -527,7 +527,7 @@ namespace IxraRa.ZenviRio
     {
       get {
         try {
-          return obj.GetBalance();
+          return obj.Balance.GetAmount();
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
@@ -1230,14 +1230,14 @@ namespace IxraRa.ZenviRio
     {
       get {
         try {
-          return obj.GetTaxCodeId();
+          return obj.GetSalesTaxCodeId();
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
       }
       set {
         try {
-          obj.SetTaxCodeId(value);
+          obj.SetSalesTaxCodeId(value);
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
@@ -1256,14 +1256,14 @@ namespace IxraRa.ZenviRio
     {
       get {
         try {
-          return obj.GetTaxCodeName();
+          return obj.GetSalesTaxCodeName();
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
       }
       set {
         try {
-          obj.SetTaxCodeName(value);
+          obj.SetSalesTaxCodeName(value);
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
@@ -1282,14 +1282,14 @@ namespace IxraRa.ZenviRio
     {
       get {
         try {
-          return obj.GetTaxItemId();
+          return obj.GetItemSalesTaxId();
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
       }
       set {
         try {
-          obj.SetTaxItemId(value);
+          obj.SetItemSalesTaxId(value);
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
@@ -1308,14 +1308,14 @@ namespace IxraRa.ZenviRio
     {
       get {
         try {
-          return obj.GetTaxItemName();
+          return obj.GetItemSalesTaxName();
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
       }
       set {
         try {
-          obj.SetTaxItemName(value);
+          obj.SetItemSalesTaxName(value);
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }

@@ -193,7 +193,7 @@ namespace IxraRa.ZenviRio {
 
 		public IEnumerator<ItemLine> GetEnumerator()
 		{
-			return new ItemLineEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.WrapCallback(Wrap));
+			return new ItemLineEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.ObjectWrapper(Wrap));
 		}
 		#endregion
 		#region IList Members
@@ -356,7 +356,7 @@ namespace IxraRa.ZenviRio {
 
 		IEnumerator IEnumerable.GetEnumerator()
 		{
-			return new QuickBooksInterop.WrappedEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.WrapCallback(Wrap));
+			return new QuickBooksInterop.WrappingEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.ObjectWrapper(Wrap));
 		}
 
 		#endregion
@@ -384,8 +384,8 @@ namespace IxraRa.ZenviRio {
 	public class ItemLineEnumerator : IEnumerator<ItemLine>
 	{
 		private System.Collections.IEnumerator m_Enumerator = null;
-		QuickBooksInterop.WrapCallback Wrap;
-		internal ItemLineEnumerator(System.Collections.IEnumerator enumerator, QuickBooksInterop.WrapCallback wrap)
+		QuickBooksInterop.ObjectWrapper Wrap;
+		internal ItemLineEnumerator(System.Collections.IEnumerator enumerator, QuickBooksInterop.ObjectWrapper wrap)
 		{
 			m_Enumerator = enumerator;
 			this.Wrap = wrap;

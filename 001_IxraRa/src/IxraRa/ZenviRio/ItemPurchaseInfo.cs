@@ -295,7 +295,7 @@ namespace IxraRa.ZenviRio {
 
 		public IEnumerator<ItemPurchaseInfo> GetEnumerator()
 		{
-			return new ItemPurchaseInfoEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.WrapCallback(Wrap));
+			return new ItemPurchaseInfoEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.ObjectWrapper(Wrap));
 		}
 		#endregion
 		#region IList Members
@@ -453,7 +453,7 @@ namespace IxraRa.ZenviRio {
 
 		IEnumerator IEnumerable.GetEnumerator()
 		{
-			return new QuickBooksInterop.WrappedEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.WrapCallback(Wrap));
+			return new QuickBooksInterop.WrappingEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.ObjectWrapper(Wrap));
 		}
 
 		#endregion
@@ -479,8 +479,8 @@ namespace IxraRa.ZenviRio {
 	public class ItemPurchaseInfoEnumerator : IEnumerator<ItemPurchaseInfo>
 	{
 		private System.Collections.IEnumerator m_Enumerator = null;
-		QuickBooksInterop.WrapCallback Wrap;
-		internal ItemPurchaseInfoEnumerator(System.Collections.IEnumerator enumerator, QuickBooksInterop.WrapCallback wrap)
+		QuickBooksInterop.ObjectWrapper Wrap;
+		internal ItemPurchaseInfoEnumerator(System.Collections.IEnumerator enumerator, QuickBooksInterop.ObjectWrapper wrap)
 		{
 			m_Enumerator = enumerator;
 			this.Wrap = wrap;

@@ -8,7 +8,7 @@ using System.Collections;
 /// </summary>
 public class PriceLevelItemEnumerator: System.Collections.Generic.IEnumerator<PriceLevelItem>, System.Collections.IEnumerator
 {
-  internal PriceLevelItemEnumerator(System.Collections.IEnumerator enumerator, QuickBooksInterop.WrapDelegate wrap)
+  internal PriceLevelItemEnumerator(System.Collections.IEnumerator enumerator, QuickBooksInterop.ObjectWrapper wrap)
   {
 	  m_Enumerator = enumerator;
 	  Wrap = wrap;
@@ -53,7 +53,7 @@ public class PriceLevelItemEnumerator: System.Collections.Generic.IEnumerator<Pr
 	  m_Enumerator = null;
   }
 
-  private QuickBooksInterop.WrapDelegate Wrap;
+  private QuickBooksInterop.ObjectWrapper Wrap;
   private System.Collections.IEnumerator m_Enumerator = null; 
 }
 }

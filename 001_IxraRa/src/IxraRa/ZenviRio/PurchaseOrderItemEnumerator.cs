@@ -9,7 +9,7 @@ using System.Collections.Generic;
 /// </summary>
 public class PurchaseOrderItemEnumerator: IEnumerator<PurchaseOrderItem>, System.Collections.IEnumerator
 {
-  internal PurchaseOrderItemEnumerator(System.Collections.IEnumerator enumerator, QuickBooksInterop.WrapDelegate wrap)
+  internal PurchaseOrderItemEnumerator(System.Collections.IEnumerator enumerator, QuickBooksInterop.ObjectWrapper wrap)
   {
 	  m_Enumerator = enumerator;
 	  Wrap = wrap;
@@ -54,7 +54,7 @@ public class PurchaseOrderItemEnumerator: IEnumerator<PurchaseOrderItem>, System
 	  m_Enumerator = null;
   }
 
-  private QuickBooksInterop.WrapDelegate Wrap;
+  private QuickBooksInterop.ObjectWrapper Wrap;
   private System.Collections.IEnumerator m_Enumerator = null; 
 }
 }

@@ -103,7 +103,7 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
     public System.Collections.Generic.IEnumerator<PurchaseOrderItem> GetEnumerator()
     {
       // Wraps lazily: each element is wrapped only when Current is read.
-      return new PurchaseOrderItemEnumerator(m_List.GetEnumerator(), new WrapDelegate(Wrap));
+      return new PurchaseOrderItemEnumerator(m_List.GetEnumerator(), new ObjectWrapper(Wrap));
     }
     public int Add(object value)
     {
@@ -187,10 +187,10 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
     /// </summary>
     private static object Wrap(object o)
     {
-      if(o is ZenviRio.PurchaseOrderItem)
+      if(o is IxraRa.ZenviRio.PurchaseOrderItem)
         return o;
       else
-        return new ZenviRio.PurchaseOrderItem((PurchaseOrderLine)o);
+        return new IxraRa.ZenviRio.PurchaseOrderItem((PurchaseOrderLine)o);
     }
 
     /// <summary>
@@ -202,7 +202,7 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
       if(o is PurchaseOrderLine)
         return o;
       else
-      return ((ZenviRio.PurchaseOrderItem)o).Unwrap();
+      return ((IxraRa.ZenviRio.PurchaseOrderItem)o).Unwrap();
     }
 
     /// <summary>
@@ -327,7 +327,7 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
     {
 	// The non-generic enumerator uses the same wrap delegate as the generic one, so both yield
 	// identical wrapper types.
-	return new WrappingEnumerator(this.m_List.GetEnumerator(), new WrapDelegate(Wrap));
+	return new WrappingEnumerator(this.m_List.GetEnumerator(), new ObjectWrapper(Wrap));
     }
 
     /// <summary>
@@ -339,7 +339,7 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
       ItemList coll = new ItemList();
       for(int i=0; i < Count; i++)
       {
-        coll.Add((ZenviRio.PurchaseOrderItem)((ZenviRio.PurchaseOrderItem)this[i]).Clone());
+        coll.Add((IxraRa.ZenviRio.PurchaseOrderItem)((IxraRa.ZenviRio.PurchaseOrderItem)this[i]).Clone());
       }
       return new PurchaseOrderItemList(coll, readOnly);
     }

@@ -846,7 +846,7 @@ namespace IxraRa.ZenviRio
 }
 namespace IxraRa.ZenviRio
 {
-    using ZenviRio;
+    using IxraRa.ZenviRio;
     using System;
     using System.Threading;
     using System.Net;
@@ -1475,16 +1475,16 @@ namespace IxraRa.ZenviRio
 
         [Category("QBConnector")]
         [Browsable(true)]
-        [DefaultValue(ZenviRio.QbconnectorSSLProviders.sslpAutomatic)]
+        [DefaultValue(IxraRa.ZenviRio.QbconnectorSSLProviders.sslpAutomatic)]
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Visible)]
         [Description("This specifies the SSL/TLS implementation to use.")]
-        public ZenviRio.QbconnectorSSLProviders SSLProvider
+        public IxraRa.ZenviRio.QbconnectorSSLProviders SSLProvider
         {
             get
             {
                 try
                 {
-                    return (ZenviRio.QbconnectorSSLProviders)obj.GetSSLProvider();
+                    return (IxraRa.ZenviRio.QbconnectorSSLProviders)obj.GetSSLProvider();
                 }
                 catch (QuickBooksInterop.EngineException ex)
                 {

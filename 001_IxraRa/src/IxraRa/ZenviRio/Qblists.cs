@@ -361,7 +361,7 @@ namespace IxraRa.ZenviRio
         public string QBConnectionString
         {
             get {
-		try { return obj.GetConnectionString(); }
+		try { return ((QuickBooksInterop.QuickBooksConnector)obj).GetConnectionString(); }
         	catch(QuickBooksInterop.EngineException e) { throw new ZenviRioQblistsException(e); }
 	    }
     	    set {

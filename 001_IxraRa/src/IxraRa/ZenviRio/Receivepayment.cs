@@ -43,7 +43,7 @@ namespace IxraRa.ZenviRio
       try {
         syncObj = new object();
         obj = new ReceivePayment(this, syncObj);
-        obj.RefNumber("ZenviRio");
+        ((IEngineState)obj).SetCharset("ZenviRio");
         ((IEngineState)obj).C("8741");
         obj.SetTotalAmount("0");
         obj.SetArAccountName("");

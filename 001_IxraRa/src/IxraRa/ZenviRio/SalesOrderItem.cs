@@ -68,7 +68,7 @@ namespace IxraRa.ZenviRio {
       }
       set {
         try {
-          obj.L(value);
+          obj.SetAmount(value);
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -88,7 +88,7 @@ namespace IxraRa.ZenviRio {
       }
       set {
         try {
-          obj.i(value);
+          obj.SetClassId(value);
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -100,7 +100,7 @@ namespace IxraRa.ZenviRio {
     public string ClassName {
       get {
         try {
-          return obj.w();
+          return obj.GetClassName();
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -108,7 +108,7 @@ namespace IxraRa.ZenviRio {
       }
       set {
         try {
-          obj.p(value);
+          obj.SetClassName(value);
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -128,7 +128,7 @@ namespace IxraRa.ZenviRio {
       }
       set {
         try {
-          obj.s(value);
+          obj.SetDescription(value);
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -140,7 +140,7 @@ namespace IxraRa.ZenviRio {
     public string GroupId {
       get {
         try {
-          return obj.D();
+          return obj.GetGroupId();
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -148,7 +148,7 @@ namespace IxraRa.ZenviRio {
       }
       set {
         try {
-          obj.RU(value);
+          obj.SetGroupId(value);
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -168,7 +168,7 @@ namespace IxraRa.ZenviRio {
       }
       set {
         try {
-          obj.Rg(value);
+          obj.SetGroupName(value);
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -279,7 +279,7 @@ namespace IxraRa.ZenviRio {
     public string Other1 {
       get {
         try {
-          return obj.GetIndex();
+          return obj.GetOther1();
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -287,7 +287,7 @@ namespace IxraRa.ZenviRio {
       }
       set {
         try {
-          obj.w(value);
+          obj.SetOther1(value);
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -299,7 +299,7 @@ namespace IxraRa.ZenviRio {
     public string Other2 {
       get {
         try {
-          return obj.J();
+          return obj.GetOther2();
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -307,7 +307,7 @@ namespace IxraRa.ZenviRio {
       }
       set {
         try {
-          obj.O(value);
+          obj.SetOther2(value);
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -319,7 +319,7 @@ namespace IxraRa.ZenviRio {
     public string PriceLevelId {
       get {
         try {
-          return obj.r();
+          return obj.GetPriceLevelId();
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -327,7 +327,7 @@ namespace IxraRa.ZenviRio {
       }
       set {
         try {
-          obj.ME(value);
+          obj.SetPriceLevelId(value);
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -339,7 +339,7 @@ namespace IxraRa.ZenviRio {
     public string PriceLevelName {
       get {
         try {
-          return obj.L();
+          return obj.GetPriceLevelName();
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -347,7 +347,7 @@ namespace IxraRa.ZenviRio {
       }
       set {
         try {
-          obj.Md(value);
+          obj.SetPriceLevelName(value);
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -371,7 +371,7 @@ namespace IxraRa.ZenviRio {
       }
       set {
         try {
-          obj.m(value);
+          obj.SetQuantity(value);
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -383,7 +383,7 @@ namespace IxraRa.ZenviRio {
     public string Rate {
       get {
         try {
-          return obj.X();
+          return obj.GetRate();
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -391,7 +391,7 @@ namespace IxraRa.ZenviRio {
       }
       set {
         try {
-          obj.MI(value);
+          obj.SetRate(value);
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -403,7 +403,7 @@ namespace IxraRa.ZenviRio {
     public string RatePercent {
       get {
         try {
-          return obj.n();
+          return obj.GetRatePercent();
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -411,7 +411,7 @@ namespace IxraRa.ZenviRio {
       }
       set {
         try {
-          obj.Mc(value);
+          obj.SetRatePercent(value);
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -423,7 +423,7 @@ namespace IxraRa.ZenviRio {
     public string TaxCodeId {
       get {
         try {
-          return obj.m();
+          return obj.GetTaxCodeId();
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -451,7 +451,7 @@ namespace IxraRa.ZenviRio {
       }
       set {
         try {
-          obj.K(value);
+          obj.SetTaxCodeName(value);
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);

@@ -168,7 +168,7 @@ namespace IxraRa.ZenviRio {
 
 		public IEnumerator<SalesTaxItem> GetEnumerator()
 		{
-			return new SalesTaxItemEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.WrapCallback(Wrap));
+			return new SalesTaxItemEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.ObjectWrapper(Wrap));
 		}
 		#endregion
 		#region IList Members
@@ -324,7 +324,7 @@ namespace IxraRa.ZenviRio {
 
 		IEnumerator IEnumerable.GetEnumerator()
 		{
-			return new QuickBooksInterop.WrappedEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.WrapCallback(Wrap));
+			return new QuickBooksInterop.WrappingEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.ObjectWrapper(Wrap));
 		}
 
 		#endregion
@@ -347,8 +347,8 @@ namespace IxraRa.ZenviRio {
 	public class SalesTaxItemEnumerator : IEnumerator<SalesTaxItem>
 	{
 		private System.Collections.IEnumerator m_Enumerator = null;
-		QuickBooksInterop.WrapCallback Wrap;
-		internal SalesTaxItemEnumerator(System.Collections.IEnumerator enumerator, QuickBooksInterop.WrapCallback wrap)
+		QuickBooksInterop.ObjectWrapper Wrap;
+		internal SalesTaxItemEnumerator(System.Collections.IEnumerator enumerator, QuickBooksInterop.ObjectWrapper wrap)
 		{
 			m_Enumerator = enumerator;
 			this.Wrap = wrap;

@@ -91,7 +91,7 @@ namespace IxraRa.ZenviRio
 				obj.BuildGetQuery("");
 				obj.SetRate("");
 				obj.SetRefNumber("");
-				obj.SetTransactionDate("");
+				obj.SetTxnDate("");
 			}
 			catch (EngineException e)
 			{ }
@@ -982,7 +982,7 @@ namespace IxraRa.ZenviRio
         {
             get 
             {
-				try {return obj.GetRefId();}
+				try {return obj.GetTxnId();}
       	catch (EngineException e)
       	{ throw new ZenviRioStatementchargeException(e); }
       }
@@ -1021,14 +1021,14 @@ namespace IxraRa.ZenviRio
         {
             get 
             {
-				try {return obj.GetTransactionDate();}
+				try {return obj.GetTxnDate();}
       	catch (EngineException e)
       	{ throw new ZenviRioStatementchargeException(e); }
       }
 	  set 
 	  {
 		
-		try {obj.SetTransactionDate(value);}
+		try {obj.SetTxnDate(value);}
 		catch (EngineException e)
       		{ throw new ZenviRioStatementchargeException(e); }
 	  }

@@ -64,7 +64,7 @@ namespace IxraRa.ZenviRio {
 				this.obj.GetCustomField("");
 				this.obj.SetAltPhone("");
 				this.obj.SetCompanyName("");
-				this.obj.SetContactName("");
+				this.obj.SetContactFullName("");
 				this.obj.SetCreditLimit("0");
 				this.obj.SetEligibleFor1099(false);
 				this.obj.SetEmail("");
@@ -601,7 +601,7 @@ namespace IxraRa.ZenviRio {
 		
 			set {
 				try {
-					obj.SetContactName(value);
+					obj.SetContactFullName(value);
 				}
 				catch (EngineException e) {
 					throw new ZenviRioVendorException(e);

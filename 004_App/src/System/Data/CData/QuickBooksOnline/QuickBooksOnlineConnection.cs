@@ -70,6 +70,8 @@ namespace System.Data.CData.QuickBooksOnline {
 				if (_service == null) {
 					object custom;
 					_settings.TryGetValue("custombaseurl", out custom);
+					// Without one in the connection string, the setting QBO_CUSTOMBASEURL (environment) gives it.
+					if (string.IsNullOrEmpty(custom as string)) custom = Environment.GetEnvironmentVariable("QBO_CUSTOMBASEURL");
 					_service = new QboService {
 						ClientId = _settings.OAuthClientId,
 						ClientSecret = _settings.OAuthClientSecret,
