@@ -138,7 +138,7 @@ namespace SqlServerStandIn
                 return cmd;
             }
 
-            public ResultSet Query(string sql, Dictionary<string, object> vars, bool schema)
+            public ResultSet Query(string sql, Dictionary<string, object> vars, bool schema = true)
             {
                 using (var cmd = Cmd(sql, vars))
                 using (var r = cmd.ExecuteReader())
@@ -147,9 +147,19 @@ namespace SqlServerStandIn
                     var rs = new ResultSet { Names = new string[n], Kinds = new Kind[n] };
                     var decl = new string[n];
                     for (int i = 0; i < n; i++) { rs.Names[i] = r.GetName(i); if (!System.Text.RegularExpressions.Regex.IsMatch(rs.Names[i] ?? "", @"^[\w@#$ ]+$") || rs.Names[i].Contains(" ")) rs.Names[i] = ""; try { decl[i] = r.GetDataTypeName(i); } catch { } }
-                    if (schema)
+                    // base table, key, identity and NOT NULL of each column: identity and nullability go out with every result, the rest in browse mode
+                    // (the reader's schema table is slow to build, so it is kept per statement text until the catalog's schema changes)
+                    long ver = 0; string key = Db + "\n" + sql;
+                    if (schema) using (var vc = new SqliteCommand("PRAGMA schema_version", Conn)) ver = Convert.ToInt64(vc.ExecuteScalar());
+                    if (schema && SchemaCache.TryGetValue(key, out var known) && known.Key == ver && known.Value.Identity.Length == n)
                     {
-                        rs.BaseTables = new string[n]; rs.BaseColumns = new string[n]; rs.Keys = new bool[n]; rs.Identity = new bool[n];
+                        var k = known.Value; rs.BaseTables = k.BaseTables; rs.BaseColumns = k.BaseColumns; rs.Keys = k.Keys; rs.Identity = k.Identity; rs.NotNull = k.NotNull;
+                    }
+                    else if (schema)
+                    {
+                        rs.BaseTables = new string[n]; rs.BaseColumns = new string[n]; rs.Keys = new bool[n]; rs.Identity = new bool[n]; rs.NotNull = new bool[n];
+                        if (SchemaCache.Count > 2000) SchemaCache.Clear();
+                        SchemaCache[key] = new KeyValuePair<long, ResultSet>(ver, new ResultSet { BaseTables = rs.BaseTables, BaseColumns = rs.BaseColumns, Keys = rs.Keys, Identity = rs.Identity, NotNull = rs.NotNull });
                         try
                         {
                             var st = r.GetSchemaTable();
@@ -161,6 +171,7 @@ namespace SqlServerStandIn
                                 rs.BaseTables[i] = bt; rs.BaseColumns[i] = row["BaseColumnName"] as string;
                                 rs.Keys[i] = row["IsKey"] is bool k && k;
                                 rs.Identity[i] = row["IsAutoIncrement"] is bool a && a;
+                                rs.NotNull[i] = rs.Identity[i] || row["AllowDBNull"] is bool nb && !nb;
                             }
                         }
                         catch { }
@@ -176,6 +187,8 @@ namespace SqlServerStandIn
                 }
             }
         }
+
+        static readonly Dictionary<string, KeyValuePair<long, ResultSet>> SchemaCache = new Dictionary<string, KeyValuePair<long, ResultSet>>();
 
         public static object ToSqlite(object v)
         {

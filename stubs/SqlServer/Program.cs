@@ -133,6 +133,8 @@ namespace SqlServerStandIn
                                 if (mm.Success) { num = 208; m = "Invalid object name '" + mm.Groups[1].Value + "'."; }
                                 else if (mc.Success) { num = 207; m = "Invalid column name '" + mc.Groups[1].Value + "'."; }
                                 else if (m.Contains("UNIQUE constraint")) num = 2627;
+                                var mn = Regex.Match(m, "NOT NULL constraint failed: (\\w+)\\.(\\w+)");
+                                if (mn.Success) { num = 515; m = "Cannot insert the value NULL into column '" + mn.Groups[2].Value + "', table '" + s.Db + ".dbo." + mn.Groups[1].Value + "'; column does not allow nulls."; }
                             }
                             if (Environment.GetEnvironmentVariable("SQLSTANDIN_TRACE") != null) Console.Error.WriteLine(e);
                             w.Error(num, m);

@@ -150,7 +150,7 @@ namespace SqlServerStandIn
                             int cnt = s.Exec("CREATE TABLE " + TSql.Join(new[] { tbl }) + " AS " + Sql(q, s), c.V);
                             Done(c, 0xC1, cnt, true); return;
                         }
-                        var rs = s.Query(Sql(t, s), c.V, s.Browse);
+                        var rs = s.Query(Sql(t, s), c.V);
                         s.W?.Result(rs, s.Browse, !s.FmtOnly);
                         s.RowCount = rs.Rows.Count;
                         Done(c, 0xC1, rs.Rows.Count, true);
@@ -164,7 +164,7 @@ namespace SqlServerStandIn
                     {
                         if (s.FmtOnly) { Done(c, 0xC1, 0, false); return; }
                         if (K == "WITH" && t.Any(x => x.Is("SELECT")) && !t.Any(x => x.Is("INSERT") || x.Is("UPDATE") || x.Is("DELETE")))
-                        { var rs = s.Query(Sql(t, s), c.V, false); s.W?.Result(rs, false, true); Done(c, 0xC1, rs.Rows.Count, true); return; }
+                        { var rs = s.Query(Sql(t, s), c.V); s.W?.Result(rs, false, true); Done(c, 0xC1, rs.Rows.Count, true); return; }
                         if (K == "INSERT" && t.Any(x => x.Is("EXEC") || x.Is("EXECUTE"))) throw new SqlError(50000, "INSERT ... EXEC is not supported by this stand-in.");
                         int n = s.Exec(Sql(t, s), c.V);
                         s.RowCount = n;
@@ -287,8 +287,10 @@ namespace SqlServerStandIn
             if (name.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase))
             {
                 foreach (var a in args.Skip(2)) if (a.Key != null) c.V[a.Key.ToLowerInvariant()] = a.Value;
-                bool nc0 = s.NoCount;
-                try { if (args.Count > 0) RunBatch(s, Convert.ToString(args[0].Value, Inv), c); } finally { s.NoCount = nc0; }
+                // as in SQL Server, SET options made inside the statement (SqlClient's FMTONLY / NO_BROWSETABLE
+                // for FillSchema and KeyInfo) end with it
+                bool nc0 = s.NoCount, fo0 = s.FmtOnly, br0 = s.Browse;
+                try { if (args.Count > 0) RunBatch(s, Convert.ToString(args[0].Value, Inv), c); } finally { s.NoCount = nc0; s.FmtOnly = fo0; s.Browse = br0; }
                 return c;
             }
             if (name.Equals("sp_password", StringComparison.OrdinalIgnoreCase)) return c;
@@ -316,8 +318,8 @@ namespace SqlServerStandIn
                 else throw new SqlError(201, "Procedure or function '" + name + "' expects parameter '" + f[0] + "', which was not supplied.");
                 c.V[pn] = v == null ? null : TSql.Convert_(type, v is DateTime d ? TSql.F(d) : v is bool b ? (b ? 1L : 0L) : v, null);
             }
-            bool nc = s.NoCount;
-            try { RunBatch(s, body, c); } finally { s.NoCount = nc; }
+            bool nc = s.NoCount, fo = s.FmtOnly, br = s.Browse;
+            try { RunBatch(s, body, c); } finally { s.NoCount = nc; s.FmtOnly = fo; s.Browse = br; }
             return c;
         }
 

@@ -255,6 +255,12 @@ namespace SqlServerStandIn
                            " AS TABLE_CATALOG, p.cid + 1 AS ORDINAL_POSITION, CASE WHEN p.\"notnull\" THEN 'NO' ELSE 'YES' END AS IS_NULLABLE FROM sqlite_master m JOIN pragma_table_info(m.name) p WHERE m.type = 'table')";
                 case "tables":
                     return "(SELECT name COLLATE NOCASE AS TABLE_NAME, name COLLATE NOCASE AS name, 'dbo' AS TABLE_SCHEMA, " + Q(sess.Db) + " AS TABLE_CATALOG, 'BASE TABLE' AS TABLE_TYPE, 'U' AS xtype, 'U' AS type FROM sqlite_master WHERE type = 'table')";
+                case "table_constraints": // primary keys only
+                    return "(SELECT DISTINCT 'PK_' || m.name COLLATE NOCASE AS CONSTRAINT_NAME, m.name COLLATE NOCASE AS TABLE_NAME, 'PRIMARY KEY' AS CONSTRAINT_TYPE, 'dbo' AS TABLE_SCHEMA, 'dbo' AS CONSTRAINT_SCHEMA, " + Q(sess.Db) +
+                           " AS TABLE_CATALOG, " + Q(sess.Db) + " AS CONSTRAINT_CATALOG FROM sqlite_master m JOIN pragma_table_info(m.name) p WHERE m.type = 'table' AND p.pk > 0 AND m.name NOT LIKE 'sqlite\\_%' ESCAPE '\\' AND m.name NOT LIKE '\\_\\_%' ESCAPE '\\')";
+                case "key_column_usage":
+                    return "(SELECT 'PK_' || m.name COLLATE NOCASE AS CONSTRAINT_NAME, m.name COLLATE NOCASE AS TABLE_NAME, p.name COLLATE NOCASE AS COLUMN_NAME, p.pk AS ORDINAL_POSITION, 'dbo' AS TABLE_SCHEMA, 'dbo' AS CONSTRAINT_SCHEMA, " + Q(sess.Db) +
+                           " AS TABLE_CATALOG, " + Q(sess.Db) + " AS CONSTRAINT_CATALOG FROM sqlite_master m JOIN pragma_table_info(m.name) p WHERE m.type = 'table' AND p.pk > 0 AND m.name NOT LIKE 'sqlite\\_%' ESCAPE '\\' AND m.name NOT LIKE '\\_\\_%' ESCAPE '\\')";
                 case "objects": case "procedures": case "routines":
                     return "(SELECT name COLLATE NOCASE AS name, name COLLATE NOCASE AS ROUTINE_NAME, name COLLATE NOCASE AS TABLE_NAME, CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS xtype, CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS type FROM sqlite_master UNION ALL SELECT name, name, name, 'P', 'P' FROM __procs)";
                 case "databases":

@@ -19,6 +19,7 @@ namespace SqlServerStandIn
         public string[] BaseColumns;
         public bool[] Keys;
         public bool[] Identity;
+        public bool[] NotNull;
         public List<object[]> Rows = new List<object[]>();
     }
 
@@ -71,22 +72,30 @@ namespace SqlServerStandIn
         public void Result(ResultSet rs, bool browse, bool rows)
         {
             int n = rs.Names.Length;
+            // A NOT NULL column goes out as SQL Server sends it: without fNullable, and then (SqlClient reads it
+            // so) with the fixed-length type and no length byte before each value. An identity column is
+            // NOT NULL and read-only. A column holding NULL here (outer join) stays nullable.
+            var notNull = new bool[n];
+            for (int i = 0; i < n; i++)
+                notNull[i] = rs.NotNull != null && rs.NotNull[i] && rs.Rows.TrueForAll(r => r[i] != null && !(r[i] is DBNull));
             B(0x81); U16(n);
             for (int i = 0; i < n; i++)
             {
                 I32(0);
                 int flags = 0x01 | 0x08 /* nullable, updatable unknown */;
-                if (rs.Identity != null && rs.Identity[i]) flags = 0x10;
-                else if (rs.BaseTables != null && rs.BaseTables[i] == null) flags = 0x01;
+                if (rs.Identity != null && rs.Identity[i]) flags = 0x11;
+                else if (browse && rs.BaseTables != null && rs.BaseTables[i] == null) flags = 0x01;
+                if (notNull[i]) flags &= ~0x01;
                 U16(flags);
+                bool f = notNull[i];
                 switch (rs.Kinds[i])
                 {
-                    case Kind.Int: B(0x26); B(4); break;
-                    case Kind.BigInt: B(0x26); B(8); break;
-                    case Kind.Bit: B(0x68); B(1); break;
-                    case Kind.Float: B(0x6D); B(8); break;
-                    case Kind.DateTime: B(0x6F); B(8); break;
-                    case Kind.Money: B(0x6E); B(8); break;
+                    case Kind.Int: if (f) B(0x38); else { B(0x26); B(4); } break;
+                    case Kind.BigInt: if (f) B(0x7F); else { B(0x26); B(8); } break;
+                    case Kind.Bit: if (f) B(0x32); else { B(0x68); B(1); } break;
+                    case Kind.Float: if (f) B(0x3E); else { B(0x6D); B(8); } break;
+                    case Kind.DateTime: if (f) B(0x3D); else { B(0x6F); B(8); } break;
+                    case Kind.Money: if (f) B(0x3C); else { B(0x6E); B(8); } break;
                     case Kind.NVarChar: B(0xE7); U16(8000); Collation5(); break;
                     default: B(0xE7); U16(0xFFFF); Collation5(); break;
                 }
@@ -116,11 +125,12 @@ namespace SqlServerStandIn
             foreach (var row in rs.Rows)
             {
                 B(0xD1);
-                for (int i = 0; i < n; i++) Value(rs.Kinds[i], row[i]);
+                for (int i = 0; i < n; i++) Value(rs.Kinds[i], row[i], notNull[i]);
             }
         }
 
-        void Value(Kind k, object v)
+        // fixedLen: the column went out with a fixed-length type, so no length byte precedes the value
+        void Value(Kind k, object v, bool fixedLen)
         {
             if (v == null || v is DBNull)
             {
@@ -129,24 +139,25 @@ namespace SqlServerStandIn
                 else B(0);
                 return;
             }
+            void Len(byte len) { if (!fixedLen) B(len); }
             switch (k)
             {
-                case Kind.Int: B(4); I32(Convert.ToInt32(v)); break;
-                case Kind.BigInt: B(8); I64(Convert.ToInt64(v)); break;
-                case Kind.Bit: B(1); B((byte)(Convert.ToBoolean(v) ? 1 : 0)); break;
-                case Kind.Float: B(8); Bytes(BitConverter.GetBytes(Convert.ToDouble(v))); break;
+                case Kind.Int: Len(4); I32(Convert.ToInt32(v)); break;
+                case Kind.BigInt: Len(8); I64(Convert.ToInt64(v)); break;
+                case Kind.Bit: Len(1); B((byte)(Convert.ToBoolean(v) ? 1 : 0)); break;
+                case Kind.Float: Len(8); Bytes(BitConverter.GetBytes(Convert.ToDouble(v))); break;
                 case Kind.DateTime:
                     {
                         var d = (DateTime)v;
                         var baseDate = new DateTime(1900, 1, 1);
                         int days = (int)Math.Floor((d.Date - baseDate).TotalDays);
                         uint ticks = (uint)Math.Round((d - d.Date).TotalMilliseconds * 0.3, MidpointRounding.AwayFromZero);
-                        B(8); I32(days); Bytes(BitConverter.GetBytes(ticks)); break;
+                        Len(8); I32(days); Bytes(BitConverter.GetBytes(ticks)); break;
                     }
                 case Kind.Money:
                     {
                         long m = (long)Math.Round(Convert.ToDecimal(v) * 10000m);
-                        B(8); I32((int)(m >> 32)); Bytes(BitConverter.GetBytes((uint)(m & 0xFFFFFFFF))); break;
+                        Len(8); I32((int)(m >> 32)); Bytes(BitConverter.GetBytes((uint)(m & 0xFFFFFFFF))); break;
                     }
                 case Kind.NVarChar:
                     {
