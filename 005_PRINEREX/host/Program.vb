@@ -4,7 +4,7 @@
 ' writes every command the control sends back (frmMainEvent2) to the console.
 '
 '   PRINEREX.Host.exe [--account Sample] [--data DIR] [--accounts DIR/accounts.brd]
-'                     [--mode 1|2] [--transmitting] [--timeout 600] [--role Administrator] [--login NAME]
+'                     [--mode 1|2] [--transmitting] [--timeout 600] [--role Admin] [--login NAME]
 Module Program
 
     <STAThread>
@@ -26,7 +26,7 @@ Module Program
         ' An unregistered copy: not licensed, every level 0, no registration id or password.
         main.PassLicenseInfo(False, 0, 0, 0, 0, 0, "", "", 0, 0)
         main.PassAccountLoaded(True, 0)
-        main.VB6UACVariables(Setting(args, "--role", "Administrator"))
+        main.VB6UACVariables(Setting(args, "--role", "Admin"))
         main.LoginName(Setting(args, "--login", Environment.UserName))
         main.frmMaingetconnections(account, dataDir, accountsBrd, mode, achOrPosPay, CInt(Setting(args, "--timeout", "600")))
         main.updatemenus()

@@ -27,14 +27,14 @@ CREATE TABLE dbo.tblACH (
     [fldtblACHText9] nvarchar(255) NULL,
     [fldImmediateDestination] nvarchar(255) NULL,
     [fldDestination] nvarchar(255) NULL,
-    [fldImmediateOriginNumber] int NULL,
+    [fldImmediateOriginNumber] nvarchar(255) NULL,
     [fldImmediateOriginName] nvarchar(255) NULL,
-    [fldCEVLookup_ID_Name] nvarchar(255) NULL,
+    [fldCEVLookup_ID_Name] bit NOT NULL DEFAULT ((0)),
     [fldtblACHBoolean24] bit NOT NULL DEFAULT ((0)),
     [fldtblACHBoolean38] bit NOT NULL DEFAULT ((0)),
-    [fldEffectiveEntryDateOffset] datetime NULL,
+    [fldEffectiveEntryDateOffset] int NULL,
     [fldtblACHBoolean42] bit NOT NULL DEFAULT ((0)),
-    [ACH_PersonalorCorporate] nvarchar(255) NULL,
+    [ACH_PersonalorCorporate] int NULL,
     [fldtblACHBoolean27] bit NOT NULL DEFAULT ((0))
 )
 GO
@@ -69,7 +69,15 @@ CREATE TABLE dbo.tblACHCEV (
     [fldCEVCurrency3] money NULL,
     [fldCEVCurrency4] money NULL,
     [fldCEVCurrency5] money NULL,
-    [s] nvarchar(255) NULL
+    [s] nvarchar(255) NULL,
+    [fldCEVText6] nvarchar(255) NULL,
+    [fldCEVText7] nvarchar(255) NULL,
+    [fldCEVText8] nvarchar(255) NULL,
+    [fldCEVBool5] bit NOT NULL DEFAULT ((0)),
+    [fldCTX_Print_4] bit NOT NULL DEFAULT ((0)),
+    [fldCTX_Data_4] nvarchar(255) NULL,
+    [fldCTX_Data_5] nvarchar(255) NULL,
+    [LocalLibraryNumber] int NULL
 )
 GO
 CREATE TABLE dbo.tblACHCTX_Detail_Permanent (
@@ -79,7 +87,8 @@ CREATE TABLE dbo.tblACHCTX_Detail_Permanent (
 GO
 CREATE TABLE dbo.tblACHLog (
     sourceseq int IDENTITY(1,1) NOT NULL PRIMARY KEY,
-    [ACHLogNo] int NULL
+    [ACHLogNo] int NULL,
+    [filename] nvarchar(255) NULL
 )
 GO
 CREATE TABLE dbo.tblACHOriginationAccountLookup (
@@ -147,7 +156,21 @@ CREATE TABLE dbo.tblCreditCardTypes (
 GO
 CREATE TABLE dbo.tblCustomImportMenuSelections (
     sourceseq int IDENTITY(1,1) NOT NULL PRIMARY KEY,
-    [fldselection] int NULL
+    [fldselection] int NULL,
+    [fldactivemenu] bit NOT NULL DEFAULT ((0)),
+    [fldNameMenuDisplay] nvarchar(255) NULL,
+    [fldAutoReportCustom_ShrinkWrap] bit NOT NULL DEFAULT ((0)),
+    [fldAutoReportShrinkWrapName] nvarchar(255) NULL,
+    [fldAutoReportCustomName] nvarchar(255) NULL,
+    [fldAutoReportExportonOff] int NULL,
+    [fldAutoReportExportDirectory] nvarchar(255) NULL,
+    [fldAutoReportExportFileName] nvarchar(255) NULL,
+    [fldAutoReportExportFileUniqueOn_Off] bit NOT NULL DEFAULT ((0)),
+    [fldAutoReportExportFileUniqueFormat] nvarchar(255) NULL,
+    [fldAutoReportDateRelativeorAbsolute] bit NOT NULL DEFAULT ((0)),
+    [fldAutoReportDateRelativeName] nvarchar(255) NULL,
+    [fldAutoReportDateAbsoluteFrom] datetime NULL,
+    [fldAutoReportDateAbsoluteTo] datetime NULL
 )
 GO
 CREATE TABLE dbo.tblDeletedRecords (
@@ -835,7 +858,7 @@ CREATE TABLE dbo.tblPersistent2 (
     [fldPers2bool24] bit NOT NULL DEFAULT ((0)),
     [fldPers2bool49] bit NOT NULL DEFAULT ((0)),
     [fldPers2bool34] bit NOT NULL DEFAULT ((0)),
-    [fldReportAllBankGL] bit NOT NULL DEFAULT ((0)),
+    [fldReportAllBankGL] nvarchar(255) NULL,
     [fldPers2Text47] nvarchar(max) NULL,
     [fldPers2bool48] bit NOT NULL DEFAULT ((0)),
     [fldPers2Text31] nvarchar(255) NULL,
@@ -861,7 +884,57 @@ CREATE TABLE dbo.tblPersistent2 (
     [fldPers2bool27] bit NOT NULL DEFAULT ((0)),
     [fldPers2bool28] bit NOT NULL DEFAULT ((0)),
     [fldPers2Text29] nvarchar(255) NULL,
-    [fldPers2bool25] bit NOT NULL DEFAULT ((0))
+    [fldPers2bool25] bit NOT NULL DEFAULT ((0)),
+    [fldMO_chkChecktoCheck] bit NULL,
+    [fldMO_chkVoidtoIssue] bit NULL,
+    [fldMO_chkNonCheck] bit NULL,
+    [fldMO_chkAlphaMatch] bit NULL,
+    [fldMO_optAlpha] bit NULL,
+    [fldMO_optNumeric] bit NULL,
+    [fldMO_chkfuture1] bit NULL,
+    [fldMO_chkfuture2] bit NULL,
+    [fldMO_chkAmount2] bit NULL,
+    [fldMO_chkDate] bit NULL,
+    [fldMO_chkTransactionType] bit NULL,
+    [fldMO_chkSiteNumber] bit NULL,
+    [fldMO_chkAmountDateInclude] bit NULL,
+    [fldMO_chkLegacyAmountMatching] bit NULL,
+    [fldMO_chkMaxDays] bit NULL,
+    [fldMO_chkMinDays] bit NULL,
+    [fldMO_numMaxDays] int NULL,
+    [fldMO_numMinDays] int NULL,
+    [fldMO_numMaxDays2] int NULL,
+    [fldMO_numMinDays2] int NULL,
+    [fldMO_txtMaxNumofDaysAmount] nvarchar(255) NULL,
+    [fldMO_txtMaxNumofDaysIncremental] nvarchar(255) NULL,
+    [fldMO_ChkManytoMany] bit NULL,
+    [fldMO_chkCreditCard] bit NULL,
+    [fldMO_curMMTolerance] money NULL,
+    [fldMO_numMMEarliest2] int NULL,
+    [fldMO_numMMLatest2] int NULL,
+    [fldMO_chkMMLegacyText_MM_1] bit NULL,
+    [fldMO_chkMMRule_MM_Check_2] bit NULL,
+    [fldMO_chkMMRule_MM_Date_3] bit NULL,
+    [fldMO_chkMMRule_1M_GroupOnly_4] bit NULL,
+    [fldMO_chkMMRule_MM_DateCat_5] bit NULL,
+    [fldMO_chkMMRule_1M_UseText1_6] bit NULL,
+    [fldMO_chkMMRule_MM_GroupOnly_7] bit NULL,
+    [fldMO_chkMMRule_MM_UseText1_8] bit NULL,
+    [fldMO_chkMMRule_1M_DateCat_9] bit NULL,
+    [fldMO_chkMMRule_1M_Date_10] bit NULL,
+    [fldMO_CurEditorToleranceBank_GL] money NULL,
+    [fldMO_CurEditorToleranceBank_Bank] money NULL,
+    [fldMO_CurEditorToleranceGL_GL] money NULL,
+    [fldMO_chkExcludeSelectUnmatchedFromRematching] bit NULL,
+    [fldMO_chkExcludeCategorizedFromAmountOnly] bit NULL,
+    [fldMO_chkExcludeCategorizedFromAmountOnlyNew] bit NULL,
+    [fldMO_chkDisplay1PeriodOptionBank] bit NULL,
+    [fldMO_chkDisplay1PeriodOptionGL] bit NULL,
+    [fldMO_chkSuppressMoreThan1PeriodWarning] bit NULL,
+    [fldMO_chkTrackConditional] bit NULL,
+    [fldPers2Text19] nvarchar(255) NULL,
+    [fldPers2Text20] nvarchar(255) NULL,
+    [fldPers2Memo2] nvarchar(max) NULL
 )
 GO
 CREATE TABLE dbo.tblPersistent3 (
@@ -938,7 +1011,8 @@ CREATE TABLE dbo.tblPersistent4 (
 GO
 CREATE TABLE dbo.tblPosPayLog (
     sourceseq int IDENTITY(1,1) NOT NULL PRIMARY KEY,
-    [PosPayNo] int NULL
+    [PosPayNo] int NULL,
+    [filename] nvarchar(255) NULL
 )
 GO
 CREATE TABLE dbo.tblSummaryMatchingBank (
@@ -977,11 +1051,10 @@ CREATE TABLE dbo.tblzGlobalLog (
 )
 GO
 CREATE TABLE dbo.ztblPPSampleData (
-    sourceseq int IDENTITY(1,1) NOT NULL PRIMARY KEY,
+    UserNumber int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [fldRole] nvarchar(255) NULL,
     [fldgroup] int NULL,
     [oldrole] nvarchar(255) NULL,
-    [UserNumber] int NULL,
     [fldUser] nvarchar(255) NULL,
     [fldPassword] nvarchar(255) NULL,
     [fldAdministrator] bit NOT NULL DEFAULT ((0)),
