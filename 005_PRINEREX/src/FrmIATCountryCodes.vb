@@ -2,33 +2,14 @@
 ''' ISO country codes (for IAT entries), from the ISO data of the .NET region tables.
 ''' </summary>
 Public Class FrmIATCountryCodes
-    Inherits System.Windows.Forms.Form
-
-    Friend dgvCodes As New DataGridView
+    Inherits frmGridList
 
     Public Sub New()
-        Me.Name = "FrmIATCountryCodes"
-        Me.Text = "IAT Country Codes"
+        MyBase.New("FrmIATCountryCodes", "IAT Country Codes", New Size(460, 520))
         Me.StartPosition = FormStartPosition.CenterParent
-        Me.ClientSize = New Size(460, 520)
-        dgvCodes.Dock = DockStyle.Fill
-        dgvCodes.ReadOnly = True : dgvCodes.AllowUserToAddRows = False
-        dgvCodes.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
-        Me.Controls.Add(dgvCodes)
     End Sub
 
     Private Sub FrmIATCountryCodes_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim dt As New DataTable
-        dt.Columns.Add("Code") : dt.Columns.Add("Country")
-        Dim seen As New HashSet(Of String)
-        For Each ci As Globalization.CultureInfo In Globalization.CultureInfo.GetCultures(Globalization.CultureTypes.SpecificCultures)
-            Try
-                Dim ri As New Globalization.RegionInfo(ci.Name)
-                If seen.Add(ri.TwoLetterISORegionName) Then dt.Rows.Add(ri.TwoLetterISORegionName, ri.EnglishName)
-            Catch ex As ArgumentException
-            End Try
-        Next
-        dt.DefaultView.Sort = "Code"
-        dgvCodes.DataSource = dt.DefaultView
+        dgvList.DataSource = RegionCodes("Country", Function(ri) ri.TwoLetterISORegionName, Function(ri) ri.EnglishName)
     End Sub
 End Class

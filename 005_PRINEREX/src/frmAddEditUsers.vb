@@ -22,20 +22,11 @@ Public Class frmAddEditUsers
     Private bolAdding As Boolean
 
     Public Sub New()
-        Me.Name = "frmAddEditUsers"
-        Me.Text = "Add / Edit User"
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ClientSize = New Size(380, 330)
+        SetUpDialog(Me, "frmAddEditUsers", "Add / Edit User", New Size(380, 330))
         txtPassword.UseSystemPasswordChar = True : txtPasswordConfirm.UseSystemPasswordChar = True
         cboRole.DropDownStyle = ComboBoxStyle.DropDownList
-        Dim y As Integer = 15
-        For Each r As Object() In New Object()() {New Object() {"User Name", txtUser}, New Object() {"Password", txtPassword}, New Object() {"Confirm Password", txtPasswordConfirm},
-            New Object() {"Role", cboRole}, New Object() {"First Name", txtFirst}, New Object() {"Last Name", txtLast}, New Object() {"Email Address", txtEmail}, New Object() {"", chkAdministrator}}
-            Me.Controls.Add(New Label With {.Text = r(0), .Location = New Point(15, y + 3), .AutoSize = True})
-            CType(r(1), Control).SetBounds(140, y, 220, 24) : Me.Controls.Add(r(1))
-            y += 32
-        Next
+        AddLabelledRows(Me, 140, 220, {"User Name", txtUser}, {"Password", txtPassword}, {"Confirm Password", txtPasswordConfirm},
+            {"Role", cboRole}, {"First Name", txtFirst}, {"Last Name", txtLast}, {"Email Address", txtEmail}, {"", chkAdministrator})
         chkAdministrator.Text = "Administrator"
         cmdSave.SetBounds(180, 290, 85, 28) : cmdSave.Text = "Save"
         cmdCancel.SetBounds(275, 290, 85, 28) : cmdCancel.Text = "Cancel"
@@ -81,7 +72,7 @@ Public Class frmAddEditUsers
             txtPasswordConfirm.Text = txtPassword.Text
             Me.Text = If(bolAdding, "Add User", "Edit User")
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmAddEditUsers.frmAddEditUsers_VisibleChanged " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmAddEditUsers.frmAddEditUsers_VisibleChanged")
         End Try
     End Sub
 
@@ -126,39 +117,11 @@ Public Class frmAddEditUsers
             End If
             Me.Close()
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmAddEditUsers.cmdSave_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmAddEditUsers.cmdSave_Click")
         End Try
     End Sub
 
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
         Me.Close()
     End Sub
-
-    ''' <summary>
-    ''' Runs strSQLText on the account database (intDatabase 1: cnnhomebrd, 2: cnnhome) with the
-    ''' values for its @ parameters in order, and returns the rows (or Nothing when bolQuery is False).
-    ''' </summary>
-    Private Function RunSQL(strSQLText As String, bolQuery As Boolean, ParamArray objValues() As Object) As DataTable
-        Dim dt As New DataTable
-        Dim cmd As System.Data.Common.DbCommand
-        If intDatabase = 1 Then
-            cmd = New OleDb.OleDbCommand(System.Text.RegularExpressions.Regex.Replace(strSQLText, "@\w+", "?"), cnnhomebrd)
-        Else
-            cmd = New SqlClient.SqlCommand(strSQLText, cnnhome)
-        End If
-        Dim ms As System.Text.RegularExpressions.MatchCollection = System.Text.RegularExpressions.Regex.Matches(strSQLText, "@\w+")
-        For i As Integer = 0 To objValues.Length - 1
-            Dim prm As System.Data.Common.DbParameter = cmd.CreateParameter()
-            prm.ParameterName = ms(i).Value
-            prm.Value = If(objValues(i) Is Nothing, DBNull.Value, objValues(i))
-            cmd.Parameters.Add(prm)
-        Next
-        If cmd.Connection.State = ConnectionState.Closed Then cmd.Connection.Open()
-        If bolQuery Then
-            dt.Load(cmd.ExecuteReader())
-            Return dt
-        End If
-        cmd.ExecuteNonQuery()
-        Return Nothing
-    End Function
 End Class

@@ -22,7 +22,7 @@ Partial Public Class frmCategorizeRecordsvb
     ''' groups according to the view checkboxes. Errors go to a message box and are not rethrown, so
     ''' a failure leaves the layout partly done.
     ''' </summary>
-    Private Sub ugCCBank_InitializeLayout(ByVal sender As System.Object, ByVal e As Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs)
+    Private Sub ugCCBank_InitializeLayout(ByVal sender As System.Object, ByVal e As Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs) Handles ugCCBank.InitializeLayout
         Dim intCounter As Integer = 126
         Try
 

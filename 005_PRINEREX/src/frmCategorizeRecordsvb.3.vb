@@ -11,7 +11,7 @@ Partial Public Class frmCategorizeRecordsvb
     ''' its group, sets captions and widths, and attaches the drop-down lists that turn stored
     ''' integer codes into readable text.
     ''' </summary>
-    Private Sub ugCCGL_InitializeLayout(sender As Object, e As InitializeLayoutEventArgs)
+    Private Sub ugCCGL_InitializeLayout(sender As Object, e As InitializeLayoutEventArgs) Handles ugCCGL.InitializeLayout
 692:
 
         ' The order of steps matters. Groups are cleared and added before any column is assigned

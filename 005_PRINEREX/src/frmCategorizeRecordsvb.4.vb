@@ -12,7 +12,7 @@ Partial Public Class frmCategorizeRecordsvb
     ''' every active rule in both grids first, so one bad value stops the save and nothing is
     ''' written to either table.
     ''' </summary>
-    Public Sub cmdSave_Click()
+    Public Sub cmdSave_Click() Handles cmdSave.Click
         '     Note, this button click is public because it can be called from the Read: or Write: buttonclicks by user in _ts form
 
         Try
@@ -360,7 +360,7 @@ Partial Public Class frmCategorizeRecordsvb
         End Try
     End Sub
 
-    Private Sub cmdExportToExcelBank_Click(sender As Object, e As EventArgs)
+    Private Sub cmdExportToExcelBank_Click(sender As Object, e As EventArgs) Handles cmdExportToExcelBank.Click
 
         Try
 
@@ -402,7 +402,7 @@ Partial Public Class frmCategorizeRecordsvb
         End Try
     End Sub
 
-    Private Sub cmdExportToExcelGL_Click(sender As Object, e As EventArgs)
+    Private Sub cmdExportToExcelGL_Click(sender As Object, e As EventArgs) Handles cmdExportToExcelGL.Click
 
         Try
             ' Same paths and file naming as the bank export, but with a Rules_GL_ prefix.
@@ -452,7 +452,7 @@ Partial Public Class frmCategorizeRecordsvb
         End Try
     End Sub
 
-    Private Sub ugCCBank_Resize(sender As Object, e As EventArgs)
+    Private Sub ugCCBank_Resize(sender As Object, e As EventArgs) Handles ugCCBank.Resize
 
 
     End Sub

@@ -14,11 +14,7 @@ Public Class frmChangePeriod
     Private dtPeriods As DataTable
 
     Public Sub New()
-        Me.Name = "frmChangePeriod"
-        Me.Text = "Change Current Period"
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ClientSize = New Size(360, 160)
+        SetUpDialog(Me, "frmChangePeriod", "Change Current Period", New Size(360, 160))
         cboPeriod.SetBounds(20, 20, 320, 24) : cboPeriod.DropDownStyle = ComboBoxStyle.DropDownList
         btnchangeperiod.SetBounds(20, 55, 320, 22) : btnchangeperiod.Text = "Change the current period for this session"
         btnchangesaveperiod.SetBounds(20, 80, 320, 22) : btnchangesaveperiod.Text = "Change and save the current period"
@@ -38,7 +34,7 @@ Public Class frmChangePeriod
                 If CLng(dr("period")) = lngperiod Then cboPeriod.SelectedIndex = cboPeriod.Items.Count - 1
             Next
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmChangePeriod.frmChangePeriod_Load " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmChangePeriod.frmChangePeriod_Load")
         End Try
     End Sub
 
@@ -55,39 +51,11 @@ Public Class frmChangePeriod
             End If
             Me.Close()
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmChangePeriod.cmdOK_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmChangePeriod.cmdOK_Click")
         End Try
     End Sub
 
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
         Me.Close()
     End Sub
-
-    ''' <summary>
-    ''' Runs strSQLText on the account database (intDatabase 1: cnnhomebrd, 2: cnnhome) with the
-    ''' values for its @ parameters in order, and returns the rows (or Nothing when bolQuery is False).
-    ''' </summary>
-    Private Function RunSQL(strSQLText As String, bolQuery As Boolean, ParamArray objValues() As Object) As DataTable
-        Dim dt As New DataTable
-        Dim cmd As System.Data.Common.DbCommand
-        If intDatabase = 1 Then
-            cmd = New OleDb.OleDbCommand(System.Text.RegularExpressions.Regex.Replace(strSQLText, "@\w+", "?"), cnnhomebrd)
-        Else
-            cmd = New SqlClient.SqlCommand(strSQLText, cnnhome)
-        End If
-        Dim ms As System.Text.RegularExpressions.MatchCollection = System.Text.RegularExpressions.Regex.Matches(strSQLText, "@\w+")
-        For i As Integer = 0 To objValues.Length - 1
-            Dim prm As System.Data.Common.DbParameter = cmd.CreateParameter()
-            prm.ParameterName = ms(i).Value
-            prm.Value = If(objValues(i) Is Nothing, DBNull.Value, objValues(i))
-            cmd.Parameters.Add(prm)
-        Next
-        If cmd.Connection.State = ConnectionState.Closed Then cmd.Connection.Open()
-        If bolQuery Then
-            dt.Load(cmd.ExecuteReader())
-            Return dt
-        End If
-        cmd.ExecuteNonQuery()
-        Return Nothing
-    End Function
 End Class

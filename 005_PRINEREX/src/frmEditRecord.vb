@@ -18,19 +18,10 @@ Public Class frmEditRecord
     Friend WithEvents cmdCancel As New Button
 
     Public Sub New()
-        Me.Name = "frmEditRecord"
-        Me.Text = "Edit Record"
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ClientSize = New Size(420, 330)
+        SetUpDialog(Me, "frmEditRecord", "Edit Record", New Size(420, 330))
         dtpDate.Format = DateTimePickerFormat.Short
-        Dim y As Integer = 15
-        For Each r As Object() In New Object()() {New Object() {"Date", dtpDate}, New Object() {"Check Number", txtCheckNumber}, New Object() {"Amount", txtAmount},
-            New Object() {"Description", txtDescription}, New Object() {"Text1", txtText1}, New Object() {"Text2", txtText2}, New Object() {"Text3", txtText3}}
-            Me.Controls.Add(New Label With {.Text = r(0), .Location = New Point(15, y + 3), .AutoSize = True})
-            CType(r(1), Control).SetBounds(130, y, 270, 24) : Me.Controls.Add(r(1))
-            y += 32
-        Next
+        Dim y As Integer = AddLabelledRows(Me, 130, 270, {"Date", dtpDate}, {"Check Number", txtCheckNumber}, {"Amount", txtAmount},
+            {"Description", txtDescription}, {"Text1", txtText1}, {"Text2", txtText2}, {"Text3", txtText3})
         lblNote.SetBounds(15, y, 390, 36) : lblNote.ForeColor = Color.Red
         cmdSave.SetBounds(220, 290, 85, 28) : cmdSave.Text = "Save"
         cmdCancel.SetBounds(315, 290, 85, 28) : cmdCancel.Text = "Cancel"
@@ -60,7 +51,7 @@ Public Class frmEditRecord
                 lblNote.Text = "The record has been transmitted: its check number and amount cannot be changed."
             End If
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmEditRecord.frmEditRecord_Load " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmEditRecord.frmEditRecord_Load")
         End Try
     End Sub
 
@@ -80,39 +71,11 @@ Public Class frmEditRecord
                    Now, Environment.UserName, Environment.MachineName, lngEditSourceseq)
             Me.Close()
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmEditRecord.cmdSave_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmEditRecord.cmdSave_Click")
         End Try
     End Sub
 
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
         Me.Close()
     End Sub
-
-    ''' <summary>
-    ''' Runs strSQLText on the account database (intDatabase 1: cnnhomebrd, 2: cnnhome) with the
-    ''' values for its @ parameters in order, and returns the rows (or Nothing when bolQuery is False).
-    ''' </summary>
-    Private Function RunSQL(strSQLText As String, bolQuery As Boolean, ParamArray objValues() As Object) As DataTable
-        Dim dt As New DataTable
-        Dim cmd As System.Data.Common.DbCommand
-        If intDatabase = 1 Then
-            cmd = New OleDb.OleDbCommand(System.Text.RegularExpressions.Regex.Replace(strSQLText, "@\w+", "?"), cnnhomebrd)
-        Else
-            cmd = New SqlClient.SqlCommand(strSQLText, cnnhome)
-        End If
-        Dim ms As System.Text.RegularExpressions.MatchCollection = System.Text.RegularExpressions.Regex.Matches(strSQLText, "@\w+")
-        For i As Integer = 0 To objValues.Length - 1
-            Dim prm As System.Data.Common.DbParameter = cmd.CreateParameter()
-            prm.ParameterName = ms(i).Value
-            prm.Value = If(objValues(i) Is Nothing, DBNull.Value, objValues(i))
-            cmd.Parameters.Add(prm)
-        Next
-        If cmd.Connection.State = ConnectionState.Closed Then cmd.Connection.Open()
-        If bolQuery Then
-            dt.Load(cmd.ExecuteReader())
-            Return dt
-        End If
-        cmd.ExecuteNonQuery()
-        Return Nothing
-    End Function
 End Class

@@ -74,7 +74,7 @@ Partial Public Class frmEmailMarkUnmarkNet
     ''' <summary>
     ''' This depends on cmdShowNever_Click having stored a query first.
     ''' </summary>
-    Private Sub btnShowNever_Click(sender As Object, e As EventArgs)
+    Private Sub btnShowNever_Click(sender As Object, e As EventArgs) Handles btnShowNever.Click
 408:    Try
 410:        EmailMarkUnmarkLoadNevers()
 412:
@@ -84,7 +84,7 @@ Partial Public Class frmEmailMarkUnmarkNet
         End Try
     End Sub
 
-    Private Sub btnRefresh_Click(sender As Object, e As EventArgs)
+    Private Sub btnRefresh_Click(sender As Object, e As EventArgs) Handles btnRefresh.Click
 418:    Try
 420:        EmailMarkUnmarkLoadGrid()
 422:
@@ -99,7 +99,7 @@ Partial Public Class frmEmailMarkUnmarkNet
     ''' passes, so one day can be listed. The query keeps only status 3 and 4, which the grid's
     ''' value list shows as Sent and Send Failed.
     ''' </summary>
-    Private Sub cmdShowRecords_Click(sender As Object, e As EventArgs)
+    Private Sub cmdShowRecords_Click(sender As Object, e As EventArgs) Handles cmdShowRecords.Click
 428:    Try
 430:        If Me.dtpRSStart.Value Is DBNull.Value Then
 432:            MessageBox.Show("You must select a Start Date.", "No Start Date Selected")
@@ -159,7 +159,7 @@ Partial Public Class frmEmailMarkUnmarkNet
     ''' Every column key used here must match a column name in the re-send SELECT. If a column is
     ''' renamed in the query, this handler throws and the error box is shown.
     ''' </summary>
-    Private Sub ugReSend_InitializeLayout(sender As Object, e As Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs)
+    Private Sub ugReSend_InitializeLayout(sender As Object, e As Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs) Handles ugReSend.InitializeLayout
 504:    Try
 506:        ugReSend.DisplayLayout.Override.RowSelectors = Infragistics.Win.DefaultableBoolean.True
 508:        ugReSend.DisplayLayout.Override.ActiveRowAppearance.Reset()
@@ -213,7 +213,7 @@ Partial Public Class frmEmailMarkUnmarkNet
     ''' dsEmailMarkUnmark before the adapter Update. After saving, the list is reloaded, and since
     ''' it only queries statuses 3 and 4, rows now at 1 drop out of the grid.
     ''' </summary>
-    Private Sub btnReSendMarkSend_Click(sender As Object, e As EventArgs)
+    Private Sub btnReSendMarkSend_Click(sender As Object, e As EventArgs) Handles btnReSendMarkSend.Click
 586:    Try
 588:        Dim intRecordCount As Integer = 0
 590:        If ugReSend.Selected.Rows.Count < 1 Then
@@ -255,7 +255,7 @@ Partial Public Class frmEmailMarkUnmarkNet
     ''' The rows are added to the selection, so marking then applies to every row in this
     ''' collection.
     ''' </summary>
-    Private Sub btnReSendSelectAll_Click(sender As Object, e As EventArgs)
+    Private Sub btnReSendSelectAll_Click(sender As Object, e As EventArgs) Handles btnReSendSelectAll.Click
 642:    Try
 644:        ugReSend.Selected.Rows.AddRange(CType(ugReSend.Rows.All, Infragistics.Win.UltraWinGrid.UltraGridRow()))
 646:
@@ -268,7 +268,7 @@ Partial Public Class frmEmailMarkUnmarkNet
     ''' <summary>
     ''' Only the selection is cleared; no data changes.
     ''' </summary>
-    Private Sub btnReSendClearAll_Click(sender As Object, e As EventArgs)
+    Private Sub btnReSendClearAll_Click(sender As Object, e As EventArgs) Handles btnReSendClearAll.Click
 652:    Try
 654:        ugReSend.Selected.Rows.Clear()
 656:
@@ -284,7 +284,7 @@ Partial Public Class frmEmailMarkUnmarkNet
     ''' and adapter fields with the re-send list. The command builder is recreated so it matches
     ''' this SELECT.
     ''' </summary>
-    Private Sub cmdShowNever_Click(sender As Object, e As EventArgs)
+    Private Sub cmdShowNever_Click(sender As Object, e As EventArgs) Handles cmdShowNever.Click
 662:    Try
 664:        If Me.dtpShowNeverStart.Value Is DBNull.Value Then
 666:            MessageBox.Show("You must select a Start Date.", "No Start Date Selected")

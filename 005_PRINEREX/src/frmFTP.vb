@@ -15,18 +15,9 @@ Public Class frmFTP
     Friend WithEvents cmdClose As New Button
 
     Public Sub New()
-        Me.Name = "frmFTP"
-        Me.Text = "FTP"
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ClientSize = New Size(500, 230)
-        Dim y As Integer = 15
-        For Each r As Object() In New Object()() {New Object() {"Server (host[:port])", txtServer}, New Object() {"User", txtUser}, New Object() {"Password", txtPassword},
-            New Object() {"Remote folder", txtRemoteFolder}, New Object() {"Local file", txtLocalFile}}
-            Me.Controls.Add(New Label With {.Text = r(0), .Location = New Point(15, y + 3), .AutoSize = True})
-            CType(r(1), Control).SetBounds(150, y, 250, 24) : Me.Controls.Add(r(1))
-            y += 32
-        Next
+        SetUpDialog(Me, "frmFTP", "FTP", New Size(500, 230))
+        AddLabelledRows(Me, 150, 250, {"Server (host[:port])", txtServer}, {"User", txtUser}, {"Password", txtPassword},
+            {"Remote folder", txtRemoteFolder}, {"Local file", txtLocalFile})
         cmdBrowse.SetBounds(410, 141, 80, 28) : cmdBrowse.Text = "Browse..."
         cmdSend.SetBounds(310, 190, 85, 30) : cmdSend.Text = "Send"
         cmdClose.SetBounds(405, 190, 85, 30) : cmdClose.Text = "Close"
@@ -64,7 +55,7 @@ Public Class frmFTP
                 MessageBox.Show("Sent: " & resp.StatusDescription, "FTP")
             End Using
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmFTP.cmdSend_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmFTP.cmdSend_Click")
         End Try
     End Sub
 

@@ -10,11 +10,7 @@ Public Class frmForceMatch
     Friend WithEvents cmdCancel As New Button
 
     Public Sub New()
-        Me.Name = "frmForceMatch"
-        Me.Text = "Force Match"
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ClientSize = New Size(420, 130)
+        SetUpDialog(Me, "frmForceMatch", "Force Match", New Size(420, 130))
         lblDifference.SetBounds(15, 15, 390, 60)
         lblDifference.Text = "The selected Bank and GL amounts do not net to zero." & vbNewLine & "Continue to match them and add an offset record for the difference?"
         cmdContinue.SetBounds(220, 88, 90, 30) : cmdContinue.Text = "Continue"

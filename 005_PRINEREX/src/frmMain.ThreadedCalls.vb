@@ -9,7 +9,7 @@ Partial Public Class frmMainNET
 
 
     '###################################################################################################
-    Private Sub EditUntransmittedRecordsToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub EditUntransmittedRecordsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EditUntransmittedRecordsToolStripMenuItem.Click
 6542:   Try
 6544:       If rsttblPersistent.Fields("fldCTX_EDI_Import").Value = True Then
 6546:           strrptnamefrmmainNET = "Untransmitted CTX Records"
@@ -22,7 +22,7 @@ Partial Public Class frmMainNET
 6560:   End Try
     End Sub
 
-    Private Sub AddNewToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub AddNewToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AddNewToolStripMenuItem.Click
 6562:   Try
 6564:       RaiseEvent frmMainEvent2(0, "MNUEDITACHADDCEV", "")
 6566:   Catch ex As Exception
@@ -30,7 +30,7 @@ Partial Public Class frmMainNET
 6570:   End Try
     End Sub
 
-    Private Sub EditListingToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub EditListingToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EditListingToolStripMenuItem.Click
 6572:   Try
 6574:       strrptnamefrmmainNET = "ALLPROFILES"
 6576:       SHOWRPTS()
@@ -39,7 +39,7 @@ Partial Public Class frmMainNET
 6582:   End Try
     End Sub
 
-    Private Sub EditListingToolStripMenuItem1_Click(sender As Object, e As EventArgs)
+    Private Sub EditListingToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles EditListingToolStripMenuItem1.Click
 6584:   Try
 6586:       strrptnamefrmmainNET = "TXPGOVT"
 6588:       SHOWRPTS()
@@ -48,7 +48,7 @@ Partial Public Class frmMainNET
 6594:   End Try
     End Sub
 
-    Private Sub TransactionsToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub TransactionsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TransactionsToolStripMenuItem.Click
 6596:   Try
 6598:       RaiseEvent frmMainEvent2(0, "MNUIMPORTTRANSACTIONS", "")
 6600:       Call ShowHOME()
@@ -57,7 +57,7 @@ Partial Public Class frmMainNET
 6606:   End Try
     End Sub
 
-    Private Sub TransactionsCTXEDIToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub TransactionsCTXEDIToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TransactionsCTXEDIToolStripMenuItem.Click
 6608:   Try
 6610:       RaiseEvent frmMainEvent2(0, "MNUIMPORTTRANSACTIONSCTX", "")
 6612:       Call ShowHOME()
@@ -66,10 +66,10 @@ Partial Public Class frmMainNET
 6618:   End Try
     End Sub
 
-    Private Sub CustomersEmpToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub CustomersEmpToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CustomersEmpToolStripMenuItem.Click
     End Sub
 
-    Private Sub ReturnFileToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ReturnFileToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ReturnFileToolStripMenuItem.Click
 6620:   Try
 6622:       RaiseEvent frmMainEvent2(0, "MNUIMPORTACHFILERETURN", "")
 6624:   Catch ex As Exception
@@ -77,7 +77,7 @@ Partial Public Class frmMainNET
 6628:   End Try
     End Sub
 
-    Private Sub ACHFileToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ACHFileToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ACHFileToolStripMenuItem.Click
 6630:   Try
 6632:       RaiseEvent frmMainEvent2(0, "MNUIMPORTACHFILEACHFILE", "")
 6634:   Catch ex As Exception
@@ -85,7 +85,7 @@ Partial Public Class frmMainNET
 6638:   End Try
     End Sub
 
-    Private Sub PeriodListToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub PeriodListToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PeriodListToolStripMenuItem.Click
 6640:   Try
 6642:       RaiseEvent frmMainEvent2(0, "MNUIMPORTPERIODLIST", "")
 6644:   Catch ex As Exception
@@ -93,7 +93,7 @@ Partial Public Class frmMainNET
 6648:   End Try
     End Sub
 
-    Private Sub ColumnMappingTemplateImportToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ColumnMappingTemplateImportToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ColumnMappingTemplateImportToolStripMenuItem.Click
 6650:   Try
 6652:       RaiseEvent frmMainEvent2(0, "MNUIMPORTCOLUMNMAPPINGTEMPLATE", "")
 6654:   Catch ex As Exception
@@ -101,7 +101,7 @@ Partial Public Class frmMainNET
 6658:   End Try
     End Sub
 
-    Private Sub CustomImportMenuSetupToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub CustomImportMenuSetupToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CustomImportMenuSetupToolStripMenuItem.Click
 
     End Sub
 

@@ -169,7 +169,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' The report is chosen only by the key string. No other state is set before SHOWRPTS runs.
     ''' </summary>
-    Private Sub EditListingToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EditListingToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditListingToolStripMenuItem2.Click
 
 6872:
         Try
@@ -194,7 +194,7 @@ Partial Public Class frmMainNET
 
     End Sub
 
-    Private Sub AddNewToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AddNewToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddNewToolStripMenuItem1.Click
 
 6884:
         Try
@@ -216,7 +216,7 @@ Partial Public Class frmMainNET
 
     End Sub
 
-    Private Sub AddNewToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AddNewToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddNewToolStripMenuItem2.Click
 
 6894:
         Try
@@ -367,7 +367,7 @@ Partial Public Class frmMainNET
     ''' The ten CIM selection handlers differ only in the key: item N raises CIMSelectionN. Keep the
     ''' number in the key in step with the menu item.
     ''' </summary>
-    Private Sub Selection1ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Selection1ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Selection1ToolStripMenuItem.Click
 6966:
         Try
 6968:
@@ -385,7 +385,7 @@ Partial Public Class frmMainNET
         End Try
     End Sub
 
-    Private Sub Selection2ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Selection2ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Selection2ToolStripMenuItem.Click
 6976:
         Try
 6978:
@@ -403,7 +403,7 @@ Partial Public Class frmMainNET
         End Try
     End Sub
 
-    Private Sub Selection3ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Selection3ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Selection3ToolStripMenuItem.Click
 6986:
         Try
 6988:
@@ -421,7 +421,7 @@ Partial Public Class frmMainNET
         End Try
     End Sub
 
-    Private Sub Selection4ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Selection4ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Selection4ToolStripMenuItem.Click
 6996:
         Try
 6998:
@@ -439,7 +439,7 @@ Partial Public Class frmMainNET
         End Try
     End Sub
 
-    Private Sub Selection5ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Selection5ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Selection5ToolStripMenuItem.Click
 7006:
         Try
 7008:
@@ -457,7 +457,7 @@ Partial Public Class frmMainNET
         End Try
     End Sub
 
-    Private Sub Selection6ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Selection6ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Selection6ToolStripMenuItem.Click
 7016:
         Try
 7018:
@@ -475,7 +475,7 @@ Partial Public Class frmMainNET
         End Try
     End Sub
 
-    Private Sub Selection7ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Selection7ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Selection7ToolStripMenuItem.Click
 7026:
         Try
 7028:
@@ -494,7 +494,7 @@ Partial Public Class frmMainNET
     End Sub
 
 
-    Private Sub Selection8ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Selection8ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Selection8ToolStripMenuItem.Click
 7036:
         Try
 7038:
@@ -512,7 +512,7 @@ Partial Public Class frmMainNET
         End Try
     End Sub
 
-    Private Sub Selection9ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Selection9ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Selection9ToolStripMenuItem.Click
 7046:
         Try
 7048:
@@ -531,7 +531,7 @@ Partial Public Class frmMainNET
     End Sub
 
 
-    Private Sub Selection10ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Selection10ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Selection10ToolStripMenuItem.Click
 7056:
         Try
 7058:

@@ -12,7 +12,7 @@ Imports Microsoft.Win32
 Partial Public Class frmMainNET
     Inherits System.Windows.Forms.UserControl
 
-    Private Sub Selection11ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Selection11ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Selection11ToolStripMenuItem.Click
         ' Each handler here has numbered labels because Err.Erl reports the last numbered label
         ' passed before the error, and that number is what the message box shows. Keep the labels
         ' around the statements they mark.
@@ -29,7 +29,7 @@ ErrHandler:
 7074:
     End Sub
 
-    Private Sub Selection12ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Selection12ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Selection12ToolStripMenuItem.Click
         On Error GoTo ErrHandler
 7078:
         RaiseEvent frmMainEvent2(0, "CIMSelection12", "")
@@ -40,7 +40,7 @@ ErrHandler:
 7084:
     End Sub
 
-    Private Sub Selection13ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Selection13ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Selection13ToolStripMenuItem.Click
         On Error GoTo ErrHandler
 7088:
         RaiseEvent frmMainEvent2(0, "CIMSelection13", "")
@@ -128,7 +128,7 @@ ErrHandler:
 7164:
     End Sub
 
-    Private Sub AddNewToolStripMenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AddNewToolStripMenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddNewToolStripMenuItem3.Click
         On Error GoTo ErrHandler
 7168:
         RaiseEvent frmMainEvent2(0, "MNUEDITTRANSFERSCORPACCTADD", "")
@@ -139,7 +139,7 @@ ErrHandler:
 7174:
     End Sub
 
-    Private Sub DeleteAnEntireImportToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DeleteAnEntireImportToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteAnEntireImportToolStripMenuItem.Click
         On Error GoTo ErrHandler
 7178:
         ' SHOWRPTS takes no argument, so the shared report name has to be set before the call. A
@@ -154,7 +154,7 @@ ErrHandler:
 7186:
     End Sub
 
-    Private Sub DeleteRecordsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DeleteRecordsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteRecordsToolStripMenuItem.Click
         On Error GoTo ErrHandler
 7190:
         strrptnamefrmmainNET = "DELETERECORDS"
@@ -167,7 +167,7 @@ ErrHandler:
 7198:
     End Sub
 
-    Private Sub EditListingToolStripMenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EditListingToolStripMenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditListingToolStripMenuItem3.Click
         On Error GoTo ErrHandler
 7202:
         strrptnamefrmmainNET = "EDITTRANSFERS"
@@ -181,7 +181,7 @@ ErrHandler:
     End Sub
 
 
-    Private Sub MakeATransferToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MakeATransferToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MakeATransferToolStripMenuItem.Click
         'THIS IS THE TRANSFER TO INTERACCOUNTS FORM
         On Error GoTo ErrHandler
 7214:

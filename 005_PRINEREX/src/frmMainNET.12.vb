@@ -252,7 +252,7 @@ Partial Public Class frmMainNET
 7540:   End Try
     End Sub
 
-    Private Sub CP2TestToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub CP2TestToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CP2TestToolStripMenuItem.Click
 7542:   Try
 7544:       RaiseEvent frmMainEvent2(0, "MNUCONTROLPANEL", "")
 7546:   Catch ex As Exception

@@ -78,7 +78,7 @@ Partial Public Class frmMainNET
     ''' The host handles the action; this control only raises the event with code 0 and an empty
     ''' argument.
     ''' </summary>
-    Private Sub UGALERTOPENToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub UGALERTOPENToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UGALERTOPENToolStripMenuItem.Click
 7702:
         Try
 7704:       RaiseEvent frmMainEvent2(0, "UGALERTOPEN", "")
@@ -90,7 +90,7 @@ Partial Public Class frmMainNET
         End Try
     End Sub
 
-    Private Sub UGALERTCLOSEToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub UGALERTCLOSEToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UGALERTCLOSEToolStripMenuItem.Click
 7712:
         Try
 7714:       RaiseEvent frmMainEvent2(0, "UGALERTCLOSE", "")
@@ -122,7 +122,7 @@ Partial Public Class frmMainNET
     End Function
 
 
-    Private Sub ReportingGridVersionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ReportingGridVersionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReportingGridVersionToolStripMenuItem.Click
 7734:
         Try
 7736:       MessageBox.Show(strVersionCodedEXE, "Current Reporting Grid Version")
@@ -136,10 +136,10 @@ Partial Public Class frmMainNET
     End Sub
 
 
-    Private Sub ABANumbersToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ABANumbersToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ABANumbersToolStripMenuItem.Click
     End Sub
 
-    Private Sub MatchingOptionsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MatchingOptionsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MatchingOptionsToolStripMenuItem.Click
 7744:
         ' The same dialog instance is reused and not disposed here, so it can be shown again on
         ' the next click.
@@ -153,7 +153,7 @@ Partial Public Class frmMainNET
         End Try
     End Sub
 
-    Private Sub BackupRestoreToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BackupRestoreToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackupRestoreToolStripMenuItem.Click
 7754:
         ' When bolUsingUACSecurity is False, no permission lookup happens and backup goes straight
         ' to the backend branch.
@@ -255,7 +255,7 @@ Partial Public Class frmMainNET
         End Try
     End Sub
 
-    Private Sub RestoreToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RestoreToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RestoreToolStripMenuItem.Click
     End Sub
     ''' <summary>
     ''' Loads the saved selection whose fldselection equals intactivemenu. It fills the report

@@ -27,7 +27,7 @@ Partial Public Class frmMainNET
 #Region "Menu Functions - DO NOT DELETE UNLESS MOVING TO 2010WS"
 
 
-    Private Sub AUTOREPORTToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub AUTOREPORTToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AUTOREPORTToolStripMenuItem.Click
 
         On Error GoTo ERROR_HANDLER
 
@@ -40,7 +40,7 @@ ERROR_HANDLER:
         On Error GoTo 0
     End Sub
 
-    Private Sub SSHGENToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub SSHGENToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SSHGENToolStripMenuItem.Click
 
         On Error GoTo ERROR_HANDLER
         Dim frm As New frmSSHKeyGen
@@ -55,7 +55,7 @@ ERROR_HANDLER:
         On Error GoTo 0
     End Sub
 
-    Private Sub SSHTRANSMITToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub SSHTRANSMITToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SSHTRANSMITToolStripMenuItem.Click
 
         On Error GoTo ERROR_HANDLER
         Dim frm As New frmSSHTransmit
@@ -99,7 +99,7 @@ ERRORHANDLER:
     End Sub
 
 
-    Private Sub DownloadAndUpdateToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub DownloadAndUpdateToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DownloadAndUpdateToolStripMenuItem.Click
         On Error GoTo ERROR_HANDLER
 
         ' Process.Start returns as soon as the updater launches. The alert only says the update
@@ -118,7 +118,7 @@ ERROR_HANDLER:
         MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmMainNET.DownloadandupdateToolStripMenuItem_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
         On Error GoTo 0
     End Sub
-    Private Sub ManualUpdateToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ManualUpdateToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ManualUpdateToolStripMenuItem.Click
         On Error GoTo ERROR_HANDLER
         ' The flag is set before the modal dialog opens, so it is in place while the dialog runs.
         bolABAAutomated = False
@@ -129,7 +129,7 @@ ERROR_HANDLER:
     End Sub
 
 
-    Private Sub ClassicHelpToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ClassicHelpToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ClassicHelpToolStripMenuItem.Click
 
         On Error GoTo ERROR_HANDLER
 
@@ -140,7 +140,7 @@ ERROR_HANDLER:
         On Error GoTo 0
     End Sub
 
-    Private Sub JKSecurityToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub JKSecurityToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles JKSecurityToolStripMenuItem.Click
 
         On Error GoTo ERROR_HANDLER
 
@@ -186,7 +186,7 @@ ERROR_HANDLER:
     End Sub
 
 
-    Private Sub SecurityAdministrationToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub SecurityAdministrationToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SecurityAdministrationToolStripMenuItem.Click
 
         On Error GoTo ERROR_HANDLER
 
@@ -214,7 +214,7 @@ ERROR_HANDLER:
         On Error GoTo 0
     End Sub
 
-    Private Sub ChangeUserPasswordToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ChangeUserPasswordToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ChangeUserPasswordToolStripMenuItem.Click
 
         On Error GoTo ERROR_HANDLER
 
@@ -295,7 +295,7 @@ ERROR_HANDLER:
     End Function
 
 
-    Private Sub TestshowToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub TestshowToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TestshowToolStripMenuItem.Click
 
         On Error GoTo ERROR_HANDLER
 
@@ -310,7 +310,7 @@ ERROR_HANDLER:
     End Sub
 
 
-    Private Sub ConsolidateToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ConsolidateToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ConsolidateToolStripMenuItem.Click
 
         On Error GoTo ERROR_HANDLER
 

@@ -14,7 +14,7 @@ Partial Public Class frmMainNET
 
 #Region "frmMainNET Events"
 
-    Private Sub UnimportableNotificationToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub UnimportableNotificationToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles UnimportableNotificationToolStripMenuItem.Click
         On Error GoTo UnimportableNotificationToolStripMenuItem_Click_Error
 
 70:     frmUnimportableOptions2.ShowDialog()
@@ -30,7 +30,7 @@ UnimportableNotificationToolStripMenuItem_Click_Error:
         MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMainNET.UnimportableNotificationToolStripMenuItem_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & (Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
     End Sub
 
-    Private Sub ExportUnimportableToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ExportUnimportableToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExportUnimportableToolStripMenuItem.Click
         On Error GoTo ExportUnimportableToolStripMenuItem_Click_Error
 
 70:     AutoExportUnimportable(100, 100)
@@ -54,7 +54,7 @@ SHOWUNIMPORTABLEFORM_Error:
         MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMainNET.SHOWUNIMPORTABLEFORM " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & (Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
     End Sub
 
-    Public Sub TestUnimportableEmail(ByVal strUnimportableAction As String)
+    Public Sub TestUnimportableEmail(ByVal strUnimportableAction As String) Handles frmUnimportableOptions2.frmUnimportableEventtoMain
         On Error GoTo TestUnimportableEmail_Error
 
 70:     RaiseEvent frmMainEvent2(0, "EMAILUNIMPORTABLETESTING", "")
@@ -69,7 +69,7 @@ TestUnimportableEmail_Error:
     ''' <summary>
     ''' Sends the command to the host first, then returns the right panel to the home view.
     ''' </summary>
-    Private Sub AddAnInternationalTransactionToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub AddAnInternationalTransactionToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddAnInternationalTransactionToolStripMenuItem.Click
         On Error GoTo AddAnInternationalTransactionToolStripMenuItem_Click_Error
 
 70:     RaiseEvent frmMainEvent2(0, "MNUACHADDINTERNATIONAL", "")
@@ -82,11 +82,11 @@ AddAnInternationalTransactionToolStripMenuItem_Click_Error:
         MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMainNET.AddAnInternationalTransactionToolStripMenuItem_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & (Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
     End Sub
 
-    Private Sub ImportToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ImportToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ImportToolStripMenuItem.Click
 
     End Sub
 
-    Private Sub ToolStripSeparator13_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripSeparator13_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripSeparator13.Click
 
     End Sub
 
@@ -95,7 +95,7 @@ AddAnInternationalTransactionToolStripMenuItem_Click_Error:
     ''' Only shows reports and does not ask the host to generate anything first.
     ''' strrptnamefrmmainNET must be set before SHOWRPTS runs.
     ''' </summary>
-    Private Sub BalanceByAccountGenerateAndDisplayToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BalanceByAccountGenerateAndDisplayToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BalanceByAccountGenerateAndDisplayToolStripMenuItem.Click
         On Error GoTo BalanceByAccountGenerateAndDisplayToolStripMenuItem_Click_Error
 
 70:     strrptnamefrmmainNET = "FENVIVIKNET"
@@ -112,7 +112,7 @@ BalanceByAccountGenerateAndDisplayToolStripMenuItem_Click_Error:
     ''' Unlike the handler above, this one asks the host to build the balance report before showing
     ''' reports. The wait cursor covers only that host call.
     ''' </summary>
-    Private Sub BalanceByAccountGenerateAndDisplayToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BalanceByAccountGenerateAndDisplayToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BalanceByAccountGenerateAndDisplayToolStripMenuItem1.Click
         On Error GoTo BalanceByAccountGenerateAndDisplayToolStripMenuItem1_Click_Error
 
 70:     Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
@@ -129,7 +129,7 @@ BalanceByAccountGenerateAndDisplayToolStripMenuItem1_Click_Error:
         MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMainNET.BalanceByAccountDisplayToolStripMenuItem1_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & (Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
     End Sub
 
-    Private Sub CustomImportMenusSoftwareIntegrationKitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub CustomImportMenusSoftwareIntegrationKitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CustomImportMenusSoftwareIntegrationKitToolStripMenuItem.Click
         On Error GoTo CustomImportMenusSoftwareIntegrationKitToolStripMenuItem_Click_Error
 
 70:     RaiseEvent frmMainEvent2(0, "FORMAUTOMATIONCIM", "")
@@ -141,7 +141,7 @@ CustomImportMenusSoftwareIntegrationKitToolStripMenuItem_Click_Error:
         MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMainNET.CustomImportMenusSoftwareIntegrationKitToolStripMenuItem_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & (Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
     End Sub
 
-    Private Sub GlobalToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub GlobalToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles GlobalToolStripMenuItem.Click
         On Error GoTo GlobalToolStripMenuItem_Click_Error
 
 70:     RaiseEvent frmMainEvent2(0, "FORMAUTOMATIONGLOBAL", "")
@@ -249,7 +249,7 @@ ShowGettingStarted_Error:
         MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMainNET.ShowGettingStarted " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & (Err.Number) & vbCrLf & "Line #: " & CStr(Err.Erl) & vbCrLf & strGlobalErrorStringEnd)
     End Sub
 
-    Public Sub GettingStartedEventHandler(ByVal strGettingStartedItem As String)
+    Public Sub GettingStartedEventHandler(ByVal strGettingStartedItem As String) Handles frmGettingStartedACH2.frmGettingStartedEvent, frmGettingStartedBR2.frmGettingStartedEvent, frmGettingStartedBPP2.frmGettingStartedEvent
         On Error GoTo GettingStartedEventHandler_Error
 
 70:     Select Case strGettingStartedItem

@@ -36,11 +36,11 @@ Partial Public Class frmMainNET
 
     End Sub
 
-    Private Sub FenvivikToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FenvivikToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FenvivikToolStripMenuItem.Click
 
     End Sub
 
-    Private Sub FenvivikCOVToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FenvivikCOVToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FenvivikCOVToolStripMenuItem.Click
 9604:
         Try
 9606:       Cursor.Current = Cursors.WaitCursor

@@ -11,7 +11,7 @@ Partial Public Class frmMainNET
     ''' exception is shown with the VB line label held in Err.Erl, so keep the numeric labels when
     ''' editing.
     ''' </summary>
-    Private Sub UltraExplorerBar1_ItemClick(sender As Object, e As Infragistics.Win.UltraWinExplorerBar.ItemEventArgs)
+    Private Sub UltraExplorerBar1_ItemClick(sender As Object, e As Infragistics.Win.UltraWinExplorerBar.ItemEventArgs) Handles UltraExplorerBar1.ItemClick
 262:    Try
 264:        frmVideo2.StopVideo()
 266:

@@ -22,7 +22,7 @@ Partial Public Class frmMainNET
     ''' runs, the CheckForAnotherUser event is raised whenever intDatabase is 2 and
     ''' bolCheckforAnotherUser is set, so this happens on every click, including back and forward.
     ''' </summary>
-    Private Sub UltraToolbarsManager1_ToolClick1(ByVal sender As System.Object, ByVal e As Infragistics.Win.UltraWinToolbars.ToolClickEventArgs)
+    Private Sub UltraToolbarsManager1_ToolClick1(ByVal sender As System.Object, ByVal e As Infragistics.Win.UltraWinToolbars.ToolClickEventArgs) Handles UltraToolbarsManager1.ToolClick
         ' An error raised here, or one a called procedure does not handle itself, jumps to the
         ' handler at the end. The handler shows the message and ends the click without rethrowing,
         ' so any flag reset or cursor reset later in the same case is skipped.

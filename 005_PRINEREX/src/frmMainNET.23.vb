@@ -211,7 +211,7 @@ Partial Public Class frmMainNET
         End Try
     End Sub
 
-    Private Sub ControlPanelToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ControlPanelToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ControlPanelToolStripMenuItem.Click
 
     End Sub
 

@@ -18,7 +18,7 @@ Partial Public Class frmMainNET
     ''' host. Names not listed go to the host unchanged through Case Else. An error in any branch
     ''' ends up in the Catch block as a message box and is not passed back to the caller.
     ''' </summary>
-    Public Sub frmTransmit2(lngsourceseqNET As Integer, stractionfromNET As String, strNETreportname As String)
+    Public Sub frmTransmit2(lngsourceseqNET As Integer, stractionfromNET As String, strNETreportname As String) Handles frmtransmitNET2.frmTransmitNET2, frmwelcome2.frmTransmitNET2, frmwelcome3a.frmTransmitNET2, frmwelcomeUtilitiesa.frmTransmitNET2, frmhomenet2.frmTransmitNET2, frmhomeACH2.frmTransmitNET2, frmhomebr2.frmTransmitNET2, frmhomebpp2.frmTransmitNET2, frmhomebrbpp2.frmTransmitNET2, frmabaupdate2.frmTransmitNET2, frmVideo2.frmTransmitNET2, frmQuickPay2.frmTransmitNET2, frmOptionsNet30.frmTransmitNET2, frmQuickBooksOnline2.frmTransmitNET2, frmmatchingoptions2.frmMatchingOptions, frmManualMatchingNET2.frmManualMatchingNET, frmSSH2a.frmSSH2, frmSecurity2.frmSecurity, frmChangePassword2.frmChangePassword, frmSQLConfigurationNET2.frmSQLConfigurationNET2, frmEmailMarkUnmarkNet2.frmEmailMarkUnmarkNet, frmcategorizerecordsvb5.frmcategorizerecordsvb, frmCategoryTypes5.frmCategoryTypes, frmrpts.CEVEvent
 
         Try
             ' Placeholder sender and arguments for the click handlers called directly below.

@@ -98,7 +98,7 @@ Partial Public Class frmMainNET
 #Region "File Menu"
 
 
-    Private Sub OriginationAccountsMultipleToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OriginationAccountsMultipleToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OriginationAccountsMultipleToolStripMenuItem.Click
     End Sub
 
 
@@ -107,7 +107,7 @@ Partial Public Class frmMainNET
     ''' handles the command first. The host matches on the command string, so the string must not
     ''' change.
     ''' </summary>
-    Private Sub NewAccountToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub NewAccountToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewAccountToolStripMenuItem.Click
 6348:   Try
 
 6350:       RaiseEvent frmMainEvent2(0, "MNUFILENEWACCOUNT", "")
@@ -127,7 +127,7 @@ Partial Public Class frmMainNET
     ''' Sets the same flag as the New Account item before repopulating the list from the same
     ''' accounts path.
     ''' </summary>
-    Private Sub OpenSelectAccountToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OpenSelectAccountToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenSelectAccountToolStripMenuItem.Click
 
 6362:   Try
 
@@ -147,7 +147,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' Raises the host command first, then shows the home view. Transmit to Bank does the same.
     ''' </summary>
-    Private Sub GeneralToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GeneralToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GeneralToolStripMenuItem.Click
 6376:   Try
 
 6378:       RaiseEvent frmMainEvent2(0, "MNUFILEOPTSGENERAL", "")
@@ -163,7 +163,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' Uses the same order as General: the host command, then the home view.
     ''' </summary>
-    Private Sub TransmitToBankToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TransmitToBankToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TransmitToBankToolStripMenuItem.Click
 6388:   Try
 
 6390:       RaiseEvent frmMainEvent2(0, "MNUFILEOPTSTRANSMIT", "")
@@ -182,7 +182,7 @@ Partial Public Class frmMainNET
     ''' empty string. Errors are shown in a message box with the procedure name and are not
     ''' rethrown, so the host never sees them.
     ''' </summary>
-    Private Sub MaintenanceToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MaintenanceToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MaintenanceToolStripMenuItem.Click
 6400:   Try
 
 6402:       RaiseEvent frmMainEvent2(0, "MNUFILEMAINTENANCE", "")
@@ -197,7 +197,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' This item raises no host event. The report name is assigned before SHOWRPTS is called.
     ''' </summary>
-    Private Sub PeriodsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub PeriodsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PeriodsToolStripMenuItem.Click
 6410:   Try
 6412:       strrptnamefrmmainNET = "PERIODS"
 
@@ -212,11 +212,11 @@ Partial Public Class frmMainNET
     End Sub
 
 
-    Private Sub SecurityToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub SecurityToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SecurityToolStripMenuItem.Click
     End Sub
 
 
-    Private Sub CreditCardSetupToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CreditCardSetupToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CreditCardSetupToolStripMenuItem.Click
 6422:   Try
 
 6424:       RaiseEvent frmMainEvent2(0, "MNUFILECREDITCARDSETUP", "")
@@ -229,7 +229,7 @@ Partial Public Class frmMainNET
 
     End Sub
 
-    Private Sub ProgramsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ProgramsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProgramsToolStripMenuItem.Click
 6432:   Try
 
 6434:       RaiseEvent frmMainEvent2(0, "MNUFILEPROGRAMS", "")
@@ -246,7 +246,7 @@ Partial Public Class frmMainNET
     ''' This item raises no host event. The return to the welcome view is handled inside this
     ''' control.
     ''' </summary>
-    Private Sub WelcomeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub WelcomeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WelcomeToolStripMenuItem.Click
 6442:   Try
 6444:       back2welcome()
 6446:
@@ -259,7 +259,7 @@ Partial Public Class frmMainNET
 
 #Region "Conversion"
 
-    Private Sub BAIFileConversionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BAIFileConversionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BAIFileConversionToolStripMenuItem.Click
 6452:   Try
 
 6454:       RaiseEvent frmMainEvent2(0, "MNUFILEBAIFILECONVERSION", "")
@@ -273,7 +273,7 @@ Partial Public Class frmMainNET
     End Sub
 
 
-    Private Sub ACHFileConversionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ACHFileConversionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ACHFileConversionToolStripMenuItem.Click
 6462:   Try
 
 6464:       RaiseEvent frmMainEvent2(0, "MNUFILEACHFILECONVERSION", "")
@@ -286,7 +286,7 @@ Partial Public Class frmMainNET
 
     End Sub
 
-    Private Sub EDIFileConversionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EDIFileConversionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EDIFileConversionToolStripMenuItem.Click
 6472:   Try
 
 6474:       RaiseEvent frmMainEvent2(0, "MNUFILEEDIFILECONVERSION", "")
@@ -301,7 +301,7 @@ Partial Public Class frmMainNET
 #End Region
 
 
-    Private Sub ArchiveRestoreToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ArchiveRestoreToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ArchiveRestoreToolStripMenuItem.Click
 6482:   Try
 
 6484:       RaiseEvent frmMainEvent2(0, "MNUFILEARCHIVERESTORE", "")
@@ -316,7 +316,7 @@ Partial Public Class frmMainNET
 
 #Region "Update"
 
-    Private Sub PrivateLabelServiceOnlyBankCodesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub PrivateLabelServiceOnlyBankCodesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrivateLabelServiceOnlyBankCodesToolStripMenuItem.Click
 6492:   Try
 
 6494:       RaiseEvent frmMainEvent2(0, "MNUFILEUPDATESBANKCODES", "")
@@ -331,7 +331,7 @@ Partial Public Class frmMainNET
 #End Region
 
 
-    Private Sub EnterLicenseCodesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EnterLicenseCodesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EnterLicenseCodesToolStripMenuItem.Click
 6502:   Try
 
 6504:       RaiseEvent frmMainEvent2(0, "MNUFILEENTERLICENSECODES", "")
@@ -347,7 +347,7 @@ Partial Public Class frmMainNET
     ''' Once frmMaingetconnections disables this item, Windows Forms raises no Click for it, so this
     ''' event is only sent while the item is enabled.
     ''' </summary>
-    Private Sub MigrateToSQLSQLExpressToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MigrateToSQLSQLExpressToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MigrateToSQLSQLExpressToolStripMenuItem.Click
 6512:   Try
 
 6514:       RaiseEvent frmMainEvent2(0, "MNUFILEMIGRATETOSQL", "")
@@ -362,7 +362,7 @@ Partial Public Class frmMainNET
     ''' <summary>
     ''' Only notifies the host. This control does nothing else of its own on exit.
     ''' </summary>
-    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
 6522:   Try
 
 6524:       RaiseEvent frmMainEvent2(0, "MNUFILEEXIT", "")
@@ -374,7 +374,7 @@ Partial Public Class frmMainNET
     End Sub
 
 
-    Private Sub AddRecordsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AddRecordsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddRecordsToolStripMenuItem.Click
 6532:   Try
 
 6534:       RaiseEvent frmMainEvent2(0, "MNUEDITACHADDRECORD", "")

@@ -18,7 +18,7 @@ Partial Class frmMainNET
 	Private form22 As New Form3
 	
     Private frmOptionNET33 As New frmCategorizeRecordsvb
-    Private frmhomenet2 As New frmHomeNET
+    Private WithEvents frmhomenet2 As New frmHomeNET
 	Private WithEvents frmtransmitNET2 As New frmTransmitNET
 	Private WithEvents frmrpts As New InteropUserControl
 	Private WithEvents frmwelcome2 As New frmWelcomeNET
@@ -29,7 +29,7 @@ Partial Class frmMainNET
 	Private WithEvents frmhomebpp2 As New frmHomeBPP
 	Private WithEvents frmabaupdate2 As New frmABAUpdate
 	Private WithEvents frmUnimportableOptions2 As New frmUnimportableNotification
-    Private frmhomebrbpp2 As New frmHomeBRBPP
+    Private WithEvents frmhomebrbpp2 As New frmHomeBRBPP
     Private WithEvents frmmatchingoptions2 As New frmMatchingOptions
 	Private grp2 As New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarGroup
 	Private rstpopulateaccounts As New ADODB.Recordset

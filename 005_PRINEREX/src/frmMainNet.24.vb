@@ -23,7 +23,7 @@ Partial Public Class frmMainNET
 #End Region
 
 
-    Private Sub Cahnnel3ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Cahnnel3ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cahnnel3ToolStripMenuItem.Click
         On Error GoTo UI_ErrorHandler
         Dim tmpvar As System.Diagnostics.Process
         tmpvar = System.Diagnostics.Process.Start("https://www.webex.com/login/attend-a-meeting")
@@ -36,7 +36,7 @@ UI_ErrorHandler:
         Resume UI_ExitFunction
     End Sub
 
-    Private Sub EncryptDatabaseToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EncryptDatabaseToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles EncryptDatabaseToolStripMenuItem.Click
         On Error GoTo UI_ErrorHandler
         ' The host acts on the command text, so it must match what the host expects exactly. If no
         ' handler is attached, RaiseEvent does nothing.
@@ -49,7 +49,7 @@ UI_ErrorHandler:
         Resume UI_ExitFunction
     End Sub
 
-    Private Sub SiteMatchingToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub SiteMatchingToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SiteMatchingToolStripMenuItem.Click
 
         On Error GoTo UI_ErrorHandler
         RaiseEvent frmMainEvent2(0, "COTTONWOODSITE", "")
@@ -61,11 +61,11 @@ UI_ErrorHandler:
         Resume UI_ExitFunction
     End Sub
 
-    Private Sub MatchingToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub MatchingToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MatchingToolStripMenuItem.Click
 
     End Sub
 
-    Private Sub MarkUnmarkToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MarkUnmarkToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MarkUnmarkToolStripMenuItem1.Click
         On Error GoTo UI_ErrorHandler
         RaiseEvent frmMainEvent2(0, "MNUTRANSMITEMAILMARKUNMARK", "")
 
@@ -76,7 +76,7 @@ UI_ErrorHandler:
         Resume UI_ExitFunction
     End Sub
 
-    Private Sub SendToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub SendToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SendToolStripMenuItem1.Click
         On Error GoTo UI_ErrorHandler
         RaiseEvent frmMainEvent2(0, "MNUTRANSMITEMAILSEND", "")
 
@@ -87,7 +87,7 @@ UI_ErrorHandler:
         Resume UI_ExitFunction
     End Sub
 
-    Private Sub EmailSetupToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub EmailSetupToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles EmailSetupToolStripMenuItem.Click
         On Error GoTo UI_ErrorHandler
         RaiseEvent frmMainEvent2(0, "MNUTRANSMITEMAILSETUP", "")
 
@@ -98,11 +98,11 @@ UI_ErrorHandler:
         Resume UI_ExitFunction
     End Sub
 
-    Private Sub SplitContainer1_Panel2_Paint(sender As Object, e As PaintEventArgs)
+    Private Sub SplitContainer1_Panel2_Paint(sender As Object, e As PaintEventArgs) Handles SplitContainer1.Panel2.Paint
 
     End Sub
 
-    Private Sub EncryptionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EncryptionToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EncryptionToolStripMenuItem.Click
         On Error GoTo UI_ErrorHandler
         ' Raises the same command as EncryptDatabaseToolStripMenuItem_Click, so both menu items
         ' lead to the same host action.
@@ -115,7 +115,7 @@ UI_ErrorHandler:
         Resume UI_ExitFunction
     End Sub
 
-    Private Sub FixDatabasetryFirstToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub FixDatabasetryFirstToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles FixDatabasetryFirstToolStripMenuItem.Click
         On Error GoTo UI_ErrorHandler
         RaiseEvent frmMainEvent2(0, "COMPRESSFIXBRD", "")
 
@@ -127,7 +127,7 @@ UI_ErrorHandler:
 
     End Sub
 
-    Public Sub RestoreDatabaseToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Public Sub RestoreDatabaseToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RestoreDatabaseToolStripMenuItem.Click
         On Error GoTo UI_ErrorHandler
 
 
@@ -205,7 +205,7 @@ UI_ErrorHandler:
         Resume UI_ExitFunction
     End Sub
 
-    Private Sub MigrateToRemoteDesktopServicesCitrixToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MigrateToRemoteDesktopServicesCitrixToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MigrateToRemoteDesktopServicesCitrixToolStripMenuItem.Click
         On Error GoTo UI_ErrorHandler
         RaiseEvent frmMainEvent2(0, "MNUFILEMIGRATECITRIX", "")
 
@@ -216,7 +216,7 @@ UI_ErrorHandler:
         Resume UI_ExitFunction
     End Sub
 
-    Private Sub ManageUserAccountsAndSettingsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ManageUserAccountsAndSettingsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ManageUserAccountsAndSettingsToolStripMenuItem.Click
         On Error GoTo UI_ErrorHandler
         RaiseEvent frmMainEvent2(0, "MNUFILEMANAGECITRIX", "")
 
@@ -227,7 +227,7 @@ UI_ErrorHandler:
         Resume UI_ExitFunction
     End Sub
 
-    Private Sub EncryptDecryptTransmissionFileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub EncryptDecryptTransmissionFileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EncryptDecryptTransmissionFileToolStripMenuItem.Click
         On Error GoTo UI_ErrorHandler
         RaiseEvent frmMainEvent2(0, "MNUTRANSMISSIONENCRYPTION", "")
 
@@ -277,7 +277,7 @@ UI_ErrorHandler:
         End If
 
     End Function
-    Private Sub OpenFileDialog1_FileOk(sender As Object, e As CancelEventArgs)
+    Private Sub OpenFileDialog1_FileOk(sender As Object, e As CancelEventArgs) Handles OpenFileDialog1.FileOk
 
         On Error GoTo UI_ErrorHandler
 
@@ -294,7 +294,7 @@ UI_ErrorHandler:
         Resume UI_ExitFunction
     End Sub
 
-    Private Sub ViewRibbonBarToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ViewRibbonBarToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ViewRibbonBarToolStripMenuItem.Click
         Try
 
             ' These flags are set before the save. If the retry below also fails, the outer Catch

@@ -6,7 +6,7 @@ Partial Public Class frmMatchingOptions
     ''' sets captions and widths, attaches the dropdown lists, and then sets visibility from the
     ''' view checkboxes. Any failure partway through skips every later step.
     ''' </summary>
-    Private Sub ugCCBank_InitializeLayout(sender As Object, e As Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs)
+    Private Sub ugCCBank_InitializeLayout(sender As Object, e As Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs) Handles ugCCBank.InitializeLayout
 1416:   Try
 1418:       ugCCBank.DisplayLayout.Override.RowSelectors = Infragistics.Win.DefaultableBoolean.True
 1420:       ugCCBank.DisplayLayout.Override.AllowUpdate = Infragistics.Win.DefaultableBoolean.True

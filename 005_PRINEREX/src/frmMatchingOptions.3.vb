@@ -16,7 +16,7 @@ Partial Public Class frmMatchingOptions
     ''' second group under an existing key. The "2nd Test", "3rd Test" and "Copy" groups start
     ''' hidden, but the check boxes at the end decide their final visibility.
     ''' </summary>
-    Private Sub ugCCGL_InitializeLayout(sender As Object, e As InitializeLayoutEventArgs)
+    Private Sub ugCCGL_InitializeLayout(sender As Object, e As InitializeLayoutEventArgs) Handles ugCCGL.InitializeLayout
 2230:
         ' Any failure shows a message box and skips every later step, leaving the grid partly laid
         ' out. Err.Erl in the message reports the nearest numeric label before the failing

@@ -55,7 +55,7 @@ ErrorTrap:
     ''' writes card names onto tblCreditCards. bolSaveCancelled_Ran is True afterwards only when
     ''' validation stopped the save.
     ''' </summary>
-    Private Sub SaveCategoryRules_Click()
+    Private Sub SaveCategoryRules_Click() Handles SaveCategoryRules.Click
         'When first looking at this code, it mimics what we do with the Common Words.
         Const strThisSub As String = "PRINEREX.frmMatchingOptions.cmdSave_Click "
         On Error GoTo ErrorTrap

@@ -9,7 +9,7 @@ Partial Public Class frmMatchingOptions
     ''' Saves the category rules with their own confirmation message silenced, then asks the form's
     ''' listener to re-run category rules on bank transactions and then on GL transactions.
     ''' </summary>
-    Private Sub cmdSaveandRerunCatRules_v4_Click(sender As Object, e As EventArgs)
+    Private Sub cmdSaveandRerunCatRules_v4_Click(sender As Object, e As EventArgs) Handles cmdSaveandRerunCatRules_v4.Click
 4094:
         Try
 4096:
@@ -240,7 +240,7 @@ Partial Public Class frmMatchingOptions
     ''' Opens the help page in the default browser. If the shell cannot open it, the Catch shows the
     ''' error and the form stays open.
     ''' </summary>
-    Private Sub cmdHelp1stPage_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub cmdHelp1stPage_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelp1stPage.LinkClicked
 4266:
         Try
 4268:
@@ -257,7 +257,7 @@ Partial Public Class frmMatchingOptions
     ''' Same pattern as the other help links: one page per link, with any launch failure reported in
     ''' a message box.
     ''' </summary>
-    Private Sub cmdHelpMantoMany_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub cmdHelpMantoMany_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelpMantoMany.LinkClicked
 4276:
         Try
 4278:
@@ -270,7 +270,7 @@ Partial Public Class frmMatchingOptions
         End Try
     End Sub
 
-    Private Sub cmdHelpCategoryRules_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub cmdHelpCategoryRules_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelpCategoryRules.LinkClicked
 4286:
         Try
 4288:
@@ -296,7 +296,7 @@ Partial Public Class frmMatchingOptions
         End Try
     End Sub
 
-    Private Sub cmdHelpMantoMany1ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub cmdHelpMantoMany1ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelpMantoMany1ofx.LinkClicked
 4306:
         Try
 4308:
@@ -309,7 +309,7 @@ Partial Public Class frmMatchingOptions
         End Try
     End Sub
 
-    Private Sub cmdHelpMantoMany2ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub cmdHelpMantoMany2ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelpMantoMany2ofx.LinkClicked
 4316:
         Try
 4318:
@@ -324,7 +324,7 @@ Partial Public Class frmMatchingOptions
         End Try
     End Sub
 
-    Private Sub cmdHelpMantoMany3ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub cmdHelpMantoMany3ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelpMantoMany3ofx.LinkClicked
 4326:
         Try
 4328:
@@ -337,7 +337,7 @@ Partial Public Class frmMatchingOptions
         End Try
     End Sub
 
-    Private Sub cmdHelpMantoMany4ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub cmdHelpMantoMany4ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelpMantoMany4ofx.LinkClicked
 4336:
         Try
 4338:
@@ -350,7 +350,7 @@ Partial Public Class frmMatchingOptions
         End Try
     End Sub
 
-    Private Sub cmdHelpMantoMany5ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub cmdHelpMantoMany5ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelpMantoMany5ofx.LinkClicked
 4346:
         Try
 4348:
@@ -363,7 +363,7 @@ Partial Public Class frmMatchingOptions
         End Try
     End Sub
 
-    Private Sub cmdHelpMantoMany6ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub cmdHelpMantoMany6ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelpMantoMany6ofx.LinkClicked
 4356:
         Try
 4358:
@@ -376,7 +376,7 @@ Partial Public Class frmMatchingOptions
         End Try
     End Sub
 
-    Private Sub cmdHelpMantoMany7ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub cmdHelpMantoMany7ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelpMantoMany7ofx.LinkClicked
 4366:
         Try
 4368:
@@ -389,7 +389,7 @@ Partial Public Class frmMatchingOptions
         End Try
     End Sub
 
-    Private Sub cmdHelpMantoMany8ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub cmdHelpMantoMany8ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelpMantoMany8ofx.LinkClicked
 4376:
         Try
 4378:
@@ -492,7 +492,7 @@ Partial Public Class frmMatchingOptions
     ''' Writes each category's name (tblCreditCardTypes.CardName) onto the rules of that record
     ''' type (tblCreditCards.fldCatText05) and reloads the rule grids.
     ''' </summary>
-    Private Sub cmdUpdateCategoriesinRules_LinkClicked()
+    Private Sub cmdUpdateCategoriesinRules_LinkClicked() Handles cmdUpdateCategoriesinRules.LinkClicked
         Try
             For Each drType As DataRow In dsCLBankCat.Tables(0).Rows
                 If drType.RowState = DataRowState.Deleted OrElse IsDBNull(drType("RecordType")) Then Continue For

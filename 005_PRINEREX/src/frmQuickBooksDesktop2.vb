@@ -16,11 +16,7 @@ Public Class frmQuickBooksDesktop2
         "Sales receipts: write back the reference number", "Sales receipts: write back the memo"}
 
     Public Sub New()
-        Me.Name = "frmQuickBooksDesktop2"
-        Me.Text = "QuickBooks Desktop"
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ClientSize = New Size(440, 300)
+        SetUpDialog(Me, "frmQuickBooksDesktop2", "QuickBooks Desktop", New Size(440, 300))
         Me.Controls.Add(New Label With {.Text = "Text written back", .Location = New Point(15, 18), .AutoSize = True})
         txtWriteBackText.SetBounds(140, 15, 280, 24)
         Me.Controls.Add(txtWriteBackText)
@@ -53,7 +49,7 @@ Public Class frmQuickBooksDesktop2
             Next
             rst.Close()
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmQuickBooksDesktop2.frmQuickBooksDesktop2_Load " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmQuickBooksDesktop2.frmQuickBooksDesktop2_Load")
         End Try
     End Sub
 
@@ -68,7 +64,7 @@ Public Class frmQuickBooksDesktop2
             rst.Close()
             Me.Close()
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmQuickBooksDesktop2.cmdSave_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmQuickBooksDesktop2.cmdSave_Click")
         End Try
     End Sub
 

@@ -326,7 +326,7 @@ Partial Public Class frmQuickBooksOnline
         End Try
     End Sub
 
-    Private Sub ugProfiles4_InitializeLayout(sender As Object, e As Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs)
+    Private Sub ugProfiles4_InitializeLayout(sender As Object, e As Infragistics.Win.UltraWinGrid.InitializeLayoutEventArgs) Handles ugProfiles4.InitializeLayout
 
         Dim intTYPE As Integer = 8058
 
@@ -455,7 +455,7 @@ Partial Public Class frmQuickBooksOnline
     End Sub
 
 
-    Private Sub btnProfilesAdd_Click(sender As Object, e As EventArgs)
+    Private Sub btnProfilesAdd_Click(sender As Object, e As EventArgs) Handles btnProfilesAdd.Click
 
         Dim intType As Integer = 8124
 
@@ -478,7 +478,7 @@ Partial Public Class frmQuickBooksOnline
         End Try
     End Sub
 
-    Private Sub btnProfilesEdit_Click(sender As Object, e As EventArgs)
+    Private Sub btnProfilesEdit_Click(sender As Object, e As EventArgs) Handles btnProfilesEdit.Click
 
         Dim intType As Integer = 8134
 
@@ -522,7 +522,7 @@ Partial Public Class frmQuickBooksOnline
             intType = 8162
         End Try
     End Sub
-    Private Sub btnProfilesRefresh2_Click(sender As Object, e As EventArgs)
+    Private Sub btnProfilesRefresh2_Click(sender As Object, e As EventArgs) Handles btnProfilesRefresh2.Click
 
         Dim intType As Integer = 8164
 
@@ -541,7 +541,7 @@ Partial Public Class frmQuickBooksOnline
         End Try
     End Sub
 
-    Private Sub btnProfilesExcel_Click(sender As Object, e As EventArgs)
+    Private Sub btnProfilesExcel_Click(sender As Object, e As EventArgs) Handles btnProfilesExcel.Click
 
         Dim intType As Integer = 8174
 

@@ -12,7 +12,7 @@ Partial Public Class frmQuickBooksOnline
     ''' reads the in-memory copies. If those were skipped, the old tokens would still be sent. The
     ''' numeric line labels are what Err.Erl reports as "Line #".
     ''' </summary>
-    Public Sub lblClearConnectionInfo_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Public Sub lblClearConnectionInfo_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles lblClearConnectionInfo.LinkClicked
 8564:   Try
 8566:       msgReturn = MsgBox("This will clear your current QuickBooks connection information.  Click Ok to continue", MsgBoxStyle.OkCancel, "Reset QuickBooks connection information?")
 8568:       If msgReturn = 1 Then
@@ -89,7 +89,7 @@ Partial Public Class frmQuickBooksOnline
     ''' Fill throws. The DataTable sits outside both Using blocks, so the grid keeps its rows after
     ''' the connection closes.
     ''' </summary>
-    Private Sub cmdTestMay2019A_Click(sender As Object, e As EventArgs)
+    Private Sub cmdTestMay2019A_Click(sender As Object, e As EventArgs) Handles cmdTestMay2019A.Click
 8650:   Try
 8652:       If rsttblPersistent3.State Then
 8654:           rsttblPersistent3.Close()

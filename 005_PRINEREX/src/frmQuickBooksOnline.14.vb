@@ -62,7 +62,7 @@ Partial Public Class frmQuickBooksOnline
 
     End Sub
 
-    Private Sub UltraButton4_Click_1(sender As Object, e As EventArgs)
+    Private Sub UltraButton4_Click_1(sender As Object, e As EventArgs) Handles UltraButton4.Click
 
         Dim startdate As Date
         Dim enddate As Date
@@ -205,7 +205,7 @@ Partial Public Class frmQuickBooksOnline
 
     End Sub
 
-    Private Sub cmdDisplayTestingTab_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub cmdDisplayTestingTab_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdDisplayTestingTab.LinkClicked
 
         Dim strAsk As String
 
@@ -241,7 +241,7 @@ Partial Public Class frmQuickBooksOnline
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PrineRex.frmQuickBooksOnline.cmdPopulateEmailDetails" & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
         End Try
     End Sub
-    Public Sub LblDisconnect_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Public Sub LblDisconnect_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles LblDisconnect.LinkClicked
 
         Try
 
@@ -482,7 +482,7 @@ afteeverything:
     ''' Resets the connect button image and disables the disconnect link without contacting the
     ''' service or touching stored tokens.
     ''' </summary>
-    Private Sub lblTestCdataSupport_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub lblTestCdataSupport_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles lblTestCdataSupport.LinkClicked
 
         Dim connectionString As QuickBooksOnlineConnectionStringBuilder
 

@@ -20,7 +20,7 @@ Partial Public Class frmQuickBooksOnline
     ''' </summary>
     Public Delegate Sub frmTransmitNET2eventhandler(ByVal lngsourceseqNET As Integer, ByVal stractionfromNET As String, ByVal strNETreportname As String)
 
-    Private Sub cmdAuthorizeButton_Click(sender As Object, e As EventArgs)
+    Private Sub cmdAuthorizeButton_Click(sender As Object, e As EventArgs) Handles cmdAuthorizeButton.Click
         On Error GoTo UI_ErrorHandler
         If intDatabase = 2 Then
             DidAnotherUserLogin()
@@ -42,7 +42,7 @@ UI_ErrorHandler:
         Resume UI_ErrorHandlerExit
     End Sub
 
-    Private Sub btnProfilesTransactionsTab_Click(sender As Object, e As EventArgs)
+    Private Sub btnProfilesTransactionsTab_Click(sender As Object, e As EventArgs) Handles btnProfilesTransactionsTab.Click
         On Error GoTo UI_ErrorHandler
         Dim i2 As Integer
         Dim str1 As String
@@ -67,11 +67,11 @@ UI_ErrorHandler:
         Resume UI_ErrorHandlerExit
     End Sub
 
-    Private Sub UltraLabel8_Click(sender As Object, e As EventArgs)
+    Private Sub UltraLabel8_Click(sender As Object, e As EventArgs) Handles UltraLabel8.Click
 
     End Sub
 
-    Private Sub cmdTestSecurity_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub cmdTestSecurity_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdTestSecurity.LinkClicked
         Dim frm1 As New frmSecurity
         Call frm1.CmdAddCurrentUserAsAdminIntegratedQBO()
     End Sub
@@ -127,7 +127,7 @@ UI_ErrorHandler:
         Resume UI_ErrorHandlerExit
     End Sub
 
-    Private Sub cmdSaveSecurity_Click(sender As Object, e As EventArgs)
+    Private Sub cmdSaveSecurity_Click(sender As Object, e As EventArgs) Handles cmdSaveSecurity.Click
         On Error GoTo UI_ErrorHandler
         ' The recordset is closed and reopened so the edit works on fresh values. ADO raises an
         ' error when Open is called on a recordset that is already open.
@@ -162,7 +162,7 @@ UI_ErrorHandler:
 
     End Sub
 
-    Private Sub cmdAdvancedOptionsDisplay_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub cmdAdvancedOptionsDisplay_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdAdvancedOptionsDisplay.LinkClicked
         On Error GoTo UI_ErrorHandler
 
 UI_ErrorHandlerExit:
@@ -173,7 +173,7 @@ UI_ErrorHandler:
 
     End Sub
 
-    Private Sub cmdSaveQBOECommonSettings_Click_1(sender As Object, e As EventArgs)
+    Private Sub cmdSaveQBOECommonSettings_Click_1(sender As Object, e As EventArgs) Handles cmdSaveQBOECommonSettings.Click
         On Error GoTo UI_ErrorHandler
         If rsttblPersistent3.State <> 0 Then
             rsttblPersistent3.Close()
@@ -202,7 +202,7 @@ UI_ErrorHandler:
 
     End Sub
 
-    Private Sub lblViewACHDateQBOE_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub lblViewACHDateQBOE_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles lblViewACHDateQBOE.LinkClicked
         On Error GoTo UI_ErrorHandler
 
         ' RaiseEvent runs its handlers before returning, so any date they place in
@@ -224,7 +224,7 @@ UI_ErrorHandler:
         Resume UI_ErrorHandlerExit
     End Sub
 
-    Private Sub cmdDateTest_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs)
+    Private Sub cmdDateTest_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdDateTest.LinkClicked
         Dim dateTimeFormats As Globalization.CultureInfo
         ' useUserOverride False gives the built-in en-US short date pattern.
         dateTimeFormats = New System.Globalization.CultureInfo("en-US", False)
@@ -237,7 +237,7 @@ UI_ErrorHandler:
 
     End Sub
 
-    Private Sub cmdTestEncrypt_Click(sender As Object, e As EventArgs)
+    Private Sub cmdTestEncrypt_Click(sender As Object, e As EventArgs) Handles cmdTestEncrypt.Click
         On Error GoTo UI_ErrorHandler
         '
         Dim mobjCryptKeeperaes As New CryptKeeper
@@ -253,7 +253,7 @@ UI_ErrorHandler:
         Resume UI_ErrorHandlerExit
     End Sub
 
-    Private Sub cmdTestDecrypt_Click(sender As Object, e As EventArgs)
+    Private Sub cmdTestDecrypt_Click(sender As Object, e As EventArgs) Handles cmdTestDecrypt.Click
         On Error GoTo UI_ErrorHandler
         '
         Dim mobjCryptKeeperaes As New CryptKeeper
@@ -267,7 +267,7 @@ UI_ErrorHandler:
         Resume UI_ErrorHandlerExit
     End Sub
 
-    Private Sub cmdSaveQBOEProfileNames_Click(sender As Object, e As EventArgs)
+    Private Sub cmdSaveQBOEProfileNames_Click(sender As Object, e As EventArgs) Handles cmdSaveQBOEProfileNames.Click
         On Error GoTo UI_ErrorHandler
         If rsttblPersistent3.State <> 0 Then
             rsttblPersistent3.Close()

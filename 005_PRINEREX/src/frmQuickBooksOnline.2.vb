@@ -52,7 +52,7 @@ Partial Public Class frmQuickBooksOnline
         End Try
 
     End Sub
-    Private Sub cmdDownloadandProcess_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdDownloadandProcess_Click(sender As System.Object, e As System.EventArgs) Handles cmdDownloadandProcess.Click
         Dim errmsg As Integer = 1082
 
         Try
@@ -82,7 +82,7 @@ Partial Public Class frmQuickBooksOnline
     Private Sub cmdHeightofPanel_Click(sender As System.Object, e As System.EventArgs)
     End Sub
 
-    Private Sub cmdChangePanelHeightto100_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdChangePanelHeightto100_Click(sender As System.Object, e As System.EventArgs) Handles cmdChangePanelHeightto100.Click
         Dim errmsg As Integer = 1092
 
         Try
@@ -101,10 +101,10 @@ Partial Public Class frmQuickBooksOnline
         End Try
     End Sub
 
-    Private Sub cmdShowWidth_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdShowWidth_Click(sender As System.Object, e As System.EventArgs) Handles cmdShowWidth.Click
     End Sub
 
-    Private Sub cmdChangewidth_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdChangewidth_Click(sender As System.Object, e As System.EventArgs) Handles cmdChangewidth.Click
         Dim errmsg As Integer = 1102
 
         Try
@@ -127,7 +127,7 @@ Partial Public Class frmQuickBooksOnline
 
     End Sub
 
-    Private Sub cmdProcess_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdProcess_Click(sender As System.Object, e As System.EventArgs) Handles cmdProcess.Click
         Dim errmsg As Integer = 1112
 
         Try
@@ -318,7 +318,7 @@ Partial Public Class frmQuickBooksOnline
 
     End Sub
 
-    Private Sub cmdViewTransactions_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdViewTransactions_Click(sender As System.Object, e As System.EventArgs) Handles cmdViewTransactions.Click
         Dim errmsg As Integer = 1256
 
         Try
@@ -474,7 +474,7 @@ Partial Public Class frmQuickBooksOnline
 
     End Sub
 
-    Private Sub cmdRun_Click_1(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdRun_Click_1(sender As System.Object, e As System.EventArgs) Handles cmdRun.Click
         Dim errmsg As Integer = 1360
 
         Try

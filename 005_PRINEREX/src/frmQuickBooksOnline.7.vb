@@ -8,7 +8,7 @@ Partial Public Class frmQuickBooksOnline
     ''' through the data adapter. Unlike the permanent exclusion, it adds no row to
     ''' tblMasterboth.
     ''' </summary>
-    Private Sub btnHoldTemp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnHoldTemp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHoldTemp.Click
 4206:
         Try
 4208:
@@ -104,7 +104,7 @@ Partial Public Class frmQuickBooksOnline
     ''' Permanently excludes the selected rows. Each row gets a DoNotImport flag in the grid,
     ''' and a matching "Do not transmit" record is written to tblMasterboth.
     ''' </summary>
-    Private Sub btnHoldPerm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnHoldPerm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHoldPerm.Click
         ' Holds the parsed check number; it is a Double despite the prefix.
         Dim lngHoldCount As Double
 4278:
@@ -288,7 +288,7 @@ Partial Public Class frmQuickBooksOnline
         End Try
     End Sub
 
-    Private Sub cmdExportExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdExportExcel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExportExcel.Click
 4424:
         Try
 4426:
@@ -326,7 +326,7 @@ Partial Public Class frmQuickBooksOnline
         End Try
     End Sub
 
-    Private Sub btnUnmarkAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnUnmarkAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUnmarkAll.Click
 4454:
         Try
 4456:
@@ -340,7 +340,7 @@ Partial Public Class frmQuickBooksOnline
         End Try
     End Sub
 
-    Private Sub btnMarkAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnMarkAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMarkAll.Click
 4464:
         Try
 4466:
@@ -358,7 +358,7 @@ Partial Public Class frmQuickBooksOnline
     ''' <summary>
     ''' Re-includes selected rows for the next send by clearing DoNotImport and PriorInvalid.
     ''' </summary>
-    Private Sub btnSendoverride_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSendoverride_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendoverride.Click
         Dim bolFoundMissing As Boolean
 4474:
         Try

@@ -218,7 +218,7 @@ Partial Public Class frmQuickBooksOnline
     Friend WithEvents cmdSaveQBOEProfileNames As Infragistics.Win.Misc.UltraButton
 
     '<Events>
-    Private Event frmTransmitNET2 As frmTransmitNET2eventhandler
+    Public Event frmTransmitNET2 As frmTransmitNET2eventhandler
 
     'VARIABLES AND CONSTANTS FOR SETTING FORM PROPERTIES
     Dim intNameToUse As Integer

@@ -21,11 +21,7 @@ Public Class frmQuickFind
     Friend WithEvents cmdCancel As New Button
 
     Public Sub New()
-        Me.Name = "frmQuickFind"
-        Me.Text = "Quick Find"
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ClientSize = New Size(520, 290)
+        SetUpDialog(Me, "frmQuickFind", "Quick Find", New Size(520, 290))
         Dim y As Integer = 15
         For Each r As Object() In New Object()() {New Object() {"Check # from / to", txtCheckFrom, txtCheckTo}, New Object() {"Amount from / to", txtAmountFrom, txtAmountTo},
             New Object() {"Description contains", txtDescription, chkDescriptionIs}, New Object() {"Text1 starts with", txtText1, Nothing},
@@ -89,7 +85,7 @@ Public Class frmQuickFind
             bolranquickfind = True
             Me.Close()
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmQuickFind.cmdFind_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmQuickFind.cmdFind_Click")
         End Try
     End Sub
 

@@ -45,7 +45,7 @@ Public Class frmQuickPay
             ugQuickPay.Columns("fldCEVCurrency3").HeaderText = "Credit"
             dtpEffectiveDate.Value = Today.AddDays(1)
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmQuickPay.LoadQPGrid " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmQuickPay.LoadQPGrid")
         End Try
     End Sub
 
@@ -90,39 +90,11 @@ Public Class frmQuickPay
             MessageBox.Show(intCount & " Quick Pay transaction(s) created.", "Quick Pay")
             RaiseEvent frmTransmitNET2(0, "REFRESHACH", "")
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmQuickPay.cmdCreate_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmQuickPay.cmdCreate_Click")
         End Try
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
         Me.Close()
     End Sub
-
-    ''' <summary>
-    ''' Runs strSQLText on the account database (intDatabase 1: cnnhomebrd, 2: cnnhome) with the
-    ''' values for its @ parameters in order, and returns the rows (or Nothing when bolQuery is False).
-    ''' </summary>
-    Private Function RunSQL(strSQLText As String, bolQuery As Boolean, ParamArray objValues() As Object) As DataTable
-        Dim dt As New DataTable
-        Dim cmd As System.Data.Common.DbCommand
-        If intDatabase = 1 Then
-            cmd = New OleDb.OleDbCommand(System.Text.RegularExpressions.Regex.Replace(strSQLText, "@\w+", "?"), cnnhomebrd)
-        Else
-            cmd = New SqlClient.SqlCommand(strSQLText, cnnhome)
-        End If
-        Dim ms As System.Text.RegularExpressions.MatchCollection = System.Text.RegularExpressions.Regex.Matches(strSQLText, "@\w+")
-        For i As Integer = 0 To objValues.Length - 1
-            Dim prm As System.Data.Common.DbParameter = cmd.CreateParameter()
-            prm.ParameterName = ms(i).Value
-            prm.Value = If(objValues(i) Is Nothing, DBNull.Value, objValues(i))
-            cmd.Parameters.Add(prm)
-        Next
-        If cmd.Connection.State = ConnectionState.Closed Then cmd.Connection.Open()
-        If bolQuery Then
-            dt.Load(cmd.ExecuteReader())
-            Return dt
-        End If
-        cmd.ExecuteNonQuery()
-        Return Nothing
-    End Function
 End Class

@@ -12,17 +12,8 @@ Public Class frmSSHKeyGen
     Friend WithEvents cmdClose As New Button
 
     Public Sub New()
-        Me.Name = "frmSSHKeyGen"
-        Me.Text = "Generate SSH Keys"
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ClientSize = New Size(460, 160)
-        Dim y As Integer = 15
-        For Each r As Object() In New Object()() {New Object() {"Folder", txtFolder}, New Object() {"Key size", cboKeySize}, New Object() {"Comment", txtComment}}
-            Me.Controls.Add(New Label With {.Text = r(0), .Location = New Point(15, y + 3), .AutoSize = True})
-            CType(r(1), Control).SetBounds(110, y, 335, 24) : Me.Controls.Add(r(1))
-            y += 32
-        Next
+        SetUpDialog(Me, "frmSSHKeyGen", "Generate SSH Keys", New Size(460, 160))
+        AddLabelledRows(Me, 110, 335, {"Folder", txtFolder}, {"Key size", cboKeySize}, {"Comment", txtComment})
         cboKeySize.Items.AddRange(New Object() {"2048", "3072", "4096"}) : cboKeySize.SelectedIndex = 0
         txtComment.Text = Environment.UserName & "@" & Environment.MachineName
         cmdGenerate.SetBounds(265, 120, 90, 30) : cmdGenerate.Text = "Generate"
@@ -59,7 +50,7 @@ Public Class frmSSHKeyGen
             MessageBox.Show("Private key: " & strPrivate & vbNewLine & "Public key: " & strPublic & vbNewLine & vbNewLine & "Send only the public key to your bank.", "Keys Created")
         Catch ex As Exception
             Me.Cursor = Cursors.Default
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmSSHKeyGen.cmdGenerate_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmSSHKeyGen.cmdGenerate_Click")
         End Try
     End Sub
 

@@ -12,11 +12,7 @@ Public Class frmServicePackUpdate
     Friend WithEvents cmdClose As New Button
 
     Public Sub New()
-        Me.Name = "frmServicePackUpdate"
-        Me.Text = "Manual Update"
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ClientSize = New Size(500, 130)
+        SetUpDialog(Me, "frmServicePackUpdate", "Manual Update", New Size(500, 130))
         lblVersion.SetBounds(15, 15, 470, 20)
         txtServicePackFile.SetBounds(15, 50, 370, 24)
         cmdBrowse.SetBounds(395, 48, 90, 28) : cmdBrowse.Text = "Browse..."
@@ -45,7 +41,7 @@ Public Class frmServicePackUpdate
             Process.Start(txtServicePackFile.Text)
             Me.Close()
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmServicePackUpdate.cmdInstall_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmServicePackUpdate.cmdInstall_Click")
         End Try
     End Sub
 

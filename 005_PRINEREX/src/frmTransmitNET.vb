@@ -72,7 +72,7 @@ Public Class frmTransmitNET
             lblFileLocation.Text = "File location: " & dlg.FileName
             RaiseEvent frmTransmitNET2(0, "REFRESHP", "")
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmTransmitNET.cmdChangeFileLocation_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmTransmitNET.cmdChangeFileLocation_Click")
         End Try
     End Sub
 

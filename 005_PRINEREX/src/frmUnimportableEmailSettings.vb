@@ -16,11 +16,7 @@ Public Class frmUnimportableEmailSettings
     Friend WithEvents cmdCancel As New Button
 
     Public Sub New()
-        Me.Name = "frmUnimportableEmailSettings"
-        Me.Text = "Unimportable Records - Email Settings"
-        Me.FormBorderStyle = FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ClientSize = New Size(460, 300)
+        SetUpDialog(Me, "frmUnimportableEmailSettings", "Unimportable Records - Email Settings", New Size(460, 300))
         Me.Controls.Add(New Label With {.Text = "Send to (separate with ;)", .Location = New Point(15, 18), .AutoSize = True})
         Me.Controls.Add(New Label With {.Text = "Subject", .Location = New Point(15, 50), .AutoSize = True})
         Me.Controls.Add(New Label With {.Text = "Message", .Location = New Point(15, 82), .AutoSize = True})
@@ -42,7 +38,7 @@ Public Class frmUnimportableEmailSettings
             txtSubject.Text = dt.Rows(0)("fldPers2Text20") & ""
             txtMessage.Text = dt.Rows(0)("fldPers2Memo2") & ""
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmUnimportableEmailSettings_VisibleChanged " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmUnimportableEmailSettings_VisibleChanged")
         End Try
     End Sub
 
@@ -59,7 +55,7 @@ Public Class frmUnimportableEmailSettings
         Try
             If SaveSettings() Then Me.Close()
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmUnimportableEmailSettings.cmdSave_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmUnimportableEmailSettings.cmdSave_Click")
         End Try
     End Sub
 
@@ -67,39 +63,11 @@ Public Class frmUnimportableEmailSettings
         Try
             If SaveSettings() Then RaiseEvent frmUnimportableEmailtoMain("TEST")
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmUnimportableEmailSettings.cmdTest_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmUnimportableEmailSettings.cmdTest_Click")
         End Try
     End Sub
 
     Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
         Me.Close()
     End Sub
-
-    ''' <summary>
-    ''' Runs strSQLText on the account database (intDatabase 1: cnnhomebrd, 2: cnnhome) with the
-    ''' values for its @ parameters in order, and returns the rows (or Nothing when bolQuery is False).
-    ''' </summary>
-    Private Function RunSQL(strSQLText As String, bolQuery As Boolean, ParamArray objValues() As Object) As DataTable
-        Dim dt As New DataTable
-        Dim cmd As System.Data.Common.DbCommand
-        If intDatabase = 1 Then
-            cmd = New OleDb.OleDbCommand(System.Text.RegularExpressions.Regex.Replace(strSQLText, "@\w+", "?"), cnnhomebrd)
-        Else
-            cmd = New SqlClient.SqlCommand(strSQLText, cnnhome)
-        End If
-        Dim ms As System.Text.RegularExpressions.MatchCollection = System.Text.RegularExpressions.Regex.Matches(strSQLText, "@\w+")
-        For i As Integer = 0 To objValues.Length - 1
-            Dim prm As System.Data.Common.DbParameter = cmd.CreateParameter()
-            prm.ParameterName = ms(i).Value
-            prm.Value = If(objValues(i) Is Nothing, DBNull.Value, objValues(i))
-            cmd.Parameters.Add(prm)
-        Next
-        If cmd.Connection.State = ConnectionState.Closed Then cmd.Connection.Open()
-        If bolQuery Then
-            dt.Load(cmd.ExecuteReader())
-            Return dt
-        End If
-        cmd.ExecuteNonQuery()
-        Return Nothing
-    End Function
 End Class

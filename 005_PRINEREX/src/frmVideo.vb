@@ -29,7 +29,7 @@ Public Class frmVideo
             WebBrowser1.Navigate(strURL)
             RaiseEvent frmTransmitNET2(0, "VIDEOFOCUS", "")
         Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmVideo.LoadURL " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
+            ShowFormError("frmVideo.LoadURL")
         End Try
     End Sub
 

@@ -133,30 +133,17 @@ namespace QuickBooksInterop
 		internal void Ri(string value) { SetLotNumber(value); }
 		protected internal new EnumeratedIntegerField f { get { return BillableStatus; } set { BillableStatus = value; } }
 	}
-	internal sealed partial class AuthCredentials : IDescriptiveObject, IWrapper, System.IDisposable
+	/// <summary>A wrapper with no descriptive properties, always serialized, with nothing to dispose.</summary>
+	internal abstract class PlainWrapper : IDescriptiveObject, IWrapper, System.IDisposable
 	{
 		public string[] GetDescriptiveProps() { return new string[0]; }
 		public bool GetShouldSerialize() { return true; }
 		public void Dispose() { }
 	}
-	internal sealed partial class PurchaseInfo : IDescriptiveObject, IWrapper, System.IDisposable
-	{
-		public string[] GetDescriptiveProps() { return new string[0]; }
-		public bool GetShouldSerialize() { return true; }
-		public void Dispose() { }
-	}
-	internal sealed partial class ResponseItem : IDescriptiveObject, IWrapper, System.IDisposable
-	{
-		public string[] GetDescriptiveProps() { return new string[0]; }
-		public bool GetShouldSerialize() { return true; }
-		public void Dispose() { }
-	}
-	internal sealed partial class ItemSalesTax : IDescriptiveObject, IWrapper, System.IDisposable
-	{
-		public string[] GetDescriptiveProps() { return new string[0]; }
-		public bool GetShouldSerialize() { return true; }
-		public void Dispose() { }
-	}
+	internal sealed partial class AuthCredentials : PlainWrapper { }
+	internal sealed partial class PurchaseInfo : PlainWrapper { }
+	internal sealed partial class ResponseItem : PlainWrapper { }
+	internal sealed partial class ItemSalesTax : PlainWrapper { }
 
 	/// <summary>The sales line fields under the names the line wrappers use.</summary>
 	internal partial class SalesItemLine
@@ -172,12 +159,7 @@ namespace QuickBooksInterop
 		internal void SetOther2(string value) { Other2.AssignValue(value); }
 
 	}
-	internal sealed partial class QwcFileSettings : IDescriptiveObject, IWrapper, System.IDisposable
-	{
-		public string[] GetDescriptiveProps() { return new string[0]; }
-		public bool GetShouldSerialize() { return true; }
-		public void Dispose() { }
-	}
+	internal sealed partial class QwcFileSettings : PlainWrapper { }
 }
 
 namespace QuickBooksInterop

@@ -4,14 +4,16 @@ using System;
 using QuickBooksInterop;
 
 namespace IxraRa.ZenviRio {
-	public class CheckErrorEventArgs : EventArgs {
+	// The data of the Error, SSLServerAuthentication, SSLStatus and Status (a message) and Warning
+	// events, the same for every component; each component's own event classes below derive from these.
+	public class ComponentErrorEventArgs : EventArgs {
 		internal string Charset = null;
 		internal int _ErrorCode = 0;
 		public int ErrorCode { get { return _ErrorCode; } }
 		internal string _Description = null;
 		public string Description { get { return _Description; } }
 	}
-	public class CheckSSLServerAuthenticationEventArgs : EventArgs {
+	public class ComponentSSLServerAuthenticationEventArgs : EventArgs {
 		internal string Charset = null;
 		internal byte[] _CertEncodedB = null;
 		public byte[] CertEncodedB { get { return _CertEncodedB; } }
@@ -25,137 +27,38 @@ namespace IxraRa.ZenviRio {
 		internal bool _Accept = false;
 		public bool Accept { get { return _Accept; } set { _Accept = value; } }
 	}
-	public class CheckSSLStatusEventArgs : EventArgs {
+	public class ComponentMessageEventArgs : EventArgs {
 		internal string Charset = null;
 		internal string _Message = null;
 		public string Message { get { return _Message; } }
 	}
-	public class CheckStatusEventArgs : EventArgs {
-		internal string Charset = null;
-		internal string _Message = null;
-		public string Message { get { return _Message; } }
-	}
-	public class CheckWarningEventArgs : EventArgs {
+	public class ComponentWarningEventArgs : EventArgs {
 		internal string Charset = null;
 		internal int _Code = 0;
 		public int Code { get { return _Code; } }
 		internal string _Description = null;
 		public string Description { get { return _Description; } }
 	}
-	public class BillErrorEventArgs : EventArgs {
-		internal string Charset = null;
-		internal int _ErrorCode = 0;
-		public int ErrorCode { get { return _ErrorCode; } }
-		internal string _Description = null;
-		public string Description { get { return _Description; } }
-	}
-	public class BillSSLServerAuthenticationEventArgs : EventArgs {
-		internal string Charset = null;
-		internal byte[] _CertEncodedB = null;
-		public byte[] CertEncodedB { get { return _CertEncodedB; } }
-		public string CertEncoded { get { return CertificateTextDecoder.Decode(CertEncodedB, Charset); } }
-		internal string _CertSubject = null;
-		public string CertSubject { get { return _CertSubject; } }
-		internal string _CertIssuer = null;
-		public string CertIssuer { get { return _CertIssuer; } }
-		internal string _Status = null;
-		public string Status { get { return _Status; } }
-		internal bool _Accept = false;
-		public bool Accept { get { return _Accept; } set { _Accept = value; } }
-	}
-	public class BillSSLStatusEventArgs : EventArgs {
-		internal string Charset = null;
-		internal string _Message = null;
-		public string Message { get { return _Message; } }
-	}
-	public class BillStatusEventArgs : EventArgs {
-		internal string Charset = null;
-		internal string _Message = null;
-		public string Message { get { return _Message; } }
-	}
-	public class BillWarningEventArgs : EventArgs {
-		internal string Charset = null;
-		internal int _Code = 0;
-		public int Code { get { return _Code; } }
-		internal string _Description = null;
-		public string Description { get { return _Description; } }
-	}
-	public class InvoiceErrorEventArgs : EventArgs {
-		internal string Charset = null;
-		internal int _ErrorCode = 0;
-		public int ErrorCode { get { return _ErrorCode; } }
-		internal string _Description = null;
-		public string Description { get { return _Description; } }
-	}
-	public class InvoiceSSLServerAuthenticationEventArgs : EventArgs {
-		internal string Charset = null;
-		internal byte[] _CertEncodedB = null;
-		public byte[] CertEncodedB { get { return _CertEncodedB; } }
-		public string CertEncoded { get { return CertificateTextDecoder.Decode(CertEncodedB, Charset); } }
-		internal string _CertSubject = null;
-		public string CertSubject { get { return _CertSubject; } }
-		internal string _CertIssuer = null;
-		public string CertIssuer { get { return _CertIssuer; } }
-		internal string _Status = null;
-		public string Status { get { return _Status; } }
-		internal bool _Accept = false;
-		public bool Accept { get { return _Accept; } set { _Accept = value; } }
-	}
-	public class InvoiceSSLStatusEventArgs : EventArgs {
-		internal string Charset = null;
-		internal string _Message = null;
-		public string Message { get { return _Message; } }
-	}
-	public class InvoiceStatusEventArgs : EventArgs {
-		internal string Charset = null;
-		internal string _Message = null;
-		public string Message { get { return _Message; } }
-	}
-	public class InvoiceWarningEventArgs : EventArgs {
-		internal string Charset = null;
-		internal int _Code = 0;
-		public int Code { get { return _Code; } }
-		internal string _Description = null;
-		public string Description { get { return _Description; } }
-	}
-	public class VendorErrorEventArgs : EventArgs {
-		internal string Charset = null;
-		internal int _ErrorCode = 0;
-		public int ErrorCode { get { return _ErrorCode; } }
-		internal string _Description = null;
-		public string Description { get { return _Description; } }
-	}
-	public class VendorSSLServerAuthenticationEventArgs : EventArgs {
-		internal string Charset = null;
-		internal byte[] _CertEncodedB = null;
-		public byte[] CertEncodedB { get { return _CertEncodedB; } }
-		public string CertEncoded { get { return CertificateTextDecoder.Decode(CertEncodedB, Charset); } }
-		internal string _CertSubject = null;
-		public string CertSubject { get { return _CertSubject; } }
-		internal string _CertIssuer = null;
-		public string CertIssuer { get { return _CertIssuer; } }
-		internal string _Status = null;
-		public string Status { get { return _Status; } }
-		internal bool _Accept = false;
-		public bool Accept { get { return _Accept; } set { _Accept = value; } }
-	}
-	public class VendorSSLStatusEventArgs : EventArgs {
-		internal string Charset = null;
-		internal string _Message = null;
-		public string Message { get { return _Message; } }
-	}
-	public class VendorStatusEventArgs : EventArgs {
-		internal string Charset = null;
-		internal string _Message = null;
-		public string Message { get { return _Message; } }
-	}
-	public class VendorWarningEventArgs : EventArgs {
-		internal string Charset = null;
-		internal int _Code = 0;
-		public int Code { get { return _Code; } }
-		internal string _Description = null;
-		public string Description { get { return _Description; } }
-	}
+	public class CheckErrorEventArgs : ComponentErrorEventArgs { }
+	public class CheckSSLServerAuthenticationEventArgs : ComponentSSLServerAuthenticationEventArgs { }
+	public class CheckSSLStatusEventArgs : ComponentMessageEventArgs { }
+	public class CheckStatusEventArgs : ComponentMessageEventArgs { }
+	public class CheckWarningEventArgs : ComponentWarningEventArgs { }
+	public class BillErrorEventArgs : ComponentErrorEventArgs { }
+	public class BillSSLServerAuthenticationEventArgs : ComponentSSLServerAuthenticationEventArgs { }
+	public class BillSSLStatusEventArgs : ComponentMessageEventArgs { }
+	public class BillStatusEventArgs : ComponentMessageEventArgs { }
+	public class BillWarningEventArgs : ComponentWarningEventArgs { }
+	public class InvoiceErrorEventArgs : ComponentErrorEventArgs { }
+	public class InvoiceSSLServerAuthenticationEventArgs : ComponentSSLServerAuthenticationEventArgs { }
+	public class InvoiceSSLStatusEventArgs : ComponentMessageEventArgs { }
+	public class InvoiceStatusEventArgs : ComponentMessageEventArgs { }
+	public class InvoiceWarningEventArgs : ComponentWarningEventArgs { }
+	public class VendorErrorEventArgs : ComponentErrorEventArgs { }
+	public class VendorSSLServerAuthenticationEventArgs : ComponentSSLServerAuthenticationEventArgs { }
+	public class VendorSSLStatusEventArgs : ComponentMessageEventArgs { }
+	public class VendorStatusEventArgs : ComponentMessageEventArgs { }
+	public class VendorWarningEventArgs : ComponentWarningEventArgs { }
 	public class QbwcserverAuthenticateEventArgs : EventArgs {
 		internal string Charset = null;
 		internal string _User = null;
@@ -206,13 +109,7 @@ namespace IxraRa.ZenviRio {
 		internal string _CompanyFile = null;
 		public string CompanyFile { get { return _CompanyFile; } set { _CompanyFile = value; } }
 	}
-	public class QbwcserverErrorEventArgs : EventArgs {
-		internal string Charset = null;
-		internal int _ErrorCode = 0;
-		public int ErrorCode { get { return _ErrorCode; } }
-		internal string _Description = null;
-		public string Description { get { return _Description; } }
-	}
+	public class QbwcserverErrorEventArgs : ComponentErrorEventArgs { }
 	public class QbwcserverGetInteractiveURLEventArgs : EventArgs {
 		internal string Charset = null;
 		internal string _SessionTicket = null;

@@ -7,76 +7,42 @@ using System.Text;
 using QuickBooksInterop;
 
 namespace IxraRa.ZenviRio {
-	internal sealed class EstimateExtraValues : LicenseProvider {
+	// The provider itself; each component's provider names its product number and how the saved
+	// key reaches the component's RuntimeLicense.
+	internal abstract class SavedKeyLicenseProvider : LicenseProvider {
+		private readonly int product;
+		private readonly Action<object, string> setRuntimeLicense;
+		protected SavedKeyLicenseProvider(int product, Action<object, string> setRuntimeLicense) {
+			this.product = product;
+			this.setRuntimeLicense = setRuntimeLicense;
+		}
 		public override License GetLicense(LicenseContext context, Type type, object instance, bool allowExceptions) {
 			if (context == null) return null;
 			if (context.UsageMode == LicenseUsageMode.Runtime) {
 				string savedKey = null;
 				try { savedKey = context.GetSavedLicenseKey(type, null); } catch (System.Security.SecurityException) { }
 				if (savedKey != null) {
-					((Estimate)instance).RuntimeLicense = savedKey;
+					setRuntimeLicense(instance, savedKey);
 					return new EmbeddedLicense(Encoding.Default.GetBytes(savedKey + "\0"));
 				}
 			}
 			string key = null;
 			int j = 0;
-			try { key = LicenseHelper.GetRuntimeLicense(62, type, ref j); } catch (Exception) { }
+			try { key = LicenseHelper.GetRuntimeLicense(product, type, ref j); } catch (Exception) { }
 			if (key != null) context.SetSavedLicenseKey(type, key);
 			return new EmbeddedLicense(null);
 		}
 	}
-	internal sealed class PurchaseorderExtraValues : LicenseProvider {
-		public override License GetLicense(LicenseContext context, Type type, object instance, bool allowExceptions) {
-			if (context == null) return null;
-			if (context.UsageMode == LicenseUsageMode.Runtime) {
-				string savedKey = null;
-				try { savedKey = context.GetSavedLicenseKey(type, null); } catch (System.Security.SecurityException) { }
-				if (savedKey != null) {
-					((Purchaseorder)instance).RuntimeLicense = savedKey;
-					return new EmbeddedLicense(Encoding.Default.GetBytes(savedKey + "\0"));
-				}
-			}
-			string key = null;
-			int j = 0;
-			try { key = LicenseHelper.GetRuntimeLicense(39, type, ref j); } catch (Exception) { }
-			if (key != null) context.SetSavedLicenseKey(type, key);
-			return new EmbeddedLicense(null);
-		}
+	internal sealed class EstimateExtraValues : SavedKeyLicenseProvider {
+		public EstimateExtraValues() : base(62, (instance, key) => ((Estimate)instance).RuntimeLicense = key) { }
 	}
-	internal sealed class AdjustinventoryExtraValues : LicenseProvider {
-		public override License GetLicense(LicenseContext context, Type type, object instance, bool allowExceptions) {
-			if (context == null) return null;
-			if (context.UsageMode == LicenseUsageMode.Runtime) {
-				string savedKey = null;
-				try { savedKey = context.GetSavedLicenseKey(type, null); } catch (System.Security.SecurityException) { }
-				if (savedKey != null) {
-					((Adjustinventory)instance).RuntimeLicense = savedKey;
-					return new EmbeddedLicense(Encoding.Default.GetBytes(savedKey + "\0"));
-				}
-			}
-			string key = null;
-			int j = 0;
-			try { key = LicenseHelper.GetRuntimeLicense(94, type, ref j); } catch (Exception) { }
-			if (key != null) context.SetSavedLicenseKey(type, key);
-			return new EmbeddedLicense(null);
-		}
+	internal sealed class PurchaseorderExtraValues : SavedKeyLicenseProvider {
+		public PurchaseorderExtraValues() : base(39, (instance, key) => ((Purchaseorder)instance).RuntimeLicense = key) { }
 	}
-	internal sealed class CccreditExtraValues : LicenseProvider {
-		public override License GetLicense(LicenseContext context, Type type, object instance, bool allowExceptions) {
-			if (context == null) return null;
-			if (context.UsageMode == LicenseUsageMode.Runtime) {
-				string savedKey = null;
-				try { savedKey = context.GetSavedLicenseKey(type, null); } catch (System.Security.SecurityException) { }
-				if (savedKey != null) {
-					((Cccredit)instance).RuntimeLicense = savedKey;
-					return new EmbeddedLicense(Encoding.Default.GetBytes(savedKey + "\0"));
-				}
-			}
-			string key = null;
-			int j = 0;
-			try { key = LicenseHelper.GetRuntimeLicense(34, type, ref j); } catch (Exception) { }
-			if (key != null) context.SetSavedLicenseKey(type, key);
-			return new EmbeddedLicense(null);
-		}
+	internal sealed class AdjustinventoryExtraValues : SavedKeyLicenseProvider {
+		public AdjustinventoryExtraValues() : base(94, (instance, key) => ((Adjustinventory)instance).RuntimeLicense = key) { }
+	}
+	internal sealed class CccreditExtraValues : SavedKeyLicenseProvider {
+		public CccreditExtraValues() : base(34, (instance, key) => ((Cccredit)instance).RuntimeLicense = key) { }
 	}
 }

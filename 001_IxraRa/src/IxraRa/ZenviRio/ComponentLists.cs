@@ -76,6 +76,11 @@ namespace IxraRa.ZenviRio {
 		internal override PriceLevelItem WrapItem(object o) { return new PriceLevelItem((QuickBooksInterop.PriceLevelPerItem)o); }
 		internal override object UnwrapItem(PriceLevelItem item) { return item.Unwrap(); }
 	}
+	// Runs an engine call of an item's property, with an engine error thrown as a ZenviRioException.
+	internal static class EngineCall {
+		internal static T Get<T>(Func<T> call) { try { return call(); } catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); } }
+		internal static void Set(Action call) { try { call(); } catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); } }
+	}
 	/// <summary>Sales receipt line item.</summary>
 	[TypeConverter(typeof(ExpandableObjectConverter))]
 	public class SalesReceiptItem : ICloneable {
@@ -93,12 +98,12 @@ namespace IxraRa.ZenviRio {
 		internal LinkedTransaction(QuickBooksInterop.LinkedTxn obj) { this.obj = obj; }
 		internal QuickBooksInterop.LinkedTxn Unwrap() { return obj; }
 		public object Clone() { return new LinkedTransaction((QuickBooksInterop.LinkedTxn)obj.Clone()); }
-		public string TxnId { get { try { return obj.TxnId.GetValue(); } catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); } } }
-		public string TxnType { get { try { return obj.TxnType.GetValue(); } catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); } } }
-		public string TxnDate { get { try { return obj.TxnDate.GetValue(); } catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); } } }
-		public string RefNumber { get { try { return obj.RefNumber.GetValue(); } catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); } } }
-		public string LinkType { get { try { return obj.LinkType.GetValue(); } catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); } } }
-		public string Amount { get { try { return obj.Amount.GetAmount(); } catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); } } }
+		public string TxnId { get { return EngineCall.Get(() => obj.TxnId.GetValue()); } }
+		public string TxnType { get { return EngineCall.Get(() => obj.TxnType.GetValue()); } }
+		public string TxnDate { get { return EngineCall.Get(() => obj.TxnDate.GetValue()); } }
+		public string RefNumber { get { return EngineCall.Get(() => obj.RefNumber.GetValue()); } }
+		public string LinkType { get { return EngineCall.Get(() => obj.LinkType.GetValue()); } }
+		public string Amount { get { return EngineCall.Get(() => obj.Amount.GetAmount()); } }
 	}
 	/// <summary>A transaction a payment is applied to.</summary>
 	[TypeConverter(typeof(ExpandableObjectConverter))]
@@ -108,10 +113,10 @@ namespace IxraRa.ZenviRio {
 		internal AppliedTo(QuickBooksInterop.AppliedToTxnLine obj) { this.obj = obj; }
 		internal QuickBooksInterop.AppliedToTxnLine Unwrap() { return obj; }
 		public object Clone() { return new AppliedTo((QuickBooksInterop.AppliedToTxnLine)obj.Clone()); }
-		public string RefId { get { try { return obj.GetTxnId(); } catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); } } set { try { obj.SetTxnId(value); } catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); } } }
-		public string TxnType { get { try { return obj.GetTxnType(); } catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); } } }
-		public string DiscountAmount { get { try { return obj.GetDiscountAmount(); } catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); } } set { try { obj.SetDiscountAmount(value); } catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); } } }
-		public string PaymentAmount { set { try { obj.SetPaymentAmount(value); } catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); } } }
+		public string RefId { get { return EngineCall.Get(() => obj.GetTxnId()); } set { EngineCall.Set(() => obj.SetTxnId(value)); } }
+		public string TxnType { get { return EngineCall.Get(() => obj.GetTxnType()); } }
+		public string DiscountAmount { get { return EngineCall.Get(() => obj.GetDiscountAmount()); } set { EngineCall.Set(() => obj.SetDiscountAmount(value)); } }
+		public string PaymentAmount { set { EngineCall.Set(() => obj.SetPaymentAmount(value)); } }
 	}
 	/// <summary>A per-item price of a price level.</summary>
 	[TypeConverter(typeof(ExpandableObjectConverter))]
@@ -121,7 +126,7 @@ namespace IxraRa.ZenviRio {
 		internal PriceLevelItem(QuickBooksInterop.PriceLevelPerItem obj) { this.obj = obj; }
 		internal QuickBooksInterop.PriceLevelPerItem Unwrap() { return obj; }
 		public object Clone() { return new PriceLevelItem((QuickBooksInterop.PriceLevelPerItem)obj.Clone()); }
-		public string CustomPrice { get { try { return obj.CustomPrice.GetAmount(); } catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); } } }
+		public string CustomPrice { get { return EngineCall.Get(() => obj.CustomPrice.GetAmount()); } }
 	}
 	/// <summary>A service the company subscribes to.</summary>
 	[TypeConverter(typeof(ExpandableObjectConverter))]

@@ -1,50 +1,18 @@
 // The Employee component: reads, adds, changes and deletes QuickBooks employee records through the
-// engine's Employee2, in the form of the other components.
+// engine's Employee2, in the form of the other components (see RecordComponent in Deposit.cs).
 using System;
 using System.ComponentModel;
-using System.Threading;
 using QuickBooksInterop;
 
 namespace IxraRa.ZenviRio {
 	[DefaultEvent("OnWarning")]
 	[LicenseProvider(typeof(EmployeeExtraValues))]
-	public class Employee : Component, IConfigurable, ConnectionBase {
-		private Employee2 obj;
-		private object syncObj = new object();
-		private string rtk;
-		private bool rtk_pass = false;
-		private License lob = null;
-		private SynchronizationContext invoker = SynchronizationContext.Current;
-
+	public class Employee : RecordComponent {
 		public Employee() : this(null, null) { }
 		public Employee(string rtk) : this(null, rtk) { }
 		public Employee(IContainer container) : this(container, null) { }
-		public Employee(IContainer container, string rtk) {
-			if (container != null) container.Add(this);
-			obj = new Employee2(this, syncObj);
-			((IEngineState)obj).SetProductCode("ZenviRio");
-			((IEngineState)obj).SetBuildNumber("8741");
-			if (rtk != null) { this.rtk = rtk; RTKCheck(); }
-			else lob = LicenseManager.Validate(typeof(Employee), this);
-		}
-
-		[Browsable(false)]
-		public string RuntimeLicense {
-			get {
-				if (rtk != null && rtk.Length > 0) return rtk;
-				try { int c = 0; rtk = LicenseHelper.GetRuntimeLicense(37, typeof(Employee), ref c); } catch (Exception) { }
-				return rtk ?? "";
-			}
-			set { if (value != null && value.Length > 0) rtk = value; if (value == "-") rtk = null; }
-		}
-
-		private void RTKCheck() {
-			if (!rtk_pass) { LicenseHelper.ValidateRuntimeLicense(37, typeof(Employee), rtk); rtk_pass = true; }
-		}
-
-		protected override void Dispose(bool disposing) {
-			try { if (lob != null) { lob.Dispose(); lob = null; } if (obj != null) obj.Dispose(); } finally { base.Dispose(disposing); }
-		}
+		public Employee(IContainer container, string rtk)
+			: base(container, rtk, 37, typeof(Employee), (session, owner) => new Employee2(session, owner), ex => new ZenviRioEmployeeException(ex)) { }
 
 		public delegate void OnErrorHandler(object sender, EmployeeErrorEventArgs e);
 		public event OnErrorHandler OnError;
@@ -57,59 +25,27 @@ namespace IxraRa.ZenviRio {
 		public delegate void OnWarningHandler(object sender, EmployeeWarningEventArgs e);
 		public event OnWarningHandler OnWarning;
 
-		private void Raise(Delegate handler, EventArgs e) {
-			if (handler == null) return;
-			if (invoker != null && !invoker.Equals(SynchronizationContext.Current)) invoker.Send(delegate { handler.DynamicInvoke(this, e); }, null);
-			else handler.DynamicInvoke(this, e);
-		}
-
 		[EditorBrowsable(EditorBrowsableState.Never)]
-		public void FireError(int errorCode, string description) {
+		public override void FireError(int errorCode, string description) {
 			EmployeeErrorEventArgs e = new EmployeeErrorEventArgs(); e.Charset = obj.GetCharset(); e._ErrorCode = errorCode; e._Description = description; Raise(OnError, e);
 		}
 		[EditorBrowsable(EditorBrowsableState.Never)]
-		public void FireSSLServerAuthentication(byte[] certEncoded, string certSubject, string certIssuer, string status, bool[] accept) {
+		public override void FireSSLServerAuthentication(byte[] certEncoded, string certSubject, string certIssuer, string status, bool[] accept) {
 			EmployeeSSLServerAuthenticationEventArgs e = new EmployeeSSLServerAuthenticationEventArgs(); e.Charset = obj.GetCharset();
 			e._CertEncodedB = certEncoded; e._CertSubject = certSubject; e._CertIssuer = certIssuer; e._Status = status; e._Accept = accept[0];
 			Raise(OnSSLServerAuthentication, e); accept[0] = e._Accept;
 		}
 		[EditorBrowsable(EditorBrowsableState.Never)]
-		public void FireSSLStatus(string message) { EmployeeSSLStatusEventArgs e = new EmployeeSSLStatusEventArgs(); e.Charset = obj.GetCharset(); e._Message = message; Raise(OnSSLStatus, e); }
+		public override void FireSSLStatus(string message) { EmployeeSSLStatusEventArgs e = new EmployeeSSLStatusEventArgs(); e.Charset = obj.GetCharset(); e._Message = message; Raise(OnSSLStatus, e); }
 		[EditorBrowsable(EditorBrowsableState.Never)]
-		public void FireStatus(string message) { EmployeeStatusEventArgs e = new EmployeeStatusEventArgs(); e.Charset = obj.GetCharset(); e._Message = message; Raise(OnStatus, e); }
+		public override void FireStatus(string message) { EmployeeStatusEventArgs e = new EmployeeStatusEventArgs(); e.Charset = obj.GetCharset(); e._Message = message; Raise(OnStatus, e); }
 		[EditorBrowsable(EditorBrowsableState.Never)]
-		public void FireWarning(int code, string description) { EmployeeWarningEventArgs e = new EmployeeWarningEventArgs(); e.Charset = obj.GetCharset(); e._Code = code; e._Description = description; Raise(OnWarning, e); }
+		public override void FireWarning(int code, string description) { EmployeeWarningEventArgs e = new EmployeeWarningEventArgs(); e.Charset = obj.GetCharset(); e._Code = code; e._Description = description; Raise(OnWarning, e); }
 
-		[DefaultValue("")]
-		public string QBConnectionString {
-			get { try { return ((QuickBooksConnector)obj).GetConnectionString(); } catch (EngineException ex) { throw new ZenviRioEmployeeException(ex); } }
-			set { try { ((QuickBooksConnector)obj).SetConnectionString(value); } catch (EngineException ex) { throw new ZenviRioEmployeeException(ex); } }
-		}
-		[DefaultValue("")]
-		public string QBXMLVersion {
-			get { try { return ((QuickBooksConnector)obj).GetQbXmlVersion(); } catch (EngineException ex) { throw new ZenviRioEmployeeException(ex); } }
-			set { try { ((QuickBooksConnector)obj).SetQbXmlVersion(value); } catch (EngineException ex) { throw new ZenviRioEmployeeException(ex); } }
-		}
 		[DefaultValue(EmployeeQBRequestModes.rmOnline)]
 		public EmployeeQBRequestModes QBRequestMode {
-			get { return (EmployeeQBRequestModes)((XmlRequestBase2)obj).RequestMode; }
-			set { ((XmlRequestBase2)obj).SetRequestMode((int)value); }
+			get { return (EmployeeQBRequestModes)obj.RequestMode; }
+			set { obj.SetRequestMode((int)value); }
 		}
-		[Browsable(false)]
-		public string QBResponseAggregate { get { return ((XmlRequestBase2)obj).ResponseXml; } }
-
-		public string Config(string configurationString) {
-			if (configurationString == "NodeID") return NodeIdentity.GetNodeId();
-			if (configurationString == "LicenseInfo") return LicenseHelper.GetLicenseInfo(37, typeof(Employee), rtk, "");
-			RTKCheck();
-			try { return ((ConnectionListener)obj).Config(configurationString); } catch (EngineException ex) { throw new ZenviRioEmployeeException(ex); }
-		}
-		public void OpenQBConnection() { RTKCheck(); try { ((QuickBooksConnector)obj).Connect(); } catch (EngineException ex) { throw new ZenviRioEmployeeException(ex); } }
-		public void CloseQBConnection() { RTKCheck(); try { ((QuickBooksConnector)obj).InitializeSession(); } catch (EngineException ex) { throw new ZenviRioEmployeeException(ex); } }
-		public void Get(string id) { RTKCheck(); try { ((XmlRequestBase2)obj).GetById(id); } catch (EngineException ex) { throw new ZenviRioEmployeeException(ex); } }
-		public void Add() { RTKCheck(); try { ((XmlRequestBase2)obj).Add(); } catch (EngineException ex) { throw new ZenviRioEmployeeException(ex); } }
-		public void Update() { RTKCheck(); try { ((XmlRequestBase2)obj).Modify(); } catch (EngineException ex) { throw new ZenviRioEmployeeException(ex); } }
-		public void Delete() { RTKCheck(); try { ((XmlRequestBase2)obj).GetProductName(); } catch (EngineException ex) { throw new ZenviRioEmployeeException(ex); } }
-		public void Reset() { RTKCheck(); try { ((XmlRequestBase2)obj).ResetRequestState(); } catch (EngineException ex) { throw new ZenviRioEmployeeException(ex); } }
 	}
 }
