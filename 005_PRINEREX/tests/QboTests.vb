@@ -1,0 +1,54 @@
+''' <summary>Job 12: QuickBooks Online connect and download into tblHoldingGLIntegration, against stubs/QuickBooksOnline.</summary>
+Public Class QboTests
+    Implements IClassFixture(Of SqlFixture), IDisposable
+
+    Private ReadOnly db As SqlFixture
+    Private ReadOnly service As Process
+
+    Public Sub New(db As SqlFixture)
+        Me.db = db
+        Dim port = SqlFixture.FreePort()
+        Dim company = Path.Combine(db.DataDir, "qbo-company.json")
+        File.Copy(Path.Combine(db.Root, "004_App", "tests", "qbo-company.json"), company, True)
+        Dim exe = Path.Combine(db.Root, "stubs", "QuickBooksOnline", "bin", "Release", "QuickBooksOnline.exe")
+        If Not File.Exists(exe) Then exe = Path.Combine(db.Root, "stubs", "QuickBooksOnline", "bin", "Debug", "QuickBooksOnline.exe")
+        service = Process.Start(New ProcessStartInfo("mono", """" & exe & """ --port " & port & " --data """ & company & """") With {.UseShellExecute = False})
+        SqlFixture.KillOnExit(service)
+        ' The provider reaches the service at the address of this setting (QBO_CUSTOMBASEURL).
+        Environment.SetEnvironmentVariable("QBO_CUSTOMBASEURL", "http://127.0.0.1:" & port)
+        Dim until = DateTime.Now.AddSeconds(20)
+        Do
+            Try
+                Using c As New Net.Sockets.TcpClient("127.0.0.1", port)
+                End Using
+                Exit Do
+            Catch ex As Net.Sockets.SocketException
+                If DateTime.Now > until OrElse service.HasExited Then Throw New Exception("the QuickBooks Online stand-in did not start")
+                Thread.Sleep(100)
+            End Try
+        Loop
+    End Sub
+
+    <Fact>
+    Public Sub ConnectThenDownloadFillsTheHoldingTableWithTheBankAccountsTransactions()
+        ' The bank account chosen on the settings tab: Checking (Id 35) of the company file.
+        db.Execute("UPDATE tblPersistent3 SET fldPers3Text46 = '35'")
+        Using p = Host.Start(db)
+            Ui.OnShown("frmQuickBooksOnline", Sub(f)
+                                                  Press(Member(f, "cmdAuthenticate2"))
+                                                  Member(f, "dtQBOEStart").Value = #3/1/2024#
+                                                  Member(f, "dtQBOEEnd").Value = #4/30/2024#
+                                                  Press(Member(f, "cmdDownloadandProcess"))
+                                                  f.Close()
+                                              End Sub)
+            Ui.Run(Sub() p.Tool("QBOEBR"))
+            Ui.AssertNoError()
+        End Using
+        Assert.True(db.Count("SELECT COUNT(*) FROM tblHoldingGLIntegration") > 0, "nothing downloaded")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.SetEnvironmentVariable("QBO_CUSTOMBASEURL", Nothing)
+        If Not service.HasExited Then service.Kill()
+    End Sub
+End Class
