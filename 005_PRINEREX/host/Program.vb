@@ -12,6 +12,8 @@ Module Program
         Dim account = Setting(args, "--account", "Sample")
         Dim dataDir = Setting(args, "--data", Path.Combine(Environment.CurrentDirectory, "data"))
         Dim accountsBrd = Setting(args, "--accounts", Path.Combine(dataDir, "accounts.brd"))
+        ' The program appends its folder names to this one directly.
+        If Not dataDir.EndsWith(Path.DirectorySeparatorChar) Then dataDir &= Path.DirectorySeparatorChar
         Dim mode = CInt(Setting(args, "--mode", "1"))
         Dim achOrPosPay = Array.IndexOf(args, "--transmitting") >= 0
 

@@ -199,6 +199,18 @@ Partial Public Class InteropUserControl
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Reversals: shown together with the main window's Edit > Create Reversals (see
+    ''' frmMainNET.ACHEASYSteps), and asks the host for the same command through CEVEvent.
+    ''' </summary>
+    Private Sub ReversalsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ReversalsToolStripMenuItem.Click, mnuReversalsToolStripMenuItem.Click, btnReversal.Click
+        Try
+            RaiseEvent CEVEvent(0, "MNUEDITCREATEREVERSALS", "")
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.InteropUserControl.ReversalsToolStripMenuItem_Click" & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
 #End Region
 
 End Class

@@ -468,6 +468,7 @@ Partial Public Class frmCategorizeRecordsvb
             chkViewTest2nd.Checked = rsttblPersistent3CategoryType.Fields("fldPers3bool42").Value = True
             chkViewTest3rd.Checked = rsttblPersistent3CategoryType.Fields("fldPers3bool43").Value = True
             chkViewTestCopy.Checked = rsttblPersistent3CategoryType.Fields("fldPers3bool44").Value = True
+            LoadCCCatTypes()
             LoadBankCCGrid()
             LoadGLCCGrid()
         Catch ex As Exception

@@ -451,6 +451,7 @@ Partial Public Class frmMatchingOptions
             chkViewTest3rd.Checked = rsttblPersistent3.Fields("fldPers3bool43").Value = True
             chkViewTestCopy.Checked = rsttblPersistent3.Fields("fldPers3bool44").Value = True
             chkSuppressCatRulesPrompt.Checked = rsttblPersistent4.Fields("fldPers4bool11").Value = True
+            LoadCCCatTypes()
             LoadBankCCGrid()
             LoadGLCCGrid()
             LoadbankCCGridCatList()
