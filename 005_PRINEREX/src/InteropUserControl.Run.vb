@@ -168,6 +168,9 @@ Partial Public Class InteropUserControl
                 Return "SELECT * FROM tblDeletedRecords WHERE " & strDates & " ORDER BY [Date]"
             Case "Unimportable Records", "Unimportable Records - Last Import"
                 Return "SELECT * FROM tblHoldingGLUnimported"
+            Case "Unimportable Records - Range"
+                pars.Add(lngMinImportNumberUnimportable) : pars.Add(lngMaxImportNumberUnimportable)
+                Return "SELECT * FROM tblHoldingGLUnimported WHERE importno >= @p0 AND importno <= @p1"
             Case "Transmittal Log", "Re-Transmit a File"
                 Return If(bolTransmittingwithACHorPosPay, "SELECT * FROM tblACHLog ORDER BY ACHLogNo DESC", "SELECT * FROM tblPosPayLog ORDER BY PosPayNo DESC")
             Case "All Profiles", "Customers, Employees, and Vendors"

@@ -94,21 +94,24 @@ Partial Public Class frmQuickBooksOnline
                 If rstSample.State <> 0 Then rstSample.Close()
                 rstSample.Open("SELECT * FROM tblPersistent3", cnnSampleADODB, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
             End If
-            ' The token memos come from the sample store only in multi-company mode when that
-            ' store is in use. Otherwise they come from this store's tblPersistent3.
-            If bolSingle_Multiple_CompanyIDs = True Then
-                If bolUsecnnSample = True Then
-                    ' Concatenating with "" turns a null field into an empty string, so the cached
-                    ' strings never hold DBNull.
-                    strSamplePers3Memo01 = rstSample.Fields("fldPers3Memo01").Value & ""
-                    strSamplePers3Memo02 = rstSample.Fields("fldPers3Memo02").Value & ""
+            ' Tokens kept only in memory (no database storage) stay as the sign-in left them.
+            If bolQBOEUseDatabase_Variable = True Then
+                ' The token memos come from the sample store only in multi-company mode when that
+                ' store is in use. Otherwise they come from this store's tblPersistent3.
+                If bolSingle_Multiple_CompanyIDs = True Then
+                    If bolUsecnnSample = True Then
+                        ' Concatenating with "" turns a null field into an empty string, so the cached
+                        ' strings never hold DBNull.
+                        strSamplePers3Memo01 = rstSample.Fields("fldPers3Memo01").Value & ""
+                        strSamplePers3Memo02 = rstSample.Fields("fldPers3Memo02").Value & ""
+                    Else
+                        strPers3Pers3Memo01 = rsttblPersistent3.Fields("fldPers3Memo01").Value & ""
+                        strPers3Pers3Memo02 = rsttblPersistent3.Fields("fldPers3Memo02").Value & ""
+                    End If
                 Else
                     strPers3Pers3Memo01 = rsttblPersistent3.Fields("fldPers3Memo01").Value & ""
                     strPers3Pers3Memo02 = rsttblPersistent3.Fields("fldPers3Memo02").Value & ""
                 End If
-            Else
-                strPers3Pers3Memo01 = rsttblPersistent3.Fields("fldPers3Memo01").Value & ""
-                strPers3Pers3Memo02 = rsttblPersistent3.Fields("fldPers3Memo02").Value & ""
             End If
 
             objectCoName = My.Resources.ResourceManager

@@ -7,6 +7,10 @@ Partial Public Class frmQuickBooksOnline
 
     Private Sub frmQuickBooksOnline_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         On Error GoTo UI_ErrorHandler
+        ' The app's QuickBooks Online sign-in credentials come from the environment, not the repository.
+        OAuthClientId = Environment.GetEnvironmentVariable("QBO_OAUTH_CLIENT_ID")
+        OAuthClientSecret = Environment.GetEnvironmentVariable("QBO_OAUTH_CLIENT_SECRET")
+        OAuthCallBackRedirect = Environment.GetEnvironmentVariable("QBO_OAUTH_CALLBACK_URL")
         If rsttblPersistent3.State <> 0 Then
             rsttblPersistent3.Close()
         End If

@@ -219,6 +219,39 @@ ERROR_HANDLER:
     End Sub
 
     ''' <summary>
+    ''' The Roles and Users tabs load their grids when shown; the Permissions tab fills ddroles with the
+    ''' roles of tblDisableFeature, whose choice PopulateFeaturesDS loads.
+    ''' </summary>
+    Private Sub UltraTabControl1_SelectedTabChanged(sender As Object, e As SelectedTabChangedEventArgs) Handles UltraTabControl1.SelectedTabChanged
+
+        Try
+
+            Select Case UltraTabControl1.SelectedTab.Key
+
+                Case "Roles"
+                    PopulateRoles()
+
+                Case "Users"
+                    PopulateUsers()
+
+                Case "Permissions"
+                    ddroles.Items.Clear()
+                    For Each dr As DataRow In RunSQL("SELECT fldgroupname FROM tbldisablefeature ORDER BY fldgroupname", True).Rows
+                        ddroles.Items.Add(dr("fldgroupname"))
+                    Next
+
+            End Select
+
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbNewLine & _
+                   "Procedure: PRINEREX.frmSecurity.UltraTabControl1_SelectedTabChanged " & vbNewLine & _
+                   Err.Description & vbNewLine & "Error Number: " & Err.Number & _
+                   vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
+        End Try
+
+    End Sub
+
+    ''' <summary>
     ''' Each of the four dollar-limit handlers marks the settings as changed and enables the
     ''' matching amount box only while its box is ticked.
     ''' </summary>

@@ -16,6 +16,10 @@ Public Class QboTests
         SqlFixture.KillOnExit(service)
         ' The provider reaches the service at the address of this setting (QBO_CUSTOMBASEURL).
         Environment.SetEnvironmentVariable("QBO_CUSTOMBASEURL", "http://127.0.0.1:" & port)
+        ' The app's sign-in credentials (any client is accepted by the stand-in).
+        Environment.SetEnvironmentVariable("QBO_OAUTH_CLIENT_ID", "test-client")
+        Environment.SetEnvironmentVariable("QBO_OAUTH_CLIENT_SECRET", "test-secret")
+        Environment.SetEnvironmentVariable("QBO_OAUTH_CALLBACK_URL", "http://localhost:33333")
         Dim until = DateTime.Now.AddSeconds(20)
         Do
             Try
@@ -31,8 +35,8 @@ Public Class QboTests
 
     <Fact>
     Public Sub ConnectThenDownloadFillsTheHoldingTableWithTheBankAccountsTransactions()
-        ' The bank account chosen on the settings tab: Checking (Id 35) of the company file.
-        db.Execute("UPDATE tblPersistent3 SET fldPers3Text46 = '35'")
+        ' The bank account chosen on the settings tab (name in fldPers3Text46, Id in fldPers3Text47): Checking (Id 35) of the company file.
+        db.Execute("UPDATE tblPersistent3 SET fldPers3Text46 = 'Checking', fldPers3Text47 = '35'")
         Using p = Host.Start(db)
             Ui.OnShown("frmQuickBooksOnline", Sub(f)
                                                   Press(Member(f, "cmdAuthenticate2"))
@@ -49,6 +53,9 @@ Public Class QboTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("QBO_CUSTOMBASEURL", Nothing)
+        For Each v In {"QBO_OAUTH_CLIENT_ID", "QBO_OAUTH_CLIENT_SECRET", "QBO_OAUTH_CALLBACK_URL"}
+            Environment.SetEnvironmentVariable(v, Nothing)
+        Next
         If Not service.HasExited Then service.Kill()
     End Sub
 End Class

@@ -850,7 +850,7 @@ namespace Infragistics.Win.UltraWinGrid
 
         private void EnsureBound() { if (bindPending) DataBind(); }
 
-        /// <summary>Binds again to DataSource/DataMember: columns from the list's fields, then InitializeLayout.</summary>
+        /// <summary>Binds again to DataSource/DataMember: columns from the list's fields, then InitializeLayout (not when nothing is bound).</summary>
         public void DataBind()
         {
             bindPending = false;
@@ -878,7 +878,7 @@ namespace Infragistics.Win.UltraWinGrid
             {
                 syncing = true;
                 try { base.DataSource = null; base.Columns.Clear(); } finally { syncing = false; }
-                OnInitializeLayout(new InitializeLayoutEventArgs(DisplayLayout));
+                if (list != null) OnInitializeLayout(new InitializeLayoutEventArgs(DisplayLayout));
             }
             finally { layoutUpdate--; }
             syncing = true;
