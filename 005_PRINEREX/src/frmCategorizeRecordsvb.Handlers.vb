@@ -12,28 +12,9 @@ Partial Public Class frmCategorizeRecordsvb
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Fills dsCCCatTypes, the category choices (RecordType shown as CardName) the rule grids'
-    ''' InitializeLayout attaches to their RecordType column; Load runs it before the rule grids.
-    ''' </summary>
+    ' Fills dsCCCatTypes, the category choices the rule grids attach; Load runs it before them.
     Sub LoadCCCatTypes()
-        On Error GoTo ErrorTrap
-        dsCCCatTypes = New DataSet
-        Select Case intDatabase
-            Case 1 'BRD
-                cmdCCCatTypesBRD.CommandText = "SELECT RecordType, CardName FROM TBLCREDITCARDTYPES ORDER BY CardName"
-                cmdCCCatTypesBRD.Connection = cnnhomebrd
-                daCCCatTypesBRD.SelectCommand = cmdCCCatTypesBRD
-                daCCCatTypesBRD.Fill(dsCCCatTypes)
-            Case 2 'SQL
-                cmdCCCatTypes.CommandText = "SELECT RecordType, CardName FROM TBLCREDITCARDTYPES ORDER BY CardName"
-                cmdCCCatTypes.Connection = cnnhome
-                daCCCatTypes.SelectCommand = cmdCCCatTypes
-                daCCCatTypes.Fill(dsCCCatTypes)
-        End Select
-        Exit Sub
-ErrorTrap:
-        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: " & Me.Name & ".LoadCCCatTypes" & vbNewLine & Err.Description & vbNewLine & "Error Number: " & CStr(Err.Number) & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
+        LoadCatTypes(Me, dsCCCatTypes, cmdCCCatTypesBRD, daCCCatTypesBRD, cmdCCCatTypes, daCCCatTypes)
     End Sub
 
 End Class

@@ -373,67 +373,12 @@ ErrorTrap:
 
 #End Region
 
-    ''' <summary>
-    ''' Loads the bank category rules (tblCreditCards rows with BankorGL 'b', in rule order) into
-    ''' ugCCBank; rows added in the grid get BankorGL 'b'. The command builder gives the adapter the
-    ''' insert, update and delete commands the save uses.
-    ''' </summary>
     Sub LoadBankCCGrid()
-        On Error GoTo ErrorTrap
-        dsBankCat = New DataSet
-        Select Case intDatabase
-            Case 1
-                cmdBankCatBRD.CommandText = strCCRulesSQL & "'b' ORDER BY fldCatInt07"
-                cmdBankCatBRD.Connection = cnnhomebrd
-                daBankCatBRD.SelectCommand = cmdBankCatBRD
-                daBankCatBRD.Fill(dsBankCat)
-                cmdBuilderBankBRD = New OleDb.OleDbCommandBuilder(daBankCatBRD)
-            Case 2
-                cmdBankCat.CommandText = strCCRulesSQL & "'b' ORDER BY fldCatInt07"
-                cmdBankCat.Connection = cnnhome
-                daBankCat.SelectCommand = cmdBankCat
-                daBankCat.Fill(dsBankCat)
-                cmdBuilderBank = New SqlClient.SqlCommandBuilder(daBankCat)
-        End Select
-        dsBankCat.Tables(0).Columns("BankorGL").DefaultValue = "b"
-        ugCCBank.DataSource = dsBankCat
-        ugCCBank.DataBind()
-        ugCCBank.DisplayLayout.Bands(0).Columns("BankorGL").Hidden = True
-        Exit Sub
-ErrorTrap:
-        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: " & Me.Name & ".LoadBankCCGrid" & vbNewLine & Err.Description & vbNewLine & "Error Number: " & CStr(Err.Number) & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
+        LoadCCRules(Me, "LoadBankCCGrid", dsBankCat, "b", ugCCBank, cmdBankCatBRD, daBankCatBRD, cmdBuilderBankBRD, cmdBankCat, daBankCat, cmdBuilderBank)
     End Sub
 
-    ''' <summary>
-    ''' Loads the GL category rules (BankorGL 'g') into ugCCGL, the same way as the bank rules.
-    ''' </summary>
     Sub LoadGLCCGrid()
-        On Error GoTo ErrorTrap
-        dsGLCat = New DataSet
-        Select Case intDatabase
-            Case 1
-                cmdGLCatBRD.CommandText = strCCRulesSQL & "'g' ORDER BY fldCatInt07"
-                cmdGLCatBRD.Connection = cnnhomebrd
-                daGLCatBRD.SelectCommand = cmdGLCatBRD
-                daGLCatBRD.Fill(dsGLCat)
-                cmdBuilderGLBRD = New OleDb.OleDbCommandBuilder(daGLCatBRD)
-            Case 2
-                cmdGLCat.CommandText = strCCRulesSQL & "'g' ORDER BY fldCatInt07"
-                cmdGLCat.Connection = cnnhome
-                daGLCat.SelectCommand = cmdGLCat
-                daGLCat.Fill(dsGLCat)
-                cmdBuilderGL = New SqlClient.SqlCommandBuilder(daGLCat)
-        End Select
-        dsGLCat.Tables(0).Columns("BankorGL").DefaultValue = "g"
-        ugCCGL.DataSource = dsGLCat
-        ugCCGL.DataBind()
-        ugCCGL.DisplayLayout.Bands(0).Columns("BankorGL").Hidden = True
-        Exit Sub
-ErrorTrap:
-        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: " & Me.Name & ".LoadGLCCGrid" & vbNewLine & Err.Description & vbNewLine & "Error Number: " & CStr(Err.Number) & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
+        LoadCCRules(Me, "LoadGLCCGrid", dsGLCat, "g", ugCCGL, cmdGLCatBRD, daGLCatBRD, cmdBuilderGLBRD, cmdGLCat, daGLCat, cmdBuilderGL)
     End Sub
-
-    ' The rule columns the grid layouts arrange, for one side (BankorGL) of tblCreditCards.
-    Private Const strCCRulesSQL As String = "SELECT sourceseq, fldCatInt07, ActiveCC, fldCatInt08, TextBank, fldCatInt01, fldCatInt09, fldCatText01, fldCatInt11, fldCatInt10, fldCatText02, fldCatInt12, fldCatInt14, fldCatInt02, fldCatInt03, fldCatInt04, fldCatInt05, fldCatInt13, fldCatInt06, MerchantOffsetStartGL, fldCatText05, RecordType, fldCatBool01, BankorGL FROM tblCreditCards WHERE BankorGL = "
 
 End Class
