@@ -395,14 +395,11 @@ Partial Public Class frmMainNET
     End Sub
 
     ''' <summary>
-    ''' Online meeting, first channel (Cahnnel3ToolStripMenuItem_Click is the third).
+    ''' Online meeting, first channel (Cahnnel3ToolStripMenuItem_Click is the third). The ribbon's
+    ''' StartOnlineMeeting calls it; its meeting address is not in the code, so it opens nothing and,
+    ''' like Channel 2, its menu item stays unjoined.
     ''' </summary>
-    Private Sub PrimaryChannelToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrimaryChannelToolStripMenuItem.Click
-        Try
-            System.Diagnostics.Process.Start("https://global.gotomeeting.com/join")
-        Catch ex As Exception
-            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMainNET.PrimaryChannelToolStripMenuItem_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
-        End Try
+    Private Sub PrimaryChannelToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
 
 #End Region
