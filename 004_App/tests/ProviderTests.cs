@@ -113,6 +113,16 @@ namespace App.Tests
 		}
 
 		[Fact]
+		public void SelectAccounts_PageSmallerThanTable_ReadsEveryPage()
+		{
+			var b = new QuickBooksOnlineConnectionStringBuilder(svc.ConnectionString());
+			b.Pagesize = 2;
+			using (var cn = new QuickBooksOnlineConnection(b.ToString())) {
+				Assert.Equal(3, Fill(cn, "SELECT * FROM Accounts").Rows.Count);
+			}
+		}
+
+		[Fact]
 		public void Purchases_DateRangeInCultureFormAndAccountRef_KeepsOnlyMatchingRows()
 		{
 			string from = new DateTime(2024, 3, 1).ToString("d", CultureInfo.CurrentCulture);

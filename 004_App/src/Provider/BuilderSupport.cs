@@ -1,5 +1,5 @@
 // Helpers called by QuickBooksOnlineConnectionStringBuilder: the connection-string reader and writer,
-// the property editors and converters named in its attributes, and the small value helpers.
+// the property editors and converters named in its attributes (the value helpers are in App/Runtime/Values.cs).
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -112,44 +112,5 @@ namespace App.Channels
 
 	internal sealed class FileSelector : System.Windows.Forms.Design.FileNameEditor
 	{
-	}
-}
-
-namespace App.Channels
-{
-	/// <summary>An ordered table of named values, keyed without regard to case.</summary>
-	internal class AttributeTable
-	{
-		readonly System.Collections.Generic.List<string> names = new System.Collections.Generic.List<string>();
-		readonly System.Collections.Generic.Dictionary<string, object> values = new System.Collections.Generic.Dictionary<string, object>(System.StringComparer.OrdinalIgnoreCase);
-
-		/// <summary>Sets a value, keeping the name's first position.</summary>
-		public void M(string name, object value)
-		{
-			if (!values.ContainsKey(name)) {
-				names.Add(name);
-			}
-			values[name] = value;
-		}
-
-		public object Get(string name)
-		{
-			object v;
-			return values.TryGetValue(name, out v) ? v : null;
-		}
-
-		public string[] Names
-		{
-			get { return names.ToArray(); }
-		}
-	}
-
-	internal static class ValueHelper
-	{
-		/// <summary>True for a null or empty string.</summary>
-		public static bool vH(string value)
-		{
-			return string.IsNullOrEmpty(value);
-		}
 	}
 }

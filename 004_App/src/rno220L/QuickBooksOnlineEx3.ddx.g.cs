@@ -620,7 +620,14 @@ namespace CData.Sql {
     XAuthProperties,
     HttpInBufferSize,
     SQLKeywords,
-    ThrowsTokenStoreException
+    ThrowsTokenStoreException,
+    AggregateMappingColumns,
+    ExcludedCustomFields,
+    ReadPreferenceTicks,
+    SchemaCacheMetadataColumnName,
+    StatementPerSchemaCollections,
+    StaticBoundaryEntities,
+    SuppressColumns
 }
 
     /// <summary>
@@ -726,7 +733,9 @@ namespace CData.Sql {
     /// <summary>
     /// Descending order.
     /// </summary>
-    Desc
+    Desc,
+    ASC = Asc,
+    DESC = Desc
 }
 
     /// <summary>

@@ -72,7 +72,7 @@ namespace App.Channels {
             return buf;
         }
         
-        public void AddRecord(DataRecord record) {
+        public void ProcessRecord(DataRecord record) {
             records.Add(record);
         }
 
@@ -722,7 +722,7 @@ namespace App.Channels {
         /// Copies the Attachable fields from the current row into a new output record, marks it
         /// Success, and emits it.
         /// </summary>
-        public void CopyAttachableFields(OperationContext context) {
+        public void ProcessRow(OperationContext context) {
         	DataRecord record = context.Rd();
         	record.RL(true);
             foreach(string field in AttachableFields) {
@@ -735,7 +735,7 @@ namespace App.Channels {
             
         }
         
-        public void OnResponseEnd(ItemList<DataRecord> records) {
+        public void ProcessResults(ItemList<DataRecord> records) {
         }
         
         static string[] AttachableFields = {

@@ -132,14 +132,14 @@ namespace App.Channels {
       return body;
     }
 
-    public void ReadAttachmentInfo(OperationContext context) {
+    public void ProcessRow(OperationContext context) {
       DataRecord record = context.Rm();
       this.fileName = record.Ry("FileName");
       this.downloadUri = record.Ry("TempDownloadUri");
       this.note = record.Ry("note");
     }
 
-    public void OnRows(ItemList<DataRecord> rows) {
+    public void ProcessResults(ItemList<DataRecord> rows) {
       return;
     }
   }

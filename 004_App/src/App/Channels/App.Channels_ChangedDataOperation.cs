@@ -40,7 +40,7 @@ namespace App.Channels {
       }
     }
 
-    public void ProcessChangedRecords(ItemList<DataRecord> records) {
+    public void ProcessResults(ItemList<DataRecord> records) {
       bool hasMore = false;
       string nextValue = null;
       if (records.Wd() >= 1000) {
@@ -60,7 +60,7 @@ namespace App.Channels {
         Context.Rx();
       }
     }
-    public void ReadParameters(OperationContext context) { return; }
+    public void ProcessRow(OperationContext context) { return; }
 
     public string GetBody() {
       string body = null;

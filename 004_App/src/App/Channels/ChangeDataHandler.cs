@@ -2,7 +2,7 @@ using System;
 namespace App.Channels {
 internal class ChangeDataHandler : QueryProcessorBase, IExecutable, IBatchContext {
 	private string nextPage;
-	public virtual void Run(OperationContext rs) {
+	public virtual void Execute(OperationContext rs) {
 		Initialize(rs);
 		Parameters.WO("EntityName", EntityName);
 		isLineItem=ValueHelper.Ch(Parameters.Ry("objecttype"), "IPPLineItem");

@@ -1,6 +1,6 @@
 namespace App.Channels {
 internal class EntityChangeHandler : ChangeDataHandler {
-	public override void Run(OperationContext rs) {
+	public override void Execute(OperationContext rs) {
 		Initialize(rs);
 		CData.Sql.SqlStatement query= Parser.GetStatement();
 		string queryByType=AttributeFormatter.Gx(query.GetCriteria(), "EntityName");

@@ -33,7 +33,7 @@ namespace App.Channels
         /// extra info is copied into Parameters before the custom-field query is built, because
         /// that query takes its entity name and xpath from those settings.
         /// </summary>
-        public virtual void LoadTable(OperationContext dbAccess)
+        public virtual void Execute(OperationContext dbAccess)
         {
             Initialize(dbAccess);
             tableName = dbAccess.GetProperty("tableName");

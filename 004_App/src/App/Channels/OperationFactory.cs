@@ -6,7 +6,7 @@ namespace App.Channels
 	/// Maps an operation name to a new handler object; names without the "qbipp" prefix never
 	/// match.
 	/// </summary>
-	internal class OperationFactory
+	internal partial class OperationFactory
 	{
 		/// <summary>
 		/// Every call returns a new instance. An unknown name throws OperationNotFoundException,

@@ -123,7 +123,7 @@ private int lineDetailTypeIndex = -1;
 private string tableName = null;
 private bool isRecurring = false;
 private bool doFetch = true;
-public void ExecuteQuery(OperationContext statement) {
+public void Execute(OperationContext statement) {
 Initialize(statement);
 pageProvider = (IPageProvider)statement.Get("PageProvider");
 SqlParser sQuery = (SqlParser)statement.Get("query");
@@ -595,7 +595,7 @@ if(ValueHelper.IsNullOrEmpty(nextPageToken)) {
 ((IPageControl)pageProvider).SetStartPage(page);
 ((IPageControl)pageProvider).SetLimit(Parser.GetSelect().GetLimit());
 // SetInitialPageParameters only hands paging to the page provider when no next-page token was
-// read, and clears doFetch so the direct fetch at the end of ExecuteQuery is skipped; the provider
+// read, and clears doFetch so the direct fetch at the end of Execute is skipped; the provider
 // then drives the requests.
 pageProvider.SetOrder("foo");
 doFetch = false;
@@ -640,7 +640,7 @@ selectName = StringUtil.SubstringFrom(columnName, columnName.IndexOf('_') + 1);
 }
 }
 internal class QboCompanyInfoQuery : QueryProcessorBase, IExecutable {
-public void ExecuteQuery(OperationContext statement) {
+public void Execute(OperationContext statement) {
 Parameters = statement.GetParameters();
 ValueHelper.SetFaultPaths(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
 IConnection connection = (IConnection)statement.Get("connection");

@@ -19,7 +19,7 @@ namespace App.Channels
             return result;
         }
 
-        public void LoadTable(OperationContext dbAccess)
+        public void Execute(OperationContext dbAccess)
         {
             // Nothing is initialised or written unless a table list is asked for.
             bool listTables = AttributeFormatter.ShouldListTables(dbAccess);

@@ -825,7 +825,7 @@ namespace App.Channels
 
 		private string BuildJsonValue(OperationContext context, ColumnInfo column, string tempTable)
 		{
-			TableSchema tableSchema = AttributeFormatter.GetTableSchema(context, context.Get("entityname"));
+			TableSchema tableSchema = AttributeFormatter.GetTableSchema(context, context.GetValue("entityname"));
 			DataRecord[] array;
 			try
 			{

@@ -26,7 +26,7 @@ namespace App.Channels
 		private string lineKeyColumn = "";
 
 		/// <summary>
-		/// Batch numbers that already have an error row; AddRowResult skips these so service
+		/// Batch numbers that already have an error row; ProcessRecord skips these so service
 		/// results do not reuse a number taken by a failed row.
 		/// </summary>
 		private SafeDictionary<int, bool> failedBatches;
@@ -311,7 +311,7 @@ namespace App.Channels
 		/// Called for each result the service returns. Only non-line-item subquery deletes are
 		/// recorded here, because line item rows are added directly in Execute.
 		/// </summary>
-		public void AddRowResult(DataRecord row)
+		public void ProcessRecord(DataRecord row)
 		{
 			if (isSubqueryDelete && !isLineItemDelete)
 			{
@@ -377,11 +377,7 @@ namespace App.Channels
 			}
 			Items.Clear();
 			MarkClientSecretSensitive();
-			// The request is sent only when CustomBaseURL is empty.
-			if (ValueHelper.vH(Parameters.Ry("CustomBaseURL")))
-			{
-				((BatchSink)(object)context).Kz(Cache.g(text), Parameters);
-			}
+			((BatchSink)(object)context).Kz(Cache.g(text), Parameters);
 		}
 
 		/// <summary>
@@ -749,7 +745,7 @@ namespace App.Channels
 		/// <summary>
 		/// Each returned row stands for one inserted record.
 		/// </summary>
-		public void AddRowResult(DataRecord row)
+		public void ProcessRecord(DataRecord row)
 		{
 			row.WO("@affectedrows", "1");
 			Items.Add(row);

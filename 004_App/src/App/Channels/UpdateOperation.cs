@@ -13,7 +13,7 @@ namespace App.Channels
 		/// reads it.
 		/// </summary>
 		private SafeDictionary<int, bool> lineFlags;
-		public void RunUpdate(OperationContext context)
+		public void Execute(OperationContext context)
 		{
 			Initialize(context);
 			// A blank or missing companyid stops the statement here, before any request is built.
@@ -26,9 +26,9 @@ namespace App.Channels
 			isSelectUpdate = base.Parser.GetUpdate().GetSelect() !=  null;
 			sourceTableName = (isSelectUpdate) ? base.Parser.GetUpdate().GetSelect().GetTableName() : "";
 			ErrorSink = Connection.Gz();
-			// The UseSandbox flag picks the sandbox host; realmId is then appended, so the final
-			// URL has the form ".../v3/company/{realmId}/batch".
-			batchUrl = (ValueHelper.Ch(Parameters.Ry("UseSandbox"), "true")) ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/";
+			// CustomBaseURL, when given, is the host; otherwise the UseSandbox flag picks the sandbox
+			// host. realmId is then appended, so the final URL has the form ".../v3/company/{realmId}/batch".
+			batchUrl = !ValueHelper.vH(Parameters.Ry("CustomBaseURL")) ? Parameters.Ry("CustomBaseURL") + "/v3/company/" : (ValueHelper.Ch(Parameters.Ry("UseSandbox"), "true")) ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/";
 			batchUrl += Parameters.Ry("realmId") + "/batch";
 			requestedEntity = ValueHelper.wJ(Parameters.Ry("entityname"), "EntityName is required for this operation.");
 			// From here on @as is reused for each branch test, so its earlier meaning is gone.
@@ -94,7 +94,7 @@ namespace App.Channels
 							{
 								lineValues[index] = Parameters.Wf("LineId", index);
 							}
-							// Stores this entity's line ids under its id, so CollectResult can
+							// Stores this entity's line ids under its id, so ProcessRecord can
 							// check whether a returned line was one that was asked for.
 							lineIdsById.g(Parameters.Ry("id"), lineValues);
 							ValueHelper.vU(Parameters, batchRecord, false);
@@ -313,7 +313,7 @@ namespace App.Channels
 		/// <summary>
 		/// Called for each returned record; it decides which records become result rows.
 		/// </summary>
-		public void CollectResult(DataRecord record)
+		public void ProcessRecord(DataRecord record)
 		{
 			bool matches;
 			bool @as = isSelectUpdate;
@@ -323,7 +323,7 @@ namespace App.Channels
 				if (!@as)
 				{
 					// A line counts as a match only if its Lineid is among the ids recorded for
-					// its parent entity in RunUpdate.
+					// its parent entity in Execute.
 					matches = ValueHelper.Ci(lineIdsById.k(record.Ry(EntityName + "id")), record.Ry("Lineid"));
 					@as = ValueHelper.vH(record.Ry(LineKey)) || !matches;
 					if (!@as)

@@ -902,7 +902,7 @@ namespace App.Channels {
       /// </summary>
       public void OnBinaryChunk(int type, Int64 offset, int length, byte[] data) {
         if (this.listener != null) {
-          ((IBinaryChunkHandler)this.listener).OnBinaryChunk(type, offset, length, data);
+          ((IChunkListener)this.listener).ReceiveChunk(type, offset, length, data);
         }
 
         if (type == 1 && error == null) {

@@ -742,7 +742,7 @@ namespace App.Channels
 			string label = null;
 			return label;
 		}
-		public void ProcessColumn(OperationContext context)
+		public void ProcessRow(OperationContext context)
 		{
 			AddColumn(context.Rm().Ry("coltitle"), context.Rm().Ry("coltype"));
 		}
@@ -768,7 +768,7 @@ namespace App.Channels
 		private bool inSummary = false;
 		private bool groupsSettled = true;
 	}
-	internal sealed class ColumnDefinition
+	internal sealed partial class ColumnDefinition
 	{
 		public string ColumnName = "";
 		public string ColumnType = "";

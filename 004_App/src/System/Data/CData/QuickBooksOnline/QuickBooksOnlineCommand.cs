@@ -48,45 +48,61 @@ namespace System.Data.CData.QuickBooksOnline {
 		protected override DbParameter CreateDbParameter() { return new QuickBooksOnlineParameter(); }
 
 		/// <summary>
-		/// The statement: the text parsed, or for a stored procedure an EXECUTE of the named procedure
-		/// with every parameter as an input.
+		/// The statement's text: the text as written, or for a stored procedure an EXECUTE of the
+		/// named procedure with every parameter as an input of the same name.
 		/// </summary>
-		private SqlStatement Parse() {
+		private string StatementText() {
 			string text = (CommandText ?? "").Trim();
 			if (CommandType == CommandType.StoredProcedure && !text.StartsWith("EXEC", StringComparison.OrdinalIgnoreCase)) {
-				var exec = new SqlExecStatement { Procedure = text };
-				foreach (QuickBooksOnlineParameter p in _parameters) {
-					string name = p.ParameterName.TrimStart('@', ':');
-					exec.Arguments.Add(new System.Collections.Generic.KeyValuePair<string, SqlExpression>(name, new SqlParameterRef { Name = name }));
+				var sql = new Text.StringBuilder("EXECUTE [" + text + "]");
+				for (int i = 0; i < _parameters.Count; i++) {
+					string name = _parameters[i].ParameterName.TrimStart('@', ':');
+					sql.Append(i == 0 ? " " : ", ").Append("[" + name + "] = @" + name);
 				}
-				return exec;
+				return sql.ToString();
 			}
-			return new SqlParser(text).Parse();
+			return text;
 		}
 
-		private object ParameterValue(string name) {
-			int i = _parameters.IndexOf(name);
-			if (i < 0) throw new QboException("The parameter @" + name + " was not given a value.");
-			object v = _parameters[i].Value;
-			return v == DBNull.Value ? null : v;
-		}
-
-		private DataTable Run() {
+		/// <summary>
+		/// Runs the statement through the connection's data-access chain. Errors reach the caller as
+		/// DbExceptions.
+		/// </summary>
+		private global::CData.Sql.IResultSet Run(CommandBehavior behavior) {
 			if (_connection == null) throw new InvalidOperationException("The command has no connection.");
 			// A command on a closed connection opens it, as the callers run commands without Open.
 			if (_connection.State != ConnectionState.Open) _connection.Open();
-			var runner = new StatementRunner(_connection.Service, _connection.Settings.Location, _connection.Settings.MaxRows, ParameterValue);
-			return runner.Run(Parse());
+			try {
+				global::CData.Sql.IDataAccess access = _connection.DataAccess;
+				var parameters = new global::CData.Sql.QueryParameterCollection();
+				foreach (QuickBooksOnlineParameter p in _parameters) {
+					parameters.Add(p.ParameterName.TrimStart('@', ':'), p.Value == DBNull.Value ? null : p.Value);
+				}
+				global::CData.Sql.IDataStatement statement = access.CreateStatement(new global::CData.Sql.SQLQuery(StatementText()));
+				statement.SetTimeout(CommandTimeout);
+				statement.SetQueryParameters(parameters);
+				return access.ExecuteQuery(statement, parameters, (int)behavior);
+			} catch (DbException) {
+				throw;
+			} catch (Exception e) {
+				throw new QuickBooksOnlineException(e.Message, e);
+			}
 		}
 
 		public override int ExecuteNonQuery() {
-			DataTable t = Run();
-			return t == null ? 0 : -1;
+			global::CData.Sql.IResultSet rs = Run(CommandBehavior.Default);
+			int affected = rs.GetRowsAffected();
+			rs.Close();
+			return affected;
 		}
 
 		public override object ExecuteScalar() {
-			DataTable t = Run();
-			return t == null || t.Rows.Count == 0 || t.Columns.Count == 0 ? null : t.Rows[0][0];
+			global::CData.Sql.IResultSet rs = Run(CommandBehavior.Default);
+			try {
+				return rs.GetColumnCount() > 0 && rs.Next() ? rs.GetValue(0) : null;
+			} finally {
+				rs.Close();
+			}
 		}
 
 		public new QuickBooksOnlineDataReader ExecuteReader() {
@@ -98,8 +114,7 @@ namespace System.Data.CData.QuickBooksOnline {
 		}
 
 		protected override DbDataReader ExecuteDbDataReader(CommandBehavior behavior) {
-			DataTable t = Run() ?? new DataTable();
-			return new QuickBooksOnlineDataReader(t, (behavior & CommandBehavior.CloseConnection) != 0 ? _connection : null);
+			return new QuickBooksOnlineDataReader(Run(behavior), (behavior & CommandBehavior.CloseConnection) != 0 ? _connection : null);
 		}
 	}
 }

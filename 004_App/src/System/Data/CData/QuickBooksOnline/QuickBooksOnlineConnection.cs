@@ -7,13 +7,15 @@ namespace System.Data.CData.QuickBooksOnline {
 	/// <summary>
 	/// A connection to a QuickBooks Online company. The settings come from the connection string
 	/// (read through QuickBooksOnlineConnectionStringBuilder); the OAuth tokens, once got or refreshed,
-	/// are kept for the connection's life.
+	/// are kept for the connection's life. Its statements run through the data-access chain that
+	/// ConnectorSetup.CreateDataAccess builds over the connection's settings.
 	/// </summary>
 	public class QuickBooksOnlineConnection : DbConnection {
 		private string _connectionString = "";
 		private ConnectionState _state = ConnectionState.Closed;
 		private QuickBooksOnlineConnectionStringBuilder _settings = new QuickBooksOnlineConnectionStringBuilder();
-		private QboService _service;
+		private ProviderConnection _provider;
+		private global::CData.Sql.IDataAccess _access;
 
 		public QuickBooksOnlineConnection() { }
 
@@ -26,7 +28,8 @@ namespace System.Data.CData.QuickBooksOnline {
 			set {
 				_settings = new QuickBooksOnlineConnectionStringBuilder(value ?? "");
 				_connectionString = value ?? "";
-				_service = null;
+				_provider = null;
+				_access = null;
 			}
 		}
 
@@ -37,12 +40,14 @@ namespace System.Data.CData.QuickBooksOnline {
 
 		public override void Open() {
 			if (_settings.Offline) {
-				throw new QboException("Offline mode needs a cache, which this provider does not keep.");
+				throw new QuickBooksOnlineException("Offline mode needs a cache, which this provider does not keep.");
 			}
+			DataAccess.Connect();
 			_state = ConnectionState.Open;
 		}
 
 		public override void Close() {
+			if (_access != null && _state == ConnectionState.Open) _access.Disconnect();
 			_state = ConnectionState.Closed;
 		}
 
@@ -64,31 +69,48 @@ namespace System.Data.CData.QuickBooksOnline {
 
 		internal QuickBooksOnlineConnectionStringBuilder Settings { get { return _settings; } }
 
-		/// <summary>The service session: addresses, client and tokens from the settings.</summary>
-		internal QboService Service {
+		/// <summary>
+		/// The connection the operations read ("connection"): every setting of the connection string
+		/// by its lower-case name. Without a CustomBaseURL in the connection string, the setting
+		/// QBO_CUSTOMBASEURL (environment) gives it.
+		/// </summary>
+		internal ProviderConnection Provider {
 			get {
-				if (_service == null) {
-					object custom;
-					_settings.TryGetValue("custombaseurl", out custom);
-					// Without one in the connection string, the setting QBO_CUSTOMBASEURL (environment) gives it.
-					if (string.IsNullOrEmpty(custom as string)) custom = Environment.GetEnvironmentVariable("QBO_CUSTOMBASEURL");
-					_service = new QboService {
-						ClientId = _settings.OAuthClientId,
-						ClientSecret = _settings.OAuthClientSecret,
-						CallbackUrl = _settings.CallbackURL,
-						CompanyId = _settings.CompanyId,
-						AccessToken = _settings.OAuthAccessToken,
-						RefreshToken = _settings.OAuthRefreshToken,
-						UseSandbox = _settings.UseSandbox,
-						CustomBaseUrl = custom as string,
-						Timeout = _settings.Timeout > 0 ? _settings.Timeout : 60
-					};
-					if (!string.IsNullOrEmpty(_settings.MinorVersion)) {
-						_service.MinorVersion = _settings.MinorVersion;
+				if (_provider == null) {
+					var values = new Collections.Generic.List<Collections.Generic.KeyValuePair<string, string>>();
+					foreach (string key in _settings.Keys) {
+						object value;
+						if (_settings.TryGetValue(key, out value) && value != null) {
+							values.Add(new Collections.Generic.KeyValuePair<string, string>(key.Replace(" ", "").ToLowerInvariant(), Convert.ToString(value, Globalization.CultureInfo.InvariantCulture)));
+						}
+					}
+					// The undocumented settings given (CustomBaseURL, ...).
+					foreach (Collections.Generic.KeyValuePair<string, string> entry in _settings.UndocumentedProperties) {
+						values.Add(entry);
+					}
+					_provider = new ProviderConnection(values);
+					if (string.IsNullOrEmpty(_provider.GetConnectionProperty("custombaseurl"))) {
+						_provider.SetConnectionProperty("custombaseurl", Environment.GetEnvironmentVariable("QBO_CUSTOMBASEURL"));
 					}
 				}
-				return _service;
+				return _provider;
 			}
 		}
+
+		/// <summary>The data-access chain over Provider.</summary>
+		internal global::CData.Sql.IDataAccess DataAccess {
+			get {
+				if (_access == null) {
+					_access = ConnectorSetup.CreateDataAccess(Provider, DataAccessOptions.Default);
+				}
+				return _access;
+			}
+		}
+	}
+
+	/// <summary>An error reported by the provider or the service, as ADO.NET callers catch it.</summary>
+	internal sealed class QuickBooksOnlineException : DbException {
+		public QuickBooksOnlineException(string message) : base(message) { }
+		public QuickBooksOnlineException(string message, Exception inner) : base(message, inner) { }
 	}
 }
