@@ -67,18 +67,14 @@ namespace App.Channels {
     public string GetSchemaName() { return "QuickBooksOnline"; }
 
     /// <summary>
-    /// The ProviderPermissions property, when given, lists what the connection may do (names of the
-    /// permissions or of the operations, comma-separated); without it every operation is allowed.
+    /// Demands the permission an operation needs before it runs (reading or writing a file on this
+    /// machine, or running an operation) from the code calling the provider.
     /// </summary>
     public void D(ConnectionSetting permission, string operation) {
-      string allowed = GetConnectionProperty("ProviderPermissions");
-      if (string.IsNullOrEmpty(allowed)) return;
-      string kind = permission == null ? "" : permission.ToString();
-      foreach (string entry in allowed.Split(',')) {
-        string e = entry.Trim();
-        if (e.Equals(kind, StringComparison.OrdinalIgnoreCase) || e.Equals(operation, StringComparison.OrdinalIgnoreCase)) return;
-      }
-      throw new LoggingException("500", "The operation " + operation + " is not permitted by the connection property ProviderPermissions.");
+      System.Security.IPermission demanded = permission == ConnectionSetting.FileAccess
+        ? (System.Security.IPermission)new System.Security.Permissions.FileIOPermission(System.Security.Permissions.PermissionState.Unrestricted)
+        : new System.Security.Permissions.SecurityPermission(System.Security.Permissions.SecurityPermissionFlag.Execution);
+      demanded.Demand();
     }
 
     public ErrorHandler2 Gz() { return tempTables; }
