@@ -122,6 +122,17 @@ namespace App.Channels
 			return value == null ? null : value.ToLowerInvariant();
 		}
 
+		/// <summary>A setting's name as a key of a settings table: lower case.</summary>
+		public static string ke(string name)
+		{
+			return ToLower(name);
+		}
+
+		public static string kN(string name)
+		{
+			return ke(name);
+		}
+
 		/// <summary>Splits on a separator, keeping empty parts; null gives no parts.</summary>
 		public static string[] Split(string value, string separator)
 		{
@@ -599,6 +610,16 @@ namespace App.Channels
 			{
 				return inner.Compare(x, y);
 			}
+		}
+	}
+
+	/// <summary>Name comparison of the settings store.</summary>
+	internal static class StringHelper
+	{
+		/// <summary>Compares two names without regard to case (ordinal): 0 when they are equal.</summary>
+		public static int Compare(string left, string right)
+		{
+			return string.Compare(left, right, StringComparison.OrdinalIgnoreCase);
 		}
 	}
 
