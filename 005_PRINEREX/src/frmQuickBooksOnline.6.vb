@@ -247,7 +247,7 @@ Partial Public Class frmQuickBooksOnline
             Using qbConnection1 As New QuickBooksOnlineConnection(qbCS.ToString)
                 intEventID = 3970
                 'CREATE PROCEDURE generates a data table that matches the columns and rows in a standard PrineRex report
-                Dim sqlstr As String = "EXECUTE CreateTranListReport ReportName = @p1;"
+                Dim sqlstr As String = "EXECUTE CreateTransactionListReport ReportName = @p1;"
                 Using qbCommand1 As New QuickBooksOnlineCommand(sqlstr, qbConnection1)
                     'Execute the stored procedure, which will create a table with the options set here.
                     intEventID = 3972
