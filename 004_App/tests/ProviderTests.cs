@@ -156,6 +156,19 @@ namespace App.Tests
 		}
 
 		[Fact]
+		public void Vendors_ActiveTrueOrderById_KeepsTheActiveOnesInOrderWithTheListedColumns()
+		{
+			using (var cn = new QuickBooksOnlineConnection(svc.ConnectionString())) {
+				DataTable dt = Fill(cn, "SELECT Id, DisplayName, CompanyName, PrintOnCheckName, Active FROM Vendors WHERE Active = True Order by Id");
+				var names = new string[dt.Columns.Count];
+				for (int i = 0; i < names.Length; i++) names[i] = dt.Columns[i].ColumnName;
+				Assert.Equal(new[] { "Id", "DisplayName", "CompanyName", "PrintOnCheckName", "Active" }, names);
+				Assert.Equal(2, dt.Rows.Count);
+				Assert.Equal(new[] { "12", "56" }, new[] { (string)dt.Rows[0]["Id"], (string)dt.Rows[1]["Id"] });
+			}
+		}
+
+		[Fact]
 		public void CreateTransactionListReport_ThenSelect_ReturnsTheRangesTransactions()
 		{
 			using (var cn = new QuickBooksOnlineConnection(svc.ConnectionString())) {
@@ -183,7 +196,7 @@ namespace App.Tests
 		public void DisconnectOAuthAccessToken_RevokesTheToken()
 		{
 			using (var cn = new QuickBooksOnlineConnection(svc.ConnectionString(null, "rt-disconnect"))) {
-				Assert.Single(Fill(cn, "SELECT Id FROM Vendors WHERE Active = True Order by Id").Rows);
+				Assert.Equal(2, Fill(cn, "SELECT Id FROM Vendors WHERE Active = True Order by Id").Rows.Count);
 				var cmd = new QuickBooksOnlineCommand("DisconnectOAuthAccessToken", cn);
 				cmd.CommandType = CommandType.StoredProcedure;
 				cmd.ExecuteNonQuery();
