@@ -493,31 +493,13 @@ namespace App.Channels {
   }
 
   /// <summary>
-  /// The connection's temp tables (#TEMP...): the rows a statement inserted into one, read back by the
-  /// statements that take their rows from it.
+  /// The connection's temp tables (#TEMP...), which the statements that take their rows from one read.
+  /// No statement this provider runs writes one, so a temp table has no rows.
   /// </summary>
   internal partial class ErrorHandler2 {
-    private readonly Dictionary<string, DataTable> tables = new Dictionary<string, DataTable>(StringComparer.OrdinalIgnoreCase);
-
-    /// <summary>Adds a row to a temp table (columns added as they first come).</summary>
-    public void AddRow(string table, IEnumerable<KeyValuePair<string, string>> row) {
-      DataTable t;
-      if (!tables.TryGetValue(table, out t)) tables[table] = t = new DataTable(table);
-      DataRow r = t.NewRow();
-      foreach (KeyValuePair<string, string> v in row) {
-        if (!t.Columns.Contains(v.Key)) t.Columns.Add(v.Key, typeof(string));
-        r[v.Key] = (object)v.Value ?? DBNull.Value;
-      }
-      t.Rows.Add(r);
-    }
-
-    public void Drop(string table) { tables.Remove(table); }
-
-    /// <summary>A reader over a temp table's rows (none when there is no such table).</summary>
+    /// <summary>A reader over a temp table's rows.</summary>
     public DataReader Open(SqlTable table) {
-      DataTable t;
-      if (!tables.TryGetValue(table.GetName(), out t)) t = new DataTable(table.GetName());
-      return new DataReader(t);
+      return new DataReader(new DataTable(table.GetName()));
     }
 
     public DataReader UC(SqlTable table) { return Open(table); }

@@ -152,22 +152,6 @@ namespace App.Channels {
 		protected internal string EntityTable = AnyEntityTable;
 
 		public virtual void ApplyDefaults() { }
-
-		public static QboSettingsBase Create(IDataConnection connection) {
-			Type type = connection == null ? null : connection.GetDbOption(DbOptions.QuerySlicer) as Type;
-			QboSettingsBase settings = type != null && typeof(QboSettingsBase).IsAssignableFrom(type)
-				? (QboSettingsBase)Activator.CreateInstance(type, true) : new QboSettingsBase();
-			settings.ApplyDefaults();
-			return settings;
-		}
-
-		public int GetMaxResults() { return MaxResults; }
-
-		/// <summary>The columns the table's rows must be sorted by (the entity tables' entry when it has none), or null.</summary>
-		public string[] GetRequiredSort(string table) {
-			if (table != null && SortOrderRequired.ContainsKey(table)) return SortOrderRequired.Get(table);
-			return SortOrderRequired.ContainsKey(EntityTable) ? SortOrderRequired.Get(EntityTable) : null;
-		}
 	}
 
 	/// <summary>The rows of one table of the FROM clause: its column names and data types, one object[] a row.</summary>
@@ -201,8 +185,6 @@ namespace App.Channels {
 		public readonly List<object[]> Rows;
 
 		public EvaluationResult(string[] names, int[] dataTypes, List<object[]> rows) { Names = names; DataTypes = dataTypes; Rows = rows; }
-
-		public Type GetClrType(int column) { return QueryEvaluation.ClrType(DataTypes[column]); }
 	}
 
 	/// <summary>What EvaluateQuery decided for one SELECT, and the local evaluation of the rest.</summary>
@@ -228,9 +210,6 @@ namespace App.Channels {
 			if (!Local.TryGetValue(rank, out list)) Local[rank] = list = new List<object>();
 			if (!list.Contains(element)) list.Add(element);
 		}
-
-		/// <summary>The parts of the statement done locally, by rank.</summary>
-		public Dictionary<OperationRank, List<object>> GetLocalOperations() { return Local; }
 
 		// IQueryEvaluationResult: Complete when the service does everything, else Partial.
 		public ResultInfo GetResultInfo() { return Local.Count == 0 ? ResultInfo.Complete : ResultInfo.Partial; }

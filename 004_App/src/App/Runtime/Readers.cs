@@ -212,14 +212,6 @@ namespace App.Channels {
       }
     }
 
-    /// <summary>Everything left to read in the stream.</summary>
-    public byte[] ReadAll() {
-      using (MemoryStream copy = new MemoryStream()) {
-        stream.CopyTo(copy);
-        return copy.ToArray();
-      }
-    }
-
     public void xx(byte[] data) { WriteAll(data); }
   }
 }

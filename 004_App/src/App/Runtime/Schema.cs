@@ -557,24 +557,6 @@ namespace App.Channels {
       }
     }
 
-    /// <summary>The .NET type a value of a code is read as.</summary>
-    public static Type GetClrType(int dataType) {
-      switch (dataType) {
-        case BOOLEAN: return typeof(bool);
-        case DATE: case DATETIME: return typeof(DateTime);
-        case TIME: return typeof(TimeSpan);
-        case DECIMAL: return typeof(decimal);
-        case DOUBLE: return typeof(double);
-        case FLOAT: return typeof(float);
-        case INT: return typeof(int);
-        case LONG: return typeof(long);
-        case SMALLINT: return typeof(short);
-        case TINYINT: return typeof(byte);
-        case BINARY: return typeof(byte[]);
-        default: return typeof(string);
-      }
-    }
-
     /// <summary>The default column size, precision and scale of a code.</summary>
     public static int[] GetTypeSize(int dataType) {
       switch (dataType) {

@@ -142,13 +142,12 @@ namespace CData.Sql {
 		public override string ToString() { return "[" + name + "]" + (alias == null ? "" : " AS [" + alias + "]"); }
 
 		public sealed class Builder {
-			string catalog, schema, alias;
+			string catalog, schema;
 			readonly string name;
 			internal Builder(string name) { this.name = name; }
 			public Builder Catalog(string value) { catalog = value; return this; }
 			public Builder Schema(string value) { schema = value; return this; }
-			public Builder Alias(string value) { alias = value; return this; }
-			public SqlTable Build() { return new SqlTable(catalog, schema, name, alias); }
+			public SqlTable Build() { return new SqlTable(catalog, schema, name, null); }
 		}
 	}
 
@@ -365,18 +364,6 @@ namespace CData.Sql {
 		public SqlParser(SqlStatement statement) {
 			this.statement = statement;
 			original = statement.ToString();
-		}
-
-		/// <summary>"EXECUTE name @p = value, ..." for a command of type StoredProcedure (names with or without '@').</summary>
-		public static SqlParser ForProcedure(string name, IEnumerable<KeyValuePair<string, object>> arguments) {
-			var e = new SqlExecStatement(name);
-			if (arguments != null) {
-				foreach (var a in arguments) {
-					string key = a.Key != null && (a.Key.StartsWith("@") || a.Key.StartsWith(":")) ? a.Key.Substring(1) : a.Key;
-					e.GetArguments().Add(new KeyValuePair<string, SqlExpression>(key, new SqlValueExpression(new SqlValue(a.Value))));
-				}
-			}
-			return new SqlParser(e);
 		}
 
 		public string GetOriginal() { return original; }
