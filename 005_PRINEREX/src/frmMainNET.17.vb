@@ -335,6 +335,8 @@ ShowBankRecReconciliation_Error:
 79:             frmManualMatchingNET2.TopLevel = False
 82:             SplitContainer1.Panel2.Controls.Clear()
 85:             SplitContainer1.Panel2.Controls.Add(frmManualMatchingNET2)
+86:             frmManualMatchingNET2.Show()
+87:             frmManualMatchingNET2.Dock = DockStyle.Fill
 
 88:             frmManualMatchingNET2.ClearLayouts()
 91:             frmManualMatchingNET2.RefreshGrids()

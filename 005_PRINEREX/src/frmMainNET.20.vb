@@ -237,6 +237,8 @@ Partial Public Class frmMainNET
 292:            frmManualMatchingNET2.TopLevel = False
 294:            SplitContainer1.Panel2.Controls.Clear()
 296:            SplitContainer1.Panel2.Controls.Add(frmManualMatchingNET2)
+297:            frmManualMatchingNET2.Show()
+            frmManualMatchingNET2.Dock = DockStyle.Fill
 
 
 298:            frmManualMatchingNET2.ClearLayouts()

@@ -314,11 +314,16 @@ ErrorHandler:
     End Sub
 
     ''' <summary>
-    ''' Asks (frmForceMatch) whether rows that do not net to zero are matched with an offset record.
+    ''' Asks (frmForceMatch) whether rows that do not net to zero are matched with an offset record:
+    ''' its amount is the difference shown, its description the one the dialog offers (the first
+    ''' selected bank row's, which the user may change).
     ''' </summary>
     Private Sub cmdForceMatch_Click(sender As Object, e As EventArgs) Handles cmdForceMatch.Click
         bolContinueForceMatch = False
+        frmForceMatch2.txtDescription.Text = ugBankGrid.Selected.Rows(0).Cells("Description").Text
         frmForceMatch2.ShowDialog()
+        dblRoundingAmount = PVCurrencyDiff.Value
+        strOffestdescription = frmForceMatch2.txtDescription.Text
         If bolContinueForceMatch Then cmdMatchBanktoGL_Click(sender, e)
         bolContinueForceMatch = False
         EnableButtons()
