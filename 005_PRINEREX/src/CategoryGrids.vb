@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The category grids' work that frmCategorizeRecordsvb and frmMatchingOptions share (the rule grid and
-''' category choice loads), and the handlers of frmMatchingOptions' category list grid, which work as
+''' category choice loads, adding and deleting rules, clearing the categories of unmatched records), and the handlers of frmMatchingOptions' category list grid, which work as
 ''' frmCategoryTypes' do on the same list. Each takes the form's own grid, data set, commands and
 ''' adapters; intDatabase 1 uses the OleDb (BRD) ones and 2 the SqlClient ones.
 ''' </summary>
@@ -156,6 +156,64 @@ ErrorTrap:
             UpdateCC(ds, daBRD, da)
         Catch ex As Exception
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & strForm & ".mnuDeleteBankRow_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Adds a rule to a rule grid's data set, numbered after the last (fldCatInt07, the rule #), as
+    ''' CatListAddRow adds to the category list; the form's Save writes it.
+    ''' </summary>
+    Friend Sub RuleAddRow(ByVal ds As DataSet, ByVal strForm As String)
+        Try
+            Dim objLast As Object = ds.Tables(0).Compute("MAX(fldCatInt07)", "")
+            Dim drnewrow As DataRow = ds.Tables(0).NewRow
+            drnewrow("fldCatInt07") = If(IsDBNull(objLast), 1, objLast + 1)
+            ds.Tables(0).Rows.Add(drnewrow)
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & strForm & ".mnuAddBankRow_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Deletes the selected rules of a rule grid (with bolAll every rule) after the grid's own prompt;
+    ''' the form's Save writes the change.
+    ''' </summary>
+    Friend Sub RuleDeleteRows(ByVal ug As Infragistics.Win.UltraWinGrid.UltraGrid, ByVal bolAll As Boolean, ByVal strForm As String)
+        Try
+            If bolAll Then
+                For Each row As Infragistics.Win.UltraWinGrid.UltraGridRow In ug.Rows
+                    row.Selected = True
+                Next
+            End If
+            If ug.Selected.Rows.Count = 0 Then
+                MessageBox.Show("Please select a row to delete", "No Row Selected")
+            Else
+                ug.DeleteSelectedRows()
+            End If
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & strForm & ".mnuDeleteBankRow_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' After an OK, clears the category (Text5) of every unmatched transaction (Audit 0), so the rules
+    ''' can be applied to them again.
+    ''' </summary>
+    Friend Sub ClearUnmatchedCategories(ByVal strForm As String)
+        Const strSQL As String = "UPDATE tblMasterBoth SET Text5 = NULL WHERE Audit = 0"
+        Try
+            If MessageBox.Show("Clear the category of every unmatched transaction?", "Clear the Categories", MessageBoxButtons.OKCancel) <> DialogResult.OK Then Exit Sub
+            Select Case intDatabase
+                Case 1
+                    Dim cmdBRD As New OleDb.OleDbCommand(strSQL, cnnhomebrd)
+                    cmdBRD.ExecuteNonQuery()
+                Case 2
+                    Dim cmd As New SqlClient.SqlCommand(strSQL, cnnhome)
+                    cmd.ExecuteNonQuery()
+            End Select
+            MsgBox("Done.")
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & strForm & ".cmdClearCategoriesUnmatchedRecords_LinkClicked " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
         End Try
     End Sub
 

@@ -12,7 +12,7 @@ Partial Public Class frmCategorizeRecordsvb
     ''' every active rule in both grids first, so one bad value stops the save and nothing is
     ''' written to either table.
     ''' </summary>
-    Public Sub cmdSave_Click() Handles cmdSave.Click
+    Public Sub cmdSave_Click() Handles cmdSave.Click, mnuBankSaveChanges.Click, mnuGLSaveChanges.Click
         '     Note, this button click is public because it can be called from the Read: or Write: buttonclicks by user in _ts form
 
         Try
@@ -37,6 +37,10 @@ Partial Public Class frmCategorizeRecordsvb
                     '' go ahead ''
                 End If
             End If
+            ' The switch is kept where Load reads it, as frmMatchingOptions' save keeps it.
+            rsttblPersistent2.Fields("fldPers2bool49").Value = chkRulesOnOff.Checked
+            rsttblPersistent2.Update()
+            bolTypesOn_Off = chkRulesOnOff.Checked
 
             Cursor.Current = Cursors.WaitCursor
 

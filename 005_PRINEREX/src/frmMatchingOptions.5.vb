@@ -240,7 +240,7 @@ Partial Public Class frmMatchingOptions
     ''' Opens the help page in the default browser. If the shell cannot open it, the Catch shows the
     ''' error and the form stays open.
     ''' </summary>
-    Private Sub cmdHelp1stPage_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelp1stPage.LinkClicked
+    Private Sub cmdHelp1stPage_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelp1stPage.LinkClicked, cmdMaxDaysv3_Amount.LinkClicked, cmdMaxDaysv3_UserDefined.LinkClicked
 4266:
         Try
 4268:
@@ -309,7 +309,7 @@ Partial Public Class frmMatchingOptions
         End Try
     End Sub
 
-    Private Sub cmdHelpMantoMany2ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelpMantoMany2ofx.LinkClicked
+    Private Sub cmdHelpMantoMany2ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelpMantoMany2ofx.LinkClicked, UltraFormattedLinkLabel1.LinkClicked
 4316:
         Try
 4318:
@@ -324,7 +324,7 @@ Partial Public Class frmMatchingOptions
         End Try
     End Sub
 
-    Private Sub cmdHelpMantoMany3ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelpMantoMany3ofx.LinkClicked
+    Private Sub cmdHelpMantoMany3ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelpMantoMany3ofx.LinkClicked, UltraFormattedLinkLabelDate.LinkClicked
 4326:
         Try
 4328:
@@ -337,7 +337,7 @@ Partial Public Class frmMatchingOptions
         End Try
     End Sub
 
-    Private Sub cmdHelpMantoMany4ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelpMantoMany4ofx.LinkClicked
+    Private Sub cmdHelpMantoMany4ofx_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdHelpMantoMany4ofx.LinkClicked, UltraFormattedLinkLabel2.LinkClicked
 4336:
         Try
 4338:

@@ -1,6 +1,7 @@
 ''' <summary>
-''' The many-to-many save, the G/L rules export (as frmCategorizeRecordsvb's) and the category list
-''' grid's handlers (as frmCategoryTypes', which shows the same list).
+''' The many-to-many save, the rule buttons, the rule grids' menus and exports (as
+''' frmCategorizeRecordsvb's) and the category list grid's handlers (as frmCategoryTypes', which shows
+''' the same list).
 ''' </summary>
 Partial Public Class frmMatchingOptions
 
@@ -73,6 +74,46 @@ Partial Public Class frmMatchingOptions
 
     Private Sub cmdDisplayRecordTypeNumber2CatList_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdDisplayRecordTypeNumber2CatList.LinkClicked
         CatListShowRecordType(ugCCBankCatList, "PRINEREX.frmMatchingOptions")
+    End Sub
+
+    ''' <summary>
+    ''' Each rule button of the first page turns its rule on or off; User Defined only on SQL Server,
+    ''' as lblRequiredAdvanced says.
+    ''' </summary>
+    Private Sub cmdRule_Click(sender As Object, e As EventArgs) Handles cmdAlphaMatch.Click, cmdChecktoCheck.Click, cmdVoidtoIssue.Click, cmdNonCheck.Click, cmdFuture2.Click
+        Dim chk As CheckBox = chkfuture2
+        Select Case True
+            Case sender Is cmdAlphaMatch : chk = chkAlphaMatch
+            Case sender Is cmdChecktoCheck : chk = chkChecktoCheck
+            Case sender Is cmdVoidtoIssue : chk = chkVoidtoIssue
+            Case sender Is cmdNonCheck : chk = chkNonCheck
+            Case intDatabase <> enumDatabase.SQLServer
+                MessageBox.Show(lblRequiredAdvanced.Text)
+                Exit Sub
+        End Select
+        chk.Checked = Not chk.Checked
+    End Sub
+
+    ' Its label: the earliest days are expressed as a negative (or 0).
+    Private Sub numMMEarliest2_ValueChanged(sender As Object, e As EventArgs) Handles numMMEarliest2.ValueChanged
+        If numMMEarliest2.Value > 0 Then numMMEarliest2.Value = -numMMEarliest2.Value
+    End Sub
+
+    ' The rule grids' menus and the category reset of the Category Rules tab (CategoryGrids.vb).
+    Private Sub mnuAddRow_Click(sender As Object, e As EventArgs) Handles mnuAddBankRow.Click, mnuAddGLRow.Click
+        RuleAddRow(If(sender Is mnuAddBankRow, dsBankCat, dsGLCat), "PRINEREX.frmMatchingOptions")
+    End Sub
+
+    Private Sub mnuDeleteRow_Click(sender As Object, e As EventArgs) Handles mnuDeleteBankRow.Click, mnuDeleteGLRow.Click
+        RuleDeleteRows(If(sender Is mnuDeleteBankRow, ugCCBank, ugCCGL), False, "PRINEREX.frmMatchingOptions")
+    End Sub
+
+    Private Sub cmdExportToExcelBank_Click(sender As Object, e As EventArgs) Handles cmdExportToExcelBank.Click
+        ExportRulesGrid(ugCCBank, "Rules_Bank_", "cmdExportToExcelBank_Click")
+    End Sub
+
+    Private Sub cmdClearCategoriesUnmatchedRecords_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles cmdClearCategoriesUnmatchedRecords.LinkClicked
+        ClearUnmatchedCategories("PRINEREX.frmMatchingOptions")
     End Sub
 
     ' Fills dsCCCatTypes, the category choices the rule grids attach; Load runs it before them.
