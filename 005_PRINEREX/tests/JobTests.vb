@@ -12,27 +12,6 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub CategoryRuleAddedInTheRulesWindowIsSavedToTblCreditCards()
-        Using p = Host.Start(db)
-            Ui.OnShown("frmCategorizeRecordsvb", Sub(f)
-                                                     Dim rules As DataTable = Member(f, "dsBankCat").Tables(0)
-                                                     Dim rule = rules.NewRow()
-                                                     rule("fldCatInt07") = 1
-                                                     rule("ActiveCC") = True
-                                                     rule("fldCatInt08") = 1
-                                                     rule("TextBank") = "Staples"
-                                                     rule("RecordType") = 10
-                                                     rules.Rows.Add(rule)
-                                                     Invoke(f, "cmdSave_Click")
-                                                     f.Close()
-                                                 End Sub)
-            Ui.Run(Sub() p.Tool("Rules"))
-            Ui.AssertNoError()
-            Assert.Equal(1, db.Count("SELECT COUNT(*) FROM tblCreditCards WHERE BankorGL = 'b' AND TextBank = 'Staples' AND RecordType = 10"))
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub RecurringEntryIsCreatedInTblMasterBothForTheSelectedProfile()
         db.Execute("INSERT INTO tblACHCEV (Description, ACH_Routing_ABA, ACH_Account, fldActive, Account4, fldInternalStatus, fldtaxformat, fldCEV_type, ACH_CheckingorSavings, ACH_PersonalorCorporate, fldRecurringAmount, fldCEVCurrency2, fldCEVCurrency3) " &
                    "VALUES ('Office Rent', '021000021', '556677', 1, '6677', 0, 0, 3, '0', '22', 1500, 1500, 0)")

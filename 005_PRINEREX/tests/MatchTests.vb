@@ -1,4 +1,4 @@
-''' <summary>Job 4: manual matching; job 5: matching options; job 20: change period.</summary>
+''' <summary>Job 4: manual matching; job 5: matching options; job 6: categorise records; job 20: change period.</summary>
 Public Class MatchTests
     Implements IClassFixture(Of SqlFixture)
 
@@ -8,14 +8,18 @@ Public Class MatchTests
         Me.db = db
     End Sub
 
-    ''' <summary>Opens manual matching as the host does, selects one bank and one GL row by description and clicks Match.</summary>
-    Private Sub Match(p As Host, bank As String, gl As String)
+    ''' <summary>
+    ''' Opens the matching window from the ribbon, selects bank and GL rows by description and presses
+    ''' the button (Match Bank to GL unless another is named).
+    ''' </summary>
+    Private Sub Match(p As Host, bank As String, gl As String, Optional button As String = "cmdMatchBanktoGL")
         Ui.Run(Sub()
-                   p.Main.ShowBankRecManualMatching()
-                   Dim form = Member(p.Main, "frmManualMatchingNET2")
+                   p.Tool("MatchingWindow")
+                   Dim form As Form = Member(p.Main, "frmManualMatchingNET2")
+                   Assert.True(form.Visible AndAlso form.Parent Is Member(p.Main, "SplitContainer1").Panel2, "the matching window is not shown in the panel")
                    Host.SelectRows(Member(form, "ugBankGrid"), "Description", bank)
                    Host.SelectRows(Member(form, "ugGLGrid"), "Description", gl)
-                   Press(Member(form, "cmdMatchBanktoGL"))
+                   Press(Member(form, button))
                End Sub)
     End Sub
 
@@ -42,6 +46,67 @@ Public Class MatchTests
             Ui.AssertNoError()
             Assert.Contains("Bank and GL Amounts must net to zero before matching.", Ui.Messages)
             Assert.Equal(0, CInt(db.Scalar("SELECT Audit FROM tblMasterBoth WHERE Description = 'Deposit'")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ForceMatchWritesTheOffsetRecordForTheDifference()
+        db.Execute("INSERT INTO tblMasterBoth (BankorGL, fldOrigin, [Date], CheckNumber, Amount, Description, ImportNo, Period, dtPeriod, Audit, RecStmtCat, fldStatus, Summary, recordtype, Site, SiteAN) " &
+                   "VALUES ('b', 'Import', '2026-03-09', 0, 100.00, 'Wire in', 1, 3, '2026-03-31', 0, 0, 'Unmatched', 0, 2, 1, 'A1'), " &
+                   "('g', 'Import', '2026-03-09', 0, 99.99, 'Wire receipt', 2, 3, '2026-03-31', 0, 0, 'Unmatched', 0, 2, 1, 'A1')")
+        Using p = Host.Start(db)
+            Ui.OnShown("frmForceMatch", Sub(f) Press(Member(f, "cmdContinue")))
+            Match(p, "Wire in", "Wire receipt", "cmdForceMatch")
+            Ui.AssertNoError()
+            Dim audit = CInt(db.Scalar("SELECT Audit FROM tblMasterBoth WHERE Description = 'Wire in'"))
+            Assert.NotEqual(0, audit)
+            Assert.Equal(0.01D, CDec(db.Scalar("SELECT Amount FROM tblMasterBoth WHERE RecStmtCat = 490 AND Audit = @p0", audit)))
+            Assert.Equal("Offset Record: Wire in", CStr(db.Scalar("SELECT Description FROM tblMasterBoth WHERE RecStmtCat = 490 AND Audit = @p0", audit)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RuleButtonTurnsItsRuleOnAndTheSavedOptionComesBackOnReopening()
+        Using p = Host.Start(db)
+            Dim before As Boolean
+            Ui.OnShown("frmMatchingOptions", Sub(f)
+                                                 before = Member(f, "chkChecktoCheck").Checked
+                                                 Press(Member(f, "cmdChecktoCheck"))
+                                                 Press(Member(f, "cmdSaveandClose"))
+                                             End Sub)
+            Ui.Run(Sub() p.Tool("MatchingRules"))
+            Assert.Equal(Not before, CBool(db.Scalar("SELECT fldMO_chkChecktoCheck FROM tblPersistent2")))
+            Dim after As Boolean = before
+            Ui.OnShown("frmMatchingOptions", Sub(f)
+                                                 after = Member(f, "chkChecktoCheck").Checked
+                                                 f.Close()
+                                             End Sub)
+            Ui.Run(Sub() p.Tool("MatchingRules"))
+            Ui.AssertNoError()
+            Assert.NotEqual(before, after)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CategoryRuleAddedThroughTheMenuIsSavedToTblCreditCardsAndRerun()
+        Using p = Host.Start(db)
+            Ui.OnShown("frmCategorizeRecordsvb", Sub(f)
+                                                     Press(Member(f, "mnuAddBankRow"))
+                                                     Dim rules = Member(f, "ugCCBank").Rows
+                                                     Dim rule = rules(rules.Count - 1)
+                                                     rule.Cells("ActiveCC").Value = True
+                                                     rule.Cells("fldCatInt08").Value = 1
+                                                     rule.Cells("TextBank").Value = "Staples"
+                                                     rule.Cells("RecordType").Value = 10
+                                                     Press(Member(f, "cmdSaveandRerun"))
+                                                     f.Close()
+                                                 End Sub)
+            Ui.Run(Sub() p.Tool("Rules"))
+            Ui.AssertNoError()
+            Assert.Equal(1, db.Count("SELECT COUNT(*) FROM tblCreditCards WHERE BankorGL = 'b' AND TextBank = 'Staples' AND RecordType = 10 AND fldCatInt07 = 1"))
+            ' The rules switch, turned on at the save's question, is kept.
+            Assert.True(CBool(db.Scalar("SELECT fldPers2bool49 FROM tblPersistent2")))
+            Assert.Equal({"RERUN_BR_CATEGORIES_Bank", "RERUN_BR_CATEGORIES_GL"}, p.Commands.Where(Function(c) c.StartsWith("RERUN")))
         End Using
     End Sub
 
