@@ -53,7 +53,8 @@ Partial Public Class frmCategorizeRecordsvb
 
             '' Validate the Text fields for numbers  ''
             '' Validate Bank Rules                  ''
-            For Each dr As DataRow In dsBankCat.Tables(0).Rows
+            ' Select() leaves out the rules deleted in the grid, whose values cannot be read.
+            For Each dr As DataRow In dsBankCat.Tables(0).Select()
                 ' A null ActiveCC is treated like an inactive rule, so its conditions are not
                 ' checked.
                 If IsDBNull(dr("ActiveCC")) Then
@@ -148,7 +149,7 @@ Partial Public Class frmCategorizeRecordsvb
                 End If
             Next
             '' Validate GL Rules                     ''
-            For Each dr1 As DataRow In dsGLCat.Tables(0).Rows
+            For Each dr1 As DataRow In dsGLCat.Tables(0).Select()
                 If IsDBNull(dr1("ActiveCC")) Then
                 Else
                     If dr1("ActiveCC") = True Then

@@ -140,7 +140,8 @@ TryThisWithTrue:
         ' Only active rows are checked. A condition type from 10 to 39 needs a number in its
         ' paired value field. Type 15 with "12.50" passes, while "abc" stops the save. Type 9 or
         ' 40 skips the check.
-        For Each oRow As DataRow In dsBankCat.Tables(0).Rows
+        ' Select() leaves out the rules deleted in the grid, whose values cannot be read.
+        For Each oRow As DataRow In dsBankCat.Tables(0).Select()
             If IsDBNull(oRow("ActiveCC")) Then
                 'nothing
             Else
@@ -201,7 +202,7 @@ TryThisWithTrue:
 
         ' Same checks as the bank loop, but for the GL rules. The bank loop runs first, so a bank
         ' error is reported before any GL error.
-        For Each oRow As DataRow In dsGLCat.Tables(0).Rows
+        For Each oRow As DataRow In dsGLCat.Tables(0).Select()
             If IsDBNull(oRow("ActiveCC")) Then
                 'nothing
             Else

@@ -111,6 +111,22 @@ Public Class MatchTests
     End Sub
 
     <Fact>
+    Public Sub DeletedCategoryRuleIsRemovedFromTblCreditCardsOnSave()
+        db.Execute("INSERT INTO tblCreditCards (BankorGL, fldCatInt07, ActiveCC, fldCatInt08, TextBank, RecordType) VALUES ('b', 5, 1, 1, 'Old rule', 10)")
+        Using p = Host.Start(db)
+            Ui.OnShown("frmCategorizeRecordsvb", Sub(f)
+                                                     Host.SelectRows(Member(f, "ugCCBank"), "TextBank", "Old rule")
+                                                     Press(Member(f, "mnuDeleteBankRow"))
+                                                     Press(Member(f, "mnuBankSaveChanges"))
+                                                     f.Close()
+                                                 End Sub)
+            Ui.Run(Sub() p.Tool("Rules"))
+            Ui.AssertNoError()
+            Assert.Equal(0, db.Count("SELECT COUNT(*) FROM tblCreditCards WHERE TextBank = 'Old rule'"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MatchingOptionsSaveWritesTblPersistent2()
         Using p = Host.Start(db)
             Ui.OnShown("frmMatchingOptions", Sub(f)
