@@ -4,8 +4,10 @@ Imports System.Data.SqlClient
 Partial Public Class frmRecurring
     Inherits Form
 
-    'Create Transactions
-    Public Sub AddRecurringTransactions()
+    'Create Transactions for the selected profile rows of ugRecurring (this form's grid or the reports
+    'grid, InteropUserControl.AddRecurringGroupTransactions) from the amounts of group intRecurGroup,
+    'effective intRecurDays business days from today
+    Public Sub AddRecurringTransactions(ugRecurring As Infragistics.Win.UltraWinGrid.UltraGrid, intRecurGroup As Integer, intRecurDays As Integer)
         Try
 
         Dim i As Date
