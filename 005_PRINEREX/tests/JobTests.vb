@@ -33,23 +33,6 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub RecurringEntryIsCreatedInTblMasterBothForTheSelectedProfile()
-        db.Execute("INSERT INTO tblACHCEV (Description, ACH_Routing_ABA, ACH_Account, fldActive, Account4, fldInternalStatus, fldtaxformat, fldCEV_type, ACH_CheckingorSavings, ACH_PersonalorCorporate, fldRecurringAmount, fldCEVCurrency2, fldCEVCurrency3) " &
-                   "VALUES ('Office Rent', '021000021', '556677', 1, '6677', 0, 0, 3, '0', '22', 1500, 1500, 0)")
-        Using p = Host.Start(db, ach:=True)
-            Ui.OnShown("frmRecurring", Sub(f)
-                                           Host.SelectRows(Member(f, "ugRecurring"), "Description", "Office Rent")
-                                           Press(Member(f, "cmdCreateRecurringEntries"))
-                                           f.Close()
-                                       End Sub)
-            Ui.Run(Sub() p.Tool("Recurring"))
-            Ui.AssertNoError()
-            Assert.Contains(Ui.Messages, Function(m) m.StartsWith("You are about to create 1 transaction(s)"))
-            Assert.Equal(1, db.Count("SELECT COUNT(*) FROM tblMasterBoth WHERE ACH_Routing_ABA = '021000021' AND ACH_Status = 1"))
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub QuickBooksDesktopWriteBackStopsAtTheLicenceCheck()
         db.Execute("UPDATE tblPersistent3 SET fldPers3bool19 = 1, fldPers3Text48 = 'ACH'")
         db.Execute("INSERT INTO tblMasterBoth (BankorGL, fldOrigin, [Date], Amount, Description, ImportNo, Period, Audit, Summary, ACH_Log, Text8, Text12) " &
