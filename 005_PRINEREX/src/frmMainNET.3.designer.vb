@@ -38,9 +38,4 @@ Partial Class frmMainNET
     Friend WithEvents VendorsonlyToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents PrimaryChannelToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SecondaryChannelToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-
-    ' Opens the QuickBooks Online window as the ribbon's QBOE tool does.
-    Private Sub QuickBooksIntegrationToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles QuickBooksIntegrationToolStripMenuItem.Click
-        frmTransmit2(0, "DisplayQBOE", "")
-    End Sub
 End Class

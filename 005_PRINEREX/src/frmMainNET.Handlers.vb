@@ -97,6 +97,11 @@ ProcError:
         End Try
     End Sub
 
+    ' Opens the QuickBooks Online window as the ribbon's QBOE tool does.
+    Private Sub QuickBooksIntegrationToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles QuickBooksIntegrationToolStripMenuItem.Click
+        frmTransmit2(0, "DisplayQBOE", "")
+    End Sub
+
     ' Ribbon "ProfileImportC", "ProfileImportE", "ProfileImportV", "ProfileImportT"
     Private Sub CustomersToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CustomersToolStripMenuItem.Click
         MenuToHost("MNUIMPORTCEV_C", "CustomersToolStripMenuItem_Click")
