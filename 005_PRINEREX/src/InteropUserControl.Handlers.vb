@@ -87,12 +87,51 @@ Partial Public Class InteropUserControl
         End Try
     End Sub
 
-    Private Sub SaveUserReportToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SaveUserReportToolStripMenuItem.Click, cmdSaveAutoLayout.Click
+    Private Sub cmdSaveAutoLayout_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSaveAutoLayout.Click
         btnSaveLayout_Click(sender, e)
     End Sub
 
+    ''' <summary>
+    ''' Save User Layout: the layout of the report run goes to strtemplayoutpath, which
+    ''' frmUserReports copies under the name the user gives and records in tblUserReports.
+    ''' </summary>
+    Private Sub SaveUserReportToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SaveUserReportToolStripMenuItem.Click
+        Try
+            If bolRanReport = False Or bolismanagerpt Then
+                MsgBox("Please run a report")
+                Exit Sub
+            End If
+            strtemplayoutpath = strdefaultdir & "UserDefinedReports\Temp\" & strComLineParameterAccountName & "USERRPTTEMP.XML"
+            UltraGrid1.DisplayLayout.SaveAsXml(strtemplayoutpath)
+            Using frm As New frmUserReports
+                frm.ShowDialog()
+            End Using
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.InteropUserControl.SaveUserReportToolStripMenuItem_Click" & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Load User Layout: with a user report selected in the Manage User Layout list, runs its basis
+    ''' report and applies its layout; otherwise the layout saved for the report shown.
+    ''' </summary>
     Private Sub LoadUserReportToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LoadUserReportToolStripMenuItem.Click
-        btnLoadLayout_Click(sender, e)
+        Try
+            If Not bolismanagerpt Then
+                btnLoadLayout_Click(sender, e)
+                Exit Sub
+            End If
+            If UltraGrid1.Selected.Rows.Count <> 1 Then
+                MessageBox.Show("Please select 1 row to show the details")
+                Exit Sub
+            End If
+            Dim strLayout As String = UltraGrid1.Selected.Rows(0).Cells("fldlayoutpath").Value.ToString
+            Combo1.Text = UltraGrid1.Selected.Rows(0).Cells("fldreportbasis").Value.ToString
+            cmdRun_Click(sender, e)
+            UltraGrid1.DisplayLayout.LoadFromXml(strLayout)
+        Catch ex As Exception
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.InteropUserControl.LoadUserReportToolStripMenuItem_Click" & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+        End Try
     End Sub
 
     Private Sub ManageUserReportsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ManageUserReportsToolStripMenuItem.Click

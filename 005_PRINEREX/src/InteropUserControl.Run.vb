@@ -56,10 +56,12 @@ Partial Public Class InteropUserControl
                     Next
                     dsRecords.Clear()
                     dsRecords = New DataSet
-                    daRecords.SelectCommand = command2
-                    daRecords.FillSchema(dsRecords, SchemaType.Source)
-                    daRecords.Fill(dsRecords)
-                    cmdbuilder = New SqlClient.SqlCommandBuilder(daRecords)
+                    ' The in-process rows are deleted through da2/ds2 (and cmdbuilder2).
+                    Dim da As SqlClient.SqlDataAdapter = If(strRpt = "In process - integration only", da2, daRecords)
+                    da.SelectCommand = command2
+                    da.FillSchema(dsRecords, SchemaType.Source)
+                    da.Fill(dsRecords)
+                    If da Is da2 Then ds2 = dsRecords Else cmdbuilder = New SqlClient.SqlCommandBuilder(daRecords)
                     UltraGrid1.DataSource = dsRecords
                 Case Else
                     Exit Sub
@@ -77,6 +79,22 @@ Partial Public Class InteropUserControl
             bolImportLookup = False
             bolTransLookup = False
             bolCPwhereclause = False
+            bolBankSummarylookup = False
+            bolGLSummarylookup = False
+
+            ' The items hidden in the Designer that act only on one report's rows.
+            Dim bolStatement As Boolean = strRpt Like "* Statement Summary" Or strRpt Like "* Statement Detail"
+            For Each itm As ToolStripItem In New ToolStripItem() {btnBankSummary, btnBankDetail, btnGLSummary, btnGLDetail, btnBankGLDetail_Toggle_Group_On, btnBankGLDetail_Toggle_Group_Off, ToolFollowup, ToolHeaders}
+                itm.Visible = bolStatement
+            Next
+            mnuQuickPayTransactions.Visible = strRpt = "Quick Pay"
+            Dim bolRecurring As Boolean = strRpt = "Recurring & Pre-note Transactions"
+            For Each itm As ToolStripItem In New ToolStripItem() {mnuPrenotesToolStripMenuItem, sepActionsPRenotes, mnuActionsDebitPreNote, mnuActionsCreditPreNote}
+                itm.Visible = bolRecurring And bolPreNoteMenuClicked
+            Next
+            For Each itm As ToolStripItem In New ToolStripItem() {mnuRecurringToolStripMenuItem, sepActionsRecurring, mnuActionsRecurGroup, mnuActionsRecurGroup2}
+                itm.Visible = bolRecurring And Not bolPreNoteMenuClicked
+            Next
 
             ' The layout saved for this report with btnSaveLayout, when there is one.
             Dim strLayout As String = strdefaultdir & "Reports\WINGLAYOUT" & strRpt & ".XML"
@@ -110,6 +128,12 @@ Partial Public Class InteropUserControl
                 pars.Add(inttranslookup)
                 Return strRecords & If(bolTransmittingwithACHorPosPay, "ACH_Log", "PosPayLog") & " = @p0 ORDER BY Sourceseq"
             End If
+            ' ... or of one line of a statement summary: its recordtype is the RecRunLog2 tag
+            ' (check, deposit, other) that PeriodStatements gives the period's records.
+            If bolBankSummarylookup Or bolGLSummarylookup Then
+                pars.Add(lngperiod) : pars.Add(intrecordtypelookup)
+                Return strRecords & "Period = @p0 AND Summary = 0 AND RecRunLog2 = @p1 AND BankorGL = '" & If(bolBankSummarylookup, "b", "g") & "' ORDER BY [Date], Sourceseq"
+            End If
             Return ""
         End If
 
@@ -136,7 +160,7 @@ Partial Public Class InteropUserControl
                 Return strRecords & "ACH_Status = 2 ORDER BY ACH_Log DESC, Sourceseq"
             Case "Last Records Imported"
                 Return strRecords & "ImportNo = (SELECT MAX(ImportNo) FROM tblImportLogBank) ORDER BY Sourceseq"
-            Case "Unmatched Items thru current"
+            Case "Unmatched Items thru current", "Unmatched Records"
                 pars.Add(dateto)
                 Return strRecords & "Audit = 0 AND Summary = 0 AND [Date] <= @p0 ORDER BY BankorGL, [Date]"
             Case "Unmatched Items (period sensitive)", "Unmatched without OS Checks", "Outstanding Checks"
@@ -153,6 +177,18 @@ Partial Public Class InteropUserControl
             Case "Manually Added Records"
                 pars.Add(datefrom) : pars.Add(dateto)
                 Return strRecords & "ImportNo = 0 AND " & strDates & " ORDER BY [Date], Sourceseq"
+            Case "Issued Checks", "Voided Checks"
+                ' G/L check records; a void carries the check number with the opposite sign.
+                pars.Add(datefrom) : pars.Add(dateto)
+                Return strRecords & strDates & " AND BankorGL = 'g' AND CheckNumber <> 0 AND Amount " & If(strRpt = "Issued Checks", "<", ">") & " 0 ORDER BY CheckNumber"
+            Case "ACH Return Files - All Records", "ACH Return Files - Returns Only", "ACH Return Files - Changes Only"
+                ' ReturnNOC_Code: the return reason (R..) or notification of change (C..) of a return entry.
+                pars.Add(datefrom) : pars.Add(dateto)
+                Dim strCode As String = If(strRpt.EndsWith("Returns Only"), "R%", If(strRpt.EndsWith("Changes Only"), "C%", "_%"))
+                Return strRecords & strDates & " AND ReturnNOC_Code LIKE '" & strCode & "' ORDER BY [Date], Sourceseq"
+            Case "Lookup Records by Site"
+                pars.Add(datefrom) : pars.Add(dateto) : pars.Add(intsitelookup)
+                Return strRecords & strDates & " AND Site = @p2 ORDER BY [Date], Sourceseq"
         End Select
 
         ' Lists kept in other tables.
@@ -161,6 +197,38 @@ Partial Public Class InteropUserControl
             Case "Import Logs"
                 bolRecords = True
                 Return "SELECT * FROM tblImportLogBank ORDER BY ImportNo DESC"
+            Case "Reconciliation Report", "Reconciliation Report Out of Balance"
+                ' The statement lines the period calculation writes; recordtype 6 is a difference.
+                RunPeriodStatements(True, True, False)
+                pars.Add(lngperiod)
+                Return "SELECT sourceseq, Currentcode, RecStmtCat, Parent, levelfld, Period, Periodmatch, Amount, Date, AmountReport, AmountBankPos, Summary, description, fldOrigin, recordtype FROM tblMasterBoth WHERE Period = @p0 AND RecStmtCat > 979" & If(strRpt.EndsWith("Out of Balance"), " AND recordtype = 6", "") & " ORDER BY RecStmtCat"
+            Case "Bank Statement Summary", "GL Statement Summary"
+                RunPeriodStatements(strRpt.StartsWith("Bank"), strRpt.StartsWith("GL"), True)
+                Return "SELECT * FROM tblPeriodStmtBank ORDER BY recordtype"
+            Case "Bank Statement Detail", "GL Statement Detail"
+                ' The side's records of the period (tagged by RecRunLog2) and its statement lines.
+                RunPeriodStatements(strRpt.StartsWith("Bank"), strRpt.StartsWith("GL"), False)
+                pars.Add(lngperiod)
+                Return "SELECT * FROM tblmasterboth WHERE Period = @p0 AND " & If(strRpt.StartsWith("Bank"), "(BankorGL = 'b' OR fldOrigin = 'Bank')", "(BankorGL = 'g' OR fldOrigin = 'G/L')") & " ORDER BY RecStmtCat, RecRunLog2, [Date]"
+            Case "In process - integration only"
+                bolRecords = True
+                Return "SELECT * FROM tblHoldingGLIntegration"
+            Case "Quick Pay"
+                ' The amounts typed into fldCEVCurrency2 (credit) and fldCEVCurrency3 (debit) are
+                ' what AddQuickPayTransactions creates.
+                Return "SELECT sourceseq, Description, Text1, ACH_Routing_ABA, Account4, fldCEVCurrency2, fldCEVCurrency3 FROM tblACHCEV WHERE fldActive = " & T & " AND fldInternalStatus = 0 ORDER BY Description"
+            Case "Recurring & Pre-note Transactions"
+                bolRecords = True
+                Return "SELECT * FROM tblACHCEV WHERE fldActive = " & T & " AND fldInternalStatus = 0 AND fldtaxformat = 0 ORDER BY Description"
+            Case "Profiles – Information Missing"
+                bolRecords = True
+                Return "SELECT * FROM tblACHCEV WHERE fldInternalStatus = 0 AND (ACH_Routing_ABA IS NULL OR ACH_Routing_ABA = '' OR ACH_Account IS NULL OR ACH_Account = '') ORDER BY Description"
+            Case "Site Listing", "Site Information", "Records By Site", "Merchant Numbers"
+                ' Add Site stores a site without a merchant number as merchant number 0.
+                bolRecords = True
+                Return "SELECT * FROM tblCreditCardLookup" & If(strRpt = "Merchant Numbers", " WHERE fldMerchantnumber <> '0' ORDER BY fldMerchantnumber", " ORDER BY fldsite")
+            Case "ABA Numbers (by ABA Number)", "ABA Numbers (by Bank Name)"
+                Return "SELECT * FROM tblAbaNumbers2 ORDER BY " & If(strRpt.EndsWith("(by ABA Number)"), "ABA", "BankName")
             Case "Periods", "Unmark a Period as Reconciled", "Unmark Reconciled Periods"
                 Return strSQLPeriods
             Case "Deleted Records"
@@ -201,6 +269,18 @@ Partial Public Class InteropUserControl
         End Select
         Return ""
     End Function
+
+    ''' <summary>
+    ''' The period calculation (as PERIODCALCToolStripMenuItem_Click runs it) for the statement
+    ''' reports: the bank side, the G/L side or both; a summary also fills tblPeriodStmtBank.
+    ''' </summary>
+    Private Sub RunPeriodStatements(ByVal bolBank As Boolean, ByVal bolGL As Boolean, ByVal bolSummary As Boolean)
+        bolRunPeriodStatementBank = bolBank
+        bolRunPeriodStatementGL = bolGL
+        bolisSummaryReport = bolSummary
+        PeriodStatementCalculations()
+        PeriodStatements()
+    End Sub
 
     ''' <summary>
     ''' Quick Find: the record columns of strNewQuickFind (per product) with the conditions chosen

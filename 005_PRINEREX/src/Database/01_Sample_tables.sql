@@ -623,7 +623,8 @@ CREATE TABLE dbo.tblImportLogBank (
     sourceseq int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [importno] int NULL,
     [fldACHorBRBPPImport] int NULL,
-    [FileNameNoPath] nvarchar(255) NULL
+    [FileNameNoPath] nvarchar(255) NULL,
+    [fldorigin] nvarchar(255) NULL
 )
 GO
 CREATE TABLE dbo.tbllngperiod (

@@ -55,8 +55,8 @@ GO
 INSERT INTO tblCreditCardTypes (CardName, RecordType, fldCCTText1) VALUES ('Office Supplies', 10, '')
 INSERT INTO tblCreditCardTypes (CardName, RecordType, fldCCTText1) VALUES ('Travel', 11, '')
 GO
-INSERT INTO tblImportLogBank (importno, FileNameNoPath, fldACHorBRBPPImport) VALUES (1, 'sample_bank.csv', 0)
-INSERT INTO tblImportLogBank (importno, FileNameNoPath, fldACHorBRBPPImport) VALUES (2, 'sample_gl.csv', 0)
+INSERT INTO tblImportLogBank (importno, FileNameNoPath, fldACHorBRBPPImport, fldorigin) VALUES (1, 'sample_bank.csv', 0, 'b')
+INSERT INTO tblImportLogBank (importno, FileNameNoPath, fldACHorBRBPPImport, fldorigin) VALUES (2, 'sample_gl.csv', 0, 'g')
 INSERT INTO tblMasterBoth (BankorGL, fldOrigin, [Date], CheckNumber, Amount, Description, ImportNo, Period, dtPeriod, Audit, RecStmtCat, fldStatus, Summary, recordtype, Site, SiteAN,
     PeriodMatch, RecRunLog, MatchTo, BAI, AmountReport, fldAbsoluteAmount, Text1, Text2, Text3, Text4, Text5, UserDesc, ACH_Status, Email_Status)
 VALUES ('b', 'Import', '2026-03-02', 1001, -250.00, 'Check 1001', 1, 3, '2026-03-31', 0, 0, 'Unmatched', 0, 1, 1, 'A1',
