@@ -712,7 +712,7 @@ CREATE TABLE dbo.tblMasterBoth (
     [AmountBankPos] money NULL,
     [Text7] nvarchar(255) NULL,
     [col1] bit NOT NULL DEFAULT ((0)),
-    [RecRunLog2] int NULL,
+    [RecRunLog2] int NULL DEFAULT ((0)),
     [fldACHDetailSeqNumFromReturn7] int NULL,
     [fldACHResubmissionStatus] int NULL,
     [Text25] nvarchar(255) NULL,
