@@ -84,6 +84,120 @@ Public Class ReportTests
             db.Execute("UPDATE tblMasterBoth SET Audit = 0 WHERE Description = 'Check 1001'")
         End Try
     End Sub
+
+    Private Shared Function Shown(p As Host, item As String) As Boolean
+        Return DirectCast(Member(p.Reports, item), ToolStripItem).Available
+    End Function
+
+    Private Shared Function Column(p As Host, name As String) As String()
+        Return p.Reports.UltraGrid1.Rows.Cast(Of Infragistics.Win.UltraWinGrid.UltraGridRow).Select(Function(r) Convert.ToString(r.Cells(name).Value)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub StatementReportsSumThePeriodsRecordsAndDrillDownToThem()
+        db.Execute("INSERT INTO tblMasterBoth (BankorGL, [Date], CheckNumber, Amount, Description, ImportNo, Period, Audit, Summary) VALUES ('b', '2026-12-03', 2001, -200, 'Check 2001', 0, 12, 0, 0)")
+        db.Execute("INSERT INTO tblMasterBoth (BankorGL, [Date], CheckNumber, Amount, Description, ImportNo, Period, Audit, Summary) VALUES ('b', '2026-12-04', 0, 500, 'Lockbox 12', 0, 12, 0, 0)")
+        db.Execute("UPDATE tblPeriods SET BankStmt = 310 WHERE Period = 12")
+        Using p = Host.Start(db)
+            Ui.Run(Sub()
+                       p.RunReport("Bank Statement Summary")
+                       Dim amount = Function(t As String) CDec(Column(p, "Amount")(Array.IndexOf(Column(p, "recordtype"), t)))
+                       Assert.Equal({-200D, 500D, 10D}, {amount("1"), amount("2"), amount("8")})
+                       Assert.True(Shown(p, "btnGLDetail") AndAlso Shown(p, "ToolHeaders"))
+                       Host.SelectRows(p.Reports.UltraGrid1, "recordtype", 1)
+                       Press(Member(p.Reports, "command1"))
+                       Assert.Equal({"Check 2001"}, Column(p, "Description"))
+                       Assert.False(Shown(p, "btnGLDetail"))
+                       p.RunReport("Reconciliation Report Out of Balance")
+                       Assert.Contains(10D, Column(p, "Amount").Select(Function(a) CDec(a)))
+                       Assert.All(Column(p, "recordtype"), Sub(t) Assert.Equal("6", t))
+                   End Sub)
+            Ui.AssertNoError()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub QuickPayCreatesATransactionForTheAmountTypedOnAProfile()
+        db.Execute("INSERT INTO tblACHCEV (Description, ACH_Routing_ABA, ACH_Account, fldActive, fldInternalStatus, fldtaxformat, Text1, ACH_CheckingorSavings, ACH_PersonalorCorporate) VALUES ('Quick Vendor', '011000015', '12345', 1, 0, 0, 'QV', '0', '0')")
+        ' A period the effective date (a day or more ahead) falls in.
+        db.Execute("INSERT INTO tblPeriods (Period, Month, Reconciled) VALUES (99, '2099-12-31', 0)")
+        Using p = Host.Start(db)
+            Ui.Run(Sub()
+                       p.RunReport("Quick Pay")
+                       Assert.True(Shown(p, "mnuQuickPayTransactions"))
+                       Assert.False(Shown(p, "btnBankSummary"))
+                       Host.SelectRows(p.Reports.UltraGrid1, "Description", "Quick Vendor")
+                       p.Reports.UltraGrid1.Selected.Rows(0).Cells("fldCEVCurrency2").Value = 125D
+                       Press(Member(p.Reports, "mnuNextDayQuickPay"))
+                   End Sub)
+            Ui.AssertNoError()
+            Assert.Equal(1, db.Count("SELECT COUNT(*) FROM tblMasterBoth WHERE Description = 'Quick Vendor' AND Amount = 125 AND ACH_Status = 1"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InProcessRowsAreDeletedFromTblHoldingGLIntegration()
+        db.Execute("INSERT INTO tblHoldingGLIntegration (Description) VALUES ('Pending invoice')")
+        Using p = Host.Start(db)
+            Ui.Run(Sub()
+                       p.RunReport("In process - integration only")
+                       Host.SelectRows(p.Reports.UltraGrid1, "Description", "Pending invoice")
+                       Press(Member(p.Reports, "btnDelete"))
+                   End Sub)
+            Ui.AssertNoError()
+            Assert.Equal(0, db.Count("SELECT COUNT(*) FROM tblHoldingGLIntegration WHERE Description = 'Pending invoice'"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReturnFileReportsSplitReturnsFromNotificationsOfChange()
+        db.Execute("INSERT INTO tblMasterBoth (BankorGL, [Date], Amount, Description, Period, Audit, Summary, ReturnNOC_Code) VALUES ('b', '2026-05-02', -40, 'Return of Smith', 5, 0, 0, 'R01')")
+        db.Execute("INSERT INTO tblMasterBoth (BankorGL, [Date], Amount, Description, Period, Audit, Summary, ReturnNOC_Code) VALUES ('b', '2026-05-03', 0, 'Change for Jones', 5, 0, 0, 'C01')")
+        Using p = Host.Start(db)
+            Dim names = Ui.Run(Function() {"Returns Only", "Changes Only", "All Records"}.Select(Function(kind)
+                                                                                                   p.RunReport("ACH Return Files - " & kind)
+                                                                                                   Return String.Join(",", Column(p, "Description"))
+                                                                                               End Function).ToArray())
+            Ui.AssertNoError()
+            Assert.Equal({"Return of Smith", "Change for Jones", "Return of Smith,Change for Jones"}, names)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeleteOfAnEntireImportRemovesItsRecordsAndItsLog()
+        db.Execute("INSERT INTO tblImportLogBank (importno, FileNameNoPath, fldACHorBRBPPImport, fldorigin) VALUES (7, 'june_bank.csv', 0, 'b')")
+        db.Execute("INSERT INTO tblMasterBoth (BankorGL, [Date], Amount, Description, ImportNo, Period, Audit, Summary) VALUES ('b', '2026-06-02', 90, 'June deposit', 7, 6, 0, 0)")
+        Using p = Host.Start(db)
+            Ui.Run(Sub()
+                       p.RunReport("Import Logs")
+                       Host.SelectRows(p.Reports.UltraGrid1, "importno", 7)
+                       Press(Member(p.Reports, "btnDelete"))
+                   End Sub)
+            Ui.AssertNoError()
+            Assert.Equal(0, db.Count("SELECT COUNT(*) FROM tblMasterBoth WHERE ImportNo = 7"))
+            Assert.Equal(0, db.Count("SELECT COUNT(*) FROM tblImportLogBank WHERE importno = 7"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveUserLayoutRecordsTheReportWithACopyOfTheGridLayout()
+        ' The folders the installed program has for user layouts.
+        Directory.CreateDirectory(Path.Combine(db.DataDir, "UserDefinedReports", "Temp"))
+        Using p = Host.Start(db)
+            Ui.OnShown("frmUserReports", Sub(f)
+                                              Member(f, "txtUserReport").Text = "My ledger"
+                                              Member(f, "ComboBox1").Text = "All Periods"
+                                              Press(Member(f, "Button1"))
+                                          End Sub)
+            Ui.Run(Sub()
+                       p.RunReport("General Ledger Only")
+                       Press(Member(p.Reports, "SaveUserReportToolStripMenuItem"))
+                   End Sub)
+            Ui.AssertNoError()
+            Dim layout = CStr(db.Scalar("SELECT fldlayoutpath FROM tblUserReports WHERE fldReportName = 'My ledger'"))
+            Assert.True(File.Exists(layout.Replace("\", Path.DirectorySeparatorChar)))
+        End Using
+    End Sub
 End Class
 
 ''' <summary>Job 3: delete last import (the host calls DeleteLastImport).</summary>

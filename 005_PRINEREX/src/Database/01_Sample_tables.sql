@@ -641,7 +641,7 @@ CREATE TABLE dbo.tblMasterBoth (
     [Audit] int NULL,
     [PeriodMatch] int NULL,
     [RecRunLog] int NULL,
-    [RecStmtCat] int NULL,
+    [RecStmtCat] int NULL DEFAULT ((0)),
     [MatchStatus] nvarchar(255) NULL,
     [fldStatus] nvarchar(255) NULL,
     [Text22] nvarchar(255) NULL,
