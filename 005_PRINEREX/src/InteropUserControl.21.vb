@@ -75,11 +75,11 @@ Partial Public Class InteropUserControl
 23886:              adocmdChart.CommandText = "Insert into tblCreditCardLookup (fldMerchantnumber, fldsite) VALUES ('" & CStr(lngMerchantNumber) & "', '" & CStr(lngSiteNumber) & "')"
 23888:              adocmdChart.ExecuteNonQuery()
 23890:              If bolEntryTypeMerchantNumber = False Then
-23892:                  Combo1.SelectedItem = "Site Listing"
+23892:                  Combo1.Text = "Site Listing"
 23894:                  cmdRun_Click(sender, e)
 23896:
                     Else
-23898:                  Combo1.SelectedItem = "Merchant Numbers"
+23898:                  Combo1.Text = "Merchant Numbers"
 23900:                  cmdRun_Click(sender, e)
 23902:
                     End If
@@ -92,11 +92,11 @@ Partial Public Class InteropUserControl
 23910:              sqlcmdChart.CommandText = "Insert into tblCreditCardLookup (fldMerchantnumber, fldsite) VALUES ('" & CStr(lngMerchantNumber) & "', '" & CStr(lngSiteNumber) & "')"
 23912:              sqlcmdChart.ExecuteNonQuery()
 23914:              If bolEntryTypeMerchantNumber = False Then
-23916:                  Combo1.SelectedItem = "Site Listing"
+23916:                  Combo1.Text = "Site Listing"
 23918:                  cmdRun_Click(sender, e)
 23920:
                     Else
-23922:                  Combo1.SelectedItem = "Merchant Numbers"
+23922:                  Combo1.Text = "Merchant Numbers"
 23924:                  cmdRun_Click(sender, e)
 23926:
                     End If
@@ -184,7 +184,7 @@ Partial Public Class InteropUserControl
 24024:              adocmdChart.Connection = cnnhomebrd
 24026:              adocmdChart.CommandText = "Update tblCreditCardLookup set fldmerchantnumber = " & CStr(lngmerchantNumber) & ", fldsite = " & CStr(lngSiteNumber) & " WHERE sourceseq = " & CStr(SourceSeq) & ""
 24028:              adocmdChart.ExecuteNonQuery()
-24030:              Combo1.SelectedItem = "Merchant Numbers"
+24030:              Combo1.Text = "Merchant Numbers"
 24032:              cmdRun_Click(sender, e)
 24034:
                 ' The rerun prompt that follows is shown for every saved edit, whatever kind of
@@ -194,7 +194,7 @@ Partial Public Class InteropUserControl
 24038:              sqlcmdChart.Connection = cnnhome
 24040:              sqlcmdChart.CommandText = "Update tblCreditCardLookup set fldmerchantnumber = " & CStr(lngmerchantNumber) & ", fldsite = " & CStr(lngSiteNumber) & " WHERE sourceseq = " & CStr(SourceSeq) & ""
 24042:              sqlcmdChart.ExecuteNonQuery()
-24044:              Combo1.SelectedItem = "Merchant Numbers"
+24044:              Combo1.Text = "Merchant Numbers"
 24046:              cmdRun_Click(sender, e)
 24048:
             End Select

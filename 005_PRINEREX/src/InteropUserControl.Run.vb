@@ -88,6 +88,8 @@ Partial Public Class InteropUserControl
                 itm.Visible = bolStatement
             Next
             mnuQuickPayTransactions.Visible = strRpt = "Quick Pay"
+            AddSiteToolStripMenuItem.Visible = strRpt = "Site Listing" Or strRpt = "Site Information" Or strRpt = "Merchant Numbers"
+            EditSiteToolStripMenuItem.Visible = AddSiteToolStripMenuItem.Available
             Dim bolRecurring As Boolean = strRpt = "Recurring & Pre-note Transactions"
             For Each itm As ToolStripItem In New ToolStripItem() {mnuPrenotesToolStripMenuItem, sepActionsPRenotes, mnuActionsDebitPreNote, mnuActionsCreditPreNote}
                 itm.Visible = bolRecurring And bolPreNoteMenuClicked

@@ -136,6 +136,19 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub PreNotesFromTheRibbonShowThePreNoteItemsInsteadOfTheRecurringOnes()
+        Using p = Host.Start(db, ach:=True)
+            Ui.Run(Sub()
+                       p.Tool("PreNotes")
+                       Assert.Equal("Recurring & Pre-note Transactions", Member(p.Reports, "Combo1").Text)
+                       Assert.True(Shown(p, "mnuPrenotesToolStripMenuItem") AndAlso Shown(p, "mnuActionsCreditPreNote"))
+                       Assert.False(Shown(p, "mnuRecurringToolStripMenuItem") OrElse Shown(p, "mnuActionsRecurGroup"))
+                   End Sub)
+            Ui.AssertNoError()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InProcessRowsAreDeletedFromTblHoldingGLIntegration()
         db.Execute("INSERT INTO tblHoldingGLIntegration (Description) VALUES ('Pending invoice')")
         Using p = Host.Start(db)
