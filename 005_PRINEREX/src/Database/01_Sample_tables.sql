@@ -623,7 +623,8 @@ CREATE TABLE dbo.tblImportLogBank (
     sourceseq int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [importno] int NULL,
     [fldACHorBRBPPImport] int NULL,
-    [FileNameNoPath] nvarchar(255) NULL
+    [FileNameNoPath] nvarchar(255) NULL,
+    [fldorigin] nvarchar(255) NULL
 )
 GO
 CREATE TABLE dbo.tbllngperiod (
@@ -640,7 +641,7 @@ CREATE TABLE dbo.tblMasterBoth (
     [Audit] int NULL,
     [PeriodMatch] int NULL,
     [RecRunLog] int NULL,
-    [RecStmtCat] int NULL,
+    [RecStmtCat] int NULL DEFAULT ((0)),
     [MatchStatus] nvarchar(255) NULL,
     [fldStatus] nvarchar(255) NULL,
     [Text22] nvarchar(255) NULL,
@@ -711,7 +712,7 @@ CREATE TABLE dbo.tblMasterBoth (
     [AmountBankPos] money NULL,
     [Text7] nvarchar(255) NULL,
     [col1] bit NOT NULL DEFAULT ((0)),
-    [RecRunLog2] int NULL,
+    [RecRunLog2] int NULL DEFAULT ((0)),
     [fldACHDetailSeqNumFromReturn7] int NULL,
     [fldACHResubmissionStatus] int NULL,
     [Text25] nvarchar(255) NULL,
