@@ -1,7 +1,8 @@
 ' The start. The outside desktop program that creates and drives frmMainNET is not part of this
 ' project; this does its part and no more: it docks frmMainNET in a window, hands it the licence
-' state of an unregistered copy, the account and its folders, builds the menus and the ribbon, and
-' writes every command the control sends back (frmMainEvent2) to the console.
+' state of an unregistered copy, the account and its folders and the accounts file's list, builds
+' the menus and the ribbon, and writes every command the control sends back (frmMainEvent2) to the
+' console.
 '
 '   PRINEREX.Host.exe [--account Sample] [--data DIR] [--accounts DIR/accounts.brd]
 '                     [--mode 1|2] [--transmitting] [--timeout 600] [--role Admin] [--login NAME]
@@ -31,6 +32,8 @@ Module Program
         main.VB6UACVariables(Setting(args, "--role", "Admin"))
         main.LoginName(Setting(args, "--login", Environment.UserName))
         main.frmMaingetconnections(account, dataDir, accountsBrd, mode, achOrPosPay, CInt(Setting(args, "--timeout", "600")))
+        ' The explorer bar's Accounts group lists the accounts file's accounts.
+        main.PopulateAccounts(accountsBrd)
         main.updatemenus()
         ' The ribbon of the product: 1 is bank rec; 2 is ACH when transmitting, else positive pay.
         If mode = 1 Then

@@ -1,7 +1,8 @@
 #!/usr/bin/env bash
 # Starts the program: builds it, makes the Sample catalog and accounts.brd on first use, starts the
 # SQL Server and QuickBooks Online stand-ins on 127.0.0.1, then the host with the Sample account
-# under the user's display. Both stand-ins stop when the program closes.
+# under the user's display. Both stand-ins stop when the program closes. The SQL stand-in takes the
+# sa password of the login accounts.brd names (fldSQLServer_MSDE: sa with the program's own password).
 #   bash 005_PRINEREX/host/start.sh [DATA_DIR]     (default ~/.prinerex; ports: SQL_PORT, QBO_PORT)
 set -euo pipefail
 root=$(cd "$(dirname "$0")/../.." && pwd)
@@ -17,10 +18,12 @@ mkdir -p "$data"
 # accounts.brd names the server's port: a new port makes the data afresh.
 if [ ! -e "$data/accounts.brd" ] || [ "$(cat "$data/sql_port" 2>/dev/null)" != "$sql_port" ]; then
   mono "$sqlserver" --data "$data" --init "$root/005_PRINEREX/src/Database" --port "$sql_port" --brd "$data/accounts.brd"
-  cp "$root/004_App/tests/qbo-company.json" "$data/qbo-company.json"
+  cp "$root/stubs/QuickBooksOnline/sample-company.json" "$data/qbo-company.json"
   echo "$sql_port" > "$data/sql_port"
 fi
-mono "$sqlserver" --port "$sql_port" --data "$data" & sql_pid=$!
+# The account folders the program writes into, as an installation makes them.
+mkdir -p "$data/Reports" "$data/UserDefinedReports/Temp" "$data/CustomOutput"
+mono "$sqlserver" --port "$sql_port" --data "$data" --sa-password SQL_SA_PASSWORD & sql_pid=$!
 mono "$root/stubs/QuickBooksOnline/bin/Debug/QuickBooksOnline.exe" --port "$qbo_port" --data "$data/qbo-company.json" & qbo_pid=$!
 trap 'kill $sql_pid $qbo_pid 2>/dev/null' EXIT
 export SMO_SQLSERVERS=${SMO_SQLSERVERS:-127.0.0.1,$sql_port} OUTLOOK_OUTBOX=${OUTLOOK_OUTBOX:-$data/Outbox}

@@ -7,7 +7,7 @@ Partial Public Class frmMainNET
 
         Try
 
-            Dim dtDateTime As Date
+            Dim dtDateTime As Date = Now
             Dim dbEmailCount As Double
 
             Dim recADO1 As New ADODB.Recordset

@@ -18,7 +18,7 @@ Partial Public Class frmMainNET
     ''' Saves the chosen SQL Server settings into the local Jet database, then keeps only the demo
     ''' accounts. Three cases: MSDE, SQL authentication, or Windows authentication.
     ''' </summary>
-    Private Sub frmSQLConfigurationEventHandler(ByVal intSQLDatabase As Integer, strSQLServer As String, strSQLUserID As String, strSQLPwd As String, bolIsMSDE As Boolean, bolIsSQLAuth As Boolean)
+    Private Sub frmSQLConfigurationEventHandler(ByVal intSQLDatabase As Integer, strSQLServer As String, strSQLUserID As String, strSQLPwd As String, bolIsMSDE As Boolean, bolIsSQLAuth As Boolean) Handles frmSQLConfigurationNET2.frmSQLConfigurationNET
 
 
 

@@ -70,6 +70,7 @@ Partial Public Class frmQuickBooksOnline
 
         Try
 
+            bolStopTransactionProcess = False
             ' A reversed date range is refused before anything is touched.
             If dtQBOEStart.Value > dtQBOEEnd.Value Then
                 ' The stop flag is set before every early exit so that whatever checks it after

@@ -11,14 +11,17 @@ Public NotInheritable Class SqlFixture
 
     Public ReadOnly Root As String = RepoRoot()
     Public ReadOnly Port As Integer = FreePort()
-    ''' <summary>The program's data folder (strdefaultdir), ending in a separator; holds accounts.brd and Reports.</summary>
+    ''' <summary>The program's data folder (strdefaultdir), ending in a separator; holds accounts.brd and the account folders.</summary>
     Public ReadOnly DataDir As String
     Public ReadOnly AccountsBrd As String
     Private ReadOnly server As Process
 
     Public Sub New()
         Dim dir = Path.Combine(Path.GetTempPath(), "prinerex-tests-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(Path.Combine(dir, "Reports"))
+        ' The account folders the program writes into, as start.sh makes them.
+        For Each folder In {"Reports", Path.Combine("UserDefinedReports", "Temp"), "CustomOutput"}
+            Directory.CreateDirectory(Path.Combine(dir, folder))
+        Next
         DataDir = dir & Path.DirectorySeparatorChar
         AccountsBrd = Path.Combine(dir, "accounts.brd")
         Dim exe = Path.Combine(Root, "stubs", "SqlServer", "bin", "Release", "SqlServer.exe")
@@ -26,7 +29,7 @@ Public NotInheritable Class SqlFixture
         Dim sqlData = Path.Combine(dir, "sql")
         Dim init = Mono(exe, "--data """ & sqlData & """ --init """ & Path.Combine(Root, "005_PRINEREX", "src", "Database") & """ --port " & Port & " --brd """ & AccountsBrd & """")
         If Not init.WaitForExit(120000) OrElse init.ExitCode <> 0 Then Throw New Exception("SqlServer --init failed")
-        server = Mono(exe, "--port " & Port & " --data """ & sqlData & """")
+        server = Mono(exe, "--port " & Port & " --data """ & sqlData & """ --sa-password " & SaPassword)
         Dim until = DateTime.Now.AddSeconds(30)
         Do
             Try
@@ -40,9 +43,12 @@ Public NotInheritable Class SqlFixture
         Loop
     End Sub
 
+    ''' <summary>The sa password of the login accounts.brd names (fldSQLServer_MSDE: the program's own), as start.sh passes it.</summary>
+    Public Const SaPassword As String = "SQL_SA_PASSWORD"
+
     Public ReadOnly Property ConnectionString As String
         Get
-            Return "Data Source=127.0.0.1," & Port & ";Initial Catalog=Sample;User ID=sa;Password=x"
+            Return "Data Source=127.0.0.1," & Port & ";Initial Catalog=Sample;User ID=sa;Password=" & SaPassword
         End Get
     End Property
 
@@ -361,7 +367,8 @@ End Module
 
 ''' <summary>
 ''' The program started as the host (005_PRINEREX/host) starts it: frmMainNET docked in a window, an
-''' unregistered copy, the Sample account of the fixture, the menus and the bank rec (or ACH) ribbon.
+''' unregistered copy, the Sample account of the fixture and the accounts file's list, the menus and the
+''' bank rec (or ACH) ribbon.
 ''' Everything here runs on the UI thread.
 ''' </summary>
 Public NotInheritable Class Host
@@ -383,6 +390,7 @@ Public NotInheritable Class Host
         Main.LoginName("admin")
         ' Bank rec is product 1; ACH is product 2 transmitting with ACH (the host's two starts).
         Main.frmMaingetconnections(account, db.DataDir, db.AccountsBrd, If(ach, 2, 1), ach, 600)
+        Main.PopulateAccounts(db.AccountsBrd)
         Main.updatemenus()
         If ach Then Main.BuildACHRibbonBar() Else Main.BuildBankRecRibbonBar()
         Application.DoEvents()

@@ -48,6 +48,7 @@ namespace Infragistics.Win.UltraWinGrid
         private int visiblePosition = -1;
         public string Caption { get { return caption; } set { caption = value; Changed?.Invoke(); } }
         public int VisiblePosition { get { return visiblePosition; } set { visiblePosition = value; Changed?.Invoke(); } }
+        internal void Place(int position) { visiblePosition = position; }
         public Appearance Appearance { get; set; } = new Appearance();
         public string ToolTipText { get; set; }
         public bool Fixed { get; set; }
@@ -169,7 +170,8 @@ namespace Infragistics.Win.UltraWinGrid
         public bool Exists(string key) { return Find(key) != null; }
         public int IndexOf(UltraGridColumn c) { return list.IndexOf(c); }
         public int IndexOf(string key) { return list.FindIndex(c => string.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase)); }
-        internal void AddBound(UltraGridColumn c) { list.Add(c); }
+        /// <summary>A bound column's VisiblePosition is its position in the band, as in the real grid.</summary>
+        internal void AddBound(UltraGridColumn c) { c.Header.Place(list.Count); list.Add(c); }
         internal void Reset() { list.Clear(); }
         /// <summary>Adds an unbound column.</summary>
         public UltraGridColumn Add(string key) { var c = new UltraGridColumn(band, key, null); list.Add(c); band.Changed(); return c; }

@@ -7,7 +7,7 @@
 //   GET  /v3/company/{realm}/query?query=...           -> IntuitResponse/QueryResponse (XML)
 //   GET  /v3/company/{realm}/reports/{name}?start_date&end_date
 //   POST /v3/company/{realm}/{entity}, /batch
-// Usage: mono QuickBooksOnline.exe --port N --data file.json
+// Usage: mono QuickBooksOnline.exe --port N --data file.json   (sample-company.json here is a sample company to start from)
 using System;
 using System.Collections.Generic;
 using System.Globalization;

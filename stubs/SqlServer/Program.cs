@@ -1,7 +1,9 @@
 // Stands in for a SQL Server instance on this machine, for the program's System.Data.SqlClient and
 // ADODB (SQLNCLI11) connections: a TDS listener on 127.0.0.1 whose catalogs are SQLite files.
 //
-//   mono SqlServer.exe --port N --data DIR [--stop-file FILE]        serve until Ctrl-C, SIGTERM or FILE appears
+//   mono SqlServer.exe --port N --data DIR [--stop-file FILE] [--sa-password PWD]
+//        serve until Ctrl-C, SIGTERM or FILE appears; with --sa-password, a login as sa with another
+//        password is refused (error 18456) as SQL Server does
 //   mono SqlServer.exe --data DIR --init SCRIPTDIR [--port N] [--brd FILE]
 //        start afresh: delete DIR/*.db, run SCRIPTDIR/*.sql (T-SQL, batches split by GO lines) and,
 //        with --brd, build FILE from SCRIPTDIR/accounts.brd.sqlite (SQLite script; {SERVER} becomes 127.0.0.1,N)
@@ -21,6 +23,7 @@ namespace SqlServerStandIn
     static class Program
     {
         static volatile bool stopping;
+        static string saPassword;
 
         static int Main(string[] args)
         {
@@ -30,6 +33,7 @@ namespace SqlServerStandIn
             Engine.DataDir = Path.GetFullPath(opt.TryGetValue("data", out var d) ? d : "sqldata");
             Directory.CreateDirectory(Engine.DataDir);
             TSql.RegisterFunctions();
+            opt.TryGetValue("sa-password", out saPassword);
             if (opt.TryGetValue("init", out var scripts)) return Init(scripts, port, opt.TryGetValue("brd", out var brd) ? brd : null);
 
             var listener = new TcpListener(IPAddress.Loopback, port);
@@ -175,6 +179,14 @@ namespace SqlServerStandIn
             string db = Field(68);
             if (string.IsNullOrEmpty(db)) db = "master";
             if (packet < 512 || packet > 32767) packet = 4096;
+            // LOGIN7 carries the password with each byte's nibbles swapped and XORed with 0xA5.
+            var pwd = m.Skip(BitConverter.ToUInt16(m, 44)).Take(BitConverter.ToUInt16(m, 46) * 2).Select(b => (byte)(((b ^ 0xA5) << 4 | (b ^ 0xA5) >> 4) & 0xFF)).ToArray();
+            if (saPassword != null && Field(40).Equals("sa", StringComparison.OrdinalIgnoreCase) && Encoding.Unicode.GetString(pwd) != saPassword)
+            {
+                w.Error(18456, "Login failed for user '" + Field(40) + "'.", 14);
+                w.Done(TdsWriter.DoneError, 0, 0);
+                return -1;
+            }
             if (Engine.CatalogPath(db) == null)
             {
                 w.Error(4060, "Cannot open database \"" + db + "\" requested by the login. The login failed.", 11);

@@ -544,12 +544,13 @@ CREATE TABLE dbo.tblHoldingGLIntegration (
     [Date] datetime NULL,
     [CheckNumber] bigint NULL,
     [Amount] money NULL,
-    [DebitUse] nvarchar(255) NULL,
-    [CreditUse] nvarchar(255) NULL,
+    [DebitUse] money NULL,
+    [CreditUse] money NULL,
     [Text5] nvarchar(255) NULL,
     [text9] nvarchar(255) NULL,
     [BAIInvalid] bit NOT NULL DEFAULT ((0)),
-    [AmountUse] nvarchar(255) NULL,
+    [CheckInvalid] bit NOT NULL DEFAULT ((0)),
+    [AmountUse] money NULL,
     [Text20] nvarchar(255) NULL,
     [Text21] nvarchar(255) NULL,
     [Memo_Field] nvarchar(max) NULL,
@@ -1028,13 +1029,13 @@ GO
 CREATE TABLE dbo.tblUserReports (
     sourceseq int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [fldReportName] nvarchar(255) NULL,
-    [fldreportbasis] int NULL,
+    [fldreportbasis] nvarchar(255) NULL,
     [fldlayoutpath] nvarchar(255) NULL,
-    [fldaccount] int NULL,
+    [fldaccount] nvarchar(255) NULL,
     [flddatefrom] datetime NULL,
     [flddateto] datetime NULL,
-    [flddaterange] datetime NULL,
-    [flddatechoice] datetime NULL
+    [flddaterange] int NULL,
+    [flddatechoice] nvarchar(255) NULL
 )
 GO
 CREATE TABLE dbo.tblUsers (

@@ -44,6 +44,8 @@ INSERT INTO tblDisableFeature (fldGroupName, fldGroupNumber) VALUES ('Admin', 1)
 INSERT INTO ztblPPSampleData (fldUser, fldPassword, fldRole, fldgroup, fldAdministrator, fldFirst, fldLast, fldEmailAddress)
 VALUES ('admin', '', 'Admin', 1, 1, 'Sample', 'Administrator', '')
 GO
+-- The login row of the administrator who opened the account.
+INSERT INTO tblMasterBothManualAddSecurity (fldUsername, fldComputerName, fldDate) VALUES ('admin', 'SAMPLE-PC', '2026-01-02 09:00')
 INSERT INTO tblPeriodStmtBank (recordtype, Description, Amount) VALUES (1, 'Checks', 0)
 INSERT INTO tblPeriodStmtBank (recordtype, Description, Amount) VALUES (2, 'Deposits', 0)
 INSERT INTO tblPeriodStmtBank (recordtype, Description, Amount) VALUES (3, 'Other', 0)
