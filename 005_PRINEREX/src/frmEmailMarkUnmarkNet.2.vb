@@ -116,8 +116,8 @@ Partial Public Class frmEmailMarkUnmarkNet
 454:            Exit Sub
             End If
 458:        Dim SQLSelect As String
-460:        dsEmailMarkUnmark.Clear()
-462:        dsEmailMarkUnmark = New DataSet
+460:        dsReSend.Clear()
+462:        dsReSend = New DataSet
 464:        Select Case intDatabase
                 ' The desktop database takes date literals inside # signs, with the Date converted
                 ' to text by the default conversion.
@@ -129,7 +129,7 @@ Partial Public Class frmEmailMarkUnmarkNet
 468:                cmdEmailMarkUnmarkBRD.Connection = cnnhomebrd
 470:                cmdEmailMarkUnmarkBRD.CommandText = SQLSelect
 472:                daEmailMarkUnmarkBRD.SelectCommand = cmdEmailMarkUnmarkBRD
-474:                daEmailMarkUnmarkBRD.Fill(dsEmailMarkUnmark)
+474:                daEmailMarkUnmarkBRD.Fill(dsReSend)
 476:                cmdbuilderEmailMarkUnmarkBRD = New OleDb.OleDbCommandBuilder(daEmailMarkUnmarkBRD)
 478:
                 ' The server query passes each date as a quoted string in MM/dd/yyyy form, for
@@ -142,11 +142,11 @@ Partial Public Class frmEmailMarkUnmarkNet
 482:                cmdEmailMarkUnmark.Connection = cnnhome
 484:                cmdEmailMarkUnmark.CommandText = SQLSelect
 486:                daEmailMarkUnmark.SelectCommand = cmdEmailMarkUnmark
-488:                daEmailMarkUnmark.Fill(dsEmailMarkUnmark)
+488:                daEmailMarkUnmark.Fill(dsReSend)
 490:                cmdbuilderEmailMarkUnmark = New SqlClient.SqlCommandBuilder(daEmailMarkUnmark)
 492:
             End Select
-494:        ugReSend.DataSource = dsEmailMarkUnmark
+494:        ugReSend.DataSource = dsReSend
 496:        ugReSend.DataBind()
 498:
         Catch ex As Exception
@@ -210,7 +210,7 @@ Partial Public Class frmEmailMarkUnmarkNet
     ''' <summary>
     ''' Writing Email_Status from code works even though the column is NoEdit, because that setting
     ''' only blocks edits typed by the user. UpdateData pushes the cell values into
-    ''' dsEmailMarkUnmark before the adapter Update. After saving, the list is reloaded, and since
+    ''' dsReSend before the adapter Update. After saving, the list is reloaded, and since
     ''' it only queries statuses 3 and 4, rows now at 1 drop out of the grid.
     ''' </summary>
     Private Sub btnReSendMarkSend_Click(sender As Object, e As EventArgs) Handles btnReSendMarkSend.Click
@@ -235,10 +235,10 @@ Partial Public Class frmEmailMarkUnmarkNet
                 ' Update sends only the changed rows, using the UPDATE that the command builder
                 ' generated from the most recent Fill on this adapter.
                 Case 1 'BRD
-622:                daEmailMarkUnmarkBRD.Update(dsEmailMarkUnmark)
+622:                daEmailMarkUnmarkBRD.Update(dsReSend)
 624:
                 Case 2 'SQL
-626:                daEmailMarkUnmark.Update(dsEmailMarkUnmark)
+626:                daEmailMarkUnmark.Update(dsReSend)
 628:
             End Select
 630:        MessageBox.Show(intRecordCount & " record(s) marked to be re-sent.", "Success")

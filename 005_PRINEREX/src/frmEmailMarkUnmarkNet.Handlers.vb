@@ -1,22 +1,20 @@
 ''' <summary>
 ''' Closing the mark/unmark window: the Email_Status changes made in UltraGrid1 (the form has no
-''' save button for them) are written back through the adapter, as btnReSendMarkSend_Click writes
-''' its own. The toolbar buttons of the Mark/Unmark and Never Send tabs, written like the Re-Send
-''' tab's.
+''' save button for them) are written back through the adapter EmailMarkUnmarkLoadGrid filled, as
+''' btnReSendMarkSend_Click writes its own. The toolbar buttons of the Mark/Unmark and Never Send
+''' tabs, written like the Re-Send tab's.
 ''' </summary>
 Partial Public Class frmEmailMarkUnmarkNet
 
     Private Sub frmEmailMarkUnmarkNet_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
             UltraGrid1.UpdateData()
-            ' The re-send list's Show Records replaces dsEmailMarkUnmark: the set shown in UltraGrid1 is saved.
-            Dim dsMarkUnmark As DataSet = UltraGrid1.DataSource
-            If dsMarkUnmark.HasChanges() Then
+            If dsEmailMarkUnmark.HasChanges() Then
                 Select Case intDatabase
                     Case 1 'BRD
-                        daEmailMarkUnmarkBRD.Update(dsMarkUnmark)
+                        daEmailMarkUnmarkBRD.Update(dsEmailMarkUnmark)
                     Case 2 'SQL
-                        daEmailMarkUnmark.Update(dsMarkUnmark)
+                        daEmailMarkUnmark.Update(dsEmailMarkUnmark)
                 End Select
             End If
         Catch ex As Exception

@@ -31,6 +31,10 @@ Partial Public Class frmEmailMarkUnmarkNet
     Dim bolCellChanged As Boolean = False
 
     Dim dsNeverSend As New DataSet
+    ''' <summary>
+    ''' The re-send list's own set, so that showing it leaves the Mark/Unmark list and its edits alone.
+    ''' </summary>
+    Dim dsReSend As New DataSet
     Dim dtNeverSendStart As Date
     Dim dtNeverSendEnd As Date
 

@@ -1,4 +1,4 @@
-''' <summary>Job 12: QuickBooks Online connect and download into tblHoldingGLIntegration, against stubs/QuickBooksOnline.</summary>
+''' <summary>Job 12: QuickBooks Online connect, download into tblHoldingGLIntegration and process, against stubs/QuickBooksOnline and its sample company.</summary>
 Public Class QboTests
     Implements IClassFixture(Of SqlFixture), IDisposable
 
@@ -9,7 +9,7 @@ Public Class QboTests
         Me.db = db
         Dim port = SqlFixture.FreePort()
         Dim company = Path.Combine(db.DataDir, "qbo-company.json")
-        File.Copy(Path.Combine(db.Root, "004_App", "tests", "qbo-company.json"), company, True)
+        File.Copy(Path.Combine(db.Root, "stubs", "QuickBooksOnline", "sample-company.json"), company, True)
         Dim exe = Path.Combine(db.Root, "stubs", "QuickBooksOnline", "bin", "Release", "QuickBooksOnline.exe")
         If Not File.Exists(exe) Then exe = Path.Combine(db.Root, "stubs", "QuickBooksOnline", "bin", "Debug", "QuickBooksOnline.exe")
         service = Process.Start(New ProcessStartInfo("mono", """" & exe & """ --port " & port & " --data """ & company & """") With {.UseShellExecute = False})
@@ -34,21 +34,31 @@ Public Class QboTests
     End Sub
 
     <Fact>
-    Public Sub ConnectThenDownloadFillsTheHoldingTableWithTheBankAccountsTransactions()
+    Public Sub ConnectDownloadViewAndProcessHandsTheHostQBOE()
         ' The bank account chosen on the settings tab (name in fldPers3Text46, Id in fldPers3Text47): Checking (Id 35) of the company file.
         db.Execute("UPDATE tblPersistent3 SET fldPers3Text46 = 'Checking', fldPers3Text47 = '35'")
+        Dim shown As Integer
         Using p = Host.Start(db)
             Ui.OnShown("frmQuickBooksOnline", Sub(f)
                                                   Press(Member(f, "cmdAuthenticate2"))
-                                                  Member(f, "dtQBOEStart").Value = #3/1/2024#
-                                                  Member(f, "dtQBOEEnd").Value = #4/30/2024#
+                                                  ' A reversed range first: refused, and the next View still shows its rows.
+                                                  Member(f, "dtQBOEStart").Value = #2/28/2026#
+                                                  Member(f, "dtQBOEEnd").Value = #2/1/2026#
                                                   Press(Member(f, "cmdDownloadandProcess"))
+                                                  Member(f, "dtQBOEStart").Value = #2/1/2026#
+                                                  Member(f, "dtQBOEEnd").Value = #2/28/2026#
+                                                  Press(Member(f, "cmdViewTransactions"))
+                                                  shown = Member(f, "ugQBOEMain").Rows.Count
+                                                  Press(Member(f, "cmdProcess"))
                                                   f.Close()
                                               End Sub)
             Ui.Run(Sub() p.Tool("QBOEBR"))
             Ui.AssertNoError()
+            Assert.Contains("The 'From' date is more current than the 'To' date.  Please revisit.", Ui.Messages)
+            Assert.Equal(5, shown)
+            Assert.Equal("QBOE", p.Commands.Last())
         End Using
-        Assert.True(db.Count("SELECT COUNT(*) FROM tblHoldingGLIntegration") > 0, "nothing downloaded")
+        Assert.Equal(5, db.Count("SELECT COUNT(*) FROM tblHoldingGLIntegration"))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
