@@ -193,9 +193,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub SaveUserLayoutRecordsTheReportWithACopyOfTheGridLayout()
-        ' The folders the installed program has for user layouts.
-        Directory.CreateDirectory(Path.Combine(db.DataDir, "UserDefinedReports", "Temp"))
+    Public Sub SavedUserLayoutIsRecordedWithACopyOfTheGridLayoutAndLoadsItsReport()
         Using p = Host.Start(db)
             Ui.OnShown("frmUserReports", Sub(f)
                                               Member(f, "txtUserReport").Text = "My ledger"
@@ -209,6 +207,15 @@ Public Class ReportTests
             Ui.AssertNoError()
             Dim layout = CStr(db.Scalar("SELECT fldlayoutpath FROM tblUserReports WHERE fldReportName = 'My ledger'"))
             Assert.True(File.Exists(layout.Replace("\", Path.DirectorySeparatorChar)))
+            Ui.Run(Sub()
+                       p.RunReport("All Records")
+                       Press(Member(p.Reports, "ManageUserReportsToolStripMenuItem"))
+                       Host.SelectRows(p.Reports.UltraGrid1, "fldReportName", "My ledger")
+                       Press(Member(p.Reports, "LoadUserReportToolStripMenuItem"))
+                       Assert.Equal("General Ledger Only", Member(p.Reports, "Combo1").Text)
+                       Assert.Contains("Office supplies", Column(p, "Description"))
+                   End Sub)
+            Ui.AssertNoError()
         End Using
     End Sub
 End Class
