@@ -56,8 +56,8 @@ Partial Public Class InteropUserControl
                     Next
                     dsRecords.Clear()
                     dsRecords = New DataSet
-                    ' The in-process rows are deleted through da2/ds2 (and cmdbuilder2).
-                    Dim da As SqlClient.SqlDataAdapter = If(strRpt = "In process - integration only", da2, daRecords)
+                    ' The in-process and security rows are deleted through da2/ds2 (and cmdbuilder2).
+                    Dim da As SqlClient.SqlDataAdapter = If(strRpt = "In process - integration only" Or strRpt = "Security - Users" Or strRpt = "Security - Roles", da2, daRecords)
                     da.SelectCommand = command2
                     da.FillSchema(dsRecords, SchemaType.Source)
                     da.Fill(dsRecords)
@@ -265,7 +265,9 @@ Partial Public Class InteropUserControl
             Case "Automation log"
                 Return "SELECT * FROM tblzGlobalLog ORDER BY fldLogdtDateTime DESC"
             Case "Security - Users"
-                Return "SELECT * FROM tblUsers ORDER BY fldUser"
+                ' The security users (frmSecurity's list), whose fldAdministrator, fldPassword, fldRole
+                ' and UserNumber the delete and edit read.
+                Return "SELECT * FROM ztblPPSampleData ORDER BY fldUser"
             Case "Security - Roles", "Security - Features"
                 Return "SELECT * FROM tblDisableFeature ORDER BY fldGroupName"
         End Select

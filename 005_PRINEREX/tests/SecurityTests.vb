@@ -1,4 +1,4 @@
-''' <summary>Job 13: security login and a role permission; job 14: change password.</summary>
+''' <summary>Job 13: security login, a role permission and the users report; job 14: change password.</summary>
 Public Class SecurityTests
     Implements IClassFixture(Of SqlFixture)
 
@@ -60,6 +60,21 @@ Public Class SecurityTests
             Ui.AssertNoError()
             Assert.Contains("The credentials entered did not match.  Please try again", Ui.Messages)
             Assert.False(CBool(GlobalValue("bolPassedLogin")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SecurityUsersReportDeletesTheSelectedUser()
+        db.Execute("INSERT INTO ztblPPSampleData (fldUser, fldPassword, fldRole, fldgroup, fldAdministrator) VALUES ('clerk', 'Clerk9pw', 'Admin', 1, 0)")
+        Using p = Host.Start(db)
+            Ui.Run(Sub()
+                       p.RunReport("Security - Users")
+                       Host.SelectRows(p.Reports.UltraGrid1, "fldUser", "clerk")
+                       Press(Member(p.Reports, "btnDelete"))
+                   End Sub)
+            Ui.AssertNoError()
+            Assert.Equal(0, db.Count("SELECT COUNT(*) FROM ztblPPSampleData WHERE fldUser = 'clerk'"))
+            Assert.Equal(1, db.Count("SELECT COUNT(*) FROM ztblPPSampleData WHERE fldUser = 'admin'"))
         End Using
     End Sub
 
