@@ -1033,8 +1033,8 @@ CREATE TABLE dbo.tblUserReports (
     [fldreportbasis] nvarchar(255) NULL,
     [fldlayoutpath] nvarchar(255) NULL,
     [fldaccount] nvarchar(255) NULL,
-    [flddatefrom] datetime NULL,
-    [flddateto] datetime NULL,
+    [flddatefrom] nvarchar(255) NULL,
+    [flddateto] nvarchar(255) NULL,
     [flddaterange] int NULL,
     [flddatechoice] nvarchar(255) NULL
 )
