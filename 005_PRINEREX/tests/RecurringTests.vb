@@ -9,6 +9,8 @@ Public Class RecurringTests
 
     Public Sub New(db As SqlFixture)
         Me.db = db
+        ' A period the effective dates (today and a few business days ahead) fall in, whatever today is.
+        If db.Count("SELECT COUNT(*) FROM tblPeriods WHERE Period = 99") = 0 Then db.Execute("INSERT INTO tblPeriods (Period, Month, Reconciled) VALUES (99, '2099-12-31', 0)")
     End Sub
 
     <Fact>
