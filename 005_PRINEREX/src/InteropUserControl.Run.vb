@@ -208,10 +208,11 @@ Partial Public Class InteropUserControl
                 RunPeriodStatements(strRpt.StartsWith("Bank"), strRpt.StartsWith("GL"), True)
                 Return "SELECT * FROM tblPeriodStmtBank ORDER BY recordtype"
             Case "Bank Statement Detail", "GL Statement Detail"
-                ' The side's records of the period (tagged by RecRunLog2) and its statement lines.
+                ' The side's records of the period (tagged by RecRunLog2) and its statement lines;
+                ' StmtDescription, the statement line a record counts in, is what Grouping On groups by.
                 RunPeriodStatements(strRpt.StartsWith("Bank"), strRpt.StartsWith("GL"), False)
                 pars.Add(lngperiod)
-                Return "SELECT * FROM tblmasterboth WHERE Period = @p0 AND " & If(strRpt.StartsWith("Bank"), "(BankorGL = 'b' OR fldOrigin = 'Bank')", "(BankorGL = 'g' OR fldOrigin = 'G/L')") & " ORDER BY RecStmtCat, RecRunLog2, [Date]"
+                Return "SELECT m.*, COALESCE(s.Description, m.Description) AS StmtDescription FROM tblmasterboth m LEFT JOIN tblPeriodStmtBank s ON s.recordtype = m.RecRunLog2 AND m.RecStmtCat <= 979 WHERE m.Period = @p0 AND " & If(strRpt.StartsWith("Bank"), "(m.BankorGL = 'b' OR m.fldOrigin = 'Bank')", "(m.BankorGL = 'g' OR m.fldOrigin = 'G/L')") & " ORDER BY m.RecStmtCat, m.RecRunLog2, m.[Date]"
             Case "In process - integration only"
                 bolRecords = True
                 Return "SELECT * FROM tblHoldingGLIntegration"
