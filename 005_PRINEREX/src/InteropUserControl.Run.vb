@@ -84,8 +84,12 @@ Partial Public Class InteropUserControl
 
             ' The items hidden in the Designer that act only on one report's rows.
             Dim bolStatement As Boolean = strRpt Like "* Statement Summary" Or strRpt Like "* Statement Detail"
-            For Each itm As ToolStripItem In New ToolStripItem() {btnBankSummary, btnBankDetail, btnGLSummary, btnGLDetail, btnBankGLDetail_Toggle_Group_On, btnBankGLDetail_Toggle_Group_Off, ToolFollowup, ToolHeaders}
+            For Each itm As ToolStripItem In New ToolStripItem() {btnBankSummary, btnBankDetail, btnGLSummary, btnGLDetail}
                 itm.Visible = bolStatement
+            Next
+            ' Grouping and the follow-up field act on the detail reports' records.
+            For Each itm As ToolStripItem In New ToolStripItem() {btnBankGLDetail_Toggle_Group_On, btnBankGLDetail_Toggle_Group_Off, ToolFollowup, ToolHeaders}
+                itm.Visible = strRpt Like "* Statement Detail"
             Next
             mnuQuickPayTransactions.Visible = strRpt = "Quick Pay"
             AddSiteToolStripMenuItem.Visible = strRpt = "Site Listing" Or strRpt = "Site Information" Or strRpt = "Merchant Numbers"
