@@ -241,6 +241,19 @@ Public NotInheritable Class Ui
         seen.Clear()
     End Sub
 
+    ''' <summary>Types text into the next InputBox of this title (on Mono a plain Form) and presses OK; run it on the UI thread before the click that opens the box.</summary>
+    Public Shared Sub AnswerInputBox(title As String, text As String)
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim box = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.Text = title)
+                               If box Is Nothing Then Return
+                               t.Dispose()
+                               box.Controls.OfType(Of TextBox)().First().Text = text
+                               box.DialogResult = DialogResult.OK
+                           End Sub
+        t.Start()
+    End Sub
+
     Public Shared Sub AssertNoError()
         Assert.True(Errors.Length = 0, "error messages: " & String.Join(" || ", Errors))
     End Sub

@@ -79,7 +79,7 @@ Public Class RecurringTests
             Ui.Run(Sub()
                        p.RunReport("Untransmitted Records")
                        Host.SelectRows(Member(p.Reports, "UltraGrid1"), "Description", "Vendor A")
-                       AnswerInputBox("Change Dates", "06/15/2026")
+                       Ui.AnswerInputBox("Change Dates", "06/15/2026")
                        Press(Member(p.Reports, "mnuChangeDates"))
                    End Sub)
             Ui.AssertNoError()
@@ -98,16 +98,4 @@ Public Class RecurringTests
         Return d
     End Function
 
-    ''' <summary>Types text into the next InputBox of this title (on Mono a plain Form) and presses OK.</summary>
-    Private Shared Sub AnswerInputBox(title As String, text As String)
-        Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               Dim box = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.Text = title)
-                               If box Is Nothing Then Return
-                               t.Dispose()
-                               box.Controls.OfType(Of TextBox)().First().Text = text
-                               box.DialogResult = DialogResult.OK
-                           End Sub
-        t.Start()
-    End Sub
 End Class

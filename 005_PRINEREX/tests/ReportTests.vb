@@ -158,6 +158,21 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub AddSiteOnTheSiteListingStoresTheSiteAndListsIt()
+        Using p = Host.Start(db)
+            Ui.Run(Sub()
+                       p.RunReport("Site Listing")
+                       Assert.True(Shown(p, "AddSiteToolStripMenuItem"))
+                       Ui.AnswerInputBox("Site number", "42")
+                       Press(Member(p.Reports, "AddSiteToolStripMenuItem"))
+                       Assert.Contains("42", Column(p, "fldsite"))
+                   End Sub)
+            Ui.AssertNoError()
+            Assert.Equal(1, db.Count("SELECT COUNT(*) FROM tblCreditCardLookup WHERE fldsite = '42' AND fldMerchantnumber = '0'"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InProcessRowsAreDeletedFromTblHoldingGLIntegration()
         db.Execute("INSERT INTO tblHoldingGLIntegration (Description) VALUES ('Pending invoice')")
         Using p = Host.Start(db)
