@@ -37,10 +37,6 @@ Partial Public Class frmCategorizeRecordsvb
                     '' go ahead ''
                 End If
             End If
-            ' The switch is kept where Load reads it, as frmMatchingOptions' save keeps it.
-            rsttblPersistent2.Fields("fldPers2bool49").Value = chkRulesOnOff.Checked
-            rsttblPersistent2.Update()
-            bolTypesOn_Off = chkRulesOnOff.Checked
 
             Cursor.Current = Cursors.WaitCursor
 
@@ -239,6 +235,10 @@ Partial Public Class frmCategorizeRecordsvb
             ''' before you save   '''''''''
 
             ''' Save all changes, ''''
+            ' The switch is kept where Load reads it, as frmMatchingOptions' save keeps it.
+            rsttblPersistent2.Fields("fldPers2bool49").Value = chkRulesOnOff.Checked
+            rsttblPersistent2.Update()
+            bolTypesOn_Off = chkRulesOnOff.Checked
             ugCCBank.PerformAction(UltraGridAction.ExitEditMode)
             ' Leaving edit mode and calling UpdateData pushes the grid's pending cell and row
             ' edits into the DataSet, so the adapter can see them.
