@@ -137,6 +137,10 @@ Partial Public Class InteropUserControl
         UltraGrid1.DisplayLayout.Bands(0).Columns("userdesc").Hidden = (sender Is btnSplitFollowUpSuppress)
     End Sub
 
+    Private Sub btnHeader_Click(sender As Object, e As EventArgs) Handles btnHeaderDisplay.Click, btnHeaderSuppress.Click
+        UltraGrid1.DisplayLayout.Bands(0).ColHeadersVisible = (sender Is btnHeaderDisplay)
+    End Sub
+
     ''' <summary>Groups the grid by StmtDescription (UltraGrid1_InitializeGroupByRow counts its rows).</summary>
     Private Sub btnBankGLDetail_Toggle_Group_On_Click(sender As Object, e As EventArgs) Handles btnBankGLDetail_Toggle_Group_On.Click
         UltraGrid1.DisplayLayout.Bands(0).SortedColumns.Add("StmtDescription", False, True)

@@ -101,6 +101,8 @@ Partial Public Class InteropUserControl
             For Each itm As ToolStripItem In New ToolStripItem() {mnuRecurringToolStripMenuItem, sepActionsRecurring, mnuActionsRecurGroup, mnuActionsRecurGroup2}
                 itm.Visible = bolRecurring And Not bolPreNoteMenuClicked
             Next
+            ' PreNotes sets the flag for the run it opens; a later run from the report list shows the recurring items.
+            bolPreNoteMenuClicked = False
 
             ' The layout saved for this report with btnSaveLayout, when there is one.
             Dim strLayout As String = strdefaultdir & "Reports\WINGLAYOUT" & strRpt & ".XML"
@@ -204,10 +206,10 @@ Partial Public Class InteropUserControl
                 bolRecords = True
                 Return "SELECT * FROM tblImportLogBank ORDER BY ImportNo DESC"
             Case "Reconciliation Report", "Reconciliation Report Out of Balance"
-                ' The statement lines the period calculation writes; recordtype 6 is a difference.
+                ' The statement lines the period calculation writes; recordtype 6 is a difference, out of balance when not zero.
                 RunPeriodStatements(True, True, False)
                 pars.Add(lngperiod)
-                Return "SELECT sourceseq, Currentcode, RecStmtCat, Parent, levelfld, Period, Periodmatch, Amount, Date, AmountReport, AmountBankPos, Summary, description, fldOrigin, recordtype FROM tblMasterBoth WHERE Period = @p0 AND RecStmtCat > 979" & If(strRpt.EndsWith("Out of Balance"), " AND recordtype = 6", "") & " ORDER BY RecStmtCat"
+                Return "SELECT sourceseq, Currentcode, RecStmtCat, Parent, levelfld, Period, Periodmatch, Amount, Date, AmountReport, AmountBankPos, Summary, description, fldOrigin, recordtype FROM tblMasterBoth WHERE Period = @p0 AND RecStmtCat > 979" & If(strRpt.EndsWith("Out of Balance"), " AND recordtype = 6 AND Amount <> 0", "") & " ORDER BY RecStmtCat"
             Case "Bank Statement Summary", "GL Statement Summary"
                 RunPeriodStatements(strRpt.StartsWith("Bank"), strRpt.StartsWith("GL"), True)
                 Return "SELECT * FROM tblPeriodStmtBank ORDER BY recordtype"
@@ -234,8 +236,8 @@ Partial Public Class InteropUserControl
                 ' Add Site stores a site without a merchant number as merchant number 0.
                 bolRecords = True
                 Return "SELECT * FROM tblCreditCardLookup" & If(strRpt = "Merchant Numbers", " WHERE fldMerchantnumber <> '0' ORDER BY fldMerchantnumber", " ORDER BY fldsite")
-            Case "ABA Numbers (by ABA Number)", "ABA Numbers (by Bank Name)"
-                Return "SELECT * FROM tblAbaNumbers2 ORDER BY " & If(strRpt.EndsWith("(by ABA Number)"), "ABA", "BankName")
+            Case "ABA Numbers (by ABA Number)", "ABA Numbers (by Date)", "ABA Numbers (by Bank Name)"
+                Return "SELECT * FROM tblAbaNumbers2 ORDER BY " & If(strRpt.EndsWith("(by ABA Number)"), "ABA", If(strRpt.EndsWith("(by Date)"), "ChangeDate", "BankName"))
             Case "Periods", "Unmark a Period as Reconciled", "Unmark Reconciled Periods"
                 Return strSQLPeriods
             Case "Deleted Records"

@@ -111,6 +111,8 @@ Public Class ReportTests
                        p.RunReport("Bank Statement Detail")
                        Press(Member(p.Reports, "btnSplitFollowUpSuppress"))
                        Assert.True(p.Reports.UltraGrid1.DisplayLayout.Bands(0).Columns("userdesc").Hidden)
+                       Press(Member(p.Reports, "btnHeaderSuppress"))
+                       Assert.False(p.Reports.UltraGrid1.DisplayLayout.Bands(0).ColHeadersVisible)
                        Press(Member(p.Reports, "btnBankGLDetail_Toggle_Group_On"))
                        Dim groups = p.Reports.UltraGrid1.Rows.OfType(Of Infragistics.Win.UltraWinGrid.UltraGridGroupByRow)().Select(Function(g) Convert.ToString(g.Value)).ToArray()
                        Assert.Contains("Checks", groups)
@@ -120,6 +122,10 @@ Public Class ReportTests
                        p.RunReport("Reconciliation Report Out of Balance")
                        Assert.Contains(10D, Column(p, "Amount").Select(Function(a) CDec(a)))
                        Assert.All(Column(p, "recordtype"), Sub(t) Assert.Equal("6", t))
+                       ' A balanced bank side drops its difference line; the G/L side is now out of balance.
+                       db.Execute("UPDATE tblPeriods SET BankStmt = 300, GLStmt = 273.5 WHERE Period = 12")
+                       p.RunReport("Reconciliation Report Out of Balance")
+                       Assert.Equal({"1005"}, Column(p, "RecStmtCat"))
                    End Sub)
             Ui.AssertNoError()
         End Using
@@ -152,6 +158,10 @@ Public Class ReportTests
                        Assert.Equal("Recurring & Pre-note Transactions", Member(p.Reports, "Combo1").Text)
                        Assert.True(Shown(p, "mnuPrenotesToolStripMenuItem") AndAlso Shown(p, "mnuActionsCreditPreNote"))
                        Assert.False(Shown(p, "mnuRecurringToolStripMenuItem") OrElse Shown(p, "mnuActionsRecurGroup"))
+                       ' Chosen again from the report list, it shows the recurring-group items.
+                       p.RunReport("Recurring & Pre-note Transactions")
+                       Assert.True(Shown(p, "mnuRecurringToolStripMenuItem") AndAlso Shown(p, "mnuActionsRecurGroup"))
+                       Assert.False(Shown(p, "mnuPrenotesToolStripMenuItem") OrElse Shown(p, "mnuActionsCreditPreNote"))
                    End Sub)
             Ui.AssertNoError()
         End Using

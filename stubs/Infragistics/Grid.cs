@@ -345,7 +345,8 @@ namespace Infragistics.Win.UltraWinGrid
         public bool CardView { get; set; }
         public int ColHeaderLines { get; set; } = 1;
         public bool Hidden { get; set; }
-        public bool ColHeadersVisible { get; set; } = true;
+        private bool colHeadersVisible = true;
+        public bool ColHeadersVisible { get { return colHeadersVisible; } set { colHeadersVisible = value; Changed(); } }
         public HeaderBase Header { get; } = new HeaderBase();
         public string SummaryFooterCaption { get; set; }
 
@@ -1046,6 +1047,7 @@ namespace Infragistics.Win.UltraWinGrid
                 ReadOnly = !allowUpdate;
                 EditMode = ov.CellClickAction == CellClickAction.RowSelect ? DataGridViewEditMode.EditOnF2 : DataGridViewEditMode.EditOnKeystrokeOrF2;
                 RowHeadersVisible = Allowed(o => o.RowSelectors, true);
+                ColumnHeadersVisible = band.ColHeadersVisible;
                 AllowUserToDeleteRows = Allowed(o => o.AllowDelete, true);
                 AllowUserToAddRows = false;
                 if (!layout.Appearance.BackColor.IsEmpty) BackgroundColor = layout.Appearance.BackColor;

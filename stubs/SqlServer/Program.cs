@@ -2,8 +2,8 @@
 // ADODB (SQLNCLI11) connections: a TDS listener on 127.0.0.1 whose catalogs are SQLite files.
 //
 //   mono SqlServer.exe --port N --data DIR [--stop-file FILE] [--sa-password PWD]
-//        serve until Ctrl-C, SIGTERM or FILE appears; with --sa-password, a login as sa with another
-//        password is refused (error 18456) as SQL Server does
+//        serve until Ctrl-C, SIGTERM or FILE appears; with --sa-password the server holds only the sa
+//        login: any other login name, or sa with another password, is refused (error 18456) as SQL Server does
 //   mono SqlServer.exe --data DIR --init SCRIPTDIR [--port N] [--brd FILE]
 //        start afresh: delete DIR/*.db, run SCRIPTDIR/*.sql (T-SQL, batches split by GO lines) and,
 //        with --brd, build FILE from SCRIPTDIR/accounts.brd.sqlite (SQLite script; {SERVER} becomes 127.0.0.1,N)
@@ -181,7 +181,7 @@ namespace SqlServerStandIn
             if (packet < 512 || packet > 32767) packet = 4096;
             // LOGIN7 carries the password with each byte's nibbles swapped and XORed with 0xA5.
             var pwd = m.Skip(BitConverter.ToUInt16(m, 44)).Take(BitConverter.ToUInt16(m, 46) * 2).Select(b => (byte)(((b ^ 0xA5) << 4 | (b ^ 0xA5) >> 4) & 0xFF)).ToArray();
-            if (saPassword != null && Field(40).Equals("sa", StringComparison.OrdinalIgnoreCase) && Encoding.Unicode.GetString(pwd) != saPassword)
+            if (saPassword != null && (!Field(40).Equals("sa", StringComparison.OrdinalIgnoreCase) || Encoding.Unicode.GetString(pwd) != saPassword))
             {
                 w.Error(18456, "Login failed for user '" + Field(40) + "'.", 14);
                 w.Done(TdsWriter.DoneError, 0, 0);

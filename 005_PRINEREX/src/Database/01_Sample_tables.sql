@@ -8,7 +8,21 @@ GO
 CREATE TABLE dbo.tblAbaNumbers2 (
     sourceseq int IDENTITY(1,1) NOT NULL PRIMARY KEY,
     [ABA] nvarchar(255) NULL,
-    [BankName] nvarchar(255) NULL
+    [OfficeCode] nvarchar(255) NULL,
+    [ServicingFRBNumber] nvarchar(255) NULL,
+    [RecordTypeCode] nvarchar(255) NULL,
+    [ChangeDate] datetime NULL,
+    [NewRoutingNumber] nvarchar(255) NULL,
+    [BankName] nvarchar(255) NULL,
+    [Address] nvarchar(255) NULL,
+    [City] nvarchar(255) NULL,
+    [StateCode] nvarchar(255) NULL,
+    [ZipCode] nvarchar(255) NULL,
+    [ZipExtension] nvarchar(255) NULL,
+    [TelephoneAreaCode] nvarchar(255) NULL,
+    [TelephoneNumber] nvarchar(255) NULL,
+    [InstitutionStatusCode] nvarchar(255) NULL,
+    [DataViewCode] nvarchar(255) NULL
 )
 GO
 CREATE TABLE dbo.tblAccounts (
