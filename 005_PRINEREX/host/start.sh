@@ -3,7 +3,7 @@
 # SQL Server and QuickBooks Online stand-ins on 127.0.0.1, then the host with the Sample account
 # under the user's display. Both stand-ins stop when the program closes. The SQL stand-in takes the
 # sa password of the login accounts.brd names (fldSQLServer_MSDE: sa with the program's own password).
-#   bash 005_PRINEREX/host/start.sh [DATA_DIR]     (default ~/.prinerex; ports: SQL_PORT, QBO_PORT)
+#   bash 005_PRINEREX/host/start.sh [DATA_DIR [HOST_OPTIONS...]]     (default ~/.prinerex; ports: SQL_PORT, QBO_PORT)
 set -euo pipefail
 root=$(cd "$(dirname "$0")/../.." && pwd)
 data=${1:-$HOME/.prinerex}
@@ -28,4 +28,4 @@ mono "$root/stubs/QuickBooksOnline/bin/Debug/QuickBooksOnline.exe" --port "$qbo_
 trap 'kill $sql_pid $qbo_pid 2>/dev/null' EXIT
 export SMO_SQLSERVERS=${SMO_SQLSERVERS:-127.0.0.1,$sql_port} OUTLOOK_OUTBOX=${OUTLOOK_OUTBOX:-$data/Outbox}
 export QBO_CUSTOMBASEURL=${QBO_CUSTOMBASEURL:-http://127.0.0.1:$qbo_port}
-mono "$root/005_PRINEREX/host/bin/Debug/PRINEREX.Host.exe" --account Sample --data "$data" --accounts "$data/accounts.brd"
+mono "$root/005_PRINEREX/host/bin/Debug/PRINEREX.Host.exe" --account Sample --data "$data" --accounts "$data/accounts.brd" "${@:2}"
