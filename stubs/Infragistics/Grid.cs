@@ -866,6 +866,7 @@ namespace Infragistics.Win.UltraWinGrid
             band.SortedColumns.Clear();
             band.Groups.Clear();
             band.Summaries.Clear();
+            band.ColHeadersVisible = true;
             if (dataSource != null)
             {
                 list = ResolveList(dataSource, dataMember);
