@@ -216,7 +216,7 @@ namespace IxraRa.ZenviRio
 			QuickBooksInterop.ItemList realList = new QuickBooksInterop.ItemList();
 			for (int i = 0; i < Count; i++)
 			{
-				realList.Add(this[i].Clone());
+				realList.Add(UnwrapHelper(this[i].Clone()));
 			}
 			return new CompanyServiceList(realList, readOnly);
 		}
