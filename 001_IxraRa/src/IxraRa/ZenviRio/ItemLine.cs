@@ -370,7 +370,7 @@ namespace IxraRa.ZenviRio {
 			for (int i = 0; i < this.Count; i++)
 			{
 				// Items are cloned one by one, which makes the copy deep.
-				lst.Add(this[i].Clone());
+				lst.Add(UnwrapHelper(this[i].Clone()));
 			}
 			return new ItemLineList(lst, this.readOnly);
 		}
