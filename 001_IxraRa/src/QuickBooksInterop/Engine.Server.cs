@@ -105,6 +105,7 @@ namespace QuickBooksInterop
 		public int GetLocalPort() { return localPort; }
 		public void SetLocalPort(int value) { localPort = value; }
 		public void SetConnectionTimeout(int seconds) { connectionTimeout = seconds; }
+		public int GetConnectionTimeout() { return connectionTimeout; }
 		public int GetSSLProvider() { return sslProvider; }
 		public void SetSSLProvider(int value) { sslProvider = value; }
 		public bool GetSSLAuthenticateClients() { return sslAuthenticateClients; }

@@ -1515,7 +1515,7 @@ namespace IxraRa.ZenviRio
             {
                 try
                 {
-                    return obj.GetConnectionCount();
+                    return obj.GetConnectionTimeout();
                 }
                 catch (QuickBooksInterop.EngineException ex)
                 {
