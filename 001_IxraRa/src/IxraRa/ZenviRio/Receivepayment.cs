@@ -501,13 +501,17 @@ namespace IxraRa.ZenviRio
     {
       lock (syncObj) {
         bool finished = false;
+        Exception handlerError = null;
         // Post queues the call and returns at once, so the loop below is the only thing that keeps
         // this call synchronous.
         invoker.Post(delegate(object obj)
-          { try { onEventDelegate.DynamicInvoke(new object[] { this, onEventArgs }); } finally { finished = true; } }, null);
+          { try { onEventDelegate.DynamicInvoke(new object[] { this, onEventArgs }); }
+            catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
+            finally { finished = true; } }, null);
         while (!finished) {
           ThreadWaiter.l(syncObj, 10);
         }
+        if (handlerError != null) throw handlerError;
       }
     }
 
