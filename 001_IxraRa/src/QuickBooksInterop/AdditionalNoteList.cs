@@ -53,7 +53,7 @@ internal override string BuildText()
     noteXml = note.GetNoteText() + noteXml;
    }
    // Text already wrapped in either open tag is left as is, so a note is never wrapped twice.
-   if (!noteXml.StartsWith(note.GetOpenTag(), System.StringComparison.Ordinal) && !noteXml.StartsWith(note.GetCloseModTag(), System.StringComparison.Ordinal)) {
+   if (!noteXml.StartsWith(note.GetOpenTag(), System.StringComparison.Ordinal) && !noteXml.StartsWith(note.GetOpenModTag(), System.StringComparison.Ordinal)) {
     // Mode 0 uses the add tags; any other mode uses the modify tags.
     noteXml = (MessageMode == 0? note.GetOpenTag(): note.GetOpenModTag()) + noteXml + (MessageMode == 0? note.GetCloseTag(): note.GetCloseModTag());
    }
