@@ -298,7 +298,7 @@ namespace QuickBooksInterop {
                 }
                 if (key.t == 4) {
                     if ("crv".Equals(name)) {
-                        if ("Ed25519".Equals(value)) key.E.air = 3; else if ("Ed448".Equals(value)) key.E.air = 4; else if ("X25519".Equals(value)) key.E.air = 5; else if ("X448".Equals(value)) key.E.air = 5; else throw new EngineException(271, "Unsupported 'crv' value.");
+                        if ("Ed25519".Equals(value)) key.E.air = 3; else if ("Ed448".Equals(value)) key.E.air = 4; else if ("X25519".Equals(value)) key.E.air = 5; else if ("X448".Equals(value)) key.E.a("1.3.101.111"); else throw new EngineException(271, "Unsupported 'crv' value.");
                     } else if ("x".Equals(name))
                         key.E.aip = StringUtil.C(value); else if ("d".Equals(name))
                         key.E.aiq = StringUtil.C(value);
