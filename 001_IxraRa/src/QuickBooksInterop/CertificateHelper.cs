@@ -219,7 +219,7 @@ namespace QuickBooksInterop
 		public static bool VerifyData(byte[] signature, byte[] data, string algorithmOid, CertificateStoreLoader issuer) {
 			if (issuer.qw() == 1) {
 				System.Security.Cryptography.RSAParameters rsaParams = (System.Security.Cryptography.RSAParameters) B(issuer);
-				return CryptoBridge.F(rsaParams, signature, data, RsaHashAlgorithmName(algorithmOid));
+				return CryptoBridge.F(rsaParams, StringUtil.M(signature, 1, signature.Length - 1), data, RsaHashAlgorithmName(algorithmOid));
 			}
 			if (issuer.qw() == 2) {
 				System.Security.Cryptography.DSAParameters dsaParams = (System.Security.Cryptography.DSAParameters) n(issuer);
