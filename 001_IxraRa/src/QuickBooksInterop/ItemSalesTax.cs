@@ -1,7 +1,7 @@
 namespace QuickBooksInterop {
 /// <summary>
-/// Wraps a single list reference. MemberwiseClone copies the reference field itself, so a clone
-/// shares the same itemRef.
+/// Wraps a single list reference. MemberwiseClone copies the reference field itself, so Clone
+/// gives the copy its own itemRef.
 /// </summary>
 internal sealed partial class ItemSalesTax : System.ICloneable {
 private ListOrNameRefField itemRef;
@@ -13,7 +13,10 @@ internal ItemSalesTax(string value) : this() {
 itemRef.AddItem(value);
 }
 public object Clone() {
-return this.MemberwiseClone();
+ItemSalesTax copy = (ItemSalesTax)this.MemberwiseClone();
+copy.itemRef = new ListOrNameRefField(null, "", "ItemSalesTax", "ItemSalesTaxRef", 0, 0, 2);
+copy.itemRef.AddItem("<ListID>"+itemRef.GetListId()+"</ListID><FullName>"+XmlTextCodec.EncodeXmlEntities(itemRef.GetFullName())+"</FullName>");
+return copy;
 }
 internal void SetItemSalesTaxRef(string value) {
 itemRef.SetFullName(value);
