@@ -57,7 +57,7 @@ namespace QuickBooksInterop {
             // dueDay starts at -1 while the other integer fields start at 0. Both dueDay and
             // discountDay carry a placeholder second name until ApplyListTypeRules sets one for
             // the terms types.
-            dueDay = new IntegerField(this, -1, "DueDay ", "not set yet", 2, 2, 2);
+            dueDay = new IntegerField(this, -1, "DueDay", "not set yet", 2, 2, 2);
             discountDay = new IntegerField(this, 0, "DiscountDay", "not set yet", 2, 2, 2);
             // The order fields are added to the array sets their index and may set the order they
             // are written in. It differs from the declaration order, so new fields must be placed
