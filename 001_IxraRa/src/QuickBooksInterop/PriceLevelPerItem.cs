@@ -82,12 +82,13 @@ namespace QuickBooksInterop
 
       /// <summary>
       /// Throws 201 before building the XML unless CustomPrice or CustomPricePercent has a value,
-      /// so an item set only by adjustment fails here.
+      /// or AdjustPercentage is set together with an AdjustRelativeTo base.
       /// </summary>
       public override string Evaluate(object context)
       {
-         if (!CustomPrice.HasItems() && !CustomPricePercent.HasItems())
-            throw new QbStatusException(201, "You must set either the CustomPrice or CustomPricePercent for each PriceLevel item.");
+         if (!CustomPrice.HasItems() && !CustomPricePercent.HasItems()
+            && !(this.AdjustPercentage.HasItems() && AdjustRelativeTo.GetCurrentValue() != 0))
+            throw new QbStatusException(201, "You must set the CustomPrice, CustomPricePercent, or AdjustPercentage with AdjustRelativeTo for each PriceLevel item.");
          return base.Evaluate(context);
       }
 
