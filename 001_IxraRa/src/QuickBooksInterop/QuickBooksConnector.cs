@@ -839,7 +839,7 @@ namespace QuickBooksInterop
                 try {
                 	int singleQuote = connectionString.IndexOf ( "'", index, StringComparison.Ordinal );
                 	int doubleQuote = connectionString.IndexOf ( "\"", index, StringComparison.Ordinal );
-                	if ( singleQuote != -1 ) {
+                	if ( singleQuote != -1 && ( doubleQuote == -1 || singleQuote < doubleQuote ) ) {
                 		int end = connectionString.IndexOf ( "'", singleQuote + 1, StringComparison.Ordinal );
                 		result = StringUtil.S ( connectionString, 0, index );
                 		if ( end < connectionString.Length )
