@@ -119,7 +119,8 @@ namespace QuickBooksInterop {
 							if(digits.Length==0)continue;
 							// Only base-10 digits parse here; a non-numeric or overflowing value
 							// throws, is swallowed, and the whole reference up to ';' is dropped.
-							result+=((char)(int.Parse(digits))).ToString();
+							int code=int.Parse(digits);
+							result+=code>0xFFFF?char.ConvertFromUtf32(code):((char)code).ToString();
 						} catch (System.Exception){}
 						// Skips past the ';' whether or not the parse succeeded; the loop's i++
 						// then lands on the following character.
@@ -134,9 +135,12 @@ namespace QuickBooksInterop {
 			for(int i=0;i<text.Length;i++){
 				char c=text[i];
 				// Every non-ASCII character becomes a decimal reference, e.g. 'é' (233) becomes
-				// "&#233;". Surrogate pairs are emitted as two separate references.
+				// "&#233;". A surrogate pair becomes one reference to its combined code point.
 				if(c>127){
-					result+="&#"+((int)c).ToString()+";";
+					if(char.IsHighSurrogate(c) && i+1 < text.Length && char.IsLowSurrogate(text[i+1])){
+						result+="&#"+char.ConvertToUtf32(c,text[i+1]).ToString()+";";
+						i++;
+					} else result+="&#"+((int)c).ToString()+";";
 				} else if(c<0x20){
 					bool keep=c=='\t' || c=='\n' || c=='\r';
 					if(keep)result+=c.ToString();
