@@ -30,6 +30,17 @@ namespace IxraRa.Tests
 					stranger.SetConnectionString("URL=\"http://127.0.0.1:" + server.GetLocalPort() + "\" User=\"clerk\" Password=\"wrong\"");
 					stranger.SetQbXmlVersion("13.0");
 					Assert.ThrowsAny<EngineException>(() => stranger.GetById("C-7"));
+
+					// A request as the local user is checked against localhost only; the allowed clients stay as set.
+					server.SetAllowedClients("127.0.0.1");
+					server.SetLocalAuth("local-secret");
+					server.Config("DefaultConnectionString=" + file.ConnectionString);
+					CheckTransaction local = new CheckTransaction(null, new object());
+					local.SetConnectionString("URL=\"http://127.0.0.1:" + server.GetLocalPort() + "\" User=\"\\localuser\\\" Password=\"local-secret\"");
+					local.SetQbXmlVersion("13.0");
+					local.GetById("C-7");
+					Assert.Equal("42.00", local.ExportOverWeb());
+					Assert.Equal("127.0.0.1", server.GetAllowedClients());
 				}
 				finally { server.SetListening(false); }
 			}

@@ -366,8 +366,15 @@ namespace QuickBooksInterop {
 				sTemp = conn.GetCompanyFile();
 				authUser = conn.GetUserName();
 			} else {
-				SetAllowedClients("localhost");
-				if (!IsClientAllowed(((ClientEndpoint)Clients()[connectionId]).GetRemoteHost())) {
+				string savedClients = GetAllowedClients();
+				bool localAllowed;
+				try {
+					SetAllowedClients("localhost");
+					localAllowed = IsClientAllowed(((ClientEndpoint)Clients()[connectionId]).GetRemoteHost());
+				} finally {
+					SetAllowedClients(savedClients);
+				}
+				if (!localAllowed) {
 					string response = "HTTP/1.0 403 Forbidden\r\n";
 					response += "Connection: close\r\n";
 					response += "\r\n\r\n";
