@@ -1418,7 +1418,7 @@ namespace QuickBooksInterop
 
 			if (this.IsTransactionQuery())
 			{
-				if (!this.HasConnectionInfo() && this.GetIncludeLineItems())
+				if (this.QueryType != ETQTCHARGEQUERY && !this.HasConnectionInfo() && this.GetIncludeLineItems())
 					_requestXML += "<IncludeLineItems>true</IncludeLineItems>";
 				if (this.ShouldIncludeLinkedTxns())
 					_requestXML += "<IncludeLinkedTxns>true</IncludeLinkedTxns>";
@@ -1816,6 +1816,7 @@ namespace QuickBooksInterop
 				// elementStack is popped for every element, matched or not, so parent lookups in
 				// OnStartElement stay correct.
 				elementStack.RemoveAt(elementStack.Count - 1);
+				depth--;
 			}
 
 			public void OnDocumentStart(String text)
