@@ -1202,14 +1202,14 @@ namespace QuickBooksInterop
 			// Five spaces are appended so the substring and k[c + d] reads below stay in range
 			// near the end of short input. The lowercase copy makes "MR" match "mr".
 			String k = b.ToLower(CultureInfo.InvariantCulture) + "     ";
-			if (StringUtil.S(k, c, c + 2).Equals("mr"))
-				d = 2;
+			if (StringUtil.S(k, c, c + 3).Equals("mrs"))
+				d = 3;
 			else if (StringUtil.S(k, c, c + 2).Equals("ms"))
 				d = 2;
 			else if (StringUtil.S(k, c, c + 2).Equals("dr"))
 				d = 2;
-			else if (StringUtil.S(k, c, c + 3).Equals("mrs"))
-				d = 3;
+			else if (StringUtil.S(k, c, c + 2).Equals("mr"))
+				d = 2;
 			else if (StringUtil.S(k, c, c + 4).Equals("miss"))
 				d = 4;
 			// A prefix counts only if it is followed by '.' or a space, and that character is
@@ -1223,8 +1223,8 @@ namespace QuickBooksInterop
 			}
 			// The clamp keeps the length within the unpadded string, because the delimiter found
 			// above may be padding.
-			if ((d > 0) && (d > b.Length))
-				d = b.Length;
+			if ((d > 0) && (c + d > b.Length))
+				d = b.Length - c;
 
 			return d;
 		} // end findSalutationLength()
