@@ -49,9 +49,8 @@ namespace QuickBooksInterop
          SecondaryLink.SetContactName("CA2.0");
          RateListener.SetContactName("CA2.0");
 
-         // PrimaryLink gets "6.0" as its second version tag here, while the other two fields get
-         // "CA3.0".
-         PrimaryLink.SetFromDecimalHours("6.0");
+         // All three fields get "CA3.0" as their second version tag.
+         PrimaryLink.SetFromDecimalHours("CA3.0");
          SecondaryLink.SetFromDecimalHours("CA3.0");
          RateListener.SetFromDecimalHours("CA3.0");
 
