@@ -449,7 +449,7 @@ namespace App.Channels {
     		foreach(TreeNode entity in rdr.GetEntities()) {
     			// Parameters becomes the record whose Id equals the entity's first child value. If
     			// no record matches, the previous Parameters stay in effect for this entity.
-    			foreach(DataRecord record in records) {
+    			if(records != null) foreach(DataRecord record in records) {
     			   if(ValueHelper.Ch(entity.ChildNodes.M(0).Value,record.Ry("Id"))) {
     			   	Parameters=record;
     			   	break;
