@@ -30,7 +30,7 @@ namespace App.Channels
 				// to match.
 				key = name.ToUpper();
 				// From here on, hasName is true when the key is absent.
-				hasName = !settings.ContainsKey(key);
+				hasName = settings == null || !settings.ContainsKey(key);
 				if (!hasName)
 				{
 					value = settings.k(key);
