@@ -33,7 +33,7 @@ namespace App.Channels
             // The parent of AttachableRefs. The childtables and childlinekeys values are
             // comma-separated lists that pair up by position, so the first child key goes with the
             // first child table.
-            attachables.Add(new string[] { "TABLE", "title", "Attachables", "description", "Attachables", "other:supportgetdeleted", "true", "other:entityname", "Attachable", "other:objecttype", "IPPEntity", "other:aggregatecolumns", "AttachableRefAggregate", "other:childtables", "AttachableRefs", "other:childlinekeys", "AttachacbleRef_EntityRef", "other:includecolumns", "[_query.SelectColumns]" });
+            attachables.Add(new string[] { "TABLE", "title", "Attachables", "description", "Attachables", "other:supportgetdeleted", "true", "other:entityname", "Attachable", "other:objecttype", "IPPEntity", "other:aggregatecolumns", "AttachableRefAggregate", "other:childtables", "AttachableRefs", "other:childlinekeys", "AttachableRef_EntityRef", "other:includecolumns", "[_query.SelectColumns]" });
             System.Collections.Generic.List<string[]> balanceSheetSummaryReport = catalog;
             // A report view. It has no entityname or objecttype, only reporttype, so it is
             // described differently from the entity-backed entries.
