@@ -57,6 +57,7 @@ namespace App.Channels
 					if (flag2)
 					{
 						text = CertificateUtil.vQ(text);
+						data = System.Text.Encoding.UTF8.GetBytes(text);
 					}
 				}
 				string text2 = "";
