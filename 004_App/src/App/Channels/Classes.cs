@@ -133,7 +133,7 @@ namespace App.Channels
 			}
 			// The second walk starts from the original first entry, not from the top issuer found
 			// above, because everything above it is already placed.
-			current = (CertificateEntry)chain[0];
+			current = (CertificateEntry)chain[chain.Count-1];
 			for (;;) 
 			{
 				CertificateEntry next = FindCertificateToAddForward(current, certificates, false);
@@ -519,7 +519,7 @@ namespace App.Channels
 					found = entry;
 				}
 			}
-			return YE(found.Certificate);
+			return found == null ? "" : YE(found.Certificate);
 		}
 		/// <summary>
 		/// When the password is "" or "\0" and the first result fails DerNode.xZ, decryption is
@@ -529,8 +529,17 @@ namespace App.Channels
 		/// </summary>
 		private byte[] Decrypt(byte[] data, string algorithm, AAL parameters) 
 		{
-			byte[] result = DecryptWithPassword(data, algorithm, parameters);
-			if ((A.Equals("") || A.Equals("\0")) && !DerNode.xZ(result))
+			byte[] result = null;
+			StreamWrapperException firstError = null;
+			try
+			{
+				result = DecryptWithPassword(data, algorithm, parameters);
+			}
+			catch (StreamWrapperException ex) when ((A.Equals("") || A.Equals("\0")) && ex.F() != 4001)
+			{
+				firstError = ex;
+			}
+			if ((A.Equals("") || A.Equals("\0")) && (result == null || !DerNode.xZ(result)))
 			{
 				string savedPassword = A;
 				try
@@ -549,6 +558,10 @@ namespace App.Channels
 				{
 					A = savedPassword;
 				}
+			}
+			if (result == null && firstError != null)
+			{
+				throw firstError;
 			}
 			return result;
 		}
@@ -709,7 +722,7 @@ namespace App.Channels
 			}
 			try 
 			{
-				byte[] encoded = ExportPrivateKey(entry.EncryptedKey);
+				byte[] encoded = entry.EncryptedKey != null ? ExportPrivateKey(entry.EncryptedKey) : ExportPrivateKeyInfo(entry.UnencryptedKey.F());
 				// Only RSA, DSA, EC, Ed25519 and Ed448 keys are returned, as PEM "PRIVATE KEY".
 				// Any other algorithm returns "".
 				if ((keyAlgorithm.Equals("1.2.840.113549.1.1.1") || keyAlgorithm.Equals("1.2.840.10040.4.1")) || keyAlgorithm.Equals("1.2.840.10045.2.1") || keyAlgorithm.Equals("1.3.101.112") || keyAlgorithm.Equals("1.3.101.113")) 
@@ -737,6 +750,10 @@ namespace App.Channels
 				AAL parameters = encryptedKey.s.H;
 				decrypted = Decrypt(encryptedKey.ghv.esz, algorithm, parameters);
 			}
+			return ExportPrivateKeyInfo(decrypted);
+		}
+		private byte[] ExportPrivateKeyInfo(byte[] decrypted)
+		{
 			AYZ privateKeyInfo = new AYZ();
 			privateKeyInfo.J(decrypted);
 			keyAlgorithm = privateKeyInfo.s.V.etb;
@@ -818,9 +835,16 @@ namespace App.Channels
 			{
 				AOD encryptedKey = ((KeyEntry)keyEntries[0]).EncryptedKey;
 				byte[] decrypted = null;
-				string algorithm = encryptedKey.s.V.etb;
-				AAL parameters = encryptedKey.s.H;
-				decrypted = Decrypt(encryptedKey.ghv.esz, algorithm, parameters);
+				if (encryptedKey != null)
+				{
+					string algorithm = encryptedKey.s.V.etb;
+					AAL parameters = encryptedKey.s.H;
+					decrypted = Decrypt(encryptedKey.ghv.esz, algorithm, parameters);
+				}
+				else
+				{
+					decrypted = ((KeyEntry)keyEntries[0]).UnencryptedKey.F();
+				}
 				AYZ privateKeyInfo = new AYZ();
 				privateKeyInfo.J(decrypted);
 				keyAlgorithm = privateKeyInfo.s.V.etb;
@@ -862,6 +886,7 @@ namespace App.Channels
 				else if (entry.UnencryptedKey != null) 
 				{
 					privateKeyInfo = entry.UnencryptedKey;
+					decrypted = entry.UnencryptedKey.F();
 				}
 				// For an encrypted key, the decrypted bytes are parsed here. An unencrypted key
 				// bag is used as is.
