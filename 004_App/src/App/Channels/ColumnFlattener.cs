@@ -914,6 +914,8 @@ namespace App.Channels
 			}
 
 			rowSet.Clear();
+			FreeIndices.Clear();
+			HasFreeIndices = false;
 
 			flattenPathMap.Clear();
 			if (flattenColumnRange != null)
