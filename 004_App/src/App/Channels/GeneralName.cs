@@ -72,8 +72,7 @@ namespace App.Channels
             element = null;
             tag = (Y(data, offset) & 15);
             this.TagNumber = tag;
-            // Tags not listed here leave element null, so the F call below throws a
-            // NullReferenceException.
+            // Tags not listed here are rejected with a StreamWrapperException.
             switch (tag)
             {
                 case 0:
@@ -91,6 +90,8 @@ namespace App.Channels
                 case 7:
                     element = new AAn();
                     break;
+                default:
+                    throw new StreamWrapperException("SubjectAltName:" + tag + " not supported.");
             }
             // The tag is stored as context-specific, for example form 2 becomes 0x82.
             esy = (tag | 0x80);
