@@ -93,7 +93,7 @@ internal sealed class OcspMessage {
   private static void WriteSignature(DerNode node, byte[] tbsRequest, CertificateItem certificate) {
     try {
       var algorithm = new AlgorithmIdentifier();
-      algorithm.V.etb = "1.3.14.3.2.26";
+      algorithm.V.etb = "1.2.840.113549.1.1.5";
       var signature = SignatureUtils.k(certificate, tbsRequest, "SHA1", false, 1);
       node.kT();
       node.xw(algorithm.F());
@@ -274,13 +274,18 @@ internal sealed class OcspMessage {
     try {
       var signer = new CertificateItem(signerData);
       var issuer = new CertificateItem(issuerData);
-      if (CertificateUtil.fC(signer.kr(), issuer.kr()))
+      if (ByteHelper.ds(signerData, issuerData))
         return;
       var usages = signer.kq();
       if (!(usages.Contains("1.3.6.1.5.5.7.3.9")))
         throw new StreamWrapperException(280, "Untrusted certificate is used to sign the response");
       if (!CertificateUtil.fC(signer.kJ(), issuer.kr()))
         throw new StreamWrapperException(280, "Untrusted certificate is used to sign the response");
+      var signerCert = new DerNode(signerData);
+      signerCert.kJ();
+      var signerAlgorithm = new AlgorithmIdentifier();
+      signerAlgorithm.J(signerCert.wf(1).s);
+      CertificateUtil.g(signerCert.wf(2).s, signerCert.wf(0).s, signerAlgorithm.V.etb, issuer);
     } catch (Exception) {
       throw new StreamWrapperException(280, "Failed to verify the signing certificate");
     }
