@@ -70,7 +70,7 @@ namespace App.Channels
 
 		/// <summary>
 		/// Add a child node.  When this node has a parent and the child being
-		/// added has a different name than the previously added child, this
+		/// added has the same name as the previously added child, this
 		/// node is marked as an array.
 		/// </summary>
 		/// <param name="val"></param>
@@ -82,9 +82,9 @@ namespace App.Channels
 			{
 				int parentChildrenIndex = (this.GetChildren()).Q();
 
-				// Only a change of name between consecutive children marks an array; repeated
-				// children with the same name leave the flag unset.
-				if (parentChildrenIndex > 0 && !(this.GetChildren()).M(parentChildrenIndex - 1).GetName()
+				// Only consecutive children with the same name mark an array; a change of
+				// name between children leaves the flag unset.
+				if (parentChildrenIndex > 0 && (this.GetChildren()).M(parentChildrenIndex - 1).GetName()
 					 .Equals(val.GetName()))
 				{
 					SetIsArray(true);
