@@ -327,6 +327,11 @@ namespace App.Channels {
 			// the loop the linked entries are at the start of the list.
 			for (int i = moved.v() - 1; i >= 0; i--) {
 				int position = moved.c(i);
+				for (int k = i + 1; k < moved.v(); k++) {
+					if (moved.c(k) > moved.c(i)) {
+						position++;
+					}
+				}
 				SafeBagEntry entry = EntryAt(position);
 				entries.RemoveAt(position);
 				entries.mG(entry, 0);
@@ -495,13 +500,20 @@ namespace App.Channels {
 		}
 
 		private byte[] DecryptContent(byte[] data, String algorithm, AAL parameters) {
-			byte[] result = DecryptWithPassword(data, algorithm, parameters);
+			byte[] result = null;
+			StreamWrapperException firstError = null;
+			try {
+				result = DecryptWithPassword(data, algorithm, parameters);
+			} catch (StreamWrapperException ex) when ((password.Equals("") || password.Equals("\0")) && ex.F() != 4001) {
+				firstError = ex;
+			}
 			// Empty and "\0" are both tried as the password, because an empty password may have
 			// been encoded either way; the retry result is kept only when it parses as DER and the
-			// first result did not.
-			if ((password.Equals("") || password.Equals("\0")) && !(DerNode.xZ(result))) {
+			// first result did not, or the first attempt failed.
+			if ((password.Equals("") || password.Equals("\0")) && (result == null || !(DerNode.xZ(result)))) {
 				String original = password;
-				// Errors from the retry are swallowed so that the first result is still returned.
+				// Errors from the retry are swallowed so that the first result, or the first
+				// error, still stands.
 				try {
 					password = password.Equals("") ? "\0" : "";
 					byte[] retry = DecryptWithPassword(data, algorithm, parameters);
@@ -514,6 +526,9 @@ namespace App.Channels {
 					// that was supplied.
 					password = original;
 				}
+			}
+			if (result == null && firstError != null) {
+				throw firstError;
 			}
 			return result;
 		}
