@@ -163,6 +163,8 @@ ValueHelper.EqualsIgnoreCase(tableName, "RecurringInvoiceTransactions"
 ) || ValueHelper.EqualsIgnoreCase(tableName, "RecurringPurchaseTransactionsLineItems"
 ) || ValueHelper.EqualsIgnoreCase(tableName, "RecurringRefundReceiptTransactions"
 ) || ValueHelper.EqualsIgnoreCase(tableName, "RecurringRefundReceiptTransactionsLineItems"
+) || ValueHelper.EqualsIgnoreCase(tableName, "RecurringVendorCreditTransactions"
+) || ValueHelper.EqualsIgnoreCase(tableName, "RecurringVendorCreditTransactionsLineItems"
 ) || ValueHelper.EqualsIgnoreCase(tableName, "RecurringTransferTransactions"
 )) isRecurring = true;
 Query = new SqlQueryTranslator();
@@ -322,15 +324,15 @@ chunkSize = QueryProcessorBase.MaxPageSize;
 if(!ValueHelper.EqualsIgnoreCase(Query.GetSelectClause(), "COUNT(*)") && ValueHelper.ParseBool(TableInfo.GetExtraInfo("other:supportsQuery"), true)) {
 requestedLimit = Limit;
 if(sQuery.GetSelect().GetOffset() > 0) {
-// The SQL offset is passed on unchanged as the start position, and anything below 1 becomes 1.
-page = sQuery.GetSelect().GetOffset();
+// The start position counts from 1, so it is the SQL offset plus one, and anything below 1 becomes 1.
+page = sQuery.GetSelect().GetOffset() + 1;
 if(page < 1) {
 page = 1;
 }
 }
 if(Limit > 0) {
-// The row limit is widened by the start position. Example: LIMIT 10 OFFSET 5 gives Limit 15 and
-// page 5.
+// The row limit is widened by the start position. Example: LIMIT 10 OFFSET 5 gives Limit 16 and
+// page 6.
 Limit = Limit + page;
 }
 else {
