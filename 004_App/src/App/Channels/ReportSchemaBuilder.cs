@@ -285,7 +285,7 @@ namespace App.Channels {
         string columnName = MapColumnName(metadata[0].Wf("columnname", i));
         string columnType = metadata[0].Wf("columntype", i);
         columnName = GetUniqueName(usedNames, columnName);
-        usedNames.Add(columnName);
+        usedNames.Add(columnName.ToLower());
         string type = "string";
         if (columnType.Equals("Money")) {
           type = "decimal";
@@ -621,8 +621,11 @@ namespace App.Channels {
 
       schema.RB("  <api:call op=\"quickbooksonlineadoOnlineExecuteReport\">\r\n");
 
+      usedNames = new ColumnList<string>();
       for (int i = 0; i < metadata[0].RK("columnname"); i++) {
         string columnName = MapColumnName(metadata[0].Wf("columnname", i));
+        columnName = GetUniqueName(usedNames, columnName);
+        usedNames.Add(columnName.ToLower());
         if (ValueHelper.Ch(columnName, "rowgroup") || ValueHelper.Ch(columnName, "rowtype")) {
           schema.RB("    <api:set attr=\"").RB(EscapeValue(columnName, true)).RB("\" value=\"[").RB(EscapeValue(columnName, true)).RB(" | def()]\" />\r\n");
         }
@@ -716,7 +719,7 @@ namespace App.Channels {
     private string FormatInput(string format, string value) {
       string result;
       if (!ValueHelper.vH(value)) {
-          format = string.Format(format, "default=\"" + value + "\"");
+          format = string.Format(format, "default=\"" + ValueHelper.vf(value) + "\"");
       } else {
         format = string.Format(format, "");
       }
