@@ -28,10 +28,10 @@ namespace App.Channels
             this.Exponent1.OV(content);
             this.Exponent2.OV(content);
             this.Coefficient.OV(content);
-            // The other primes are written only when present, and they are retagged 0xa0.
+            // The other primes are written only when present, and they keep the sequence tag 48.
             if (this.OtherPrimeInfos.s())
             {
-                this.OtherPrimeInfos.F(0xa0);
+                this.OtherPrimeInfos.F(48);
                 this.OtherPrimeInfos.OV(content);
             }
             content.a(esy);
