@@ -405,6 +405,7 @@ namespace App.Channels {
                             this.CollectRows(queries.Kn(0), pendingResult, rows);
                         } finally {
                             pendingResult.Close();
+                            pendingResult = null;
                         }
                     } else if (asynchronous) {
                         this.FetchAsynchronously(rows);
@@ -508,7 +509,13 @@ namespace App.Channels {
             }
 
             public object GetCellValueAt(int index, int row) {
-                object value = GetCellValue(index);
+                object value;
+                var outOfRange = row >= this.results.Wd();
+                if (!outOfRange) {
+                    value = this.results.Kn(row).Kn(index).Wp();
+                } else {
+                    value = null;
+                }
                 return value;
             }
 
