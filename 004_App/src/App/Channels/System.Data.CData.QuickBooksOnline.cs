@@ -167,7 +167,7 @@ namespace App.Channels
 					}
 					// Sends a partly filled batch that is left over. When num is 1 nothing was
 					// added after the last send, so nothing is sent.
-					if (num > 1 && num < BatchSize)
+					if (num > 1)
 					{
 						WriteBatchItem(text4, num, true);
 						SendBatch(text2, context);
@@ -186,9 +186,10 @@ namespace App.Channels
 				}
 				catch (Exception ex)
 				{
-					// An exception is written to the console and not thrown again, so a failed
-					// batch delete gives back whatever rows it has collected so far.
+					// An exception is written to the console and then thrown again, so the
+					// caller learns that the batch delete did not finish.
 					Console.Out.WriteLine(ValueHelper.Uw(ex));
+					throw;
 				}
 			}
 			else
@@ -254,7 +255,7 @@ namespace App.Channels
 					}
 				}
 				// In a subquery delete this is checked for each row, so a row without an id stops
-				// the loop; the catch above only writes the exception out.
+				// the loop; the catch above writes the exception out and throws it again.
 				if (ValueHelper.vH(text))
 				{
 					throw ErrorMessages.CreateError("500", "Id must be specified to execute a delete.", new object[0]);
@@ -601,7 +602,7 @@ namespace App.Channels
 				{
 					if (ValueHelper.Ch(column.k, "AccountType"))
 					{
-						filterValues.g(column.k.ToLower(), GetAccountTypeFilter(Request.xf(column.k), @operator));
+						filterValues.g(column.k.ToLower(), GetAccountTypeFilter(value.nO(), @operator));
 					}
 					else
 					{
