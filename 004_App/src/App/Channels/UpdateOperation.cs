@@ -116,13 +116,14 @@ namespace App.Channels
 					}
 					catch (Exception ex)
 					{
-						// Errors in the batch loop are written to the console and not rethrown, so
-						// the statement can finish with only part of its rows sent.
+						// Errors in the batch loop are written to the console and then rethrown, so
+						// the caller learns that the statement did not finish.
 						@as = ValueHelper.Ch(ValueHelper.Uw(ex), "null");
 						if (!@as)
 						{
 							Console.Out.WriteLine(ValueHelper.Uw(ex));
 						}
+						throw;
 					}
 				}
 				else
@@ -193,6 +194,7 @@ namespace App.Channels
 						{
 							Console.Out.WriteLine(ValueHelper.Uw(ex));
 						}
+						throw;
 					}
 				}
 			}
