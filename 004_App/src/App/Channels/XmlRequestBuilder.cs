@@ -767,7 +767,7 @@ namespace App.Channels {
     private void CopyValues(ColumnList<TreeNode> existing, ColumnList<TreeNode> updates) {
       foreach (TreeNode cursor in existing) {
         foreach (TreeNode update in updates) {
-          if (cursor.ChildNodes.Q() > 0 && update.ChildNodes.Q() > 0)
+          if (cursor.ChildNodes.Q() > 0 && update.ChildNodes.Q() > 0 && ValueHelper.CJ(cursor.Name, update.Name))
             this.CopyValues(cursor.ChildNodes, update.ChildNodes);
           else if (ValueHelper.CJ(cursor.Name, update.Name) && !ValueHelper.kH(new String[] { "Id", "TxnId" }, cursor.Name, false))
             cursor.Value = update.Value;
@@ -925,6 +925,8 @@ namespace App.Channels {
       /// capture can be reused for a second run.
       /// </summary>
       public void Reset() {
+        error = null;
+        buffer = new ChunkBuffer();
         Parser = new RequestExecutor(Stream);
         Parser.b(this);
       }
