@@ -464,11 +464,11 @@ namespace App.Channels
 				bool flag5 = result == null;
 				if (flag5)
 				{
-					result = new ColumnCriteria(this.GetColumnReference(), kept);
+					result = new ColumnCriteria(this.GetColumnReference(), filtered);
 				}
 				else
 				{
-					result.Add(kept);
+					result.Add(filtered);
 				}
 			}
 			return result;
