@@ -142,10 +142,9 @@ namespace App.Channels {
                 sb.Append("\r\n");
                 first = true;
                 pos = offset;
-                // count is compared with an absolute position, so it acts as an end index rather
-                // than a length from offset.
-                while ((pos < count)) {
-                    for (col = 1; ((pos < count) 
+                // count is a length from offset, so the end position is offset + count.
+                while ((pos < (offset + count))) {
+                    for (col = 1; ((pos < (offset + count)) 
                                 && (col <= 4096)); col = (col + 1)) {
                         value = bt[pos];
                         sb.Append(ForwardingLogger.HexDigits[((value >> 4) 
