@@ -24,8 +24,8 @@ namespace App.Channels {
         
         public RotatingFileWriter(string pathname, string connStr, long maxLogFileSizeKB, int maxLogFileCnt, App.Channels.IRowValues col) : 
                 base(pathname, connStr, col) {
-            // Stored as given and compared directly with byte counts in RotateIfNeeded.
-            this.maxLogFileSize = maxLogFileSizeKB;
+            // Converted to bytes so it compares directly with byte counts in RotateIfNeeded.
+            this.maxLogFileSize = (maxLogFileSizeKB * 1024);
             // A count of 1 is raised to 2, so rotation keeps at least one older file beside the
             // active one.
             this.maxLogFileCount = ((maxLogFileCnt == 1) ? 2 : maxLogFileCnt);
