@@ -1065,7 +1065,9 @@ namespace System.Data.CData.QuickBooksOnline {
 				}
 				return true;
 			} else if (key.StartsWith("_persist_")) {
-				UndocumentedProperties.Add(key, Convert.ToString(value));
+				if (UndocumentedProperties.ContainsKey(key)) {
+					value = UndocumentedProperties[key];
+				}
 				return true;
 			}
 			return false;
