@@ -524,9 +524,9 @@ namespace rno220L
     protected override bool Modify(SqlStatement statement)
     {
       if (!(statement is SqlSelectStatement) && !(statement is SqlSelectUnionStatement)) return false;
-      if ((statement is SqlSelectStatement))
+      if ((statement is SqlSelectStatement) || (statement is SqlSelectUnionStatement))
       {
-        // The WITH clause is captured from the first SELECT visited. It is indexed and removed
+        // The WITH clause is captured from the first SELECT or UNION statement visited. It is indexed and removed
         // only once, so nested statements do not re-index their own.
         if (withClause == null)
           withClause = statement.GetWithClause();
