@@ -87,6 +87,10 @@ namespace rno220L {
                                         pushAll = false;
                                     }
                                 }
+                                else
+                                {
+                                    pushAll = false;
+                                }
                             }
                         }
                     }
