@@ -1200,7 +1200,7 @@ namespace rno220L {
 			}
 
 			public override object Subtract(CFF left, CFF right, CEw context) {
-				object result = - base .Compare (right, left, context);
+				object result = - (( int) base .Subtract (right, left, context));
 				return result;
 			}
 
