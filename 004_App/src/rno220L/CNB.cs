@@ -336,8 +336,8 @@ namespace rno220L {
 				return value;
 			}
 
-			return converter.w(converter.Ns(value), bottomMetadata[index].GetDataType(),
-				bottomMetadata[index].GetScale());
+			return converter.w(converter.Ns(value), topMetadata[index].GetDataType(),
+				topMetadata[index].GetScale());
 		}
 
 		private int HashRow(CFj row) {
