@@ -19,7 +19,7 @@ namespace rno220L {
 		}
 
 		public override bool Ig() {
-			bool r = values.gm() == 0;
+			bool r = values.gm() == 0 && base.Ig();
 			return r;
 		}
 
