@@ -91,7 +91,10 @@ namespace rno220L {
       return hashCode;
     }
     public override bool Equals(object obj) {
-      return (object)this == obj || (obj != null && GetHashCode() == obj.GetHashCode());
+      CSS other = obj as CSS;
+      return (object)this == obj || (other != null && !e() && !other.e() && GetHashCode() == other.GetHashCode()
+        && CNT.v(J(), other.J())
+        && CNT.v(base.b().Eq(), ((CSC<CYa>)other).b().Eq()));
     }
     // PK comparer
     public sealed class IQ : CSE, IComparer<CSS> {
