@@ -130,7 +130,7 @@ namespace rno220L
                             outerSelectedFunctions.Add(col.Clone() as EvdeFen.Sql.SqlColumn);
                         }
 
-                        newGb.Add(new EvdeFen.Sql.SqlGeneralColumn(col.GetAlias()));
+                        newGb.Add(new EvdeFen.Sql.SqlGeneralColumn(string.IsNullOrEmpty(col.GetAlias()) ? col.GetColumnName() : col.GetAlias()));
                     }
 
                     else
