@@ -46,9 +46,9 @@ namespace rno220L
             }
 
             var tables = ((EvdeFen.Sql.SqlSelectStatement)stmt).GetTables();
-            // A null table list, more than one table, or a join means no transform. If the list is
-            // empty, Get(0) is called on it here.
-            if (tables == null || tables.Size() > 1 || tables.Get(0).HasJoin())
+            // A null table list, more than one table, or a join means no transform. An empty list
+            // means no transform as well.
+            if (tables == null || tables.Size() != 1 || tables.Get(0).HasJoin())
             {
                 return null;
             }
