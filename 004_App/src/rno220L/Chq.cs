@@ -542,7 +542,9 @@ namespace rno220L
                 {
                     EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlExpression> arguments = new EvdeFen.Sql.SqlCollection<EvdeFen.Sql.SqlExpression>();
                     
-                    for (int column = 0; column < targets.Length; column++) 
+                    int target = 0;
+                    
+                    for (int column = 0; column < valueTypes.Length; column++) 
                     {
                         if (valueTypes[column] < 0) 
                         {
@@ -550,10 +552,11 @@ namespace rno220L
                         }
                         
                         arguments.Clear();
-                        arguments.Add(targets[column]);
+                        arguments.Add(targets[target]);
                         // Each remaining target is wrapped in the same function, so both sides of
                         // the comparison are transformed alike.
-                        targets[column] = new EvdeFen.Sql.SqlFormulaColumn(filter.e(), arguments);
+                        targets[target] = new EvdeFen.Sql.SqlFormulaColumn(filter.e(), arguments);
+                        target++;
                     }
                 }
                 
