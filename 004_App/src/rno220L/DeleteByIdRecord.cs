@@ -114,6 +114,10 @@ namespace rno220L
 					prefix += "  <SyncToken>" + CORE.urlEncodePath(m.Get("synctoken")) + "</SyncToken>\r\n";
 
 					prefix += "</" + entityname + ">\r\n";
+					if (batchsupport)
+					{
+						return prefix;
+					}
 				}
 			}
 			s.Add("operation", "delete");
