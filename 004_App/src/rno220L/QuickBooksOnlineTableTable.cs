@@ -617,7 +617,7 @@ namespace rno220L {
        }
       }
       // In header-only mode rowCount is incremented only for rows that are written.
-      if(rowCount<=limit||limit<1){
+      if(rowCount<limit||limit<1){
        rowCount++;
        if((rowCount<limit||limit<1)&&maxResults>=chunkSize){
         q.jm("rows@next",""+nextStart);
