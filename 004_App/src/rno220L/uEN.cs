@@ -177,6 +177,7 @@ namespace rno220L {
 					this.S(a, a2, text);
 				} catch (System.Exception ex) {
 					System.Console.Out.WriteLine(hi.bH(ex));
+					throw;
 				}
 			} else {
 				d = this.ResolveOperation(d);
