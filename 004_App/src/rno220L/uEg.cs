@@ -93,11 +93,12 @@ namespace rno220L {
 							this.FlushBatch(conn, true);
 						}
 					} catch (System.Exception ex) {
-						// Errors are only written to the console and are not rethrown, so a failed
-						// batch update still goes on to the row filtering and result steps below.
+						// Errors are written to the console and then rethrown, so a failed batch
+						// update does not go on to the row filtering and result steps below.
 						if (!hi.MH(hi.bH(ex), "null")) {
 							System.Console.Out.WriteLine(hi.bH(ex));
 						}
+						throw;
 					}
 				} else {
 					try {
@@ -152,6 +153,7 @@ namespace rno220L {
 						if (!hi.MH(hi.bH(ex), "null")) {
 							System.Console.Out.WriteLine(hi.bH(ex));
 						}
+						throw;
 					}
 				}
 			} else {
