@@ -177,7 +177,7 @@ namespace rno220L
 				string columnName = mapColumnName(columns2[0].gF("columnname", i));
 				string columnTypeString = columns2[0].gF("columntype", i);
 				columnName = uniqueVarName(collisions, columnName);
-				collisions.Add(columnName);
+				collisions.Add(columnName.ToLower());
 
 				// Map column types to schema types
 				String schemaType = "string";
@@ -473,8 +473,10 @@ namespace rno220L
 
 			stringBuilder.AR("  <api:call op=\"quickbooksonlineadoOnlineExecuteReport\">\r\n");
 			// Set each column of the schema from the report values.
+			CdL<string> setCollisions = new CdL<string>();
 			for (int i = 0; i < columns2[0].Aq("columnname"); i++) {
-				string columnName = mapColumnName(columns2[0].gF("columnname", i));
+				string columnName = uniqueVarName(setCollisions, mapColumnName(columns2[0].gF("columnname", i)));
+				setCollisions.Add(columnName.ToLower());
 				if (hi.MH(columnName, "rowgroup") || hi.MH(columnName, "rowtype")) {
 					stringBuilder.AR("    <api:set attr=\"").AR(escapeValue(@columnName, true)).AR("\" value=\"[").AR(escapeValue(@columnName, true)).AR(" | def()]\" />\r\n");
 				} else if (hi.MH(columnName, "rowid")) {
@@ -551,7 +553,7 @@ namespace rno220L
 		private string inputWithDefault(string input, string val) {
 			string text;
 			if (!hi.tz(val)) {
-				input = string.Format(input, "default=\"" + val + "\"");
+				input = string.Format(input, "default=\"" + hi.dC(val) + "\"");
 			} else {
 				input = string.Format(input, "");
 			}
