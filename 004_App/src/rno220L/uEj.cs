@@ -176,7 +176,7 @@ namespace rno220L {
 						if (flag) {
 							flag = hi.MH(tq.M, "AccountType");
 							if (flag) {
-								this.filterValues.y(tq.M.ToLower(), this.AccountTypeFilter(this.k.Bh(tq.M), @operator));
+								this.filterValues.y(tq.M.ToLower(), this.AccountTypeFilter(tq2.Og(), @operator));
 							} else {
 								this.filterValues.y(tq.M.ToLower(), tq2.Og());
 							}
