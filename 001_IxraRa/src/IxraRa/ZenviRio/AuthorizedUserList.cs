@@ -333,7 +333,7 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
       ItemList coll = new ItemList();
       for(int i=0; i < Count; i++)
       {
-        coll.Add((IxraRa.ZenviRio.AuthorizedUser)((IxraRa.ZenviRio.AuthorizedUser)this[i]).Clone());
+        coll.Add(UnwrapHelper((IxraRa.ZenviRio.AuthorizedUser)((IxraRa.ZenviRio.AuthorizedUser)this[i]).Clone()));
       }
       return new AuthorizedUserList(coll, readOnly);
     }
