@@ -215,7 +215,7 @@ namespace IxraRa.ZenviRio
 			QuickBooksInterop.ItemList realList = new QuickBooksInterop.ItemList();
 			for (int i = 0; i < Count; i++)
 			{
-				realList.Add(this[i].Clone());
+				realList.Add(UnwrapHelper(this[i].Clone()));
 			}
 			return new CreditMemoItemList(realList, readOnly);
 		}
