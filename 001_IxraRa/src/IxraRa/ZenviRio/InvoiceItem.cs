@@ -332,7 +332,7 @@ namespace IxraRa.ZenviRio {
 		public object Clone() {
 			QuickBooksInterop.ItemList res = new QuickBooksInterop.ItemList();
 			for (int i = 0; i < this.Count; i++) {
-				res.Add(this[i].Clone());
+				res.Add(UnwrapHelper(this[i].Clone()));
 			}
 			return new InvoiceItemList(res, readOnly);
 		}
