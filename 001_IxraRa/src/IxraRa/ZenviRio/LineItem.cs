@@ -797,7 +797,7 @@ namespace IxraRa.ZenviRio {
         public System.Object Clone() {
             global::QuickBooksInterop.ItemList list = new global::QuickBooksInterop.ItemList();
             for (int i = 0; (i < this.Count); i++) {
-                list.Add(this[i].Clone());
+                list.Add(UnwrapHelper(this[i].Clone()));
             }
             return new IxraRa.ZenviRio.LineItemList(list, readOnly);
         }
