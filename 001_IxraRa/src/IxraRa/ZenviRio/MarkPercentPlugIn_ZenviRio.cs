@@ -386,7 +386,7 @@ public sealed class AdjustmentList : System.Collections.Generic.IList<Adjustment
 	public Object Clone () {
 		QuickBooksInterop.ItemList list = new QuickBooksInterop.ItemList();
 		for (int i = 0; i < Count; i++) {
-			list.Add(this[i].Clone());
+			list.Add(UnwrapHelper(this[i].Clone()));
 		}
 		return new AdjustmentList(list, readOnly);
 	}
@@ -780,7 +780,7 @@ public sealed class ExpenseLineList : System.Collections.Generic.IList<ExpenseLi
 	public Object Clone () {
 		QuickBooksInterop.ItemList list = new QuickBooksInterop.ItemList();
 		for (int i = 0; i < Count; i++) {
-			list.Add(this[i].Clone());
+			list.Add(UnwrapHelper(this[i].Clone()));
 		}
 		return new ExpenseLineList(list, readOnly);
 	}
