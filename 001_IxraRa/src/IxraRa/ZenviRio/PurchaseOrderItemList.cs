@@ -339,7 +339,7 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
       ItemList coll = new ItemList();
       for(int i=0; i < Count; i++)
       {
-        coll.Add((IxraRa.ZenviRio.PurchaseOrderItem)((IxraRa.ZenviRio.PurchaseOrderItem)this[i]).Clone());
+        coll.Add(UnwrapHelper((IxraRa.ZenviRio.PurchaseOrderItem)((IxraRa.ZenviRio.PurchaseOrderItem)this[i]).Clone()));
       }
       return new PurchaseOrderItemList(coll, readOnly);
     }
