@@ -337,7 +337,7 @@ namespace IxraRa.ZenviRio {
 			QuickBooksInterop.ItemList lst = new QuickBooksInterop.ItemList();
 			for (int i = 0; i < this.Count; i++)
 			{
-				lst.Add(this[i].Clone());
+				lst.Add(UnwrapHelper(this[i].Clone()));
 			}
 			return new SalesTaxItemList(lst, this.readOnly);
 		}
