@@ -661,7 +661,7 @@ namespace App.Channels
                 }
               }
             }
-            skip = rowCount > this.limit && this.limit >= 1;
+            skip = rowCount >= this.limit && this.limit >= 1;
             if (!skip) {
               rowCount++;
               skip = rowCount >= this.limit && this.limit >= 1 || maxResults < chunkSize;
