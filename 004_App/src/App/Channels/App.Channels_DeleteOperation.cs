@@ -96,6 +96,9 @@ namespace App.Channels {
           "  <Id>" + ValueHelper.vf(id) + "</Id>\r\n" +
           "  <SyncToken>" + ValueHelper.vf(Parameters.Ry("synctoken")) + "</SyncToken>\r\n" +
           "</" + entityName + ">\r\n";
+        if (bodyOnly) {
+          return requestBody;
+        }
       }
 
       query.M("operation", "delete");
