@@ -516,14 +516,17 @@ namespace IxraRa
 			private void InvokeEvent(System.Delegate onEventDelegate, object onEventArgs) {
 				lock (syncObj) {
 					bool finished = false;
+					Exception handlerError = null;
 					invoker.Post(
 						delegate(object obj) {
 							try {
 								onEventDelegate.DynamicInvoke(new object[]{this, onEventArgs});
+							} catch (Exception ex) {
+								handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex;
 							} finally {
 								// Set in a finally block so the waiting loop ends even when the
-								// handler throws. That exception stays on the context's thread and
-								// does not reach the catch in the Fire methods.
+								// handler throws. That exception is rethrown after the wait, so it
+								// reaches the catch in the Fire methods.
 								finished = true;
 							}
 						}, null
@@ -534,6 +537,7 @@ namespace IxraRa
 					while (!finished) {
 						QuickBooksInterop.ThreadWaiter.Wait(syncObj, 10);
 					}
+					if (handlerError != null) throw handlerError;
 				}
 			}
 			
