@@ -376,14 +376,17 @@ namespace IxraRa.ZenviRio {
 		/// Runs a handler on the InvokeThrough context and blocks the calling thread until it has
 		/// run. Post queues the work and returns at once, so the loop polls the finished flag every
 		/// 10 ms under syncObj. The finally block sets the flag even when the handler throws, so
-		/// the wait still ends; that exception stays on the target context.
+		/// the wait still ends; that exception is rethrown to the caller after the wait.
 		/// </summary>
 		private void InvokeEvent(Delegate onEventDelegate, object onEventArgs) {
 			lock (syncObj) {
 				bool finished = false;
+				Exception handlerError = null;
 				invoker.Post(delegate(object obj) {
 					try {
 						onEventDelegate.DynamicInvoke(new object[] { this, onEventArgs });
+					} catch (Exception ex) {
+						handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex;
 					} finally {
 						finished = true;
 					}
@@ -393,6 +396,7 @@ namespace IxraRa.ZenviRio {
 				// directly when invoker equals SynchronizationContext.Current.
 				while (!finished)
 					QuickBooksInterop.ThreadWaiter.Wait(syncObj, 10);
+				if (handlerError != null) throw handlerError;
 			}
 		}
 		
