@@ -390,6 +390,7 @@ namespace IxraRa.ZenviRio
 			lock (syncObj)
 			{
 				bool finished = false;
+				Exception handlerError = null;
 				// The flag is set in a finally block, so an exception thrown by a handler still
 				// ends the wait loop instead of leaving the firing thread waiting.
 				invoker.Post(delegate(object obj)
@@ -398,6 +399,7 @@ namespace IxraRa.ZenviRio
 						{
 							onEventDelegate.DynamicInvoke(new object[] { this, onEventArgs });
 						}
+						catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
 						finally
 						{
 							finished = true;
@@ -407,6 +409,7 @@ namespace IxraRa.ZenviRio
 				while (!finished)
 					// Yield to the other thread
 					QuickBooksInterop.ThreadWaiter.l(syncObj, 10);
+				if (handlerError != null) throw handlerError;
 			}
 		}
 
