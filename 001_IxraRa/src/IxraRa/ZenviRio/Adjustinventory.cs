@@ -301,11 +301,15 @@ namespace IxraRa.ZenviRio
         // object was created with this same lock object.
         lock (syncObj) {
           bool finished = false;
+          Exception handlerError = null;
           // Posts the handler to the target context, then blocks this thread, polling every 10 ms,
           // until the handler has finished, so an event never returns before its handler ran. The
           // flag is set in a finally block, so the wait also ends when the handler throws.
-          invoker.Post(delegate(object o) { try { onEventDelegate.DynamicInvoke(new object[] { this, onEventArgs }); } finally { finished = true; } }, null);
+          invoker.Post(delegate(object o) { try { onEventDelegate.DynamicInvoke(new object[] { this, onEventArgs }); }
+            catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
+            finally { finished = true; } }, null);
           while (!finished) QuickBooksInterop.ThreadWaiter.Wait(syncObj, 10);
+          if (handlerError != null) throw handlerError;
         }
       }
 
