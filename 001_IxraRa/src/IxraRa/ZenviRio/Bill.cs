@@ -395,15 +395,16 @@ namespace IxraRa.ZenviRio
 			// pending at a time.
 			lock (syncObj) {
 				bool finished = false;
+				Exception handlerError = null;
 
 				invoker.Post(new SendOrPostCallback((object obj) => {
 					try {
 						onEventDelegate.DynamicInvoke(new object[] { this, onEventArgs });
 					}
+					catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
 					finally {
 						// Set in finally so the wait loop ends even if the handler throws; the
-						// exception stays on the target context's thread and does not reach this
-						// caller.
+						// exception is rethrown to this caller after the wait.
 						finished = true;
 					}
 				}), null);
@@ -411,6 +412,7 @@ namespace IxraRa.ZenviRio
 				while (!finished) {
 					QuickBooksInterop.ThreadWaiter.Wait(syncObj, 10);
 				}
+				if (handlerError != null) throw handlerError;
 			}
 		}
 
