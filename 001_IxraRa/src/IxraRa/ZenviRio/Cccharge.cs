@@ -438,6 +438,7 @@ namespace IxraRa.ZenviRio
             lock (syncObj)
             {
                 Boolean finished = false;
+                Exception handlerError = null;
                 // The callback runs on the target context while this thread holds syncObj and
                 // polls the flag every 10 ms, so Fire* returns only after the handler has
                 // finished; a handler that never returns blocks the firing thread forever.
@@ -447,11 +448,11 @@ namespace IxraRa.ZenviRio
                     {
                         onEventDelegate.DynamicInvoke(this, onEventArgs);
                     }
+                    catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
                     finally
                     {
                         // Set in finally so the wait loop ends even when the handler throws; such
-                        // an exception is raised on the target context, not back to the firing
-                        // thread.
+                        // an exception is rethrown to the firing thread after the wait.
                         finished = true;
                     }
                 }, null);
@@ -460,6 +461,7 @@ namespace IxraRa.ZenviRio
                 {
                     ThreadWaiter.Wait(syncObj, 10);
                 }
+                if (handlerError != null) throw handlerError;
             }  
         }
     
