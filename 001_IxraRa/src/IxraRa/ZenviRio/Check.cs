@@ -365,18 +365,22 @@ namespace IxraRa.ZenviRio {
 			// Shouldn't get called unless invoker is set and doesn't match current thread
 			lock (syncObj) {// This lock ensures events are invoked sequentially and only once the calling thread has synchronized its own data and settings.
 				// The flag is set in a finally block so that the waiting thread is released even
-				// when the handler throws. An exception from a posted handler is raised on the
-				// invoker's thread, so the catch in the Fire methods never sees it.
+				// when the handler throws. An exception from a posted handler is rethrown here
+				// after the wait, so the catch in the Fire methods sees it.
 				bool finished = false;
+				Exception handlerError = null;
 				invoker.Post(delegate {
 					try {
 					    onEventDelegate.DynamicInvoke(new Object[] {this, onEventArgs});
+					} catch (Exception ex) {
+					    handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex;
 					} finally {
 					     finished = true;
 					}
 				}, null);
 				// While the above registered delegate finishes it own execution, keep in sync with it.
 				while (!finished) ThreadWaiter.Wait(syncObj, 10);
+				if (handlerError != null) throw handlerError;
 			}
 		}
 		#endregion
