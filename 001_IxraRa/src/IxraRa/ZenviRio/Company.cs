@@ -339,22 +339,24 @@ namespace IxraRa.ZenviRio
 		void InvokeEvent(System.Delegate onEventDelegate, object onEventArgs) {
 			lock (syncObj) {
 				bool finished = false;
+				Exception handlerError = null;
 				invoker.Post((object obj) => {
 					try 
 					{ 
 						onEventDelegate.DynamicInvoke(new object[] { this, onEventArgs }); 
 					}
+					catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
 					finally 
 					{ 
 						// Set in finally so the waiting loop ends even when the handler throws.
-						// The exception surfaces from DynamicInvoke on the invoker's thread, not
-						// in the Fire method that waits.
+						// The exception is rethrown to the Fire method that waits, after the wait.
 						finished = true;
 					}
 				}, null);
 
 				while (!finished) 
 					QuickBooksInterop.ThreadWaiter.l(syncObj, 10);
+				if (handlerError != null) throw handlerError;
 			}
 		}
 		
