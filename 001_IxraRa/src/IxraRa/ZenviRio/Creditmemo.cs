@@ -1387,18 +1387,22 @@ namespace IxraRa.ZenviRio {
 			// outstanding at a time per component.
 			lock (syncObj) {
 				bool finished = false;
+				Exception handlerError = null;
 				// Post is asynchronous; the wait loop below turns it into a synchronous call. If
 				// the target context never pumps its queue, this thread waits forever.
 				invoker.Post(new System.Threading.SendOrPostCallback(obj => {
 					try {
 						onEventDelegate.DynamicInvoke(new object[] {this, onEventArgs});
+					} catch (Exception ex) {
+						handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex;
 					} finally {
 						// Set in finally so the waiting thread is released even when the handler
-						// throws; the exception itself surfaces on the invoker's thread, not here.
+						// throws; the exception itself is rethrown here after the wait.
 						finished = true;
 					}
 				}), null);
 				while (!finished) QuickBooksInterop.ThreadWaiter.Wait(syncObj, 10);
+				if (handlerError != null) throw handlerError;
 			}
 		}
 		private System.Threading.SynchronizationContext invoker;
