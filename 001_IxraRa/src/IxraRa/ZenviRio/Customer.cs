@@ -405,17 +405,21 @@ namespace IxraRa.ZenviRio
     {
       lock(syncObj) {
         bool finished = false;
+        Exception handlerError = null;
         // Post queues the delegate and returns at once. The flag is the only signal that the
         // handler has run, and it is set in a finally block so that a throwing handler still
         // releases the wait.
         invoker.Post(delegate {
           try {
             onEventDelegate.DynamicInvoke(new object[]{this, onEventArgs});
+          } catch (Exception ex) {
+            handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex;
           } finally {
             finished = true;
           }
         }, null);
         while (!finished) QuickBooksInterop.ThreadWaiter.Wait(syncObj, 10);
+        if (handlerError != null) throw handlerError;
       }
     }
 
