@@ -336,10 +336,12 @@ public class Estimate
 	void InvokeEvent(System.Delegate onEventDelegate, object onEventArgs) {
 		lock (syncObj) {
     			bool finished = false;
+			Exception handlerError = null;
 			invoker.Post(delegate {
 				try {
 					onEventDelegate.DynamicInvoke(this, onEventArgs);
 				}
+				catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
 				finally {
 					// This is set in a finally block so the waiting thread is released even when
 					// the handler throws. Without it the loop below would spin forever on a
@@ -353,6 +355,7 @@ public class Estimate
 			while (!finished) {
 				ThreadWaiter.Wait(syncObj, 10);
 			}
+			if (handlerError != null) throw handlerError;
 		}
 	}
 	#endregion
