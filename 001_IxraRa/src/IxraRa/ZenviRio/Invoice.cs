@@ -520,6 +520,7 @@ namespace IxraRa.ZenviRio
 			lock (syncObj) 
 			{
 				bool finished = false;
+				Exception handlerError = null;
 				invoker.Post(
 					delegate 
 					{
@@ -527,11 +528,12 @@ namespace IxraRa.ZenviRio
 						{
 							onEventDelegate.DynamicInvoke(this, onEventArgs);
 						} 
+						catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
 						finally 
 						{
 							// Set in finally so the waiting loop ends even when the handler
-							// throws. The exception itself stays on the invoker's thread and does
-							// not reach the firing thread.
+							// throws. The exception itself is rethrown to the firing thread after
+							// the wait.
 							finished = true;
 						}
 					},
@@ -539,6 +541,7 @@ namespace IxraRa.ZenviRio
 				);
 				while (!finished) 
 					ThreadWaiter.Wait(syncObj, 10);
+				if (handlerError != null) throw handlerError;
 			}
 		}
 		
