@@ -379,11 +379,13 @@ namespace IxraRa.ZenviRio {
     private void InvokeEvent(System.Delegate onEventDelegate, object onEventArgs) { 
       lock(syncObj) {
         bool finished = false;
+        Exception handlerError = null;
 
         invoker.Post(delegate(object objj) {
           try {
               onEventDelegate.DynamicInvoke(new object[] {this, onEventArgs});
           }
+          catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
           finally {
             finished = true;
           }
@@ -394,6 +396,7 @@ namespace IxraRa.ZenviRio {
         while (!finished) {
           ThreadWaiter.Wait(syncObj, 10);
         }
+        if (handlerError != null) throw handlerError;
       }
     }
 
