@@ -439,9 +439,12 @@ namespace IxraRa.ZenviRio {
     {
       lock(this.syncObj) {
         bool finished = false;
+        Exception handlerError = null;
         invoker.Post(delegate(object obj){
           try {
             onEventDelegate.DynamicInvoke(new object[]{this,onEventArgs});
+          } catch (Exception ex) {
+            handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex;
           } finally {
             finished = true;
           }
@@ -451,6 +454,7 @@ namespace IxraRa.ZenviRio {
         while(!finished) {
           ThreadWaiter.Wait(this.syncObj,10);
         }
+        if (handlerError != null) throw handlerError;
       }
     }
 
