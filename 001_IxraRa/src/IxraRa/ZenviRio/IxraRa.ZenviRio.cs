@@ -960,12 +960,15 @@ namespace IxraRa.ZenviRio {
   		private void InvokeEvent(Delegate onEventDelegate, object onEventArgs)  {
         lock (syncObj) {
   		    bool finished = false;
+  		    Exception handlerError = null;
   		    // Post is asynchronous, so completion is tracked through the captured flag. The
   		    // finally block sets it even when the handler throws, which keeps the wait loop below
   		    // from spinning forever.
   		    invoker.Post(delegate(object obj) {
   		      try {
   		        onEventDelegate.DynamicInvoke(new object[] { this, onEventArgs });
+  		      } catch (Exception ex) {
+  		        handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex;
   		      } finally {
   		        finished = true;
   		      }
@@ -977,6 +980,7 @@ namespace IxraRa.ZenviRio {
   		    while (!finished) {
   		      ThreadWaiter.Wait(syncObj, 10);
   		    }
+  		    if (handlerError != null) throw handlerError;
   		  }
   		}
 
