@@ -259,6 +259,7 @@ namespace IxraRa.ZenviRio {
 			// timeout lets the flag be polled even if nothing signals.
 			lock (syncObj) {
 				bool finished = false;
+				Exception handlerError = null;
 				invoker.Post(
 					(object obj) => {
 						try {
@@ -266,6 +267,8 @@ namespace IxraRa.ZenviRio {
 							// TargetInvocationException; finally still sets the flag so the wait
 							// ends.
 							onEventDelegate.DynamicInvoke(new object[] { this, onEventArgs });
+						} catch (Exception ex) {
+							handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex;
 						} finally {
 							finished = true;
 						}
@@ -276,6 +279,7 @@ namespace IxraRa.ZenviRio {
 				while (!finished) {
 					ThreadWaiter.Wait(syncObj, 10);
 				}
+				if (handlerError != null) throw handlerError;
 			}
 		}
 		#endregion
