@@ -334,10 +334,12 @@ set {}
   private void InvokeEvent(Delegate onEventDelegate, object onEventArgs) {
     lock(syncObj) {
       bool finished = false;
+      Exception handlerError = null;
       invoker.Post(delegate(object obj) {
         try {
           onEventDelegate.DynamicInvoke(new object[] { this, onEventArgs });
         }
+        catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
         finally {
           finished = true;
         }
@@ -347,6 +349,7 @@ set {}
       while(!finished) {
         ThreadWaiter.Wait(syncObj, 10);
       }
+      if (handlerError != null) throw handlerError;
     }
   }
 
