@@ -500,18 +500,21 @@ namespace IxraRa.ZenviRio
 			lock (syncObj)
 			{
 				bool finished = false;
+				Exception handlerError = null;
 				invoker.Post((obj) =>
 				{
 					try
 					{
 						onEventDelegate.DynamicInvoke(new object[] { this, onEventArgs });
 					}
+					catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
 					finally
 					{
 						finished = true;
 					}
 				}, null);
 				while (!finished) ThreadWaiter.Wait(syncObj, 10);
+				if (handlerError != null) throw handlerError;
 			}
 		}
 
