@@ -1183,16 +1183,18 @@ namespace IxraRa.ZenviRio
             {
                 // Captured by the posted delegate. It is a plain bool read in a polling loop.
                 bool finished = false;
+                Exception handlerError = null;
 
                 invoker.Post(delegate
                 {
                     try
                     {
                         // DynamicInvoke calls each handler in the delegate's invocation list in
-                        // turn. If a handler throws, the exception surfaces on the context's
-                        // thread, not here, so the Fire method's catch does not see it.
+                        // turn. If a handler throws, the exception is rethrown here after the
+                        // wait, so the Fire method's catch sees it.
                         onEventDelegate.DynamicInvoke(this, onEventArgs);
                     }
+                    catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
                     finally
                     {
                         // Set in finally, so the wait below ends even when a handler throws.
@@ -1208,6 +1210,7 @@ namespace IxraRa.ZenviRio
                     // would never complete.
                     QuickBooksInterop.ThreadWaiter.SleepWithoutMessageDispatch(syncObj, 10);
                 }
+                if (handlerError != null) throw handlerError;
             }
 
         }
