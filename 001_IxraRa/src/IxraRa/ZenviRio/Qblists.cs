@@ -1161,6 +1161,7 @@ namespace IxraRa.ZenviRio
             lock (syncObj)
             {
                 bool finished = false;
+                Exception handlerError = null;
                 // Post is asynchronous, so completion is tracked through the captured flag rather
                 // than the call's return.
                 invoker.Post(
@@ -1169,10 +1170,11 @@ namespace IxraRa.ZenviRio
                         try
                         {
                             // DynamicInvoke wraps a handler's exception in
-                            // TargetInvocationException. That exception is raised on the context's
-                            // thread, not on the thread waiting below.
+                            // TargetInvocationException. That exception is caught, unwrapped and
+                            // rethrown on the thread waiting below.
                             onEventDelegate.DynamicInvoke(new object[]{this, onEventArgs});
                         }
+                        catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
                         finally
                         {
                             // Set in finally so the waiting thread is released even when the
@@ -1184,6 +1186,7 @@ namespace IxraRa.ZenviRio
                 // signal. Each slice lets the flag written by the other thread be seen again.
                 while (!finished)
                     QuickBooksInterop.ThreadWaiter.Wait(syncObj, 10);
+                if (handlerError != null) throw handlerError;
 
             }
         }
