@@ -361,13 +361,15 @@ namespace IxraRa.ZenviRio
             lock (syncObj)
             {
                 bool finished = false;
+                Exception handlerError = null;
                 // The callback always sets finished in its finally block, so an exception thrown
-                // by the handler still releases the waiting thread. That exception then surfaces
-                // on the posting context, not here.
+                // by the handler still releases the waiting thread. That exception is then rethrown
+                // here after the wait.
                 invoker.Post((object obj) => {
                     try {
                         onEventDelegate.DynamicInvoke(new object[] {this, onEventArgs});
                     }
+                    catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
                     finally {
                         finished = true;
                     }
@@ -378,6 +380,7 @@ namespace IxraRa.ZenviRio
                 {
                     QuickBooksInterop.ThreadWaiter.Wait(syncObj, 10);
                 }
+                if (handlerError != null) throw handlerError;
             }
         }
 		private QuickBooksInterop.ObjectQuery obj;
