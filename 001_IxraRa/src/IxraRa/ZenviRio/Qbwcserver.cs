@@ -667,15 +667,18 @@ namespace IxraRa.ZenviRio {
 		/// finished, so values the handler writes into the event args are in place when the caller
 		/// copies them back. Holding syncObj makes only one marshalled event run at a time. The
 		/// wait polls in 10 ms slices. The finally sets the flag even when the handler throws, so
-		/// the wait always ends. Such an exception is raised on the context's thread, not here, so
-		/// the Fire methods' catch blocks never see it.
+		/// the wait always ends. Such an exception is rethrown here after the wait, so the Fire
+		/// methods' catch blocks see it.
 		/// </summary>
 		private void InvokeEvent(Delegate onEventDelegate, Object onEventArgs) {
 			lock (syncObj) {
 				bool finished = false;
+				Exception handlerError = null;
 				invoker.Post(delegate(object obj) {
 					try {
 						onEventDelegate.DynamicInvoke(new Object[] {this, onEventArgs});
+					} catch (Exception ex) {
+						handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex;
 					} finally {
 						finished = true;
 					}
@@ -683,6 +686,7 @@ namespace IxraRa.ZenviRio {
 				while (!finished) {
 					ThreadWaiter.l(syncObj, 10);
 				}
+				if (handlerError != null) throw handlerError;
 			}
 		}
 
