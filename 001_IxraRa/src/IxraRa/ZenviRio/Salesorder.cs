@@ -541,6 +541,7 @@ namespace IxraRa.ZenviRio {
       lock(syncObj)
       {
         bool finished = false;
+        Exception handlerError = null;
         // Post is asynchronous. The loop below turns it into a blocking call while polling on
         // syncObj.
         invoker.Post(new SendOrPostCallback(
@@ -548,10 +549,11 @@ namespace IxraRa.ZenviRio {
             {
             try
             {
-            // A handler exception is raised on the target context, not here. Callers therefore
-            // cannot catch it on this path.
+            // A handler exception is rethrown to the caller after the wait, so callers can catch
+            // it on this path.
             onEventDelegate.DynamicInvoke(new Object[] { this, onEventArgs });
             }
+            catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
             finally
             {
             // The flag is set in finally, so a throwing handler still releases the waiting thread.
@@ -562,6 +564,7 @@ namespace IxraRa.ZenviRio {
         // Re-checks about every 10 ms until the posted callback has run.
         while (!finished)
           QuickBooksInterop.ThreadWaiter.Wait(syncObj, 10);
+        if (handlerError != null) throw handlerError;
       }
     }
 
