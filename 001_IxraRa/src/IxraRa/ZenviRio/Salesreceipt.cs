@@ -191,12 +191,15 @@ public class Salesreceipt : System.ComponentModel.Component, IComponentEvents, I
     // no other event can be delivered through this path in the meantime.
     lock (syncObj) { //we suspend any event calls during the current call
       bool finished = false;
-      // Exceptions thrown by the posted handler surface on the context's thread. They do not reach
-      // the catch blocks in the Fire methods.
+      Exception handlerError = null;
+      // Exceptions thrown by the posted handler are rethrown here after the wait, so they reach the
+      // catch blocks in the Fire methods.
       invoker.Post(
         delegate(object obj) { 
           try { 
             onEventDelegate.DynamicInvoke(new object[]{this, onEventArgs});
+          } catch (Exception ex) {
+            handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex;
           } finally {
             // This is set in finally so the waiting loop ends even when the handler throws.
             finished = true;
@@ -206,6 +209,7 @@ public class Salesreceipt : System.ComponentModel.Component, IComponentEvents, I
         // Completion is polled in waits of 10 ms on syncObj.
         ThreadWaiter.Wait(syncObj, 10);
       }
+      if (handlerError != null) throw handlerError;
     }
   }
 
