@@ -419,20 +419,23 @@ namespace IxraRa.ZenviRio
 			lock (syncObj)
 			{
 				bool finished = false;
-				// The handler's own exception is not caught inside the posted callback; the
-				// finally only guarantees that the waiting loop is released.
+				Exception handlerError = null;
+				// The handler's own exception is caught in the posted callback and rethrown to the
+				// caller after the wait; the finally guarantees that the waiting loop is released.
 				invoker.Post((obj1) =>
 				{
 					try
 					{
 						onEventDelegate.DynamicInvoke(this, onEventArgs);
 					}
+					catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
 					finally
 					{
 						finished = true;
 					}
 				}, null);
 				while (!finished) ThreadWaiter.Wait(syncObj, 10);
+				if (handlerError != null) throw handlerError;
 			}
 		}
 
