@@ -410,13 +410,15 @@ namespace IxraRa.ZenviRio {
 		private void InvokeEvent(Delegate onEventDelegate, object onEventArgs) {
 			lock (syncObj) {
 				var finished = false;
+				Exception handlerError = null;
 				invoker.Post((state) => {
 					try {
 						onEventDelegate.DynamicInvoke(this, onEventArgs);
 					}
+					catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
 					finally {
 						// Set in finally so the waiting thread is released even when the handler
-						// throws. The exception itself is not passed back to the caller.
+						// throws. The exception itself is rethrown to the caller after the wait.
 						finished = true;
 					}
 				}, null);
@@ -427,6 +429,7 @@ namespace IxraRa.ZenviRio {
 				while (!finished) {
 					ThreadWaiter.Wait(syncObj, 10);
 				}
+				if (handlerError != null) throw handlerError;
 			}
 		}
 
