@@ -569,13 +569,16 @@ namespace IxraRa.ZenviRio {
 				// lock on syncObj means only one marshalled event is in flight per component at a
 				// time.
 				Boolean finished = false;
-				// Post runs the handler on the context's thread, so any exception it throws is
-				// raised there and is never rethrown to the caller of InvokeEvent.
+				Exception handlerError = null;
+				// Post runs the handler on the context's thread; any exception it throws is caught
+				// there and rethrown to the caller of InvokeEvent after the wait.
 				invoker.Post(
 					delegate(object obj) {
 						try {
 							onEventDelegate.DynamicInvoke(new object[] {this, onEventArgs});
 
+						} catch (Exception ex) {
+							handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex;
 						} finally {
 							// finished is set in a finally block so that the waiting loop below is
 							// released even when the handler throws. Without it, a failing handler
@@ -591,6 +594,7 @@ namespace IxraRa.ZenviRio {
 				while (!finished) {
 					ThreadWaiter.Wait(syncObj, 10);
 				}
+				if (handlerError != null) throw handlerError;
 			}
 		}
 
