@@ -917,6 +917,7 @@ namespace IxraRa.ZenviRio
 			lock (syncObj)
 			{
 				bool finished = false;
+				Exception handlerError = null;
 				// The delegate's own parameter is unused, and the arguments are captured from the
 				// enclosing scope.
 				invoker.Post(delegate(Object obj)
@@ -925,11 +926,12 @@ namespace IxraRa.ZenviRio
 						{
 							onEventDelegate.DynamicInvoke(this, onEventArgs);
 						}
+						catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
 						finally
 						{
 							// This is set in finally, so the waiting thread is released even when
-							// the handler throws. The exception itself surfaces on the invoker's
-							// thread, not to the caller.
+							// the handler throws. The exception itself is rethrown to the caller
+							// after the wait.
 							finished = true;
 						}
 					}, null);
@@ -939,6 +941,7 @@ namespace IxraRa.ZenviRio
 				// waits.
 				while (!finished)
 					QuickBooksInterop.ThreadWaiter.l(syncObj, 10);
+				if (handlerError != null) throw handlerError;
 			}
 		}
 		#endregion
