@@ -43,7 +43,7 @@ throw uSP.H("500","Attempted to execute an unsupported query: {0}",new object[] 
 tableName = parser.GetSelect().GetTableName();
 // Recurring tables return rows of every recurring type, so sY later keeps only rows whose type
 // matches the table.
-check = !((hi.MH(tableName,"RecurringInvoiceTransactions") || hi.MH(tableName,"RecurringBillTransactions") || hi.MH(tableName,"RecurringJournalEntryTransactions") || hi.MH(tableName,"RecurringJournalEntryTransactionsLineItems") || hi.MH(tableName,"RecurringInvoiceTransactionsLineItems") || hi.MH(tableName,"RecurringEstimateTransactions") || hi.MH(tableName,"RecurringEstimateTransactionsLineItems") || hi.MH(tableName,"RecurringSalesReceiptTransactions") || hi.MH(tableName,"RecurringSalesReceiptTransactionsLineItems") || hi.MH(tableName,"RecurringCreditMemoTransactions") || hi.MH(tableName,"RecurringCreditMemoTransactionsLineItems") || hi.MH(tableName,"RecurringDepositTransactions") || hi.MH(tableName,"RecurringDepositTransactionsLineItems") || hi.MH(tableName,"RecurringPurchaseTransactions") || hi.MH(tableName,"RecurringPurchaseTransactionsLineItems") || hi.MH(tableName,"RecurringRefundReceiptTransactions") || hi.MH(tableName,"RecurringRefundReceiptTransactionsLineItems") || hi.MH(tableName,"RecurringTransferTransactions")));
+check = !((hi.MH(tableName,"RecurringInvoiceTransactions") || hi.MH(tableName,"RecurringBillTransactions") || hi.MH(tableName,"RecurringJournalEntryTransactions") || hi.MH(tableName,"RecurringJournalEntryTransactionsLineItems") || hi.MH(tableName,"RecurringInvoiceTransactionsLineItems") || hi.MH(tableName,"RecurringEstimateTransactions") || hi.MH(tableName,"RecurringEstimateTransactionsLineItems") || hi.MH(tableName,"RecurringSalesReceiptTransactions") || hi.MH(tableName,"RecurringSalesReceiptTransactionsLineItems") || hi.MH(tableName,"RecurringCreditMemoTransactions") || hi.MH(tableName,"RecurringCreditMemoTransactionsLineItems") || hi.MH(tableName,"RecurringDepositTransactions") || hi.MH(tableName,"RecurringDepositTransactionsLineItems") || hi.MH(tableName,"RecurringPurchaseTransactions") || hi.MH(tableName,"RecurringPurchaseTransactionsLineItems") || hi.MH(tableName,"RecurringRefundReceiptTransactions") || hi.MH(tableName,"RecurringRefundReceiptTransactionsLineItems") || hi.MH(tableName,"RecurringVendorCreditTransactions") || hi.MH(tableName,"RecurringVendorCreditTransactionsLineItems") || hi.MH(tableName,"RecurringTransferTransactions")));
 if(!check) {
 this.isRecurringTable = true;}
 uER queryBuilder = new uER();
@@ -231,9 +231,9 @@ if(!check) {
 int requestedLimit = limit;
 check = parser.GetSelect().GetOffset() <= 0;
 if(!check) {
-// The SQL OFFSET is used directly as the service's one-based start position; any value below 1
-// falls back to 1.
-page = parser.GetSelect().GetOffset();
+// The service's start position counts from 1, so it is the SQL OFFSET plus one; any value
+// below 1 falls back to 1.
+page = parser.GetSelect().GetOffset() + 1;
 check = page >= 1;
 if(!check) {
 page = 1;
@@ -242,7 +242,7 @@ page = 1;
 check = limit <= 0;
 if(!check) {
 // A positive LIMIT is widened by the starting position so the total still covers the requested
-// rows after skipping. For example, LIMIT 10 with OFFSET 5 gives a limit of 15.
+// rows after skipping. For example, LIMIT 10 with OFFSET 5 gives a limit of 16.
 limit = limit + page;
 } else {
 limit = 0;
