@@ -1,4 +1,4 @@
-''' <summary>Job 8: ATPEG confirmation files; job 10: file zip/encrypt/decrypt; job 17: unimportable export.</summary>
+''' <summary>ATPEG confirmation files; file zip/encrypt/decrypt; unimportable export.</summary>
 Public Class FileTests
     Implements IClassFixture(Of SqlFixture)
 

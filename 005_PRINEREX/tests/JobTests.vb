@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 11: QuickBooks Desktop write-back; job 15: email mark/unmark and send; job 18: migrate to SQL Server.
+''' QuickBooks Desktop write-back; email mark/unmark and send; migrate to SQL Server.
 ''' </summary>
 Public Class JobTests
     Implements IClassFixture(Of SqlFixture)

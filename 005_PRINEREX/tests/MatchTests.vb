@@ -1,4 +1,4 @@
-''' <summary>Job 4: manual matching; job 5: matching options; job 6: categorise records; job 20: change period.</summary>
+''' <summary>Manual matching; matching options; categorise records; change period.</summary>
 Public Class MatchTests
     Implements IClassFixture(Of SqlFixture)
 

@@ -1,4 +1,4 @@
-''' <summary>Job 12: QuickBooks Online connect, download into tblHoldingGLIntegration and process, against stubs/QuickBooksOnline and its sample company.</summary>
+''' <summary>QuickBooks Online connect, download into tblHoldingGLIntegration and process, against stubs/QuickBooksOnline and its sample company.</summary>
 Public Class QboTests
     Implements IClassFixture(Of SqlFixture), IDisposable
 

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Job 7: recurring entries (the recurring window and the report grid's group items share one
-''' path); job 2: the grid's pre-notes and change dates.
+''' Recurring entries (the recurring window and the report grid's group items share one
+''' path); the grid's pre-notes and change dates.
 ''' </summary>
 Public Class RecurringTests
     Implements IClassFixture(Of SqlFixture)

@@ -1,4 +1,4 @@
-''' <summary>Job 2: the report grid (Run, a record delete, Excel and PDF export) and job 3: delete last import.</summary>
+''' <summary>The report grid (Run, a record delete, Excel and PDF export) and delete last import.</summary>
 Public Class ReportTests
     Implements IClassFixture(Of SqlFixture)
 
@@ -254,7 +254,7 @@ Public Class ReportTests
     End Sub
 End Class
 
-''' <summary>Job 3: delete last import (the host calls DeleteLastImport).</summary>
+''' <summary>Delete last import (the host calls DeleteLastImport).</summary>
 Public Class ImportTests
     Implements IClassFixture(Of SqlFixture)
 

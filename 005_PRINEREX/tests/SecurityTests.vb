@@ -1,4 +1,4 @@
-''' <summary>Job 13: security login, a role permission and the users report; job 14: change password.</summary>
+''' <summary>Security login, a role permission and the users report; change password.</summary>
 Public Class SecurityTests
     Implements IClassFixture(Of SqlFixture)
 

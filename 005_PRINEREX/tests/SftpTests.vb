@@ -1,4 +1,4 @@
-''' <summary>Job 9: SFTP transmission (frmSSHTransmit2) to an OpenSSH server this test starts on 127.0.0.1.</summary>
+''' <summary>SFTP transmission (frmSSHTransmit2) to an OpenSSH server this test starts on 127.0.0.1.</summary>
 Public Class SftpTests
     Implements IClassFixture(Of SqlFixture), IDisposable
 

@@ -1,4 +1,4 @@
-''' <summary>Job 1: the host's start and the account connect (GetConnections).</summary>
+''' <summary>The host's start and the account connect (GetConnections).</summary>
 Public Class StartTests
     Implements IClassFixture(Of SqlFixture)
 
