@@ -1,4 +1,4 @@
-// More of ColumnDefinition (App/Channels/jkEj.cs): the column EntitySchemaLoader builds from a
+// More of ColumnDefinition (App/Channels/ReportRequestHandler.cs): the column EntitySchemaLoader builds from a
 // schema row or a custom field and writes as one metadata row. The report reader uses only the
 // ColumnName and ColumnType fields of the other part.
 using System;
