@@ -135,7 +135,7 @@ namespace IxraRa.Tests
 				customer.SetCustomerName("Acme Supplies");                 // CustomerName
 				customer.SetPhone("555-0100");                             // Phone
 				customer.Add();
-				string id = customer.GetOutgoingXml();                     // RefId
+				string id = customer.GetListId();                     // RefId
 				customer.InitializeSession();
 
 				Assert.NotEqual("", id);

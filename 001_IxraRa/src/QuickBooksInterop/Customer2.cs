@@ -281,7 +281,7 @@ protected internal override void ResetFields()
  Fields[48] = JobTypeRef;
  Fields[49] = this.Notes;
  Fields[41] = this.PreferreobmeRiaMethodRef;
- // SetDataExtensions puts its card back in slot 42, so this index must match there.
+ // SetCreditCard puts its card back in slot 42, so this index must match there.
  Fields[42] = CreditCard;
  Fields[55] = ShippingAddressBlock;
  Fields[56] = BillingAddressBlock;
@@ -316,7 +316,7 @@ public CreditCardInfo GetCreditCard()
 /// <summary>
 /// Sets the credit card information of this customer; null creates an empty one.
 /// </summary>
-public void SetDataExtensions(CreditCardInfo card)
+public void SetCreditCard(CreditCardInfo card)
 {
  CreditCard = card;
  // A null card is replaced by an empty one so slot 42 is never null.
@@ -327,7 +327,7 @@ public void SetDataExtensions(CreditCardInfo card)
 /// <summary>
 /// Gets the ListID of this customer.
 /// </summary>
-public string GetOutgoingXml()
+public string GetListId()
 {
  return ListId.GetValue();
 }
@@ -335,7 +335,7 @@ public string GetOutgoingXml()
 /// <summary>
 /// Gets the name of this customer.
 /// </summary>
-public string GetProductName()
+public string GetCustomerName()
 {
  return CustomerName.GetValue();
 }
@@ -343,7 +343,7 @@ public string GetProductName()
 /// <summary>
 /// Tells whether this customer is active.
 /// </summary>
-public bool GetTxnLineId()
+public bool GetIsActive()
 {
  return IsActive.GetFlag();
 }
@@ -359,7 +359,7 @@ public string GetQbXmlVersion()
 /// <summary>
 /// Gets the ListID of the parent of this customer.
 /// </summary>
-public string IsExtendedRegion()
+public string GetParentId()
 {
  return ParentRef.GetListId();
 }
@@ -367,7 +367,7 @@ public string IsExtendedRegion()
 /// <summary>
 /// Gets the company name of this customer.
 /// </summary>
-public string BuildIncludeRetElements()
+public string GetCompanyName()
 {
  return CompanyName.GetValue();
 }
@@ -407,7 +407,7 @@ public void SetIsActive(bool value)
 /// <summary>
 /// Sets the full name of the parent of this customer.
 /// </summary>
-public void AddDataExt(string value)
+public void SetParentName(string value)
 {
  ParentRef.SetFullName(value);
 }
@@ -415,7 +415,7 @@ public void AddDataExt(string value)
 /// <summary>
 /// Sets the ListID of the parent of this customer.
 /// </summary>
-public void FindFieldIndex(string value)
+public void SetParentId(string value)
 {
  ParentRef.SetListId(value);
 }
@@ -463,7 +463,7 @@ public string GetAltContactName()
 /// <summary>
 /// Sets the name of the customer's contact.
 /// </summary>
-public void HasXPath(string value)
+public void SetContactName(string value)
 {
  ContactNameField.ResetAndParse(value);
 }
@@ -471,7 +471,7 @@ public void HasXPath(string value)
 /// <summary>
 /// Sets the name of the customer's alternate contact.
 /// </summary>
-public void GetCustomField(string value)
+public void SetAltContactName(string value)
 {
  AltContactName.SetText(value);
 }

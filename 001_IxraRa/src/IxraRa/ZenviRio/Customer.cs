@@ -94,10 +94,10 @@ namespace IxraRa.ZenviRio
         // both sides share one monitor.
         obj = new QuickBooksInterop.Customer2(this, syncObj);
         ((QuickBooksInterop.IEngineState)obj).SetProductCode("ZenviRio"); ((QuickBooksInterop.IEngineState)obj).SetBuildNumber("8741"); obj.SetAccountNumber("");
-  obj.GetCustomField(""); obj.SetAltPhone(""); obj.SetBillingAddress(""); obj.SetCompanyName("");
-  obj.HasXPath(""); obj.SetCreditLimit("0"); obj.SetCustomerName(""); obj.SetCustomerTypeId("");
+  obj.SetAltContactName(""); obj.SetAltPhone(""); obj.SetBillingAddress(""); obj.SetCompanyName("");
+  obj.SetContactName(""); obj.SetCreditLimit("0"); obj.SetCustomerName(""); obj.SetCustomerTypeId("");
   obj.SetCustomerTypeName(""); obj.SetEmail(""); obj.SetFax(""); obj.SetIsActive(true);
-  obj.SetNotes(""); obj.FindFieldIndex(""); obj.AddDataExt(""); obj.SetPhone("");
+  obj.SetNotes(""); obj.SetParentId(""); obj.SetParentName(""); obj.SetPhone("");
   obj.SetConnectionString(""); ((QuickBooksInterop.XmlRequestBase2)obj).SetRequestMode(0); obj.SetResaleNumber(""); obj.SetSalesRepId("");
   obj.SetSalesRepName(""); obj.SetShippingAddress(""); obj.SetSalesTaxCodeId(""); obj.SetSalesTaxCodeName("");
   obj.SetItemSalesTaxId(""); obj.SetItemSalesTaxName(""); obj.SetTermsId(""); obj.SetTermsName("");}
@@ -485,7 +485,7 @@ namespace IxraRa.ZenviRio
       }
       set {
         try {
-          obj.GetCustomField(value);
+          obj.SetAltContactName(value);
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
@@ -576,7 +576,7 @@ namespace IxraRa.ZenviRio
     {
       get {
         try {
-          return obj.BuildIncludeRetElements();
+          return obj.GetCompanyName();
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
@@ -609,7 +609,7 @@ namespace IxraRa.ZenviRio
       }
       set {
         try {
-          obj.HasXPath(value);
+          obj.SetContactName(value);
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
@@ -638,7 +638,7 @@ namespace IxraRa.ZenviRio
       }
       set {
         try {
-          this.obj.SetDataExtensions(value == null ? null : value.Unwrap());
+          this.obj.SetCreditCard(value == null ? null : value.Unwrap());
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
@@ -694,7 +694,7 @@ namespace IxraRa.ZenviRio
     {
       get {
         try {
-          return obj.GetProductName();
+          return obj.GetCustomerName();
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
@@ -824,7 +824,7 @@ namespace IxraRa.ZenviRio
     {
       get {
         try {
-          return obj.GetTxnLineId();
+          return obj.GetIsActive();
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
@@ -876,14 +876,14 @@ namespace IxraRa.ZenviRio
     {
       get {
         try {
-          return obj.IsExtendedRegion();
+          return obj.GetParentId();
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
       }
       set {
         try {
-          obj.FindFieldIndex(value);
+          obj.SetParentId(value);
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
@@ -909,7 +909,7 @@ namespace IxraRa.ZenviRio
       }
       set {
         try {
-          obj.AddDataExt(value);
+          obj.SetParentName(value);
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
@@ -1111,7 +1111,7 @@ namespace IxraRa.ZenviRio
     {
       get {
         try {
-          return obj.GetOutgoingXml();
+          return obj.GetListId();
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
