@@ -126,13 +126,13 @@ return note.GetValue();
 internal string GetClassName() {
 return ClassRef.GetFullName();
 }
-internal string GetInvoicedAmount() {
+internal string GetClassId() {
 return ClassRef.GetListId();
 }
-internal string IsAssembly() {
+internal string GetAmount() {
 return Amount.GetAmount();
 }
-internal string GetOther2() {
+internal string GetSalesTaxCodeName() {
 return SalesTaxCode.GetFullName();
 }
 internal string GetSalesTaxCodeId() {

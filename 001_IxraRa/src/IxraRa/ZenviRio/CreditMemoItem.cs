@@ -67,7 +67,7 @@ namespace IxraRa.ZenviRio
 		{
 			get
 			{ 
-				try { return obj.IsAssembly(); }
+				try { return obj.GetAmount(); }
 				catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); }
 			}
 			set
@@ -85,7 +85,7 @@ namespace IxraRa.ZenviRio
 		{
 			get
 			{ 
-				try { return obj.GetInvoicedAmount(); }
+				try { return obj.GetClassId(); }
 				catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); }
 			}
 			set
@@ -430,7 +430,7 @@ namespace IxraRa.ZenviRio
 		{
 			get
 			{ 
-				try { return ((QuickBooksInterop.ItemLine2)obj).GetOther2(); }
+				try { return ((QuickBooksInterop.ItemLine2)obj).GetSalesTaxCodeName(); }
 				catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); }
 			}
 			set

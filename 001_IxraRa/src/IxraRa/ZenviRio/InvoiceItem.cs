@@ -33,12 +33,12 @@ namespace IxraRa.ZenviRio {
 		}
 		[DefaultValue("")]
 		public string Amount {
-			get { try { return obj.IsAssembly(); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); } }
+			get { try { return obj.GetAmount(); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); } }
 			set { try { obj.SetAmount(value); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); } }
 		}
 		[DefaultValue("")]
 		public string ClassId {
-			get { try { return obj.GetInvoicedAmount(); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); } }
+			get { try { return obj.GetClassId(); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); } }
 			set { try { obj.SetClassId(value); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); } }
 		}
 		[DefaultValue("")]
@@ -147,7 +147,7 @@ namespace IxraRa.ZenviRio {
 		}
 		[DefaultValue("")]
 		public string TaxCodeName {
-			get { try { return ((QuickBooksInterop.ItemLine2)obj).GetOther2(); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); } }
+			get { try { return ((QuickBooksInterop.ItemLine2)obj).GetSalesTaxCodeName(); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); } }
 			set { try { obj.SetTaxCodeName(value); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); } }
 		}
 		[DefaultValue("")]

@@ -56,7 +56,7 @@ namespace IxraRa.ZenviRio {
         public System.String Amount {
             get {
                 try {
-                    return obj.IsAssembly();
+                    return obj.GetAmount();
                 }
                 catch (QuickBooksInterop.EngineException x) {
                     throw new ZenviRioException(x);
@@ -101,7 +101,7 @@ namespace IxraRa.ZenviRio {
         public System.String ClassId {
             get {
                 try {
-                    return ((QuickBooksInterop.ItemLine2)obj).GetInvoicedAmount();
+                    return ((QuickBooksInterop.ItemLine2)obj).GetClassId();
                 }
                 catch (QuickBooksInterop.EngineException x) {
                     throw new ZenviRioException(x);
@@ -507,7 +507,7 @@ namespace IxraRa.ZenviRio {
         public System.String TaxCodeName {
             get {
                 try {
-                    return ((QuickBooksInterop.ItemLine2)obj).GetOther2();
+                    return ((QuickBooksInterop.ItemLine2)obj).GetSalesTaxCodeName();
                 }
                 catch (QuickBooksInterop.EngineException x) {
                     throw new ZenviRioException(x);

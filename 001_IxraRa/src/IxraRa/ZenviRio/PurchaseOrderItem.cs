@@ -95,7 +95,7 @@ public class PurchaseOrderItem: System.ICloneable, System.IDisposable, QuickBook
 		  {
 			  try
 				{
-					return ((ItemLine2)obj).IsAssembly();
+					return ((ItemLine2)obj).GetAmount();
 				}
 			  catch(QuickBooksInterop.EngineException ex)
 				{
@@ -123,7 +123,7 @@ public class PurchaseOrderItem: System.ICloneable, System.IDisposable, QuickBook
 		  {
 			  try
 				{
-					return obj.GetInvoicedAmount();
+					return obj.GetClassId();
 				}
 			  catch(QuickBooksInterop.EngineException ex)
 				{

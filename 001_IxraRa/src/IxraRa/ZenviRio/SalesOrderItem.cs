@@ -60,7 +60,7 @@ namespace IxraRa.ZenviRio {
     public string Amount {
       get {
         try {
-          return obj.IsAssembly();
+          return obj.GetAmount();
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -80,7 +80,7 @@ namespace IxraRa.ZenviRio {
     public string ClassId {
       get {
         try {
-          return obj.GetInvoicedAmount();
+          return obj.GetClassId();
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -443,7 +443,7 @@ namespace IxraRa.ZenviRio {
     public string TaxCodeName {
       get {
         try {
-          return ((QuickBooksInterop.ItemLine2)(obj)).GetOther2();
+          return ((QuickBooksInterop.ItemLine2)(obj)).GetSalesTaxCodeName();
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);

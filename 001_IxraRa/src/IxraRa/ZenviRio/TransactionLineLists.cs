@@ -859,7 +859,7 @@ public class ExpenseLineEnumerator: System.Collections.Generic.IEnumerator<Expen
 
 	[DefaultValue ("")] public System.String Amount {
 		get {
-			try { return obj.IsAssembly(); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); }
+			try { return obj.GetAmount(); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); }
 		}
 		set {
 			try { obj.SetAmount(value); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); }
@@ -881,7 +881,7 @@ public class ExpenseLineEnumerator: System.Collections.Generic.IEnumerator<Expen
 
 	[DefaultValue ("")] public System.String ClassId {
 		get {
-			try { return obj.GetInvoicedAmount(); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); }
+			try { return obj.GetClassId(); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); }
 		}
 		set {
 			try { obj.SetClassId(value); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); }
@@ -1016,7 +1016,7 @@ public class ExpenseLineEnumerator: System.Collections.Generic.IEnumerator<Expen
 
 	[DefaultValue ("")] public System.String TaxCodeName {
 		get {
-			try { return obj.GetOther2(); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); }
+			try { return obj.GetSalesTaxCodeName(); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); }
 		}
 		set {
 			try { obj.SetTaxCodeName(value); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); }
