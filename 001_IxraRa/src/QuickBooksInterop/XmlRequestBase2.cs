@@ -1362,7 +1362,7 @@ namespace QuickBooksInterop
 			SetCardNumber(b);
 			this.SetExpirationMonth(c);
 			// The third argument is the expiration year.
-			SetCurrentValue(k);
+			SetExpirationYear(k);
 			SetCardAddress(@as);
 			SetCardPostalCode(bb);
 		}
@@ -1397,7 +1397,7 @@ namespace QuickBooksInterop
 		/// <summary>
 		/// Accessor for NameOnCard.
 		/// </summary>
-		public string GetForceFullAddress() {
+		public string GetNameOnCard() {
 			return nameOnCard.GetValue();
 		}
 		/// <summary>
@@ -1409,7 +1409,7 @@ namespace QuickBooksInterop
 		/// <summary>
 		/// Accessor for CreditCardPostalCode.
 		/// </summary>
-		public string GetDefaultShipTo() {
+		public string GetCardPostalCode() {
 			return this.cardPostalCode.GetValue();
 		}
 		/// <summary>
@@ -1427,7 +1427,7 @@ namespace QuickBooksInterop
 		/// <summary>
 		/// Mutator for ExpirationYear.
 		/// </summary>
-		public void SetCurrentValue(int b) {
+		public void SetExpirationYear(int b) {
 			expirationYear.AssignInt(b);
 		}
 		/// <summary>

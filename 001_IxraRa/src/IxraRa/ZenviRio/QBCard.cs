@@ -94,7 +94,7 @@ namespace IxraRa.ZenviRio
 			// expiry year.
 			set
 			{ 
-				try { obj.SetCurrentValue(value); }
+				try { obj.SetExpirationYear(value); }
 				catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); }
 			}
 		}
@@ -107,7 +107,7 @@ namespace IxraRa.ZenviRio
 		{
 			get
 			{ 
-				try { return obj.GetForceFullAddress(); }
+				try { return obj.GetNameOnCard(); }
 				catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); }
 			}
 			set
@@ -143,7 +143,7 @@ namespace IxraRa.ZenviRio
 		{
 			get
 			{ 
-				try { return obj.GetDefaultShipTo(); }
+				try { return obj.GetCardPostalCode(); }
 				catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); }
 			}
 			set
