@@ -1015,7 +1015,7 @@ namespace IxraRa
 			{
 				get {
 				try {
-				return (BillpaymentQBRequestModes) obj.GetDebugTrace();
+				return (BillpaymentQBRequestModes) obj.GetRequestMode();
 				} catch (QuickBooksInterop.EngineException e) {
 				throw new ZenviRioBillpaymentException(e);
 				}
@@ -1251,7 +1251,7 @@ namespace IxraRa
 			{
 				RTKCheck();
 				try {
-					obj.GetProductName();
+					obj.Delete();
 				} catch (QuickBooksInterop.EngineException e) {
 				throw new ZenviRioBillpaymentException(e);
 				}

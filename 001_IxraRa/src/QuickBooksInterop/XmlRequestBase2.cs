@@ -729,7 +729,7 @@ namespace QuickBooksInterop
 		/// <summary>
 		/// Gets the request mode.
 		/// </summary>
-		public int GetDebugTrace() {
+		public int GetRequestMode() {
 			return RequestMode;
 		}
 		
@@ -814,7 +814,7 @@ namespace QuickBooksInterop
 		/// <summary>
 		/// Deletes the object.
 		/// </summary>
-		public void GetProductName() {
+		public void Delete() {
 			EnsureSessionOpen();
 			string x=WrapRequest(5,DeletePrefix(),DeleteSuffix());
 			ProcessRequest(x,5);

@@ -743,7 +743,7 @@ namespace IxraRa.ZenviRio
 		public BillQBRequestModes QBRequestMode {
 			get {
 				try {
-					return (BillQBRequestModes)obj.GetDebugTrace();
+					return (BillQBRequestModes)obj.GetRequestMode();
 				}
 				catch (QuickBooksInterop.EngineException ex) {
 					throw new ZenviRioBillException(ex);
@@ -1047,7 +1047,7 @@ namespace IxraRa.ZenviRio
 		public void Delete() {
 			RTKCheck();
 			try {
-				((QuickBooksInterop.XmlRequestBase2)obj).GetProductName();
+				((QuickBooksInterop.XmlRequestBase2)obj).Delete();
 			}
 			catch (QuickBooksInterop.EngineException ex) {
 				throw new ZenviRioBillException(ex);

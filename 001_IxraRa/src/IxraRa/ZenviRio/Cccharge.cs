@@ -846,7 +846,7 @@ namespace IxraRa.ZenviRio
                    // The engine value is cast straight to the enum; a number outside
                    // CcchargeQBRequestModes is returned as an undefined enum value rather than
                    // rejected.
-                   return (CcchargeQBRequestModes)obj.GetDebugTrace();
+                   return (CcchargeQBRequestModes)obj.GetRequestMode();
                 }
                 catch (EngineException ex) 
                 {
@@ -1126,7 +1126,7 @@ namespace IxraRa.ZenviRio
             RTKCheck();
             try 
             {
-                ((XmlRequestBase2)obj).GetProductName();
+                ((XmlRequestBase2)obj).Delete();
             }
             catch (EngineException ex) 
             {

@@ -441,7 +441,7 @@ namespace IxraRa.ZenviRio {
   		public void Delete() {
         RTKCheck();
         try {
-  		    ((XmlRequestBase2)obj).GetProductName();
+  		    ((XmlRequestBase2)obj).Delete();
   		} catch (EngineException ex) {
   		    throw new ZenviRioCccreditException(ex);
   		}
@@ -816,7 +816,7 @@ namespace IxraRa.ZenviRio {
   		    try {
   		      // The engine's integer is cast directly to the enum. A value outside the defined
   		      // members is passed through unchanged, not rejected.
-  		      return (CccreditQBRequestModes)(obj.GetDebugTrace());
+  		      return (CccreditQBRequestModes)(obj.GetRequestMode());
   		    } catch (EngineException ex) {
   		      throw new ZenviRioCccreditException(ex);
   		    }

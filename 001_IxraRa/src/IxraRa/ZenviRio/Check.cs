@@ -705,7 +705,7 @@ namespace IxraRa.ZenviRio {
 				try {
 					// The engine's integer is cast without a range check, so an unknown value
 					// comes back as an undeclared enum member rather than an error.
-					return (CheckQBRequestModes) obj.GetDebugTrace();
+					return (CheckQBRequestModes) obj.GetRequestMode();
 				}
 				catch (EngineException ex) {
 					throw new ZenviRioCheckException(ex);
@@ -911,7 +911,7 @@ if (configurationString == "LicenseInfo") return QuickBooksInterop.LicenseHelper
 		public void Delete() {
 			RTKCheck();
 			try {
-				((XmlRequestBase2)obj).GetProductName();
+				((XmlRequestBase2)obj).Delete();
 			}
 			catch (EngineException ex) {
 				throw new ZenviRioCheckException(ex);

@@ -535,7 +535,7 @@ namespace IxraRa.ZenviRio {
 		public CreditmemoQBRequestModes QBRequestMode {
 			get {
 				try {
-					return (CreditmemoQBRequestModes)obj.GetDebugTrace();
+					return (CreditmemoQBRequestModes)obj.GetRequestMode();
 				} catch (QuickBooksInterop.EngineException ex) {
 					throw new ZenviRioCreditmemoException(ex);
 				}
@@ -990,7 +990,7 @@ namespace IxraRa.ZenviRio {
 		public void Delete() {
 			RTKCheck();
 			try {
-				((QuickBooksInterop.XmlRequestBase2)obj).GetProductName();
+				((QuickBooksInterop.XmlRequestBase2)obj).Delete();
 			} catch (QuickBooksInterop.EngineException ex) {
 				throw new ZenviRioCreditmemoException(ex);
 			}

@@ -1032,7 +1032,7 @@ namespace IxraRa.ZenviRio
     {
       get {
         try {
-          return (CustomerQBRequestModes)obj.GetDebugTrace();
+          return (CustomerQBRequestModes)obj.GetRequestMode();
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
@@ -1458,7 +1458,7 @@ namespace IxraRa.ZenviRio
     {
     RTKCheck();
       try {
-        ((QuickBooksInterop.XmlRequestBase2)obj).GetProductName();
+        ((QuickBooksInterop.XmlRequestBase2)obj).Delete();
       } catch(QuickBooksInterop.EngineException e) {
         throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
       }

@@ -88,7 +88,7 @@ namespace IxraRa.ZenviRio {
 		public void Get(string id) { Call(() => obj.GetById(id)); }
 		public void Add() { Call(() => obj.Add()); }
 		public void Update() { Call(() => obj.Modify()); }
-		public void Delete() { Call(() => obj.GetProductName()); }
+		public void Delete() { Call(() => obj.Delete()); }
 		public void Reset() { Call(() => obj.ResetRequestState()); }
 	}
 	[DefaultEvent("OnWarning")]

@@ -425,7 +425,7 @@ public class Estimate
 	public void Delete() {
 		RTKCheck();
 		try {
-			((XmlRequestBase2)obj).GetProductName();
+			((XmlRequestBase2)obj).Delete();
 		}
 		catch (EngineException exception) {
 			throw new ZenviRioEstimateException(exception);
@@ -976,7 +976,7 @@ public class Estimate
 			{
 				// The engine's integer is cast straight to the enum without a range check, so an
 				// unknown value comes back as an undefined enum member rather than throwing.
-				return (EstimateQBRequestModes) obj.GetDebugTrace();
+				return (EstimateQBRequestModes) obj.GetRequestMode();
 			}
 			catch (EngineException exception) {
 				throw new ZenviRioEstimateException(exception);

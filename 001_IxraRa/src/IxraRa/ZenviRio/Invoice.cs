@@ -1260,7 +1260,7 @@ namespace IxraRa.ZenviRio
 		  {
 			  try
 		      {
-			    return (InvoiceQBRequestModes)((XmlRequestBase2)obj).GetDebugTrace();
+			    return (InvoiceQBRequestModes)((XmlRequestBase2)obj).GetRequestMode();
 		      }
 		      catch (EngineException ce)
 		      {
@@ -1952,7 +1952,7 @@ namespace IxraRa.ZenviRio
         RTKCheck();
 		  try
 		  {
-			obj.GetProductName();
+			obj.Delete();
 		  }
 		  catch (EngineException ce)
 		  {

@@ -854,7 +854,7 @@ namespace IxraRa.ZenviRio {
     public ItemQBRequestModes QBRequestMode {
       get {
         try{
-          return (ItemQBRequestModes) obj.GetDebugTrace();
+          return (ItemQBRequestModes) obj.GetRequestMode();
         }
         catch (EngineException cee) {
           throw new ZenviRioItemException(cee);
@@ -1060,7 +1060,7 @@ namespace IxraRa.ZenviRio {
     public void Delete() {
       RTKCheck();
       try{
-        ((XmlRequestBase2)obj).GetProductName();
+        ((XmlRequestBase2)obj).Delete();
       }
       catch (EngineException cee) {
         throw new ZenviRioItemException(cee);

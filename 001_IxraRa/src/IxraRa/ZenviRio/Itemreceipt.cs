@@ -823,7 +823,7 @@ namespace IxraRa.ZenviRio {
     public ItemreceiptQBRequestModes QBRequestMode {
       get {
         try {
-          return (ItemreceiptQBRequestModes)this.obj.GetDebugTrace();
+          return (ItemreceiptQBRequestModes)this.obj.GetRequestMode();
         }
         catch(EngineException e) {
           throw new ZenviRioItemreceiptException(e);
@@ -1154,7 +1154,7 @@ namespace IxraRa.ZenviRio {
     public void Delete() {
       this.RTKCheck();
       try {
-        ((XmlRequestBase2)this.obj).GetProductName();
+        ((XmlRequestBase2)this.obj).Delete();
       }
       catch(EngineException e) {
         throw new ZenviRioItemreceiptException(e);

@@ -1157,7 +1157,7 @@ namespace IxraRa.ZenviRio
 			{
 				try
 				{
-					return (JournalentryQBRequestModes)obj.GetDebugTrace();
+					return (JournalentryQBRequestModes)obj.GetRequestMode();
 				}
 				catch (QuickBooksInterop.EngineException e)
 				{
@@ -1486,7 +1486,7 @@ namespace IxraRa.ZenviRio
 			RTKCheck();
 			try
 			{
-				obj.GetProductName();
+				obj.Delete();
 			}
 			catch (QuickBooksInterop.EngineException e)
 			{

@@ -989,7 +989,7 @@ namespace IxraRa.ZenviRio
 			{
 				try
 				{
-					return (PurchaseorderQBRequestModes)((QuickBooksInterop.XmlRequestBase2)obj).GetDebugTrace();
+					return (PurchaseorderQBRequestModes)((QuickBooksInterop.XmlRequestBase2)obj).GetRequestMode();
 				}
 				catch (EngineException e)
 				{
@@ -1638,7 +1638,7 @@ namespace IxraRa.ZenviRio
 			RTKCheck();
 			
 			try {
-				((XmlRequestBase2)obj).GetProductName();
+				((XmlRequestBase2)obj).Delete();
 			}
 			catch (EngineException e) {
 				throw new ZenviRioPurchaseorderException(e);

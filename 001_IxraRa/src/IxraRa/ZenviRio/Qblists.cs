@@ -417,7 +417,7 @@ namespace IxraRa.ZenviRio
         {
             get {
 		// Cast without a range check, the same as ListType.
-		try { return  (QblistsQBRequestModes) obj.GetDebugTrace(); }
+		try { return  (QblistsQBRequestModes) obj.GetRequestMode(); }
         	catch(QuickBooksInterop.EngineException e) { throw new ZenviRioQblistsException(e); }
 	    }
     	    set {
@@ -708,7 +708,7 @@ namespace IxraRa.ZenviRio
         public void Delete()
         {
     	    RTKCheck();
-            try { obj.GetProductName(); }
+            try { obj.Delete(); }
 	        catch(QuickBooksInterop.EngineException e) { throw new ZenviRioQblistsException(e); }
         }
 

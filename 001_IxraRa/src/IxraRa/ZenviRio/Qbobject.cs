@@ -559,7 +559,7 @@ namespace IxraRa.ZenviRio
 			{
 				try
 				{
-					return (QbobjectQBRequestModes) obj.GetDebugTrace();
+					return (QbobjectQBRequestModes) obj.GetRequestMode();
 				}
 				catch (QuickBooksInterop.EngineException ex)
 				{
@@ -856,7 +856,7 @@ catch (QuickBooksInterop.EngineException ex)
 			RTKCheck();
 try
 {
-			obj.GetProductName();
+			obj.Delete();
 }
 catch (QuickBooksInterop.EngineException ex)
 {

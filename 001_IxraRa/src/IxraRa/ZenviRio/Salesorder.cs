@@ -1297,7 +1297,7 @@ namespace IxraRa.ZenviRio {
         try
         {
           // Cast without a range check, like ManuallyClosed.
-          return (SalesorderQBRequestModes) ((QuickBooksInterop.XmlRequestBase2)obj).GetDebugTrace();
+          return (SalesorderQBRequestModes) ((QuickBooksInterop.XmlRequestBase2)obj).GetRequestMode();
         }
         catch (QuickBooksInterop.EngineException e)
         {
@@ -2005,7 +2005,7 @@ namespace IxraRa.ZenviRio {
       RTKCheck();
       try
       {
-        (obj).GetProductName();
+        (obj).Delete();
       }
       catch (QuickBooksInterop.EngineException e)
       {

@@ -436,7 +436,7 @@ public class Salesreceipt : System.ComponentModel.Component, IComponentEvents, I
   [Category("SalesReceipt")]
   [Description("Defines whether the request is made online or stored offline.")]
   public SalesreceiptQBRequestModes QBRequestMode {
-    get { try { return (SalesreceiptQBRequestModes) this.obj.GetDebugTrace();} catch (EngineException ex) { throw new ZenviRioSalesreceiptException(ex); } }
+    get { try { return (SalesreceiptQBRequestModes) this.obj.GetRequestMode();} catch (EngineException ex) { throw new ZenviRioSalesreceiptException(ex); } }
     set { try { this.obj.SetRequestMode((int)value); } catch (EngineException ex) { throw new ZenviRioSalesreceiptException(ex);} }
   }
 
@@ -812,7 +812,7 @@ public class Salesreceipt : System.ComponentModel.Component, IComponentEvents, I
   public void Delete() {
   this.RTKCheck();
   try {
-  ((XmlRequestBase2) this.obj).GetProductName();  // Delete(void)
+  ((XmlRequestBase2) this.obj).Delete();  // Delete(void)
   } catch (EngineException ex) { throw new ZenviRioSalesreceiptException(ex); }
 }
 

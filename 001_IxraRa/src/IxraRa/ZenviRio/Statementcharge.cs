@@ -865,7 +865,7 @@ namespace IxraRa.ZenviRio
             {
 				// The engine's integer is cast straight to the enum. A value outside the defined
 				// members passes through without being checked.
-				try {return (StatementchargeQBRequestModes)obj.GetDebugTrace();}
+				try {return (StatementchargeQBRequestModes)obj.GetRequestMode();}
       	catch (EngineException e)
       	{ throw new ZenviRioStatementchargeException(e); }
       }
@@ -1109,7 +1109,7 @@ namespace IxraRa.ZenviRio
         public void Delete()
         {
 			RTKCheck();
-			try {obj.GetProductName();}
+			try {obj.Delete();}
       	catch (EngineException e)
       	{ throw new ZenviRioStatementchargeException(e); }
 		}

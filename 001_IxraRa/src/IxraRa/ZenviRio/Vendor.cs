@@ -895,7 +895,7 @@ namespace IxraRa.ZenviRio {
 		public VendorQBRequestModes QBRequestMode {
 			get {
 				try {
-					return (VendorQBRequestModes)((XmlRequestBase2)obj).GetDebugTrace();
+					return (VendorQBRequestModes)((XmlRequestBase2)obj).GetRequestMode();
 				}
 				catch (EngineException e) {
 					throw new ZenviRioVendorException(e);
@@ -1187,7 +1187,7 @@ namespace IxraRa.ZenviRio {
   		public void Delete() {
 			RTKCheck();
 			try {
-      			obj.GetProductName();
+      			obj.Delete();
     		}
 			catch (EngineException e) {
 				throw new ZenviRioVendorException(e);

@@ -707,7 +707,7 @@ namespace IxraRa.ZenviRio {
 		public void Delete() {
 			this.RTKCheck();
 			try {
-				((XmlRequestBase2)this.obj).GetProductName();
+				((XmlRequestBase2)this.obj).Delete();
 			} catch (EngineException ce) {
 				throw new ZenviRioVendorcreditException(ce);
 			}
@@ -1074,7 +1074,7 @@ namespace IxraRa.ZenviRio {
 					// The engine stores the mode as an integer, and it is cast to the enum
 					// unchecked. An unknown number comes back as an undefined enum value instead
 					// of an error.
-					return (VendorcreditQBRequestModes)this.obj.GetDebugTrace();
+					return (VendorcreditQBRequestModes)this.obj.GetRequestMode();
 				} catch (EngineException ce) {
 					throw new ZenviRioVendorcreditException(ce);
 				}
