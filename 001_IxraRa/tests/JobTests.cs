@@ -34,7 +34,7 @@ namespace IxraRa.Tests
 				check.SetRefNumber("1001-WB");
 				check.SetMemo("rent cleared");
 				check.Modify();                                            // Update
-				check.InitializeSession();                                 // CloseQBConnection
+				check.CloseConnection();                                 // CloseQBConnection
 
 				XElement stored = file.Record("Check", "C-1");
 				Assert.Equal("1001-WB", (string)stored.Element("RefNumber"));
@@ -62,7 +62,7 @@ namespace IxraRa.Tests
 				bill.SetRefNumber("2002-WB");
 				bill.AddDataExt("paid");                                   // Memo
 				bill.Modify();
-				bill.InitializeSession();
+				bill.CloseConnection();
 
 				XElement stored = file.Record("BillPaymentCheck", "B-1");
 				Assert.Equal("2002-WB", (string)stored.Element("RefNumber"));
@@ -88,7 +88,7 @@ namespace IxraRa.Tests
 				payment.SetRefNumber("3003-WB");
 				payment.SetMemo("deposit matched");
 				payment.Modify();
-				payment.InitializeSession();
+				payment.CloseConnection();
 
 				XElement stored = file.Record("ReceivePayment", "R-1");
 				Assert.Equal("3003-WB", (string)stored.Element("RefNumber"));
@@ -114,7 +114,7 @@ namespace IxraRa.Tests
 				receipt.FindFieldIndex("4004-WB");                         // RefNumber
 				receipt.SetMemo("cash banked");
 				receipt.Modify();
-				receipt.InitializeSession();
+				receipt.CloseConnection();
 
 				XElement stored = file.Record("SalesReceipt", "S-1");
 				Assert.Equal("4004-WB", (string)stored.Element("RefNumber"));
@@ -136,7 +136,7 @@ namespace IxraRa.Tests
 				customer.SetPhone("555-0100");                             // Phone
 				customer.Add();
 				string id = customer.GetListId();                     // RefId
-				customer.InitializeSession();
+				customer.CloseConnection();
 
 				Assert.NotEqual("", id);
 				XElement stored = file.Record("Customer", id);
@@ -159,7 +159,7 @@ namespace IxraRa.Tests
 				list.QueryByFullName("Retail");                            // GetByName
 				Assert.Equal("80000001-1", list.GetListId());              // RefId
 				Assert.Equal("Retail", list.GetDisplayName());             // QBName
-				list.InitializeSession();
+				list.CloseConnection();
 			}
 		}
 

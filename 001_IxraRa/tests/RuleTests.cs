@@ -33,7 +33,7 @@ namespace IxraRa.Tests
 				check.GetById("NO-SUCH");
 				Assert.Equal("", check.ExportOverWeb());
 				Assert.Equal("", ((TransactionBase2)check).Cancel());
-				check.InitializeSession();
+				check.CloseConnection();
 			}
 		}
 
@@ -52,7 +52,7 @@ namespace IxraRa.Tests
 				QbStatusException ex = Assert.Throws<QbStatusException>(() => check.Modify());
 				Assert.Equal(811, ex.GetCode());   // QuickBooks status 3200
 				Assert.Contains("edit sequence", ex.Message);
-				check.InitializeSession();
+				check.CloseConnection();
 				Assert.Null(file.Record("Check", "C-1").Element("Memo"));
 			}
 		}
@@ -66,7 +66,7 @@ namespace IxraRa.Tests
 				check.GetById("C-1");
 				check.SetQbXmlVersion("5.0");
 				Assert.Equal(752, Assert.Throws<QbStatusException>(() => check.Modify()).GetCode());
-				check.InitializeSession();
+				check.CloseConnection();
 			}
 		}
 

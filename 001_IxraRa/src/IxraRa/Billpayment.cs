@@ -1213,7 +1213,7 @@ namespace IxraRa
 			{
 				RTKCheck();
 				try {
-					obj.InitializeSession();
+					obj.CloseConnection();
 				} catch (QuickBooksInterop.EngineException e) {
 				throw new ZenviRioBillpaymentException(e);
 				}

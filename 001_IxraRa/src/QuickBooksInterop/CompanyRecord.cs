@@ -115,14 +115,14 @@ namespace QuickBooksInterop
 
 		/// <summary>
 		/// Connects first, sends one CompanyQueryRq wrapped in the message header and end, then
-		/// calls InitializeSession.
+		/// calls CloseConnection.
 		/// </summary>
 		public void HasConnectionInfo()
 		{
 			this.Connect();
 			System.String @as = this.BuildMessage(3) + this.BuildCompanyQuery() + ((QuickBooksConnector)this).GetMessageEnd();
 			this.ProcessRequest(@as, 3);
-			this.InitializeSession();
+			this.CloseConnection();
 		}
 
 		#region qbXML Property Get Accessors

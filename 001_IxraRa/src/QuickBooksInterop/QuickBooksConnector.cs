@@ -871,7 +871,7 @@ namespace QuickBooksInterop
                     throw new QbStatusException ( 871, "You may not set QBConnectionTicket. This value is readonly." );
 
                 if ( connectionString.IndexOf ( "QBConnectionTicket", StringComparison.Ordinal ) != -1 ) {
-                    InitializeSession();
+                    CloseConnection();
                     return;
                 }
             }
@@ -2071,7 +2071,7 @@ namespace QuickBooksInterop
             }
         }
 
-        public void InitializeSession()
+        public void CloseConnection()
         {
             if ( HasConnectionInfo() )
                 return;

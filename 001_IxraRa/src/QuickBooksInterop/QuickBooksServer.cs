@@ -111,7 +111,7 @@ namespace QuickBooksInterop {
 		public override void ResetConnection() {
 			ShutdownServer();
 			if (IsConnected())
-				qbCOM.InitializeSession();
+				qbCOM.CloseConnection();
 			CloseConnection(false);
 			SetServerState(3);
 			SetLocalPort(2080);
@@ -130,7 +130,7 @@ namespace QuickBooksInterop {
 				Stop();
 			} finally {
 				if (IsConnected())
-					qbCOM.InitializeSession();
+					qbCOM.CloseConnection();
 			}
 		}
 		/// <summary>Start listener.</summary>
@@ -211,13 +211,13 @@ namespace QuickBooksInterop {
 				interactionType = 0;
 			// Make sure the agent is using the correct connection type.
 			if (!(useQBPOS == ((QuickBooksConnector)qbCOM).IsQbpos())) {
-				qbCOM.InitializeSession();
+				qbCOM.CloseConnection();
 				qbCOM.ResetRequestState();
 				qbCOM.Config("ParseResponse=False");
 			}
 			if (IsConnected() && useQBPOS) {
 				if (qbposPractice != qbCOM.backend.IsPosPractice() || !(qbposVersion.Equals(qbCOM.backend.GetPosVersion()))) {
-					qbCOM.InitializeSession();
+					qbCOM.CloseConnection();
 					qbCOM.ResetRequestState();
 					qbCOM.Config("ParseResponse=False");
 				}
@@ -225,7 +225,7 @@ namespace QuickBooksInterop {
 			if (IsConnected()) {
 				// We need to close the connection if the connection string has changed.
 				if (!(currentConnectionString.Equals(connectionString))) {
-					qbCOM.InitializeSession();
+					qbCOM.CloseConnection();
 					qbCOM.ResetRequestState();
 					qbCOM.Config("ParseResponse=False");
 				}
@@ -256,7 +256,7 @@ namespace QuickBooksInterop {
 					try {
 						xmlResponse = qbCOM.SendRawXml(xmlRequest);
 					} catch (System.Exception ex) {
-						qbCOM.InitializeSession();
+						qbCOM.CloseConnection();
 						SetStatus("-1", "QuickBooks Error: " + ex.Message);
 						SetStatus("", "Closed persistent connection to QuickBooks.");
 						throw ex;
@@ -273,7 +273,7 @@ namespace QuickBooksInterop {
 						SetStatus("", "Persistent connection enabled, ignoring close connection request.");
 					else {
 						if (IsConnected())
-							qbCOM.InitializeSession();
+							qbCOM.CloseConnection();
 						SetStatus("", "Closed persistent connection to QuickBooks.");
 					}
 					break;
@@ -281,10 +281,10 @@ namespace QuickBooksInterop {
 					try {
 						SetStatus("", string.Format("Authorizing connection to QuickBooks (User {0}).", authID));
 						qbCOM.Connect();
-						qbCOM.InitializeSession();
+						qbCOM.CloseConnection();
 						SetStatus("", string.Format("Authorization to QuickBooks succeeded (User {0}).", authID));
 					} catch (System.Exception ex) {
-						qbCOM.InitializeSession();
+						qbCOM.CloseConnection();
 						SetStatus("-1", "Authorization to QuickBooks failed: " + ex.Message);
 						throw ex;
 					}
@@ -779,7 +779,7 @@ namespace QuickBooksInterop {
 					return IsConnected() ? "True" : "False";
 				} else {
 					if (!config.Bool()) {
-						qbCOM.InitializeSession();
+						qbCOM.CloseConnection();
 						return "";
 					}
 					if (IsConnected())

@@ -939,7 +939,7 @@ namespace IxraRa.ZenviRio {
 		public void CloseQBConnection() {
 			RTKCheck();
 			try {
-				this.obj.InitializeSession();
+				this.obj.CloseConnection();
 			}
 			catch (QuickBooksInterop.EngineException _ex) {
 				throw new IxraRa.ZenviRio.ZenviRioAccountException(_ex);

@@ -721,7 +721,7 @@ namespace IxraRa.ZenviRio
       public void CloseQBConnection() {
         RTKCheck();
         try {
-          obj.InitializeSession();
+          obj.CloseConnection();
         } catch (QuickBooksInterop.EngineException e) {
           throw new ZenviRioAdjustinventoryException(e);
         }

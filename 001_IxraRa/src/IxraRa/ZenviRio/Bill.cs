@@ -1006,7 +1006,7 @@ namespace IxraRa.ZenviRio
 		public void CloseQBConnection() {
 			RTKCheck();
 			try {
-				obj.InitializeSession();
+				obj.CloseConnection();
 			}
 			catch (QuickBooksInterop.EngineException ex) {
 				throw new ZenviRioBillException(ex);

@@ -1081,7 +1081,7 @@ namespace IxraRa.ZenviRio
             RTKCheck();
             try 
             {
-                obj.InitializeSession();
+                obj.CloseConnection();
             }
             catch (EngineException ex) 
             {

@@ -395,7 +395,7 @@ namespace IxraRa.ZenviRio {
   		public void CloseQBConnection() {
         RTKCheck();
         try {
-  		    obj.InitializeSession();
+  		    obj.CloseConnection();
   		} catch (EngineException ex) {
   		    throw new ZenviRioCccreditException(ex);
   		}

@@ -875,7 +875,7 @@ namespace IxraRa.ZenviRio {
 		public void CloseQBConnection() {
 			RTKCheck();
 			try {
-				obj.InitializeSession();
+				obj.CloseConnection();
 			}
 			catch (EngineException ex) {
 				throw new ZenviRioCheckException(ex);

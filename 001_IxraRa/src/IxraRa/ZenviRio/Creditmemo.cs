@@ -957,7 +957,7 @@ namespace IxraRa.ZenviRio {
 		public void CloseQBConnection() {
 			RTKCheck();
 			try {
-				obj.InitializeSession();
+				obj.CloseConnection();
 			} catch (QuickBooksInterop.EngineException ex) {
 				throw new ZenviRioCreditmemoException(ex);
 			}

@@ -1414,7 +1414,7 @@ namespace IxraRa.ZenviRio
     {
     RTKCheck();
       try {
-        obj.InitializeSession();
+        obj.CloseConnection();
       } catch(QuickBooksInterop.EngineException e) {
         throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
       }

@@ -84,7 +84,7 @@ namespace IxraRa.ZenviRio {
 		// Checks the licence, then runs an engine call.
 		private void Call(Action engineCall) { RTKCheck(); try { engineCall(); } catch (EngineException ex) { throw wrapError(ex); } }
 		public void OpenQBConnection() { Call(() => ((QuickBooksConnector)obj).Connect()); }
-		public void CloseQBConnection() { Call(() => ((QuickBooksConnector)obj).InitializeSession()); }
+		public void CloseQBConnection() { Call(() => ((QuickBooksConnector)obj).CloseConnection()); }
 		public void Get(string id) { Call(() => obj.GetById(id)); }
 		public void Add() { Call(() => obj.Add()); }
 		public void Update() { Call(() => obj.Modify()); }

@@ -389,7 +389,7 @@ public class Estimate
 	public void CloseQBConnection() {
 		RTKCheck();
 		try {
-			obj.InitializeSession();
+			obj.CloseConnection();
 		}
 		catch (EngineException exception) {
 			throw new ZenviRioEstimateException(exception);

@@ -1905,7 +1905,7 @@ namespace IxraRa.ZenviRio
         RTKCheck();
 		  try
 		  {
-			obj.InitializeSession();
+			obj.CloseConnection();
 		  }
 		  catch (EngineException ce)
 		  {

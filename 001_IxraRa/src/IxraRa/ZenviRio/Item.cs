@@ -1027,7 +1027,7 @@ namespace IxraRa.ZenviRio {
     public void CloseQBConnection() {
       RTKCheck();
       try{
-        obj.InitializeSession();
+        obj.CloseConnection();
       }
       catch (EngineException cee) {
         throw new ZenviRioItemException(cee);

@@ -1108,7 +1108,7 @@ namespace IxraRa.ZenviRio {
     public void CloseQBConnection() {
       this.RTKCheck();
       try {
-        this.obj.InitializeSession();
+        this.obj.CloseConnection();
       }
       catch(EngineException e) {
         throw new ZenviRioItemreceiptException(e);

@@ -1426,7 +1426,7 @@ namespace IxraRa.ZenviRio
 			RTKCheck();
 			try
 			{
-				obj.InitializeSession();
+				obj.CloseConnection();
 			}
 			catch (QuickBooksInterop.EngineException e)
 			{

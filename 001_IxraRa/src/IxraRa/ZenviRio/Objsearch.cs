@@ -748,7 +748,7 @@ set {}
   public void CloseQBConnection() {
     RTKCheck();
     try {
-      obj.InitializeSession();
+      obj.CloseConnection();
     }
     catch (EngineException qb) {
       throw new ZenviRioObjsearchException(qb);

@@ -1602,7 +1602,7 @@ namespace IxraRa.ZenviRio
 			RTKCheck();
 			
 			try {
-				obj.InitializeSession();
+				obj.CloseConnection();
 			}
 			catch (EngineException e) {
 				throw new ZenviRioPurchaseorderException(e);

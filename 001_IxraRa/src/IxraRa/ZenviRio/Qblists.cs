@@ -677,7 +677,7 @@ namespace IxraRa.ZenviRio
         public void CloseQBConnection()
         {
     	    RTKCheck();
-            try { obj.InitializeSession(); }
+            try { obj.CloseConnection(); }
 	        catch(QuickBooksInterop.EngineException e) { throw new ZenviRioQblistsException(e); }
         }
 

@@ -809,7 +809,7 @@ catch (QuickBooksInterop.EngineException ex)
 			RTKCheck();
 try
 {
-			obj.InitializeSession();
+			obj.CloseConnection();
 }
 catch (QuickBooksInterop.EngineException ex)
 {

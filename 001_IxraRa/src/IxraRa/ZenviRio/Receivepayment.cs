@@ -1053,7 +1053,7 @@ namespace IxraRa.ZenviRio
     {
       RTKCheck();
       try {
-        obj.InitializeSession();
+        obj.CloseConnection();
       } catch (EngineException ce) {
         throw new ZenviRioReceivepaymentException(ce);
       }

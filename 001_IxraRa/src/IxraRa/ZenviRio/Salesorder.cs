@@ -1943,7 +1943,7 @@ namespace IxraRa.ZenviRio {
       RTKCheck();
       try
       {
-        (obj).InitializeSession();
+        (obj).CloseConnection();
       }
       catch (QuickBooksInterop.EngineException e)
       {

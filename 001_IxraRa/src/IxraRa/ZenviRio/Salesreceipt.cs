@@ -784,7 +784,7 @@ public class Salesreceipt : System.ComponentModel.Component, IComponentEvents, I
   public void CloseQBConnection() {
   this.RTKCheck();
   try {
-  this.obj.InitializeSession();  // CloseQBConnection(void)
+  this.obj.CloseConnection();  // CloseQBConnection(void)
   } catch (EngineException ex) { throw new ZenviRioSalesreceiptException(ex); }
 }
   public string Config(string configurationString) {

@@ -1071,7 +1071,7 @@ namespace IxraRa.ZenviRio
         public void CloseQBConnection()
         {
 			RTKCheck();
-			try {obj.InitializeSession();}
+			try {obj.CloseConnection();}
       	catch (EngineException e)
       	{ throw new ZenviRioStatementchargeException(e); }
 		}

@@ -1155,7 +1155,7 @@ namespace IxraRa.ZenviRio {
 		public void CloseQBConnection() {
 			RTKCheck();
 			try {
-		        obj.InitializeSession();
+		        obj.CloseConnection();
 		    }
 		    catch (EngineException e) {
 				throw new ZenviRioVendorException(e);

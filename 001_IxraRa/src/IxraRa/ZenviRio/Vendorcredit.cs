@@ -660,7 +660,7 @@ namespace IxraRa.ZenviRio {
 		public void CloseQBConnection() {
 			this.RTKCheck();
 			try {
-				this.obj.InitializeSession();
+				this.obj.CloseConnection();
 			} catch (EngineException ce) {
 				throw new ZenviRioVendorcreditException(ce);
 			}
