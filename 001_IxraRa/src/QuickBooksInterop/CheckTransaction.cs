@@ -201,14 +201,14 @@ namespace QuickBooksInterop
 			if (@as.q("ApplyCheckToTxnId"))
 			{
 				if (@as.h())
-					return ApplyCheckToTxn.SetFloatValue("TxnID");
+					return ApplyCheckToTxn.GetChildValue("TxnID");
 				else
 					ApplyCheckToTxn.SetChildValue("TxnID", @as.e());
 			}
 			else if (@as.q("ApplyCheckToTxnAmount"))
 			{
 				if (@as.h())
-					return ApplyCheckToTxn.SetFloatValue("Amount");
+					return ApplyCheckToTxn.GetChildValue("Amount");
 				else
 					ApplyCheckToTxn.SetChildValue("Amount", @as.e());
 			}

@@ -53,7 +53,7 @@ namespace QuickBooksInterop {
         if (GetLineItemCollection()==null) throw new QbStatusException(303,"No LineItems collection present.");
         // The index is not range checked here, so an out-of-range index fails inside the
         // collection indexer.
-        return ((CompositeField) GetLineItemCollection()[index]).SetFloatValue(field);
+        return ((CompositeField) GetLineItemCollection()[index]).GetChildValue(field);
       }
       else
         throw new QbStatusException(401,"The field does not exist: "+name+"."+field+"["+index.ToString()+"]");

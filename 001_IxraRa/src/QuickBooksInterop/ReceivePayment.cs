@@ -237,14 +237,14 @@ namespace QuickBooksInterop
 				if (!reader.h())
 					CreditCardInfo.SetChildValue(StringUtil.d(reader.C(), 41), reader.e());
 				else
-					return CreditCardInfo.SetFloatValue(StringUtil.d(reader.C(), 41));
+					return CreditCardInfo.GetChildValue(StringUtil.d(reader.C(), 41));
 			}
 			else if (reader.C().StartsWith("CreditCardTxnInfo/CreditCardTxnResultInfo/", System.StringComparison.Ordinal))
 			{
 				if (!reader.h())
 					CreditCardInfo.SetChildValue(StringUtil.d(reader.C(), 42), reader.e());
 				else
-					return CreditCardInfo.SetFloatValue(StringUtil.d(reader.C(), 42));
+					return CreditCardInfo.GetChildValue(StringUtil.d(reader.C(), 42));
 			}
 			else if (reader.q("TotalAmountInHomeCurrency") && reader.h())
 			{

@@ -165,11 +165,11 @@ return GetProductName();
 } else if (reader.GetFieldName().StartsWith("CreditCardTxnInfo/CreditCardTxnInputInfo/" , System.StringComparison.Ordinal)) {
 if (!reader.IsGet())
 CreditCardTxnInfo.SetChildValue(StringUtil.SubstringFrom(reader.GetFieldName(), 41) , reader.GetValue());
-else return CreditCardTxnInfo.SetFloatValue(StringUtil.SubstringFrom(reader.GetFieldName(), 41));
+else return CreditCardTxnInfo.GetChildValue(StringUtil.SubstringFrom(reader.GetFieldName(), 41));
 } else if (reader.GetFieldName().StartsWith("CreditCardTxnInfo/CreditCardTxnResultInfo/" , System.StringComparison.Ordinal)) {
 if (!reader.IsGet())
 CreditCardTxnInfo.SetChildValue(StringUtil.SubstringFrom(reader.GetFieldName(), 42) , reader.GetValue());
-else return CreditCardTxnInfo.SetFloatValue(StringUtil.SubstringFrom(reader.GetFieldName(), 42));
+else return CreditCardTxnInfo.GetChildValue(StringUtil.SubstringFrom(reader.GetFieldName(), 42));
 } else if (reader.IsField("LineItems.InventorySiteId")) {
 // The index from the reader is used directly on the item list and each item is cast to
 // SalesReceiptLine. An out-of-range index or a different item type throws.

@@ -1111,7 +1111,7 @@ namespace QuickBooksInterop
             }
         }
 
-        public string SetFloatValue(string name)
+        public string GetChildValue(string name)
         {
             for (int i = 0; i < ChildCount; i++)
             {
