@@ -1,5 +1,5 @@
 ''' <summary>
-''' Target of the import in frmManualMatchingNET.5.vb. What that file uses is declared in Module1 and the
+''' Target of the import in frmManualMatchingNET.GridCommands.vb. What that file uses is declared in Module1 and the
 ''' forms, so the module holds nothing.
 ''' </summary>
 Module CustomToolbarBuilder
