@@ -816,7 +816,7 @@ namespace IxraRa.ZenviRio {
 		{
 			get {
 				try {
-					return ((IxraRa.ZenviRio.AccountQBRequestModes)(((QuickBooksInterop.XmlRequestBase2)(this.obj)).GetRequestMode()));
+					return ((IxraRa.ZenviRio.AccountQBRequestModes)(this.obj.GetRequestMode()));
 				}
 				catch (QuickBooksInterop.EngineException _ex) {
 					throw new IxraRa.ZenviRio.ZenviRioAccountException(_ex);
@@ -973,7 +973,7 @@ namespace IxraRa.ZenviRio {
 		public void Delete() {
 			RTKCheck();
 			try {
-				((QuickBooksInterop.XmlRequestBase2)(this.obj)).Delete();
+				this.obj.Delete();
 			}
 			catch (QuickBooksInterop.EngineException _ex) {
 				throw new IxraRa.ZenviRio.ZenviRioAccountException(_ex);

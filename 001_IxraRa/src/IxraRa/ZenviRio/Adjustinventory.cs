@@ -564,7 +564,7 @@ namespace IxraRa.ZenviRio
           try {  
             // The engine's integer is cast to the enum, and the setter stores the enum's integer
             // value. The two must stay in step, and rmOnline is the default.
-            return (AdjustinventoryQBRequestModes)((QuickBooksInterop.XmlRequestBase2)obj).GetRequestMode();
+            return (AdjustinventoryQBRequestModes)obj.GetRequestMode();
           } catch (QuickBooksInterop.EngineException e) {
             throw new ZenviRioAdjustinventoryException(e);
           }
@@ -750,7 +750,7 @@ namespace IxraRa.ZenviRio
       public void Delete() {
         RTKCheck();
         try {
-          ((QuickBooksInterop.XmlRequestBase2)obj).Delete();
+          obj.Delete();
         } catch (QuickBooksInterop.EngineException e) {
           throw new ZenviRioAdjustinventoryException(e);
         }

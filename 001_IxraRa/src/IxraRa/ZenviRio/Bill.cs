@@ -1047,7 +1047,7 @@ namespace IxraRa.ZenviRio
 		public void Delete() {
 			RTKCheck();
 			try {
-				((QuickBooksInterop.XmlRequestBase2)obj).Delete();
+				obj.Delete();
 			}
 			catch (QuickBooksInterop.EngineException ex) {
 				throw new ZenviRioBillException(ex);

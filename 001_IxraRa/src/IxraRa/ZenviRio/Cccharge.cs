@@ -1126,7 +1126,7 @@ namespace IxraRa.ZenviRio
             RTKCheck();
             try 
             {
-                ((XmlRequestBase2)obj).Delete();
+                obj.Delete();
             }
             catch (EngineException ex) 
             {

@@ -441,7 +441,7 @@ namespace IxraRa.ZenviRio {
   		public void Delete() {
         RTKCheck();
         try {
-  		    ((XmlRequestBase2)obj).Delete();
+  		    obj.Delete();
   		} catch (EngineException ex) {
   		    throw new ZenviRioCccreditException(ex);
   		}

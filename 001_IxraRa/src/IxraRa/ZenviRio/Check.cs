@@ -911,7 +911,7 @@ if (configurationString == "LicenseInfo") return QuickBooksInterop.LicenseHelper
 		public void Delete() {
 			RTKCheck();
 			try {
-				((XmlRequestBase2)obj).Delete();
+				obj.Delete();
 			}
 			catch (EngineException ex) {
 				throw new ZenviRioCheckException(ex);

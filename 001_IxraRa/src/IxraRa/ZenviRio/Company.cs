@@ -661,7 +661,7 @@ namespace IxraRa.ZenviRio
 				try {
 					// The engine returns an integer that is cast straight to the enum, so an
 					// unknown value yields an undefined enum member rather than an error.
-					return (IxraRa.ZenviRio.CompanyQBRequestModes)((XmlRequestBase2)obj).GetRequestMode();
+					return (IxraRa.ZenviRio.CompanyQBRequestModes)obj.GetRequestMode();
 				}
 				catch (EngineException ex) {
 					throw new IxraRa.ZenviRio.ZenviRioCompanyException(ex);

@@ -990,7 +990,7 @@ namespace IxraRa.ZenviRio {
 		public void Delete() {
 			RTKCheck();
 			try {
-				((QuickBooksInterop.XmlRequestBase2)obj).Delete();
+				obj.Delete();
 			} catch (QuickBooksInterop.EngineException ex) {
 				throw new ZenviRioCreditmemoException(ex);
 			}

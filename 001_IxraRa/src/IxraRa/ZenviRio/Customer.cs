@@ -980,7 +980,7 @@ namespace IxraRa.ZenviRio
     {
       get {
         try {
-          return ((QuickBooksInterop.XmlRequestBase2)obj).GetOutgoingXml();
+          return obj.GetOutgoingXml();
         } catch(QuickBooksInterop.EngineException e) {
           throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
         }
@@ -1458,7 +1458,7 @@ namespace IxraRa.ZenviRio
     {
     RTKCheck();
       try {
-        ((QuickBooksInterop.XmlRequestBase2)obj).Delete();
+        obj.Delete();
       } catch(QuickBooksInterop.EngineException e) {
         throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
       }
@@ -1500,7 +1500,7 @@ namespace IxraRa.ZenviRio
     {
     RTKCheck();
       try {
-        return ((QuickBooksInterop.XmlRequestBase2)obj).GetCustomField(fieldName);
+        return obj.GetCustomField(fieldName);
       } catch(QuickBooksInterop.EngineException e) {
         throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
       }

@@ -425,7 +425,7 @@ public class Estimate
 	public void Delete() {
 		RTKCheck();
 		try {
-			((XmlRequestBase2)obj).Delete();
+			obj.Delete();
 		}
 		catch (EngineException exception) {
 			throw new ZenviRioEstimateException(exception);

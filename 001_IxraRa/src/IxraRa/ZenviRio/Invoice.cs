@@ -1260,7 +1260,7 @@ namespace IxraRa.ZenviRio
 		  {
 			  try
 		      {
-			    return (InvoiceQBRequestModes)((XmlRequestBase2)obj).GetRequestMode();
+			    return (InvoiceQBRequestModes)obj.GetRequestMode();
 		      }
 		      catch (EngineException ce)
 		      {

@@ -806,7 +806,7 @@ namespace IxraRa.ZenviRio {
     public string QBRequestAggregate {
       get {
         try{
-          return ((XmlRequestBase2)obj).GetOutgoingXml();
+          return obj.GetOutgoingXml();
         }
         catch (EngineException cee) {
           throw new ZenviRioItemException(cee);
@@ -886,7 +886,7 @@ namespace IxraRa.ZenviRio {
       }
       set {
         try{
-          ((XmlRequestBase2)obj).HandleResponse(value);
+          obj.HandleResponse(value);
         }
         catch (EngineException cee) {
           throw new ZenviRioItemException(cee);
@@ -1060,7 +1060,7 @@ namespace IxraRa.ZenviRio {
     public void Delete() {
       RTKCheck();
       try{
-        ((XmlRequestBase2)obj).Delete();
+        obj.Delete();
       }
       catch (EngineException cee) {
         throw new ZenviRioItemException(cee);
@@ -1070,7 +1070,7 @@ namespace IxraRa.ZenviRio {
     public void Get( string id ) {
       RTKCheck();
       try{
-        ((XmlRequestBase2)obj).GetById( id );
+        obj.GetById( id );
       }
       catch (EngineException cee) {
         throw new ZenviRioItemException(cee);

@@ -1154,7 +1154,7 @@ namespace IxraRa.ZenviRio {
     public void Delete() {
       this.RTKCheck();
       try {
-        ((XmlRequestBase2)this.obj).Delete();
+        this.obj.Delete();
       }
       catch(EngineException e) {
         throw new ZenviRioItemreceiptException(e);

@@ -989,7 +989,7 @@ namespace IxraRa.ZenviRio
 			{
 				try
 				{
-					return (PurchaseorderQBRequestModes)((QuickBooksInterop.XmlRequestBase2)obj).GetRequestMode();
+					return (PurchaseorderQBRequestModes)obj.GetRequestMode();
 				}
 				catch (EngineException e)
 				{
@@ -1638,7 +1638,7 @@ namespace IxraRa.ZenviRio
 			RTKCheck();
 			
 			try {
-				((XmlRequestBase2)obj).Delete();
+				obj.Delete();
 			}
 			catch (EngineException e) {
 				throw new ZenviRioPurchaseorderException(e);

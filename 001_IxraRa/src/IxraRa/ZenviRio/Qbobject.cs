@@ -70,7 +70,7 @@ namespace IxraRa.ZenviRio
 				obj.AddDataExt("");
 				obj.SetEntityKind("");
 				obj.SetConnectionString("");
-				((QuickBooksInterop.XmlRequestBase2)(obj)).SetRequestMode(0);
+				obj.SetRequestMode(0);
 				obj.CheckSupported("");
 				obj.CheckSupportedValue("");
 			}
@@ -571,7 +571,7 @@ namespace IxraRa.ZenviRio
 			{
 				try
 				{
-					((QuickBooksInterop.XmlRequestBase2)(obj)).SetRequestMode((int) value);
+					obj.SetRequestMode((int) value);
 				}
 				catch (QuickBooksInterop.EngineException ex)
 				{

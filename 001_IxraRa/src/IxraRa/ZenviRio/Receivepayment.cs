@@ -877,7 +877,7 @@ namespace IxraRa.ZenviRio
     {
       get {
         try {
-          return (ReceivepaymentQBRequestModes)((XmlRequestBase2)obj).GetRequestMode();
+          return (ReceivepaymentQBRequestModes)obj.GetRequestMode();
         } catch (EngineException ce) {
           throw new ZenviRioReceivepaymentException(ce);
         }
@@ -1096,7 +1096,7 @@ namespace IxraRa.ZenviRio
     {
       RTKCheck();
       try {
-        ((XmlRequestBase2)obj).Delete();
+        obj.Delete();
       } catch (EngineException ce) {
         throw new ZenviRioReceivepaymentException(ce);
       }

@@ -1297,7 +1297,7 @@ namespace IxraRa.ZenviRio {
         try
         {
           // Cast without a range check, like ManuallyClosed.
-          return (SalesorderQBRequestModes) ((QuickBooksInterop.XmlRequestBase2)obj).GetRequestMode();
+          return (SalesorderQBRequestModes) obj.GetRequestMode();
         }
         catch (QuickBooksInterop.EngineException e)
         {

@@ -812,7 +812,7 @@ public class Salesreceipt : System.ComponentModel.Component, IComponentEvents, I
   public void Delete() {
   this.RTKCheck();
   try {
-  ((XmlRequestBase2) this.obj).Delete();  // Delete(void)
+  this.obj.Delete();  // Delete(void)
   } catch (EngineException ex) { throw new ZenviRioSalesreceiptException(ex); }
 }
 

@@ -895,7 +895,7 @@ namespace IxraRa.ZenviRio {
 		public VendorQBRequestModes QBRequestMode {
 			get {
 				try {
-					return (VendorQBRequestModes)((XmlRequestBase2)obj).GetRequestMode();
+					return (VendorQBRequestModes)obj.GetRequestMode();
 				}
 				catch (EngineException e) {
 					throw new ZenviRioVendorException(e);

@@ -707,7 +707,7 @@ namespace IxraRa.ZenviRio {
 		public void Delete() {
 			this.RTKCheck();
 			try {
-				((XmlRequestBase2)this.obj).Delete();
+				this.obj.Delete();
 			} catch (EngineException ce) {
 				throw new ZenviRioVendorcreditException(ce);
 			}
