@@ -130,9 +130,10 @@ namespace QuickBooksInterop
 		protected static int ParseInt(string text) { int v; return int.TryParse(text, out v) ? v : 0; }
 		/// <summary>Hosts allowed to connect: comma-separated names or addresses; empty or "*" allows all.</summary>
 		protected void SetClientFilter(string hosts) { allowedHosts = hosts ?? ""; }
-		protected bool IsClientAllowed(string remoteHost)
+		protected bool IsClientAllowed(string remoteHost) { return IsClientAllowed(remoteHost, allowedHosts); }
+		protected bool IsClientAllowed(string remoteHost, string hosts)
 		{
-			string list = allowedHosts.Trim();
+			string list = hosts.Trim();
 			if (list.Length == 0 || list == "*") return true;
 			foreach (string entry in list.Split(','))
 			{

@@ -366,15 +366,7 @@ namespace QuickBooksInterop {
 				sTemp = conn.GetCompanyFile();
 				authUser = conn.GetUserName();
 			} else {
-				string savedClients = GetAllowedClients();
-				bool localAllowed;
-				try {
-					SetAllowedClients("localhost");
-					localAllowed = IsClientAllowed(((ClientEndpoint)Clients()[connectionId]).GetRemoteHost());
-				} finally {
-					SetAllowedClients(savedClients);
-				}
-				if (!localAllowed) {
+				if (!IsClientAllowed(((ClientEndpoint)Clients()[connectionId]).GetRemoteHost(), "localhost")) {
 					string response = "HTTP/1.0 403 Forbidden\r\n";
 					response += "Connection: close\r\n";
 					response += "\r\n\r\n";
