@@ -122,8 +122,6 @@ namespace QuickBooksInterop
 		internal void SetOverrideAccountId(string value) { SetOverrideItemAccountId(value); }
 		internal void SetOverrideAccountName(string value) { SetOverrideItemAccountName(value); }
 		internal string GetTaxCodeId() { return SalesTaxCode.GetListId(); }
-		internal string GetTaxCodeName() { return SalesTaxCode.GetFullName(); }
-		internal void SetTaxCodeId(string value) { SetFloatValue(value); }
 		internal void SetTaxCodeName(string value) { SetSalesTaxCodeName(value); }
 		internal string K() { return GetInventorySiteLocationName(); }
 		internal void X(string value) { SetInventorySiteLocationId(value); }
