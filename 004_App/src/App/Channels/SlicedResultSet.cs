@@ -497,15 +497,8 @@ namespace App.Channels {
             }
 
             public object GetCellValue(int index) {
-                object value;
-                // rowIndex is -1 before the first MoveNextRow, which this check does not catch.
-                var outOfRange = rowIndex >= this.results.Wd();
-                if (!outOfRange) {
-                    value = this.results.Kn(rowIndex).Kn(index).Wp();
-                } else {
-                    value = null;
-                }
-                return value;
+                // rowIndex is -1 before the first MoveNextRow, which GetCellValueAt does not catch.
+                return GetCellValueAt(index, rowIndex);
             }
 
             public object GetCellValueAt(int index, int row) {
