@@ -50,6 +50,7 @@ delstep5:
 delstep6:
         Dim cmdRunImportDeleteRJSTypeLoad As New SqlCommand
         Dim strTemp As String
+        Dim rsRolesCheck As ADODB.Recordset = Nothing
 delstep7:
         ' strTemp copies one TBLMASTERBOTH row into TBLDELETEDRECORDS, and callers append "WHERE
         ' SOURCESEQ = n", so the trailing space must stay. The INSERT column list and the SELECT
@@ -453,6 +454,7 @@ delstep_109:
                     ' A keyset cursor is opened so that MoveFirst can rewind it for each selected
                     ' role. Every fldRole row is read, duplicates included.
                     rs.Open("SELECT ztblPPSampleData.fldRole FROM ztblPPSampleData", cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic) 'can't be distinct since comparing other table
+                    rsRolesCheck = rs
 delstep_110:
                     ' An empty ztblPPSampleData means no user holds any role, so the selected
                     ' roles go straight to deletion.
@@ -475,6 +477,7 @@ delstep_115b:
                                 Dim rolename As String = rs.Fields("fldRole").Value
                                 If strCellValue = rolename Then
                                     MsgBox("Cannot delete a role in use ('" & rolename & "').  Change the user's role in the 'Security - Users' report.")
+                                    rs.Close()
                                     Exit Sub
                                 End If
 delstep_128b:
@@ -486,6 +489,7 @@ delstep_129c:
 delstep_130b:
                         Next rows
                     End If
+                    rs.Close()
 
 delstep_131b:
                     UltraGrid1.DeleteSelectedRows()
@@ -674,11 +678,11 @@ delstep76aACHAppenddeltblACHmainrun:
                                                     Dim reportsourceseq As Long = commandbrd.ExecuteScalar
 delstep77ACHdeleteselectedgrid:
                                                     ' On the OleDb path, Date.Now is written into the
-                                                    ' SQL text between # delimiters, using the current
-                                                    ' culture's date format. User name and machine name
+                                                    ' SQL text between # delimiters, in a fixed
+                                                    ' year-month-day format. User name and machine name
                                                     ' go in as positional parameters, in the same order
                                                     ' as the two ? marks.
-                                                    commandbrd.CommandText = "Update tbldeletedrecords set fldLastModify_Date = #" & Date.Now & "#,fldLastModify_UserName = ? ,fldLastModify_Computername = ? where sourceseq = " & reportsourceseq & ";"
+                                                    commandbrd.CommandText = "Update tbldeletedrecords set fldLastModify_Date = #" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "#,fldLastModify_UserName = ? ,fldLastModify_Computername = ? where sourceseq = " & reportsourceseq & ";"
                                                     commandbrd.Parameters.Clear()
                                                     commandbrd.Parameters.AddWithValue("?", Environment.UserName)
                                                     commandbrd.Parameters.AddWithValue("?", Environment.MachineName)
@@ -950,7 +954,7 @@ delstep4_3:
                                     commandbrd.ExecuteNonQuery()
                                     commandbrd.CommandText = "Select max(sourceseq) from tbldeletedrecords"
                                     Dim reportsourceseq As Long = commandbrd.ExecuteScalar
-                                    commandbrd.CommandText = "Update tbldeletedrecords set fldLastModify_Date = #" & Date.Now & "#,fldLastModify_UserName = ? ,fldLastModify_Computername = ? where sourceseq = " & reportsourceseq & ";"
+                                    commandbrd.CommandText = "Update tbldeletedrecords set fldLastModify_Date = #" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "#,fldLastModify_UserName = ? ,fldLastModify_Computername = ? where sourceseq = " & reportsourceseq & ";"
                                     commandbrd.Parameters.Clear()
                                     commandbrd.Parameters.AddWithValue("?", Environment.UserName)
                                     commandbrd.Parameters.AddWithValue("?", Environment.MachineName)
@@ -1389,7 +1393,7 @@ delstep_67_all_imports:
                                                 cmdDelete.ExecuteNonQuery()
                                                 cmdDelete.CommandText = "Select max(sourceseq) from tbldeletedrecords"
                                                 Dim reportsourceseq As Long = cmdDelete.ExecuteScalar
-                                                cmdDelete.CommandText = "Update tbldeletedrecords set fldLastModify_Date = #" & Date.Now & "#,fldLastModify_UserName = ? ,fldLastModify_Computername = ? where sourceseq = " & reportsourceseq & ";"
+                                                cmdDelete.CommandText = "Update tbldeletedrecords set fldLastModify_Date = #" & Date.Now.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "#,fldLastModify_UserName = ? ,fldLastModify_Computername = ? where sourceseq = " & reportsourceseq & ";"
                                                 cmdDelete.Parameters.Clear()
                                                 cmdDelete.Parameters.AddWithValue("?", Environment.UserName)
                                                 cmdDelete.Parameters.AddWithValue("?", Environment.MachineName)
@@ -1685,6 +1689,9 @@ ErrorHandler:
         ' The message shows the procedure name, the error text and number, and Erl. The procedure
         ' then ends without undoing earlier statements.
         MsgBox(strGloBalerrorstring & vbCrLf & "Procedure: " & "PRINEREX.InteropUserControl.btnDelete_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGloBalerrorstringend)
+        If rsRolesCheck IsNot Nothing AndAlso rsRolesCheck.State <> ObjectStateEnum.adStateClosed Then
+            rsRolesCheck.Close()
+        End If
 
     End Sub
 
