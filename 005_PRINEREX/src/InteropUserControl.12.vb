@@ -34,7 +34,7 @@ Partial Public Class InteropUserControl
             writecolumnname = New StreamWriter(path, False)
             '' Write the column names          
             comma = ""
-            For Each column In dtableRecords.Columns
+            For Each column In table.Columns
                 ' The separator is written before each field and is empty for the first, so no
                 ' comma ends the line.
                 writecolumnname.Write(comma)
@@ -44,14 +44,14 @@ Partial Public Class InteropUserControl
             writecolumnname.WriteLine()
 
             '' Write all rows          
-            For Each row In dtableRecords.Rows
+            For Each row In table.Rows
                 comma = ""
                 For Each obj In row.ItemArray
                     writecolumnname.Write(comma)
 
                     If TypeOf obj Is String Then
                         writecolumnname.Write(""""c)
-                        writecolumnname.Write(obj)
+                        writecolumnname.Write(CStr(obj).Replace("""", """"""))
                         writecolumnname.Write(""""c)
                     ElseIf TypeOf obj Is DateTime Then
                         Dim objDate As Date = CType(obj, Date)
@@ -82,6 +82,7 @@ Partial Public Class InteropUserControl
             If bolRunningAutomatedReports = True Then Exit Sub
             MsgBox("Data successfully exported")
         Catch ex As Exception
+            If writecolumnname IsNot Nothing Then writecolumnname.Close()
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PrineRex.Form1.ExportCSV" & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
         End Try
     End Sub
@@ -174,6 +175,7 @@ Partial Public Class InteropUserControl
     End Sub
 
     Public Sub ExportCSVVisbile(ByVal path As String, ByVal e As EventArgs)
+        Dim WriteColumnName As StreamWriter = Nothing
         Try
 
             ' Grouping turns the top-level rows into group-by rows instead of data rows, so
@@ -199,7 +201,7 @@ Partial Public Class InteropUserControl
 
             Dim intColumnArray(99999) As Integer      'max # of columns
 
-            Dim WriteColumnName As StreamWriter = New StreamWriter(path, False) 'Creates Text File
+            WriteColumnName = New StreamWriter(path, False) 'Creates Text File
 
 
             Dim intCount2 As Integer = 0
@@ -280,7 +282,7 @@ Partial Public Class InteropUserControl
                         If instance2 = "System.String" Then
                             ' Uses the cell's displayed Text, so the column's display format is
                             ' what reaches the file, not the raw value.
-                            strRowString += strQoutes & curr.Cells(intColumnArray(intColumnIndex)).Text.ToString & strQoutes
+                            strRowString += strQoutes & Replace(curr.Cells(intColumnArray(intColumnIndex)).Text.ToString, strQoutes, strQoutes & strQoutes) & strQoutes
                         Else
                             If instance2 = "System.Decimal" Then
                                 ' Thousands separators are removed so the number stays one field,
@@ -320,6 +322,7 @@ Partial Public Class InteropUserControl
             ' Clears the selection after export, including one made because nothing was selected.
             Me.UltraGrid1.Selected.Rows.Clear()
         Catch ex As Exception
+            If WriteColumnName IsNot Nothing Then WriteColumnName.Close()
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PrineRex.Form1.exptCSV2_click" & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
         End Try
 
