@@ -108,6 +108,7 @@ Partial Public Class InteropUserControl
       Next
       ' Each row is already saved by Update. UpdateBatch pushes any rows still pending.
       rsmtable.UpdateBatch(AffectEnum.adAffectAll)
+      rsmtable.Close()
 
       'Clear the col1 flag in tblmasterboth
       Select Case intDatabase
@@ -166,6 +167,7 @@ Partial Public Class InteropUserControl
         rstemp.Open(strSQL, cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         If rstemp.BOF And rstemp.EOF Then
           'Something went wrong here, the 501's must have been deleted or renamed in some way.
+          rstemp.Close()
         Else
           Dim intperiod As Integer
           rsstable.MoveFirst()
@@ -176,11 +178,12 @@ Partial Public Class InteropUserControl
             ' Find searches forward from the current row, so the MoveFirst above is needed on
             ' every pass.
             rstemp.Find("period=" & intperiod)
-            ' If a period has no 501 line, the loop stops and later periods are not adjusted. The
-            ' delete below still runs.
+            ' If a period has no 501 line, that period is skipped and later periods are still
+            ' adjusted. The delete below still runs.
             If rstemp.EOF Then
               MsgBox("Delete.  (msg 501EOF)")
-              Exit Do
+              rsstable.MoveNext()
+              Continue Do
             End If
             decamount = rstemp.Fields("amount").Value
             ' The period's total is added to its 501 line. For example, a 501 amount of 500 and a
@@ -256,6 +259,10 @@ Partial Public Class InteropUserControl
       Me.Cursor = Cursors.Default
 
     Catch ex As Exception
+      Me.Cursor = Cursors.Default
+      If strtemplayoutpath IsNot Nothing AndAlso strtemplayoutpath.EndsWith("UNMATCHTEMP.XML") AndAlso File.Exists(strtemplayoutpath) Then
+        File.Delete(strtemplayoutpath)
+      End If
       MsgBox(strGlobalErrorString &
              vbCrLf & "Procedure: PRINEREX.InteropUserControl.btnUnMatchRecords_Click " &
              vbCrLf & Err.Description &
