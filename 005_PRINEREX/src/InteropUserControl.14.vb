@@ -65,6 +65,7 @@ Partial Public Class InteropUserControl
                     intenterprisesourceseq = UltraGrid1.Rows(intRow).Cells("usernumber").Value
                     Dim frm_Enterprise As New frmAddEditUsers
                     frm_Enterprise.ShowDialog()
+                    frm_Enterprise.Dispose()
                     'next line refreshes the report
                     cmdRun_Click(sender, e)
 
@@ -75,6 +76,7 @@ Partial Public Class InteropUserControl
                     intenterprisesourceseq = UltraGrid1.Rows(intRow).Cells("sourceseq").Value
                     Dim frm_Enterprise As New frmAddEditRoles
                     frm_Enterprise.ShowDialog()
+                    frm_Enterprise.Dispose()
                     'next line refreshes the report
                     cmdRun_Click(sender, e)
 
@@ -175,8 +177,8 @@ Partial Public Class InteropUserControl
                     strAccount = InputBox("Edit the Account number", "Account Number", UltraGrid1.Selected.Rows(0).Cells("fldAccount").Value)
                     strABA = InputBox("Edit the ABA Number", "ABA Number", UltraGrid1.Selected.Rows(0).Cells("fldABA").Value)
 
-                    UltraGrid1.Selected.Rows(0).Cells("fldAccount").Value = strAccount
-                    UltraGrid1.Selected.Rows(0).Cells("fldABA").Value = strABA
+                    If strAccount <> "" Then UltraGrid1.Selected.Rows(0).Cells("fldAccount").Value = strAccount
+                    If strABA <> "" Then UltraGrid1.Selected.Rows(0).Cells("fldABA").Value = strABA
 
                     ' UpdateData commits the edited cells to the grid's data source. No report
                     ' rerun follows here, unlike the user and role branches.
@@ -277,8 +279,9 @@ Partial Public Class InteropUserControl
             ' The period dialog is modal. Focus returns to this control only after the dialog
             ' closes.
             Dim A As New frmChangePeriod
-            A.ShowDialog()
             A.btnchangeperiod.Checked = True
+            A.ShowDialog()
+            A.Dispose()
 
             Me.Focus()
 
@@ -303,6 +306,7 @@ Partial Public Class InteropUserControl
             A.btnchangesaveperiod.Checked = True
             A.ShowDialog()
             A.btnchangesaveperiod.Checked = True
+            A.Dispose()
 
             Me.Focus()
 
