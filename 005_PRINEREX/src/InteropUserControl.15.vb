@@ -59,7 +59,7 @@ Partial Public Class InteropUserControl
                    "Procedure: PRINEREX.InteropUserControl.MenuStrip1_MouseEnter " & vbCrLf &
                    Err.Description & vbCrLf &
                    "Error Number: " & Err.Number & vbCrLf &
-                   "Line #: " & Err.Erl & vbCrLf &
+                   "Line #: " & intStep & vbCrLf &
                    strGlobalErrorStringEnd)
         End Try
     End Sub
@@ -79,7 +79,7 @@ Partial Public Class InteropUserControl
                    "Procedure: PRINEREX.InteropUserControl.ToolStrip1_MouseEnter " & vbCrLf &
                    Err.Description & vbCrLf &
                    "Error Number: " & Err.Number & vbCrLf &
-                   "Line #: " & Err.Erl & vbCrLf &
+                   "Line #: " & intStep & vbCrLf &
                    strGlobalErrorStringEnd)
         End Try
     End Sub
@@ -117,6 +117,7 @@ Partial Public Class InteropUserControl
                     ' UltraDateTimeEditorTo_ValueChanged, which also resets bolRanReport and
                     ' dateto.
                     UltraDateTimeEditorTo.Value = Date.Today
+                    bolRanReport = False
                     intStep = 20270
                 Case 2
                     intStep = 20272
@@ -137,6 +138,7 @@ Partial Public Class InteropUserControl
                     ' As in the OleDb branch, a changed end date also runs the ValueChanged
                     ' handler.
                     UltraDateTimeEditorTo.Value = Date.Today
+                    bolRanReport = False
                     intStep = 20288
             End Select
 
@@ -145,7 +147,7 @@ Partial Public Class InteropUserControl
                    "Procedure: PRINEREX.InteropUserControl.ClearGrid " & vbCrLf &
                    Err.Description & vbCrLf &
                    "Error Number: " & Err.Number & vbCrLf &
-                   "Line #: " & Err.Erl & vbCrLf &
+                   "Line #: " & intStep & vbCrLf &
                    strGlobalErrorStringEnd)
         End Try
 
@@ -171,7 +173,7 @@ Partial Public Class InteropUserControl
                                "Procedure: PrineRex.Form1.UltraDateTimeEditorTo_ValueChanged" & vbCrLf &
                                Err.Description & vbCrLf &
                                "Error Number: " & Err.Number & vbCrLf &
-                               "Line #: " & Err.Erl & vbCrLf &
+                               "Line #: " & intStep & vbCrLf &
                                 strGlobalErrorStringEnd)
         End Try
     End Sub
