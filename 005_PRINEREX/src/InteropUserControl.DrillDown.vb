@@ -167,6 +167,8 @@ Partial Public Class InteropUserControl
 20508:                 Dim strWorkingVariable As String
 20510:                 Dim strSearch As String = "SELECT * FROM tblmasterboth WHERE Audit=1"
 20512:                 Dim strSql2 As String
+20536:                 Dim strCEVString As String
+                    Try
 20514:                 dtMatchFrom = DateAdd(DateInterval.Day, -90, Date.Now)
 20516:                 Select Case intDatabase
                         ' The match window starts 90 days before the current moment, including
@@ -176,7 +178,7 @@ Partial Public Class InteropUserControl
 20518:                         rstreturnscursor.Open(strSearch, cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 20520:                         strSql2 = "SELECT tblmasterboth.SourceSeq, tblmasterboth.Date, tblmasterboth.Amount, tblmasterboth.ACH_Routing_ABA, tblmasterboth.ACH_Account, " _
                                 & "tblmasterboth.fldACHDetailSequenceNumber, tblmasterboth.fldACHDetailSeqNumFromReturn7, tblmasterboth.fldACHResubmissionStatus " _
-                                & "FROM tblmasterboth Where (((tblmasterboth.[Date]) >= #" & dtMatchFrom & "#)) "
+                                & "FROM tblmasterboth Where (((tblmasterboth.[Date]) >= #" & dtMatchFrom.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#)) "
 20522:                         rstreturnsrecordset.Open(strSql2, cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 20524:
                         ' Same query, but the date goes in quotes for this dialect.
@@ -184,12 +186,11 @@ Partial Public Class InteropUserControl
 20526:                         rstreturnscursor.Open(strSearch, cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 20528:                         strSql2 = "SELECT tblmasterboth.SourceSeq, tblmasterboth.Date, tblmasterboth.Amount, tblmasterboth.ACH_Routing_ABA, tblmasterboth.ACH_Account, " _
                                 & "tblmasterboth.fldACHDetailSequenceNumber, tblmasterboth.fldACHDetailSeqNumFromReturn7, tblmasterboth.fldACHResubmissionStatus " _
-                                & "FROM tblmasterboth Where (((tblmasterboth.[Date]) >= '" & dtMatchFrom & "')) "
+                                & "FROM tblmasterboth Where (((tblmasterboth.[Date]) >= '" & dtMatchFrom.ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "')) "
 20530:                         rstreturnsrecordset.Open(strSql2, cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 20532:
                     End Select
 20534:                 Dim intNumberofEntries As Integer
-20536:                 Dim strCEVString As String
 20538:                 Dim clscrypt2 As New CryptKeeper
 20540:                 Dim strReturnGUID As String
 20542:                 Dim strencryptedGUID3 As String
@@ -316,6 +317,13 @@ Partial Public Class InteropUserControl
 20728:                         daRecords.Update(dsRecords, "table")
 20730:
                     End Select
+                    Finally
+                        If rstreturnscursor.State = ADODB.ObjectStateEnum.adStateOpen Then
+                            If rstreturnscursor.EditMode = ADODB.EditModeEnum.adEditAdd Then rstreturnscursor.CancelUpdate()
+                            rstreturnscursor.Close()
+                        End If
+                        If rstreturnsrecordset.State = ADODB.ObjectStateEnum.adStateOpen Then rstreturnsrecordset.Close()
+                    End Try
                     ' Reset before the message boxes, so the wait cursor does not show while
                     ' they are open.
                     Cursor = Cursors.Default
@@ -568,6 +576,7 @@ Partial Public Class InteropUserControl
 21074:
                     Next
 21076:                 rsttemp4.UpdateBatch()
+                    rsttemp4.Close()
 21078:                 If Combo1.Text = "Conditional Matches to Review" Then
 21080:                     Select Case intDatabase
                             ' Matches on audit only; sourceseq in tblTemp is not used by the
