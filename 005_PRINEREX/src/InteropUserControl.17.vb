@@ -126,6 +126,7 @@ Partial Public Class InteropUserControl
 21276:      Dim xfrmchangeperiod As New frmChangePeriod
 21278:      xfrmchangeperiod.ShowDialog()
 21280:      xfrmchangeperiod.btnchangeperiod.Checked = True
+            xfrmchangeperiod.Dispose()
 21282:      Me.Focus()
 21284:      RaiseEvent CEVEvent(lngperiod, "CHANGECURRENTPERIODTOVB6", dtMonth.ToString("MM/dd/yyyy"))
 21286:      DtpToolStripMenuItem.Text = "Change Current Period - " & dtMonth
@@ -143,6 +144,7 @@ Partial Public Class InteropUserControl
 21298:      xfrmchangeperiod.btnchangesaveperiod.Checked = True
 21300:      xfrmchangeperiod.ShowDialog()
 21302:      xfrmchangeperiod.btnchangesaveperiod.Checked = True
+            xfrmchangeperiod.Dispose()
 21304:      Me.Focus()
 21306:      RaiseEvent CEVEvent(lngperiod, "CHANGECURRENTPERIODTOVB6", dtMonth.ToString("MM/dd/yyyy"))
 21308:      DtpToolStripMenuItem.Text = "Change Current Period - " & dtMonth
@@ -232,6 +234,7 @@ Partial Public Class InteropUserControl
 21406:                  .Fields("Parent").Value = 999
 21408:                  .Update()
 21410:              End With
+                    xrst.Close()
 21412:          Else
 21414:              With xrst
 21416:                  .Fields("Period").Value = rsttblPersistent.Fields("BegPeriod").Value
