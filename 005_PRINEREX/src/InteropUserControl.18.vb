@@ -111,6 +111,7 @@ Partial Public Class InteropUserControl
 
         Catch ex As Exception
 21552:      MsgBox(strGlobalErrorString & vbNewLine & "Procedure: " & "PRINEREX.InteropUserControl.PlaceOnHoldToolStripMenuItem_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & CStr(Err.Number) & vbNewLine & "Line #: " & CStr(Err.Erl) & vbNewLine & strGlobalErrorStringEnd)
+            Me.Cursor = Cursors.Default
 21554:
         End Try
     End Sub
@@ -205,6 +206,7 @@ Partial Public Class InteropUserControl
 
         Catch ex As Exception
 21652:      MsgBox(strGlobalErrorString & vbNewLine & "Procedure: " & "PRINEREX.InteropUserControl.RemoveHoldToolStripMenuItem_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & CStr(Err.Number) & vbNewLine & "Line #: " & CStr(Err.Erl) & vbNewLine & strGlobalErrorStringEnd)
+            Me.Cursor = Cursors.Default
 21654:
         End Try
     End Sub
@@ -256,6 +258,8 @@ Partial Public Class InteropUserControl
 #Region "Period Statements"
 
 
+    Private bolPeriodCalcCompleted As Boolean
+
     ''' <summary>
     ''' Loads tblPeriods in period order and takes the month and statement balances for lngPeriod,
     ''' with a null balance read as 0. It then finds the period just before it and loads that
@@ -272,6 +276,7 @@ Partial Public Class InteropUserControl
         ' The prior period is the record before lngPeriod in period order, not lngPeriod minus 1,
         ' so with periods 10 and 12 the prior of 12 is 10.
         Dim iRs5 As ADODB.Recordset
+        bolPeriodCalcCompleted = False
 
 21692:
         ' dsBRPeriodCalc is replaced before every Fill so Tables(0) holds only the latest query's
@@ -355,7 +360,7 @@ Partial Public Class InteropUserControl
 21776:
                     Else
 21778:                  iRs5.MovePrevious()
-21780:                  lngMAXPRIORperiod = iRs5.Fields("period").Value
+21780:                  If Not iRs5.BOF Then lngMAXPRIORperiod = iRs5.Fields("period").Value
 21782:
                     End If
 
@@ -500,10 +505,14 @@ Partial Public Class InteropUserControl
 21948:
 21950:
             End If
+            bolPeriodCalcCompleted = True
 21952:
 
         Catch ex As Exception
 21954:      MsgBox(strGlobalErrorString & vbNewLine & "Procedure: " & "PRINEREX.InteropUserControl.PeriodStatementCalculations " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & CStr(Err.Number) & vbNewLine & "Line #: " & CStr(Err.Erl) & vbNewLine & strGlobalErrorStringEnd)
+            If iRs5 IsNot Nothing AndAlso iRs5.State <> ADODB.ObjectStateEnum.adStateClosed Then
+                iRs5.Close()
+            End If
 21956:
         End Try
 
@@ -511,9 +520,8 @@ Partial Public Class InteropUserControl
 
 
     ''' <summary>
-    ''' Sets both flags so the calculation fills bank and GL totals. PeriodStatements still runs
-    ''' when the calculation exits early after a message, and then sees whatever the totals held
-    ''' before.
+    ''' Sets both flags so the calculation fills bank and GL totals. PeriodStatements runs only
+    ''' when the calculation completes without exiting early after a message.
     ''' </summary>
     Private Sub PERIODCALCToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PERIODCALCToolStripMenuItem.Click
 
@@ -524,7 +532,7 @@ Partial Public Class InteropUserControl
 21962:      bolRunPeriodStatementGL = True
 
 21964:      PeriodStatementCalculations()
-21966:      PeriodStatements()
+21966:      If bolPeriodCalcCompleted Then PeriodStatements()
 21968:
 
         Catch ex As Exception
