@@ -147,10 +147,10 @@ Partial Public Class InteropUserControl
                             intLevelFld & ", " & _
                             lngRecPeriod & ", " & _
                             lngPeriodmatch & ", " & _
-                            dblAmount & ", #" & _
+                            dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", #" & _
                             datDate & "#, " & _
-                            dblAmountReport & ", " & _
-                            dblAmountBankPos & ", " & _
+                            dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                            dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                             bool & ", '" & _
                             strBankOrGL & "', " & _
                             intdescription & ") "
@@ -167,10 +167,10 @@ Partial Public Class InteropUserControl
                               intLevelFld & ", " & _
                               lngRecPeriod & ", " & _
                               lngPeriodmatch & ", " & _
-                              dblAmount & ", " & _
+                              dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                               "convert(datetime,'" & FormatDateTime(datDate, 2) & "',103)" & ", " & _
-                              dblAmountReport & ", " & _
-                              dblAmountBankPos & ", 1, '" & _
+                              dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                              dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", 1, '" & _
                               strBankOrGL & "', " & _
                               intdescription & ") "
                             Else
@@ -185,10 +185,10 @@ Partial Public Class InteropUserControl
                             intLevelFld & ", " & _
                             lngRecPeriod & ", " & _
                             lngPeriodmatch & ", " & _
-                            dblAmount & ", " & _
+                            dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                             "'" & datDate & "'" & ", " & _
-                            dblAmountReport & ", " & _
-                            dblAmountBankPos & ", 1, '" & _
+                            dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                            dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", 1, '" & _
                             strBankOrGL & "', " & _
                             intdescription & ") "
                             End If
@@ -269,10 +269,10 @@ Partial Public Class InteropUserControl
                             intLevelFld & ", " & _
                             lngRecPeriod & ", " & _
                             lngPeriodmatch & ", " & _
-                            dblAmount & ", #" & _
+                            dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", #" & _
                             datDate & "#, " & _
-                            dblAmountReport & ", " & _
-                            dblAmountBankPos & ", " & _
+                            dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                            dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                             bool & ", '" & _
                             strBankOrGL & "', " & _
                             intdescription & ") "
@@ -288,10 +288,10 @@ Partial Public Class InteropUserControl
                               intLevelFld & ", " & _
                               lngRecPeriod & ", " & _
                               lngPeriodmatch & ", " & _
-                              dblAmount & ", " & _
+                              dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                               "convert(datetime,'" & FormatDateTime(datDate, 2) & "',103)" & ", " & _
-                              dblAmountReport & ", " & _
-                              dblAmountBankPos & ", 1, '" & _
+                              dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                              dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", 1, '" & _
                               strBankOrGL & "', " & _
                               intdescription & ") "
                             Else
@@ -304,10 +304,10 @@ Partial Public Class InteropUserControl
                             intLevelFld & ", " & _
                             lngRecPeriod & ", " & _
                             lngPeriodmatch & ", " & _
-                            dblAmount & ", " & _
+                            dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                             "'" & datDate & "', " & _
-                            dblAmountReport & ", " & _
-                            dblAmountBankPos & ", 1, '" & _
+                            dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                            dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", 1, '" & _
                             strBankOrGL & "', " & _
                             intdescription & ") "
                             End If
@@ -384,10 +384,10 @@ Partial Public Class InteropUserControl
                             intLevelFld & ", " & _
                             lngRecPeriod & ", " & _
                             lngPeriodmatch & ", " & _
-                            dblAmount & ", #" & _
+                            dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", #" & _
                             datDate & "#, " & _
-                            dblAmountReport & ", " & _
-                            dblAmountBankPos & ", " & _
+                            dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                            dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                             bool & ", '" & _
                             strBankOrGL & "', " & _
                             intdescription & ") "
@@ -403,10 +403,10 @@ Partial Public Class InteropUserControl
                               intLevelFld & ", " & _
                               lngRecPeriod & ", " & _
                               lngPeriodmatch & ", " & _
-                              dblAmount & ", " & _
+                              dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                               "convert(datetime,'" & FormatDateTime(datDate, 2) & "',103)" & ", " & _
-                              dblAmountReport & ", " & _
-                              dblAmountBankPos & ", 1, '" & _
+                              dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                              dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", 1, '" & _
                               strBankOrGL & "', " & _
                               intdescription & ") "
                             Else
@@ -419,10 +419,10 @@ Partial Public Class InteropUserControl
                             intLevelFld & ", " & _
                             lngRecPeriod & ", " & _
                             lngPeriodmatch & ", " & _
-                            dblAmount & ", " & _
+                            dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                             "'" & datDate & "', " & _
-                            dblAmountReport & ", " & _
-                            dblAmountBankPos & ", 1, '" & _
+                            dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                            dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", 1, '" & _
                             strBankOrGL & "', " & _
                             intdescription & ") "
                             End If
@@ -511,10 +511,10 @@ Partial Public Class InteropUserControl
                             intLevelFld & ", " & _
                             lngRecPeriod & ", " & _
                             lngPeriodmatch & ", " & _
-                            dblAmount & ", #" & _
+                            dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", #" & _
                             datDate & "#, " & _
-                            dblAmountReport & ", " & _
-                            dblAmountBankPos & ", " & _
+                            dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                            dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                             bool & ", '" & _
                             strBankOrGL & "', " & _
                             intdescription & ") "
@@ -530,10 +530,10 @@ Partial Public Class InteropUserControl
                               intLevelFld & ", " & _
                               lngRecPeriod & ", " & _
                               lngPeriodmatch & ", " & _
-                              dblAmount & ", " & _
+                              dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                               "convert(datetime,'" & FormatDateTime(datDate, 2) & "',103)" & ", " & _
-                              dblAmountReport & ", " & _
-                              dblAmountBankPos & ",1, '" & _
+                              dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                              dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",1, '" & _
                               strBankOrGL & "', " & _
                               intdescription & ") "
                             Else
@@ -546,10 +546,10 @@ Partial Public Class InteropUserControl
                             intLevelFld & ", " & _
                             lngRecPeriod & ", " & _
                             lngPeriodmatch & ", " & _
-                            dblAmount & ", " & _
+                            dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                             "'" & datDate & "', " & _
-                            dblAmountReport & ", " & _
-                            dblAmountBankPos & ",1, '" & _
+                            dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                            dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",1, '" & _
                             strBankOrGL & "', " & _
                             intdescription & ") "
                             End If
@@ -622,10 +622,10 @@ Partial Public Class InteropUserControl
                             intLevelFld & ", " & _
                             lngRecPeriod & ", " & _
                             lngPeriodmatch & ", " & _
-                            dblAmount & ", #" & _
+                            dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", #" & _
                             datDate & "#, " & _
-                            dblAmountReport & ", " & _
-                            dblAmountBankPos & ", " & _
+                            dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                            dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                             bool & ", '" & _
                             strBankOrGL & "', " & _
                             intdescription & ") "
@@ -641,10 +641,10 @@ Partial Public Class InteropUserControl
                               intLevelFld & ", " & _
                               lngRecPeriod & ", " & _
                               lngPeriodmatch & ", " & _
-                              dblAmount & ", " & _
+                              dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                               "convert(datetime,'" & FormatDateTime(datDate, 2) & "',103)" & ", " & _
-                              dblAmountReport & ", " & _
-                              dblAmountBankPos & ",1, '" & _
+                              dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                              dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",1, '" & _
                               strBankOrGL & "', " & _
                               intdescription & ") "
                             Else
@@ -657,10 +657,10 @@ Partial Public Class InteropUserControl
                             intLevelFld & ", " & _
                             lngRecPeriod & ", " & _
                             lngPeriodmatch & ", " & _
-                            dblAmount & ", " & _
+                            dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                             "'" & datDate & "', " & _
-                            dblAmountReport & ", " & _
-                            dblAmountBankPos & ",1, '" & _
+                            dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                            dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",1, '" & _
                             strBankOrGL & "', " & _
                             intdescription & ") "
                             End If
@@ -734,10 +734,10 @@ Partial Public Class InteropUserControl
                             intLevelFld & ", " & _
                             lngRecPeriod & ", " & _
                             lngPeriodmatch & ", " & _
-                            dblAmount & ", #" & _
+                            dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", #" & _
                             datDate & "#, " & _
-                            dblAmountReport & ", " & _
-                            dblAmountBankPos & ", " & _
+                            dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                            dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                             bool & ", '" & _
                             strBankOrGL & "', " & _
                             intdescription & ") "
@@ -753,10 +753,10 @@ Partial Public Class InteropUserControl
                               intLevelFld & ", " & _
                               lngRecPeriod & ", " & _
                               lngPeriodmatch & ", " & _
-                              dblAmount & ", " & _
+                              dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                               "convert(datetime,'" & FormatDateTime(datDate, 2) & "',103)" & ", " & _
-                              dblAmountReport & ", " & _
-                              dblAmountBankPos & ",1, '" & _
+                              dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                              dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",1, '" & _
                               strBankOrGL & "', " & _
                               intdescription & ") "
                             Else
@@ -769,10 +769,10 @@ Partial Public Class InteropUserControl
                             intLevelFld & ", " & _
                             lngRecPeriod & ", " & _
                             lngPeriodmatch & ", " & _
-                            dblAmount & ", " & _
+                            dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                             "'" & datDate & "', " & _
-                            dblAmountReport & ", " & _
-                            dblAmountBankPos & ",1, '" & _
+                            dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                            dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",1, '" & _
                             strBankOrGL & "', " & _
                             intdescription & ") "
                             End If
@@ -897,10 +897,10 @@ Partial Public Class InteropUserControl
                             intLevelFld & ", " & _
                             lngRecPeriod & ", " & _
                             lngPeriodmatch & ", " & _
-                            dblAmount & ", #" & _
+                            dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", #" & _
                             datDate & "#, " & _
-                            dblAmountReport & ", " & _
-                            dblAmountBankPos & ", " & _
+                            dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                            dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                             bool & ", '" & _
                             strBankOrGL & "', " & _
                             intdescription & ") "
@@ -916,10 +916,10 @@ Partial Public Class InteropUserControl
                               intLevelFld & ", " & _
                               lngRecPeriod & ", " & _
                               lngPeriodmatch & ", " & _
-                              dblAmount & ", " & _
+                              dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                               "convert(datetime,'" & FormatDateTime(datDate, 2) & "',103)" & ", " & _
-                              dblAmountReport & ", " & _
-                              dblAmountBankPos & ",1, '" & _
+                              dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                              dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",1, '" & _
                               strBankOrGL & "', " & _
                               intdescription & ") "
                             Else
@@ -932,10 +932,10 @@ Partial Public Class InteropUserControl
                             intLevelFld & ", " & _
                             lngRecPeriod & ", " & _
                             lngPeriodmatch & ", " & _
-                            dblAmount & ", " & _
+                            dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                             "'" & datDate & "', " & _
-                            dblAmountReport & ", " & _
-                            dblAmountBankPos & ",1, '" & _
+                            dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                            dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",1, '" & _
                             strBankOrGL & "', " & _
                             intdescription & ") "
                             End If
@@ -1016,10 +1016,10 @@ Partial Public Class InteropUserControl
                             intLevelFld & ", " & _
                             lngRecPeriod & ", " & _
                             lngPeriodmatch & ", " & _
-                            dblAmount & ", #" & _
+                            dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", #" & _
                             datDate & "#, " & _
-                            dblAmountReport & ", " & _
-                            dblAmountBankPos & ", " & _
+                            dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                            dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                             bool & ", '" & _
                             strBankOrGL & "', " & _
                             intdescription & ") "
@@ -1035,10 +1035,10 @@ Partial Public Class InteropUserControl
                               intLevelFld & ", " & _
                               lngRecPeriod & ", " & _
                               lngPeriodmatch & ", " & _
-                              dblAmount & "," & _
+                              dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & _
                               "convert(datetime,'" & FormatDateTime(datDate, 2) & "',103)" & ", " & _
-                              dblAmountReport & ", " & _
-                              dblAmountBankPos & ",1, '" & _
+                              dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                              dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",1, '" & _
                               strBankOrGL & "', " & _
                               intdescription & ") "
                             Else
@@ -1051,10 +1051,10 @@ Partial Public Class InteropUserControl
                             intLevelFld & ", " & _
                             lngRecPeriod & ", " & _
                             lngPeriodmatch & ", " & _
-                            dblAmount & ", " & _
+                            dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                            "'" & datDate & "', " & _
-                            dblAmountReport & ", " & _
-                            dblAmountBankPos & ",1, '" & _
+                            dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
+                            dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",1, '" & _
                             strBankOrGL & "', " & _
                             intdescription & ") "
                             End If
