@@ -159,7 +159,7 @@ Partial Public Class InteropUserControl
 26582:      dtEffectiveDate = CalcBusinessDays(intRecurringDays, Date.Today)
 
 
-26584:      dtEffectiveDate = Format$(dtEffectiveDate, "MM/dd/yyyy")
+26584:      dtEffectiveDate = dtEffectiveDate.Date
 
 
 26586:      strModCreate_UserName = Environment.UserName
@@ -191,7 +191,7 @@ Click OK to continue or Cancel to exit", "Confirm Record Creation", MessageBoxBu
 
 26606:              Dim drgrdrw As Infragistics.Win.UltraWinGrid.UltraGridRow
 26608:              For Each drgrdrw In Me.UltraGrid1.Rows
-26610:                  If drgrdrw.Cells("fldCEVCurrency2").Value = 0 Then
+26610:                  If drgrdrw.Cells("fldCEVCurrency2").Value = 0 And drgrdrw.Cells("fldCEVCurrency3").Value = 0 Then
 26612:                      'do nothing
                         Else
 
@@ -212,7 +212,7 @@ Click OK to continue or Cancel to exit", "Confirm Record Creation", MessageBoxBu
 
 
 26622:                      cmdGetPeriodBRD.Connection = cnnhomebrd
-26624:                      cmdGetPeriodBRD.CommandText = "select * from tblperiods where month >= #" & dtEffectiveDate & "#"
+26624:                      cmdGetPeriodBRD.CommandText = "select * from tblperiods where month >= #" & dtEffectiveDate.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "#"
 26626:                      daGetPeriodBRD.SelectCommand = cmdGetPeriodBRD
 26628:                      daGetPeriodBRD.Fill(dsGetPeriod)
 
@@ -279,7 +279,7 @@ Click OK to continue or Cancel to exit", "Confirm Record Creation", MessageBoxBu
 26694:                      objOleDbTransaction = cnnhomebrd.BeginTransaction()
 26696:                      Try
 26698:                          cmdtblmasterboth.Transaction = objOleDbTransaction
-26700:                          Dim stradd As String = "Insert into tblmasterboth (BankorGL,fldOrigin,[Date], Amount, ImportNo, fldStatus, RecordType, Period, dtPeriod, ACH_Account, ACH_Routing_ABA, ACH_CheckingorSavings, CHK_SAV, Text1, Description, Class_3_Letters, fldACHDescription, ACH_Status, Text10, fldImportSourceSeq, Account4, ACH_PersonalorCorporate, ACHCEV_Lookup, fldCreateRecord_Date, fldCreateRecord_UserName, fldCreateRecord_Computername, fldLastModify_Date, fldLastModify_UserName, fldLastModify_Computername) VALUES ('g','G/L', #" & dtEffectiveDate & "# , '" & decAmount & " ', '1', 'Unmatched', '2', '" & lngPeriod & "', #" & dtPeriod & "# , '" & Replace(strACH_Account, "'", "''") & "', '" & Replace(strACH_Routing_ABA, "'", "''") & "', '" & lngACH_CheckingorSavings & " ','" & strACH_Status & "', '" & Replace(strText1, "'", "''") & "', '" & Replace(strDescription, "'", "''") & "', '" & strACH_PersonalorCorporate & "', '" & strACHCEV_Lookup & "','1','Untransmitted','1', '" & Replace(strACH_Account_Snippet, "'", "''") & "','" & intACHPersonalorCorporate & "','" & lngImportSourceSeq & "', #" & dtModCreate_Date & "#, '" & Replace(strModCreate_UserName, "'", "''") & "', '" & Replace(strModCreate_PCName, "'", "''") & "', #" & dtModCreate_Date & "#, '" & Replace(strModCreate_UserName, "'", "''") & "', '" & Replace(strModCreate_PCName, "'", "''") & "') "
+26700:                          Dim stradd As String = "Insert into tblmasterboth (BankorGL,fldOrigin,[Date], Amount, ImportNo, fldStatus, RecordType, Period, dtPeriod, ACH_Account, ACH_Routing_ABA, ACH_CheckingorSavings, CHK_SAV, Text1, Description, Class_3_Letters, fldACHDescription, ACH_Status, Text10, fldImportSourceSeq, Account4, ACH_PersonalorCorporate, ACHCEV_Lookup, fldCreateRecord_Date, fldCreateRecord_UserName, fldCreateRecord_Computername, fldLastModify_Date, fldLastModify_UserName, fldLastModify_Computername) VALUES ('g','G/L', #" & dtEffectiveDate.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "# , '" & decAmount & " ', '1', 'Unmatched', '2', '" & lngPeriod & "', #" & dtPeriod & "# , '" & Replace(strACH_Account, "'", "''") & "', '" & Replace(strACH_Routing_ABA, "'", "''") & "', '" & lngACH_CheckingorSavings & " ','" & strACH_Status & "', '" & Replace(strText1, "'", "''") & "', '" & Replace(strDescription, "'", "''") & "', '" & strACH_PersonalorCorporate & "', '" & strACHCEV_Lookup & "','1','Untransmitted','1', '" & Replace(strACH_Account_Snippet, "'", "''") & "','" & intACHPersonalorCorporate & "','" & lngImportSourceSeq & "', #" & dtModCreate_Date & "#, '" & Replace(strModCreate_UserName, "'", "''") & "', '" & Replace(strModCreate_PCName, "'", "''") & "', #" & dtModCreate_Date & "#, '" & Replace(strModCreate_UserName, "'", "''") & "', '" & Replace(strModCreate_PCName, "'", "''") & "') "
 26702:                          cmdtblmasterboth.CommandText = stradd
 26704:                          cmdtblmasterboth.ExecuteNonQuery()
 26706:                          objOleDbTransaction.Commit()
@@ -337,7 +337,7 @@ Click OK to continue or Cancel to exit", "Confirm Record Creation", MessageBoxBu
 
 
 26748:                          cmdGetPeriodSQL.Connection = cnnhome
-26750:                          cmdGetPeriodSQL.CommandText = "select * from tblperiods where month >= '" & dtEffectiveDate & "'"
+26750:                          cmdGetPeriodSQL.CommandText = "select * from tblperiods where month >= '" & dtEffectiveDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'"
 
 26752:                          daGetPeriodSQL.SelectCommand = cmdGetPeriodSQL
 26754:                          daGetPeriodSQL.Fill(dsGetPeriod)
@@ -402,7 +402,7 @@ Click OK to continue or Cancel to exit", "Confirm Record Creation", MessageBoxBu
 26820:                          objSqlTransaction = cnnhome.BeginTransaction()
 26822:                          Try
 26824:                              cmdtblmasterbothSQL.Transaction = objSqlTransaction
-26826:                              Dim stradd As String = "Insert into tblmasterboth (BankorGL,fldOrigin,[Date], Amount, ImportNo, fldStatus, RecordType, Period, dtPeriod, ACH_Account, ACH_Routing_ABA, ACH_CheckingorSavings, CHK_SAV, Text1, Description, Class_3_Letters, fldACHDescription, ACH_Status, Text10, fldImportSourceSeq, Account4, ACH_PersonalorCorporate, ACHCEV_Lookup, fldCreateRecord_Date, fldCreateRecord_UserName, fldCreateRecord_Computername, fldLastModify_Date, fldLastModify_UserName, fldLastModify_Computername) VALUES ('g','G/L', '" & dtEffectiveDate & "' , '" & decAmount & " ', '1', 'Unmatched', '2', '" & lngPeriod & "', '" & dtPeriod & "' , '" & Replace(strACH_Account, "'", "''") & "', '" & Replace(strACH_Routing_ABA, "'", "''") & "', '" & lngACH_CheckingorSavings & " ','" & strACH_Status & "', '" & Replace(strText1, "'", "''") & "', '" & Replace(strDescription, "'", "''") & "', '" & strACH_PersonalorCorporate & "', '" & strACHCEV_Lookup & "','1','Untransmitted','1', '" & Replace(strACH_Account_Snippet, "'", "''") & "','" & intACHPersonalorCorporate & "','" & lngImportSourceSeq & "', '" & dtModCreate_Date & "', '" & Replace(strModCreate_UserName, "'", "''") & "', '" & Replace(strModCreate_PCName, "'", "''") & "', '" & dtModCreate_Date & "', '" & Replace(strModCreate_UserName, "'", "''") & "', '" & Replace(strModCreate_PCName, "'", "''") & "') "
+26826:                              Dim stradd As String = "Insert into tblmasterboth (BankorGL,fldOrigin,[Date], Amount, ImportNo, fldStatus, RecordType, Period, dtPeriod, ACH_Account, ACH_Routing_ABA, ACH_CheckingorSavings, CHK_SAV, Text1, Description, Class_3_Letters, fldACHDescription, ACH_Status, Text10, fldImportSourceSeq, Account4, ACH_PersonalorCorporate, ACHCEV_Lookup, fldCreateRecord_Date, fldCreateRecord_UserName, fldCreateRecord_Computername, fldLastModify_Date, fldLastModify_UserName, fldLastModify_Computername) VALUES ('g','G/L', '" & dtEffectiveDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' , '" & decAmount & " ', '1', 'Unmatched', '2', '" & lngPeriod & "', '" & dtPeriod & "' , '" & Replace(strACH_Account, "'", "''") & "', '" & Replace(strACH_Routing_ABA, "'", "''") & "', '" & lngACH_CheckingorSavings & " ','" & strACH_Status & "', '" & Replace(strText1, "'", "''") & "', '" & Replace(strDescription, "'", "''") & "', '" & strACH_PersonalorCorporate & "', '" & strACHCEV_Lookup & "','1','Untransmitted','1', '" & Replace(strACH_Account_Snippet, "'", "''") & "','" & intACHPersonalorCorporate & "','" & lngImportSourceSeq & "', '" & dtModCreate_Date & "', '" & Replace(strModCreate_UserName, "'", "''") & "', '" & Replace(strModCreate_PCName, "'", "''") & "', '" & dtModCreate_Date & "', '" & Replace(strModCreate_UserName, "'", "''") & "', '" & Replace(strModCreate_PCName, "'", "''") & "') "
 26828:                              cmdtblmasterbothSQL.CommandText = stradd
 
 26830:                              cmdtblmasterbothSQL.ExecuteNonQuery()
