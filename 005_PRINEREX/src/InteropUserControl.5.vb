@@ -189,20 +189,21 @@ Partial Public Class InteropUserControl
             End If
 
             e = 552
-            ' After the "No accounts listed" message, execution continues. The connection
-            ' steps below then use strdeskaccountpath as it stood before this call.
+            ' After the "No accounts listed" message, setup ends before any account database
+            ' is opened.
             If rstAccounts.BOF And rstAccounts.EOF Then
                 e = 554
                 MsgBox("No accounts listed")
                 e = 556
+                Exit Sub
             Else
                 e = 558
                 rstAccounts.MoveFirst()
                 e = 560
                 ' Find searches forward from the current row, which is why MoveFirst comes
-                ' first. It uses the account name as the whole criteria value, and EOF after
+                ' first. It uses the quoted account name as the criteria value, and EOF after
                 ' Find means the name is not in AccountMaster.
-                rstAccounts.Find("Name" & "=" & "'" & strComLineParameterAccountName & "'")
+                rstAccounts.Find("Name" & "=" & "'" & Replace(strComLineParameterAccountName, "'", "''") & "'")
                 e = 562
                 If rstAccounts.EOF Then
                     e = 564
@@ -275,6 +276,7 @@ Partial Public Class InteropUserControl
                     e = 618
                     strSQLInitialCatalog = strComLineParameterAccountName
                     e = 620
+                    bolsspi = False
                     ' Three login modes are chosen in order: the MSDE flag selects a fixed
                     ' login, a non-empty stored user ID selects that user with its decrypted
                     ' password, and otherwise Windows integrated security is used.
@@ -295,9 +297,9 @@ Partial Public Class InteropUserControl
                             e = 634
                         Else
                             e = 636
-                            ' bolsspi is only ever set to True in this method, never back to
-                            ' False. A value set during an earlier call therefore carries into
-                            ' the connection strings built below.
+                            ' bolsspi is cleared above and set to True only here, so the
+                            ' connection strings built below use integrated security only for
+                            ' this login mode.
                             bolsspi = True
                             e = 638
                         End If
@@ -1892,12 +1894,11 @@ Partial Public Class InteropUserControl
                     rsttblPeriods.Find("period=" & lngperiod)
 
                     e = 1980
-                    ' The exact, case-sensitive test against "Sample" differs from the LCase
-                    ' test used for the path redirect. An account named "sample" in lower case
-                    ' gets the redirected path but not this fallback. When the current period
-                    ' is missing from tblPeriods for Sample, the code searches again from the
-                    ' first row for the fixed period 114.
-                    If rsttblPeriods.EOF = True And straccount = "Sample" Then
+                    ' The test against "sample" ignores case, like the LCase test used for
+                    ' the path redirect. When the current period is missing from tblPeriods
+                    ' for Sample, the code searches again from the first row for the fixed
+                    ' period 114.
+                    If rsttblPeriods.EOF = True And LCase(straccount) = "sample" Then
                         '1/8/2020 if you delete the most current periods in the periods file and are using a previous economic period with the sample file, it could crash.
                         e = 1982
                         rsttblPeriods.MoveFirst()
@@ -2313,9 +2314,9 @@ PeriodsLoaded:
             End If
 
             e = 2328
-            ' Only five combinations of the three flags are handled. Deletions disabled set to
-            ' False together with either of the other flags set to True matches no branch, and
-            ' the four security flags then keep their earlier values.
+            ' Five combinations of the three flags are handled explicitly. Deletions disabled
+            ' set to False together with either of the other flags set to True falls to the
+            ' last branch, which sets the security flags from the other two flags.
             If rsttblPersistent2.Fields("flddisablerecorddeletions").Value = False And rsttblPersistent2.Fields("fldRequireDesktopLogin").Value = False And rsttblPersistent2.Fields("fldAllowDomainIDandPassword").Value = False Then
                 e = 2330
                 bolUsingUACSecurity = False
@@ -2369,6 +2370,11 @@ PeriodsLoaded:
                 e = 2376
                 bolEnabledSomeLevelofSecurity = True
                 e = 2378
+            Else
+                bolUsingUACSecurity = rsttblPersistent2.Fields("fldRequireDesktopLogin").Value
+                bolUsingAccountSecurity = Not bolUsingUACSecurity
+                bolUsingWindowsAuth = rsttblPersistent2.Fields("fldAllowDomainIDandPassword").Value
+                bolEnabledSomeLevelofSecurity = True
             End If
 
             e = 2380
