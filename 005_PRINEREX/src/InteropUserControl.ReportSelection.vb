@@ -31,6 +31,7 @@ Partial Public Class InteropUserControl
 10986:
                         ' The dialog is modal, so bolranquickfind is read only after it closes.
                         frm.ShowDialog()
+                        frm.Dispose()
 10988:
                         If bolranquickfind = True Then
 10990:
@@ -166,6 +167,7 @@ Partial Public Class InteropUserControl
 
 11096:
                             frmqf.ShowDialog()
+                            frmqf.Dispose()
 11098:
                             If bolranquickfind = True Then
 11100:
@@ -208,6 +210,7 @@ Partial Public Class InteropUserControl
                             frmqf.Width = 550
 11130:
                             frmqf.ShowDialog()
+                            frmqf.Dispose()
 
 11132:
                             If bolranquickfind = True Then
@@ -314,9 +317,9 @@ Partial Public Class InteropUserControl
 11218:
                     bolRanReport = False
 11220:
-                    UltraDateTimeEditorFrom.Enabled = False
+                    UltraDateTimeEditorFrom.Enabled = True
 11222:
-                    UltraDateTimeEditorTo.Enabled = False
+                    UltraDateTimeEditorTo.Enabled = True
 11224:
                     Combo2.Enabled = True
 11226:
@@ -479,12 +482,13 @@ Partial Public Class InteropUserControl
 11374:
                     UltraDateTimeEditorTo.Enabled = False
 11376:
-                ' Combo2 is left as it was. After a Quick Find it stays disabled.
+                ' All three fields are turned on, so a period or dates can be set after a Quick Find.
                 Case "Unmatched Items (period sensitive)"
 11378:
-                    UltraDateTimeEditorFrom.Enabled = False
+                    UltraDateTimeEditorFrom.Enabled = True
 11380:
-                    UltraDateTimeEditorTo.Enabled = False
+                    UltraDateTimeEditorTo.Enabled = True
+                    Combo2.Enabled = True
 11382:
                 ' Any report not listed above gets all three fields enabled.
                 Case Else
