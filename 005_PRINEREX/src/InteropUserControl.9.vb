@@ -56,11 +56,11 @@ Partial Public Class InteropUserControl
 16490:
                 Dim abc As String = e.Row.Description
 16492:
-                ' The mask lives on the layout-wide Override, so it governs every group row whose
-                ' description is not set directly in this handler. [count,items,item,items] gives
+                ' The description is set on this group row alone, so group rows of other columns
+                ' keep their own format. The count gives
                 ' "item" for a count of 1 and "items" otherwise. The trailing spaces are part of
                 ' the rendered text.
-                Me.UltraGrid1.DisplayLayout.Override.GroupByRowDescriptionMask = "[value] ([count] [count,items,item,items])             "
+                e.Row.Description = (e.Row.Value & "") + " (" + e.Row.Rows.Count.ToString + " " + If(e.Row.Rows.Count = 1, "item", "items") + ")             "
 16494:
             Else
 
@@ -588,6 +588,7 @@ Partial Public Class InteropUserControl
             ccd.Text = "Hide/Display Columns"
 16856:
             ccd.ShowDialog()
+            ccd.Dispose()
 16858:
         Catch ex As Exception
 16860:
