@@ -176,11 +176,14 @@ Public Class frmABAUpdate
 204:        Ftp1.ListDirectoryLong()
 206:        System.IO.Directory.SetCurrentDirectory(globalstrdefaultdirVB & "\Data")
 208:        fs = New System.IO.FileStream(System.IO.Directory.GetCurrentDirectory() & System.IO.Path.DirectorySeparatorChar & "TSABA.txt", System.IO.FileMode.Create)
-210:        Ftp1.SetDownloadStream(fs)
-212:        Ftp1.RemoteFile = "TSABA.txt"
-214:        Ftp1.Download()
-216:        Ftp1.Logoff()
-218:        fs.Close()
+            Try
+210:            Ftp1.SetDownloadStream(fs)
+212:            Ftp1.RemoteFile = "TSABA.txt"
+214:            Ftp1.Download()
+216:            Ftp1.Logoff()
+            Finally
+218:            fs.Close()
+            End Try
 220:        Ftp1.Dispose()
 
 222:        CheckBox1.Checked = True
@@ -235,6 +238,7 @@ Public Class frmABAUpdate
 292:                cnnaba.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strsamplelocation & ";Jet OLEDB:Database Password=<db-password>"
 294:                cnnaba.Open()
 296:                cmdaba.Connection = cnnaba
+                    cmdaba.Transaction = cnnaba.BeginTransaction()
 298:                cmdaba.CommandText = "Delete * from tblAbaNumbers2"
 300:                cmdaba.ExecuteNonQuery()
 302:                cmdaba.CommandText = "Select * from tblabanumbers2"
@@ -265,6 +269,7 @@ Public Class frmABAUpdate
 350:                cnnabasql.ConnectionString = connstr
 352:                cnnabasql.Open()
 354:                cmdabasql.Connection = cnnabasql
+                    cmdabasql.Transaction = cnnabasql.BeginTransaction()
 356:                cmdabasql.CommandType = CommandType.Text
 358:                cmdabasql.CommandText = "Delete from tblabanumbers2"
 360:                cmdabasql.ExecuteNonQuery()
@@ -277,7 +282,7 @@ Public Class frmABAUpdate
 
 374:        intABAprogcounter = 1
 376:        intABAProgDividend = textTable.Rows.Count
-378:        intABAProgDivisor = CInt(intABAProgDividend / 100)
+378:        intABAProgDivisor = Math.Max(1, CInt(intABAProgDividend / 100))
 380:
 382:        For Each drowtotal In textTable.Rows
 384:
@@ -316,7 +321,7 @@ Public Class frmABAUpdate
 444:        UltraProgressBar1.Value = 0
 446:        UltraProgressBar1.Minimum = 0
 448:        UltraProgressBar1.Maximum = 100
-450:        intABADivisor = dsaba.Tables(0).Rows.Count / 100
+450:        intABADivisor = Math.Max(1, CInt(dsaba.Tables(0).Rows.Count / 100))
 452:        Me.Refresh()
 454:        AddHandler daaba.RowUpdated, AddressOf OnRowUpdated
 456:        AddHandler daabasql.RowUpdated, AddressOf OnRowUpdatedSQL
@@ -329,7 +334,7 @@ Public Class frmABAUpdate
 464:                daabasql.Update(dsaba)
 466:        End Select
 468:        dtabaupdate = Date.Today
-470:        dtabaupdate = Format(dtabaupdate, "MM/dd/yyyy")
+470:        dtabaupdate = dtabaupdate.Date
 472:        Select Case intDatabase
                 Case 1
                     'MS ACCESS
@@ -337,12 +342,14 @@ Public Class frmABAUpdate
 476:                cmdaba.CommandText = "Update tblPersistent2 set fldabalastupdate = ? WHERE sourceseq = 1"
                     cmdaba.Parameters.Add("@fldabalastupdate", OleDbType.Date).Value = dtabaupdate
 478:                cmdaba.ExecuteNonQuery()
+                    cmdaba.Transaction.Commit()
 480:            Case 2
                     'MS SQL SERVER
 482:                cmdabasql.CommandType = CommandType.Text
 484:                cmdabasql.CommandText = "Update tblPersistent2 set fldabalastupdate = @fldabalastupdate WHERE sourceseq = 1"
                     cmdabasql.Parameters.AddWithValue("@fldabalastupdate", dtabaupdate)
 486:                cmdabasql.ExecuteNonQuery()
+                    cmdabasql.Transaction.Commit()
 488:        End Select
 490:        CheckBox3.Checked = True
 492:        Label1.Text = "Update Complete"
@@ -368,6 +375,13 @@ Public Class frmABAUpdate
            & Err.Description & vbCrLf _
            & "Error Number: " & Err.Number & vbCrLf _
            & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+        Finally
+            If cnnaba.State <> ConnectionState.Closed Then
+                cnnaba.Close()
+            End If
+            If cnnabasql.State <> ConnectionState.Closed Then
+                cnnabasql.Close()
+            End If
 526:    End Try
     End Sub
 
