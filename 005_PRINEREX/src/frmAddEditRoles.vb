@@ -115,6 +115,8 @@ Public Class frmAddEditRoles
 
 74:
 
+                Dim objMaxGroupNumber As Object
+
                 Select Case intDatabase
 
                     Case 1
@@ -125,7 +127,7 @@ Public Class frmAddEditRoles
                         cmdGetMaxGroupNumberBRD.CommandText = "Select Max(fldgroupnumber) as maxgroupnumber from tbldisablefeature"
 
 80:
-                        lnggetMaxGroupNumber = cmdGetMaxGroupNumberBRD.ExecuteScalar
+                        objMaxGroupNumber = cmdGetMaxGroupNumberBRD.ExecuteScalar
 
 82:
                     Case 2
@@ -136,16 +138,18 @@ Public Class frmAddEditRoles
                         cmdGetMaxGroupNumber.CommandText = "Select Max(fldgroupnumber) as maxgroupnumber from tbldisablefeature"
 
 88:
-                        lnggetMaxGroupNumber = cmdGetMaxGroupNumber.ExecuteScalar
+                        objMaxGroupNumber = cmdGetMaxGroupNumber.ExecuteScalar
 
 90:
                 End Select
 
+                lnggetMaxGroupNumber = If(IsDBNull(objMaxGroupNumber), 0, CLng(objMaxGroupNumber))
+
 92:
 
-                ' A maximum of 0 stops the save. Otherwise the new role gets the next number, e.g.
-                ' a maximum of 7 gives 8.
-                If lnggetMaxGroupNumber = 0 Then
+                ' A maximum of 0 stops the save unless the table has no rows yet. Otherwise the new
+                ' role gets the next number, e.g. a maximum of 7 gives 8, and an empty table gives 1.
+                If lnggetMaxGroupNumber = 0 And Not IsDBNull(objMaxGroupNumber) Then
 
 94:
 
@@ -273,6 +277,7 @@ Public Class frmAddEditRoles
                         MsgBox("A role already exists with this name")
 
 168:
+                        tblNewRecords.Close()
 
                         Exit Sub
 
@@ -280,6 +285,8 @@ Public Class frmAddEditRoles
 
 172:
                 End If
+
+                tblNewRecords.Close()
 
 174:
 
