@@ -750,12 +750,13 @@ Partial Public Class frmCategorizeRecordsvb
             ' Any failure is reported to the user and then swallowed. Steps done before it keep
             ' their effect and the rest are skipped, so the grid may appear with default captions,
             ' raw codes instead of names, or optional groups still hidden.
+            Dim intErrorLine As Integer = intCounter
             intCounter = 688
             MsgBox(strGlobalErrorString & vbCrLf & _
                    "Procedure: PRINEREX.frmCategorizeRecordsvb.ugCCBank_InitializeLayout " & vbCrLf & _
                    Err.Description & vbCrLf & _
                    "Error Number: " & Err.Number & vbCrLf & _
-                   "Line #: " & Err.Erl & vbCrLf & _
+                   "Line #: " & intErrorLine & vbCrLf & _
                    strGlobalErrorStringEnd)
             intCounter = 690
 
