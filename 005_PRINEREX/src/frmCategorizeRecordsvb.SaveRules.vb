@@ -356,6 +356,7 @@ Partial Public Class frmCategorizeRecordsvb
                 MsgBox("Saved", , "Ledgerline Tools")
             End If
         Catch ex As Exception
+            bolSaveCancelled_Ran = True
             MsgBox(strGlobalErrorString & vbNewLine & _
                       "Procedure: PRINEREX.frmCategorizeRecordsvb.cmdSave_Click " & vbNewLine & _
                         Err.Description & vbNewLine & _
