@@ -86,6 +86,7 @@ Public Class frmChangePassword
 88:             intlenpwdcounter += 1
 90:
             Loop
+            dsTSPWDUpdate.Clear()
 92:         Select Case intDatabase
                 Case 1
 94:                 cmdTSPWDUpdateBRD.Connection() = cnnhomebrd
