@@ -120,12 +120,12 @@ Partial Public Class frmEmailMarkUnmarkNet
 462:        dsReSend = New DataSet
 464:        Select Case intDatabase
                 ' The desktop database takes date literals inside # signs, with the Date converted
-                ' to text by the default conversion.
+                ' to text in month/day/year order whatever the machine culture.
                 Case 1 'BRD
 466:                SQLSelect = "SELECT tblmasterboth.sourceseq, tblmasterboth.Email_Status, tblmasterboth.Date, tblmasterboth.Text3, tblmasterboth.Description, " & _
                     "tblmasterboth.Text1, tblmasterboth.Amount, tblmasterboth.Text20, tblmasterboth.ImportNo, tblmasterboth.ACH_Log " & _
                    "From tblmasterboth WHERE ((((tblmasterboth.Email_Status)=3)) OR (((tblmasterboth.Email_Status)=4))) " & _
-                   "AND tblmasterboth.Date >= #" & dtResendStart & "# AND tblmasterboth.Date <= #" & dtResendEnd & "#;"
+                   "AND tblmasterboth.Date >= #" & dtResendStart.ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "# AND tblmasterboth.Date <= #" & dtResendEnd.ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#;"
 468:                cmdEmailMarkUnmarkBRD.Connection = cnnhomebrd
 470:                cmdEmailMarkUnmarkBRD.CommandText = SQLSelect
 472:                daEmailMarkUnmarkBRD.SelectCommand = cmdEmailMarkUnmarkBRD
@@ -133,12 +133,12 @@ Partial Public Class frmEmailMarkUnmarkNet
 476:                cmdbuilderEmailMarkUnmarkBRD = New OleDb.OleDbCommandBuilder(daEmailMarkUnmarkBRD)
 478:
                 ' The server query passes each date as a quoted string in MM/dd/yyyy form, for
-                ' example 03/05/2024. The time of day is left out.
+                ' example 03/05/2024, whatever the machine culture. The time of day is left out.
                 Case 2 'SQL
 480:                SQLSelect = "SELECT tblmasterboth.sourceseq, tblmasterboth.Email_Status, tblmasterboth.Date, tblmasterboth.Text3, tblmasterboth.Description, " & _
                     "tblmasterboth.Text1, tblmasterboth.Amount, tblmasterboth.Text20, tblmasterboth.ImportNo, tblmasterboth.ACH_Log " & _
                    "From tblmasterboth WHERE ((((tblmasterboth.Email_Status)=3)) OR (((tblmasterboth.Email_Status)=4))) " & _
-                   "AND tblmasterboth.Date >= '" & dtResendStart.ToString("MM/dd/yyyy") & "' AND tblmasterboth.Date <= '" & dtResendEnd.ToString("MM/dd/yyyy") & "';"
+                   "AND tblmasterboth.Date >= '" & dtResendStart.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' AND tblmasterboth.Date <= '" & dtResendEnd.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "';"
 482:                cmdEmailMarkUnmark.Connection = cnnhome
 484:                cmdEmailMarkUnmark.CommandText = SQLSelect
 486:                daEmailMarkUnmark.SelectCommand = cmdEmailMarkUnmark
@@ -308,7 +308,7 @@ Partial Public Class frmEmailMarkUnmarkNet
 698:                strEmailNeverSQL = "SELECT tblmasterboth.sourceseq, tblmasterboth.Email_Status, tblmasterboth.Date, tblmasterboth.Text3, tblmasterboth.Description, " & _
                           "tblmasterboth.Text1, tblmasterboth.Amount, tblmasterboth.Text20, tblmasterboth.ImportNo, tblmasterboth.ACH_Log " & _
                          "From tblmasterboth WHERE (tblmasterboth.Email_Status=5) And " & _
-                         "tblmasterboth.Date >= #" & dtNeverSendStart & "# AND tblmasterboth.Date <= #" & dtNeverSendEnd & "#;"
+                         "tblmasterboth.Date >= #" & dtNeverSendStart.ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "# AND tblmasterboth.Date <= #" & dtNeverSendEnd.ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#;"
 700:                cmdEmailMarkUnmarkBRD.Connection = cnnhomebrd
 702:                cmdEmailMarkUnmarkBRD.CommandText = strEmailNeverSQL
 704:                daEmailMarkUnmarkBRD.SelectCommand = cmdEmailMarkUnmarkBRD
@@ -319,7 +319,7 @@ Partial Public Class frmEmailMarkUnmarkNet
 712:                strEmailNeverSQL = "SELECT tblmasterboth.sourceseq, tblmasterboth.Email_Status, tblmasterboth.Date, tblmasterboth.Text3, tblmasterboth.Description, " & _
                           "tblmasterboth.Text1, tblmasterboth.Amount, tblmasterboth.Text20, tblmasterboth.ImportNo, tblmasterboth.ACH_Log " & _
                          "From tblmasterboth WHERE (tblmasterboth.Email_Status=5) And " & _
-                         "tblmasterboth.Date >= '" & dtNeverSendStart.ToString("MM/dd/yyyy") & "' AND tblmasterboth.Date <= '" & dtNeverSendEnd.ToString("MM/dd/yyyy") & "';"
+                         "tblmasterboth.Date >= '" & dtNeverSendStart.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' AND tblmasterboth.Date <= '" & dtNeverSendEnd.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "';"
 714:                cmdEmailMarkUnmark.Connection = cnnhome
 716:                cmdEmailMarkUnmark.CommandText = strEmailNeverSQL
 718:                daEmailMarkUnmark.SelectCommand = cmdEmailMarkUnmark
