@@ -378,7 +378,7 @@ Partial Public Class frmMainNET
             Dim strlayoutnameautoreport As String
 
             ' The unique suffix is date and time joined by an underscore. The file name then has
-            ' the form name_yyyyMMdd_hhmmss.xls.
+            ' the form name_yyyyMMdd_HHmmss.xls.
             Dim strautoexportdateformat As String
 
             Dim strrelativedate As String
@@ -456,7 +456,7 @@ Partial Public Class frmMainNET
 
 7966:           strautoexportdateformat = Format((dtmCurrentDate), "yyyyMMdd")
 
-7968:           strautoexportdateformat = strautoexportdateformat & "_" & Format((dtmCurrentDate), "hhmmss")
+7968:           strautoexportdateformat = strautoexportdateformat & "_" & Format((dtmCurrentDate), "HHmmss")
 
 7970:
 
@@ -589,6 +589,8 @@ Partial Public Class frmMainNET
         Catch ex As Exception
 8072:       MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmMainNET.AutoReportCIM " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
 8074:
+        Finally
+            bolRunningAutomatedReports = False
         End Try
     End Sub
 
