@@ -43,7 +43,7 @@ Partial Public Class frmMainNET
             Dim strCustomLayoutPath As String
             Dim strReportBasis As String, strExportLocation As String, strExportFileName As String, intExportCSV As Integer
             Dim bolAutoOpen As Boolean, bolAutoEmail As Boolean
-            ' Cleared only at the end of the Try; the early exit and the Catch leave it True.
+            ' Cleared in the Finally, so the early exit and the Catch also reset it.
             bolRunningAutomatedReports = True
 
             If Visible Then
@@ -165,13 +165,15 @@ Partial Public Class frmMainNET
             Else
             End If
 
-            If bolAutoEmail Then
+            If bolAutoEmail AndAlso (intExportCSV = 0 OrElse intExportCSV = 1) Then
                 RaiseEvent frmMainEvent2(0, "EMAILUNIMPORTABLE", strFileName)
             Else
             End If
             bolRunningAutomatedReports = False
         Catch ex As Exception
             MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmMainNET.AutoExportUnimportable " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
+        Finally
+            bolRunningAutomatedReports = False
         End Try
     End Sub
 
