@@ -160,13 +160,14 @@ Partial Public Class frmMainNET
             Try
                 ' False overwrites any existing file of the same name. If the configured path
                 ' cannot be opened, the same name is written under the default folder instead.
-                srw = New IO.StreamWriter(Filename & strNewFileExtension, False)
+                srw = New IO.StreamWriter(IO.Path.Combine(Filename, strNewFileExtension), False)
             Catch exFile As Exception
                 'filename NOT FILTLERED OUT.
                 srw = New IO.StreamWriter(globalstrdefaultdirVB & "\" & strNewFileExtension, False)
             End Try
 
 
+            Try
             adoCommand2.Connection = cnnhome
             adoCommand2.CommandType = CommandType.Text
 
@@ -369,8 +370,10 @@ Partial Public Class frmMainNET
                 srw.WriteLine()
 
             Next
+            Finally
             ' Closing flushes the buffered lines to disk. Until then the file may be empty.
             srw.Close()
+            End Try
 
         Next
         adoCommand.Dispose()
