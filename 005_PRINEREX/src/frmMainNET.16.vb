@@ -124,8 +124,8 @@ ERROR_HANDLER:
         bolABAAutomated = False
         frmabaupdate2.ShowDialog()
         Exit Sub
-' Errors here are dropped without any message, unlike the other handlers.
 ERROR_HANDLER:
+        MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmMainNET.ManualUpdateToolStripMenuItem_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
     End Sub
 
 
@@ -146,6 +146,7 @@ ERROR_HANDLER:
 
         Dim frm As New frmSecurityLogin
         frm.ShowDialog()
+        frm.Dispose()
 
         ' Both flags are read only after the modal login dialog has closed.
         If bolPassedLogin Then
@@ -192,6 +193,7 @@ ERROR_HANDLER:
 
         Dim frm As New frmSecurityLogin
         frm.ShowDialog()
+        frm.Dispose()
 
         If bolPassedLogin Then
 
@@ -340,7 +342,8 @@ ERROR_HANDLER:
         ' The find searches forward from the first row for the numeric period value.
         rstTmp.Find("period=" & lngperiod, , ADODB.SearchDirectionEnum.adSearchForward)
         If rstTmp.EOF Then
-            ' On this path none of the period dates are changed, apart from dtPeriodEnding below.
+            ' On this path none of the period dates are changed.
+            dtTmp = dtPeriodEnding
             MsgBox("Reselect an ending period. Ledgerhaus #4001")
         Else
             dtTmp = rstTmp.Fields("Month").Value
@@ -444,6 +447,7 @@ ERROR_HANDLER:
         Exit Sub
 ERROR_HANDLER:
         MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmMainNET.VB6UpdatePeriod " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
+        If rstTmp IsNot Nothing AndAlso rstTmp.State <> ADODB.ObjectStateEnum.adStateClosed Then rstTmp.Close()
         On Error GoTo 0
     End Sub
 
