@@ -39,6 +39,8 @@ Partial Public Class frmMainNET
 296:                    If ex.ErrorCode = &H800A9C68 Then
 298:                        Application.Exit()
 300:
+                        Else
+                            Throw
                         End If
 302:
                     End Try
