@@ -36,6 +36,7 @@ Partial Public Class frmMainNET
     Public Sub BuildBankRecRibbonBar()
         'RIBBON BAR
         Dim intlocation As Integer = 15544
+        Dim bolUpdateBegun As Boolean = False
 
         Try
             ' Each step assigns intlocation first, rising by 2, so its value marks the last step
@@ -50,6 +51,7 @@ Partial Public Class frmMainNET
                 ' below do not repaint one by one. The EndUpdate call must stay paired with this
                 ' one.
                 UltraToolbarsManager1.BeginUpdate()
+                bolUpdateBegun = True
 
                 'DIFFERENT REPORTS
                 'Ribbon Bottom bar contains the different reports
@@ -2051,6 +2053,7 @@ Partial Public Class frmMainNET
                 ' row. On an empty table the Fields access fails and the build drops into the
                 ' outer Catch.
                 rststckyInformationn.Open("SELECT fldPers3bool53 FROM tblPersistent3", cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
+                Try
                 intlocation = 17164
                 If rststckyInformationn.Fields("fldPers3bool53").Value = True Then
                     intlocation = 17166
@@ -2065,9 +2068,11 @@ Partial Public Class frmMainNET
                     intlocation = 17172
                 End If
                 intlocation = 17174
+                Finally
                 ' The recordset is closed straight after the read so its keyset cursor does not
                 ' stay open on cnnhomeADODB.
                 rststckyInformationn.Close()
+                End Try
 
                 intlocation = 17176
                 Dim reportstabrpt3 As Infragistics.Win.UltraWinToolbars.RibbonGroup = New Infragistics.Win.UltraWinToolbars.RibbonGroup("ViewNavigation")
@@ -2733,14 +2738,18 @@ Partial Public Class frmMainNET
                 ' This ends the suspension begun at BeginUpdate, so the finished ribbon is laid
                 ' out and painted from here.
                 UltraToolbarsManager1.EndUpdate()
+                bolUpdateBegun = False
                 intlocation = 17724
             End If
             intlocation = 17726
         Catch ex As Exception
-            intlocation = 17728
+            If bolUpdateBegun = True Then
+                bolUpdateBegun = False
+                UltraToolbarsManager1.EndUpdate()
+            End If
             ' Errors are shown in a message box and not rethrown. The caller carries on with
             ' whatever part of the ribbon was built before the failure.
-            MsgBox(Module1.strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmMainNET.BuildBankRecRibbonBar " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
+            MsgBox(Module1.strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmMainNET.BuildBankRecRibbonBar " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & intlocation & vbNewLine & strGlobalErrorStringEnd)
             intlocation = 17730
 
         End Try
