@@ -68,6 +68,7 @@ Partial Public Class frmMainNET
 19732:      myprocess.WaitForExit()
 19734:
 19736:      Dim intExitCode As Integer = myprocess.ExitCode
+            myprocess.Dispose()
 19738:      RaiseEvent frmMainEvent2(intExitCode, "WS_FTP_Results", "")
 
 19740:
