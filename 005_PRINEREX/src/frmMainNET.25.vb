@@ -23,18 +23,18 @@ Partial Public Class frmMainNET
     ''' sort order chosen by bolSortAccountAlphabeticallyGlobal.
     ''' </summary>
     Public Sub RefreshListofAccounts()
+        Dim rs As ADODB.Recordset
+        rs = New ADODB.Recordset
+
+
+        Dim cn As ADODB.Connection
+        cn = New ADODB.Connection
         Try
 
-            Dim rs As ADODB.Recordset
-            rs = New ADODB.Recordset
-
-
-            Dim cn As ADODB.Connection
-            cn = New ADODB.Connection
-            If cn.State <> 0 Then
+            If cn.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 cn.Close()
             End If
-            If rs.State <> 0 Then
+            If rs.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 rs.Close()
             End If
 
@@ -100,6 +100,12 @@ Partial Public Class frmMainNET
         Catch ex As Exception
 
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "PRINEREX.frmMainNET.RefreshListofAccounts " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Erl() & vbCrLf & strGlobalErrorStringEnd)
+            If rs.State <> ADODB.ObjectStateEnum.adStateClosed Then
+                rs.Close()
+            End If
+            If cn.State <> ADODB.ObjectStateEnum.adStateClosed Then
+                cn.Close()
+            End If
 
         End Try
     End Sub
@@ -214,6 +220,7 @@ Partial Public Class frmMainNET
                 If intcount = 0 Then
                     MessageBox.Show("There are no Imports to delete", "No Imports Found")
 
+                    Exit Sub
                 End If
                 command2.CommandText = "Select max(ImportNo) from tblImportLogBank"
                 lngImportNumber = command2.ExecuteScalar
