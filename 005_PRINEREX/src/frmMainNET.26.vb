@@ -68,8 +68,8 @@ Partial Public Class frmMainNET
             If IsDBNull(recADO_Email_Info.Fields("fldEmail_ACH_Recipients_Send_Only_Processed").Value) Then
             Else
                 If recADO_Email_Info.Fields("fldEmail_ACH_Recipients_Send_Only_Processed").Value = True Then
-                Else
                     blnSendOnlyProcessed = True
+                Else
                 End If
             End If
 
@@ -243,6 +243,7 @@ Partial Public Class frmMainNET
                 strMessage = "" & recADO_Email_Info.Fields("fldEmail_ACH_Recipients_Message").Value & ""
                 strMessage_CREDIT = "" & recADO_Email_Info.Fields("fldEmail_ACH_Recipients_Message_CREDIT").Value & ""
             End If
+            recADO_Email_Info.Close()
 
 
             Dim varDBEmail_counter As Double
@@ -251,14 +252,14 @@ Partial Public Class frmMainNET
 
             If recADOcountupdate.State <> 0 Then recADOcountupdate.Close()
             ' The run number comes from tblCounterEmailLog. If the table is empty, a row holding
-            ' 100 is created and 100 is used. Otherwise the stored value is used (100 if null) and
+            ' 101 is created and 100 is used. Otherwise the stored value is used (100 if null) and
             ' the stored value plus one is saved. For example, a stored 157 makes this run 157 and
             ' leaves 158 in the table.
             recADOcountupdate.Open("SELECT * FROM tblCounterEmailLog", cnnhomeADODB, 1, 3, 1)
             If recADOcountupdate.BOF And recADOcountupdate.EOF Then
                 recADOcountupdate.AddNew()
-                recADOcountupdate.Fields("EmailLog").Value = 100
                 varDBEmail_counter = 100
+                recADOcountupdate.Fields("EmailLog").Value = varDBEmail_counter + 1
                 recADOcountupdate.Update()
                 recADOcountupdate.Close()
             Else
