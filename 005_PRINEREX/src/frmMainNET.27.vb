@@ -222,7 +222,14 @@ Partial Public Class frmMainNET
                             ' If this call throws, for example because no transaction has this
                             ' reference, control jumps to the Catch below. The remaining rows and
                             ' passes are skipped, and rows already updated keep their new values.
-                            Check.Get(rst12.Fields("Text12").Value)
+                            Try
+                                Check.Get(rst12.Fields("Text12").Value)
+                            Catch
+                                Check.CloseQBConnection()
+                                rst12.Close()
+                                frmProgressBarB.Close()
+                                Throw
+                            End Try
 
                             Dim MyAmount As String
                             MyAmount = ""
@@ -293,7 +300,14 @@ Partial Public Class frmMainNET
                             'corresponding QuickBooks object. 
                             BillPayment.Reset()
 
-                            BillPayment.Get(rst12.Fields("Text12").Value)
+                            Try
+                                BillPayment.Get(rst12.Fields("Text12").Value)
+                            Catch
+                                BillPayment.CloseQBConnection()
+                                rst12.Close()
+                                frmProgressBarB.Close()
+                                Throw
+                            End Try
 
                             Dim MyAmount As String
                             MyAmount = ""
@@ -361,10 +375,18 @@ Partial Public Class frmMainNET
                             'corresponding QuickBooks object. 
                             Receivepayment.Reset()
 
-                            Receivepayment.Get(rst12.Fields("Text12").Value)
+                            Try
+                                Receivepayment.Get(rst12.Fields("Text12").Value)
+                            Catch
+                                Receivepayment.CloseQBConnection()
+                                rst12.Close()
+                                frmProgressBarB.Close()
+                                Throw
+                            End Try
 
                             Dim MyAmount As String
                             MyAmount = ""
+                            Dim bRateValid As Boolean = True
                             Select Case iValue
                                 Case 1
                                     MyAmount = Receivepayment.Amount
@@ -383,21 +405,24 @@ Partial Public Class frmMainNET
                                     End If
                                     If Double.TryParse(strValueB2, dValueB2) Then
                                     Else
-
+                                        bRateValid = False
                                     End If
 
                                     ' The home amount is the payment amount times the exchange
                                     ' rate, rounded to 2 places with Math.Round's default to-even
-                                    ' rule. For example, 100.00 x 1.3456 gives 134.56. A value
-                                    ' that fails to parse stays 0, so the result is 0.
+                                    ' rule. For example, 100.00 x 1.3456 gives 134.56. An amount
+                                    ' that fails to parse stays 0, so the result is 0. A rate that
+                                    ' fails to parse leaves the row unwritten and flagged.
                                     MyAmount = Math.Round(dValueB * dValueB2, 2)
 
                                 Case Else
 
                             End Select
-                            rst12.Fields("Debit").Value = MyAmount
-                            rst12.Fields("Reason5_Invalid").Value = False
-                            rst12.Update()
+                            If bRateValid Then
+                                rst12.Fields("Debit").Value = MyAmount
+                                rst12.Fields("Reason5_Invalid").Value = False
+                                rst12.Update()
+                            End If
                         End If
                     End If
 
@@ -450,10 +475,18 @@ Partial Public Class frmMainNET
                             'corresponding QuickBooks object. 
                             Salesreceipt.Reset()
 
-                            Salesreceipt.Get(rst12.Fields("Text12").Value)
+                            Try
+                                Salesreceipt.Get(rst12.Fields("Text12").Value)
+                            Catch
+                                Salesreceipt.CloseQBConnection()
+                                rst12.Close()
+                                frmProgressBarB.Close()
+                                Throw
+                            End Try
 
                             Dim MyAmount As String
                             MyAmount = ""
+                            Dim bRateValid As Boolean = True
                             Select Case iValue
                                 Case 1
                                     MyAmount = Salesreceipt.TotalAmount
@@ -470,7 +503,7 @@ Partial Public Class frmMainNET
                                     End If
                                     If Double.TryParse(strValueB2, dValueB2) Then
                                     Else
-
+                                        bRateValid = False
                                     End If
 
                                     ' Same conversion as for payments: TotalAmount times
@@ -480,9 +513,11 @@ Partial Public Class frmMainNET
                                 Case Else
 
                             End Select
-                            rst12.Fields("Debit").Value = MyAmount
-                            rst12.Fields("Reason5_Invalid").Value = False
-                            rst12.Update()
+                            If bRateValid Then
+                                rst12.Fields("Debit").Value = MyAmount
+                                rst12.Fields("Reason5_Invalid").Value = False
+                                rst12.Update()
+                            End If
                         End If
                     End If
 
