@@ -10,18 +10,19 @@ Partial Public Class frmMainNET
 
     Public Sub actionfromvb6ThreeStrings(ByVal straction As String, ByVal straction2 As String, ByVal straction3 As String)
 
+        Dim rstQBAudit As New ADODB.Recordset
+        Dim frmP As frmProgressBar = Nothing
         Try
 
             Dim strQBFileName As String
             Dim rstQBCreds As New ADODB.Recordset
-            Dim rstQBAudit As New ADODB.Recordset
             Dim rstTransaction As New ADODB.Recordset
             Dim strAuditNumber As Long
             Dim strWriteBackText As String
             Dim lngACHLog As Long
 
 
-            If rstQBAudit.State <> 0 Then
+            If rstQBAudit.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 If rstQBAudit.EditMode = ADODB.EditModeEnum.adEditInProgress Then
                     rstQBAudit.CancelUpdate()
                 End If
@@ -62,6 +63,7 @@ Partial Public Class frmMainNET
             Dim blnWriteBackCRMemo As Boolean = rstQBCreds.Fields("fldPers3bool22").Value
             Dim blnWriteBackSRRef As Boolean = rstQBCreds.Fields("fldPers3bool23").Value
             Dim blnWriteBackSRMemo As Boolean = rstQBCreds.Fields("fldPers3bool24").Value
+            rstQBCreds.Close()
 
 
             ' If straction2 is not a whole number, TryParse leaves lngACHLog at 0. A negative
@@ -132,10 +134,11 @@ Partial Public Class frmMainNET
 
             ' With nothing to write, the sub returns before the progress form is shown.
             If qbTotalCounter = 0 Then
+                rstQBAudit.Close()
                 Exit Sub
             End If
 
-            Dim frmP As New frmProgressBar()
+            frmP = New frmProgressBar()
             frmP.TopMost = True
             ' The Maximum counts all four transaction types, including any section whose
             ' write-back flags are off. Those sections are skipped below, so the bar can stop
@@ -235,7 +238,9 @@ SkipCheck:
                             strAuditNumber += 1
                             counterbook = counterbook + 1
                             frmP.UltraProgressBar1.Value = counterbook
-                            qb.Update()
+                            If Not IsDBNull(rstTransaction.Fields("Text12").Value) AndAlso Len(rstTransaction.Fields("Text12").Value) > 0 Then
+                                qb.Update()
+                            End If
                             If blnWriteBackWriteBackToDB Then
                                 rstTransaction.Update()
                             End If
@@ -338,7 +343,9 @@ SkipBillPayment:
                             ' outer Catch and ends the whole run. The rows before it keep their
                             ' writes and their counter values.
                             Try
-                                qbBills.Update()
+                                If Not IsDBNull(rstTransaction.Fields("Text12").Value) AndAlso Len(rstTransaction.Fields("Text12").Value) > 0 Then
+                                    qbBills.Update()
+                                End If
                             Catch ex As Exception
                                 tempErrorAppend = ""
                                 tempErrorAppend = rstTransaction.Fields("Description").Value & ", " & rstTransaction.Fields("Amount").Value & ", " & rstTransaction.Fields("Date").Value & ", " & rstTransaction.Fields("CheckNumber").Value & ", Attempted:" & strTransNo
@@ -411,7 +418,9 @@ SkipReceive:
                             strAuditNumber += 1
                             counterbook = counterbook + 1
                             frmP.UltraProgressBar1.Value = counterbook
-                            qbCredits.Update()
+                            If Not IsDBNull(rstTransaction.Fields("Text12").Value) AndAlso Len(rstTransaction.Fields("Text12").Value) > 0 Then
+                                qbCredits.Update()
+                            End If
                             If blnWriteBackWriteBackToDB Then
                                 rstTransaction.Update()
                             End If
@@ -475,7 +484,9 @@ SkipSalesReceipt:
                             strAuditNumber += 1
                             counterbook = counterbook + 1
                             frmP.UltraProgressBar1.Value = counterbook
-                            qbSalesReceipt.Update()
+                            If Not IsDBNull(rstTransaction.Fields("Text12").Value) AndAlso Len(rstTransaction.Fields("Text12").Value) > 0 Then
+                                qbSalesReceipt.Update()
+                            End If
                             If blnWriteBackWriteBackToDB Then
                                 rstTransaction.Update()
                             End If
@@ -522,12 +533,23 @@ SkipSalesReceipt:
                     Exit Sub
 
                 Case Else
+                    rstQBAudit.Close()
+                    frmP.Close()
 
             End Select
 
         Catch ex As Exception
             ' The wait cursor is reset before the message box, since the run stops here.
             Cursor.Current = Cursors.Default
+            If frmP IsNot Nothing AndAlso Not frmP.IsDisposed Then
+                frmP.Close()
+            End If
+            If rstQBAudit.State <> ADODB.ObjectStateEnum.adStateClosed Then
+                If rstQBAudit.EditMode = ADODB.EditModeEnum.adEditInProgress Then
+                    rstQBAudit.CancelUpdate()
+                End If
+                rstQBAudit.Close()
+            End If
             MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmMainNET.actionfromvb6ThreeStrings " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
         End Try
 
