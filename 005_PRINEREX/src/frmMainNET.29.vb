@@ -24,10 +24,6 @@ Partial Public Class frmMainNET
 
         On Error GoTo ProcError
 
-        ' This is set before the database is opened, so it is already 2 even if a later step
-        ' fails.
-        intDatabase = 2
-
         Dim adotest12 As New OleDb.OleDbCommand
         Dim adotest11 As New OleDb.OleDbConnection
         adotest11.ConnectionString = "provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & straccountsbrd & ";Jet OLEDB:Database Password=YOUR_DATABASE_PASSWORD;"
@@ -85,8 +81,11 @@ Partial Public Class frmMainNET
         adotest11.Close()
 
         adotest11.Dispose()
+        ' This is set only after every update above has succeeded.
+        intDatabase = 2
 Exit Sub
 ProcError:
+        If adotest11 IsNot Nothing Then adotest11.Dispose()
         MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmMainNET.frmSQLConfigurationEventHandler " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
 
     End Sub
