@@ -512,17 +512,18 @@ Partial Public Class frmMainNET
 1072:
                     Catch ex As Exception
 1074:
-                        ' Error 3265 here ends the method without a message, so every menu, label,
-                        ' ribbon and splitter step below is left as it was. Any other error shows
-                        ' the message and also ends the method.
+                        ' Error 3265 here hides the batch item without a message, and the menu,
+                        ' label, ribbon and splitter steps below still run. Any other error shows
+                        ' the message and ends the method.
                         If Err.Number = 3265 Then
 1076:
-                            Exit Sub
-                        End If
+                            GlobalbatchProcessesAcrossManyAccountsToolStripMenuItem.Visible = False
+                        Else
 1080:
                         MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMainNET.ACHEASYSteps " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Erl & vbCrLf & strGlobalErrorStringEnd)
 1082:
                         Exit Sub
+                        End If
                     End Try
 
 1088:
@@ -691,12 +692,13 @@ Partial Public Class frmMainNET
 1246:
                     If Err.Number = 3265 Then
 1248:
-                        Exit Sub
-                    End If
+                        GlobalbatchProcessesAcrossManyAccountsToolStripMenuItem.Visible = False
+                    Else
 1252:
                     MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMainNET.ACHEASYSteps " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Erl & vbCrLf & strGlobalErrorStringEnd)
 1254:
                     Exit Sub
+                    End If
                 End Try
 
 1260:
@@ -967,7 +969,6 @@ Partial Public Class frmMainNET
 1498:
                     SplitContainer1.Panel1Collapsed = False
 1500:
-                    intSecondSplitter = frmhomeACH2.SplitContainer1.SplitterDistance
 1502:
                     frmhomeACH2.SplitContainer1.SplitterDistance = intSecondSplitter
 1504:
@@ -1028,12 +1029,13 @@ Partial Public Class frmMainNET
 1554:
                 If Err.Number = 3265 Then
 1556:
-                    Exit Sub
-                End If
+                    EDIFileConversionToolStripMenuItem.Visible = False
+                Else
 1560:
                 MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMainNET.ACHEASYSteps " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Erl & vbCrLf & strGlobalErrorStringEnd)
 1562:
                 Exit Sub
+                End If
             End Try
 1568:
             mnuABANumbersToolStripMenuItem.Visible = True
