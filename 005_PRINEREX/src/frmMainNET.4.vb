@@ -492,8 +492,8 @@ Partial Public Class frmMainNET
             Try
 
 
-                ' Any error in this block, including 3265 (the comment beside it says the field
-                ' does not exist), ends the whole method. The ribbon, menu strip, shortcut bar,
+                ' Any error in this block other than 3265 (the comment beside it says the field
+                ' does not exist) ends the whole method. The ribbon, menu strip, shortcut bar,
                 ' EDI and Getting Started steps below then never run.
                 If rsttblPersistent2.Fields("fldPers2bool23").Value Is DBNull.Value Then
                     GlobalbatchProcessesAcrossManyAccountsToolStripMenuItem.Visible = False
@@ -512,8 +512,8 @@ Partial Public Class frmMainNET
     "Error Number: " & Err.Number & vbNewLine & _
     "Line #: " & Erl() & vbNewLine & _
     strGlobalErrorStringEnd)
+                    Exit Sub
                 End If
-                Exit Sub
             End Try
 
             mnuABANumbersToolStripMenuItem.Visible = False
@@ -544,7 +544,6 @@ Partial Public Class frmMainNET
                 Else
                     UltraExplorerBar1.Visible = True
                     SplitContainer1.Panel1Collapsed = False
-                    intSecondSplitter = frmhomebr2.SplitContainer1.SplitterDistance
                     frmhomebr2.SplitContainer1.SplitterDistance = intSecondSplitter
                 End If
             Else
@@ -566,7 +565,7 @@ Partial Public Class frmMainNET
             '------------------------------------------------
             Try
 
-                ' Any error here, including 3265, also exits before the migrate and Getting
+                ' Any error here other than 3265 also exits before the migrate and Getting
                 ' Started steps. A null field hides EDI. True shows it only with an ACH license of
                 ' 3 or more, or when bolregistered is False. Otherwise the item keeps its earlier
                 ' visibility.
@@ -589,8 +588,8 @@ Partial Public Class frmMainNET
     "Error Number: " & Err.Number & vbNewLine & _
     "Line #: " & Erl() & vbNewLine & _
     strGlobalErrorStringEnd)
+                    Exit Sub
                 End If
-                Exit Sub
             End Try
             mnuImportOriginationAccounts.Visible = False
             ACHMergeToolStripMenuItem.Visible = False
