@@ -946,12 +946,14 @@ Partial Public Class frmMainNET
             ercMain = 4078
         Catch ex As Exception
 
+            Dim ercFailed As Integer = ercMain
+
             ercMain = 4080
             ' The error is shown and not rethrown. The caller continues as if the panel loaded,
             ' and steps after the failing one are skipped.
             MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmMainNET.SHOWRPTS " & vbNewLine _
                    & Err.Description &
-                   vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & Err.Erl & vbNewLine &
+                   vbNewLine & "Error Number: " & Err.Number & vbNewLine & "Line #: " & ercFailed & vbNewLine &
                    strGlobalErrorStringEnd)
 
             ercMain = 4082
