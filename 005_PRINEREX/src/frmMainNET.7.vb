@@ -122,18 +122,21 @@ Partial Public Class frmMainNET
                     Dim frm As New FrmIATCountryCodes
 5606:
                     frm.ShowDialog()
+                    frm.Dispose()
 5608:
                 Case "currencies"
 5610:
                     Dim frm As New frmIATCurrencyCodes
 5612:
                     frm.ShowDialog()
+                    frm.Dispose()
 5614:
                 Case "SHOWOPTIONS"
 5616:
                     Dim frmr As New UltraResources7
 5618:
                     frmr.ShowDialog()
+                    frmr.Dispose()
 5620:
                 Case "RUN_QB_DESKTOP_ENCRYPTION"
 5622:
@@ -141,6 +144,7 @@ Partial Public Class frmMainNET
 5624:
                     ' The form is never shown; only its encrypt handler runs.
                     frmr.cmd4IxraRaEncrypt_Click("", New System.EventArgs)
+                    frmr.Dispose()
 5626:
                 Case "getconnections"
 5628:
