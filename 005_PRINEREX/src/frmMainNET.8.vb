@@ -103,7 +103,7 @@ Partial Public Class frmMainNET
 
             ' Both BOF and EOF mean the table has no rows. Nothing is shown or hidden, and the
             ' recordset is only closed further down.
-            If rstCustomImportMenus.BOF And rstCustomImportMenus.EOF Then
+            If rstCustomImportMenus.State = ADODB.ObjectStateEnum.adStateClosed OrElse (rstCustomImportMenus.BOF And rstCustomImportMenus.EOF) Then
                 'do not continue
             Else
                 Try
@@ -155,13 +155,13 @@ Partial Public Class frmMainNET
                             Do While Not rstCustomImportMenus.EOF
                                 'determine menu being processed now
                                 If rstCustomImportMenus.Fields("fldSelection").value Is DBNull.Value Then
-
+                                    intSubscript = 0
                                 Else
                                     intSubscript = rstCustomImportMenus.Fields("fldSelection").value
 
-                                    ' A null active flag counts as inactive, so the entry is
-                                    ' hidden.
-                                    If rstCustomImportMenus.Fields("fldactivemenu").value Is DBNull.Value Then
+                                    ' A null active flag or display name counts as inactive, so
+                                    ' the entry is hidden.
+                                    If rstCustomImportMenus.Fields("fldactivemenu").value Is DBNull.Value OrElse rstCustomImportMenus.Fields("fldNameMenuDisplay").value Is DBNull.Value Then
                                         bolMenuActive = False
                                     Else
                                         ' The field value is converted to Boolean on assignment.
@@ -491,7 +491,9 @@ Partial Public Class frmMainNET
         End If
         ' Runs both after the display loop and after the empty table or disabled paths, so the
         ' shared recordset is not left open between calls.
-        rstCustomImportMenus.Close()
+        If rstCustomImportMenus.State <> ADODB.ObjectStateEnum.adStateClosed Then
+            rstCustomImportMenus.Close()
+        End If
 
         ' The guided steps always open after the menus are refreshed. System 1 opens BREASYSTEPS.
         ' System 2 opens ACHEASYSteps when transmitting and BPPEASYSTEPS otherwise. System 3 opens
