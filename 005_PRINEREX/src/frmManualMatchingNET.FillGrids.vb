@@ -274,6 +274,7 @@ frmManualMatchingNET_Load_Error:
         HideShowDialog.Text = "Bank Hide/Display Columns"
         ' Show the dialog
         HideShowDialog.ShowDialog()
+        HideShowDialog.Dispose()
         Exit Sub
 
 btnToolStripUGColumnsBank_Click_Error:
@@ -297,14 +298,17 @@ btnToolStripUGColumnsBank_Click_Error:
                     Process.Start(globalstrdefaultdirVB & "Reports\" & "Unmatched_Bank_" & Format(System.DateTime.Today, "yyyyMMdd") & ".xlsx")
                 End If
             Catch exExport As Exception
-                ' Only error number 5 shows a message here, and it gives the path where the export
-                ' was saved so the user can open it by hand.
+                ' Error number 5 gives the path where the export was saved so the user can open it
+                ' by hand; any other error shows the standard error message.
                 If Err.Number = 5 Then
                     If boluseRemoteReportsDirectories = True Then
                         MessageBox.Show("It appears you do not have the appropriate software to open the Excel file.  Your export file can be found at: " & strRemoteReportsDirectory & "\Reports\" & "Unmatched_Bank_" & Format(System.DateTime.Today, "yyyyMMdd") & ".xlsx", "Error Opening File")
                     Else
                         MessageBox.Show("It appears you do not have the appropriate software to open the Excel file.  Your export file can be found at: " & globalstrdefaultdirVB & "\Reports\" & "Unmatched_Bank_" & Format(System.DateTime.Today, "yyyyMMdd") & ".xlsx", "Error Opening File")
                     End If
+                Else
+                    MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmManualMatchingNET.btnToolStripExcelBank_Click " & vbNewLine & exExport.Message & vbNewLine & _
+         "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
                 End If
             End Try
         Catch ex As Exception
@@ -330,6 +334,7 @@ btnToolStripUGColumnsBank_Click_Error:
         HideShowDialog.Text = "GL Hide/Display Columns"
         ' Show the dialog
         HideShowDialog.ShowDialog()
+        HideShowDialog.Dispose()
         Exit Sub
 
 btnToolStripUGColumnsGL_Click_Error:
