@@ -23,9 +23,9 @@ Partial Class frmManualMatchingNET
     ''' Only then are the period range and the offset values gathered, the audit number taken and
     ''' the rows stamped and saved. The offset values come from the row that first reaches the
     ''' highest period on each side. Ties keep the earlier row because the test is strictly greater.
-    ''' The GL loop runs second and starts from period 0. So any selected GL row with a positive
-    ''' period overwrites the bank values, even when the bank side holds the later period. Example:
-    ''' bank periods 5 and 7 with GL period 6 give dbLatestPeriodBOTH 7 but roundPeriod 6.
+    ''' The GL loop runs second and only replaces the bank values when its period is at or after
+    ''' the latest bank period. Example:
+    ''' bank periods 5 and 7 with GL period 6 give dbLatestPeriodBOTH 7 and roundPeriod 7.
     ''' Afterwards the matched rows are hidden, the totals zeroed and the active row set to the row
     ''' before the first one selected. That step is skipped when the first selected row was at index
     ''' 0.
@@ -204,7 +204,7 @@ Partial Class frmManualMatchingNET
 
 1384:               dbLatestPeriodGL = ugRowGL.Cells("Period").Value
 
-1386:               If bolContinueForceMatch = True Then
+1386:               If bolContinueForceMatch = True AndAlso dbLatestPeriodGL >= dbLatestPeriodBank Then
 
 1388:                   roundDate = ugRowGL.Cells("Date").Value
 1390:                   roundCheck = ugRowGL.Cells("CheckNumber").Value
@@ -251,7 +251,7 @@ Partial Class frmManualMatchingNET
 1440:       Select Case intDatabase
                 ' The match's audit number is the value read here, and the table is left one
                 ' higher for the next match. Example: a counter of 1500 stamps this match 1500 and
-                ' stores 1501. The read and the write are separate statements. For any intDatabase
+                ' stores 1501. In case 1 the read and the write are separate statements. For any intDatabase
                 ' other than 1 or 2, no counter is read and dblLastAudit keeps whatever value it
                 ' already held.
                 Case 1
@@ -262,16 +262,14 @@ Partial Class frmManualMatchingNET
 1450:               cmdtblAuditCounterBRD.CommandText = "Update tblAuditCounter set Audit = '" & dblLastAudit + 1 & "'"
 1452:               cmdtblAuditCounterBRD.ExecuteNonQuery()
 
-                ' This case works the same way on cnnhome. The value read becomes this match's
+                ' This case reads and raises the counter in one statement on cnnhome. The value read becomes this match's
                 ' audit number and the stored value is one higher.
                 Case 2
 
 1456:               cmdtblAuditCounter.Connection = cnnhome
 1458:               cmdtblAuditCounter.CommandType = CommandType.Text
-1460:               cmdtblAuditCounter.CommandText = "SELECT Audit FROM tblAuditCounter"
+1460:               cmdtblAuditCounter.CommandText = "BEGIN TRAN; UPDATE tblAuditCounter SET Audit = Audit + 1; SELECT Audit - 1 FROM tblAuditCounter; COMMIT"
 1462:               dblLastAudit = cmdtblAuditCounter.ExecuteScalar
-1464:               cmdtblAuditCounter.CommandText = "Update tblAuditCounter set Audit = '" & dblLastAudit + 1 & "'"
-1466:               cmdtblAuditCounter.ExecuteNonQuery()
 
 1468:       End Select
 
@@ -420,13 +418,26 @@ Partial Class frmManualMatchingNET
 1642:       Select Case intDatabase
                 ' The adapters write the grid values stamped above. If saving fails, both grids
                 ' are reloaded so the display matches the database again. The forced-match and
-                ' offset inserts are built but not executed on this path. The hiding and
+                ' offset inserts then run on cnnhomebrd, and both flags are cleared on success
+                ' and on failure. The hiding and
                 ' total-reset steps below still run after the Catch.
                 Case 1
 1644:               Try
 
 1646:                   Me.daBankManMatchingBRD.Update(dsBankManMatching)
 1648:                   Me.daGLManMatchingBRD.Update(dsGLManMatching)
+
+                    If bolContinueForceMatch = True Then
+                        cmdtblAuditCounterBRD.CommandText = strLastInsertBothSQL
+                        cmdtblAuditCounterBRD.ExecuteNonQuery()
+                        bolContinueForceMatch = False
+                    End If
+
+                    If bolImportingOffsetRecord = True Then
+                        cmdtblAuditCounterBRD.CommandText = strInsertOffsetRecordSQL
+                        cmdtblAuditCounterBRD.ExecuteNonQuery()
+                        bolImportingOffsetRecord = False
+                    End If
 
 
 1650:               Catch ex As Exception
@@ -437,6 +448,8 @@ Partial Class frmManualMatchingNET
 1656:                   FillBankGrid()
 1658:                   FillGLGrid()
 1660:                   Me.Cursor = Cursors.Default
+                    bolImportingOffsetRecord = False
+                    bolContinueForceMatch = False
 1662:               End Try
 
                 ' All row updates and inserts share one transaction, so a match is stored whole or
