@@ -118,6 +118,7 @@ Partial Public Class frmMatchingOptions
 1576:       ugCCBank.DisplayLayout.Bands(0).Columns("fldCatText01").Width = 150
 1578:       ugCCBank.DisplayLayout.Bands(0).Columns("fldCatText02").Width = 150
 
+            ugCCBank.DisplayLayout.ValueLists.Clear()
 1580:       Dim vList As New Infragistics.Win.ValueList
 1582:       vList = ugCCBank.DisplayLayout.ValueLists.Add
 1584:       vList.ValueListItems.Add(0, "Description")
