@@ -132,6 +132,10 @@ ContinueHere:
         Cursor.Current = Cursors.WaitCursor
         ' Reset here. Only the check exits below set this to True.
         bolSaveCancelled_Ran = False
+        ugCCBank.PerformAction(UltraWinGrid.UltraGridAction.CommitRow)
+        ugCCBank.UpdateData()
+        ugCCGL.PerformAction(UltraWinGrid.UltraGridAction.CommitRow)
+        ugCCGL.UpdateData()
 
         'The below code is a relic from common words.  Here, we actually need to run through the datables (from records stars on BankCat)
         '   and edit the rows to meet our criteria.  New option, make the categories greater than when none are active (10-30).
