@@ -44,6 +44,7 @@ Partial Public Class frmMatchingOptions
 4118:
         Catch ex As Exception
 4120:
+            Application.UseWaitCursor = False
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmMatchingOptions.cmdSaveandRerunCatRules_v4_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
 4122:
         End Try
