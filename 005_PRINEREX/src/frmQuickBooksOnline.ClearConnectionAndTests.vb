@@ -156,13 +156,13 @@ Partial Public Class frmQuickBooksOnline
 
     ''' <summary>
     ''' The chosen root is joined straight onto "Reports\", so strRemoteReportsDirectory and
-    ''' strdefaultdir must end in a backslash. "hh" is a 12-hour hour, so 14:05:09 stamps as 020509.
+    ''' strdefaultdir must end in a backslash. "HH" is a 24-hour hour, so 14:05:09 stamps as 140509.
     ''' Process.Start opens the new file with whatever program the shell associates with .xlsx.
     ''' </summary>
     Private Sub cmdExportToExcelTestTab_Click(sender As Object, e As EventArgs) Handles cmdExportToExcelTestTab.Click
 8738:   Try
 8740:       Dim strReportDateStamp As String
-8742:       strReportDateStamp = CStr(Format(Date.Now, "yyyyMMdd")) & "_" & CStr(Format(Now, "hhmmss"))
+8742:       strReportDateStamp = CStr(Format(Date.Now, "yyyyMMdd")) & "_" & CStr(Format(Now, "HHmmss"))
 8744:       If boluseRemoteReportsDirectories = True Then
 8746:           Me.UltraGridExcelExporter1.Export(ugProfiles3, strRemoteReportsDirectory & "Reports\QuickBooks_Online_Listing_" & strReportDateStamp & ".xlsx")
 8748:           MessageBox.Show("File exported to: " & strRemoteReportsDirectory & "Reports\QuickBooks_Online_Listing_" & strReportDateStamp & ".xlsx")
