@@ -384,7 +384,7 @@ Partial Public Class frmQuickBooksOnline
 
 9416:       Dim bolShowAccountName As Boolean = CBool(rsttblACH.Fields("fldtblACHBoolean24").Value)
 
-9420:       If Len(strAmountPaidHeader) And Len(strDescriptionHeader) And Len(strDiscountHeader) And Len(strInvoiceHeader) And Len(strDateHeader) Then
+9420:       If Len(strAmountPaidHeader) = 0 AndAlso Len(strDescriptionHeader) = 0 AndAlso Len(strDiscountHeader) = 0 AndAlso Len(strInvoiceHeader) = 0 AndAlso Len(strDateHeader) = 0 Then
 9422:           strAmountPaidHeader = "Amount Paid"
 9424:           strDescriptionHeader = "Description"
 9426:           strDiscountHeader = "Discount Taken"
@@ -462,11 +462,12 @@ Partial Public Class frmQuickBooksOnline
 9506:                       drLineItems = tblLineItems.Select(strFilter)
 9508:                       strNotes = ""
 9510:                       If drLineItems.GetUpperBound(0) = -1 Then
+                                Continue For
                             Else
 9514:                           strMemoHTML = "<br><table width='" & intTableWidth & strTableWidthUnit & "' border='0'><tr><td width='" & intColumnWidth05 & "'><div align='right'>" & strAmountPaidHeader & "</div></td><td width='" & intColumnWidth11 & "'>&nbsp;</td><td width='" & intColumnWidth10 & "'>" & strDescriptionHeader & "</td><td width='" & intColumnWidth12 & "'>&nbsp;</td><td width='" & intColumnWidth13 & "'>&nbsp;</td><td width='" & intColumnWidth14 & "'>&nbsp;</td><td width='" & intColumnWidth15 & "'>&nbsp;</td></tr>"
 9516:                           For intLineItem = 0 To drLineItems.GetUpperBound(0)
 9518:                               If bolShowAccountName Then
-9520:                                   strAccountName = CStr(drLineItems(intLineItem)("Line_AccountBasedExpenseLineDetail_AccountRef_Name"))
+9520:                                   strAccountName = drLineItems(intLineItem)("Line_AccountBasedExpenseLineDetail_AccountRef_Name") & ""
                                     Else
 9524:                                   strAccountName = ""
                                     End If
@@ -525,6 +526,7 @@ Partial Public Class frmQuickBooksOnline
 9614:                       drLineItems = tblLineItems.Select(strFilter)
 9616:                       strNotes = ""
 9618:                       If drLineItems.GetUpperBound(0) = -1 Then
+                                Continue For
                             Else
 9622:                           strMemoHTML = "<br><table width='" & intTableWidth & strTableWidthUnit & "' border='0'><tr><td width='" & intColumnWidth05 & "'><div align='right'>" & strAmountPaidHeader & "</div></td><td width='" & intColumnWidth11 & "'>&nbsp;</td><td width='" & intColumnWidth10 & "'>" & strDescriptionHeader & "</td><td width='" & intColumnWidth12 & "'>&nbsp;</td><td width='" & intColumnWidth13 & "'>&nbsp;</td><td width='" & intColumnWidth14 & "'>&nbsp;</td><td width='" & intColumnWidth15 & "'>&nbsp;</td></tr>"
 9624:                           For intLineItem = 0 To drLineItems.GetUpperBound(0)
@@ -598,6 +600,7 @@ Partial Public Class frmQuickBooksOnline
 9746:                       drLineItems = tblLineItems.Select(strFilter)
 9748:                       strNotes = ""
 9750:                       If drLineItems.GetUpperBound(0) = -1 Then
+                                Continue For
                             Else
 9754:                           strMemoHTML = "<br><table width='" & intTableWidth & strTableWidthUnit & "' border='0'><tr><td width='" & intColumnWidth05 & "'><div align='right'>" & strAmountPaidHeader & "</div></td><td width='" & intColumnWidth11 & "'>&nbsp;</td><td width='" & intColumnWidth10 & "'>" & strDescriptionHeader & "</td><td width='" & intColumnWidth12 & "'>&nbsp;</td><td width='" & intColumnWidth13 & "'>&nbsp;</td><td width='" & intColumnWidth14 & "'>&nbsp;</td><td width='" & intColumnWidth15 & "'>&nbsp;</td></tr>"
 9756:                           For intLineItem = 0 To drLineItems.GetUpperBound(0)
@@ -665,6 +668,7 @@ Partial Public Class frmQuickBooksOnline
 9866:                       drLineItems = tblLineItems.Select(strFilter)
 9868:                       strNotes = ""
 9870:                       If drLineItems.GetUpperBound(0) = -1 Then
+                                Continue For
                             Else
 9874:                           strMemoHTML = "<br><table width='" & intTableWidth & strTableWidthUnit & "' border='0'><tr><td width='" & intColumnWidth05 & "'><div align='right'>" & strAmountPaidHeader & "</div></td><td width='" & intColumnWidth11 & "'>&nbsp;</td><td width='" & intColumnWidth10 & "'>" & strDescriptionHeader & "</td><td width='" & intColumnWidth12 & "'>&nbsp;</td><td width='" & intColumnWidth13 & "'>&nbsp;</td><td width='" & intColumnWidth14 & "'>&nbsp;</td><td width='" & intColumnWidth15 & "'>&nbsp;</td></tr>"
 9876:                           For intLineItem = 0 To drLineItems.GetUpperBound(0)
@@ -723,11 +727,12 @@ Partial Public Class frmQuickBooksOnline
 9970:                       drLineItems = tblLineItems.Select(strFilter)
 9972:                       strNotes = ""
 9974:                       If drLineItems.GetUpperBound(0) = -1 Then
+                                Continue For
                             Else
 9978:                           strMemoHTML = "<br><table width='" & intTableWidth & strTableWidthUnit & "' border='0'><tr><td width='" & intColumnWidth05 & "'><div align='right'>" & strAmountPaidHeader & "</div></td><td width='" & intColumnWidth11 & "'>&nbsp;</td><td width='" & intColumnWidth10 & "'>" & strDescriptionHeader & "</td><td width='" & intColumnWidth12 & "'>&nbsp;</td><td width='" & intColumnWidth13 & "'>&nbsp;</td><td width='" & intColumnWidth14 & "'>&nbsp;</td><td width='" & intColumnWidth15 & "'>&nbsp;</td></tr>"
 9980:                           For intLineItem = 0 To drLineItems.GetUpperBound(0)
 9982:                               If bolShowAccountName Then
-9984:                                   strAccountName = CStr(drLineItems(intLineItem)("Line_AccountBasedExpenseLineDetail_AccountRef_Name"))
+9984:                                   strAccountName = drLineItems(intLineItem)("Line_AccountBasedExpenseLineDetail_AccountRef_Name") & ""
                                     Else
 9988:                                   strAccountName = ""
                                     End If
@@ -786,6 +791,7 @@ Partial Public Class frmQuickBooksOnline
 10080:                      drLineItems = tblLineItems.Select(strFilter)
 10082:                      strNotes = ""
 10084:                      If drLineItems.GetUpperBound(0) = -1 Then
+                                Continue For
                             Else
 10088:                          strMemoHTML = "<br><table width='" & intTableWidth & strTableWidthUnit & "' border='0'><tr><td width='" & intColumnWidth05 & "'><div align='right'>" & strAmountPaidHeader & "</div></td><td width='" & intColumnWidth11 & "'>&nbsp;</td><td width='" & intColumnWidth10 & "'>" & strDescriptionHeader & "</td><td width='" & intColumnWidth12 & "'>&nbsp;</td><td width='" & intColumnWidth13 & "'>&nbsp;</td><td width='" & intColumnWidth14 & "'>&nbsp;</td><td width='" & intColumnWidth15 & "'>&nbsp;</td></tr>"
 10090:                          For intLineItem = 0 To drLineItems.GetUpperBound(0)
@@ -860,6 +866,7 @@ Partial Public Class frmQuickBooksOnline
 10214:                      drLineItems = tblLineItems.Select(strFilter)
 10216:                      strNotes = ""
 10218:                      If drLineItems.GetUpperBound(0) = -1 Then
+                                Continue For
                             Else
 10222:                          strMemoHTML = "<br><table width='" & intTableWidth & strTableWidthUnit & "' border='0'><tr><td width='" & intColumnWidth05 & "'><div align='right'>" & strAmountPaidHeader & "</div></td><td width='" & intColumnWidth11 & "'>&nbsp;</td><td width='" & intColumnWidth10 & "'>" & strDescriptionHeader & "</td><td width='" & intColumnWidth12 & "'>&nbsp;</td><td width='" & intColumnWidth13 & "'>&nbsp;</td><td width='" & intColumnWidth14 & "'>&nbsp;</td><td width='" & intColumnWidth15 & "'>&nbsp;</td></tr>"
 10224:                          For intLineItem = 0 To drLineItems.GetUpperBound(0)
@@ -927,6 +934,7 @@ Partial Public Class frmQuickBooksOnline
 10336:                      drLineItems = tblLineItems.Select(strFilter)
 10338:                      strNotes = ""
 10340:                      If drLineItems.GetUpperBound(0) = -1 Then
+                                Continue For
                             Else
 10344:                          strMemoHTML = "<br><table width='" & intTableWidth & strTableWidthUnit & "' border='0'><tr><td width='" & intColumnWidth05 & "'><div align='right'>" & strAmountPaidHeader & "</div></td><td width='" & intColumnWidth11 & "'>&nbsp;</td><td width='" & intColumnWidth10 & "'>" & strDescriptionHeader & "</td><td width='" & intColumnWidth12 & "'>&nbsp;</td><td width='" & intColumnWidth13 & "'>&nbsp;</td><td width='" & intColumnWidth14 & "'>&nbsp;</td><td width='" & intColumnWidth15 & "'>&nbsp;</td></tr>"
 10346:                          For intLineItem = 0 To drLineItems.GetUpperBound(0)
