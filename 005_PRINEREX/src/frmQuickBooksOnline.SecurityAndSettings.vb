@@ -113,6 +113,7 @@ UI_ErrorHandler:
         If rsttblManualAddSeq2.BOF And rsttblManualAddSeq2.EOF Then
             ' If the row is gone between the two queries, nothing is shown and lngMyCurrentSession
             ' is left as it is, so the next check looks again.
+            rsttblManualAddSeq2.Close()
             GoTo UI_ErrorHandlerExit
         End If
         MsgBox("Another user has logged into this account:" & vbCrLf & "User " & rsttblManualAddSeq2.Fields("fldUsername").Value & vbCrLf & "Computer: " & rsttblManualAddSeq2.Fields("fldComputerName").Value & vbCrLf & "Date/time: " & rsttblManualAddSeq2.Fields("flddate").Value)
