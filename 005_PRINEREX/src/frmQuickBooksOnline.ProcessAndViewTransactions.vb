@@ -32,6 +32,9 @@ Partial Public Class frmQuickBooksOnline
             errmsg = 1070
             ' The ADO recordset's rows are loaded into dsRecords as a table named "table". The
             ' grid is bound to the whole dataset.
+            If dsRecords.Tables.Contains("table") Then
+                dsRecords.Tables("table").Clear()
+            End If
             daRecordsbrd.Fill(dsRecords, rsttblPeriods, "table")
 
             errmsg = 1072
@@ -43,10 +46,11 @@ Partial Public Class frmQuickBooksOnline
             errmsg = 1076
 
         Catch ex As Exception
+            Dim intErrLine As Integer = errmsg
             errmsg = 1078
             ' Inside a Catch, VB fills Err from the caught exception, so Description and Number
             ' describe ex. Every handler in this form uses this message layout.
-            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline.UltraButton1_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline.UltraButton1_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & intErrLine & vbCrLf & strGlobalErrorStringEnd)
             errmsg = 1080
 
         End Try
@@ -63,8 +67,9 @@ Partial Public Class frmQuickBooksOnline
 
             errmsg = 1086
         Catch ex As Exception
+            Dim intErrLine As Integer = errmsg
             errmsg = 1088
-            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline.cmdDownloadandProcess " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline.cmdDownloadandProcess " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & intErrLine & vbCrLf & strGlobalErrorStringEnd)
             errmsg = 1090
 
         End Try
@@ -94,8 +99,9 @@ Partial Public Class frmQuickBooksOnline
 
             errmsg = 1096
         Catch ex As Exception
+            Dim intErrLine As Integer = errmsg
             errmsg = 1098
-            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline. " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline. " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & intErrLine & vbCrLf & strGlobalErrorStringEnd)
 
             errmsg = 1100
         End Try
@@ -115,8 +121,9 @@ Partial Public Class frmQuickBooksOnline
 
             errmsg = 1106
         Catch ex As Exception
+            Dim intErrLine As Integer = errmsg
             errmsg = 1108
-            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline. " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline. " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & intErrLine & vbCrLf & strGlobalErrorStringEnd)
 
             errmsg = 1110
         End Try
@@ -306,8 +313,9 @@ Partial Public Class frmQuickBooksOnline
             errmsg = 1250
 
         Catch ex As Exception
+            Dim intErrLine As Integer = errmsg
             errmsg = 1252
-            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline.cmdProcess_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline.cmdProcess_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & intErrLine & vbCrLf & strGlobalErrorStringEnd)
             errmsg = 1254
 
         End Try
@@ -462,12 +470,13 @@ Partial Public Class frmQuickBooksOnline
 
             errmsg = 1352
         Catch ex As Exception
+            Dim intErrLine As Integer = errmsg
             errmsg = 1354
             ' The wait cursor is restored here too, because the normal reset above is skipped on
             ' an exception.
             Cursor.Current = Cursors.Default
             errmsg = 1356
-            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline.cmdViewTransactions_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline.cmdViewTransactions_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & intErrLine & vbCrLf & strGlobalErrorStringEnd)
             errmsg = 1358
 
         End Try
@@ -593,8 +602,9 @@ Partial Public Class frmQuickBooksOnline
             End Using
             errmsg = 1440
         Catch ex As Exception
+            Dim intErrLine As Integer = errmsg
             errmsg = 1442
-            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline.cmdRun " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline.cmdRun " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & intErrLine & vbCrLf & strGlobalErrorStringEnd)
             errmsg = 1444
         Finally
             errmsg = 1446
@@ -639,8 +649,9 @@ Partial Public Class frmQuickBooksOnline
             End If
             errmsg = 1474
         Catch ex As Exception
+            Dim intErrLine As Integer = errmsg
             errmsg = 1476
-            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline.cmdSelectBankAccount " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline.cmdSelectBankAccount " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & intErrLine & vbCrLf & strGlobalErrorStringEnd)
             errmsg = 1478
 
         End Try
@@ -703,8 +714,9 @@ Partial Public Class frmQuickBooksOnline
             UltraTabControl1.SelectedTab = UltraTabControl1.Tabs("Transactions")
             errmsg = 1520
         Catch ex As Exception
+            Dim intErrLine As Integer = errmsg
             errmsg = 1522
-            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline.cmdSaveBankAccountID " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline.cmdSaveBankAccountID " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & intErrLine & vbCrLf & strGlobalErrorStringEnd)
             errmsg = 1524
 
         End Try
@@ -722,8 +734,9 @@ Partial Public Class frmQuickBooksOnline
             System.Diagnostics.Process.Start("http://www.vendor-help.example/Help6PosPay/index.html?finding-company-id.htm")
             errmsg = 1530
         Catch ex As Exception
+            Dim intErrLine As Integer = errmsg
             errmsg = 1532
-            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline.cmdWhereisCompanyID " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+            MsgBox(strGlobalErrorString & vbCrLf & "Procedure: " & "frmQuickBooksOnline.cmdWhereisCompanyID " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & intErrLine & vbCrLf & strGlobalErrorStringEnd)
             errmsg = 1534
 
         End Try
