@@ -669,7 +669,7 @@ SkipSecondValidation:
                                 End If
                                 GoTo skip8
                             End If
-                            strACHInfoBRD = row.Item("ACH_Routing_ABA") & ""
+                            strACHInfoBRD = Trim(row.Item("ACH_Routing_ABA") & "")
                             strABAAccountBRD = row.Item("ACH_Account") & ""
                             Dim bolValidBank As Boolean
                             ' In this pass, bolValid set to True means the row fails and gets
@@ -828,7 +828,7 @@ skip8:
                                 End If
                                 GoTo skip8a
                             End If
-                            strACHInfoBRD = row.Item("ACH_Routing_ABA") & ""
+                            strACHInfoBRD = Trim(row.Item("ACH_Routing_ABA") & "")
                             strABAAccountBRD = row.Item("ACH_Account") & ""
                             Dim bolValidBank As Boolean
                             bolValid = False
