@@ -134,7 +134,7 @@ Partial Public Class frmQuickBooksOnline
             Cursor.Current = Cursors.WaitCursor
 
 4304:
-            If rstera.State <> 0 Then
+            If rstera.State <> ADODB.ObjectStateEnum.adStateClosed Then
 4306:
                 rstera.Close()
 4308:
@@ -150,6 +150,7 @@ Partial Public Class frmQuickBooksOnline
 4314:
             Dim row As Infragistics.Win.UltraWinGrid.UltraGridRow
 
+            Try
             For Each row In ugQBOEMain.Selected.Rows
 4316:
                 row.Cells("DoNotImport").Value = True
@@ -241,6 +242,11 @@ Partial Public Class frmQuickBooksOnline
                 End With
 4388:
             Next
+            Catch
+                If rstera.EditMode <> ADODB.EditModeEnum.adEditNone Then rstera.CancelUpdate()
+                If rstera.State <> ADODB.ObjectStateEnum.adStateClosed Then rstera.Close()
+                Throw
+            End Try
 4390:
             rstera.Close()
 
@@ -293,9 +299,9 @@ Partial Public Class frmQuickBooksOnline
         Try
 4426:
 4428:
-            ' The stamp has the form yyyyMMdd_hhmmss. hh is a 12-hour clock, so 2 AM and 2 PM
-            ' both give 02.
-            Dim strda As String = Format(Now, "yyyyMMdd") & "_" & Format(Now, "hhmmss")
+            ' The stamp has the form yyyyMMdd_HHmmss. HH is a 24-hour clock, so 2 AM gives 02
+            ' and 2 PM gives 14.
+            Dim strda As String = Format(Now, "yyyyMMdd") & "_" & Format(Now, "HHmmss")
 
 4430:
             If boluseRemoteReportsDirectories Then
