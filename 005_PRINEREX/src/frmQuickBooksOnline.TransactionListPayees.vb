@@ -98,7 +98,7 @@ Partial Public Class frmQuickBooksOnline
 
         Dim StartDate As Date = dtQBOEStart.Value
         Dim EndDate As Date = dtQBOEEnd.Value
-        Dim AccountName As String = "Checking - Main"
+        Dim AccountName As String = strBankAccountID
 
 
         Using conn As New QuickBooksOnlineConnection(ccsb.ToString())
