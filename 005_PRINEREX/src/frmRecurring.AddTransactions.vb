@@ -404,7 +404,7 @@ Partial Public Class frmRecurring
                             Else
                                 strCHK_SAV = "52"
                             End If
-                            strChkSav = "CHK"
+                            strChkSav = "SAV"
 
                         Case Else
                             'ASSOCATION: WORK OUT CHECKING OR SAVINGS
@@ -484,6 +484,9 @@ Partial Public Class frmRecurring
                     End If
 
                     strCTXData = ""
+                    strCTXData2 = ""
+                    strCTXData3 = ""
+                    bolMultipleTransactions = False
 
                     'Setup CTX Data variables if they exist and assign them to a ACH record
                     'Determine whether there is CTX data and if this report should print them
@@ -702,7 +705,7 @@ Partial Public Class frmRecurring
                             Else
                                 strCHK_SAV = "52"
                             End If
-                            strChkSav = "CHK"
+                            strChkSav = "SAV"
 
                         Case Else
                             'ASSOCATION: WORK OUT CHECKING OR SAVINGS
@@ -788,6 +791,8 @@ Partial Public Class frmRecurring
                     Dim intMultiple As Integer
 
                     intMultiple = 0
+                    strCTXData2 = ""
+                    strCTXData3 = ""
                     If bolCTXPrint = True Then
                         'Populate variables from account record
                         strCTXDateFormat = dstblachcev.Tables(0).Rows(0)("fldCTX_Data_5") & ""
