@@ -25,8 +25,8 @@ Partial Public Class frmRecurring
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Pushes the result past one weekend when the span would cross it. It never adds more than 2
-    ''' extra days, so spans longer than a week skip only one weekend. Weekday with vbSunday numbers
+    ''' Pushes the result past each weekend the span crosses. Each 5 days beyond the first week
+    ''' moves the date a whole calendar week, then at most 2 extra days. Weekday with vbSunday numbers
     ''' Sunday as 1 through Saturday as 7.
     ''' </summary>
     Function CalcBusinessDays(intnumdays As Integer, dtTransDate As Date)
@@ -34,6 +34,10 @@ Partial Public Class frmRecurring
         Try
             Dim dayname As Integer
             dayname = Weekday(dtTransDate, vbSunday)
+            Do While intnumdays > 5
+                dtTransDate = dtTransDate.AddDays(7)
+                intnumdays -= 5
+            Loop
 
             Select Case dayname
                 Case 1 ' Sunday so add intnumber to day
