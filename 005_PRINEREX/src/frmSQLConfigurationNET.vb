@@ -278,8 +278,9 @@ Public Class frmSQLConfigurationNET
 
                 Case "Credentials"
                     intError = 202
-                    ' Once a test has passed, Next no longer retests, even if the server or
-                    ' credentials change. Only a failed test clears the flag.
+                    ' Next always retests, so a server or credentials change made after an
+                    ' earlier test is checked before the settings are stored.
+                    bolTestedConnection = False
                     If bolTestedConnection = False Then
                         intError = 204
                         ' This calls the Test Login handler directly, which shows its own success
@@ -452,6 +453,7 @@ Public Class frmSQLConfigurationNET
 
         Catch excep As Exception
             intError = 310
+            Cursor = Cursors.Default
             MsgBox(strGlobalErrorString & vbCrLf _
   & "Procedure: PRINEREX.frmSQLConfigurationNET.UltraTabControl1_SelectedTabChanged " & vbCrLf _
   & Err.Description & vbCrLf _
@@ -964,7 +966,7 @@ Public Class frmSQLConfigurationNET
                 Exit Sub
             End If
             intError = 624
-            System.Diagnostics.Process.Start("http://www.daldalix.com/Setup/Setup_SQL_Express_Host.exe")
+            System.Diagnostics.Process.Start("https://www.daldalix.com/Setup/Setup_SQL_Express_Host.exe")
 
             intError = 626
 
@@ -1059,7 +1061,7 @@ Public Class frmSQLConfigurationNET
             ' the download starts.
             MessageBox.Show("Ledgerline will close when you start the downloading and installation process." & vbNewLine & vbNewLine & "You can restart the software when the installation is complete.")
             intError = 676
-            System.Diagnostics.Process.Start("http://www.daldalix.com/Setup/Setup_SQL_Express_Host.exe")
+            System.Diagnostics.Process.Start("https://www.daldalix.com/Setup/Setup_SQL_Express_Host.exe")
 
             intError = 678
             ' This is the same exit request that Finished uses. No settings event is raised on
