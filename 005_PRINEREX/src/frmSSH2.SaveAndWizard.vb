@@ -1,8 +1,11 @@
 Partial Public Class frmSSH2
     Inherits System.Windows.Forms.Form
 
+    Private bolSaveSucceeded As Boolean
+
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
         On Error GoTo ErrorHandler
+        bolSaveSucceeded = False
         If bolUsingUACSecurity = True Then
             Select Case intDatabase
                 Case 1
@@ -41,8 +44,6 @@ Partial Public Class frmSSH2
         If rstPersistent3.BOF = True And rstPersistent3.EOF = True Then
             rstPersistent3.AddNew()
             rstPersistent3.Update()
-            rstPersistent3.Close()
-            Exit Sub
         Else
             'do nothing still on add new record
         End If
@@ -121,6 +122,7 @@ Partial Public Class frmSSH2
         rstPersistent3.Update()
         rstPersistent3.Close()
         RaiseEvent frmSSH2(0, "REFRESHP3", "")
+        bolSaveSucceeded = True
         Exit Sub
 ErrorHandler:
         MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PRINEREX.frmSSH2.cmdSave_Click " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
@@ -134,8 +136,6 @@ ErrorHandler:
         If rstPersistent3.BOF = True And rstPersistent3.EOF = True Then
             rstPersistent3.AddNew()
             rstPersistent3.Update()
-            rstPersistent3.Close()
-            Exit Sub
         Else
             'do nothing still on add new record
         End If
@@ -190,11 +190,11 @@ ErrorHandler:
 
             Case "Settings"
                 Call cmdSave_Click(sender, e)
-                Me.Close()
+                If bolSaveSucceeded = True Then Me.Close()
 
             Case "RemoteDirectory"
                 Call cmdSave_Click(sender, e)
-                Me.Close()
+                If bolSaveSucceeded = True Then Me.Close()
 
             Case Else
 
