@@ -164,7 +164,7 @@ Partial Public Class frmSSH2
 1502:               cmdGetTransmitFile.Connection = cnnhomebrd
 1504:               cmdGetTransmitFile.CommandText = "Select PosPayDefIssueFileName from tblPersistent"
 
-1506:               strfilepath = cmdGetTransmitFile.ExecuteScalar
+1506:               strfilepath = Convert.ToString(cmdGetTransmitFile.ExecuteScalar)
 
 
                 Case 2
@@ -172,7 +172,7 @@ Partial Public Class frmSSH2
 1510:               cmdGetTransmitFileSQL.Connection = cnnhome
 1512:               cmdGetTransmitFileSQL.CommandText = "Select PosPayDefIssueFileName from tblPersistent"
 
-1514:               strfilepath = cmdGetTransmitFileSQL.ExecuteScalar
+1514:               strfilepath = Convert.ToString(cmdGetTransmitFileSQL.ExecuteScalar)
 
 
             End Select
