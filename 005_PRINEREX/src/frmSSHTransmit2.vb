@@ -104,6 +104,7 @@ Public Class frmSSHTransmit2
                 rsttblPersistent3.Update()
 84:
                 rsttblPersistent3.Close()
+                rsttblPersistent.Close()
 86:
                 Exit Sub
             Else
@@ -202,11 +203,12 @@ Public Class frmSSHTransmit2
 182:
                         strOutputFileUsed = strOutputFileUsed & "_" & Format(Now, "yyyyMMdd")
 184:
-                        strOutputFileUsed = strOutputFileUsed & "_" & Format(Now, "hhmmss")
+                        strOutputFileUsed = strOutputFileUsed & "_" & Format(Now, "HHmmss")
 186:
                         streamTimerSSH = New StreamWriter(globalstrdefaultdirVB & "\Reports\" & strOutputFileUsed & ".txt", False)
 188:
                     Catch ex As Exception
+                        bolSSHLogFileCreate = False
 190:
                     End Try
 192:
@@ -475,6 +477,7 @@ Public Class frmSSHTransmit2
 446:
                     Err.Clear()
 448:
+                    If bolSSHLogFileCreate Then streamTimerSSH.Close()
                     Exit Sub
                 End Try
 
@@ -534,6 +537,7 @@ Public Class frmSSHTransmit2
 500:
                         Err.Clear()
 502:
+                        If bolSSHLogFileCreate Then streamTimerSSH.Close()
                         Exit Sub
                     End Try
 506:
@@ -576,7 +580,7 @@ Public Class frmSSHTransmit2
 540:
                 Catch ex As Exception
 542:
-                    If bolSSHBinary_ASCII Then
+                    If bolSSHBinary_ASCII And InStr(LCase(Err.Description), If(intcustomcode = 692, "cannot resolve path", "interactive"), CompareMethod.Text) = 0 Then
 544:
                         sftp.Config("TransferMode=0")  'ascii
 546:
@@ -600,6 +604,9 @@ Public Class frmSSHTransmit2
                         Else
 564:
                             MsgBox("Logon failed" & vbCrLf & "If your bank requires that you enter your IP Address on their site, please confirm this." & vbCrLf & "Otherwise, please see the message below." & vbCrLf & vbCrLf & "If contacting support, please include:" & vbCrLf & "Procedure: PRINEREX.SSHTransmit2.TransmitNow " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+                            Err.Clear()
+                            If bolSSHLogFileCreate Then streamTimerSSH.Close()
+                            Exit Sub
 566:
                         End If
 568:
@@ -635,6 +642,7 @@ Public Class frmSSHTransmit2
 598:
                             Err.Clear()
 600:
+                            If bolSSHLogFileCreate Then streamTimerSSH.Close()
                             Exit Sub
                         End If
 604:
@@ -739,10 +747,12 @@ Public Class frmSSHTransmit2
 692:
                     Catch
 694:
-                        MsgBox("Was unable to change the remote path to " & sftp.RemotePath & vbCrLf & vbCrLf & "Consider prefacing the folder name using a slash '/' (root) or '..' to (go up one level)" & vbCrLf & vbCrLf & vbCrLf & "If contacting support, please include:" & vbCrLf & "Procedure: PRINEREX.SSHTransmit2.TransmitNow " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
+                        MsgBox("Was unable to change the remote path to " & strRemoteDirectory & vbCrLf & vbCrLf & "Consider prefacing the folder name using a slash '/' (root) or '..' to (go up one level)" & vbCrLf & vbCrLf & vbCrLf & "If contacting support, please include:" & vbCrLf & "Procedure: PRINEREX.SSHTransmit2.TransmitNow " & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
 696:
                         Err.Clear()
 698:
+                        If sftp.Connected Then sftp.SSHLogoff()
+                        If bolSSHLogFileCreate Then streamTimerSSH.Close()
                         Exit Sub
 
                     End Try
@@ -772,6 +782,7 @@ Public Class frmSSHTransmit2
                 Dim strRemoteFileName As String
 724:
                 Dim bolDynamicallyNamed As Boolean = rsttblPersistent2bAccountSpecific.Fields("fldPers2bool1").Value  'Dynamically Named
+                rsttblPersistent2bAccountSpecific.Close()
 726:
                 If bolDynamicallyNamed Then
 728:
@@ -872,6 +883,7 @@ Public Class frmSSHTransmit2
 822:
                     End If
 824:
+                    If bolSSHLogFileCreate Then streamTimerSSH.Close()
                     Exit Sub
                 End If
 828:
@@ -1003,6 +1015,7 @@ Public Class frmSSHTransmit2
 950:
             End If  'End what to do if tblPersistent3 exists yet
         Catch ex As Exception
+            If sftp.Connected Then sftp.SSHLogoff()
 952:
             If bolSSHBinary_ASCII Then
 954:
