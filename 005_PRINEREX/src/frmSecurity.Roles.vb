@@ -292,6 +292,10 @@ Partial Public Class frmSecurity
 
             strtext = InputBox("Enter the Role Name", "Role Name", UltraGrid1.Selected.Rows(0).Cells("fldgroupname").Value)
 
+            If strtext = "" Then
+                Exit Sub
+            End If
+
 
 1280:
 
