@@ -19,7 +19,7 @@ Partial Public Class frmSecurity
 2494:
             Dim strGroup As String
 2496:
-            strGroup = ddroles.SelectedText
+            strGroup = ddroles.Text
 2498:
             ' Any intDatabase value other than 1 or 2 runs no query, and the checks below read
             ' whatever dsSecurityFeatures already held.
