@@ -306,9 +306,13 @@ Partial Public Class frmSecurity
                 Dim lngGroupNumber As Long
 
                 ' The new group number is one past the highest, e.g. a maximum of 4 gives 5. On an
-                ' empty table Max returns NULL, the conversion to Long throws, and the routine
-                ' ends in the handler.
-                lngGroupNumber = CType(cmdGetGroupNumber.ExecuteScalar, Long)
+                ' empty table Max returns NULL, which is taken as 0 so the first group gets 1.
+                Dim objMaxGroup As Object = cmdGetGroupNumber.ExecuteScalar
+                If objMaxGroup Is Nothing OrElse IsDBNull(objMaxGroup) Then
+                    lngGroupNumber = 0
+                Else
+                    lngGroupNumber = CType(objMaxGroup, Long)
+                End If
 
                 cmdturnonsecurity.CommandText = "Insert into tbldisablefeature (fldgroupname, fldgroupnumber) VALUES ('Users'," & lngGroupNumber + 1 & ")"
                 cmdturnonsecurity.ExecuteNonQuery()
