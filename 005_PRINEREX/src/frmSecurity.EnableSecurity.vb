@@ -50,11 +50,13 @@ Partial Public Class frmSecurity
                     ElseIf rdAccountPrompt.Checked = True Then
 3236:                   cmdturnonsecurityBRD.CommandText = "update tblpersistent2 set fldRequireDesktopLogin = False, fldDisableRecordDeletions = True, fldAllowDomainIDandPassword = False "
 3238:                   bolUsingWindowsAuth = False
+                        bolUsingUACSecurity = False
 3240:                   bolEnabledSomeLevelofSecurity = True
 3242:
                     ElseIf rdWindowsAuth.Checked = True Then
 3244:                   cmdturnonsecurityBRD.CommandText = "update tblpersistent2 set fldRequireDesktopLogin = False, fldDisableRecordDeletions = True, fldAllowDomainIDandPassword = True "
 3246:                   bolUsingWindowsAuth = True
+                        bolUsingUACSecurity = False
 3248:                   bolEnabledSomeLevelofSecurity = True
 3250:
                     ElseIf rdUACPrompt.Checked = True Then
@@ -132,7 +134,7 @@ Partial Public Class frmSecurity
 3348:                       AdminUser = AdminUser.Replace(" ", "")
 3350:                       cmdturnonsecurityBRD.CommandText = "Insert into ztblppSampleData (fldUser, fldPassword, fldRole, fldGroup) VALUES ('" & AdminUser.Replace("'", "''") & "', '" & strpwd1 & "', '" & "Admin" & "', '" & "1" & "')"
 3352:                       cmdturnonsecurityBRD.ExecuteNonQuery()
-3354:                       MessageBox.Show("The user ‘" & Environment.UserName.ToString & "’ was created." & vbCrLf & vbCrLf & "Please enter a password on the following screen.", "Create a new password")
+3354:                       MessageBox.Show("The user ‘" & AdminUser & "’ was created." & vbCrLf & vbCrLf & "Please enter a password on the following screen.", "Create a new password")
 3356:                       UltraTabControl1.Tabs.Item("Users").Visible = True
 3358:                       UltraTabControl1.SelectedTab = UltraTabControl1.Tabs.Item("Users")
 3360:                       bolUserfromNETSecurity = True
@@ -235,16 +237,20 @@ Partial Public Class frmSecurity
 3472:               cmdturnonsecurity.Connection = cnnhome
 3474:               If rdNoSecurity.Checked = True Then
 3476:                   cmdturnonsecurity.CommandText = "update tblpersistent2 set fldRequireDesktopLogin = 0, fldDisableRecordDeletions = 0, fldAllowDomainIDandPassword = 0 "
+                        bolUsingWindowsAuth = False
+                        bolUsingUACSecurity = False
 3478:                   bolEnabledSomeLevelofSecurity = False
 3480:
                     ElseIf rdAccountPrompt.Checked = True Then
 3482:                   cmdturnonsecurity.CommandText = "update tblpersistent2 set fldRequireDesktopLogin = 0, fldDisableRecordDeletions = 1, fldAllowDomainIDandPassword = 0 "
 3484:                   bolUsingWindowsAuth = False
+                        bolUsingUACSecurity = False
 3486:                   bolEnabledSomeLevelofSecurity = True
 3488:
                     ElseIf rdWindowsAuth.Checked = True Then
 3490:                   cmdturnonsecurity.CommandText = "update tblpersistent2 set fldRequireDesktopLogin = 0, fldDisableRecordDeletions = 1, fldAllowDomainIDandPassword = 1 "
 3492:                   bolUsingWindowsAuth = True
+                        bolUsingUACSecurity = False
 3494:                   bolEnabledSomeLevelofSecurity = True
 3496:
                     ElseIf rdUACPrompt.Checked = True Then
@@ -322,7 +328,7 @@ Partial Public Class frmSecurity
 3598:                       AdminUser = AdminUser.Replace(" ", "")
 3600:                       cmdturnonsecurity.CommandText = "Insert into ztblppSampleData (fldUser, fldPassword, fldRole, fldGroup, fldAdministrator) VALUES ('" & AdminUser.Replace("'", "''") & "', '" & strpwd1 & "', '" & "Admin" & "', '" & "1" & "', 1)"
 3602:                       cmdturnonsecurity.ExecuteNonQuery()
-3604:                       MessageBox.Show("The user ‘" & Environment.UserName.ToString & "’ was created." & vbCrLf & vbCrLf & "Please enter a password on the following screen.", "Create a new password")
+3604:                       MessageBox.Show("The user ‘" & AdminUser & "’ was created." & vbCrLf & vbCrLf & "Please enter a password on the following screen.", "Create a new password")
 3606:                       UltraTabControl1.Tabs.Item("Users").Visible = True
 3608:                       UltraTabControl1.SelectedTab = UltraTabControl1.Tabs.Item("Users")
 3610:                       bolUserfromNETSecurity = True
