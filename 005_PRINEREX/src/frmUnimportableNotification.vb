@@ -316,6 +316,10 @@ Public Class frmUnimportableNotification
 
             'add the specified txt name 
 280:        If rdApplyUserLayout.CheckedIndex = 1 Then
+                If ddUserLayout.SelectedItem Is Nothing Then
+                    MessageBox.Show("Please select a User Layout", "No User Layout Selected")
+                    Exit Sub
+                End If
 282:            dsGettblPersistent2Info.Tables(0).Rows(0)("fldPers2Text16") = ddUserLayout.SelectedItem.ToString
 284:
             Else
