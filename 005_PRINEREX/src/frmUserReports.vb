@@ -223,6 +223,8 @@ Public Class frmUserReports
         Catch ex As Exception
             MsgBox(strGlobalErrorString & vbCrLf & "Procedure: PrineRex.frmUserRepors.Save_Click" & vbCrLf & Err.Description & vbCrLf & "Error Number: " & Err.Number & vbCrLf & "Line #: " & Err.Erl & vbCrLf & strGlobalErrorStringEnd)
 
+        Finally
+            If (rstUserReports.State And ObjectStateEnum.adStateOpen) <> 0 Then rstUserReports.Close()
         End Try
 
         ' This also runs after a caught error, so a failed save still closes the dialog.
