@@ -124,8 +124,8 @@ Partial Public Class InteropUserControl
     Private Sub ChangeCurrentPeriodToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ChangeCurrentPeriodToolStripMenuItem1.Click
 21274:  Try
 21276:      Dim xfrmchangeperiod As New frmChangePeriod
-21278:      xfrmchangeperiod.ShowDialog()
 21280:      xfrmchangeperiod.btnchangeperiod.Checked = True
+21278:      xfrmchangeperiod.ShowDialog()
             xfrmchangeperiod.Dispose()
 21282:      Me.Focus()
 21284:      RaiseEvent CEVEvent(lngperiod, "CHANGECURRENTPERIODTOVB6", dtMonth.ToString("MM/dd/yyyy"))
