@@ -132,9 +132,8 @@ Partial Public Class frmMainNET
             Select Case intExportCSV
                 Case 0
                     ' Example: folder C:\Out, account ACC, name Unimp and range 5 to 9 give
-                    ' C:\Out\ACC_Unimp_5_9_MMddyyyy_hhmmss.xls; hh is the 12-hour hour with no
-                    ' AM/PM marker.
-                    strFileName = strExportLocation & "\" & strComLineParameterAccountName & "_" & strExportFileName & "_" & lngMinImportNumberUnimportable & "_" & lngMaxImportNumberUnimportable & "_" & Microsoft.VisualBasic.Strings.Format(Date.Now(), "MMddyyyy_hhmmss").ToString & ".xls"
+                    ' C:\Out\ACC_Unimp_5_9_MMddyyyy_HHmmss.xls; HH is the 24-hour hour.
+                    strFileName = strExportLocation & "\" & strComLineParameterAccountName & "_" & strExportFileName & "_" & lngMinImportNumberUnimportable & "_" & lngMaxImportNumberUnimportable & "_" & Microsoft.VisualBasic.Strings.Format(Date.Now(), "MMddyyyy_HHmmss").ToString & ".xls"
                     frmrpts.UltraGridExcelExporter1.Export(frmrpts.UltraGrid1, strFileName)
                 Case 1
                     Select Case intDatabase
