@@ -73,7 +73,7 @@ Partial Public Class frmEmailMarkUnmarkNet
 
     Private Sub cmdExcel_Click(sender As Object, e As EventArgs) Handles cmdMarkUnmarkExcel.Click, cmdResendExcel.Click, cmdNeverExcel.Click
         Try
-            Dim strFile As String = strdefaultdir & "Reports\Email_" & Format(Date.Now, "yyyyMMdd_hhmmss") & ".xlsx"
+            Dim strFile As String = strdefaultdir & "Reports\Email_" & Format(Date.Now, "yyyyMMdd_HHmmss") & ".xlsx"
             UltraGridExcelExporter1.Export(If(sender Is cmdResendExcel, ugReSend, If(sender Is cmdNeverExcel, ugNeverSend, UltraGrid1)), strFile)
             MessageBox.Show("File exported to: " & strFile)
         Catch ex As Exception

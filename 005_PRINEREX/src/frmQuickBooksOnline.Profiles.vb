@@ -551,9 +551,9 @@ Partial Public Class frmQuickBooksOnline
             intType = 8176
 
             intType = 8178
-            ' hh is the 12-hour clock. A 2:05:09 PM export gets "_020509" after the eight-digit
-            ' date, the same suffix as a 2:05:09 AM export on that date.
-            Dim strDate As String = Format(Date.Now, "yyyyMMdd") & "_" & Format(Date.Now, "hhmmss")
+            ' HH is the 24-hour clock. A 2:05:09 PM export gets "_140509" after the eight-digit
+            ' date.
+            Dim strDate As String = Format(Date.Now, "yyyyMMdd") & "_" & Format(Date.Now, "HHmmss")
             intType = 8180
             If boluseRemoteReportsDirectories = True Then
                 intType = 8182
