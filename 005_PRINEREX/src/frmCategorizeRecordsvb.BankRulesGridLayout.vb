@@ -242,6 +242,7 @@ Partial Public Class frmCategorizeRecordsvb
 
 
             intCounter = 286
+            ugCCBank.DisplayLayout.ValueLists.Clear()
             Dim vlList As Infragistics.Win.ValueList
             vlList = New Infragistics.Win.ValueList
             intCounter = 288

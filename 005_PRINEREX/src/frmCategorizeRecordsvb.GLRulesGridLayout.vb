@@ -129,6 +129,7 @@ Partial Public Class frmCategorizeRecordsvb
 
 850:        ugCCGL.DisplayLayout.Bands(0).Columns("fldCatBool01").Header.Caption = "Stop if met"
 
+        ugCCGL.DisplayLayout.ValueLists.Clear()
 852:        Dim FieldLengthLST As New Infragistics.Win.ValueList()
 854:        FieldLengthLST = ugCCGL.DisplayLayout.ValueLists.Add()
 856:        FieldLengthLST.ValueListItems.Add(0, "Description")

@@ -114,6 +114,7 @@ Partial Public Class frmMatchingOptions
 2392:       ugCCGL.DisplayLayout.Bands(0).Columns("fldCatBool01").Header.Caption = "Stop if met"
 
 
+            ugCCGL.DisplayLayout.ValueLists.Clear()
             ' Despite its name, this list is bound to the Copy Target Field (fldCatInt06). It has
             ' no item with the value 5, so there is no Text5. It also lacks Amount and Check
             ' Number, which the test-field lists offer.
