@@ -53,7 +53,7 @@ ErrorTrap:
     ''' <summary>
     ''' Validates and saves the bank and GL category rules, stores the view settings, and then
     ''' writes card names onto tblCreditCards. bolSaveCancelled_Ran is True afterwards only when
-    ''' validation stopped the save.
+    ''' validation stopped the save or an error ended it.
     ''' </summary>
     Private Sub SaveCategoryRules_Click() Handles SaveCategoryRules.Click
         'When first looking at this code, it mimics what we do with the Common Words.
@@ -373,6 +373,7 @@ ErrorTrap:
         ' Clear the flag here so an error raised during the nested save does not leave messages
         ' suppressed.
         bolSuppress1stPanelSaveMessagebox = False
+        bolSaveCancelled_Ran = True
         MsgBox(strGlobalErrorString & vbNewLine & "Procedure: " & strThisSub & vbNewLine & Err.Description & vbNewLine & "Error Number: " & CStr(Err.Number) & vbNewLine & "Line #: " & Err.Erl & vbNewLine & strGlobalErrorStringEnd)
     End Sub
 
