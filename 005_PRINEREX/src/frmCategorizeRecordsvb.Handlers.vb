@@ -38,6 +38,7 @@ Partial Public Class frmCategorizeRecordsvb
             Application.UseWaitCursor = False
             MessageBox.Show("Rules applied against transactions successfully.")
         Catch ex As Exception
+            Application.UseWaitCursor = False
             MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmCategorizeRecordsvb.cmdSaveandRerun_Click " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
         End Try
     End Sub
