@@ -43,6 +43,10 @@ Partial Public Class frmCategorizeRecordsvb
             ' Reset here so that a value left from an earlier stopped save is not read as a stop
             ' for this one.
             bolSaveCancelled_Ran = False
+            ugCCBank.PerformAction(UltraGridAction.ExitEditMode)
+            ugCCBank.UpdateData()
+            ugCCGL.PerformAction(UltraGridAction.ExitEditMode)
+            ugCCGL.UpdateData()
 
             ''' Do your update   ''
             ''' before you save. ''
