@@ -172,6 +172,7 @@ Partial Public Class frmSecurity
 1224:
 
             frmRole2.ShowDialog()
+            bolRolefromNETSecurity = False
 
 1226:
 
