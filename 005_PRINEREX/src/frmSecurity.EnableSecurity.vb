@@ -36,8 +36,7 @@ Partial Public Class frmSecurity
                 ' every level, including none. bolNoUsersGroup turns True when a group named
                 ' "Users" is found, and a group is added only when none is. The new number is
                 ' MAX(fldgroupnumber) + 1, so a highest number of 4 gives 5. An empty
-                ' tbldisablefeature makes MAX return NULL, the conversion to Long throws, and the
-                ' Catch reports it.
+                ' tbldisablefeature makes MAX return NULL, which is taken as 0.
                 Case 1
 3220:               cmdturnonsecurityBRD.Connection = cnnhomebrd
 3222:               If rdNoSecurity.Checked = True Then
@@ -96,7 +95,8 @@ Partial Public Class frmSecurity
                         'Create usersID
 3308:                   cmdGetGroupNumberBRD.Connection = cnnhomebrd
 3310:                   cmdGetGroupNumberBRD.CommandText = "Select Max(fldgroupnumber) from tbldisablefeature"
-3312:                   Dim lngGroupNumber As Long = cmdGetGroupNumberBRD.ExecuteScalar
+                        Dim objMaxGroup As Object = cmdGetGroupNumberBRD.ExecuteScalar
+3312:                   Dim lngGroupNumber As Long = If(IsDBNull(objMaxGroup), 0, objMaxGroup)
 3314:                   cmdturnonsecurityBRD.CommandText = "Insert into tbldisablefeature (fldgroupname, fldgroupnumber) VALUES ('Users', " & lngGroupNumber + 1 & ")"
 3316:                   cmdturnonsecurityBRD.ExecuteNonQuery()
 3318:
@@ -291,7 +291,8 @@ Partial Public Class frmSecurity
                             'Create usersID
 3556:                       cmdGetGroupNumber.CommandText = "Select Max(fldgroupnumber) from tbldisablefeature"
 3558:                       cmdGetGroupNumber.Connection = cnnhome
-3560:                       Dim lngGroupNumber As Long = cmdGetGroupNumber.ExecuteScalar
+                            Dim objMaxGroup As Object = cmdGetGroupNumber.ExecuteScalar
+3560:                       Dim lngGroupNumber As Long = If(IsDBNull(objMaxGroup), 0, objMaxGroup)
 3562:                       cmdturnonsecurity.CommandText = "Insert into tbldisablefeature (fldgroupname, fldgroupnumber) VALUES ('Users'," & lngGroupNumber + 1 & ")"
 3564:                       cmdturnonsecurity.ExecuteNonQuery()
 3566:
