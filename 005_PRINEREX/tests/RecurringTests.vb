@@ -35,6 +35,24 @@ Public Class RecurringTests
     End Sub
 
     <Fact>
+    Public Sub RecurringEntryWeeksAheadSkipsEveryWeekendAndKeepsAnIATSavingsAccountAsSavings()
+        db.Execute("INSERT INTO tblACHCEV (Description, ACH_Routing_ABA, ACH_Account, fldActive, Account4, fldInternalStatus, fldtaxformat, fldCEV_type, ACH_CheckingorSavings, ACH_PersonalorCorporate, fldRecurringAmount) " &
+                   "VALUES ('Overseas Rent', '021000021', '774411', 1, '4411', 0, 0, 3, '50', '22', 500)")
+        Using p = Host.Start(db, ach:=True)
+            Ui.OnShown("frmRecurring", Sub(f)
+                                           Member(f, "cmbEffectiveDate").SelectedItem = "20 Days"
+                                           Host.SelectRows(Member(f, "ugRecurring"), "Description", "Overseas Rent")
+                                           Press(Member(f, "cmdCreateRecurringEntries"))
+                                           f.Close()
+                                       End Sub)
+            Ui.Run(Sub() p.Tool("Recurring"))
+            Ui.AssertNoError()
+            Assert.Equal(BusinessDays(20), CDate(db.Scalar("SELECT [Date] FROM tblMasterBoth WHERE Description = 'Overseas Rent'")).Date)
+            Assert.Equal("SAV", CStr(db.Scalar("SELECT CHK_SAV FROM tblMasterBoth WHERE Description = 'Overseas Rent'")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RecurringGroup2ItemOfTheReportGridTakesTheGroup2AmountAndItsDayCount()
         db.Execute("INSERT INTO tblACHCEV (Description, ACH_Routing_ABA, ACH_Account, fldActive, Account4, fldInternalStatus, fldtaxformat, fldCEV_type, ACH_CheckingorSavings, ACH_PersonalorCorporate, fldRecurringAmount, fldCEVCurrency2, fldCEVCurrency3, fldCEVCurrency4, fldCEVCurrency5) " &
                    "VALUES ('Lawn Care', '021000021', '112233', 1, '2233', 0, 0, 3, '0', '22', 0, 99, 0, 0, 45.5)")
