@@ -53,7 +53,9 @@ Public Class MatchTests
     Public Sub ForceMatchWritesTheOffsetRecordForTheDifference()
         db.Execute("INSERT INTO tblMasterBoth (BankorGL, fldOrigin, [Date], CheckNumber, Amount, Description, ImportNo, Period, dtPeriod, Audit, RecStmtCat, fldStatus, Summary, recordtype, Site, SiteAN) " &
                    "VALUES ('b', 'Import', '2026-03-09', 0, 100.00, 'Wire in', 1, 3, '2026-03-31', 0, 0, 'Unmatched', 0, 2, 1, 'A1'), " &
-                   "('g', 'Import', '2026-03-09', 0, 99.99, 'Wire receipt', 2, 3, '2026-03-31', 0, 0, 'Unmatched', 0, 2, 1, 'A1')")
+                   "('g', 'Import', '2026-03-09', 0, 99.99, 'Wire receipt', 2, 3, '2026-03-31', 0, 0, 'Unmatched', 0, 2, 1, 'A1'), " &
+                   "('b', 'Import', '2026-04-02', 0, 50.00, 'Late wire in', 1, 4, '2026-04-30', 0, 0, 'Unmatched', 0, 2, 1, 'A1'), " &
+                   "('g', 'Import', '2026-03-30', 0, 49.98, 'Late wire receipt', 2, 3, '2026-03-31', 0, 0, 'Unmatched', 0, 2, 1, 'A1')")
         Using p = Host.Start(db)
             Ui.OnShown("frmForceMatch", Sub(f) Press(Member(f, "cmdContinue")))
             Match(p, "Wire in", "Wire receipt", "cmdForceMatch")
@@ -62,6 +64,12 @@ Public Class MatchTests
             Assert.NotEqual(0, audit)
             Assert.Equal(0.01D, CDec(db.Scalar("SELECT Amount FROM tblMasterBoth WHERE RecStmtCat = 490 AND Audit = @p0", audit)))
             Assert.Equal("Offset Record: Wire in", CStr(db.Scalar("SELECT Description FROM tblMasterBoth WHERE RecStmtCat = 490 AND Audit = @p0", audit)))
+            ' Bank row in period 4, GL row in period 3: the offset record goes in the later period.
+            Ui.OnShown("frmForceMatch", Sub(f) Press(Member(f, "cmdContinue")))
+            Match(p, "Late wire in", "Late wire receipt", "cmdForceMatch")
+            Ui.AssertNoError()
+            audit = CInt(db.Scalar("SELECT Audit FROM tblMasterBoth WHERE Description = 'Late wire in'"))
+            Assert.Equal(4, CInt(db.Scalar("SELECT Period FROM tblMasterBoth WHERE RecStmtCat = 490 AND Audit = @p0", audit)))
         End Using
     End Sub
 
