@@ -133,7 +133,7 @@ Partial Public Class frmMainNET
                 Case 0
                     ' Example: folder C:\Out, account ACC, name Unimp and range 5 to 9 give
                     ' C:\Out\ACC_Unimp_5_9_MMddyyyy_HHmmss.xls; HH is the 24-hour hour.
-                    strFileName = strExportLocation & "\" & strComLineParameterAccountName & "_" & strExportFileName & "_" & lngMinImportNumberUnimportable & "_" & lngMaxImportNumberUnimportable & "_" & Microsoft.VisualBasic.Strings.Format(Date.Now(), "MMddyyyy_HHmmss").ToString & ".xls"
+                    strFileName = strExportLocation & "\" & strComLineParameterAccountName & "_" & strExportFileName & "_" & lngMinImportNumberUnimportable & "_" & lngMaxImportNumberUnimportable & "_" & Microsoft.VisualBasic.Strings.Format(Date.Now(), "MMddyyyy_HHmmss") & ".xls"
                     frmrpts.UltraGridExcelExporter1.Export(frmrpts.UltraGrid1, strFileName)
                 Case 1
                     Select Case intDatabase
@@ -149,7 +149,7 @@ Partial Public Class frmMainNET
                             strFileName = strExportLocation & "\" & strComLineParameterAccountName & "_" & strExportFileName & "_" & lngMinImportNumberUnimportable & "_" & lngMaxImportNumberUnimportable & ".csv"
                     End Select
                 Case Else
-                    strFileName = strExportLocation & "\" & strComLineParameterAccountName & "_" & strExportFileName & "_" & lngMaxImportNumberUnimportable & "_" & Microsoft.VisualBasic.Strings.Format(Date.Now(), "MMddyyyy_hhmmss").ToString & ".csv"
+                    strFileName = strExportLocation & "\" & strComLineParameterAccountName & "_" & strExportFileName & "_" & lngMaxImportNumberUnimportable & "_" & Microsoft.VisualBasic.Strings.Format(Date.Now(), "MMddyyyy_hhmmss") & ".csv"
             End Select
 
             If bolAutoOpen Then

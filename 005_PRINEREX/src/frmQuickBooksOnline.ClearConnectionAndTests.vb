@@ -162,7 +162,7 @@ Partial Public Class frmQuickBooksOnline
     Private Sub cmdExportToExcelTestTab_Click(sender As Object, e As EventArgs) Handles cmdExportToExcelTestTab.Click
 8738:   Try
 8740:       Dim strReportDateStamp As String
-8742:       strReportDateStamp = CStr(Format(Date.Now, "yyyyMMdd")) & "_" & CStr(Format(Now, "HHmmss"))
+8742:       strReportDateStamp = Format(Date.Now, "yyyyMMdd") & "_" & Format(Now, "HHmmss")
 8744:       If boluseRemoteReportsDirectories = True Then
 8746:           Me.UltraGridExcelExporter1.Export(ugProfiles3, strRemoteReportsDirectory & "Reports\QuickBooks_Online_Listing_" & strReportDateStamp & ".xlsx")
 8748:           MessageBox.Show("File exported to: " & strRemoteReportsDirectory & "Reports\QuickBooks_Online_Listing_" & strReportDateStamp & ".xlsx")
