@@ -344,7 +344,7 @@ Partial Public Class InteropUserControl
 
 21762:              iRs5 = New ADODB.Recordset
 
-21764:              If iRs5.State <> 0 Then
+21764:              If iRs5.State <> ADODB.ObjectStateEnum.adStateClosed Then
 21766:                  iRs5.Close()
 21768:
                     End If

@@ -179,7 +179,7 @@ TrapError:
         On Error GoTo 0
 108:    On Error GoTo TrapError
 
-110:    If cnnAccounts.State <> 0 Then
+110:    If cnnAccounts.State <> ADODB.ObjectStateEnum.adStateClosed Then
 112:        cnnAccounts.Close()
 114:    End If
 116:    If cnnhomebrd.State Then
@@ -191,7 +191,7 @@ TrapError:
 128:    If cnnSQL2.State Then
 130:        cnnSQL2.Close()
 132:    End If
-134:    If cnnhomeADODB.State <> 0 Then
+134:    If cnnhomeADODB.State <> ADODB.ObjectStateEnum.adStateClosed Then
 136:        cnnhomeADODB.Close()
 138:    End If
 140:    On Error GoTo 0

@@ -60,7 +60,7 @@ Public Class frmABAUpdate
 40:         Select Case intDatabase
                 Case 1
                     'MS ACCESS
-42:                 If rstAccounts.State <> 0 Then
+42:                 If rstAccounts.State <> ADODB.ObjectStateEnum.adStateClosed Then
 44:                     rstAccounts.MoveFirst()
 46:                     rstAccounts.Find("Name='Sample'", , SearchDirectionEnum.adSearchForward, Type.Missing)
 48:                     If rstAccounts.EOF Then

@@ -6,7 +6,7 @@ Partial Public Class frmCategorizeRecordsvb
 
     Private Sub frmCategorizeRecordsvb_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
-            If rsttblPersistent3CategoryType.State <> 0 Then rsttblPersistent3CategoryType.Close()
+            If rsttblPersistent3CategoryType.State <> ADODB.ObjectStateEnum.adStateClosed Then rsttblPersistent3CategoryType.Close()
         Catch ex As Exception
             MsgBox(strGlobalErrorString & vbNewLine & "Procedure: PRINEREX.frmCategorizeRecordsvb.frmCategorizeRecordsvb_FormClosing " & vbNewLine & Err.Description & vbNewLine & "Error Number: " & Err.Number & vbNewLine & strGlobalErrorStringEnd)
         End Try

@@ -472,7 +472,7 @@ Partial Public Class frmCategorizeRecordsvb
     ''' </summary>
     Private Sub frmCategorizeRecordsvb_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
-            If rsttblPersistent3CategoryType.State <> 0 Then rsttblPersistent3CategoryType.Close()
+            If rsttblPersistent3CategoryType.State <> ADODB.ObjectStateEnum.adStateClosed Then rsttblPersistent3CategoryType.Close()
             rsttblPersistent3CategoryType.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
             chkRulesOnOff.Checked = rsttblPersistent2.Fields("fldPers2bool49").Value = True
             chkViewTest2nd.Checked = rsttblPersistent3CategoryType.Fields("fldPers3bool42").Value = True

@@ -110,7 +110,7 @@ Public Class frmCategoryTypes
 
             intstep = 50
             ' Close first if already open, since Open on an open recordset raises an error.
-            If rstCLtblPersistentCategoryType.State <> 0 Then
+            If rstCLtblPersistentCategoryType.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 intstep = 52
                 rstCLtblPersistentCategoryType.Close()
                 intstep = 54
@@ -120,7 +120,7 @@ Public Class frmCategoryTypes
             ' value comes from the first row of tblPersistent.
             rstCLtblPersistentCategoryType.Open("SELECT ForensicGL FROM tblPersistent", cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
             intstep = 58
-            If rstCLtblPersistentCategoryType.State <> 0 Then
+            If rstCLtblPersistentCategoryType.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 intstep = 60
                 chkClassifyFeatureCatList.Checked = rstCLtblPersistentCategoryType.Fields("ForensicGL").Value
                 intstep = 62
@@ -131,7 +131,7 @@ Public Class frmCategoryTypes
             End If
 
             intstep = 66
-            If rstCLtblPersistent2CategoryType.State <> 0 Then
+            If rstCLtblPersistent2CategoryType.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 intstep = 68
                 rstCLtblPersistent2CategoryType.Close()
                 intstep = 70
@@ -139,7 +139,7 @@ Public Class frmCategoryTypes
             intstep = 72
             rstCLtblPersistent2CategoryType.Open("SELECT fldPers2Long18 FROM tblPersistent2", cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
             intstep = 74
-            If rstCLtblPersistent2CategoryType.State <> 0 Then
+            If rstCLtblPersistent2CategoryType.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 intstep = 76
                 ' A null is treated as off. Only the value 1 turns the option on, and every other
                 ' number counts as off. Save writes back only 1 or 0.

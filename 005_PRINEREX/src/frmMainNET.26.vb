@@ -51,7 +51,7 @@ Partial Public Class frmMainNET
 
             ' This is reset first so every early exit reports zero emails sent.
             dbEmailsGlobalVariable = 0
-            If recADO_Email_Info.State <> 0 Then recADO_Email_Info.Close()
+            If recADO_Email_Info.State <> ADODB.ObjectStateEnum.adStateClosed Then recADO_Email_Info.Close()
             ' The first row of tblPersistent2 holds the email setup. The keyset cursor with
             ' optimistic locking (1, 3, 1) is what lets field assignments be written back through
             ' Update.
@@ -138,7 +138,7 @@ Partial Public Class frmMainNET
 
             If intcustomcode = 268 Then
 
-                If recADOACH.State <> 0 Then recADOACH.Close()
+                If recADOACH.State <> ADODB.ObjectStateEnum.adStateClosed Then recADOACH.Close()
                 strSQL = "SELECT [tblmasterboth].[Date], tblmasterboth.Description, " &
                 "tblmasterboth.Amount, tblmasterboth.Text1, tblmasterboth.Text2, " &
                 "tblmasterboth.Text3, tblmasterboth.Text4, tblmasterboth.Text5, " &
@@ -163,7 +163,7 @@ Partial Public Class frmMainNET
             'Email options depend upon Process, Resend, ResendProcessed
             booladdcustomFields = False
 
-            If recADOsettings.State <> 0 Then recADOsettings.Close()
+            If recADOsettings.State <> ADODB.ObjectStateEnum.adStateClosed Then recADOsettings.Close()
             recADOsettings.Open("SELECT fldtblACHBoolean36, fldtblACHBoolean37, fldtblACHNumber14, fldtblACHText8, fldtblACHText9 FROM tblACH", cnnhomeADODB, 1, 3, 1)
             ' Either setting switches to HTML bodies and to the PRENOTE / fldPers2Memo1 templates
             ' instead of the plain ones.
@@ -250,7 +250,7 @@ Partial Public Class frmMainNET
 
             Dim recADOcountupdate As New ADODB.Recordset
 
-            If recADOcountupdate.State <> 0 Then recADOcountupdate.Close()
+            If recADOcountupdate.State <> ADODB.ObjectStateEnum.adStateClosed Then recADOcountupdate.Close()
             ' The run number comes from tblCounterEmailLog. If the table is empty, a row holding
             ' 101 is created and 100 is used. Otherwise the stored value is used (100 if null) and
             ' the stored value plus one is saved. For example, a stored 157 makes this run 157 and
@@ -653,7 +653,7 @@ Partial Public Class frmMainNET
 
             Dim rs As New ADODB.Recordset
             Dim rs2 As New ADODB.Recordset
-            If rs.State <> 0 Then rs.Close()
+            If rs.State <> ADODB.ObjectStateEnum.adStateClosed Then rs.Close()
             ' The Log = 1 filter only limits which existing rows are loaded. AddNew appends the
             ' run record either way. The workstation log uses cnnAccounts, while the account log
             ' below uses cnnhomeADODB.
@@ -668,7 +668,7 @@ Partial Public Class frmMainNET
                 .Update()
                 .Close()
             End With
-            If rs2.State <> 0 Then rs2.Close()
+            If rs2.State <> ADODB.ObjectStateEnum.adStateClosed Then rs2.Close()
             rs2.Open("SELECT * FROM tblEmail_Log_Account WHERE tblEmail_Log_Account.Log = 1", cnnhomeADODB, 1, 3, 1)
             With rs2
                 .AddNew()

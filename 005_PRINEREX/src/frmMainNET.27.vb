@@ -39,7 +39,7 @@ Partial Public Class frmMainNET
             Dim rst1 As New ADODB.Recordset
             Dim rst12 As New ADODB.Recordset
             Dim rst11 As New ADODB.Recordset
-            If rst11.State <> 0 Then
+            If rst11.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 If rst11.EditMode = ADODB.EditModeEnum.adEditInProgress Then
                     rst11.CancelUpdate()
                 End If

@@ -39,7 +39,7 @@ Partial Public Class frmMainNET
             Else
             End If
 
-            If rstQBCreds.State <> 0 Then
+            If rstQBCreds.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 If rstQBCreds.EditMode = ADODB.EditModeEnum.adEditInProgress Then
                     rstQBCreds.CancelUpdate()
                 End If

@@ -79,7 +79,7 @@ Partial Public Class frmMainNET
             ercMain = 3526
             ' State 0 is adStateClosed. The recordset is opened once and reused by later calls,
             ' and an already open recordset keeps whatever row it is on.
-            If rsttblPersistent2.State = 0 Then
+            If rsttblPersistent2.State = ADODB.ObjectStateEnum.adStateClosed Then
 
                 ercMain = 3528
                 rsttblPersistent2.Open("SELECT * FROM tblPersistent2", cnnhomeADODB,

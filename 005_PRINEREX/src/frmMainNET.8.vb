@@ -73,7 +73,7 @@ Partial Public Class frmMainNET
         Else
             ' The recordset is shared at class level and may still be open from an earlier call.
             ' ADO refuses to open a recordset that is already open, so it is closed first.
-            If rstCustomImportMenus.State <> 0 Then
+            If rstCustomImportMenus.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 rstCustomImportMenus.Close()
             End If
 

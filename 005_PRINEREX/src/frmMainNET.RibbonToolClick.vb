@@ -953,7 +953,7 @@ Partial Public Class frmMainNET
             ' between QBOE and QBOEUsed.
             Case "QBOE", "QBOEHA", "QBOEQBT", "QBOEBR"
 940:            If intBR1_BPP2_ACH3 = 3 Then
-942:                If cnnAccounts.State = 0 Then
+942:                If cnnAccounts.State = ADODB.ObjectStateEnum.adStateClosed Then
 944:                    cnnAccounts.Open("provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & straccountsbrd & ";Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER;")
                     End If
 
@@ -1269,7 +1269,7 @@ Partial Public Class frmMainNET
 1210:           Dim frmSecurity2Temp As frmSecurityLogin
 1212:           Dim frmSecurityLoginAdmin As frmSecurityLogin
 1214:           bolAccessControlAdminPrompt = False
-1216:           If rsttblPersistent2.State <> 0 Then rsttblPersistent2.Close()
+1216:           If rsttblPersistent2.State <> ADODB.ObjectStateEnum.adStateClosed Then rsttblPersistent2.Close()
 1218:           rsttblPersistent2.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, 1, 3)
 
                 ' True only if the marker was present before this click, not after the write

@@ -203,7 +203,7 @@ FillGLGrid_Error:
 
         ' The field is read only from an open recordset. Otherwise bolTypesOn_Off keeps its
         ' current value.
-        If Not rsttblPersistent2.State = 0 Then  'check if it is closed -- 0 is closed
+        If Not rsttblPersistent2.State = ADODB.ObjectStateEnum.adStateClosed Then  'check if it is closed -- 0 is closed
             bolTypesOn_Off = rsttblPersistent2.Fields("fldPers2bool49").Value
         End If
 

@@ -428,7 +428,7 @@ Partial Public Class frmMatchingOptions
         Try
             ' The form's own tblPersistent3 and tblPersistent4 recordsets, which the saves write to.
             For Each rst As ADODB.Recordset In New ADODB.Recordset() {rsttblPersistent3, rsttblPersistent4}
-                If rst.State <> 0 Then rst.Close()
+                If rst.State <> ADODB.ObjectStateEnum.adStateClosed Then rst.Close()
             Next
             rsttblPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
             rsttblPersistent4.Open("SELECT * FROM tblPersistent4", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)

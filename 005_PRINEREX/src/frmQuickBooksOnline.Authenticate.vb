@@ -55,7 +55,7 @@ Partial Public Class frmQuickBooksOnline
             End If
             ' ADODB will not open a Recordset that is already open, so a repeated click or a retry
             ' closes it first.
-            If rsttblPersistent3.State <> 0 Then
+            If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 rsttblPersistent3.Close()
             End If
             ' The keyset cursor with optimistic locking makes the later field assignments and
@@ -63,7 +63,7 @@ Partial Public Class frmQuickBooksOnline
             ' at least one row.
             rsttblPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
             If bolUsecnnSample = True Then
-                If rstSample.State <> 0 Then
+                If rstSample.State <> ADODB.ObjectStateEnum.adStateClosed Then
                     rstSample.Close()
                 End If
                 rstSample.Open("SELECT * FROM tblPersistent3", cnnSampleADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)

@@ -87,12 +87,12 @@ Partial Public Class frmQuickBooksOnline
 
             ' The settings recordset is reopened so the values read below reflect what is
             ' currently saved.
-            If rsttblPersistent3.State <> 0 Then rsttblPersistent3.Close()
+            If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then rsttblPersistent3.Close()
             rsttblPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 
 
             If bolUsecnnSample = True Then
-                If rstSample.State <> 0 Then rstSample.Close()
+                If rstSample.State <> ADODB.ObjectStateEnum.adStateClosed Then rstSample.Close()
                 rstSample.Open("SELECT * FROM tblPersistent3", cnnSampleADODB, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
             End If
             ' Tokens kept only in memory (no database storage) stay as the sign-in left them.
@@ -429,7 +429,7 @@ Partial Public Class frmQuickBooksOnline
                     If intDatabase = 1 Then
                         cnnhomebrd.Close()
                         connstrbrd = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strdeskaccountpath & ";Jet OLEDB:Database Password=br!1;"
-                        If cnnhomebrd.State <> 0 Then cnnhomebrd.Close()
+                        If cnnhomebrd.State <> ConnectionState.Closed Then cnnhomebrd.Close()
                         cnnhomebrd.ConnectionString = connstrbrd
                         cnnhomebrd.Open()
                     End If
@@ -908,7 +908,7 @@ Partial Public Class frmQuickBooksOnline
                 If intDatabase = 1 Then
                     cnnhomebrd.Close()
                     connstrbrd = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strdeskaccountpath & ";Jet OLEDB:Database Password=br!1;"
-                    If cnnhomebrd.State <> 0 Then cnnhomebrd.Close()
+                    If cnnhomebrd.State <> ConnectionState.Closed Then cnnhomebrd.Close()
                     cnnhomebrd.ConnectionString = connstrbrd
                     cnnhomebrd.Open()
                 End If
@@ -1959,7 +1959,7 @@ Partial Public Class frmQuickBooksOnline
                 If intDatabase = 1 Then
                     cnnhomebrd.Close()
                     connstrbrd = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strdeskaccountpath & ";Jet OLEDB:Database Password=br!1;"
-                    If cnnhomebrd.State <> 0 Then cnnhomebrd.Close()
+                    If cnnhomebrd.State <> ConnectionState.Closed Then cnnhomebrd.Close()
                     cnnhomebrd.ConnectionString = connstrbrd
                     cnnhomebrd.Open()
                 End If
@@ -1994,7 +1994,7 @@ Partial Public Class frmQuickBooksOnline
 
                         ' The settings row is reopened so the reset writes over the current
                         ' record.
-                        If rsttblPersistent3.State <> 0 Then rsttblPersistent3.Close()
+                        If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then rsttblPersistent3.Close()
                         rsttblPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, CursorTypeEnum.adOpenDynamic, LockTypeEnum.adLockOptimistic)
 
 

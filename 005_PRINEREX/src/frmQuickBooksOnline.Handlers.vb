@@ -11,7 +11,7 @@ Partial Public Class frmQuickBooksOnline
         OAuthClientId = Environment.GetEnvironmentVariable("QBO_OAUTH_CLIENT_ID")
         OAuthClientSecret = Environment.GetEnvironmentVariable("QBO_OAUTH_CLIENT_SECRET")
         OAuthCallBackRedirect = Environment.GetEnvironmentVariable("QBO_OAUTH_CALLBACK_URL")
-        If rsttblPersistent3.State <> 0 Then
+        If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
             rsttblPersistent3.Close()
         End If
         rsttblPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)

@@ -387,7 +387,7 @@ skip1:
                             'Close BRD connections
                             cnnhomebrd.Close()
                             connstrbrd = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strdeskaccountpath & ";Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER;"
-                            If cnnhomebrd.State <> 0 Then
+                            If cnnhomebrd.State <> ConnectionState.Closed Then
                                 cnnhomebrd.Close()
                             End If
                             cnnhomebrd.ConnectionString = connstrbrd
@@ -622,7 +622,7 @@ SkipSecondValidation:
                     If intDatabase = 1 Then
                         cnnhomebrd.Close()
                         connstrbrd = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strdeskaccountpath & ";Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER;"
-                        If cnnhomebrd.State <> 0 Then
+                        If cnnhomebrd.State <> ConnectionState.Closed Then
                             cnnhomebrd.Close()
                         End If
                         cnnhomebrd.ConnectionString = connstrbrd
@@ -947,7 +947,7 @@ skip8a:
                     If intDatabase = 1 Then
                         cnnhomebrd.Close()
                         connstrbrd = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strdeskaccountpath & ";Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER;"
-                        If cnnhomebrd.State <> 0 Then
+                        If cnnhomebrd.State <> ConnectionState.Closed Then
                             cnnhomebrd.Close()
                         End If
                         cnnhomebrd.ConnectionString = connstrbrd

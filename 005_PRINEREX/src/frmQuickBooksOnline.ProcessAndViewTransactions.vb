@@ -19,7 +19,7 @@ Partial Public Class frmQuickBooksOnline
             Dim rsttblPeriods As New ADODB.Recordset
             errmsg = 1062
 
-            If rsttblPeriods.State <> 0 Then
+            If rsttblPeriods.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 errmsg = 1064
                 rsttblPeriods.Close()
                 errmsg = 1066
@@ -279,7 +279,7 @@ Partial Public Class frmQuickBooksOnline
                 errmsg = 1224
                 ' ADO will not close a recordset with a pending edit, so any edit in progress is
                 ' cancelled first. The Open below needs the recordset closed.
-                If rsttblPersistent2.State <> 0 Then
+                If rsttblPersistent2.State <> ADODB.ObjectStateEnum.adStateClosed Then
                     errmsg = 1226
                     If rsttblPersistent2.EditMode = ADODB.EditModeEnum.adEditInProgress Then
                         errmsg = 1228
@@ -491,7 +491,7 @@ Partial Public Class frmQuickBooksOnline
             errmsg = 1362
             ' Open fails on a recordset that is already open, so it is closed first; State 0 means
             ' closed. The same Close-then-Open pattern is used before every Open in this form.
-            If rsttblPersistent3.State <> 0 Then
+            If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 errmsg = 1364
                 rsttblPersistent3.Close()
                 errmsg = 1366
@@ -688,7 +688,7 @@ Partial Public Class frmQuickBooksOnline
 
 
             errmsg = 1500
-            If rsttblPersistent3.State <> 0 Then
+            If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
                 errmsg = 1502
                 rsttblPersistent3.Close()
                 errmsg = 1504

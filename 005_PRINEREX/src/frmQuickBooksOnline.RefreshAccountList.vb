@@ -40,7 +40,7 @@ Partial Public Class frmQuickBooksOnline
 7330:
             ' The recordset is closed before it is reopened so that each refresh reads the current
             ' rows of tblPersistent3 from cnnhomeADODB.
-            If rsttblPersistent3.State <> 0 Then
+            If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
 7332:
                 rsttblPersistent3.Close()
 7334:
@@ -51,7 +51,7 @@ Partial Public Class frmQuickBooksOnline
             ' The sample recordset is only touched when the sample connection is in use.
             If bolUsecnnSample = True Then
 7340:
-                If rstSample.State <> 0 Then
+                If rstSample.State <> ADODB.ObjectStateEnum.adStateClosed Then
 7342:
                     rstSample.Close()
 7344:
@@ -506,13 +506,13 @@ Partial Public Class frmQuickBooksOnline
             ' use.
             If bolUsecnnSample = True Then
 7746:
-                If rstSample.State <> 0 Then
+                If rstSample.State <> ADODB.ObjectStateEnum.adStateClosed Then
 7748:
                     rstSample.Close()
 7750:
                 End If
 7752:
-                If cnnSampleADODB.State <> 0 Then
+                If cnnSampleADODB.State <> ADODB.ObjectStateEnum.adStateClosed Then
 7754:
                     cnnSampleADODB.Close()
 7756:
@@ -524,7 +524,7 @@ Partial Public Class frmQuickBooksOnline
 7760:
             ' tblPersistent3 is closed before the home connection is reopened below, and it is
             ' opened again afterwards on the new connection.
-            If rsttblPersistent3.State <> 0 Then
+            If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
 7762:
                 rsttblPersistent3.Close()
 7764:
@@ -538,7 +538,7 @@ Partial Public Class frmQuickBooksOnline
 7770:
                 connstrbrd = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strdeskaccountpath & ";Jet OLEDB:Database Password=<DB_PASSWORD>;"
 7772:
-                If cnnhomebrd.State <> 0 Then
+                If cnnhomebrd.State <> ConnectionState.Closed Then
 7774:
                     cnnhomebrd.Close()
 7776:
@@ -554,7 +554,7 @@ Partial Public Class frmQuickBooksOnline
 7786:
                 ' rsttblACH is closed before its connection is closed and reopened; it is then
                 ' opened again on the fresh connection.
-                If rsttblACH.State <> 0 Then
+                If rsttblACH.State <> ADODB.ObjectStateEnum.adStateClosed Then
 7788:
                     rsttblACH.Close()
 7790:
@@ -562,7 +562,7 @@ Partial Public Class frmQuickBooksOnline
 7792:
                 connstrbrd = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strdeskaccountpath & ";Jet OLEDB:Database Password=<DB_PASSWORD>;"
 7794:
-                If cnnhomeADODB.State <> 0 Then
+                If cnnhomeADODB.State <> ADODB.ObjectStateEnum.adStateClosed Then
 7796:
                     cnnhomeADODB.Close()
 7798:

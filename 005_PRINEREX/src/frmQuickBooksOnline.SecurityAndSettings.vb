@@ -90,7 +90,7 @@ UI_ErrorHandler:
         If bolTestReturn = True Then Exit Sub
         rsttblManualAddSeq = New ADODB.Recordset
         strSQL = "SELECT Max(tblMasterBothManualAddSecurity.Sourceseq) AS MaxOfSourceseq FROM tblMasterBothManualAddSecurity"
-        If rsttblManualAddSeq.State = 0 Then
+        If rsttblManualAddSeq.State = ADODB.ObjectStateEnum.adStateClosed Then
             rsttblManualAddSeq.Open(strSQL, cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
         End If
         If rsttblManualAddSeq.BOF And rsttblManualAddSeq.EOF Then
@@ -107,7 +107,7 @@ UI_ErrorHandler:
         ' lngMaxSourceSeq is a number read from the table, so it is joined straight into the SQL
         ' text.
         strSQL = "Select sourceseq, fldUsername, fldComputerName, fldDate FROM tblMasterBothManualAddSecurity WHERE sourceseq = " & lngMaxSourceSeq
-        If rsttblManualAddSeq2.State = 0 Then
+        If rsttblManualAddSeq2.State = ADODB.ObjectStateEnum.adStateClosed Then
             rsttblManualAddSeq2.Open(strSQL, cnnhomeADODB, CursorTypeEnum.adOpenKeyset, LockTypeEnum.adLockOptimistic)
         End If
         If rsttblManualAddSeq2.BOF And rsttblManualAddSeq2.EOF Then
@@ -132,7 +132,7 @@ UI_ErrorHandler:
         On Error GoTo UI_ErrorHandler
         ' The recordset is closed and reopened so the edit works on fresh values. ADO raises an
         ' error when Open is called on a recordset that is already open.
-        If rsttblPersistent3.State <> 0 Then
+        If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
             rsttblPersistent3.Close()
         End If
         ' Fields are written to whichever record is current after Open, which is the first row of
@@ -176,7 +176,7 @@ UI_ErrorHandler:
 
     Private Sub cmdSaveQBOECommonSettings_Click_1(sender As Object, e As EventArgs) Handles cmdSaveQBOECommonSettings.Click
         On Error GoTo UI_ErrorHandler
-        If rsttblPersistent3.State <> 0 Then
+        If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
             rsttblPersistent3.Close()
         End If
         rsttblPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
@@ -270,7 +270,7 @@ UI_ErrorHandler:
 
     Private Sub cmdSaveQBOEProfileNames_Click(sender As Object, e As EventArgs) Handles cmdSaveQBOEProfileNames.Click
         On Error GoTo UI_ErrorHandler
-        If rsttblPersistent3.State <> 0 Then
+        If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
             rsttblPersistent3.Close()
         End If
         rsttblPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)

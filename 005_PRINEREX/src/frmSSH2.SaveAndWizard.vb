@@ -39,7 +39,7 @@ Partial Public Class frmSSH2
         End If
 
         Dim rstPersistent3 As New ADODB.Recordset
-        If rstPersistent3.State <> 0 Then rstPersistent3.Close()
+        If rstPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then rstPersistent3.Close()
         rstPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         If rstPersistent3.BOF = True And rstPersistent3.EOF = True Then
             rstPersistent3.AddNew()
@@ -47,7 +47,7 @@ Partial Public Class frmSSH2
         Else
             'do nothing still on add new record
         End If
-        If rstPersistent3.State <> 0 Then
+        If rstPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
             rstPersistent3.Fields("fldPers3Text01").Value = txtServer.Text
             rstPersistent3.Fields("fldPers3Text02").Value = txtUser.Text
             rstPersistent3.Fields("fldPers3Text03").Value = txtFilePathCompany.Text
@@ -131,7 +131,7 @@ ErrorHandler:
     Private Sub cmdSaveRemoteDirectory_Click(sender As Object, e As EventArgs) Handles cmdSaveRemoteDirectory.Click
         On Error GoTo ErrorHandler
         Dim rstPersistent3 As New ADODB.Recordset
-        If rstPersistent3.State <> 0 Then rstPersistent3.Close()
+        If rstPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then rstPersistent3.Close()
         rstPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
         If rstPersistent3.BOF = True And rstPersistent3.EOF = True Then
             rstPersistent3.AddNew()
@@ -139,7 +139,7 @@ ErrorHandler:
         Else
             'do nothing still on add new record
         End If
-        If rstPersistent3.State <> 0 Then
+        If rstPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
             rstPersistent3.Fields("fldPers3Text06").Value = txtRemoteDirectory.Text
         End If
         rstPersistent3.Update()

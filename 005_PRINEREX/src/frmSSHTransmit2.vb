@@ -78,7 +78,7 @@ Public Class frmSSHTransmit2
 58:
             sftp.ChangeRemotePath("")
 60:
-            If rsttblPersistent3.State <> 0 Then
+            If rsttblPersistent3.State <> ADODB.ObjectStateEnum.adStateClosed Then
 62:
                 rsttblPersistent3.Close()
 64:
@@ -88,7 +88,7 @@ Public Class frmSSHTransmit2
 68:
             Dim rsttblPersistent As New ADODB.Recordset
 70:
-            If rsttblPersistent.State <> 0 Then
+            If rsttblPersistent.State <> ADODB.ObjectStateEnum.adStateClosed Then
 72:
                 rsttblPersistent.Close()
 74:
@@ -113,7 +113,7 @@ Public Class frmSSHTransmit2
 92:
                 Dim rsttblPersistent2bAccountSpecific As New ADODB.Recordset
 94:
-                If rsttblPersistent2bAccountSpecific.State <> 0 Then
+                If rsttblPersistent2bAccountSpecific.State <> ADODB.ObjectStateEnum.adStateClosed Then
 96:
                     rsttblPersistent2bAccountSpecific.Close()
 98:
@@ -170,7 +170,7 @@ Public Class frmSSHTransmit2
 150:
                 If bolVerboseLogging Then
 152:
-                    If rsttblzGlobalLog.State <> 0 Then
+                    If rsttblzGlobalLog.State <> ADODB.ObjectStateEnum.adStateClosed Then
 154:
                         rsttblzGlobalLog.Close()
 156:
