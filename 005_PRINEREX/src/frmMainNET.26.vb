@@ -55,7 +55,7 @@ Partial Public Class frmMainNET
             ' The first row of tblPersistent2 holds the email setup. The keyset cursor with
             ' optimistic locking (1, 3, 1) is what lets field assignments be written back through
             ' Update.
-            recADO_Email_Info.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, 1, 3, 1)
+            recADO_Email_Info.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic, 1)
             ' When ACH recipient emails are turned off, the routine leaves before reading or
             ' changing any payment rows.
             If recADO_Email_Info.Fields("fldEmail_ACH_Recipients_Active").Value <> True Then
@@ -84,7 +84,7 @@ Partial Public Class frmMainNET
                 "WHERE (((tblmasterboth.Email_Status)=1));"
             End If
 
-            recADO1.Open(strSQL, cnnhomeADODB, 1, 3, 1)
+            recADO1.Open(strSQL, cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic, 1)
 
             ' An empty result, a null count or a zero count all end the run before any Outlook
             ' work starts.
@@ -125,7 +125,7 @@ Partial Public Class frmMainNET
                 "WHERE (((tblmasterboth.Email_Status)=1));"
             End If
 
-            recADOBoth.Open(strSQL, cnnhomeADODB, 1, 3, 1)
+            recADOBoth.Open(strSQL, cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic, 1)
 
 
             ' With a display name set, the sender becomes "Name<address>". Without one, only the
@@ -152,7 +152,7 @@ Partial Public Class frmMainNET
                 "From tblmasterboth " &
                 "Where (((tblmasterboth.Email_Status) = 268)) " &
                 "ORDER BY tblmasterboth.Text1;"
-                recADOACH.Open(strSQL, cnnhomeADODB, 1, 3, 1)
+                recADOACH.Open(strSQL, cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic, 1)
             End If
 
             Dim recADOsettings As New ADODB.Recordset
@@ -164,7 +164,7 @@ Partial Public Class frmMainNET
             booladdcustomFields = False
 
             If recADOsettings.State <> ADODB.ObjectStateEnum.adStateClosed Then recADOsettings.Close()
-            recADOsettings.Open("SELECT fldtblACHBoolean36, fldtblACHBoolean37, fldtblACHNumber14, fldtblACHText8, fldtblACHText9 FROM tblACH", cnnhomeADODB, 1, 3, 1)
+            recADOsettings.Open("SELECT fldtblACHBoolean36, fldtblACHBoolean37, fldtblACHNumber14, fldtblACHText8, fldtblACHText9 FROM tblACH", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic, 1)
             ' Either setting switches to HTML bodies and to the PRENOTE / fldPers2Memo1 templates
             ' instead of the plain ones.
             If recADOsettings.Fields("fldtblACHBoolean36").Value = True Or recADOsettings.Fields("fldtblACHBoolean37").Value = True Then
@@ -255,7 +255,7 @@ Partial Public Class frmMainNET
             ' 101 is created and 100 is used. Otherwise the stored value is used (100 if null) and
             ' the stored value plus one is saved. For example, a stored 157 makes this run 157 and
             ' leaves 158 in the table.
-            recADOcountupdate.Open("SELECT * FROM tblCounterEmailLog", cnnhomeADODB, 1, 3, 1)
+            recADOcountupdate.Open("SELECT * FROM tblCounterEmailLog", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic, 1)
             If recADOcountupdate.BOF And recADOcountupdate.EOF Then
                 recADOcountupdate.AddNew()
                 varDBEmail_counter = 100
@@ -657,7 +657,7 @@ Partial Public Class frmMainNET
             ' The Log = 1 filter only limits which existing rows are loaded. AddNew appends the
             ' run record either way. The workstation log uses cnnAccounts, while the account log
             ' below uses cnnhomeADODB.
-            rs.Open("SELECT * FROM Email_Log_Workstation WHERE Email_Log_Workstation.Log = 1", cnnAccounts, 1, 3, 1)
+            rs.Open("SELECT * FROM Email_Log_Workstation WHERE Email_Log_Workstation.Log = 1", cnnAccounts, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic, 1)
             With rs
                 .AddNew()
                 .Fields("Account_Name").Value = straccountname
@@ -669,7 +669,7 @@ Partial Public Class frmMainNET
                 .Close()
             End With
             If rs2.State <> ADODB.ObjectStateEnum.adStateClosed Then rs2.Close()
-            rs2.Open("SELECT * FROM tblEmail_Log_Account WHERE tblEmail_Log_Account.Log = 1", cnnhomeADODB, 1, 3, 1)
+            rs2.Open("SELECT * FROM tblEmail_Log_Account WHERE tblEmail_Log_Account.Log = 1", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic, 1)
             With rs2
                 .AddNew()
                 .Fields("Account_Name").Value = straccountname

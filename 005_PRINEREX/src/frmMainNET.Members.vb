@@ -302,7 +302,7 @@ Partial Public Class frmMainNET
     ''' </summary>
     Private Sub SendByOutlook(ByVal strSubject As String, ByVal strBody As String, ByVal strAttachment As String)
         Dim rstEmail As New ADODB.Recordset
-        rstEmail.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, 1, 3, 1)
+        rstEmail.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic, 1)
         Dim strTo As String = "" & rstEmail.Fields("fldEmail_ACH_Recipients_From").Value
         rstEmail.Close()
         If strTo = "" Then

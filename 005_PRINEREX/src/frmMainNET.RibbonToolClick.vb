@@ -957,7 +957,7 @@ Partial Public Class frmMainNET
 944:                    cnnAccounts.Open("provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & straccountsbrd & ";Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER;")
                     End If
 
-946:                rstKeyNumbers.Open("Select * from Keynumbers", cnnAccounts, 1, 3)
+946:                rstKeyNumbers.Open("Select * from Keynumbers", cnnAccounts, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
                     ' A Null or False flag shows the prompt. Cancel is the default button, and a
                     ' result of 2 (Cancel) ends the click.
@@ -1270,7 +1270,7 @@ Partial Public Class frmMainNET
 1212:           Dim frmSecurityLoginAdmin As frmSecurityLogin
 1214:           bolAccessControlAdminPrompt = False
 1216:           If rsttblPersistent2.State <> ADODB.ObjectStateEnum.adStateClosed Then rsttblPersistent2.Close()
-1218:           rsttblPersistent2.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, 1, 3)
+1218:           rsttblPersistent2.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 
                 ' True only if the marker was present before this click, not after the write
                 ' below.

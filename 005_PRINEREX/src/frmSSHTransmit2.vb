@@ -84,7 +84,7 @@ Public Class frmSSHTransmit2
 64:
             End If
 66:
-            rsttblPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, 1, 3)
+            rsttblPersistent3.Open("SELECT * FROM tblPersistent3", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 68:
             Dim rsttblPersistent As New ADODB.Recordset
 70:
@@ -94,7 +94,7 @@ Public Class frmSSHTransmit2
 74:
             End If
 76:
-            rsttblPersistent.Open("SELECT * FROM tblPersistent", cnnhomeADODB, 1, 3)
+            rsttblPersistent.Open("SELECT * FROM tblPersistent", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 78:
             If rsttblPersistent3.BOF And rsttblPersistent3.EOF Then
                 'NOTE: This means tblPersistent3 does not yet exist - need to create it
@@ -119,7 +119,7 @@ Public Class frmSSHTransmit2
 98:
                 End If
 100:
-                rsttblPersistent2bAccountSpecific.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, 1, 3)
+                rsttblPersistent2bAccountSpecific.Open("SELECT * FROM tblPersistent2", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 102:
                 strServer = rsttblPersistent3.Fields("fldPers3Text01").Value & "" 'sets Sftp.server; stores SSHServer
 104:
@@ -176,7 +176,7 @@ Public Class frmSSHTransmit2
 156:
                     End If
 158:
-                    rsttblzGlobalLog.Open("SELECT * FROM tblzGlobalLog WHERE sourceseq=1", cnnhomeADODB, 1, 3)
+                    rsttblzGlobalLog.Open("SELECT * FROM tblzGlobalLog WHERE sourceseq=1", cnnhomeADODB, ADODB.CursorTypeEnum.adOpenKeyset, ADODB.LockTypeEnum.adLockOptimistic)
 160:
                     With rsttblzGlobalLog
 162:
