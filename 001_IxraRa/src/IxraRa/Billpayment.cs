@@ -108,7 +108,7 @@ namespace IxraRa
 					syncObj = new object();
 					obj = new QuickBooksInterop.BillPaymentTransaction(this, syncObj);
 					obj.SetNamespace("ZenviRio"); // namespace
-			((QuickBooksInterop.IEngineState)obj).SetBuildNumber("8741"); // ver
+			obj.SetBuildNumber("8741"); // ver
 			obj.CheckSupported(""); // apaccountid
 			obj.BuildGetQuery(""); // apaccountname
 			obj.SetBankAccountId(""); // bankaccountid
@@ -547,7 +547,7 @@ namespace IxraRa
 			public object SyncRoot {
 				// The lock object is owned by the engine. This property only forwards to it.
 				get {
-					return ((QuickBooksInterop.IEngineState)obj).GetSyncRoot();
+					return obj.GetSyncRoot();
 				} set {
 					
 			obj.SetSyncRoot(value);

@@ -26,9 +26,9 @@ public override void CreateItem(string value)
  if (Items == null) Items = new ItemList();
  AdditionalNote note  = new AdditionalNote();
  note.SetContactName("12.0");
- ((QbField)note).SetFloatValue("12.0");
+ note.SetFloatValue("12.0");
  note.AddItem(value);
- Items.Add((object)note);
+ Items.Add(note);
 }
 
 /// <summary>
@@ -43,7 +43,7 @@ internal override string BuildText()
   while (k < Items.Count) {
    AdditionalNote note  = (AdditionalNote)Items[k];
    // Notes never set are skipped, so blank slots from SetCount write nothing.
-   if (!((QbField)note).IsSet) {
+   if (!note.IsSet) {
     k++;
     continue;
    }
@@ -88,8 +88,8 @@ public void SetCount(int count)
   while (difference > 0) {
    AdditionalNote note  = new AdditionalNote();
    note.SetContactName("12.0");
-   ((QbField)note).SetFloatValue("12.0");
-   Items.Add((object)note);
+   note.SetFloatValue("12.0");
+   Items.Add(note);
    difference--;
   }
  }

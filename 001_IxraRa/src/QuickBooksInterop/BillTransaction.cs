@@ -89,7 +89,7 @@ namespace QuickBooksInterop
 			this.Fields[14] = this.IsTaxIncluded;
 			this.Fields[15] = this.SalesTaxCode;
 			this.Fields[19] = ClearExpenseLines;
-            this.Fields[20] = ((LineItemTransactionRequest)this).ParentRequest;
+            this.Fields[20] = this.ParentRequest;
 			this.Fields[21] = ClearItemLines;
 			this.Fields[22] = ItemLines;
 			this.Fields[23] = this.Parent;

@@ -47,7 +47,7 @@ protected internal override void ResetFields()
  TotalAmount = new CurrencyField(this, "", "TotalAmount", "TotalAmount", 2, 2, 0);
  CreditRemaining = new CurrencyField(this, "", "CreditRemaining", "CreditRemaining", 2, 2, 0);
  ExpenseLines = new ListOrNameRefField(this, "", "Template", "TemplateRef", 1, 1, 2);
- ((TransactionRequest)this).Parent = new TextRequestList(this, "LinkedTxn", "", "LinkedTxn", "", 2, 2, 0);
+ this.Parent = new TextRequestList(this, "LinkedTxn", "", "LinkedTxn", "", 2, 2, 0);
  // Lines are written as CreditMemoLine or CreditMemoLineGroup and read back from the matching Ret
  // elements.
  Lines = new MultiStringField(this, "CreditMemoLine", "CreditMemoLineGroup", "CreditMemoLineRet", "CreditMemoLineGroupRet", 1, 1, 2);
@@ -57,14 +57,14 @@ protected internal override void ResetFields()
  // Slot order sets the order fields are written in, so these indexes follow element order and not
  // declaration order.
  Fields[0] = TxnId;
- Fields[1] = ((TransactionBase)this).TimeCreated;
+ Fields[1] = this.TimeCreated;
  Fields[2] = TimeModified;
- Fields[3] = ((TransactionBase)this).EditSequence;
+ Fields[3] = this.EditSequence;
  Fields[4] = TxnNumber;
- Fields[5] = ((TransactionBase)this).Customer;
+ Fields[5] = this.Customer;
  Fields[7] = ArAccount;
  Fields[10] = RefNumber;
- Fields[9] = ((TransactionBase)this).TransactionDate;
+ Fields[9] = this.TransactionDate;
  Fields[19] = ShipDate;
  Fields[16] = DueDate;
  // Slot 34 must match the index returned by GetSecondaryLinkIndex.
@@ -86,14 +86,14 @@ protected internal override void ResetFields()
  Fields[14] = this.PoNumber;
  Fields[15] = Terms;
  Fields[31] = CustomerSalesTax;
- Fields[32] = ((TransactionBase)this).Other;
+ Fields[32] = this.Other;
  Fields[23] = SalesTaxPercentage;
  Fields[18] = FOB;
  Fields[6] = ClassRef;
- Fields[35] = ((TransactionRequest)this).Parent;
+ Fields[35] = this.Parent;
  Fields[36] = PrimaryLink;
  Fields[37] = SecondaryLink;
- Fields[38] = ((TransactionRequest)this).RateListener;
+ Fields[38] = this.RateListener;
  Fields[8] = ExpenseLines;
  Fields[39] = this.CreditRemaining;
  Fields[40] = Currency;
@@ -108,7 +108,7 @@ protected internal override void ResetFields()
 public CreditMemo(object host, object owner): base(owner)
 {
  // A host of any other type is ignored and no listener is set.
- if (host is IQBEngineHost) ((QuickBooksConnector)this).Listener = (IQBEngineHost)host;
+ if (host is IQBEngineHost) this.Listener = (IQBEngineHost)host;
  // Fields must be built before use; every accessor below reads them.
  ResetFields();
 }
@@ -136,7 +136,7 @@ public override ItemList GetLineItemCollection()
 /// </summary>
 public ItemList GetProductName()
 {
- return ((TransactionRequest)this).Parent.GetItems();
+ return this.Parent.GetItems();
 }
 
 /// <summary>

@@ -26,7 +26,7 @@ public CreditMemoLine(string value)
  Reset("CreditMemoLine", 1, 1, 2);
  // The given value is loaded and also kept as the fallback value.
  AddItem(value);
- ((XmlRequestBase)this).FallbackValue = value;
+ this.FallbackValue = value;
 }
 
 /// <summary>

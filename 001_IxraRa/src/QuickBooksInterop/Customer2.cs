@@ -179,7 +179,7 @@ protected internal override void ResetFields()
  ContactsRet.SetContactName("13.0");
  PriceLevelRef.GetDefaultShipTo();
  this.Notes.GetDefaultShipTo();
- ((QbField)CreditCard).GetDefaultShipTo();
+ CreditCard.GetDefaultShipTo();
  JobStatus.GetDefaultShipTo();
  JobStartDate.GetDefaultShipTo();
  JobProjectedEndDate.GetDefaultShipTo();

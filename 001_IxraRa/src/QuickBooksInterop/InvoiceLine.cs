@@ -8,7 +8,7 @@ namespace QuickBooksInterop {
         public InvoiceLine(string text) {
             Reset("InvoiceLine", 1, 1, 2);
             AddItem(text);
-            ((XmlRequestBase)this).FallbackValue = text;
+            this.FallbackValue = text;
         }
 
         protected internal override void OnInitialize() {
@@ -26,8 +26,8 @@ namespace QuickBooksInterop {
             // Children are serialized in the order they are added here, so this sequence sets the
             // element order of the invoice line in the request.
             Children[ChildCount++] = identifier;
-            Children[ChildCount++] = ((ItemLine2)this).itemRef;
-            Children[ChildCount++] = ((AddModAggregate)this).listRef;
+            Children[ChildCount++] = this.itemRef;
+            Children[ChildCount++] = this.listRef;
             Children[ChildCount++] = quantity;
             Children[ChildCount++] = ratio;
             Children[ChildCount++] = note;
@@ -36,11 +36,11 @@ namespace QuickBooksInterop {
             Children[ChildCount++] = RatePercent;
             Children[ChildCount++] = PriceLevel;
             Children[ChildCount++] = classRef;
-            Children[ChildCount++] = ((ItemLine2)this).amount;
+            Children[ChildCount++] = this.amount;
             Children[ChildCount++] = InventorySite;
             Children[ChildCount++] = inventorySiteLocation;
-            Children[ChildCount++] = ((ItemLine2)this).serialNumber;
-            Children[ChildCount++] = ((ItemLine2)this).lotNumber;
+            Children[ChildCount++] = this.serialNumber;
+            Children[ChildCount++] = this.lotNumber;
             Children[ChildCount++] = ServiceDate;
             Children[ChildCount++] = salesTaxCode;
             Children[ChildCount++] = IsTaxable;
@@ -77,7 +77,7 @@ namespace QuickBooksInterop {
         internal BoolField assignEvenIfUsed;
         internal BoolField allowOverride;
         public BarCode(object owner, string name, string tagName, int position, int mode, int format) : base(owner, name, tagName, position, mode, format) {
-            barCodeValue = new StringField((object)this, "", "BarCodeValue", "BarCodeValue", 1, 1, 2);
+            barCodeValue = new StringField(this, "", "BarCodeValue", "BarCodeValue", 1, 1, 2);
             assignEvenIfUsed = new BoolField(this, false, "AssignEvenIfUsed", "AssignEvenIfUsed", 1, 1, 2);
             allowOverride = new BoolField(this, false, "AllowOverride", "AllowOverride", 1, 1, 2);
             // Sized for exactly the three children added below; their order is the element order
@@ -141,7 +141,7 @@ namespace QuickBooksInterop {
         public override void CreateItem(string text) {
             // New entries take the assembly flag in force at the time they are added; BuildText
             // re-syncs them later.
-            this.Items.Add((object)new ItemLineInfo(text, isAssembly));
+            this.Items.Add(new ItemLineInfo(text, isAssembly));
         }
 
         internal override string BuildText() {
@@ -182,7 +182,7 @@ namespace QuickBooksInterop {
         }
 
         public override void CreateItem(string text) {
-            this.Items.Add((object)new ItemSalesTax(text));
+            this.Items.Add(new ItemSalesTax(text));
         }
 
         internal override string BuildText() {

@@ -33,18 +33,18 @@ return this.MemberwiseClone();
 }
 protected internal override void OnInitialize() {
 #region Component Initalization
-identifier = new StringField((object)null, "", "LineId", "TxnLineID", 2, 0, 2);
+identifier = new StringField(null, "", "LineId", "TxnLineID", 2, 0, 2);
 Item = new ListOrNameRefField(null, "", "Item", "ItemRef", 1, 1, 2);
 listRef = new ListOrNameRefField(null, "", "ItemGroup", "ItemGroupRef", 1, 1, 2);
 InventorySiteRef = new ListOrNameRefField(null, "", "InventorySiteRef", "InventorySiteRef", 1, 1, 2);
 InventorySiteLocation = new ListOrNameRefField(null, "", "InventorySiteLocationRef", "InventorySiteLocationRef", 1, 1, 2);
-SerialNumber = new StringField((object)null, "", "SerialNumber", "SerialNumber", 1, 1, 2);
-LotNumber = new StringField((object)null, "", "LotNumber", "LotNumber", 1, 1, 2);
-Description = new StringField((object)null, "", "Desc", "Desc", 1, 1, 2);
-ratio = new FloatField((object)null, "", "Quantity", "Quantity", 1, 1, 2);
-note = new StringField((object)null, "", "UnitOfMeasure", "UnitOfMeasure", 1, 1, 2);
-Cost = new CurrencyField((object)null, "", "Cost", "Cost", 1, 1, 2);
-Amount = new CurrencyField((object)null, "", "Amount", "Amount", 1, 1, 2);
+SerialNumber = new StringField(null, "", "SerialNumber", "SerialNumber", 1, 1, 2);
+LotNumber = new StringField(null, "", "LotNumber", "LotNumber", 1, 1, 2);
+Description = new StringField(null, "", "Desc", "Desc", 1, 1, 2);
+ratio = new FloatField(null, "", "Quantity", "Quantity", 1, 1, 2);
+note = new StringField(null, "", "UnitOfMeasure", "UnitOfMeasure", 1, 1, 2);
+Cost = new CurrencyField(null, "", "Cost", "Cost", 1, 1, 2);
+Amount = new CurrencyField(null, "", "Amount", "Amount", 1, 1, 2);
 Customer = new ListOrNameRefField(null, "", "Customer", "CustomerRef", 1, 1, 2);
 ClassRef = new ListOrNameRefField(null, "", "Class", "ClassRef", 1, 1, 2);
 SalesTaxCode = new ListOrNameRefField(null, "", "SalesTaxCode", "SalesTaxCodeRef", 1, 1, 2);

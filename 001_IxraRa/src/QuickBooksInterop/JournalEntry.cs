@@ -725,7 +725,7 @@ namespace QuickBooksInterop
 			// IsManuallyClosed are placed among the base fields by position.
 			Children = new QbField[26];
 			Children[ChildCount++] = identifier;
-			Children[ChildCount++] = ((ItemLine2)this).r;
+			Children[ChildCount++] = this.r;
 			Children[ChildCount++] = listRef;
 			Children[ChildCount++] = crd;
 			Children[ChildCount++] = ratio;
@@ -737,7 +737,7 @@ namespace QuickBooksInterop
 			Children[ChildCount++] = cre;
 			Children[ChildCount++] = crb;
 			Children[ChildCount++] = u;
-			Children[ChildCount++] = ((ItemLine2)this).Y;
+			Children[ChildCount++] = this.Y;
 			Children[ChildCount++] = ServiceDate;
 			Children[ChildCount++] = crc;
 			Children[ChildCount++] = crf;
@@ -747,8 +747,8 @@ namespace QuickBooksInterop
 			Children[ChildCount++] = InvoicedAmount;
 			Children[ChildCount++] = f;
 			Children[ChildCount++] = cra;
-			Children[ChildCount++] = ((ItemLine2)this).k;
-			Children[ChildCount++] = ((ItemLine2)this).V;
+			Children[ChildCount++] = this.k;
+			Children[ChildCount++] = this.V;
 			Children[ChildCount++] = IsManuallyClosed;
 		}
 

@@ -86,7 +86,7 @@ namespace QuickBooksInterop {
         // error.
         ExpenseLine line=this.ParentRequest.GetExpenseLine(index);
         if (line == null) return "";
-        if (reader.h()) return ((XmlRequestBase) line).Render(this);
+        if (reader.h()) return line.Render(this);
         ((XmlRequestBase) line).SetValue(reader.e());
         return "";
       }

@@ -402,7 +402,7 @@ namespace QuickBooksInterop {
         public override void HandleResponse(string response) {
             base.ResetRequestState();
 
-            if (response.IndexOf("<" + ((QuickBooksConnector)this).GetProductName() + ">",
+            if (response.IndexOf("<" + this.GetProductName() + ">",
                     StringComparison.Ordinal) != -1) {
                 response = ParseReturnedObject(response, 0);
             }
@@ -708,11 +708,11 @@ namespace QuickBooksInterop {
             // check for sign-in error
             if (!finalSessionTicket.Equals("")) {
                 EngineException exc =
-                    CheckResponseStatus(XmlParser, -1, "/" + ((QuickBooksConnector)this).GetProductName() + "/SignonMsgsRs/SignonTicketRs");
+                    CheckResponseStatus(XmlParser, -1, "/" + this.GetProductName() + "/SignonMsgsRs/SignonTicketRs");
                 if (exc != null) throw exc; // forward the exception
             }
             try {
-                XmlParser.SetXPath("/" + ((QuickBooksConnector)this).GetProductName() + "/" + ((QuickBooksConnector)this).GetProductName() + "MsgsRs");
+                XmlParser.SetXPath("/" + this.GetProductName() + "/" + this.GetProductName() + "MsgsRs");
             } catch (EngineException) {
                 throw new QbStatusException(901,
                     "Internal error in XML Parser (ParseForReturnedObject)");
@@ -785,7 +785,7 @@ namespace QuickBooksInterop {
 
         private void ParseResults(bool firstCheck) {
             this.results = new ItemList();
-            var prefix = "/" + ((QuickBooksConnector)this).GetProductName() + "/" + ((QuickBooksConnector)this).GetProductName() + "MsgsRs/";
+            var prefix = "/" + this.GetProductName() + "/" + this.GetProductName() + "MsgsRs/";
             // When the message set path is missing, the document is treated as a bare return
             // element. Only a root ending in "Ret" is stored, and nothing else is stored.
             if (!XmlParser.TryXPath(prefix)) {
@@ -826,8 +826,8 @@ namespace QuickBooksInterop {
                                 this.RaiseWarning(statCode, exc.GetMessageText());
                             else throw exc; // forward it to the caller
                         }
-                        insertOut = "<" + ((QuickBooksConnector)this).GetProductName() + "><" + ((QuickBooksConnector)this).GetProductName() + "MsgsRs>" + XmlParser.GetPrimaryText(curTag) + "</" + ((QuickBooksConnector)this).GetProductName()
-                            + "MsgsRs></" + ((QuickBooksConnector)this).GetProductName() + ">";
+                        insertOut = "<" + this.GetProductName() + "><" + this.GetProductName() + "MsgsRs>" + XmlParser.GetPrimaryText(curTag) + "</" + this.GetProductName()
+                            + "MsgsRs></" + this.GetProductName() + ">";
                     }
                     try {
                         this.results.Add(new ResponseItem(tag, insertOut));
@@ -844,7 +844,7 @@ namespace QuickBooksInterop {
             ResetRequestState();
             ResponseXml = response;
 
-            if (response.IndexOf("<" + ((QuickBooksConnector)this).GetProductName() + ">",
+            if (response.IndexOf("<" + this.GetProductName() + ">",
                     StringComparison.Ordinal) != -1) {
                 ParseForReturnedObject(response);
             } else if (!response.Equals(""))

@@ -64,7 +64,7 @@ namespace QuickBooksInterop
          Fields[FieldCount++] = perItemPrices;
          Fields[FieldCount++] = currency;
 
-         lastFieldIndex = (int)(FieldCount - 1);
+         lastFieldIndex = FieldCount - 1;
 
          // Sets the minimum version after the fields exist; an earlier call to
          // base.SetQbXmlVersion would have run without them.
@@ -98,7 +98,7 @@ namespace QuickBooksInterop
       /// </summary>
       public int ParseConnectionString()
       {
-         return (int)priceLevelType.GetCurrentValue();
+         return priceLevelType.GetCurrentValue();
       }
       /// <summary>
       /// Gets the percentage value for a fixed price level or for item specific price level.

@@ -62,9 +62,9 @@ namespace QuickBooksInterop
       {
          // The child fields are created with a null owner, and ItemRef has read mode 0.
          ItemRef = new ListOrNameRefField(null, "", "Item", "ItemRef", 1, 0, 2);
-         CustomPrice = new CurrencyField((object)null, "", "CustomPrice", "CustomPrice", 1, 1, 2);
-         CustomPricePercent = new FloatField((object)null, "", "CustomPricePercent", "CustomPricePercent", 1, 1, 2);
-         this.AdjustPercentage = new FloatField((object)null, "", "AdjustPercentage", "AdjustPercentage", 2, 1, 1);
+         CustomPrice = new CurrencyField(null, "", "CustomPrice", "CustomPrice", 1, 1, 2);
+         CustomPricePercent = new FloatField(null, "", "CustomPricePercent", "CustomPricePercent", 1, 1, 2);
+         this.AdjustPercentage = new FloatField(null, "", "AdjustPercentage", "AdjustPercentage", 2, 1, 1);
          AdjustRelativeTo = new EnumeratedIntegerField(null, 0, "AdjustRelativeTo", "AdjustRelativeTo", 2, 1, 1, 3);
          AdjustRelativeTo.SetEnumName("", 0);
          AdjustRelativeTo.SetEnumName("StandardPrice", 1);

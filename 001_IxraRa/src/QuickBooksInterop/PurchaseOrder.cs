@@ -319,7 +319,7 @@ namespace QuickBooksInterop
       /// </summary>
       public int GetManualCloseStatus()
       {
-         return (int)IsManuallyClosed.GetState2();
+         return IsManuallyClosed.GetState2();
       }
       /// <summary>
       /// Gets an array of line item objects containing the individual items on this PurchaseOrder.
@@ -487,7 +487,7 @@ namespace QuickBooksInterop
       /// </summary>
       public void SetManualCloseStatus(int value)
       {
-         IsManuallyClosed.SetState((int)value);
+         IsManuallyClosed.SetState(value);
       }
       /// <summary>
       /// Sets the Other1 information for this Purchase Order.

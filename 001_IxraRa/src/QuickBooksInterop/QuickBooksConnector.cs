@@ -271,7 +271,7 @@ namespace QuickBooksInterop
                             throw new Exception("Failed to invoke 'RegOpenKeyEx'.");
                         }
 
-                        if ((long)RegQueryValueEx(hKey, valueName, 0, ref type, ptr, ref cbData) != (long)errorSuccess)
+                        if (RegQueryValueEx(hKey, valueName, 0, ref type, ptr, ref cbData) != errorSuccess)
                         {
                             throw new Exception("Failed to invoke 'RegQueryValueEx'.");
                         }

@@ -652,7 +652,7 @@ namespace QuickBooksInterop {
 				XmlTextCodec xmlParse = new XmlTextCodec();
 				xmlParse.SetStrict(true);
 				xmlParse.PutDataBuffer(qbRequestToCheck);
-				string xmlSearch = "/" + ((QuickBooksConnector)qbCOM).GetProductName() + "/" + (((QuickBooksConnector)qbCOM).IsQbpos() ? "QBPOSXMLMsgsRq" : "QBXMLMsgsRq");
+				string xmlSearch = "/" + qbCOM.GetProductName() + "/" + (((QuickBooksConnector)qbCOM).IsQbpos() ? "QBPOSXMLMsgsRq" : "QBXMLMsgsRq");
 				if (xmlParse.CheckElementExists(xmlSearch)) {
 					xmlParse.FindElement(xmlSearch);
 					int childCount = xmlParse.GetChildCount();

@@ -38,13 +38,13 @@ public override void CreateItem(string value)
 {
  // The item list is created on first use, so an empty list costs nothing until an address arrives.
  if (Items == null) Items = new ItemList();
- AddressBlock address  = new AddressBlock((object)IsAssembly(), "", "ShipToAddress", "ShipToAddress", 1, 1, 2);
+ AddressBlock address  = new AddressBlock(IsAssembly(), "", "ShipToAddress", "ShipToAddress", 1, 1, 2);
  address.SetIncludeEmptyFields(omitEmptyFields);
  address.SetContactName("12.0");
  address.SetFloatValue("12.0");
  // Addresses are created only from version 12.0 requests and responses.
  address.LoadFromXmlOptions(value, false);
- Items.Add((object)address);
+ Items.Add(address);
 }
 
 /// <summary>
@@ -96,10 +96,10 @@ public void SetCount(int count)
  }
  else {
   while (difference > 0) {
-   AddressBlock address  = new AddressBlock((object)IsAssembly(), "", "ShipToAddress", "ShipToAddress", 1, 1, 2);
+   AddressBlock address  = new AddressBlock(IsAssembly(), "", "ShipToAddress", "ShipToAddress", 1, 1, 2);
    address.SetContactName("12.0");
    address.SetFloatValue("12.0");
-   Items.Add((object)address);
+   Items.Add(address);
    difference--;
   }
  }

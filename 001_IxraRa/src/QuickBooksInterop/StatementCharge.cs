@@ -44,33 +44,33 @@ SetIncludeLineItems(false);
 }
 protected internal override void ResetFields() {
 #region Component Initalization
-TimeCreated = new StringField((object)this, "", "TimeCreated", "TimeCreated", 2, 2, 0);
-TimeModified = new StringField((object)this, "", "TimeModified", "TimeModified", 2, 2, 0);
+TimeCreated = new StringField(this, "", "TimeCreated", "TimeCreated", 2, 2, 0);
+TimeModified = new StringField(this, "", "TimeModified", "TimeModified", 2, 2, 0);
 // EditSequence is built twice. The second assignment below replaces this one, the one with the
 // length limit of 16, before it goes into Fields.
-EditSequence = new StringField((object)this, "", "EditSequence", "EditSequence", 2, 0, 2, 16);
+EditSequence = new StringField(this, "", "EditSequence", "EditSequence", 2, 0, 2, 16);
 Customer = new ListOrNameRefField(this, "", "Customer", "CustomerRef", 0, 1, 2);
-TransactionDate = new DateField((object)this, "", "TransactionDate", "TxnDate", 1, 1, 2);
-RefNumber = new StringField((object)this, "", "RefNumber", "RefNumber", 1, 1, 2);
+TransactionDate = new DateField(this, "", "TransactionDate", "TxnDate", 1, 1, 2);
+RefNumber = new StringField(this, "", "RefNumber", "RefNumber", 1, 1, 2);
 Item = new ListOrNameRefField(this, "", "Item", "ItemRef", 0, 1, 2);
-Quantity = new FloatField((object)this, "", "Quantity", "Quantity", 1, 1, 2);
-Rate = new CurrencyField((object)this, "", "Rate", "Rate", 1, 1, 2);
-Description = new StringField((object)this, "", "Desc", "Desc", 1, 1, 2);
+Quantity = new FloatField(this, "", "Quantity", "Quantity", 1, 1, 2);
+Rate = new CurrencyField(this, "", "Rate", "Rate", 1, 1, 2);
+Description = new StringField(this, "", "Desc", "Desc", 1, 1, 2);
 ARAccount = new ListOrNameRefField(this, "", "ARAccount", "ARAccountRef", 1, 1, 2);
 ClassRef = new ListOrNameRefField(this, "", "Class", "ClassRef", 1, 1, 2);
-BilledDate = new DateField((object)this, "", "BilledDate", "BilledDate", 1, 1, 2);
-DueDate = new DateField((object)this, "", "DueDate", "DueDate", 1, 1, 2);
+BilledDate = new DateField(this, "", "BilledDate", "BilledDate", 1, 1, 2);
+DueDate = new DateField(this, "", "DueDate", "DueDate", 1, 1, 2);
 OverrideItemAccount = new ListOrNameRefField(this, "", "OverrideItemAccount", "OverrideItemAccountRef", 1, 1, 2);
-UnitOfMeasure = new StringField((object)this, "", "UnitOfMeasure", "UnitOfMeasure", 1, 1, 2);
-TxnId = new StringField((object)this , "", "Id", "TxnID", 2, 0, 2);
-EditSequence = new StringField((object)this, "", "EditSequence", "EditSequence", 2, 0, 2);
+UnitOfMeasure = new StringField(this, "", "UnitOfMeasure", "UnitOfMeasure", 1, 1, 2);
+TxnId = new StringField(this , "", "Id", "TxnID", 2, 0, 2);
+EditSequence = new StringField(this, "", "EditSequence", "EditSequence", 2, 0, 2);
 OverrideUOMSet = new ListOrNameRefField(this, "", "OverrideUOMSet", "OverrideUOMSetRef", 2, 1, 2);
-BalanceRemaining = new CurrencyField((object)this, "", "BalanceRemaining", "BalanceRemaining", 2, 2, 0);
-TxnNumber = new StringField((object)this, "", "TransactionNumber", "TxnNumber", 2, 2, 0);
+BalanceRemaining = new CurrencyField(this, "", "BalanceRemaining", "BalanceRemaining", 2, 2, 0);
+TxnNumber = new StringField(this, "", "TransactionNumber", "TxnNumber", 2, 2, 0);
 IsPaid = new BoolField(this, false, "IsPaid", "IsPaid", 2, 2, 0);
 // The linked-transaction list is stored in Parent and goes into the last slot.
 Parent = new TextRequestList(this, "LinkedTxn", "", "LinkedTxn", "", 2, 2, 0);
-Amount = new CurrencyField((object)this, "", "Amount", "Amount", 1, 1, 2);
+Amount = new CurrencyField(this, "", "Amount", "Amount", 1, 1, 2);
 #endregion
 #region Version Validation
 UnitOfMeasure.SetContactName("7.0");

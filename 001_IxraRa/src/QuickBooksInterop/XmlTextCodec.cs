@@ -23,10 +23,10 @@ namespace QuickBooksInterop {
 		}
 		protected internal override void OnInitialize(){
 			base.OnInitialize();
-			IsManuallyClosed = new TriStateBoolField((object)null, 0, "IsManuallyClosed", "IsManuallyClosed", 2, 1, 0x2);
-			ManufacturerPartNumber = new StringField((object)null, "", "PartNumber", "ManufacturerPartNumber", 1, 1, 0x2);
-			ReceivedQuantity = new FloatField((object)null, "", "ReceivedQuantity", "ReceivedQuantity", 2, 0x2, 0);
-			TotalAmount = new CurrencyField((object)null, "", "TotalAmount", "TotalAmount", 1, 0x1, 0);
+			IsManuallyClosed = new TriStateBoolField(null, 0, "IsManuallyClosed", "IsManuallyClosed", 2, 1, 0x2);
+			ManufacturerPartNumber = new StringField(null, "", "PartNumber", "ManufacturerPartNumber", 1, 1, 0x2);
+			ReceivedQuantity = new FloatField(null, "", "ReceivedQuantity", "ReceivedQuantity", 2, 0x2, 0);
+			TotalAmount = new CurrencyField(null, "", "TotalAmount", "TotalAmount", 1, 0x1, 0);
 			IsPrintItemsInGroup = new BoolField(null, false, "IsPrintItemsInGroup", "IsPrintItemsInGroup", 1, 1, 0);
 			ManufacturerPartNumber.SetContactName("7.0");
 			ChildCount = 0;
@@ -82,7 +82,7 @@ namespace QuickBooksInterop {
 	}
 	internal sealed class XmlTextCodec:XmlDocumentReader{
 		public bool fixEncoding=false;
-		public XmlTextCodec():base((object)null,new object()){}
+		public XmlTextCodec():base(null,new object()){}
 		/// <summary>
 		/// Replaces the five named entities and decimal character references (&amp;#NNN;) with
 		/// their characters. Hex references (&amp;#x...) are left undecoded: only the '&amp;' is

@@ -530,7 +530,7 @@ namespace QuickBooksInterop
                 string fraction = StringUtil.SubstringFrom(text, dot + 1);
                 // The fraction digits are scaled by their own count, so "5", "50" and "500" all
                 // mean one half.
-                minutes = (double)int.Parse(fraction) / System.Math.Pow(10.0, fraction.Length);
+                minutes = int.Parse(fraction) / System.Math.Pow(10.0, fraction.Length);
             }
 
             // After the scaling above, this loop would only run for a value of exactly 1.0 or
@@ -1601,7 +1601,7 @@ namespace QuickBooksInterop
 
             AdditionalContactRefBlock item = new AdditionalContactRefBlock();
             ((QbField)item).SetContactName("12.0");
-            ((QbField)item).SetFloatValue("12.0");
+            item.SetFloatValue("12.0");
             ((XmlRequestBase)item).SetValue(text);
             this.Items.Add(item);
         }
@@ -1655,7 +1655,7 @@ namespace QuickBooksInterop
                 {
                     AdditionalContactRefBlock item = new AdditionalContactRefBlock();
                     ((QbField)item).SetContactName("12.0");
-                    ((QbField)item).SetFloatValue("12.0");
+                    item.SetFloatValue("12.0");
                     this.Items.Add(item);
                     difference--;
                 }
@@ -1765,7 +1765,7 @@ namespace QuickBooksInterop
 
             ContactsRetBlock item = new ContactsRetBlock();
             item.SetContactName("13.0");
-            ((QbField)item).SetFloatValue("13.0");
+            item.SetFloatValue("13.0");
             ((XmlRequestBase)item).SetValue(text);
             this.Items.Add(item);
         }
@@ -1820,7 +1820,7 @@ namespace QuickBooksInterop
                 {
                     ContactsRetBlock item = new ContactsRetBlock();
                     item.SetContactName("13.0");
-                    ((QbField)item).SetFloatValue("13.0");
+                    item.SetFloatValue("13.0");
                     this.Items.Add(item);
                     difference--;
                 }

@@ -62,11 +62,11 @@ namespace IxraRa.ZenviRio {
 			return null;
 		}
 		
-		public Account() : this((System.ComponentModel.IContainer)null, null) {
+		public Account() : this(null, null) {
 			
 		}
 		
-		public Account(string rtk) : this((System.ComponentModel.IContainer)null, rtk) {
+		public Account(string rtk) : this(null, rtk) {
 			
 		}
 		
@@ -77,7 +77,7 @@ namespace IxraRa.ZenviRio {
 		public Account(System.ComponentModel.IContainer container, string rtk)
 			: base() {
 			if (container != null)
-				container.Add((System.ComponentModel.IComponent)this);
+				container.Add(this);
 			
 			// Seeds the engine with the same values the DefaultValue attributes declare, so
 			// designer serialization stays consistent. EngineExceptions during setup are
@@ -85,8 +85,8 @@ namespace IxraRa.ZenviRio {
 			try {
 				syncObj = new object();
 				obj = new QuickBooksInterop.AccountEngine(this, syncObj);
-				((QuickBooksInterop.IEngineState)obj).SetProductName("ZenviRio");
-				((QuickBooksInterop.IEngineState)obj).SetBuildNumber("8741");
+				obj.SetProductName("ZenviRio");
+				obj.SetBuildNumber("8741");
 				this.obj.SetAccountName("");
 				this.obj.SetAccountNumber("");
 				this.obj.SetAccountType(0);
@@ -212,7 +212,7 @@ namespace IxraRa.ZenviRio {
 					} else OnError(this, e);
 				} catch (Exception ex) {
 					QuickBooksInterop.EngineException we = new QuickBooksInterop.EngineException(ex, -1, "An unhandled error occurred in the Error event handler: " + ex.Message);
-					obj.ReportError((Exception)we);
+					obj.ReportError(we);
 				}
 			}
 		}
@@ -246,7 +246,7 @@ namespace IxraRa.ZenviRio {
 				} catch (Exception ex) {
 					QuickBooksInterop.EngineException we = new QuickBooksInterop.EngineException(ex, -1, "An unhandled error occurred in the SSLServerAuthentication event handler: " + ex.Message);
 					ReportEventError(we);
-					obj.ReportError((Exception)we);
+					obj.ReportError(we);
 				}
 				// The handler's decision goes back through the one-element array, which is how the
 				// engine reads it. It is copied back even when the handler threw, so it keeps
@@ -278,7 +278,7 @@ namespace IxraRa.ZenviRio {
 				} catch (Exception ex) {
 					QuickBooksInterop.EngineException we = new QuickBooksInterop.EngineException(ex, -1, "An unhandled error occurred in the SSLStatus event handler: " + ex.Message);
 					ReportEventError(we);
-					obj.ReportError((Exception)we);
+					obj.ReportError(we);
 				}
 			}
 		}
@@ -306,7 +306,7 @@ namespace IxraRa.ZenviRio {
 				} catch (Exception ex) {
 					QuickBooksInterop.EngineException we = new QuickBooksInterop.EngineException(ex, -1, "An unhandled error occurred in the Status event handler: " + ex.Message);
 					ReportEventError(we);
-					obj.ReportError((Exception)we);
+					obj.ReportError(we);
 				}
 			}
 		}
@@ -335,7 +335,7 @@ namespace IxraRa.ZenviRio {
 				} catch (Exception ex) {
 					QuickBooksInterop.EngineException we = new QuickBooksInterop.EngineException(ex, -1, "An unhandled error occurred in the Warning event handler: " + ex.Message);
 					ReportEventError(we);
-					obj.ReportError((Exception)we);
+					obj.ReportError(we);
 				}
 			}
 		}
@@ -362,7 +362,7 @@ namespace IxraRa.ZenviRio {
 		/// </summary>
 		[Description("If set to a valid Control, all event calls are synchronized through it.")]
 		[Browsable(true)]
-		[DefaultValue((string)null)]
+		[DefaultValue(null)]
 		public SynchronizationContext InvokeThrough {
 			get {
 				return invoker;
@@ -409,7 +409,7 @@ namespace IxraRa.ZenviRio {
 		[Description("Gets or sets an object that can be used to synchronize access to this component.")]
 		public object SyncRoot {
 			get {
-				return ((QuickBooksInterop.IEngineState)obj).GetSyncRoot();
+				return obj.GetSyncRoot();
 			}
 			set {
 				obj.SetSyncRoot(value);
@@ -874,7 +874,7 @@ namespace IxraRa.ZenviRio {
 		{
 			get {
 				try {
-					return ((QuickBooksInterop.QuickBooksConnector)(this.obj)).GetQbXmlVersion();
+					return this.obj.GetQbXmlVersion();
 				}
 				catch (QuickBooksInterop.EngineException _ex) {
 					throw new IxraRa.ZenviRio.ZenviRioAccountException(_ex);

@@ -131,8 +131,8 @@ namespace IxraRa.ZenviRio
 				syncObj = new Object();
 				obj = new AddressBlock(this, syncObj);
 
-				((QuickBooksInterop.IEngineState)obj).F("ZenviRio");
-				((QuickBooksInterop.IEngineState)obj).C("8741");
+				obj.F("ZenviRio");
+				obj.C("8741");
 				obj.LoadFromXml("");
 				obj.SetCity("");
 				obj.SetCountry("");
@@ -374,7 +374,7 @@ namespace IxraRa.ZenviRio
 		}
 
 
-		[DefaultValue((string)null)]
+		[DefaultValue(null)]
 		[Description("If set to a valid Control, all event calls are synchronized through it.")]
 		[Browsable(true)]
 		public SynchronizationContext InvokeThrough
@@ -427,7 +427,7 @@ namespace IxraRa.ZenviRio
 			{
 				// The lock object lives in the engine, so replacing it through the setter also
 				// changes the object that events use.
-				return ((QuickBooksInterop.IEngineState)obj).e();
+				return obj.e();
 			}
 			set
 			{

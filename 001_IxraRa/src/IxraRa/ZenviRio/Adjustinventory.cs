@@ -56,7 +56,7 @@ namespace IxraRa.ZenviRio
           // The engine shares syncObj with the component, so both sides lock on the same object.
           obj = new QuickBooksInterop.InventoryAdjustmentTxn(this, syncObj);
           obj.SetProductCode("ZenviRio");
-          ((QuickBooksInterop.IEngineState)obj).SetBuildNumber("8741");
+          obj.SetBuildNumber("8741");
           obj.SetAccountRef("");
           obj.CheckSupported("");
           obj.SetOutgoingXml("");
@@ -316,7 +316,7 @@ namespace IxraRa.ZenviRio
   [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
   [Browsable(false)]
   [Description("Gets or sets an object that can be used to synchronize access to this component.")]
-  public object SyncRoot { get { return ((QuickBooksInterop.IEngineState)obj).GetSyncRoot(); } set { obj.SetSyncRoot(value); }} 
+  public object SyncRoot { get { return obj.GetSyncRoot(); } set { obj.SetSyncRoot(value); }} 
 
       [DesignerSerializationVisibility(DesignerSerializationVisibility.Visible)]
       [Browsable(true)]

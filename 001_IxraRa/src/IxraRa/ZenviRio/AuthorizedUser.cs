@@ -207,7 +207,7 @@ public class AuthorizedUser: System.ICloneable, System.IDisposable, QuickBooksIn
     {
       if (obj != null && this.obj is System.IDisposable)
       {
-        ((System.IDisposable)this.obj).Dispose();
+        obj.Dispose();
   }
       this.obj = null;
     }
@@ -235,7 +235,7 @@ public class AuthorizedUser: System.ICloneable, System.IDisposable, QuickBooksIn
           // Returns an empty array rather than null when the engine object has no descriptive
           // properties.
           if (obj is IDescriptiveObject)
-              return ((IDescriptiveObject)obj).GetDescriptiveProps();
+              return obj.GetDescriptiveProps();
           else
               return new string[0];
   }
@@ -252,8 +252,8 @@ public class AuthorizedUser: System.ICloneable, System.IDisposable, QuickBooksIn
   public bool GetShouldSerialize()
   {
    // Returns false when there is no descriptive engine object, including after Dispose.
-   if((object)obj is IDescriptiveObject)
-    return ((IDescriptiveObject)obj).GetShouldSerialize();
+   if(obj is IDescriptiveObject)
+    return obj.GetShouldSerialize();
    else
     return false;
 }

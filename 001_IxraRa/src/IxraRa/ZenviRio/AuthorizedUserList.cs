@@ -36,7 +36,7 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
         throw new System.NotSupportedException("Operation prohibited: list is read-only.");
       // The stored element is the engine credentials object, so later edits through the added
       // wrapper show up in the list.
-      this.m_List.Add(UnwrapHelper((object)value));
+      this.m_List.Add(UnwrapHelper(value));
     }
 
     /// <summary>
@@ -48,7 +48,7 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
     {
       // Comparison uses the unwrapped credentials, so any wrapper over the same engine object
       // matches.
-      return this.m_List.Contains(UnwrapHelper((object)value));
+      return this.m_List.Contains(UnwrapHelper(value));
     }
 
     /// <summary>
@@ -58,7 +58,7 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
     /// </summary>
     public int IndexOf(AuthorizedUser value)
     {
-      return this.m_List.IndexOf(UnwrapHelper((object)value));
+      return this.m_List.IndexOf(UnwrapHelper(value));
     }
 
     /// <summary>
@@ -70,7 +70,7 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
     {
       if (readOnly)
         throw new System.NotSupportedException("Operation prohibited: list is read-only.");
-      this.m_List.Insert(index, UnwrapHelper((object)value));
+      this.m_List.Insert(index, UnwrapHelper(value));
     }
 
     /// <summary>
@@ -84,8 +84,8 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
         throw new System.NotSupportedException("Operation prohibited: list is read-only.");
       // Reports whether the value was present before removal. For an absent value the list is
       // unchanged and the result is false.
-      bool contains = m_List.Contains(UnwrapHelper((object)value));
-      m_List.Remove(UnwrapHelper((object)value));
+      bool contains = m_List.Contains(UnwrapHelper(value));
+      m_List.Remove(UnwrapHelper(value));
       return contains;	      
     }
 
@@ -108,7 +108,7 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
       if (readOnly)
         throw new System.NotSupportedException("Operation prohibited: list is read-only.");
       // Returns the index from the underlying list's Add.
-      return this.m_List.Add(UnwrapHelper((object)value));
+      return this.m_List.Add(UnwrapHelper(value));
     }
 
     /// <summary>
@@ -118,7 +118,7 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
     /// </summary>
     public bool Contains(object value)
     {
-      return this.m_List.Contains(UnwrapHelper((object)value));
+      return this.m_List.Contains(UnwrapHelper(value));
     }
 
     /// <summary>
@@ -128,7 +128,7 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
     /// </summary>
     public int IndexOf(object value)
     {
-      return this.m_List.IndexOf(UnwrapHelper((object)value));
+      return this.m_List.IndexOf(UnwrapHelper(value));
     }
 
     /// <summary>
@@ -140,7 +140,7 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
     {
       if (readOnly)
         throw new System.NotSupportedException("Operation prohibited: list is read-only.");
-      this.m_List.Insert(index, UnwrapHelper((object)value));
+      this.m_List.Insert(index, UnwrapHelper(value));
     }
 
     object System.Collections.IList.this[int index]
@@ -167,7 +167,7 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
     {
       if (readOnly)
         throw new System.NotSupportedException("Operation prohibited: list is read-only.");
-      this.m_List.Remove(UnwrapHelper((object)value));
+      this.m_List.Remove(UnwrapHelper(value));
     }
 
     public void CopyTo(Array array, int index)
@@ -314,7 +314,7 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
         {
 	    if (readOnly)
 		throw new System.NotSupportedException("Operation prohibited: list is read-only.");
-          this.m_List[index] = UnwrapHelper((object)value);
+          this.m_List[index] = UnwrapHelper(value);
 	}
     }
 
@@ -333,7 +333,7 @@ public sealed class AuthorizedUserList : ICloneable, System.Collections.Generic.
       ItemList coll = new ItemList();
       for(int i=0; i < Count; i++)
       {
-        coll.Add(UnwrapHelper((IxraRa.ZenviRio.AuthorizedUser)((IxraRa.ZenviRio.AuthorizedUser)this[i]).Clone()));
+        coll.Add(UnwrapHelper((IxraRa.ZenviRio.AuthorizedUser)this[i].Clone()));
       }
       return new AuthorizedUserList(coll, readOnly);
     }

@@ -56,7 +56,7 @@ namespace IxraRa.ZenviRio
 				// object, so both must use one instance.
 				obj = new QuickBooksInterop.BillTransaction(this, syncObj);
 				obj.SetProductCode("ZenviRio");
-				((QuickBooksInterop.IEngineState)obj).SetBuildNumber("8741");
+				obj.SetBuildNumber("8741");
 
 				// Each setter is primed with an empty or default value so the engine starts in a
 				// known state; any EngineException raised while priming is swallowed and the
@@ -428,7 +428,7 @@ namespace IxraRa.ZenviRio
 		public object SyncRoot {
 			// Locking on this object from outside coordinates with the engine's own locking, since
 			// it is the engine's sync root that is returned.
-			get { return ((QuickBooksInterop.IEngineState)obj).GetSyncRoot(); }
+			get { return obj.GetSyncRoot(); }
 			set { obj.SetSyncRoot(value); }
 		}
 

@@ -34,7 +34,7 @@ public class BillpaymentErrorEventArgs : EventArgs{
   /// <summary>
   /// Zero until the component fills it before raising the event.
   /// </summary>
-  internal Int32 _ErrorCode = (Int32) 0;
+  internal Int32 _ErrorCode = 0;
   /// <summary>
   /// The error code.
   /// </summary>
@@ -42,7 +42,7 @@ public class BillpaymentErrorEventArgs : EventArgs{
     get { return _ErrorCode;}
   }
 
-  internal string _Description = (string) null;
+  internal string _Description = null;
   /// <summary>
   /// Description of the error.
   /// </summary>

@@ -27,7 +27,7 @@ public class BillpaymentSSLServerAuthenticationEventArgs : EventArgs{
 
   internal string Charset = null;
 
-  internal byte[] _CertEncodedB = (byte[]) null;
+  internal byte[] _CertEncodedB = null;
   /// <summary>
   /// The complete certificate.
   /// </summary>
@@ -40,7 +40,7 @@ public class BillpaymentSSLServerAuthenticationEventArgs : EventArgs{
     get{ return QuickBooksInterop.CertificateTextDecoder.Decode(CertEncodedB, Charset); }
   }
 
-  internal string _CertSubject = (string) null;
+  internal string _CertSubject = null;
   /// <summary>
   /// The certificate subject.
   /// </summary>
@@ -48,7 +48,7 @@ public class BillpaymentSSLServerAuthenticationEventArgs : EventArgs{
     get { return _CertSubject;}
   }
 
-  internal string _CertIssuer = (string) null;
+  internal string _CertIssuer = null;
   /// <summary>
   /// The certificate issuer.
   /// </summary>
@@ -56,7 +56,7 @@ public class BillpaymentSSLServerAuthenticationEventArgs : EventArgs{
     get { return _CertIssuer;}
   }
 
-  internal string _Status = (string) null;
+  internal string _Status = null;
   /// <summary>
   /// The validation status returned from Windows.
   /// </summary>
@@ -67,7 +67,7 @@ public class BillpaymentSSLServerAuthenticationEventArgs : EventArgs{
   /// <summary>
   /// Defaults to false, so the certificate is rejected unless a handler sets Accept to true.
   /// </summary>
-  internal bool _Accept = (bool) false;
+  internal bool _Accept = false;
   /// <summary>
   /// Indicates whether ZenviRio should accept or reject the certificate.
   /// </summary>

@@ -31,7 +31,7 @@ public class BillpaymentSSLStatusEventArgs : EventArgs{
   /// <summary>
   /// Null until the component sets it; handlers see one message per handshake step.
   /// </summary>
-  internal string _Message = (string) null;
+  internal string _Message = null;
   /// <summary>
   /// The status message.
   /// </summary>

@@ -31,7 +31,7 @@ public class BillpaymentStatusEventArgs : EventArgs{
   /// <summary>
   /// Null until the component sets it before raising the event.
   /// </summary>
-  internal string _Message = (string) null;
+  internal string _Message = null;
   /// <summary>
   /// A description of the connection status.
   /// </summary>

@@ -31,7 +31,7 @@ public class BillpaymentWarningEventArgs : EventArgs{
   /// <summary>
   /// Zero until filled; Description holds the matching text.
   /// </summary>
-  internal Int32 _Code = (Int32) 0;
+  internal Int32 _Code = 0;
   /// <summary>
   /// The warning code.
   /// </summary>
@@ -39,7 +39,7 @@ public class BillpaymentWarningEventArgs : EventArgs{
     get { return _Code;}
   }
 
-  internal string _Description = (string) null;
+  internal string _Description = null;
   /// <summary>
   /// The warning message.
   /// </summary>

@@ -46,7 +46,7 @@ namespace IxraRa.ZenviRio
         public Cccharge() : this((System.ComponentModel.IContainer)null) 
         {
         }
-        public Cccharge(String rtk) : this((IContainer)null, rtk)
+        public Cccharge(String rtk) : this(null, rtk)
         {
         }
     
@@ -74,7 +74,7 @@ namespace IxraRa.ZenviRio
           syncObj = new Object();
                 obj = new CreditCardChargeTransaction(this, syncObj);
             obj.SetProductCode("ZenviRio");
-            ((IEngineState)obj).SetBuildNumber("8741");
+            obj.SetBuildNumber("8741");
 
                 // Seeds each string field with an empty value so getters return "" rather than
                 // null before anything is set; an EngineException during this setup is swallowed
@@ -479,7 +479,7 @@ namespace IxraRa.ZenviRio
             {
                 // Reads and writes go to the engine, so the lock object is the one the engine
                 // itself uses.
-                return ((IEngineState)obj).GetSyncRoot();
+                return obj.GetSyncRoot();
             }
             set 
             {

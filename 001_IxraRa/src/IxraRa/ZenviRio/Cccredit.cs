@@ -62,7 +62,7 @@ namespace IxraRa.ZenviRio {
   				syncObj = new object();
   				obj = new CreditCardCreditTransaction(this, syncObj);
           obj.SetProductCode("ZenviRio");
-  				((IEngineState)obj).SetBuildNumber("8741");
+  				obj.SetBuildNumber("8741");
   				obj.BuildGetQuery("");
   				obj.SetAccountName("");
   				obj.SetMemo("");
@@ -937,7 +937,7 @@ namespace IxraRa.ZenviRio {
   		public object SyncRoot {
   		  // Both the getter and setter read and write the engine's sync root; this class keeps no
   		  // copy.
-  		  get { return ((IEngineState)obj).GetSyncRoot(); }
+  		  get { return obj.GetSyncRoot(); }
   		  set { obj.SetSyncRoot(value); }
   		}
   		/// <summary>

@@ -61,9 +61,9 @@ namespace IxraRa.ZenviRio {
 			// remaining assignments but does not abort construction.
 			try {
 				this.syncObj = new object();
-				obj = new CheckTransaction((QuickBooksInterop.IConfigurable)this, syncObj);
+				obj = new CheckTransaction(this, syncObj);
 				obj.SetCharset(/*Charset=*/"ZenviRio");
-				((QuickBooksInterop.IEngineState)obj).SetMessageLibraryVersion(/*MessageLibraryVersion=*/"8741");
+				obj.SetMessageLibraryVersion(/*MessageLibraryVersion=*/"8741");
 				obj.SetOutgoingXml(/*AccountId=*/"");
 				obj.IsVersionSupported(/*AccountName=*/"");
 				obj.SetAddress(/*Address=*/"");
@@ -393,7 +393,7 @@ namespace IxraRa.ZenviRio {
 		public object SyncRoot
 		{
 			get {
-				return ((QuickBooksInterop.IEngineState)this.obj).GetSyncRoot();
+				return obj.GetSyncRoot();
 			}
 			set {
 				this.obj.SetSyncRoot(value);

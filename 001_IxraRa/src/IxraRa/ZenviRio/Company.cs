@@ -79,7 +79,7 @@ namespace IxraRa.ZenviRio
 				syncObj = new Object();
 				obj = new CompanyRecord(this, syncObj);
 				obj.F("ZenviRio");
-				((IEngineState)obj).C("8741");
+				obj.C("8741");
 				obj.SetOwnerId("");
 				obj.SetConnectionString("");
 				obj.SetRequestMode(0);
@@ -366,7 +366,7 @@ namespace IxraRa.ZenviRio
 		public object SyncRoot {
 			// Reading and writing the sync root go to the engine and do not touch syncObj.
 			get {
-				return ((IEngineState)obj).e();
+				return obj.e();
 			}
 			set {
 				obj.RH(value);

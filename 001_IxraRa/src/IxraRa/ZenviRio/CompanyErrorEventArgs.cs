@@ -15,7 +15,7 @@ namespace IxraRa.ZenviRio {
 		public int ErrorCode {
 		  get { return _ErrorCode; }
 		}
-		internal int _ErrorCode = (int) 0;
+		internal int _ErrorCode = 0;
 
 		public String Description {
 		  get { return _Description; }

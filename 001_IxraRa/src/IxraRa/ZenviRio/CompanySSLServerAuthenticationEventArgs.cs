@@ -46,7 +46,7 @@ namespace IxraRa.ZenviRio {
 		  get { return _Accept; }
 		  set { _Accept = value; }
 		}
-		internal bool _Accept = (bool) false;
+		internal bool _Accept = false;
 
     // This is the constructor for the CompanySSLServerAuthenticationEventArgs
 

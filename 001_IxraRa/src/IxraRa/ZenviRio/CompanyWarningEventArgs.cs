@@ -16,7 +16,7 @@ namespace IxraRa.ZenviRio {
 		public int Code {
 		  get { return _Code; }
 		}
-		internal int _Code = (int) 0;
+		internal int _Code = 0;
 
 		public String Description {
 		  get { return _Description; }

@@ -430,7 +430,7 @@ namespace IxraRa.ZenviRio
 		{
 			get
 			{ 
-				try { return ((QuickBooksInterop.ItemLine2)obj).GetSalesTaxCodeName(); }
+				try { return obj.GetSalesTaxCodeName(); }
 				catch (QuickBooksInterop.EngineException ex) { throw new ZenviRioException(ex); }
 			}
 			set
@@ -470,7 +470,7 @@ namespace IxraRa.ZenviRio
 			if(obj != null)
 				if (obj is IDisposable)
 				{
-					((IDisposable)obj).Dispose();
+					obj.Dispose();
 				}
 			obj = null;
 		}
@@ -487,7 +487,7 @@ namespace IxraRa.ZenviRio
 		{
 			// Falls back to an empty array when the engine object does not expose descriptive
 			// properties.
-			if ((object)obj is QuickBooksInterop.IDescriptiveProps)
+			if (obj is QuickBooksInterop.IDescriptiveProps)
 				return ((QuickBooksInterop.IDescriptiveProps)(object)obj).GetDescriptiveProps();
 			else
 				return new string[] {};
@@ -498,7 +498,7 @@ namespace IxraRa.ZenviRio
 		{
 			// If the engine object cannot report it, the item is treated as not needing
 			// serialization.
-			if ((object)obj is QuickBooksInterop.IDescriptiveProps)
+			if (obj is QuickBooksInterop.IDescriptiveProps)
 				return ((QuickBooksInterop.IDescriptiveProps)(object)obj).GetShouldSerialize();
 			return false;
 		}

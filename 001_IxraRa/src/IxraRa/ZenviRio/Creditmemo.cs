@@ -14,10 +14,10 @@ namespace IxraRa.ZenviRio {
 		private string rtk;
 		private System.ComponentModel.License lob;
 		#region Constructors
-		public Creditmemo() : this((System.ComponentModel.IContainer)null, (string)null) {
+		public Creditmemo() : this(null, null) {
 		}
 		
-		public Creditmemo(string rtk) : this((System.ComponentModel.IContainer)null, rtk) {
+		public Creditmemo(string rtk) : this(null, rtk) {
 		}
 		
 		public Creditmemo(System.ComponentModel.IContainer container) : this(container, null){
@@ -33,8 +33,8 @@ namespace IxraRa.ZenviRio {
 			try {
 				syncObj = new object();
 				obj = new QuickBooksInterop.CreditMemo(this, syncObj);
-				((QuickBooksInterop.IEngineState)obj).SetProductCode("ZenviRio");
-				((QuickBooksInterop.IEngineState)obj).SetBuildNumber("8741");
+				obj.SetProductCode("ZenviRio");
+				obj.SetBuildNumber("8741");
 				obj.SetCustomerName("");
 				obj.SetCustomerId("");
 				obj.IsVersionCompatible("");
@@ -1417,7 +1417,7 @@ namespace IxraRa.ZenviRio {
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
 		[Description("Gets or sets an object that can be used to synchronize access to this component.")]
 		public object SyncRoot {
-			get {return ((QuickBooksInterop.IEngineState)obj).GetSyncRoot();}
+			get {return obj.GetSyncRoot();}
 			set {obj.SetSyncRoot(value);}
 		}
 		#endregion

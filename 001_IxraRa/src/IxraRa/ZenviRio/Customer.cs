@@ -50,7 +50,7 @@ namespace IxraRa.ZenviRio
 		/// Creates an instance of this class.
 		/// </summary>
 		public Customer()
-    : this((System.ComponentModel.IContainer)null, (String)null)
+    : this(null, null)
 		{
 		}
 
@@ -59,7 +59,7 @@ namespace IxraRa.ZenviRio
     /// </summary>
     /// <param name="rtk">The runtime key to be initialized with.</param>
     public Customer(String rtk)
-    : this((System.ComponentModel.IContainer)null, rtk)
+    : this(null, rtk)
     {
     }
 		/// <summary>
@@ -67,7 +67,7 @@ namespace IxraRa.ZenviRio
 		/// </summary>
 		/// <param name="container">The IContainer to add to.</param>
 		public Customer(System.ComponentModel.IContainer container)
-    : this(container, (String)null)
+    : this(container, null)
     {
     }
 
@@ -93,7 +93,7 @@ namespace IxraRa.ZenviRio
         // The engine receives syncObj, the same object that InvokeEvent locks and waits on, so
         // both sides share one monitor.
         obj = new QuickBooksInterop.Customer2(this, syncObj);
-        ((QuickBooksInterop.IEngineState)obj).SetProductCode("ZenviRio"); ((QuickBooksInterop.IEngineState)obj).SetBuildNumber("8741"); obj.SetAccountNumber("");
+        obj.SetProductCode("ZenviRio"); obj.SetBuildNumber("8741"); obj.SetAccountNumber("");
   obj.SetAltContactName(""); obj.SetAltPhone(""); obj.SetBillingAddress(""); obj.SetCompanyName("");
   obj.SetContactName(""); obj.SetCreditLimit("0"); obj.SetCustomerName(""); obj.SetCustomerTypeId("");
   obj.SetCustomerTypeName(""); obj.SetEmail(""); obj.SetFax(""); obj.SetIsActive(true);
@@ -434,7 +434,7 @@ namespace IxraRa.ZenviRio
     {
       // Forwards to the engine, so the lock object callers get is the one the engine uses and not
       // the private syncObj.
-      get { return ((QuickBooksInterop.IEngineState)obj).GetSyncRoot(); }
+      get { return obj.GetSyncRoot(); }
       set { obj.SetSyncRoot(value); }
     }
 
@@ -454,14 +454,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetAccountNumber();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetAccountNumber(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -480,14 +480,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetAltContactName();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetAltContactName(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -506,14 +506,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetAltPhone();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetAltPhone(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -533,7 +533,7 @@ namespace IxraRa.ZenviRio
         try {
           return obj.Balance.GetAmount();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -552,14 +552,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetBillingAddress();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetBillingAddress(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -578,14 +578,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetCompanyName();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetCompanyName(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -604,14 +604,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetContactName();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetContactName(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -633,14 +633,14 @@ namespace IxraRa.ZenviRio
           QuickBooksInterop.CreditCardInfo obj = this.obj.GetCreditCard();
           return obj == null ? null : new QBCard(obj);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           this.obj.SetCreditCard(value == null ? null : value.Unwrap());
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -670,14 +670,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetCreditLimit();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetCreditLimit(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -696,14 +696,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetCustomerName();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetCustomerName(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -722,14 +722,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetCustomerTypeId();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetCustomerTypeId(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -748,14 +748,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetCustomerTypeName();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetCustomerTypeName(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -774,14 +774,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetEmail();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetEmail(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -800,14 +800,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetFax();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetFax(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -826,14 +826,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetIsActive();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetIsActive(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -852,14 +852,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetNotes();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetNotes(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -878,14 +878,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetParentId();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetParentId(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -904,14 +904,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetQbXmlVersion();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetParentName(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -930,14 +930,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetPhone();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetPhone(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -956,14 +956,14 @@ namespace IxraRa.ZenviRio
         try {
           return ((QuickBooksInterop.QuickBooksConnector)obj).GetConnectionString();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetConnectionString(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -982,14 +982,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetOutgoingXml();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetOutgoingXml(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1008,14 +1008,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetMessageSetId();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetMessageSetId(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1034,14 +1034,14 @@ namespace IxraRa.ZenviRio
         try {
           return (CustomerQBRequestModes)obj.GetRequestMode();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           ((QuickBooksInterop.XmlRequestBase2)obj).SetRequestMode((int)value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1060,14 +1060,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetResponseXml();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.HandleResponse(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1086,14 +1086,14 @@ namespace IxraRa.ZenviRio
         try {
           return ((QuickBooksInterop.QuickBooksConnector)obj).GetQbXmlVersion();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetQbXmlVersion(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1113,7 +1113,7 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetListId();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1132,14 +1132,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetResaleNumber();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetResaleNumber(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1158,14 +1158,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetSalesRepId();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetSalesRepId(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1184,14 +1184,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetSalesRepName();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetSalesRepName(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1210,14 +1210,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetShippingAddress();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetShippingAddress(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1236,14 +1236,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetSalesTaxCodeId();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetSalesTaxCodeId(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1262,14 +1262,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetSalesTaxCodeName();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetSalesTaxCodeName(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1288,14 +1288,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetItemSalesTaxId();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetItemSalesTaxId(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1314,14 +1314,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetItemSalesTaxName();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetItemSalesTaxName(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1340,14 +1340,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetTermsId();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetTermsId(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1366,14 +1366,14 @@ namespace IxraRa.ZenviRio
         try {
           return obj.GetTermsName();
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
       set {
         try {
           obj.SetTermsName(value);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1389,7 +1389,7 @@ namespace IxraRa.ZenviRio
       try {
         obj.Add();
       } catch(QuickBooksInterop.EngineException e) {
-        throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+        throw new ZenviRioCustomerException(e);
       }
     }
 
@@ -1403,7 +1403,7 @@ namespace IxraRa.ZenviRio
       try {
         return obj.GetRequestStatus(requestId);
       } catch(QuickBooksInterop.EngineException e) {
-        throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+        throw new ZenviRioCustomerException(e);
       }
     }
 
@@ -1416,7 +1416,7 @@ namespace IxraRa.ZenviRio
       try {
         obj.CloseConnection();
       } catch(QuickBooksInterop.EngineException e) {
-        throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+        throw new ZenviRioCustomerException(e);
       }
     }
 
@@ -1446,7 +1446,7 @@ namespace IxraRa.ZenviRio
         try {
           return obj.Configure(configurationString);
         } catch(QuickBooksInterop.EngineException e) {
-          throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+          throw new ZenviRioCustomerException(e);
         }
       }
     }
@@ -1460,7 +1460,7 @@ namespace IxraRa.ZenviRio
       try {
         obj.Delete();
       } catch(QuickBooksInterop.EngineException e) {
-        throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+        throw new ZenviRioCustomerException(e);
       }
     }
 
@@ -1474,7 +1474,7 @@ namespace IxraRa.ZenviRio
       try {
         obj.GetById(id);
       } catch(QuickBooksInterop.EngineException e) {
-        throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+        throw new ZenviRioCustomerException(e);
       }
     }
 
@@ -1488,7 +1488,7 @@ namespace IxraRa.ZenviRio
       try {
         obj.QueryByFullName(fullName);
       } catch(QuickBooksInterop.EngineException e) {
-        throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+        throw new ZenviRioCustomerException(e);
       }
     }
 
@@ -1502,7 +1502,7 @@ namespace IxraRa.ZenviRio
       try {
         return obj.GetCustomField(fieldName);
       } catch(QuickBooksInterop.EngineException e) {
-        throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+        throw new ZenviRioCustomerException(e);
       }
     }
 
@@ -1516,7 +1516,7 @@ namespace IxraRa.ZenviRio
       try {
         obj.LoadResponse(XMLData);
       } catch(QuickBooksInterop.EngineException e) {
-        throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+        throw new ZenviRioCustomerException(e);
       }
     }
 
@@ -1529,7 +1529,7 @@ namespace IxraRa.ZenviRio
       try {
         obj.Connect();
       } catch(QuickBooksInterop.EngineException e) {
-        throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+        throw new ZenviRioCustomerException(e);
       }
     }
 
@@ -1542,7 +1542,7 @@ namespace IxraRa.ZenviRio
       try {
         obj.ResetRequestState();
       } catch(QuickBooksInterop.EngineException e) {
-        throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+        throw new ZenviRioCustomerException(e);
       }
     }
 
@@ -1557,7 +1557,7 @@ namespace IxraRa.ZenviRio
       try {
         obj.SetCustomField(fieldName, fieldValue);
       } catch(QuickBooksInterop.EngineException e) {
-        throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+        throw new ZenviRioCustomerException(e);
       }
     }
 
@@ -1570,7 +1570,7 @@ namespace IxraRa.ZenviRio
       try {
         obj.Modify();
       } catch(QuickBooksInterop.EngineException e) {
-        throw new ZenviRioCustomerException((QuickBooksInterop.EngineException)e);
+        throw new ZenviRioCustomerException(e);
       }
     }
 

@@ -26,8 +26,8 @@ namespace IxraRa.ZenviRio {
 			this.wrapError = wrapError;
 			if (container != null) container.Add(this);
 			obj = newEngine(this, syncObj);
-			((IEngineState)obj).SetProductCode("ZenviRio");
-			((IEngineState)obj).SetBuildNumber("8741");
+			obj.SetProductCode("ZenviRio");
+			obj.SetBuildNumber("8741");
 			if (rtk != null) { this.rtk = rtk; RTKCheck(); }
 			else lob = LicenseManager.Validate(componentType, this);
 		}
@@ -65,12 +65,12 @@ namespace IxraRa.ZenviRio {
 		[DefaultValue("")]
 		public string QBConnectionString {
 			get { try { return ((QuickBooksConnector)obj).GetConnectionString(); } catch (EngineException ex) { throw wrapError(ex); } }
-			set { try { ((QuickBooksConnector)obj).SetConnectionString(value); } catch (EngineException ex) { throw wrapError(ex); } }
+			set { try { obj.SetConnectionString(value); } catch (EngineException ex) { throw wrapError(ex); } }
 		}
 		[DefaultValue("")]
 		public string QBXMLVersion {
-			get { try { return ((QuickBooksConnector)obj).GetQbXmlVersion(); } catch (EngineException ex) { throw wrapError(ex); } }
-			set { try { ((QuickBooksConnector)obj).SetQbXmlVersion(value); } catch (EngineException ex) { throw wrapError(ex); } }
+			get { try { return obj.GetQbXmlVersion(); } catch (EngineException ex) { throw wrapError(ex); } }
+			set { try { obj.SetQbXmlVersion(value); } catch (EngineException ex) { throw wrapError(ex); } }
 		}
 		[Browsable(false)]
 		public string QBResponseAggregate { get { return obj.ResponseXml; } }
@@ -79,12 +79,12 @@ namespace IxraRa.ZenviRio {
 			if (configurationString == "NodeID") return NodeIdentity.GetNodeId();
 			if (configurationString == "LicenseInfo") return LicenseHelper.GetLicenseInfo(product, componentType, rtk, "");
 			RTKCheck();
-			try { return ((ConnectionListener)obj).Config(configurationString); } catch (EngineException ex) { throw wrapError(ex); }
+			try { return obj.Config(configurationString); } catch (EngineException ex) { throw wrapError(ex); }
 		}
 		// Checks the licence, then runs an engine call.
 		private void Call(Action engineCall) { RTKCheck(); try { engineCall(); } catch (EngineException ex) { throw wrapError(ex); } }
-		public void OpenQBConnection() { Call(() => ((QuickBooksConnector)obj).Connect()); }
-		public void CloseQBConnection() { Call(() => ((QuickBooksConnector)obj).CloseConnection()); }
+		public void OpenQBConnection() { Call(() => obj.Connect()); }
+		public void CloseQBConnection() { Call(() => obj.CloseConnection()); }
 		public void Get(string id) { Call(() => obj.GetById(id)); }
 		public void Add() { Call(() => obj.Add()); }
 		public void Update() { Call(() => obj.Modify()); }

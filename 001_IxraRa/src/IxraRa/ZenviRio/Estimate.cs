@@ -43,7 +43,7 @@ public class Estimate
 			syncObj = new Object();
 			obj = new Estimate2(this, syncObj);
 			obj.SetProductCode("ZenviRio");
-			((IEngineState)obj).SetBuildNumber("8741");
+			obj.SetBuildNumber("8741");
 			// These calls put every property into its default state, mostly empty strings,
 			// IsActive true and request mode 0, which matches rmOnline as the default. The values
 			// match the DefaultValue attributes so the designer does not serialize them.
@@ -515,7 +515,7 @@ public class Estimate
 	public object SyncRoot {
 		// The lock object lives in the engine, so setting it here changes the lock the engine
 		// uses, not the syncObj used for event marshalling.
-		get { return ((IEngineState)obj).GetSyncRoot(); }
+		get { return obj.GetSyncRoot(); }
 		set { obj.SetSyncRoot(value); }
 	}
 	#endregion

@@ -134,7 +134,7 @@ namespace IxraRa.ZenviRio {
 		}
 		[DefaultValue("")]
 		public string TaxCodeName {
-			get { try { return ((QuickBooksInterop.ItemLine2)obj).GetSalesTaxCodeName(); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); } }
+			get { try { return obj.GetSalesTaxCodeName(); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); } }
 			set { try { obj.SetTaxCodeName(value); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); } }
 		}
 		[DefaultValue("")]
@@ -149,7 +149,7 @@ namespace IxraRa.ZenviRio {
 		/// </summary>
 		public void Dispose() {
 			if (obj != null && obj != null) {
-				((IDisposable)obj).Dispose();
+				obj.Dispose();
 			}
 			obj = null;
 		}
@@ -164,7 +164,7 @@ namespace IxraRa.ZenviRio {
 		public string[] GetDescriptiveProps() {
 			// Defers to the wrapped line only when it implements the interface. Otherwise there
 			// are no descriptive properties to report, so the result is an empty array.
-			if ((object)obj is QuickBooksInterop.IDescriptiveProps) {
+			if (obj is QuickBooksInterop.IDescriptiveProps) {
 				return ((QuickBooksInterop.IDescriptiveProps)(object)obj).GetDescriptiveProps();
 			} else
 				return new string[0];
@@ -173,7 +173,7 @@ namespace IxraRa.ZenviRio {
 		public bool GetShouldSerialize() {
 			// Returns false when the wrapped line does not implement the interface, so serializers
 			// skip it.
-			if ((object)obj is QuickBooksInterop.IDescriptiveProps) {
+			if (obj is QuickBooksInterop.IDescriptiveProps) {
 				return ((QuickBooksInterop.IDescriptiveProps)(object)obj).GetShouldSerialize();
 			} else
 				return false;
@@ -338,7 +338,7 @@ namespace IxraRa.ZenviRio {
 			m_Enumerator = enumerator;
 			Wrap = wrap;
 		}
-		protected object WrapHelper(object o) { return o == null ? null : (object)Wrap((object)o); }
+		protected object WrapHelper(object o) { return o == null ? null : Wrap(o); }
 		public EstimateItem Current { get { return (EstimateItem)WrapHelper(m_Enumerator.Current); } }
 		object IEnumerator.Current { get { return WrapHelper(m_Enumerator.Current); } }
 		public bool MoveNext() {

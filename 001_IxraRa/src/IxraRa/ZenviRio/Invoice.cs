@@ -42,15 +42,15 @@ namespace IxraRa.ZenviRio
 			return null;
 		}
 
-		public Invoice() : this((IContainer)null, (string)null)
+		public Invoice() : this(null, null)
 		{
 		}
 
-		public Invoice(string rtk) : this((IContainer)null, rtk)
+		public Invoice(string rtk) : this(null, rtk)
 		{
 		}
 
-		public Invoice(IContainer container) : this(container, (string)null)
+		public Invoice(IContainer container) : this(container, null)
 		{
 		}
 		    
@@ -78,8 +78,8 @@ namespace IxraRa.ZenviRio
 				syncObj = new object(); 
 				obj = new Invoice2(this, syncObj);
 
-			    ((IEngineState)obj).SetProductCode("ZenviRio");
-			    ((IEngineState)obj).SetBuildNumber("8741");
+			    obj.SetProductCode("ZenviRio");
+			    obj.SetBuildNumber("8741");
 				obj.SetCustomerName("");
 				obj.SetCustomerId("");
 				obj.IsVersionCompatible("");
@@ -558,7 +558,7 @@ namespace IxraRa.ZenviRio
 		{
 			get
 			{
-				return ((IEngineState)obj).GetSyncRoot();
+				return obj.GetSyncRoot();
 			}
 
 			set

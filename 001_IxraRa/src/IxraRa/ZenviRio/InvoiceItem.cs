@@ -147,7 +147,7 @@ namespace IxraRa.ZenviRio {
 		}
 		[DefaultValue("")]
 		public string TaxCodeName {
-			get { try { return ((QuickBooksInterop.ItemLine2)obj).GetSalesTaxCodeName(); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); } }
+			get { try { return obj.GetSalesTaxCodeName(); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); } }
 			set { try { obj.SetTaxCodeName(value); } catch (QuickBooksInterop.EngineException e) { throw new ZenviRioException(e); } }
 		}
 		[DefaultValue("")]
@@ -162,7 +162,7 @@ namespace IxraRa.ZenviRio {
 		/// </summary>
 		public void Dispose() {
 			if (obj != null && obj != null) {
-				((IDisposable)obj).Dispose();
+				obj.Dispose();
 			}
 			obj = null;
 		}
@@ -177,7 +177,7 @@ namespace IxraRa.ZenviRio {
 		public string[] GetDescriptiveProps() {
 			// Defers only when the wrapped line implements the interface. Otherwise the result is
 			// an empty array.
-			if ((object)obj is QuickBooksInterop.IDescriptiveProps) {
+			if (obj is QuickBooksInterop.IDescriptiveProps) {
 				return ((QuickBooksInterop.IDescriptiveProps)(object)obj).GetDescriptiveProps();
 			} else
 				return new string[0];
@@ -186,7 +186,7 @@ namespace IxraRa.ZenviRio {
 		public bool GetShouldSerialize() {
 			// Returns false when the line does not implement the interface, so serializers skip
 			// it.
-			if ((object)obj is QuickBooksInterop.IDescriptiveProps) {
+			if (obj is QuickBooksInterop.IDescriptiveProps) {
 				return ((QuickBooksInterop.IDescriptiveProps)(object)obj).GetShouldSerialize();
 			} else
 				return false;
@@ -347,7 +347,7 @@ namespace IxraRa.ZenviRio {
 			m_Enumerator = enumerator;
 			Wrap = wrap;
 		}
-		protected object WrapHelper(object o) { return o == null ? null : (object)Wrap((object)o); }
+		protected object WrapHelper(object o) { return o == null ? null : Wrap(o); }
 		public InvoiceItem Current { get { return (InvoiceItem)WrapHelper(m_Enumerator.Current); } }
 		object IEnumerator.Current { get { return WrapHelper(m_Enumerator.Current); } }
 		public bool MoveNext() {

@@ -40,8 +40,8 @@ namespace IxraRa.ZenviRio {
     /// The convenience constructors all funnel into the two-argument one; a null key means the
     /// license is taken from LicenseManager.
     /// </summary>
-    public Item() : this((IContainer) null,null) {}
-    public Item(string rtk) : this((IContainer) null,rtk) {}
+    public Item() : this(null,null) {}
+    public Item(string rtk) : this(null,rtk) {}
     public Item(IContainer container) : this(container,null) {}
 
     private bool rtk_pass = false;
@@ -60,7 +60,7 @@ namespace IxraRa.ZenviRio {
   obj = new ItemEngine(this, syncObj);
     
     obj.SetProductCode("ZenviRio");
-    ((IEngineState)obj).SetBuildNumber("8741");
+    obj.SetBuildNumber("8741");
 
     // These values mirror the DefaultValue attributes on the matching properties: empty strings,
     // "0" for the three inventory figures, and 0 for the two enums. The designer omits a property
@@ -406,7 +406,7 @@ namespace IxraRa.ZenviRio {
     public object SyncRoot {
       // The lock object is held by the engine, not by this wrapper, so callers that set it share
       // it with the engine.
-      get { return ((IEngineState)obj).GetSyncRoot(); }
+      get { return obj.GetSyncRoot(); }
       set { obj.SetSyncRoot(value); }
     }
 
@@ -1080,7 +1080,7 @@ namespace IxraRa.ZenviRio {
     public void GetByName( string fullName ) {
       RTKCheck();
       try{
-        ((NamedRecordRequestBase)obj).QueryByFullName( fullName );
+        obj.QueryByFullName( fullName );
       }
       catch (EngineException cee) {
         throw new ZenviRioItemException(cee);

@@ -103,7 +103,7 @@ namespace IxraRa.ZenviRio {
         this.syncObj = new object();
         this.obj = new ItemReceipt(this, this.syncObj);
         this.obj.SetProductCode("ZenviRio");
-        ((IEngineState)this.obj).SetBuildNumber("8741");
+        obj.SetBuildNumber("8741");
 
         this.obj.IsVersionSupported("");
         ((VendorTransactionBase)this.obj).SetApAccountListId("");
@@ -269,7 +269,7 @@ namespace IxraRa.ZenviRio {
           // ReportEventError, because that would raise OnError again from inside a failing OnError
           // handler.
           EngineException ex = new EngineException(our_ex, -1, "An unhandled error occurred in the Error event handler: " + our_ex.Message);
-          obj.ReportError((Exception)ex);
+          obj.ReportError(ex);
         }
       }
     }
@@ -306,7 +306,7 @@ namespace IxraRa.ZenviRio {
           // OnError event and then passed to the engine's error reporting.
           EngineException ex = new EngineException(our_ex, -1, "An unhandled error occurred in the SSLServerAuthentication event handler: " + our_ex.Message);
           this.ReportEventError(ex);
-          obj.ReportError((Exception)ex);
+          obj.ReportError(ex);
         }
         // Written back after the try block, so the value left in the event args is returned even
         // when the handler threw.
@@ -338,7 +338,7 @@ namespace IxraRa.ZenviRio {
         catch (Exception our_ex) {
           EngineException ex = new EngineException(our_ex, -1, "An unhandled error occurred in the SSLStatus event handler: " + our_ex.Message);
           this.ReportEventError(ex);
-          obj.ReportError((Exception)ex);
+          obj.ReportError(ex);
         }
       }
     }
@@ -367,7 +367,7 @@ namespace IxraRa.ZenviRio {
         catch (Exception our_ex) {
           EngineException ex = new EngineException(our_ex, -1, "An unhandled error occurred in the Status event handler: " + our_ex.Message);
           this.ReportEventError(ex);
-          obj.ReportError((Exception)ex);
+          obj.ReportError(ex);
         }
       }
     }
@@ -397,7 +397,7 @@ namespace IxraRa.ZenviRio {
         catch (Exception our_ex) {
           EngineException ex = new EngineException(our_ex, -1, "An unhandled error occurred in the Warning event handler: " + our_ex.Message);
           this.ReportEventError(ex);
-          obj.ReportError((Exception)ex);
+          obj.ReportError(ex);
         }
       }
     }
@@ -471,7 +471,7 @@ namespace IxraRa.ZenviRio {
       // Forwarded to the engine, so locking on this object serializes callers with the engine's
       // own internal locking.
       get {
-        return ((IEngineState)this.obj).GetSyncRoot();
+        return obj.GetSyncRoot();
       }
       set {
         this.obj.SetSyncRoot(value);

@@ -308,7 +308,7 @@ namespace IxraRa.ZenviRio {
             // still reach the engine object, which may now be disposed.
             if ((obj != null)
                         && (obj is System.IDisposable)) {
-                ((System.IDisposable)obj).Dispose();
+                obj.Dispose();
             }
             obj = null;
         }
@@ -326,7 +326,7 @@ namespace IxraRa.ZenviRio {
         /// </summary>
         [System.ComponentModel.EditorBrowsable(EditorBrowsableState.Never)]
         public string[] GetDescriptiveProps() {
-            return (((object)obj is QuickBooksInterop.IDescriptiveProps) ?
+            return ((obj is QuickBooksInterop.IDescriptiveProps) ?
                 ((QuickBooksInterop.IDescriptiveProps)(object)obj).GetDescriptiveProps() :
                 new string[] { });
         }
@@ -336,7 +336,7 @@ namespace IxraRa.ZenviRio {
         /// </summary>
         [System.ComponentModel.EditorBrowsable(EditorBrowsableState.Never)]
         public bool GetShouldSerialize() {
-            return (((object)obj is QuickBooksInterop.IDescriptiveProps) ?
+            return ((obj is QuickBooksInterop.IDescriptiveProps) ?
                 ((QuickBooksInterop.IDescriptiveProps)(object)obj).GetShouldSerialize() :
                 false);
         }

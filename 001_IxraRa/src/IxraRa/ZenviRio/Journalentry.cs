@@ -378,7 +378,7 @@ namespace IxraRa.ZenviRio
 		/// <summary>
 		/// Creates a new Journalentry object.
 		/// </summary>
-		public Journalentry() : this( null  , (string) null )
+		public Journalentry() : this( null  , null )
 		{
 		}
 
@@ -396,7 +396,7 @@ namespace IxraRa.ZenviRio
 		/// Creates a new Journalentry object.
 		/// </summary>
 		/// <param name="container">IContainer object</param>
-		public Journalentry( System.ComponentModel.IContainer container ) :  this( container  , (string) null )
+		public Journalentry( System.ComponentModel.IContainer container ) :  this( container  , null )
 		{
 		}
 
@@ -420,7 +420,7 @@ namespace IxraRa.ZenviRio
 				syncObj = new object();
 				obj = new QuickBooksInterop.JournalEntry(this, syncObj);
 				obj.F("ZenviRio");
-				((QuickBooksInterop.IEngineState)obj).C("8741");
+				obj.C("8741");
 				obj.SetAdjustment(0);
 				obj.SetConnectionString("");
 				obj.SetRequestMode(0);
@@ -962,7 +962,7 @@ namespace IxraRa.ZenviRio
 		{
 			// The getter and setter go to the engine, so the object returned may differ from
 			// syncObj, which is used for event marshalling.
-			get { return ((QuickBooksInterop.IEngineState)obj).e(); }
+			get { return obj.e(); }
 			set { obj.RH(value); }
 		}
 		#endregion

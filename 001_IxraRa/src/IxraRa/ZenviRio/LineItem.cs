@@ -101,7 +101,7 @@ namespace IxraRa.ZenviRio {
         public System.String ClassId {
             get {
                 try {
-                    return ((QuickBooksInterop.ItemLine2)obj).GetClassId();
+                    return obj.GetClassId();
                 }
                 catch (QuickBooksInterop.EngineException x) {
                     throw new ZenviRioException(x);
@@ -507,7 +507,7 @@ namespace IxraRa.ZenviRio {
         public System.String TaxCodeName {
             get {
                 try {
-                    return ((QuickBooksInterop.ItemLine2)obj).GetSalesTaxCodeName();
+                    return obj.GetSalesTaxCodeName();
                 }
                 catch (QuickBooksInterop.EngineException x) {
                     throw new ZenviRioException(x);
@@ -550,7 +550,7 @@ namespace IxraRa.ZenviRio {
         public void Dispose() {
             if ((obj != null)
                         && (obj is System.IDisposable)) {
-                ((System.IDisposable)obj).Dispose();
+                obj.Dispose();
             }
             obj = null;
         }
@@ -567,7 +567,7 @@ namespace IxraRa.ZenviRio {
         /// </summary>
         [System.ComponentModel.EditorBrowsable(EditorBrowsableState.Never)]
         public string[] GetDescriptiveProps() {
-            return (((object)obj is QuickBooksInterop.IDescriptiveProps) ?
+            return ((obj is QuickBooksInterop.IDescriptiveProps) ?
                 ((QuickBooksInterop.IDescriptiveProps)(object)obj).GetDescriptiveProps() :
                 new string[] { });
         }
@@ -576,7 +576,7 @@ namespace IxraRa.ZenviRio {
         /// </summary>
         [System.ComponentModel.EditorBrowsable(EditorBrowsableState.Never)]
         public bool GetShouldSerialize() {
-            return (((object)obj is QuickBooksInterop.IDescriptiveProps) ?
+            return ((obj is QuickBooksInterop.IDescriptiveProps) ?
                 ((QuickBooksInterop.IDescriptiveProps)(object)obj).GetShouldSerialize() :
                 false);
         }

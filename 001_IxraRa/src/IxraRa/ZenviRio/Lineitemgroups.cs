@@ -89,7 +89,7 @@ namespace IxraRa.ZenviRio {
 		[Browsable(false)]
 		public Object SyncRoot {
 			get {
-				return ((IEngineState)obj).GetSyncRoot();
+				return obj.GetSyncRoot();
 			}
 			set {
 				obj.SetSyncRoot(value);
@@ -101,8 +101,8 @@ namespace IxraRa.ZenviRio {
 
 
 		#region Constructors and Destructors
-		public Lineitemgroups() : this((System.ComponentModel.IContainer)null, null) {}
-		public Lineitemgroups(string rtk) : this((System.ComponentModel.IContainer)null, rtk) {}
+		public Lineitemgroups() : this(null, null) {}
+		public Lineitemgroups(string rtk) : this(null, rtk) {}
 		public Lineitemgroups(System.ComponentModel.IContainer container) : this(container, null) {}
 		public Lineitemgroups(System.ComponentModel.IContainer container, string rtk) {
 			if (container != null) container.Add(this);
@@ -118,7 +118,7 @@ namespace IxraRa.ZenviRio {
 
 
 				obj.SetProductCode("ZenviRio");
-				((IEngineState)obj).SetBuild("8741");
+				obj.SetBuild("8741");
 				// Defaults are pushed into the engine up front; an EngineException here is
 				// swallowed so construction still completes.
 				obj.SetItemGroupRefName("");
@@ -224,7 +224,7 @@ namespace IxraRa.ZenviRio {
 					// An exception from a handler is wrapped with code -1 and passed to the engine
 					// instead of propagating to the caller.
 					EngineException x = new EngineException(ex, -1, "An unhandled error occurred in the Error event handler: " + ex.Message);
-					obj.ReportError((Exception)x);
+					obj.ReportError(x);
 				}
 			}
 		}

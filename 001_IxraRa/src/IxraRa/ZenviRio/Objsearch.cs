@@ -359,7 +359,7 @@ set {}
   public object SyncRoot {
     // The lock object is shared with the engine, so callers that lock SyncRoot serialize against
     // the engine's own use of it.
-    get { return ((IEngineState) obj).GetSyncRoot(); }
+    get { return obj.GetSyncRoot(); }
     set { obj.SetSyncRoot(value); }
   }
 

@@ -95,7 +95,7 @@ public class PurchaseOrderItem: System.ICloneable, System.IDisposable, QuickBook
 		  {
 			  try
 				{
-					return ((ItemLine2)obj).GetAmount();
+					return obj.GetAmount();
 				}
 			  catch(QuickBooksInterop.EngineException ex)
 				{
@@ -752,7 +752,7 @@ public class PurchaseOrderItem: System.ICloneable, System.IDisposable, QuickBook
     {
       if (obj != null && this.obj is System.IDisposable)
       {
-        ((System.IDisposable)this.obj).Dispose();
+        obj.Dispose();
       }
       // The field is cleared even when the engine object is not disposable, so the wrapper is
       // unusable after Dispose in both cases.
@@ -783,7 +783,7 @@ public class PurchaseOrderItem: System.ICloneable, System.IDisposable, QuickBook
           // returns an empty array rather than null, so callers can enumerate the result without a
           // null check.
           if (obj is IDescriptiveObject)
-              return ((IDescriptiveObject)obj).GetDescriptiveProps();
+              return obj.GetDescriptiveProps();
           else
               return new string[0];
   }
@@ -802,7 +802,7 @@ public class PurchaseOrderItem: System.ICloneable, System.IDisposable, QuickBook
    // Returns false when the engine object gives no serialization hint, which also covers the null
    // object after Dispose.
    if(obj is IDescriptiveObject)
-    return ((IDescriptiveObject)obj).GetShouldSerialize();
+    return obj.GetShouldSerialize();
    else
     return false;
 	  }

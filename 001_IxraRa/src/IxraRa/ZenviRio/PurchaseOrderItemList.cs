@@ -38,7 +38,7 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
         throw new System.NotSupportedException("Operation prohibited: list is read-only.");
       // Only the engine line is stored, not the wrapper. Later changes through the passed item
       // therefore reach the stored element.
-      this.m_List.Add(UnwrapHelper((object)value));
+      this.m_List.Add(UnwrapHelper(value));
     }
 
     /// <summary>
@@ -50,7 +50,7 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
     {
       // Membership is tested on the unwrapped engine object. Two wrappers over the same line count
       // as the same element.
-      return this.m_List.Contains(UnwrapHelper((object)value));
+      return this.m_List.Contains(UnwrapHelper(value));
     }
 
     /// <summary>
@@ -60,7 +60,7 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
     /// </summary>
     public int IndexOf(PurchaseOrderItem value)
     {
-      return this.m_List.IndexOf(UnwrapHelper((object)value));
+      return this.m_List.IndexOf(UnwrapHelper(value));
     }
 
     /// <summary>
@@ -72,7 +72,7 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
     {
       if (readOnly)
         throw new System.NotSupportedException("Operation prohibited: list is read-only.");
-      this.m_List.Insert(index, UnwrapHelper((object)value));
+      this.m_List.Insert(index, UnwrapHelper(value));
     }
 
     /// <summary>
@@ -86,8 +86,8 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
         throw new System.NotSupportedException("Operation prohibited: list is read-only.");
       // The result is whether the element was present before removal. Removing an absent item
       // returns false and leaves the list unchanged.
-      bool contains = m_List.Contains(UnwrapHelper((object)value));
-      m_List.Remove(UnwrapHelper((object)value));
+      bool contains = m_List.Contains(UnwrapHelper(value));
+      m_List.Remove(UnwrapHelper(value));
       return contains;	      
     }
 
@@ -110,7 +110,7 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
       if (readOnly)
         throw new System.NotSupportedException("Operation prohibited: list is read-only.");
       // The return value is the underlying list's Add result, normally the new element's index.
-      return this.m_List.Add(UnwrapHelper((object)value));
+      return this.m_List.Add(UnwrapHelper(value));
     }
 
     /// <summary>
@@ -120,7 +120,7 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
     /// </summary>
     public bool Contains(object value)
     {
-      return this.m_List.Contains(UnwrapHelper((object)value));
+      return this.m_List.Contains(UnwrapHelper(value));
     }
 
     /// <summary>
@@ -130,7 +130,7 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
     /// </summary>
     public int IndexOf(object value)
     {
-      return this.m_List.IndexOf(UnwrapHelper((object)value));
+      return this.m_List.IndexOf(UnwrapHelper(value));
     }
 
     /// <summary>
@@ -142,7 +142,7 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
     {
       if (readOnly)
         throw new System.NotSupportedException("Operation prohibited: list is read-only.");
-      this.m_List.Insert(index, UnwrapHelper((object)value));
+      this.m_List.Insert(index, UnwrapHelper(value));
     }
 
     object System.Collections.IList.this[int index]
@@ -169,7 +169,7 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
     {
       if (readOnly)
         throw new System.NotSupportedException("Operation prohibited: list is read-only.");
-      this.m_List.Remove(UnwrapHelper((object)value));
+      this.m_List.Remove(UnwrapHelper(value));
     }
 
     public void CopyTo(Array array, int index)
@@ -319,7 +319,7 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
         {
 	    if (readOnly)
 		throw new System.NotSupportedException("Operation prohibited: list is read-only.");
-          this.m_List[index] = UnwrapHelper((object)value);
+          this.m_List[index] = UnwrapHelper(value);
 	}
     }
 
@@ -339,7 +339,7 @@ public sealed class PurchaseOrderItemList : ICloneable, System.Collections.Gener
       ItemList coll = new ItemList();
       for(int i=0; i < Count; i++)
       {
-        coll.Add(UnwrapHelper((IxraRa.ZenviRio.PurchaseOrderItem)((IxraRa.ZenviRio.PurchaseOrderItem)this[i]).Clone()));
+        coll.Add(UnwrapHelper((IxraRa.ZenviRio.PurchaseOrderItem)this[i].Clone()));
       }
       return new PurchaseOrderItemList(coll, readOnly);
     }

@@ -61,17 +61,17 @@ namespace IxraRa.ZenviRio
 		}
 		
 		public Purchaseorder() 
-			: this(null as System.ComponentModel.IContainer, (String)null)
+			: this(null, null)
 		{
 		}
 		
 		public Purchaseorder(string rtk) 
-			: this(null as System.ComponentModel.IContainer, rtk)
+			: this(null, rtk)
 		{
 		}
 		
 		public Purchaseorder(System.ComponentModel.IContainer container) 
-			: this(container, (String)null)
+			: this(container, null)
 		{
 		}
 		
@@ -89,8 +89,8 @@ namespace IxraRa.ZenviRio
 			try {
 				syncObj = new Object();
 				obj = new QuickBooksInterop.PurchaseOrder(this, syncObj);
-				((IEngineState)obj).SetProductCode("ZenviRio"); 
-				((IEngineState)obj).SetBuildNumber("8741"); 
+				obj.SetProductCode("ZenviRio"); 
+				obj.SetBuildNumber("8741"); 
 				
 				obj.FindFieldIndex(""); // DueDate
 				obj.SetExpectedDate(""); // ExpectedDate
@@ -526,7 +526,7 @@ namespace IxraRa.ZenviRio
 		public System.Object SyncRoot {
 			// Reads from and writes to the engine, so the lock object is the engine's own, not
 			// syncObj.
-			get { return ((IEngineState)obj).GetSyncRoot(); }
+			get { return obj.GetSyncRoot(); }
 			
 			set { obj.SetSyncRoot(value); }
 		}

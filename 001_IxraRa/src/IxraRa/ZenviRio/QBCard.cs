@@ -162,7 +162,7 @@ namespace IxraRa.ZenviRio
 			if(obj != null)
 				if (obj is IDisposable)
 				{
-					((IDisposable)obj).Dispose();
+					obj.Dispose();
 				}
 			obj = null;
 		}
@@ -178,7 +178,7 @@ namespace IxraRa.ZenviRio
 		public string[] GetDescriptiveProps()
 		{
 			// Returns an empty array when the engine object does not describe its own properties.
-			if ((object)obj is QuickBooksInterop.IDescriptiveProps)
+			if (obj is QuickBooksInterop.IDescriptiveProps)
 				return ((QuickBooksInterop.IDescriptiveProps)(object)obj).GetDescriptiveProps();
 			else
 				return new string[] {};
@@ -187,7 +187,7 @@ namespace IxraRa.ZenviRio
 		[EditorBrowsable(EditorBrowsableState.Never)]
 		public bool GetShouldSerialize()
 		{
-			if ((object)obj is QuickBooksInterop.IDescriptiveProps)
+			if (obj is QuickBooksInterop.IDescriptiveProps)
 				return ((QuickBooksInterop.IDescriptiveProps)(object)obj).GetShouldSerialize();
 			return false;
 		}

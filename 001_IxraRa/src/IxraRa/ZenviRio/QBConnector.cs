@@ -919,15 +919,15 @@ namespace IxraRa.ZenviRio
                 // used in both places for the marshalled wait to coordinate with the engine.
                 syncObj = new object();
                 obj = new QuickBooksInterop.QuickBooksServer(this, syncObj);
-                ((QuickBooksInterop.IEngineState)obj).SetProductCode("ZenviRio");
-                ((QuickBooksInterop.IEngineState)obj).SetBuildNumber("8741");
+                obj.SetProductCode("ZenviRio");
+                obj.SetBuildNumber("8741");
                 // These defaults match the DefaultValue attributes on LocalPort (2080),
                 // SSLAuthenticateClients (false), SSLProvider (0, automatic) and Timeout (30). The
                 // designer omits properties that equal their DefaultValue, so keep both in step.
                 obj.SetLocalPort(2080);
-                obj.SetSSLAuthenticateClients((Boolean)false);
-                obj.SetSSLProvider((Int32)0);
-                obj.SetTimeout((Int32)30);
+                obj.SetSSLAuthenticateClients(false);
+                obj.SetSSLProvider(0);
+                obj.SetTimeout(30);
             }
             catch (QuickBooksInterop.EngineException)
             {
@@ -1099,11 +1099,11 @@ namespace IxraRa.ZenviRio
             get
             {
                 // The sync root belongs to the engine. This property only exposes it.
-                return ((QuickBooksInterop.IEngineState)obj).GetSyncRoot();
+                return obj.GetSyncRoot();
             }
             set
             {
-                obj.SetSyncRoot((object) value);
+                obj.SetSyncRoot(value);
             }
         }
 
@@ -1154,7 +1154,7 @@ namespace IxraRa.ZenviRio
         /// <summary>
         /// Null by default, in which case handlers run on whatever thread raises the event.
         /// </summary>
-        [DefaultValue((string)null)]
+        [DefaultValue(null)]
         [Browsable(true)]
         [Description("If set to a valid Control, all event calls are synchronized through it.")]
         public SynchronizationContext InvokeThrough
@@ -1314,7 +1314,7 @@ namespace IxraRa.ZenviRio
             {
                 try
                 {
-                    return ((QuickBooksInterop.ListenerState)obj).IsListening();
+                    return obj.IsListening();
                 }
                 catch (QuickBooksInterop.EngineException ex)
                 {

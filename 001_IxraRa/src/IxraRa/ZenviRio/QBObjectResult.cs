@@ -85,7 +85,7 @@ public class QBObjectResult: System.ICloneable, System.IDisposable, QuickBooksIn
     {
       if (obj != null && this.obj is System.IDisposable)
       {
-        ((System.IDisposable)this.obj).Dispose();
+        obj.Dispose();
   }
       this.obj = null;
     }
@@ -112,7 +112,7 @@ public class QBObjectResult: System.ICloneable, System.IDisposable, QuickBooksIn
           // Returns an empty array instead of null when the engine item offers no descriptive
           // properties.
           if (obj is IDescriptiveObject)
-              return ((IDescriptiveObject)obj).GetDescriptiveProps();
+              return obj.GetDescriptiveProps();
           else
               return new string[0];
   }
@@ -129,8 +129,8 @@ public class QBObjectResult: System.ICloneable, System.IDisposable, QuickBooksIn
   public bool GetShouldSerialize()
   {
    // Returns false when no descriptive engine object is present, including after Dispose.
-   if((object)obj is IDescriptiveObject)
-    return ((IDescriptiveObject)obj).GetShouldSerialize();
+   if(obj is IDescriptiveObject)
+    return obj.GetShouldSerialize();
    else
     return false;
 	  }

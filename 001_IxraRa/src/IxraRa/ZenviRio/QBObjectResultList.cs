@@ -174,7 +174,7 @@ namespace IxraRa.ZenviRio {
 			QuickBooksInterop.ItemList clonedList = new QuickBooksInterop.ItemList();
 			for (int i = 0; i < this.Count; i++)
 			{
-				clonedList.Add(UnwrapHelper(((QBObjectResult)this[i]).Clone()));
+				clonedList.Add(UnwrapHelper(this[i].Clone()));
 			}
 			return new QBObjectResultList(clonedList, readOnly);
 		}

@@ -397,7 +397,7 @@ namespace IxraRa.ZenviRio {
     public void Dispose() {
       if ((obj != null)) {
         if ((obj is System.IDisposable)) {
-          ((System.IDisposable)(obj)).Dispose();
+          obj.Dispose();
         }
       }
       // After Dispose, every property throws NullReferenceException, which is not converted to
@@ -420,7 +420,7 @@ namespace IxraRa.ZenviRio {
     [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)]
     public string[] GetDescriptiveProps() {
       if ((obj is QuickBooksInterop.IDescriptiveProps)) {
-        return ((QuickBooksInterop.IDescriptiveProps)(obj)).GetDescriptiveProps();
+        return obj.GetDescriptiveProps();
       }
       else {
         return new string[] {  };
@@ -431,7 +431,7 @@ namespace IxraRa.ZenviRio {
     public bool GetShouldSerialize() {
       // This returns false when the engine object cannot report whether it should be serialized.
       if ((obj is QuickBooksInterop.IDescriptiveProps)) {
-        return ((QuickBooksInterop.IDescriptiveProps)(obj)).GetShouldSerialize();
+        return obj.GetShouldSerialize();
       }
       else {
         return false;

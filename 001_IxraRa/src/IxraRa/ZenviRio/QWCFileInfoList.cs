@@ -171,7 +171,7 @@ namespace IxraRa.ZenviRio {
 			QuickBooksInterop.ItemList clonedList = new QuickBooksInterop.ItemList();
 			for (int i = 0; i < this.Count; i++)
 			{
-				clonedList.Add(UnwrapHelper(((QWCFileInfo)this[i]).Clone()));
+				clonedList.Add(UnwrapHelper(this[i].Clone()));
 			}
 			return new QWCFileInfoList(clonedList, readOnly);
 		}

@@ -151,7 +151,7 @@ namespace IxraRa.ZenviRio
                 syncObj = new object();
                 obj = new QuickBooksInterop.ListQuery(this, syncObj);
                 obj.SetComponentName("ZenviRio"); //component name
-                ((QuickBooksInterop.IEngineState)obj).SetBuildNumber("8741"); // build number
+                obj.SetBuildNumber("8741"); // build number
                 obj.SetIsActive(true);
                 obj.SetIsTaxable(false);
                 obj.SetListType(0);
@@ -1200,7 +1200,7 @@ namespace IxraRa.ZenviRio
         {
             // Reads and writes go to the engine, so this component and the engine share the same
             // lock object.
-            get { return ((QuickBooksInterop.IEngineState)obj).GetSyncRoot(); }
+            get { return obj.GetSyncRoot(); }
             set { obj.SetSyncRoot(value); }
         }
         #endregion

@@ -66,7 +66,7 @@ namespace IxraRa.ZenviRio
 				// before the engine is created.
 				syncObj = new Object();
 				obj = new QuickBooksInterop.ObjectQuery(this, syncObj);obj.SetProductCode("ZenviRio");
-				((QuickBooksInterop.IEngineState)(obj)).SetBuildNumber("8741");
+				obj.SetBuildNumber("8741");
 				obj.AddDataExt("");
 				obj.SetEntityKind("");
 				obj.SetConnectionString("");
@@ -393,7 +393,7 @@ namespace IxraRa.ZenviRio
 		[Browsable(false),DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden),Description("Gets or sets an object that can be used to synchronize access to this component.")]
 		public object SyncRoot
 		{
-			get { return ((QuickBooksInterop.IEngineState)(obj)).GetSyncRoot(); }
+			get { return obj.GetSyncRoot(); }
 			set { obj.SetSyncRoot(value); }
 		}
 

@@ -65,7 +65,7 @@ namespace IxraRa.ZenviRio {
 				syncObj = new object();
 				obj = new WebConnectorServer(this, syncObj);
 				obj.F("ZenviRio");
-				((IEngineState)obj).C("8741");
+				obj.C("8741");
 				// A new component never overwrites an existing QWC file unless Overwrite is set.
 				obj.SetOverwriteAllowed(false);
 			}
@@ -227,7 +227,7 @@ namespace IxraRa.ZenviRio {
 					// Marshal only when an invoker is set and the caller is not already on that
 					// context. Posting to the current context and then waiting for it would block
 					// the only thread that could run the handler.
-					if (invoker != null && (object)invoker != System.Threading.SynchronizationContext.Current) {
+					if (invoker != null && invoker != System.Threading.SynchronizationContext.Current) {
 						this.InvokeEvent(OnAuthenticate, e);
 					} else
 						OnAuthenticate(this, e);
@@ -238,7 +238,7 @@ namespace IxraRa.ZenviRio {
 					// exchange.
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the Authenticate event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i((Exception) wue);
+					obj.i(wue);
 				}
 				accept[0] = e._Accept;
 				busy[0] = e._Busy;
@@ -270,7 +270,7 @@ namespace IxraRa.ZenviRio {
 				e._ErrorMessage = errorMessage[0];
 				e._WarningMessage = warningMessage[0];
 				try {
-					if (invoker != null && (object)invoker != System.Threading.SynchronizationContext.Current) {
+					if (invoker != null && invoker != System.Threading.SynchronizationContext.Current) {
 						this.InvokeEvent(OnClientVersion, e);
 					} else
 						OnClientVersion(this, e);
@@ -278,7 +278,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the ClientVersion event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i((Exception) wue);
+					obj.i(wue);
 				}
 				requiredVersion[0] = e._RequiredVersion;
 				errorMessage[0] = e._ErrorMessage;
@@ -304,7 +304,7 @@ namespace IxraRa.ZenviRio {
 				e._SessionTicket = sessionTicket;
 				e._ResponseMessage = responseMessage[0];
 				try {
-					if (invoker != null && (object)invoker != System.Threading.SynchronizationContext.Current) {
+					if (invoker != null && invoker != System.Threading.SynchronizationContext.Current) {
 						this.InvokeEvent(OnCloseConnection, e);
 					} else
 						OnCloseConnection(this, e);
@@ -312,7 +312,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the CloseConnection event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i((Exception) wue);
+					obj.i(wue);
 				}
 				responseMessage[0] = e._ResponseMessage;
 			}
@@ -339,7 +339,7 @@ namespace IxraRa.ZenviRio {
 				e._ErrorMessage = errorMessage;
 				e._CompanyFile = companyFile[0];
 				try {
-					if (invoker != null && (object)invoker != System.Threading.SynchronizationContext.Current) {
+					if (invoker != null && invoker != System.Threading.SynchronizationContext.Current) {
 						this.InvokeEvent(OnConnectionError, e);
 					} else
 						OnConnectionError(this, e);
@@ -347,7 +347,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the ConnectionError event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i((Exception) wue);
+					obj.i(wue);
 				}
 				companyFile[0] = e._CompanyFile;
 			}
@@ -372,7 +372,7 @@ namespace IxraRa.ZenviRio {
 				e._ErrorCode = errorCode;
 				e._Description = description;
 				try {
-					if (invoker != null && (object)invoker != System.Threading.SynchronizationContext.Current) {
+					if (invoker != null && invoker != System.Threading.SynchronizationContext.Current) {
 						this.InvokeEvent(OnError, e);
 					} else
 						OnError(this, e);
@@ -381,7 +381,7 @@ namespace IxraRa.ZenviRio {
 					// This method does not call ReportEventError, so an exception thrown by an
 					// OnError handler is not fed back into OnError.
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the Error event handler: " + ex.Message);
-					obj.i((Exception) wue);
+					obj.i(wue);
 				}
 			}
 			
@@ -404,7 +404,7 @@ namespace IxraRa.ZenviRio {
 				e._SessionTicket = sessionTicket;
 				e._URL = URL[0];
 				try {
-					if (invoker != null && (object)invoker != System.Threading.SynchronizationContext.Current) {
+					if (invoker != null && invoker != System.Threading.SynchronizationContext.Current) {
 						this.InvokeEvent(OnGetInteractiveURL, e);
 					} else
 						OnGetInteractiveURL(this, e);
@@ -412,7 +412,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the GetInteractiveURL event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i((Exception) wue);
+					obj.i(wue);
 				}
 				URL[0] = e._URL;
 			}
@@ -438,7 +438,7 @@ namespace IxraRa.ZenviRio {
 				e._InteractiveMode = interactiveMode[0];
 				e._ErrorMessage = errorMessage[0];
 				try {
-					if (invoker != null && (object)invoker != System.Threading.SynchronizationContext.Current) {
+					if (invoker != null && invoker != System.Threading.SynchronizationContext.Current) {
 						this.InvokeEvent(OnGetLastError, e);
 					} else
 						OnGetLastError(this, e);
@@ -446,7 +446,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the GetLastError event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i((Exception) wue);
+					obj.i(wue);
 				}
 				pause[0] = e._Pause;
 				interactiveMode[0] = e._InteractiveMode;
@@ -472,7 +472,7 @@ namespace IxraRa.ZenviRio {
 				e._SessionTicket = sessionTicket;
 				e._Response = response[0];
 				try {
-					if (invoker != null && (object)invoker != System.Threading.SynchronizationContext.Current) {
+					if (invoker != null && invoker != System.Threading.SynchronizationContext.Current) {
 						this.InvokeEvent(OnInteractiveDone, e);
 					} else
 						OnInteractiveDone(this, e);
@@ -480,7 +480,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the InteractiveDone event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i((Exception) wue);
+					obj.i(wue);
 				}
 				response[0] = e._Response;
 			}
@@ -505,7 +505,7 @@ namespace IxraRa.ZenviRio {
 				e._ReasonMessage = reasonMessage;
 				e._ResponseMessage = responseMessage[0];
 				try {
-					if (invoker != null && (object)invoker != System.Threading.SynchronizationContext.Current) {
+					if (invoker != null && invoker != System.Threading.SynchronizationContext.Current) {
 						this.InvokeEvent(OnInteractiveRejected, e);
 					} else
 						OnInteractiveRejected(this, e);
@@ -513,7 +513,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the InteractiveRejected event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i((Exception) wue);
+					obj.i(wue);
 				}
 				responseMessage[0] = e._ResponseMessage;
 			}
@@ -542,7 +542,7 @@ namespace IxraRa.ZenviRio {
 				e._Success = success;
 				e._PercentDone = percentDone[0];
 				try {
-					if (invoker != null && (object)invoker != System.Threading.SynchronizationContext.Current) {
+					if (invoker != null && invoker != System.Threading.SynchronizationContext.Current) {
 						this.InvokeEvent(OnReceiveResponse, e);
 					} else
 						OnReceiveResponse(this, e);
@@ -550,7 +550,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the ReceiveResponse event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i((Exception) wue);
+					obj.i(wue);
 				}
 				percentDone[0] = e._PercentDone;
 			}
@@ -581,7 +581,7 @@ namespace IxraRa.ZenviRio {
 				e._QBXMLMinorVersion = QBXMLMinorVersion;
 				e._Request = request[0];
 				try {
-					if (invoker != null && (object)invoker != System.Threading.SynchronizationContext.Current) {
+					if (invoker != null && invoker != System.Threading.SynchronizationContext.Current) {
 						this.InvokeEvent(OnSendRequest, e);
 					} else
 						OnSendRequest(this, e);
@@ -589,7 +589,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the SendRequest event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i((Exception) wue);
+					obj.i(wue);
 				}
 				request[0] = e._Request;
 			}
@@ -613,7 +613,7 @@ namespace IxraRa.ZenviRio {
 				e.Charset = obj.f();
 				e._Version = version[0];
 				try {
-					if (invoker != null && (object)invoker != System.Threading.SynchronizationContext.Current) {
+					if (invoker != null && invoker != System.Threading.SynchronizationContext.Current) {
 						this.InvokeEvent(OnServerVersion, e);
 					} else
 						OnServerVersion(this, e);
@@ -621,7 +621,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the ServerVersion event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i((Exception) wue);
+					obj.i(wue);
 				}
 				version[0] = e._Version;
 			}

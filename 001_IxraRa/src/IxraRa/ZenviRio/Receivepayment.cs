@@ -43,8 +43,8 @@ namespace IxraRa.ZenviRio
       try {
         syncObj = new object();
         obj = new ReceivePayment(this, syncObj);
-        ((IEngineState)obj).SetCharset("ZenviRio");
-        ((IEngineState)obj).C("8741");
+        obj.SetCharset("ZenviRio");
+        obj.C("8741");
         obj.SetTotalAmount("0");
         obj.SetArAccountName("");
         obj.SetArAccountId("");
@@ -523,7 +523,7 @@ namespace IxraRa.ZenviRio
     public object SyncRoot {
       // Reads and writes the object held by the engine, not syncObj, which is used internally to
       // serialise event marshalling.
-      get { return ((IEngineState)obj).e(); }
+      get { return obj.e(); }
       set { obj.RH(value); }
     }
 

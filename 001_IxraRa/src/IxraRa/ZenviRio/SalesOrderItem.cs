@@ -443,7 +443,7 @@ namespace IxraRa.ZenviRio {
     public string TaxCodeName {
       get {
         try {
-          return ((QuickBooksInterop.ItemLine2)(obj)).GetSalesTaxCodeName();
+          return obj.GetSalesTaxCodeName();
         }
         catch (QuickBooksInterop.EngineException ex) {
           throw new ZenviRioException(ex);
@@ -486,7 +486,7 @@ namespace IxraRa.ZenviRio {
     public void Dispose() {
       if ((obj != null)) {
         if ((obj != null)) {
-          ((System.IDisposable)(obj)).Dispose();
+          obj.Dispose();
         }
       }
       // After this, every property and Clone throw NullReferenceException, not ZenviRioException.
@@ -507,7 +507,7 @@ namespace IxraRa.ZenviRio {
     [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)]
     public string[] GetDescriptiveProps() {
       if ((obj is QuickBooksInterop.IDescriptiveProps)) {
-        return ((QuickBooksInterop.IDescriptiveProps)(obj)).GetDescriptiveProps();
+        return obj.GetDescriptiveProps();
       }
       else {
         return new string[] {  };
@@ -518,7 +518,7 @@ namespace IxraRa.ZenviRio {
     public bool GetShouldSerialize() {
       // This returns false when the engine line cannot report whether it should be serialized.
       if ((obj is QuickBooksInterop.IDescriptiveProps)) {
-        return ((QuickBooksInterop.IDescriptiveProps)(obj)).GetShouldSerialize();
+        return obj.GetShouldSerialize();
       }
       else {
         return false;

@@ -65,7 +65,7 @@ namespace IxraRa.ZenviRio {
 		{
 			if (obj != null && obj is IDisposable)
 			{
-				((IDisposable)obj).Dispose();
+				obj.Dispose();
 			}
 			obj = null;
 		}
@@ -89,7 +89,7 @@ namespace IxraRa.ZenviRio {
 		{
 			// An engine object that does not implement IWrapper gives an empty array, never null.
 			if (obj is QuickBooksInterop.IWrapper)
-				return ((QuickBooksInterop.IWrapper)obj).GetDescriptiveProps();
+				return obj.GetDescriptiveProps();
 			else
 				return new string[0];
 		}
@@ -98,7 +98,7 @@ namespace IxraRa.ZenviRio {
 		public bool GetShouldSerialize()
 		{
 			if (obj is QuickBooksInterop.IWrapper)
-				return ((QuickBooksInterop.IWrapper)obj).GetShouldSerialize();
+				return obj.GetShouldSerialize();
 			else
 				return false;
 		}

@@ -117,8 +117,8 @@ namespace IxraRa.ZenviRio {
         // InvokeEvent depend on both.
         this.obj = new QuickBooksInterop.SalesOrder(this, syncObj);
 
-        ((QuickBooksInterop.IEngineState)obj).SetComponentName("ZenviRio"); // component name
-        ((QuickBooksInterop.IEngineState)obj).SetComponentBuild("8741"); // component build
+        obj.SetComponentName("ZenviRio"); // component name
+        obj.SetComponentBuild("8741"); // component build
         (obj).IsVersionCompatible(""); // BillingAddress
         (obj).SetCustomerName(""); // CustomerId
         (obj).SendRequest(""); // CustomerMessageId
@@ -320,7 +320,7 @@ namespace IxraRa.ZenviRio {
     public void FireError(int errorCode, string description) {
       if (OnError != null) {
         SalesorderErrorEventArgs e = new SalesorderErrorEventArgs();
-        e.Charset = ((QuickBooksInterop.IEngineState)obj).GetCharset();
+        e.Charset = obj.GetCharset();
         e._ErrorCode = errorCode;
         e._Description = description;
         // When InvokeThrough names a different context, the handler runs there and this thread
@@ -360,7 +360,7 @@ namespace IxraRa.ZenviRio {
     public void FireSSLServerAuthentication(byte[] certEncoded, string certSubject, string certIssuer, string status, bool[] accept) {
       if (OnSSLServerAuthentication != null) {
         SalesorderSSLServerAuthenticationEventArgs e = new SalesorderSSLServerAuthenticationEventArgs();
-        e.Charset = ((QuickBooksInterop.IEngineState)obj).GetCharset();
+        e.Charset = obj.GetCharset();
         e._CertEncodedB = certEncoded;
         e._CertSubject = certSubject;
         e._CertIssuer = certIssuer;
@@ -403,7 +403,7 @@ namespace IxraRa.ZenviRio {
     public void FireSSLStatus(string message) {
       if (OnSSLStatus != null) {
         SalesorderSSLStatusEventArgs e = new SalesorderSSLStatusEventArgs();
-        e.Charset = ((QuickBooksInterop.IEngineState)obj).GetCharset();
+        e.Charset = obj.GetCharset();
         e._Message = message;
         try
         {
@@ -436,7 +436,7 @@ namespace IxraRa.ZenviRio {
     public void FireStatus(string message) {
       if (OnStatus != null) {
         SalesorderStatusEventArgs e = new SalesorderStatusEventArgs();
-        e.Charset = ((QuickBooksInterop.IEngineState)obj).GetCharset();
+        e.Charset = obj.GetCharset();
         e._Message = message;
         try
         {
@@ -469,7 +469,7 @@ namespace IxraRa.ZenviRio {
     public void FireWarning(int code, string description) {
       if (OnWarning != null) {
         SalesorderWarningEventArgs e = new SalesorderWarningEventArgs();
-        e.Charset = ((QuickBooksInterop.IEngineState)obj).GetCharset();
+        e.Charset = obj.GetCharset();
         e._Code = code;
         e._Description = description;
         try
@@ -578,7 +578,7 @@ namespace IxraRa.ZenviRio {
     public object SyncRoot {
       // The getter and setter both go to the engine. This lets callers share one lock object with
       // it.
-      get { return ((QuickBooksInterop.IEngineState)this.obj).GetSyncRoot(); }
+      get { return obj.GetSyncRoot(); }
       set { this.obj.SetSyncRoot(value); }
     }
 

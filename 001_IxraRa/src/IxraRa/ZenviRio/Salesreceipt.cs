@@ -179,7 +179,7 @@ public class Salesreceipt : System.ComponentModel.Component, IComponentEvents, I
   /// </summary>
   [Browsable(true)]
   [Description("If set to a valid Control, all event calls are synchronized through it.")]
-  [DefaultValue((string)null)]
+  [DefaultValue(null)]
   public System.Threading.SynchronizationContext InvokeThrough {
     get { return invoker; }
     set { invoker = value; }
@@ -221,7 +221,7 @@ public class Salesreceipt : System.ComponentModel.Component, IComponentEvents, I
   [Description("Gets or sets an object that can be used to synchronize access to this component.")]
   public object SyncRoot {
       // This delegates to the engine. The lock object can be replaced through the setter.
-      get { return ((IEngineState)this.obj).GetSyncRoot(); }
+      get { return obj.GetSyncRoot(); }
       set { this.obj.SetSyncRoot(value); }
   }
 
@@ -661,8 +661,8 @@ public class Salesreceipt : System.ComponentModel.Component, IComponentEvents, I
       // The same lock object is handed to the engine and used by InvokeEvent.
       syncObj = new object();
       obj = new QuickBooksInterop.SalesReceipt(this, syncObj);
-      ((IEngineState)obj).SetProductCode("ZenviRio");
-      ((IEngineState)obj).SetBuildNumber("8741");
+      obj.SetProductCode("ZenviRio");
+      obj.SetBuildNumber("8741");
       ((TransactionBase)obj).IsVersionCompatible("");
       // These calls set the engine's starting state to empty strings, false and request mode 0.
       obj.SetCheckNumber("");

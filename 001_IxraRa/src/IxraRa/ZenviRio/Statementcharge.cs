@@ -69,8 +69,8 @@ namespace IxraRa.ZenviRio
 				// InvokeEvent both lock on it.
 				syncObj = new object();
 				obj = new StatementCharge(this, syncObj);
-				((IEngineState)obj).SetProductCode("ZenviRio");
-				((IEngineState)obj).SetBuildNumber("8741");
+				obj.SetProductCode("ZenviRio");
+				obj.SetBuildNumber("8741");
 				// Gives every writable field a starting value of an empty string and the request
 				// mode a value of 0. Engine errors raised during this setup are swallowed, so
 				// construction does not fail on them.
@@ -449,7 +449,7 @@ namespace IxraRa.ZenviRio
 		{
 			// The setter replaces the lock object the engine uses. This object is separate from
 			// syncObj, which InvokeEvent locks on.
-			get { return ((IEngineState)obj).GetSyncRoot(); }
+			get { return obj.GetSyncRoot(); }
 			set { obj.SetSyncRoot(value); }
 		}
 

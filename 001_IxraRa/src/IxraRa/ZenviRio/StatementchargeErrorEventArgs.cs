@@ -48,7 +48,7 @@ namespace IxraRa.ZenviRio
         /// </summary>
         public string CertEncoded
         {
-            get { return QuickBooksInterop.CertificateTextDecoder.BytesToString((byte[])CertEncodedB, (string)Charset); }
+            get { return QuickBooksInterop.CertificateTextDecoder.BytesToString(CertEncodedB, Charset); }
         }
 
         // Certificate's subject.

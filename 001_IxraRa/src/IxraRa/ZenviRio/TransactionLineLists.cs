@@ -153,7 +153,7 @@ internal sealed class VendorcreditExtraValues : LicenseProvider {
 	/// </summary>
 	public void Dispose () {
 		if (obj != null && obj is IDisposable) {
-			((IDisposable)obj).Dispose();
+			obj.Dispose();
 		}
 		obj = null;
 	}
@@ -172,7 +172,7 @@ internal sealed class VendorcreditExtraValues : LicenseProvider {
 	/// </summary>
 	[EditorBrowsable (EditorBrowsableState.Never)] public System.String[] GetDescriptiveProps() {
 		if (obj is QuickBooksInterop.IDescriptiveProps) {
-			return ((QuickBooksInterop.IDescriptiveProps)obj).GetDescriptiveProps();
+			return obj.GetDescriptiveProps();
 		} else return new System.String[] {  };
 	}
 
@@ -181,7 +181,7 @@ internal sealed class VendorcreditExtraValues : LicenseProvider {
 	/// </summary>
 	[EditorBrowsable (EditorBrowsableState.Never)] public bool GetShouldSerialize() {
 		if (obj is QuickBooksInterop.IDescriptiveProps) {
-			return ((QuickBooksInterop.IDescriptiveProps)obj).GetShouldSerialize();
+			return obj.GetShouldSerialize();
 		} else return false;
 	}
 }
@@ -575,7 +575,7 @@ public class AdjustmentEnumerator: System.Collections.Generic.IEnumerator<Adjust
 	/// </summary>
 	public void Dispose () {
 		if (obj != null && obj is IDisposable) {
-			((IDisposable)obj).Dispose();
+			obj.Dispose();
 		}
 		obj = null;
 	}
@@ -593,13 +593,13 @@ public class AdjustmentEnumerator: System.Collections.Generic.IEnumerator<Adjust
 	/// </summary>
 	[EditorBrowsable (EditorBrowsableState.Never)] public System.String[] GetDescriptiveProps() {
 		if (obj is QuickBooksInterop.IDescriptiveProps) {
-			return ((QuickBooksInterop.IDescriptiveProps)obj).GetDescriptiveProps();
+			return obj.GetDescriptiveProps();
 		} else return new System.String[] {  };
 	}
 
 	[EditorBrowsable (EditorBrowsableState.Never)] public bool GetShouldSerialize() {
 		if (obj is QuickBooksInterop.IDescriptiveProps) {
-			return ((QuickBooksInterop.IDescriptiveProps)obj).GetShouldSerialize();
+			return obj.GetShouldSerialize();
 		} else return false;
 	}
 }

@@ -58,7 +58,7 @@ namespace IxraRa.ZenviRio {
 				obj = new VendorEntry(this, syncObj);
 
 				obj.SetProductCode("ZenviRio");
-				((IEngineState)obj).SetBuildNumber("8741");
+				obj.SetBuildNumber("8741");
 				this.obj.SetAccountNumber("");
 				this.obj.SetVendorAddress("");
 				this.obj.GetCustomField("");
@@ -438,7 +438,7 @@ namespace IxraRa.ZenviRio {
 			[DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
 			public object SyncRoot {
 			get {
-				return ((IEngineState)obj).GetSyncRoot();
+				return obj.GetSyncRoot();
 			}
 			set {
 				obj.SetSyncRoot(value);

@@ -105,7 +105,7 @@ namespace IxraRa.ZenviRio {
 				obj = new VendorCreditEntry(this, syncObj);
 
 				this.obj.SetProductCode("ZenviRio");
-				((IEngineState)this.obj).SetBuildNumber("8741");
+				obj.SetBuildNumber("8741");
 
 			
 				this.obj.IsVersionSupported("");
@@ -610,7 +610,7 @@ namespace IxraRa.ZenviRio {
 		public object SyncRoot {
 			// The lock object comes from the engine, so code that locks SyncRoot coordinates with
 			// the engine's own access.
-			get { return ((IEngineState)this.obj).GetSyncRoot(); }
+			get { return obj.GetSyncRoot(); }
 			set { this.obj.SetSyncRoot(value); }
 		}
 
