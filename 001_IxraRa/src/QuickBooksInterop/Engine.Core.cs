@@ -186,7 +186,6 @@ namespace QuickBooksInterop
 		protected int CompareText(string a, string b) { return StringUtil.CompareText(a, b); }
 		public void ReportError(Exception ex) { EngineException ce = ex as EngineException; FireError(ce != null ? ce.GetCode() : -1, ex.Message); }
 		public void ReportException(Exception ex) { ReportError(ex); }
-		public void i(Exception ex) { ReportError(ex); }
 		public void HandleEventException(Exception ex) { ReportError(ex); }
 		public void HandleEventError(Exception ex) { ReportError(ex); }
 		public void FireException(Exception ex) { ReportError(ex); }

@@ -211,7 +211,7 @@ namespace IxraRa.ZenviRio
 					// Unlike the other Fire methods, a failing Error handler is not sent to
 					// ReportEventError, since that would raise OnError again from inside OnError.
 					QuickBooksInterop.EngineException ce = new QuickBooksInterop.EngineException(ex, -1, "An unhandled error occurred in the Error event handler: " + ex.Message);
-					obj.i(ce);
+					obj.ReportError(ce);
 				}
 			}
 		}
@@ -236,7 +236,7 @@ namespace IxraRa.ZenviRio
 				} catch (System.Exception ex) {
 					QuickBooksInterop.EngineException ce = new QuickBooksInterop.EngineException(ex, -1, "An unhandled error occurred in the SSLServerAuthentication event handler: " + ex.Message);
 					ReportEventError(ce);
-					obj.i(ce);
+					obj.ReportError(ce);
 				}
 				// The accept flag comes back through a one-element array, so the handler's
 				// decision is copied into the caller's slot. This runs even when the handler
@@ -265,7 +265,7 @@ namespace IxraRa.ZenviRio
 				} catch (System.Exception ex) {
 					QuickBooksInterop.EngineException ce = new QuickBooksInterop.EngineException(ex, -1, "An unhandled error occurred in the SSLStatus event handler: " + ex.Message);
 					ReportEventError(ce);
-					obj.i(ce);
+					obj.ReportError(ce);
 				}
 			}
 		}
@@ -289,7 +289,7 @@ namespace IxraRa.ZenviRio
 				} catch (System.Exception ex) {
 					QuickBooksInterop.EngineException ce = new QuickBooksInterop.EngineException(ex, -1, "An unhandled error occurred in the Status event handler: " + ex.Message);
 					ReportEventError(ce);
-					obj.i(ce);
+					obj.ReportError(ce);
 				}
 			}
 		}
@@ -313,7 +313,7 @@ namespace IxraRa.ZenviRio
 				} catch (System.Exception ex) {
 					QuickBooksInterop.EngineException ce = new QuickBooksInterop.EngineException(ex, -1, "An unhandled error occurred in the Warning event handler: " + ex.Message);
 					ReportEventError(ce);
-					obj.i(ce);
+					obj.ReportError(ce);
 				}
 			}
 		}

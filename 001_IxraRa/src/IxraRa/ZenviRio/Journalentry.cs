@@ -676,7 +676,7 @@ namespace IxraRa.ZenviRio
 					// is not sent through ReportEventError, which would call the same failing
 					// Error handler again.
 					QuickBooksInterop.EngineException eUser = new QuickBooksInterop.EngineException(ex, -1, "An unhandled error occurred in the Error event handler: " + ex.Message);
-					obj.i(eUser);
+					obj.ReportError(eUser);
 				}
 
 
@@ -731,7 +731,7 @@ namespace IxraRa.ZenviRio
 					QuickBooksInterop.EngineException eUser = new QuickBooksInterop.EngineException(ex, -1, "An unhandled error occurred in the SSLServerAuthentication event handler: " + ex.Message);
 					// A failing handler is first reported to OnError, then to the engine.
 					ReportEventError(eUser);
-					obj.i(eUser);
+					obj.ReportError(eUser);
 				}
 
 
@@ -780,7 +780,7 @@ namespace IxraRa.ZenviRio
 				{
 					QuickBooksInterop.EngineException eUser = new QuickBooksInterop.EngineException(ex, -1, "An unhandled error occurred in the SSLStatus event handler: " + ex.Message);
 					ReportEventError(eUser);
-					obj.i(eUser);
+					obj.ReportError(eUser);
 				}
 
 
@@ -824,7 +824,7 @@ namespace IxraRa.ZenviRio
 				{
 					QuickBooksInterop.EngineException eUser = new QuickBooksInterop.EngineException(ex, -1, "An unhandled error occurred in the Status event handler: " + ex.Message);
 					ReportEventError(eUser);
-					obj.i(eUser);
+					obj.ReportError(eUser);
 				}
 
 
@@ -870,7 +870,7 @@ namespace IxraRa.ZenviRio
 				{
 					QuickBooksInterop.EngineException eUser = new QuickBooksInterop.EngineException(ex, -1, "An unhandled error occurred in the Warning event handler: " + ex.Message);
 					ReportEventError(eUser);
-					obj.i(eUser);
+					obj.ReportError(eUser);
 				}
 
 

@@ -238,7 +238,7 @@ namespace IxraRa.ZenviRio {
 					// exchange.
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the Authenticate event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i(wue);
+					obj.ReportError(wue);
 				}
 				accept[0] = e._Accept;
 				busy[0] = e._Busy;
@@ -278,7 +278,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the ClientVersion event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i(wue);
+					obj.ReportError(wue);
 				}
 				requiredVersion[0] = e._RequiredVersion;
 				errorMessage[0] = e._ErrorMessage;
@@ -312,7 +312,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the CloseConnection event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i(wue);
+					obj.ReportError(wue);
 				}
 				responseMessage[0] = e._ResponseMessage;
 			}
@@ -347,7 +347,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the ConnectionError event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i(wue);
+					obj.ReportError(wue);
 				}
 				companyFile[0] = e._CompanyFile;
 			}
@@ -381,7 +381,7 @@ namespace IxraRa.ZenviRio {
 					// This method does not call ReportEventError, so an exception thrown by an
 					// OnError handler is not fed back into OnError.
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the Error event handler: " + ex.Message);
-					obj.i(wue);
+					obj.ReportError(wue);
 				}
 			}
 			
@@ -412,7 +412,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the GetInteractiveURL event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i(wue);
+					obj.ReportError(wue);
 				}
 				URL[0] = e._URL;
 			}
@@ -446,7 +446,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the GetLastError event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i(wue);
+					obj.ReportError(wue);
 				}
 				pause[0] = e._Pause;
 				interactiveMode[0] = e._InteractiveMode;
@@ -480,7 +480,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the InteractiveDone event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i(wue);
+					obj.ReportError(wue);
 				}
 				response[0] = e._Response;
 			}
@@ -513,7 +513,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the InteractiveRejected event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i(wue);
+					obj.ReportError(wue);
 				}
 				responseMessage[0] = e._ResponseMessage;
 			}
@@ -550,7 +550,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the ReceiveResponse event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i(wue);
+					obj.ReportError(wue);
 				}
 				percentDone[0] = e._PercentDone;
 			}
@@ -589,7 +589,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the SendRequest event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i(wue);
+					obj.ReportError(wue);
 				}
 				request[0] = e._Request;
 			}
@@ -621,7 +621,7 @@ namespace IxraRa.ZenviRio {
 				catch (Exception ex) {
 					EngineException wue = new EngineException(ex, -1, "An unhandled error occurred in the ServerVersion event handler: " + ex.Message);
 					this.ReportEventError(wue);
-					obj.i(wue);
+					obj.ReportError(wue);
 				}
 				version[0] = e._Version;
 			}

@@ -256,7 +256,7 @@ namespace IxraRa.ZenviRio
           else errorHandlers(this, e);
         } catch (Exception ee) {
           EngineException cee = new EngineException(ee, -1, "An unhandled error occurred in the Error event handler: " + ee.Message);
-          obj.i(cee);
+          obj.ReportError(cee);
         }
       }
     }
@@ -310,7 +310,7 @@ namespace IxraRa.ZenviRio
         } catch (Exception ee) {
           EngineException cee = new EngineException(ee, -1, "An unhandled error occurred in the SSLServerAuthentication event handler: " + ee.Message);
           this.ReportEventError(cee);
-          obj.i(cee);
+          obj.ReportError(cee);
         }
         // The flag is written back even when the handler threw. In that case it holds whatever the
         // handler had set before the exception, or the value passed in.
@@ -362,7 +362,7 @@ namespace IxraRa.ZenviRio
         } catch (Exception ee) {
           EngineException cee = new EngineException(ee, -1, "An unhandled error occurred in the SSLStatus event handler: " + ee.Message);
           this.ReportEventError(cee);
-          obj.i(cee);
+          obj.ReportError(cee);
         }
       }
     }
@@ -412,7 +412,7 @@ namespace IxraRa.ZenviRio
         } catch (Exception ee) {
           EngineException cee = new EngineException(ee, -1, "An unhandled error occurred in the Status event handler: " + ee.Message);
           this.ReportEventError(cee);
-          obj.i(cee);
+          obj.ReportError(cee);
         }
       }
     }
@@ -461,7 +461,7 @@ namespace IxraRa.ZenviRio
         } catch (Exception ee) {
           EngineException cee = new EngineException(ee, -1, "An unhandled error occurred in the Warning event handler: " + ee.Message);
           this.ReportEventError(cee);
-          obj.i(cee);
+          obj.ReportError(cee);
         }
       }
     }
