@@ -145,19 +145,14 @@ namespace QuickBooksInterop
 		public void Attach(object syncRoot) { if (syncRoot != null) this.syncRoot = syncRoot; }
 		public object GetSyncRoot() { return syncRoot; }
 		public void SetSyncRoot(object value) { Attach(value); }
-		public void RH(object value) { Attach(value); }
 		public string GetCharset() { return charset; }
-		public string e() { return charset; }
-		public string f() { return charset; }
 		public void SetCharset(string value) { charset = value ?? ""; }
 		public void SetNamespace(string value) { SetCharset(value); }
 		public void SetBuildNumber(string value) { build = value; }
 		public void SetBuild(string value) { build = value; }
 		public void SetComponentBuild(string value) { build = value; }
-		public void C(string value) { build = value; }
 		public void SetProductCode(string value) { productCode = value; }
 		public void SetComponentName(string value) { productCode = value; }
-		public void F(string value) { productCode = value; }
 		public void SetProductName(string value) { productCode = value; }
 		public void SetMessageLibraryVersion(string value) { messageLibraryVersion = value; }
 		public virtual void Dispose() { }
@@ -179,7 +174,6 @@ namespace QuickBooksInterop
 		}
 		public string Config(string configurationString) { return HandleSpecialField(new RequestReader(configurationString)); }
 		public string Configure(string configurationString) { return Config(configurationString); }
-		public string RA(string configurationString) { return Config(configurationString); }
 		public string ApplyConfig(string configurationString) { return Config(configurationString); }
 		public string ProcessConfig(string configurationString) { return Config(configurationString); }
 		public void RaiseError(Exception ex) { ReportError(ex); }

@@ -131,8 +131,8 @@ namespace IxraRa.ZenviRio
 				syncObj = new Object();
 				obj = new AddressBlock(this, syncObj);
 
-				obj.F("ZenviRio");
-				obj.C("8741");
+				obj.SetProductCode("ZenviRio");
+				obj.SetBuildNumber("8741");
 				obj.LoadFromXml("");
 				obj.SetCity("");
 				obj.SetCountry("");
@@ -427,11 +427,11 @@ namespace IxraRa.ZenviRio
 			{
 				// The lock object lives in the engine, so replacing it through the setter also
 				// changes the object that events use.
-				return obj.e();
+				return obj.GetCharset();
 			}
 			set
 			{
-				obj.RH(value);
+				obj.SetSyncRoot(value);
 			}
 		}
 

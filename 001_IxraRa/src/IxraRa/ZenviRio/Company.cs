@@ -78,8 +78,8 @@ namespace IxraRa.ZenviRio
 			try {
 				syncObj = new Object();
 				obj = new CompanyRecord(this, syncObj);
-				obj.F("ZenviRio");
-				obj.C("8741");
+				obj.SetProductCode("ZenviRio");
+				obj.SetBuildNumber("8741");
 				obj.SetOwnerId("");
 				obj.SetConnectionString("");
 				obj.SetRequestMode(0);
@@ -202,7 +202,7 @@ namespace IxraRa.ZenviRio
 		public void FireError(int errorCode, string description) {
 			if (OnError != null) {
 				IxraRa.ZenviRio.CompanyErrorEventArgs e = new IxraRa.ZenviRio.CompanyErrorEventArgs();
-				e.Charset = obj.f(); e._ErrorCode = errorCode;e._Description = description;
+				e.Charset = obj.GetCharset(); e._ErrorCode = errorCode;e._Description = description;
 				try {
 					if (invoker != null && !object.Equals(invoker, SynchronizationContext.Current)) {
 						InvokeEvent(OnError, e);
@@ -228,7 +228,7 @@ namespace IxraRa.ZenviRio
 			if (OnSSLServerAuthentication != null) {
 				IxraRa.ZenviRio.CompanySSLServerAuthenticationEventArgs e = new IxraRa.ZenviRio.CompanySSLServerAuthenticationEventArgs();
 				// Only accept[0] is read, so callers must pass an array with at least one element.
-				e.Charset = obj.f(); e._CertEncodedB = certEncoded;e._CertSubject = certSubject;e._CertIssuer = certIssuer;e._Status = status;e._Accept = accept[0];
+				e.Charset = obj.GetCharset(); e._CertEncodedB = certEncoded;e._CertSubject = certSubject;e._CertIssuer = certIssuer;e._Status = status;e._Accept = accept[0];
 				try {
 					if (invoker != null && !object.Equals(invoker, SynchronizationContext.Current)) {
 						InvokeEvent(OnSSLServerAuthentication, e);
@@ -257,7 +257,7 @@ namespace IxraRa.ZenviRio
 		public void FireSSLStatus(string message) {
 			if (OnSSLStatus != null) {
 				IxraRa.ZenviRio.CompanySSLStatusEventArgs e = new IxraRa.ZenviRio.CompanySSLStatusEventArgs();
-				e.Charset = obj.f(); e._Message = message;
+				e.Charset = obj.GetCharset(); e._Message = message;
 				try {
 					if (invoker != null && !object.Equals(invoker, SynchronizationContext.Current)) {
 						InvokeEvent(OnSSLStatus, e);
@@ -281,7 +281,7 @@ namespace IxraRa.ZenviRio
 		public void FireStatus(string message) {
 			if (OnStatus != null) {
 				IxraRa.ZenviRio.CompanyStatusEventArgs e = new IxraRa.ZenviRio.CompanyStatusEventArgs();
-				e.Charset = obj.f(); e._Message = message;
+				e.Charset = obj.GetCharset(); e._Message = message;
 				try {
 					if (invoker != null && !object.Equals(invoker, SynchronizationContext.Current)) {
 						InvokeEvent(OnStatus, e);
@@ -305,7 +305,7 @@ namespace IxraRa.ZenviRio
 		public void FireWarning(int code, string description) {
 			if (OnWarning != null) {
 				IxraRa.ZenviRio.CompanyWarningEventArgs e = new IxraRa.ZenviRio.CompanyWarningEventArgs();
-				e.Charset = obj.f(); e._Code = code;e._Description = description;
+				e.Charset = obj.GetCharset(); e._Code = code;e._Description = description;
 				try {
 					if (invoker != null && !object.Equals(invoker, SynchronizationContext.Current)) {
 						InvokeEvent(OnWarning, e);
@@ -366,10 +366,10 @@ namespace IxraRa.ZenviRio
 		public object SyncRoot {
 			// Reading and writing the sync root go to the engine and do not touch syncObj.
 			get {
-				return obj.e();
+				return obj.GetCharset();
 			}
 			set {
-				obj.RH(value);
+				obj.SetSyncRoot(value);
 			}
 		}
 		
@@ -828,7 +828,7 @@ namespace IxraRa.ZenviRio
 			}
 			RTKCheck();
 			try {
-				return obj.RA(configurationString);
+				return obj.Config(configurationString);
 			}
 			catch (QuickBooksInterop.EngineException e) {
 				throw new IxraRa.ZenviRio.ZenviRioCompanyException(e);

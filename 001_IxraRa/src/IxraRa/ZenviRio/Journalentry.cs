@@ -419,8 +419,8 @@ namespace IxraRa.ZenviRio
 			{
 				syncObj = new object();
 				obj = new QuickBooksInterop.JournalEntry(this, syncObj);
-				obj.F("ZenviRio");
-				obj.C("8741");
+				obj.SetProductCode("ZenviRio");
+				obj.SetBuildNumber("8741");
 				obj.SetAdjustment(0);
 				obj.SetConnectionString("");
 				obj.SetRequestMode(0);
@@ -655,7 +655,7 @@ namespace IxraRa.ZenviRio
 			if (OnError != null)
 			{
 				JournalentryErrorEventArgs e = new JournalentryErrorEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._ErrorCode = errorCode;
 				e._Description = description;
 
@@ -708,7 +708,7 @@ namespace IxraRa.ZenviRio
 			if (OnSSLServerAuthentication != null)
 			{
 				JournalentrySSLServerAuthenticationEventArgs e = new JournalentrySSLServerAuthenticationEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._CertEncodedB = certEncoded;
 				e._CertSubject = certSubject;
 				e._CertIssuer = certIssuer;
@@ -764,7 +764,7 @@ namespace IxraRa.ZenviRio
 			if (OnSSLStatus != null)
 			{
 				JournalentrySSLStatusEventArgs e = new JournalentrySSLStatusEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._Message = message;
 
 
@@ -808,7 +808,7 @@ namespace IxraRa.ZenviRio
 			if (OnStatus != null)
 			{
 				JournalentryStatusEventArgs e = new JournalentryStatusEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._Message = message;
 
 
@@ -853,7 +853,7 @@ namespace IxraRa.ZenviRio
 			if (OnWarning != null)
 			{
 				JournalentryWarningEventArgs e = new JournalentryWarningEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._Code = code;
 				e._Description = description;
 
@@ -962,8 +962,8 @@ namespace IxraRa.ZenviRio
 		{
 			// The getter and setter go to the engine, so the object returned may differ from
 			// syncObj, which is used for event marshalling.
-			get { return obj.e(); }
-			set { obj.RH(value); }
+			get { return obj.GetCharset(); }
+			set { obj.SetSyncRoot(value); }
 		}
 		#endregion
 
@@ -1468,7 +1468,7 @@ namespace IxraRa.ZenviRio
 			{
 			  // Every other string, including null, goes to the engine. Its return value is passed
 			  // back unchanged.
-			  return obj.RA(configurationString);
+			  return obj.Config(configurationString);
 			}
 			catch (QuickBooksInterop.EngineException e)
 			{

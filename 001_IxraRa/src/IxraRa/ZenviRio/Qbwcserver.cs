@@ -64,8 +64,8 @@ namespace IxraRa.ZenviRio {
 			{
 				syncObj = new object();
 				obj = new WebConnectorServer(this, syncObj);
-				obj.F("ZenviRio");
-				obj.C("8741");
+				obj.SetProductCode("ZenviRio");
+				obj.SetBuildNumber("8741");
 				// A new component never overwrites an existing QWC file unless Overwrite is set.
 				obj.SetOverwriteAllowed(false);
 			}
@@ -213,7 +213,7 @@ namespace IxraRa.ZenviRio {
 			// set before failing. With no subscriber, the arrays are left exactly as passed in.
 			if (OnAuthenticate != null) {				
 				QbwcserverAuthenticateEventArgs e = new QbwcserverAuthenticateEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._User = user;
 				e._Password = password;
 				e._Accept = accept[0];
@@ -264,7 +264,7 @@ namespace IxraRa.ZenviRio {
 		public void FireClientVersion(string clientVersion, string[] requiredVersion, string[] errorMessage, string[] warningMessage) {
 			if (OnClientVersion != null) {				
 				QbwcserverClientVersionEventArgs e = new QbwcserverClientVersionEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._ClientVersion = clientVersion;
 				e._RequiredVersion = requiredVersion[0];
 				e._ErrorMessage = errorMessage[0];
@@ -300,7 +300,7 @@ namespace IxraRa.ZenviRio {
 		public void FireCloseConnection(string sessionTicket, string[] responseMessage) {
 			if (OnCloseConnection != null) {				
 				QbwcserverCloseConnectionEventArgs e = new QbwcserverCloseConnectionEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._SessionTicket = sessionTicket;
 				e._ResponseMessage = responseMessage[0];
 				try {
@@ -333,7 +333,7 @@ namespace IxraRa.ZenviRio {
 		public void FireConnectionError(string sessionTicket, string errorCode, string errorMessage, string[] companyFile) {
 			if (OnConnectionError != null) {				
 				QbwcserverConnectionErrorEventArgs e = new QbwcserverConnectionErrorEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._SessionTicket = sessionTicket;
 				e._ErrorCode = errorCode;
 				e._ErrorMessage = errorMessage;
@@ -368,7 +368,7 @@ namespace IxraRa.ZenviRio {
 		public void FireError(int errorCode, string description) {
 			if (OnError != null) {				
 				QbwcserverErrorEventArgs e = new QbwcserverErrorEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._ErrorCode = errorCode;
 				e._Description = description;
 				try {
@@ -400,7 +400,7 @@ namespace IxraRa.ZenviRio {
 		public void FireGetInteractiveURL(string sessionTicket, string[] URL) {
 			if (OnGetInteractiveURL != null) {				
 				QbwcserverGetInteractiveURLEventArgs e = new QbwcserverGetInteractiveURLEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._SessionTicket = sessionTicket;
 				e._URL = URL[0];
 				try {
@@ -432,7 +432,7 @@ namespace IxraRa.ZenviRio {
 		public void FireGetLastError(string sessionTicket, bool[] pause, bool[] interactiveMode, string[] errorMessage) {
 			if (OnGetLastError != null) {				
 				QbwcserverGetLastErrorEventArgs e = new QbwcserverGetLastErrorEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._SessionTicket = sessionTicket;
 				e._Pause = pause[0];
 				e._InteractiveMode = interactiveMode[0];
@@ -468,7 +468,7 @@ namespace IxraRa.ZenviRio {
 		public void FireInteractiveDone(string sessionTicket, string[] response) {
 			if (OnInteractiveDone != null) {				
 				QbwcserverInteractiveDoneEventArgs e = new QbwcserverInteractiveDoneEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._SessionTicket = sessionTicket;
 				e._Response = response[0];
 				try {
@@ -500,7 +500,7 @@ namespace IxraRa.ZenviRio {
 		public void FireInteractiveRejected(string sessionTicket, string reasonMessage, string[] responseMessage) {
 			if (OnInteractiveRejected != null) {				
 				QbwcserverInteractiveRejectedEventArgs e = new QbwcserverInteractiveRejectedEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._SessionTicket = sessionTicket;
 				e._ReasonMessage = reasonMessage;
 				e._ResponseMessage = responseMessage[0];
@@ -534,7 +534,7 @@ namespace IxraRa.ZenviRio {
 		public void FireReceiveResponse(string sessionTicket, string response, string errorCode, string errorMessage, bool success, int[] percentDone) {
 			if (OnReceiveResponse != null) {				
 				QbwcserverReceiveResponseEventArgs e = new QbwcserverReceiveResponseEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._SessionTicket = sessionTicket;
 				e._Response = response;
 				e._ErrorCode = errorCode;
@@ -570,7 +570,7 @@ namespace IxraRa.ZenviRio {
 		public void FireSendRequest(string sessionTicket, string companyResponse, string hostResponse, string prefsResponse, string companyFile, string QBXMLCountry, int QBXMLMajorVersion, int QBXMLMinorVersion, string[] request) {
 			if (OnSendRequest != null) {				
 				QbwcserverSendRequestEventArgs e = new QbwcserverSendRequestEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._SessionTicket = sessionTicket;
 				e._CompanyResponse = companyResponse;
 				e._HostResponse = hostResponse;
@@ -610,7 +610,7 @@ namespace IxraRa.ZenviRio {
 		public void FireServerVersion(string[] version) {
 			if (OnServerVersion != null) {				
 				QbwcserverServerVersionEventArgs e = new QbwcserverServerVersionEventArgs();
-				e.Charset = obj.f();
+				e.Charset = obj.GetCharset();
 				e._Version = version[0];
 				try {
 					if (invoker != null && invoker != System.Threading.SynchronizationContext.Current) {
@@ -698,8 +698,8 @@ namespace IxraRa.ZenviRio {
 		{
 			// SyncRoot is stored by the engine, not by this class. Its relation to the internal
 			// syncObj used for event marshalling is decided there.
-			get { return obj.e(); }
-			set { obj.RH(value); }
+			get { return obj.GetCharset(); }
+			set { obj.SetSyncRoot(value); }
 		}
 
 
@@ -817,7 +817,7 @@ namespace IxraRa.ZenviRio {
 			// Every other configuration string requires a passing key check before it reaches the
 			// engine.
 			RTKCheck();
-			try { return obj.RA(configurationString); }
+			try { return obj.Config(configurationString); }
 			catch (EngineException e) { throw new ZenviRioQbwcserverException(e); }
 		}
 

@@ -44,7 +44,7 @@ namespace IxraRa.ZenviRio
         syncObj = new object();
         obj = new ReceivePayment(this, syncObj);
         obj.SetCharset("ZenviRio");
-        obj.C("8741");
+        obj.SetBuildNumber("8741");
         obj.SetTotalAmount("0");
         obj.SetArAccountName("");
         obj.SetArAccountId("");
@@ -244,7 +244,7 @@ namespace IxraRa.ZenviRio
     {
       if (errorHandlers != null) {
         ReceivepaymentErrorEventArgs e = new ReceivepaymentErrorEventArgs();
-        e.Charset = obj.f();
+        e.Charset = obj.GetCharset();
         e._ErrorCode = errorCode;
         e._Description = description;
         try {
@@ -294,7 +294,7 @@ namespace IxraRa.ZenviRio
     {
       if (sslServerAuthenticationHandlers != null) {
         ReceivepaymentSSLServerAuthenticationEventArgs e = new ReceivepaymentSSLServerAuthenticationEventArgs();
-        e.Charset = obj.f();
+        e.Charset = obj.GetCharset();
         e._CertEncodedB = certEncoded;
         e._CertSubject = certSubject;
         e._CertIssuer = certIssuer;
@@ -352,7 +352,7 @@ namespace IxraRa.ZenviRio
     {
       if (sslStatusHandlers != null) {
         ReceivepaymentSSLStatusEventArgs e = new ReceivepaymentSSLStatusEventArgs();
-        e.Charset = obj.f();
+        e.Charset = obj.GetCharset();
         e._Message = message;
         try {
           if (invoker != null & invoker != SynchronizationContext.Current) {
@@ -402,7 +402,7 @@ namespace IxraRa.ZenviRio
     {
       if (statusHandlers != null) {
         ReceivepaymentStatusEventArgs e = new ReceivepaymentStatusEventArgs();
-        e.Charset = obj.f();
+        e.Charset = obj.GetCharset();
         e._Message = message;
         try {
           if (invoker != null & invoker != SynchronizationContext.Current) {
@@ -450,7 +450,7 @@ namespace IxraRa.ZenviRio
     {
       if (warningHandlers != null) {
         ReceivepaymentWarningEventArgs e = new ReceivepaymentWarningEventArgs();
-        e.Charset = obj.f();
+        e.Charset = obj.GetCharset();
         e._Code = code;
         e._Description = description;
         try {
@@ -523,8 +523,8 @@ namespace IxraRa.ZenviRio
     public object SyncRoot {
       // Reads and writes the object held by the engine, not syncObj, which is used internally to
       // serialise event marshalling.
-      get { return obj.e(); }
-      set { obj.RH(value); }
+      get { return obj.GetCharset(); }
+      set { obj.SetSyncRoot(value); }
     }
 
     [DefaultValue("0")]
@@ -1083,7 +1083,7 @@ namespace IxraRa.ZenviRio
       // Every other setting requires a valid runtime key before it reaches the engine.
       RTKCheck();
       try {
-        return obj.RA(configurationString);
+        return obj.Config(configurationString);
       } catch (EngineException ce) {
         throw new ZenviRioReceivepaymentException(ce);
       }
