@@ -119,8 +119,6 @@ namespace QuickBooksInterop
 		internal int GetCode() { return code; }
 		internal int Code() { return code; }
 		internal int GetErrorCode() { return code; }
-		internal int q() { return code; }
-		internal string e() { return Message; }
 		internal string Desc() { return Message; }
 		internal string GetDescription() { return Message; }
 		internal string GetErrorDescription() { return Message; }
@@ -130,7 +128,6 @@ namespace QuickBooksInterop
 		internal string GetMessage() { return Message; }
 		internal int ErrorCode() { return code; }
 		internal string ErrorMessage() { return Message; }
-		internal static string D(Exception ex) { return GetMessage(ex); }
 	}
 
 	/// <summary>Root of the engine objects: the lock they share and the component's identity strings.</summary>

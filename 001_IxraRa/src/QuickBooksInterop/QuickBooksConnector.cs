@@ -1282,12 +1282,12 @@ namespace QuickBooksInterop
                 QbStatusException error = CreateStatusError ( code, message, mode );
                 // A result with code 0 means success or a warning that has already been raised, so
                 // no error is returned.
-                if ( error.q() == 0 )
+                if ( error.GetCode() == 0 )
                     return null;
 
                 // An ignored code is still reported, but as a warning.
                 if ( IsWarningCodeIgnored ( code ) ) {
-                    RaiseWarning ( error.q(), error.e() );
+                    RaiseWarning ( error.GetCode(), error.GetMessage() );
                     return null;
                 }
 
@@ -1649,7 +1649,7 @@ namespace QuickBooksInterop
                 return "";
             }
             catch ( EngineException ex ) {
-                throw new QbStatusException ( 901, "Error in CheckRequestStatus: " + ex.e() );
+                throw new QbStatusException ( 901, "Error in CheckRequestStatus: " + ex.GetMessage() );
             }
         }
 

@@ -170,7 +170,7 @@ namespace QuickBooksInterop {
         }
         catch (System.IO.IOException ex)
         {
-          throw new QbStatusException(825,"Error creating file: "+EngineException.D(ex));
+          throw new QbStatusException(825,"Error creating file: "+EngineException.GetMessage(ex));
         }
 
         if (!created)
@@ -210,7 +210,7 @@ namespace QuickBooksInterop {
       }
       catch (System.IO.IOException ex)
       {
-        throw new EngineException(825,"Error when writing file: "+EngineException.D(ex));
+        throw new EngineException(825,"Error when writing file: "+EngineException.GetMessage(ex));
       }
     }
 
@@ -279,7 +279,7 @@ namespace QuickBooksInterop {
       }
       catch (System.Exception ex)
       {
-        throw new QbStatusException(835,EngineException.D(ex));
+        throw new QbStatusException(835,EngineException.GetMessage(ex));
       }
     }
 
@@ -311,7 +311,7 @@ namespace QuickBooksInterop {
         }
         catch (System.IO.IOException ex)
         {
-          throw new QbStatusException(825,"Error reading request stream: "+EngineException.D(ex));
+          throw new QbStatusException(825,"Error reading request stream: "+EngineException.GetMessage(ex));
         }
         HandleRequest(request);
       }
@@ -370,7 +370,7 @@ namespace QuickBooksInterop {
       }
       catch (System.Exception ex)
       {
-        throw new EngineException(ex,836,EngineException.D(ex));
+        throw new EngineException(ex,836,EngineException.GetMessage(ex));
       }
     }
 
@@ -452,7 +452,7 @@ namespace QuickBooksInterop {
         }
         catch (System.IO.IOException ex)
         {
-          throw new QbStatusException(825,"Error writing response stream. "+EngineException.D(ex));
+          throw new QbStatusException(825,"Error writing response stream. "+EngineException.GetMessage(ex));
         }
       }
     }

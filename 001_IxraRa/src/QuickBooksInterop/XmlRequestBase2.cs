@@ -580,12 +580,12 @@ namespace QuickBooksInterop
 					qfError = CreateStatusError(i2,XmlTextCodec.DecodeXmlEntities(XmlParser.DY("statusMessage")),@as);
 					// A zero status returns the inner XML of the response element, so callers get
 					// the record itself without its status wrapper.
-					if(qfError.q()==0)
+					if(qfError.GetCode()==0)
 						return XmlParser.AF();
 					// Warning codes that are set to be ignored are raised as warnings and yield an
 					// empty result, so the caller parses nothing.
 					if(IsWarningCodeIgnored(i2)) {
-						RaiseWarning(i2,qfError.e());
+						RaiseWarning(i2,qfError.GetMessage());
 						return "";
 					}
 				}
@@ -596,7 +596,7 @@ namespace QuickBooksInterop
 				throw new QbStatusException(901, "Internal error in XML Parser (ParseForReturnedObject)",b);
 			}
 
-			if(qfError.q() != 0)
+			if(qfError.GetCode() != 0)
 				throw qfError;
 
 			return "";

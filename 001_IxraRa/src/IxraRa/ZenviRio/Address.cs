@@ -366,8 +366,8 @@ namespace IxraRa.ZenviRio
 			{
 				AddressErrorEventArgs e = new AddressErrorEventArgs();
 
-				e._ErrorCode = ce.q();
-				e._Description = ce.e();
+				e._ErrorCode = ce.GetCode();
+				e._Description = ce.GetMessage();
 
 				dt(this, e);
 			}

@@ -324,8 +324,8 @@ namespace IxraRa.ZenviRio
 		void ReportEventError(QuickBooksInterop.EngineException ce) {
 			if (OnError != null) {
 				IxraRa.ZenviRio.CompanyErrorEventArgs e = new IxraRa.ZenviRio.CompanyErrorEventArgs();
-				e._ErrorCode = ce.q();
-				e._Description = ce.e();
+				e._ErrorCode = ce.GetCode();
+				e._Description = ce.GetMessage();
 				OnError(this, e);
 			}
 		}

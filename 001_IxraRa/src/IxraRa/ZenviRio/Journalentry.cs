@@ -885,8 +885,8 @@ namespace IxraRa.ZenviRio
 			if (OnError != null)
 			{
 				JournalentryErrorEventArgs e = new JournalentryErrorEventArgs();
-				e._ErrorCode = ce.q();
-				e._Description = ce.e();
+				e._ErrorCode = ce.GetCode();
+				e._Description = ce.GetMessage();
 				OnError(this, e);
 			}
 		}

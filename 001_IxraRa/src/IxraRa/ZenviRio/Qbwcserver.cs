@@ -637,8 +637,8 @@ namespace IxraRa.ZenviRio {
 		private void ReportEventError(EngineException ce) {
 			if (OnError != null) {
 				QbwcserverErrorEventArgs e = new QbwcserverErrorEventArgs();
-				e._ErrorCode = ce.q();
-				e._Description = ce.e();
+				e._ErrorCode = ce.GetCode();
+				e._Description = ce.GetMessage();
 				OnError(this, e);
 			}
 		}

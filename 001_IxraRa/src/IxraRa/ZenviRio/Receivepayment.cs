@@ -475,8 +475,8 @@ namespace IxraRa.ZenviRio
     {
       if (errorHandlers != null) {
         ReceivepaymentErrorEventArgs e = new ReceivepaymentErrorEventArgs();
-        e._ErrorCode = ce.q();
-        e._Description = ce.e();
+        e._ErrorCode = ce.GetCode();
+        e._Description = ce.GetMessage();
         errorHandlers(this, e);
       }
     }
