@@ -928,8 +928,7 @@ namespace IxraRa.ZenviRio {
 		public string CheckRequestStatus(string requestId) {
 			RTKCheck();
 			try {
-				string retVal = this.obj.GetRequestStatus(requestId);
-				return retVal;
+				return this.obj.GetRequestStatus(requestId);
 			}
 			catch (QuickBooksInterop.EngineException _ex) {
 				throw new IxraRa.ZenviRio.ZenviRioAccountException(_ex);

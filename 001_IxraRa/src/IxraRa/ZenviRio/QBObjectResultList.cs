@@ -65,8 +65,7 @@ namespace IxraRa.ZenviRio {
 		public IEnumerator<QBObjectResult> GetEnumerator() {
 			// Items are wrapped only when Current is read, so the backing list is never converted
 			// as a whole.
-			QBObjectResultEnumerator enumerator = new QBObjectResultEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.ObjectWrapper(QBObjectResultList.Wrap));
-			return enumerator;			
+			return new QBObjectResultEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.ObjectWrapper(QBObjectResultList.Wrap));
 		}
 		//interface helpers
 		public int Add(object value) {
@@ -159,8 +158,7 @@ namespace IxraRa.ZenviRio {
 		#region Interface Members
 		//interface helper
 		IEnumerator System.Collections.IEnumerable.GetEnumerator() {
-			QuickBooksInterop.WrappingEnumerator enumerator = new QuickBooksInterop.WrappingEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.ObjectWrapper(QBObjectResultList.Wrap));
-			return enumerator;
+			return new QuickBooksInterop.WrappingEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.ObjectWrapper(QBObjectResultList.Wrap));
 		}
 		#endregion
 

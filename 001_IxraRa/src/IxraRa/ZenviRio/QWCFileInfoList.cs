@@ -64,8 +64,7 @@ namespace IxraRa.ZenviRio {
 		}
 		public IEnumerator<QWCFileInfo> GetEnumerator() {
 			// Each item is wrapped only when it is read, through the shared static Wrap.
-			QWCFileInfoEnumerator enumerator = new QWCFileInfoEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.ObjectWrapper(QWCFileInfoList.Wrap));
-			return enumerator;			
+			return new QWCFileInfoEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.ObjectWrapper(QWCFileInfoList.Wrap));
 		}
 		//interface helpers
 		public int Add(object value) {
@@ -157,8 +156,7 @@ namespace IxraRa.ZenviRio {
 		#region Interface Members
 		//interface helper
 		IEnumerator System.Collections.IEnumerable.GetEnumerator() {
-			QuickBooksInterop.WrappingEnumerator enumerator = new QuickBooksInterop.WrappingEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.ObjectWrapper(QWCFileInfoList.Wrap));
-			return enumerator;
+			return new QuickBooksInterop.WrappingEnumerator(m_List.GetEnumerator(), new QuickBooksInterop.ObjectWrapper(QWCFileInfoList.Wrap));
 		}
 		#endregion
 

@@ -1014,8 +1014,7 @@ try
 }
 catch (QuickBooksInterop.EngineException ex)
 {
-	ZenviRioQbobjectException e = new ZenviRioQbobjectException(ex);
-	throw e;
+	throw new ZenviRioQbobjectException(ex);
 }
 		}
 	}
