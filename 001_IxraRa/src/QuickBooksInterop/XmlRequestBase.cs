@@ -385,8 +385,7 @@ namespace QuickBooksInterop
 			else
 				while (this.Items.Count < val)
 				{
-					StringField offset = new StringField(IsAssembly(), "", "LinkToTxnID", "LinkToTxnID", GetLine3(), this.GetLine2(), GetDefaultValue());
-					this.Items.Add(offset);
+					this.Items.Add(new StringField(IsAssembly(), "", "LinkToTxnID", "LinkToTxnID", GetLine3(), this.GetLine2(), GetDefaultValue()));
 				}
 		}
 			
@@ -476,8 +475,7 @@ namespace QuickBooksInterop
 			else
 				while (this.Items.Count < val)
 				{
-					ListOrNameRefField offset = new ListOrNameRefField(IsAssembly(), "", ListName, ListName, GetLine3(), this.GetLine2(), GetDefaultValue());
-					this.Items.Add(offset);
+					this.Items.Add(new ListOrNameRefField(IsAssembly(), "", ListName, ListName, GetLine3(), this.GetLine2(), GetDefaultValue()));
 				}
 		}
 
