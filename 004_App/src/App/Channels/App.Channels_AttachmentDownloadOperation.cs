@@ -18,10 +18,10 @@ namespace App.Channels {
       this.Configure(true);
 
       // endpoint
-      string baseUrl = ValueHelper.vH(this.Context.xf("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.xf("CustomBaseURL");
-      if (!ValueHelper.vH(this.Context.xf("usesandbox"))) {
+      string baseUrl = ValueHelper.IsNullOrEmpty(this.Context.xf("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.xf("CustomBaseURL");
+      if (!ValueHelper.IsNullOrEmpty(this.Context.xf("usesandbox"))) {
         bool useSandbox;
-        useSandbox = ValueHelper.Cx(this.Context.xf("usesandbox"), false);
+        useSandbox = ValueHelper.ToBool(this.Context.xf("usesandbox"), false);
         if (useSandbox) {
           baseUrl = "https://sandbox-quickbooks.api.intuit.com";
         }
@@ -39,7 +39,7 @@ namespace App.Channels {
 
       StreamTarget stream = (StreamTarget)context.xz("stream:FileStream");
       int target;
-      if (!ValueHelper.vH(downloadFolder)) {
+      if (!ValueHelper.IsNullOrEmpty(downloadFolder)) {
         target = ToFolder;
         IConnection connection;
         connection = (IConnection)context.xz("connection");
@@ -75,8 +75,8 @@ namespace App.Channels {
 
       byte[] data = new byte[0];
 
-      if (ValueHelper.Ch(context.xf("operationname"), "qbippDownloadNote")) {
-        if (ValueHelper.vH(this.note)) {
+      if (ValueHelper.EqualsIgnoreCase(context.xf("operationname"), "qbippDownloadNote")) {
+        if (ValueHelper.IsNullOrEmpty(this.note)) {
           throw new LoggingException("404", "Note not found in AttachmentId: " + attachmentId);
         }
         data = ValueHelper.UY(this.note);
@@ -90,7 +90,7 @@ namespace App.Channels {
           }
         }
       } else {
-        if (ValueHelper.vH(downloadUri)) {
+        if (ValueHelper.IsNullOrEmpty(downloadUri)) {
           throw new LoggingException("404", "Attachments not found in AttachmentId: " + attachmentId);
         }
 

@@ -13,10 +13,10 @@ namespace App.Channels {
       lookBackTime = this.Context.xf("LookBackTime");
       Configure(true);
       // endpoint
-      string url = ValueHelper.vH(this.Context.xf("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.xf("CustomBaseURL");
-      if (!ValueHelper.vH(this.Context.xf("useSandbox"))) {
+      string url = ValueHelper.IsNullOrEmpty(this.Context.xf("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.xf("CustomBaseURL");
+      if (!ValueHelper.IsNullOrEmpty(this.Context.xf("useSandbox"))) {
         bool useSandbox;
-        useSandbox = ValueHelper.Cx(this.Context.xf("useSandbox"), false);
+        useSandbox = ValueHelper.ToBool(this.Context.xf("useSandbox"), false);
         if (useSandbox) {
           url = "https://sandbox-quickbooks.api.intuit.com";
         }

@@ -26,7 +26,7 @@ namespace App.Channels {
             foreach (DataRecord d in records) {
                 // Records with an empty "success" value are skipped, so no output row or log line
                 // is made for them.
-                if (ValueHelper.vH(d.Ry("success")))
+                if (ValueHelper.IsNullOrEmpty(d.Ry("success")))
                     continue;
 
                 context.Rm().Rj(null);
@@ -37,13 +37,13 @@ namespace App.Channels {
                         context.Rm().UA(s, d.Wf(s, i), i);
 
                 RequestBuilder builder = new RequestBuilder();
-                if (ValueHelper.Ch(d.Ry("success"), "true")) 
+                if (ValueHelper.EqualsIgnoreCase(d.Ry("success"), "true")) 
                 {
                     // The affected-row count is set to 1 only for records the service reported as
                     // successful.
                     context.Rm().WO("@affectedrows", "1");
                     builder.RB("status: true [id = ").RB(d.Ry("id")).RB("]").RB("\n");
-                } else if (ValueHelper.Ch(d.Ry("success"), "false")) 
+                } else if (ValueHelper.EqualsIgnoreCase(d.Ry("success"), "false")) 
                 {
                     builder.RB("status: ")
                         .RB(d.Ry("success"))
@@ -55,7 +55,7 @@ namespace App.Channels {
 
                 // A log line is written only when a logfile is set and verbosity is 3 or more. A
                 // failed write is swallowed so the remaining records are still emitted.
-                if (!ValueHelper.vH(context.xf("logfile")) && (ValueHelper.Cw(context.xf("verbosity"), 1) >= 3)) {
+                if (!ValueHelper.IsNullOrEmpty(context.xf("logfile")) && (ValueHelper.ToInt(context.xf("verbosity"), 1) >= 3)) {
                     try {
                         ValueHelper.k(context, ValueHelper.UY(builder.ToString()), context.xf("logfile"), false, true);
                     } catch (Exception) { }
@@ -159,7 +159,7 @@ namespace App.Channels {
     				errorMessage=reader.b();
     			} catch (Exception) {
     			}
-    			if (ValueHelper.vH(errorMessage)) {
+    			if (ValueHelper.IsNullOrEmpty(errorMessage)) {
     				errorMessage=response;
     			}
     			throw new OperationNotFoundException ("Invalid response or error detected when attempting to renew the Access Token: "+
@@ -195,11 +195,11 @@ namespace App.Channels {
     			
     			// The sandbox host is picked first, and a non-empty CustomBaseURL then replaces
     			// it.
-    			string baseApiURI=ValueHelper.Cx(Context.xf("usesandbox"),false)?
+    			string baseApiURI=ValueHelper.ToBool(Context.xf("usesandbox"),false)?
     					"https://sandbox-quickbooks.api.intuit.com":
     					"https://quickbooks.api.intuit.com";
     					
-    			baseApiURI = ValueHelper.vH( Context.xf("CustomBaseURL") ) ? baseApiURI : Context.xf("CustomBaseURL");
+    			baseApiURI = ValueHelper.IsNullOrEmpty( Context.xf("CustomBaseURL") ) ? baseApiURI : Context.xf("CustomBaseURL");
     					
     			baseApiURI+=ValueHelper.yZ(
     					"/v3/company/{0}/invoice/{1}/send",
@@ -207,7 +207,7 @@ namespace App.Channels {
     					
     			// The sendTo query parameter is added only when an email address is given. The
     			// value is appended as is.
-    			if(!ValueHelper.vH(Context.xf("EmailAddress"))) {
+    			if(!ValueHelper.IsNullOrEmpty(Context.xf("EmailAddress"))) {
     				baseApiURI+="?sendTo="+Context.xf("EmailAddress");
     			}
     			
@@ -248,19 +248,19 @@ namespace App.Channels {
     		// The record counter sets FROMRECORDCOUNTER to true before calling back in, so this
     		// branch runs the update, and the else branch below wraps it only once instead of
     		// recursing.
-    		if(ValueHelper.Cx(context.xf("FROMRECORDCOUNTER"),false)) {
+    		if(ValueHelper.ToBool(context.xf("FROMRECORDCOUNTER"),false)) {
     			this.Context=context;
     			ResponseCapture capture=new ResponseCapture (
     					context,
     					context.Rj());
-    			batchOperation=ValueHelper.Ch(context.xf("isBatchOperation"),"true");
+    			batchOperation=ValueHelper.EqualsIgnoreCase(context.xf("isBatchOperation"),"true");
     			try {
     				// The query-then-batch path is taken only when isNormalUpdate and IsInsert are
     				// both false and isDelete is empty. Every other combination updates a single
     				// entity by id.
-    				if(!ValueHelper.Cx(
-    						context.xf("isNormalUpdate"),false) && !ValueHelper.Cx(
-    						context.xf("IsInsert"),false) && ValueHelper.vH(
+    				if(!ValueHelper.ToBool(
+    						context.xf("isNormalUpdate"),false) && !ValueHelper.ToBool(
+    						context.xf("IsInsert"),false) && ValueHelper.IsNullOrEmpty(
     						context.xf("isDelete"))) {
     					QueryAndUpdate(capture,context,null,context.Rj());
     				} else {
@@ -289,9 +289,9 @@ namespace App.Channels {
     		
     		// In this method usesandbox, when true, overrides CustomBaseURL. SendInvoiceCommand
     		// and VoidInvoiceCommand do the reverse: CustomBaseURL wins over the sandbox host.
-    		String baseApiUri=ValueHelper.vH( Context.xf("CustomBaseURL") ) ? "https://quickbooks.api.intuit.com" : Context.xf("CustomBaseURL");
+    		String baseApiUri=ValueHelper.IsNullOrEmpty( Context.xf("CustomBaseURL") ) ? "https://quickbooks.api.intuit.com" : Context.xf("CustomBaseURL");
     		
-    		if(!ValueHelper.vH(Context.xf("usesandbox")) && ValueHelper.Cx(Context.xf("usesandbox"),false)) {
+    		if(!ValueHelper.IsNullOrEmpty(Context.xf("usesandbox")) && ValueHelper.ToBool(Context.xf("usesandbox"),false)) {
     			baseApiUri="https://sandbox-quickbooks.api.intuit.com";
     		}
     				
@@ -310,7 +310,7 @@ namespace App.Channels {
     		// If the caller gives no minorversion, "8" is sent. The same table is reused for the
     		// POST below.
     		qoParams.M("minorversion",
-    				ValueHelper.Cv(Context.xf("minorversion"),"8"));
+    				ValueHelper.Coalesce(Context.xf("minorversion"),"8"));
     		try {
     			result=Execute(capture,
     					"GET",
@@ -354,7 +354,7 @@ namespace App.Channels {
     		// If either deleteelement or lineid is empty, the whole entity is rebuilt from the
     		// read-back. Only when both are given are the rows matching lineid/linekey removed
     		// instead.
-    		if(ValueHelper.vH(Context.xf("deleteelement")) || ValueHelper.vH(Context.xf("lineid"))) {
+    		if(ValueHelper.IsNullOrEmpty(Context.xf("deleteelement")) || ValueHelper.IsNullOrEmpty(Context.xf("lineid"))) {
 			    postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+BuildUpdateXml(rdr,null,false)+"</"+entityName+">\r\n";
     			capture.Stream.wv("application/xml");
     			Sender.gf("application/xml");
@@ -374,10 +374,10 @@ namespace App.Channels {
     				postData,
     				TokenRequired);
     		QueryResponseParser qoRDR=new QueryResponseParser (Context);
-    		if(!ValueHelper.vH(Context.xf("pushonaggregate"))) {
+    		if(!ValueHelper.IsNullOrEmpty(Context.xf("pushonaggregate"))) {
     			qoRDR.SetFilterElement(Context.xf("pushonaggregate"));
     		}
-    		if(!ValueHelper.vH(Context.xf("linekey"))) {
+    		if(!ValueHelper.IsNullOrEmpty(Context.xf("linekey"))) {
     			qoRDR.SetIdElement(Context.xf("linekey"));
     		}
     		qoRDR.BeginParse("/IntuitResponse",entityName,result);
@@ -392,9 +392,9 @@ namespace App.Channels {
     		
     		AttributeTable qoParams=new AttributeTable ();
     		
-			String qbUri=ValueHelper.vH(Parameters.Ry("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : Parameters.Ry("CustomBaseURL");
+			String qbUri=ValueHelper.IsNullOrEmpty(Parameters.Ry("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : Parameters.Ry("CustomBaseURL");
     		
-    		if(!ValueHelper.vH(Parameters.Ry("usesandbox")) && ValueHelper.Cx(Parameters.Ry("usesandbox"),false)) {
+    		if(!ValueHelper.IsNullOrEmpty(Parameters.Ry("usesandbox")) && ValueHelper.ToBool(Parameters.Ry("usesandbox"),false)) {
     			qbUri="https://sandbox-quickbooks.api.intuit.com";
     		}
     				
@@ -412,7 +412,7 @@ namespace App.Channels {
 
     		qoParams.M("query",qoQueryStr);
     		qoParams.M("minorversion",
-    				ValueHelper.Cv(Parameters.Ry("minorversion"),"8"));
+    				ValueHelper.Coalesce(Parameters.Ry("minorversion"),"8"));
     				
     		try {
     			// In batch mode the query GET is skipped, and any error from it is ignored. The
@@ -450,7 +450,7 @@ namespace App.Channels {
     			// Parameters becomes the record whose Id equals the entity's first child value. If
     			// no record matches, the previous Parameters stay in effect for this entity.
     			if(records != null) foreach(DataRecord record in records) {
-    			   if(ValueHelper.Ch(entity.ChildNodes.M(0).Value,record.Ry("Id"))) {
+    			   if(ValueHelper.EqualsIgnoreCase(entity.ChildNodes.M(0).Value,record.Ry("Id"))) {
     			   	Parameters=record;
     			   	break;
     			   }
@@ -461,7 +461,7 @@ namespace App.Channels {
     				inactiveIds.Add(Parameters.Ry("id"));
     				AttributeFormatter.e(AttributeFormatter.cl(context),"inactiveids",inactiveIds);
     			}
-    			if(ValueHelper.vH(Parameters.Ry("deleteelement")) || ValueHelper.vH(Parameters.Ry("lineid"))) {
+    			if(ValueHelper.IsNullOrEmpty(Parameters.Ry("deleteelement")) || ValueHelper.IsNullOrEmpty(Parameters.Ry("lineid"))) {
     				postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+BuildUpdateXml(null,entity.ChildNodes,true)+"</"+entityName+">\r\n";
     			}
     			else {
@@ -496,10 +496,10 @@ namespace App.Channels {
     				postData,
     				TokenRequired);
     		QueryResponseParser qoRDR=new QueryResponseParser (context);
-    		if(!ValueHelper.vH(Parameters.Ry("pushonaggregate"))) {
+    		if(!ValueHelper.IsNullOrEmpty(Parameters.Ry("pushonaggregate"))) {
     			qoRDR.SetFilterElement(Parameters.Ry("pushonaggregate"));
     		}
-    		if(!ValueHelper.vH(Parameters.Ry("linekey"))) {
+    		if(!ValueHelper.IsNullOrEmpty(Parameters.Ry("linekey"))) {
     			qoRDR.SetIdElement(Parameters.Ry("linekey"));
     		}
     		// Batch replies are parsed from BatchItemResponse elements rather than from the entity
@@ -547,11 +547,11 @@ namespace App.Channels {
     	/// </summary>
     	private bool IsInactive(ColumnList<TreeNode> nodes,string entityName) {
     		foreach(TreeNode node in nodes) {
-    			if(ValueHelper.Ch(node.Name,"Active") && ValueHelper.Ch(node.Value,"false")) {
+    			if(ValueHelper.EqualsIgnoreCase(node.Name,"Active") && ValueHelper.EqualsIgnoreCase(node.Value,"false")) {
     				for(int i=0;i<Parameters.RK("property");i++) {
     					string property=Parameters.Wf("property",i);
     					string propertyValue=Parameters.Wf("propertyValue",i);
-    					if(ValueHelper.Ch(property,"Active") && ValueHelper.Ch(propertyValue,"true")) {
+    					if(ValueHelper.EqualsIgnoreCase(property,"Active") && ValueHelper.EqualsIgnoreCase(propertyValue,"true")) {
     						return false;
     					}
     				}
@@ -587,9 +587,9 @@ namespace App.Channels {
     	public void Execute(OperationContext p) {
     		Context=p;
     		Configure(true);
-    		String baseApiURI=ValueHelper.vH( Context.xf("CustomBaseURL") ) ? "https://quickbooks.api.intuit.com" : Context.xf("CustomBaseURL");
+    		String baseApiURI=ValueHelper.IsNullOrEmpty( Context.xf("CustomBaseURL") ) ? "https://quickbooks.api.intuit.com" : Context.xf("CustomBaseURL");
     		
-    		if(!ValueHelper.vH(Context.xf("usesandbox")) && ValueHelper.Cx(Context.xf("usesandbox"),false)) {
+    		if(!ValueHelper.IsNullOrEmpty(Context.xf("usesandbox")) && ValueHelper.ToBool(Context.xf("usesandbox"),false)) {
     			baseApiURI="https://sandbox-quickbooks.api.intuit.com";
     		}
     		
@@ -601,7 +601,7 @@ namespace App.Channels {
     		String fileName=Context.xf("FileName");
     		
     		// A stream needs a FileName, and without a stream a FilePath is required.
-    		if((attachment==null && ValueHelper.vH(filePath))||(attachment != null && ValueHelper.vH(fileName))) {
+    		if((attachment==null && ValueHelper.IsNullOrEmpty(filePath))||(attachment != null && ValueHelper.IsNullOrEmpty(fileName))) {
     			throw new LoggingException ("500",
     					"File must be set with either FilePath or (Content and Filename).");
     		}
@@ -611,13 +611,13 @@ namespace App.Channels {
     		IConnection httpProcessor=(IConnection)p.xz("connection");
     		// Precedence is FileData first, then FilePath, then the stream. When a path is used
     		// without a FileName, the name is taken from the path.
-    		if(!ValueHelper.vH(Context.xf("FileData"))) {
+    		if(!ValueHelper.IsNullOrEmpty(Context.xf("FileData"))) {
     			fileContent=ValueHelper.UU(Context.xf("FileData"));
     		}
-    		else if(!ValueHelper.vH(filePath)) {
+    		else if(!ValueHelper.IsNullOrEmpty(filePath)) {
     			httpProcessor.D(ConnectionSetting.V,"UploadAttachment");
     			fileContent=ReportFileWriter.J(Context,filePath,2);
-    			if(ValueHelper.vH(fileName)) {
+    			if(ValueHelper.IsNullOrEmpty(fileName)) {
 					try {
 						fileName=ValueHelper.k(filePath);
 					} catch(IOException ioex) {
@@ -630,11 +630,11 @@ namespace App.Channels {
     		
     		// An explicit ContentType wins; otherwise it is derived from the file name's
     		// extension.
-    		String contentType=ValueHelper.Cv(Context.xf("ContentType"),ValueHelper.X(ValueHelper.N(fileName)));
+    		String contentType=ValueHelper.Coalesce(Context.xf("ContentType"),ValueHelper.X(ValueHelper.N(fileName)));
     		
     		// When the connection property HTTPTestFile is set, the fixed boundary is used so the
     		// request body is repeatable. Otherwise a new one is generated.
-    		String Boundary=ValueHelper.wa("{0}:N",ValueHelper.vH(httpProcessor.GetConnectionProperty("HTTPTestFile"))?
+    		String Boundary=ValueHelper.wa("{0}:N",ValueHelper.IsNullOrEmpty(httpProcessor.GetConnectionProperty("HTTPTestFile"))?
     				ValueHelper.SC() : "WUlKV_AtI1-uGU0dtt-ebGl0zL9pZudYnaI8t2g");
     				
     		String Content_Type="multipart/form-data; boundary=" + Boundary;
@@ -645,14 +645,14 @@ namespace App.Channels {
     		qoQueryData.F("/Attachable/Size",fileContent.Length+"");
     		qoQueryData.F("/Attachable/","");
     		
-    		if(!ValueHelper.vH(Context.xf("ContentType"))) {qoQueryData.F("/Attachable/ContentType",Context.xf("ContentType"));}
-    		if(!ValueHelper.vH(Context.xf("Category"))) {qoQueryData.F("/Attachable/Category",Context.xf("Category"));}
-    		if(!ValueHelper.vH(Context.xf("lat"))) {qoQueryData.F("/Attachable/Lat",Context.xf("lat"));}
-    		if(!ValueHelper.vH(Context.xf("long"))) {qoQueryData.F("/Attachable/Long",Context.xf("long"));}
-    		if(!ValueHelper.vH(p.xf("PlaceName"))) {qoQueryData.F("/Attachable/PlaceName",p.xf("PlaceName"));}
-    		if(!ValueHelper.vH(Context.xf("Note"))) {qoQueryData.F("/Attachable/Note",Context.xf("Note"));}
-    		if(!ValueHelper.vH(Context.xf("Tag"))) {qoQueryData.F("/Attachable/Tag",Context.xf("Tag"));}
-    		if(!ValueHelper.vH(Context.xf("AttachableRef_EntityRef_Value")) && !ValueHelper.vH(Context.xf("AttachableRef_EntityRef_Type"))) {
+    		if(!ValueHelper.IsNullOrEmpty(Context.xf("ContentType"))) {qoQueryData.F("/Attachable/ContentType",Context.xf("ContentType"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.xf("Category"))) {qoQueryData.F("/Attachable/Category",Context.xf("Category"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.xf("lat"))) {qoQueryData.F("/Attachable/Lat",Context.xf("lat"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.xf("long"))) {qoQueryData.F("/Attachable/Long",Context.xf("long"));}
+    		if(!ValueHelper.IsNullOrEmpty(p.xf("PlaceName"))) {qoQueryData.F("/Attachable/PlaceName",p.xf("PlaceName"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.xf("Note"))) {qoQueryData.F("/Attachable/Note",Context.xf("Note"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.xf("Tag"))) {qoQueryData.F("/Attachable/Tag",Context.xf("Tag"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.xf("AttachableRef_EntityRef_Value")) && !ValueHelper.IsNullOrEmpty(Context.xf("AttachableRef_EntityRef_Type"))) {
     			qoQueryData.F("/Attachable/AttachableRef/EntityRef@type",Context.xf("AttachableRef_EntityRef_Type"));
     			qoQueryData.F("/Attachable/AttachableRef/EntityRef",Context.xf("AttachableRef_EntityRef_Value"));
     		}
@@ -778,11 +778,11 @@ namespace App.Channels {
     				Context,
     				Context.Rj());
     		try {
-    			String baseApiURI=ValueHelper.Cx(Context.xf("usesandbox"),false)?
+    			String baseApiURI=ValueHelper.ToBool(Context.xf("usesandbox"),false)?
     					"https://sandbox-quickbooks.api.intuit.com":
     					"https://quickbooks.api.intuit.com";
     					
-    			baseApiURI = ValueHelper.vH( Context.xf("CustomBaseURL") ) ? baseApiURI : Context.xf("CustomBaseURL");
+    			baseApiURI = ValueHelper.IsNullOrEmpty( Context.xf("CustomBaseURL") ) ? baseApiURI : Context.xf("CustomBaseURL");
     					
     			baseApiURI+="/v3/company/"+Context.xf("realmid")+"/invoice?operation=void";
     					
@@ -799,7 +799,7 @@ namespace App.Channels {
     					Context.xf("InvoiceId"),
     					ColumnTypes<ColumnType>.ahp);
     					
-    			if(!ValueHelper.vH( Context.xf("BillEmail") )) {
+    			if(!ValueHelper.IsNullOrEmpty( Context.xf("BillEmail") )) {
     				jsonHolder.F("JSON/BillEmail",
     					Context.xf("BillEmail"),
     					ColumnTypes<ColumnType>.ahp);
@@ -919,7 +919,7 @@ namespace App.Channels {
     			TreeNode node=new TreeNode (elementName,"",refName,refType);
     			node.IsRequired=IsKnownEntity(elementName);
     			int prefixLength=(path+"/"+name+"/").Length;
-    			node.Prefix=ValueHelper.ke(StringUtil.h(curPath,prefixLength),"/","_");
+    			node.Prefix=ValueHelper.Replace(StringUtil.h(curPath,prefixLength),"/","_");
     			for(int ix=0;ix < reader.J();ix++) {
     				TreeNode attribute=new TreeNode ();
     				attribute.Name=reader.h(ix);

@@ -8,7 +8,7 @@ namespace App.Channels {
     private bool isBatchOperation = false;
     public void Execute(OperationContext context) {
       bool fromRecordCounter;
-      fromRecordCounter = ValueHelper.Cx(context.xf("FROMRECORDCOUNTER"), false);
+      fromRecordCounter = ValueHelper.ToBool(context.xf("FROMRECORDCOUNTER"), false);
       if (!fromRecordCounter) {
         context.xH(new RecordCounterHandler(this));
         return;
@@ -18,7 +18,7 @@ namespace App.Channels {
       this.Parameters = context.Rd();
       ValueHelper.vU(context.Rj(), this.Parameters, false);
       XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(this.Context, this.Context.Rj());
-      this.isBatchOperation = ValueHelper.Ch(Parameters.Ry("isBatchOperation"), "true");
+      this.isBatchOperation = ValueHelper.EqualsIgnoreCase(Parameters.Ry("isBatchOperation"), "true");
       try {
         DeleteEntity(capture, context, this.Parameters, false);
       } finally {
@@ -41,10 +41,10 @@ namespace App.Channels {
       AttributeTable query = new AttributeTable();
 
       // endpoint
-      string baseUrl = ValueHelper.vH(this.Parameters.Ry("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Parameters.Ry("CustomBaseURL");
-      if (!ValueHelper.vH(this.Parameters.Ry("usesandbox"))) {
+      string baseUrl = ValueHelper.IsNullOrEmpty(this.Parameters.Ry("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Parameters.Ry("CustomBaseURL");
+      if (!ValueHelper.IsNullOrEmpty(this.Parameters.Ry("usesandbox"))) {
         bool useSandbox;
-        useSandbox = ValueHelper.Cx(this.Parameters.Ry("usesandbox"), false);
+        useSandbox = ValueHelper.ToBool(this.Parameters.Ry("usesandbox"), false);
         if (useSandbox) {
           baseUrl = "https://sandbox-quickbooks.api.intuit.com";
         }
@@ -57,11 +57,11 @@ namespace App.Channels {
       string url;
       url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Ry("realmid")) + "/" + entityName.ToLower() + "/" + ValueHelper.vf(id);
 
-      query.M("minorversion", ValueHelper.Cv(this.Parameters.Ry("minorversion"), "8"));
+      query.M("minorversion", ValueHelper.Coalesce(this.Parameters.Ry("minorversion"), "8"));
 
       string requestBody = "";
       string syncToken = this.Parameters.Ry("synctoken");
-      if (ValueHelper.vH(syncToken) && !this.isBatchOperation) {
+      if (ValueHelper.IsNullOrEmpty(syncToken) && !this.isBatchOperation) {
         try {
           // get entity from server first to include get sync token
           string entityXml;

@@ -36,7 +36,7 @@ namespace App.Channels {
 
       string appCenterUrl = "https://appcenter.intuit.com";
 
-      if (!ValueHelper.vH(this.Context.xf("secret_key"))) {
+      if (!ValueHelper.IsNullOrEmpty(this.Context.xf("secret_key"))) {
         string url = null;
         bool tokenRequired = true;
 
@@ -60,7 +60,7 @@ namespace App.Channels {
       } else {
         // Oauth 2.0 API for revoke
         string url = null;
-        url = ValueHelper.vH(this.Context.xf("CustomBaseURL")) ? "https://developer.api.intuit.com/v2/oauth2/tokens/revoke" : this.Context.xf("CustomBaseURL") + "/oauth2/v1/tokens/revoke";
+        url = ValueHelper.IsNullOrEmpty(this.Context.xf("CustomBaseURL")) ? "https://developer.api.intuit.com/v2/oauth2/tokens/revoke" : this.Context.xf("CustomBaseURL") + "/oauth2/v1/tokens/revoke";
 
         capture.Stream.ww("Basic " + ValueHelper.vz(this.Context.xf("client_id") + ":" + this.Context.xf("client_secret")));
         capture.Stream.wv("application/json");

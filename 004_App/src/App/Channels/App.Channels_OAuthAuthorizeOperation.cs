@@ -16,13 +16,13 @@ namespace App.Channels {
         ValueHelper.wL(context, null);
       }
 
-      if (ValueHelper.vH(context.xf("client_id")) || ValueHelper.vH(context.xf("client_secret"))) {
+      if (ValueHelper.IsNullOrEmpty(context.xf("client_id")) || ValueHelper.IsNullOrEmpty(context.xf("client_secret"))) {
         throw new OperationNotFoundException("OAuth Client ID and OAuth Client Secret must be specified.");
       }
 
       QuickBooksOAuthContext oauth = new QuickBooksOAuthContext(context);
       string authMode;
-      authMode = ValueHelper.Cv(context.xf("authmode"), "Web").ToUpper();
+      authMode = ValueHelper.Coalesce(context.xf("authmode"), "Web").ToUpper();
 
       oauth.gz("QuickBooks Authorization Successful!");
       oauth.HC("QuickBooks Authorization Failed!");
@@ -38,7 +38,7 @@ namespace App.Channels {
         responseBody = oauth.wv();
         contentType = oauth.wH();
 
-        if (!ValueHelper.vH(responseBody) && !ValueHelper.vH(contentType)) {
+        if (!ValueHelper.IsNullOrEmpty(responseBody) && !ValueHelper.IsNullOrEmpty(contentType)) {
           ThrowResponseError(context, responseBody, contentType);
         }
 
@@ -56,7 +56,7 @@ namespace App.Channels {
         }
         context.Kp("companyid", companyId);
       } else {
-        if (!ValueHelper.vH(context.xf("companyid"))) {
+        if (!ValueHelper.IsNullOrEmpty(context.xf("companyid"))) {
           context.Kp("companyid", context.xf("companyid"));
         }
       }

@@ -18,10 +18,10 @@ namespace App.Channels {
 
       string txnId, txnType, filePath;
       txnId = this.Context.xf("");
-      if (ValueHelper.vH(txnId)) {
+      if (ValueHelper.IsNullOrEmpty(txnId)) {
         throw new LoggingException("QBOnlineDownloadPDF", "TxnId must be set");
       }
-      if (ValueHelper.vH(this.Context.xf("TxnType"))) {
+      if (ValueHelper.IsNullOrEmpty(this.Context.xf("TxnType"))) {
         throw new LoggingException("QBOnlineDownloadPDF", "TxnType must be set");
       }
       txnType = this.Context.xf("TxnType").ToLower();
@@ -33,11 +33,11 @@ namespace App.Channels {
       filePath = this.Context.xf("DownloadFolder") + "/" + txnType + txnId + ".pdf";
 
       string baseUrl, realmId;
-      baseUrl = ValueHelper.vH(this.Context.xf("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.xf("CustomBaseURL");
+      baseUrl = ValueHelper.IsNullOrEmpty(this.Context.xf("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.xf("CustomBaseURL");
 
-      if (!ValueHelper.vH(this.Context.xf("usesandbox"))) {
+      if (!ValueHelper.IsNullOrEmpty(this.Context.xf("usesandbox"))) {
         bool useSandbox;
-        useSandbox = ValueHelper.Cx(this.Context.xf("usesandbox"), false);
+        useSandbox = ValueHelper.ToBool(this.Context.xf("usesandbox"), false);
         if (useSandbox) {
           baseUrl = "https://sandbox-quickbooks.api.intuit.com";
         }
@@ -50,7 +50,7 @@ namespace App.Channels {
       baseUrl = baseUrl + "/v3/company/" + realmId + "/";
 
       int target;
-      if (!ValueHelper.vH(this.Context.xf("DownloadFolder"))) {
+      if (!ValueHelper.IsNullOrEmpty(this.Context.xf("DownloadFolder"))) {
         target = ToFolder;
         IConnection connection;
         connection = (IConnection)context.xz("connection");

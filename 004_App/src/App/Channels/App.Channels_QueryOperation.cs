@@ -24,7 +24,7 @@ namespace App.Channels {
 
       string format = "xml";
 
-      if (!ValueHelper.vH(this.Context.xf("format"))) {
+      if (!ValueHelper.IsNullOrEmpty(this.Context.xf("format"))) {
         format = this.Context.xf("format");
       }
 
@@ -37,28 +37,28 @@ namespace App.Channels {
       string url = "";
       string query = "";
 
-      if (ValueHelper.Ch(entityName, "entitlement") || ValueHelper.Ch(entityName, "threshold")) {
+      if (ValueHelper.EqualsIgnoreCase(entityName, "entitlement") || ValueHelper.EqualsIgnoreCase(entityName, "threshold")) {
         format = "xml";
 
-        if (ValueHelper.Ch(entityName, "entitlement")) {
+        if (ValueHelper.EqualsIgnoreCase(entityName, "entitlement")) {
           rowXPath = "/EntitlementsResponse/Entitlement";
         } else {
           rowXPath = "/EntitlementsResponse/Thresholds/threshold";
         }
 
         url = "https://qbo.sbfinance.intuit.com/manage/entitlements/v3/" + ValueHelper.vi(this.Context.xf("realmid"));
-        if (!ValueHelper.vH(this.Context.xf("usesandbox"))) {
+        if (!ValueHelper.IsNullOrEmpty(this.Context.xf("usesandbox"))) {
           bool useSandbox;
-          useSandbox = ValueHelper.Cx(this.Context.xf("usesandbox"), false);
+          useSandbox = ValueHelper.ToBool(this.Context.xf("usesandbox"), false);
           if (useSandbox) {
             throw new LoggingException("500", "Entitlements are only available to production accounts.");
           }
         }
       } else {
-        url = ValueHelper.vH(this.Context.xf("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.xf("CustomBaseURL");
-        if (!ValueHelper.vH(this.Context.xf("usesandbox"))) {
+        url = ValueHelper.IsNullOrEmpty(this.Context.xf("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.xf("CustomBaseURL");
+        if (!ValueHelper.IsNullOrEmpty(this.Context.xf("usesandbox"))) {
           bool useSandbox;
-          useSandbox = ValueHelper.Cx(this.Context.xf("usesandbox"), false);
+          useSandbox = ValueHelper.ToBool(this.Context.xf("usesandbox"), false);
           if (useSandbox) {
             url = "https://sandbox-quickbooks.api.intuit.com";
           }
@@ -68,16 +68,16 @@ namespace App.Channels {
         query = ValueHelper.vB(this.Context.xf("query"));
 
         parameters.M("query", query);
-        string minorVersion = ValueHelper.Cv(this.Context.xf("minorversion"), "8");
+        string minorVersion = ValueHelper.Coalesce(this.Context.xf("minorversion"), "8");
         parameters.M("minorversion", minorVersion);
 
-        if (ValueHelper.Ch(this.Context.xf("tablename"), "invoices")) {
+        if (ValueHelper.EqualsIgnoreCase(this.Context.xf("tablename"), "invoices")) {
           parameters.M("include", "invoiceLink");
         }
       }
 
       string xpath = rowXPath;
-      xpath = xpath + (!ValueHelper.vH(this.Context.xf("xpath")) ? this.Context.xf("xpath") : "");
+      xpath = xpath + (!ValueHelper.IsNullOrEmpty(this.Context.xf("xpath")) ? this.Context.xf("xpath") : "");
 
       AttributeTable pageAttributes = new AttributeTable();
       AttributeTable aggregates = new AttributeTable();
@@ -111,7 +111,7 @@ namespace App.Channels {
         }
       }
 
-      xpath = ValueHelper.vH(this.Context.xf("xpath")) ? xpath : this.Context.xf("xpath");
+      xpath = ValueHelper.IsNullOrEmpty(this.Context.xf("xpath")) ? xpath : this.Context.xf("xpath");
 
       PagedReportReader reader = new PagedReportReader(this.Context, xpath, rowXPath, entityName, capture, pageAttributes, aggregates, true, format);
 
@@ -123,10 +123,10 @@ namespace App.Channels {
 
       reader.Finish();
 
-      if (ValueHelper.Ch(this.Context.xf("tablename"), "AttachableRefs")) {
+      if (ValueHelper.EqualsIgnoreCase(this.Context.xf("tablename"), "AttachableRefs")) {
         if (!reader.IsComplete() && reader.GetTotalCount() > 4096) {
           IPageProvider pageProvider = (IPageProvider)this.Context.xz("PageProvider");
-          pageProvider.AK(ValueHelper.vg(ValueHelper.Cw(this.Context.xf("page"), 0) + ValueHelper.Cw(this.Context.xf("pagesize"), 0)));
+          pageProvider.AK(ValueHelper.vg(ValueHelper.ToInt(this.Context.xf("page"), 0) + ValueHelper.ToInt(this.Context.xf("pagesize"), 0)));
         }
       }
     }

@@ -31,9 +31,9 @@ namespace App.Channels {
       AttributeTable query = new AttributeTable();
 
       // endpoint
-      string baseUrl = ValueHelper.vH(this.Parameters.Ry("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Parameters.Ry("CustomBaseURL");
+      string baseUrl = ValueHelper.IsNullOrEmpty(this.Parameters.Ry("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Parameters.Ry("CustomBaseURL");
       bool production;
-      production = ValueHelper.vH(this.Parameters.Ry("usesandbox")) || !ValueHelper.Cx(this.Parameters.Ry("usesandbox"), false);
+      production = ValueHelper.IsNullOrEmpty(this.Parameters.Ry("usesandbox")) || !ValueHelper.ToBool(this.Parameters.Ry("usesandbox"), false);
       if (!production) {
         baseUrl = "https://sandbox-quickbooks.api.intuit.com";
       }
@@ -42,7 +42,7 @@ namespace App.Channels {
       // build url
       string url;
       url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Ry("realmid")) + "/taxservice/taxcode";
-      query.M("minorversion", ValueHelper.Cv(this.Parameters.Ry("minorversion"), "8"));
+      query.M("minorversion", ValueHelper.Coalesce(this.Parameters.Ry("minorversion"), "8"));
       string result;
       result = ExecuteWithContentType(capture, "POST", url, query, this.Parameters.Ry("qbedition"), BuildBody(), true, "application/json");
 
@@ -58,8 +58,8 @@ namespace App.Channels {
       }
 
 
-      if (ValueHelper.kH(properties, "taxratedetails", true)) {
-        if (ValueHelper.kH(properties, "RateValue", true) || ValueHelper.kH(properties, "TaxAgencyId", true) || ValueHelper.kH(properties, "TaxApplicableOn", true) || ValueHelper.kH(properties, "TaxRateName", true)) {
+      if (ValueHelper.InArray(properties, "taxratedetails", true)) {
+        if (ValueHelper.InArray(properties, "RateValue", true) || ValueHelper.InArray(properties, "TaxAgencyId", true) || ValueHelper.InArray(properties, "TaxApplicableOn", true) || ValueHelper.InArray(properties, "TaxRateName", true)) {
           throw new LoggingException("400", "Either TaxRateDetails or (RateValue, TaxAgencyId, TaxApplicableOn, TaxRateName) is required to perform this Operation.");
         }
       }
@@ -73,13 +73,13 @@ namespace App.Channels {
         column = schema.N(properties[index]);
 
         int valueType;
-        if (ValueHelper.Cx(column.GetExtraInfo("other:aggregate"), false)) {
+        if (ValueHelper.ToBool(column.GetExtraInfo("other:aggregate"), false)) {
           valueType = ColumnTypes<ColumnType>.x;
         } else {
           valueType = AttributeFormatter.Go(column.GetDataType(), ColumnTypes<ColumnType>.ahp);
         }
 
-        if (!ValueHelper.vH(column.GetExtraInfo("other:parentarray"))) {
+        if (!ValueHelper.IsNullOrEmpty(column.GetExtraInfo("other:parentarray"))) {
           writer.F("JSON/" + column.GetExtraInfo("other:parentarray") + "[0]/" + column.GetExtraInfo("other:insertname"), this.Parameters.Wf("propertyvalue", index), valueType);
         } else {
           writer.F("JSON/" + column.GetExtraInfo("other:insertname"), this.Parameters.Wf("propertyvalue", index), valueType);

@@ -10,7 +10,7 @@ namespace App.Channels {
       Context = context;
 
       bool fromRecordCounter;
-      fromRecordCounter = ValueHelper.Cx(Context.xf("FROMRECORDCOUNTER"), false);
+      fromRecordCounter = ValueHelper.ToBool(Context.xf("FROMRECORDCOUNTER"), false);
       if (!fromRecordCounter) {
         Context.Kz(new RecordCounterHandler(this), Context.Rj());
         return;
@@ -19,7 +19,7 @@ namespace App.Channels {
       this.Parameters = context.Rd();
       ValueHelper.vU(context.Rj(), this.Parameters, false);
       XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(Context, Context.Rj());
-      this.isBatchOperation = ValueHelper.Ch(Parameters.Ry("isBatchOperation"), "true");
+      this.isBatchOperation = ValueHelper.EqualsIgnoreCase(Parameters.Ry("isBatchOperation"), "true");
       try {
         ProcessResponse(capture);
       } finally {
@@ -56,10 +56,10 @@ namespace App.Channels {
       AttributeTable query = new AttributeTable();
 
       // endpoint
-      string baseUrl = ValueHelper.vH(this.Parameters.Ry("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Parameters.Ry("CustomBaseURL");
-      if (!ValueHelper.vH(this.Parameters.Ry("usesandbox"))) {
+      string baseUrl = ValueHelper.IsNullOrEmpty(this.Parameters.Ry("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Parameters.Ry("CustomBaseURL");
+      if (!ValueHelper.IsNullOrEmpty(this.Parameters.Ry("usesandbox"))) {
         bool useSandbox;
-        useSandbox = ValueHelper.Cx(this.Parameters.Ry("usesandbox"), false);
+        useSandbox = ValueHelper.ToBool(this.Parameters.Ry("usesandbox"), false);
         if (useSandbox) {
           baseUrl = "https://sandbox-quickbooks.api.intuit.com";
         }
@@ -68,7 +68,7 @@ namespace App.Channels {
       // build url
       string url;
       url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Ry("realmid")) + "/" + this.Parameters.Ry("entityname").ToLower();
-      query.M("minorversion", ValueHelper.Cv(this.Context.xf("minorversion"), "8"));
+      query.M("minorversion", ValueHelper.Coalesce(this.Context.xf("minorversion"), "8"));
 
       if (this.isBatchOperation) { // batch operation
         url = this.Parameters.Ry("batchUrl");
@@ -88,10 +88,10 @@ namespace App.Channels {
 
       QueryResponseParser parser = new QueryResponseParser(Context);
 
-      if (!ValueHelper.vH(this.Parameters.Ry("pushonaggregate"))) {
+      if (!ValueHelper.IsNullOrEmpty(this.Parameters.Ry("pushonaggregate"))) {
         parser.SetFilterElement(this.Parameters.Ry("pushonaggregate"));
       }
-      if (!ValueHelper.vH(this.Parameters.Ry("linekey"))) {
+      if (!ValueHelper.IsNullOrEmpty(this.Parameters.Ry("linekey"))) {
         parser.SetIdElement(this.Parameters.Ry("linekey"));
       }
       if (this.isBatchOperation) { // batch operation

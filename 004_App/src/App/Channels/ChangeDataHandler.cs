@@ -5,12 +5,12 @@ internal class ChangeDataHandler : QueryProcessorBase, IExecutable, IBatchContex
 	public virtual void Execute(OperationContext rs) {
 		Initialize(rs);
 		Parameters.WO("EntityName", EntityName);
-		isLineItem=ValueHelper.Ch(Parameters.Ry("objecttype"), "IPPLineItem");
+		isLineItem=ValueHelper.EqualsIgnoreCase(Parameters.Ry("objecttype"), "IPPLineItem");
 		SetLookBackTime();
 		Parameters.WO("format", "json");
 		Parameters.WO("getDeletedXPath", "/json/CDCResponse/QueryResponse/" + EntityName);
 		rs.Gp(new ChangedDataOperation(), Parameters, this);
-		while(!reported && !ValueHelper.vH(nextPage) && !ValueHelper.Ch(Parameters.Ry("lookBackTime"), nextPage)) {
+		while(!reported && !ValueHelper.IsNullOrEmpty(nextPage) && !ValueHelper.EqualsIgnoreCase(Parameters.Ry("lookBackTime"), nextPage)) {
 			Parameters.WO("lookBackTime", nextPage);
 			ResetIndexes();
 			rs.Gp(new ChangedDataOperation(), Parameters, this);
@@ -25,7 +25,7 @@ internal class ChangeDataHandler : QueryProcessorBase, IExecutable, IBatchContex
 		Parameters.WO("format", "json");
 		Parameters.WO("getDeletedXPath", "/json/CDCResponse/QueryResponse/" + objectName);
 		rs.Gp(new ChangedDataOperation(), Parameters, this);
-		while(!reported && !ValueHelper.vH(nextPage) && !ValueHelper.Ch(Parameters.Ry("lookBackTime"), nextPage)) {
+		while(!reported && !ValueHelper.IsNullOrEmpty(nextPage) && !ValueHelper.EqualsIgnoreCase(Parameters.Ry("lookBackTime"), nextPage)) {
 			Parameters.WO("lookBackTime", nextPage);
 			ResetIndexes();
 			rs.Gp(new ChangedDataOperation(), Parameters, this);
@@ -46,11 +46,11 @@ internal class ChangeDataHandler : QueryProcessorBase, IExecutable, IBatchContex
 	}
 
 	void SetLookBackTime() {
-		if (!ValueHelper.vH(Parameters.Ry("rows@next"))) {
+		if (!ValueHelper.IsNullOrEmpty(Parameters.Ry("rows@next"))) {
 			Parameters.WO("lookBackTime", Parameters.Ry("rows@next"));
 		} else {
 			ParseCriteria(Parser.GetStatement().GetCriteria());
-			if (ValueHelper.Ch(lookBackTime, "2000-01-01")) {
+			if (ValueHelper.EqualsIgnoreCase(lookBackTime, "2000-01-01")) {
 				lookBackTime=DateFormatter.w(lookBackTime).An("");
 			}
 			
@@ -66,8 +66,8 @@ internal class ChangeDataHandler : QueryProcessorBase, IExecutable, IBatchContex
 			nextPage=resultNodeList.Ry("rows@next");
 		}
 		
-		bool active=(activeColumn != -1 && !ValueHelper.Cx(resultNodeList.Ry(activeColumn), false));
-		bool deleted=ValueHelper.Ch(resultNodeList.Ry("status"), "Deleted");
+		bool active=(activeColumn != -1 && !ValueHelper.ToBool(resultNodeList.Ry(activeColumn), false));
+		bool deleted=ValueHelper.EqualsIgnoreCase(resultNodeList.Ry("status"), "Deleted");
 		if (active || deleted || isLineItem) {
 			string id=resultNodeList.Ry(idColumn);
 			if (isLineItem) {
@@ -102,7 +102,7 @@ internal class ChangeDataHandler : QueryProcessorBase, IExecutable, IBatchContex
 			Bound leftPair=new Bound();
 			Bound rightPair=new Bound();
 			AttributeFormatter.E(criteria, (IBoundTarget)leftPair, (IBoundTarget)rightPair, QueryProcessorBase.GetTable(Request, Parser.GetStatement().GetTableName()), opType, null);
-			if (ValueHelper.Ch(leftPair.k, "MetaData_LastUpdatedTime")) {
+			if (ValueHelper.EqualsIgnoreCase(leftPair.k, "MetaData_LastUpdatedTime")) {
 				if (opType == CData.Sql.ComparisonType.BIGGER_EQUAL) {
 					DateFormatter metaData=DateFormatter.w(rightPair.k);
 					metaData.a(-1);

@@ -40,7 +40,7 @@ internal class ColumnMap {
 
 	private string StripIndex(string s) {
 		string returnVar;
-		if (ValueHelper.kU(s, "#", true)) {
+		if (ValueHelper.Contains(s, "#", true)) {
 			s=StringUtil.v(s, 0, s.IndexOf("#"));
 		}
 		

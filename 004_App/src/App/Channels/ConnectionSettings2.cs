@@ -1423,210 +1423,208 @@ namespace App.Channels
         /// Adds an entry to the table for each setting it does not already contain, using this
         /// object's current field values. Entries already present are left as they are, so calling
         /// this twice, or after the table has been filled, changes nothing that was already set.
-        /// The key tested goes through ValueHelper.ke, but the key written goes through
-        /// ValueHelper.kN. Both must yield keys the table treats as the same entry, or each call
-        /// will add another entry.
+        /// The key tested and the key written both go through ValueHelper.ToLower.
         /// </summary>
         public override void AddMissingSettings(AttributeTable e)
         {
-            if (!e.ContainsKey(ValueHelper.ke("ArchiveMode"))) {
+            if (!e.ContainsKey(ValueHelper.ToLower("ArchiveMode"))) {
                 // A bool field is written through bool.ToString, which gives "True" or "False".
                 // Convert.ToBoolean in TrySetSetting reads those back.
-                e.M(ValueHelper.kN("ArchiveMode"), this.E.ToString());
+                e.M(ValueHelper.ToLower("ArchiveMode"), this.E.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("AutoCache"))) {
-                e.M(ValueHelper.kN("AutoCache"), Y.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("AutoCache"))) {
+                e.M(ValueHelper.ToLower("AutoCache"), Y.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("BatchSize"))) {
+            if (!e.ContainsKey(ValueHelper.ToLower("BatchSize"))) {
                 // An integer field is written through Int32.ToString with the current culture. The
                 // -1 defaults of Max Log File Count and Max Rows are written as "-1".
-                e.M(ValueHelper.kN("BatchSize"), this.f.ToString());
+                e.M(ValueHelper.ToLower("BatchSize"), this.f.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("BrowsableSchemas"))) {
+            if (!e.ContainsKey(ValueHelper.ToLower("BrowsableSchemas"))) {
                 // ToString on a string field throws NullReferenceException if the field is null.
                 // ResetDefaults and TrySetSetting never store null, so every string field must be
                 // given a value by one of them first.
-                e.M(ValueHelper.kN("BrowsableSchemas"), this.s.ToString());
+                e.M(ValueHelper.ToLower("BrowsableSchemas"), this.s.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("CacheConnection"))) {
-                e.M(ValueHelper.kN("CacheConnection"), d.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("CacheConnection"))) {
+                e.M(ValueHelper.ToLower("CacheConnection"), d.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("CacheLocation"))) {
-                e.M(ValueHelper.kN("CacheLocation"), this.u.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("CacheLocation"))) {
+                e.M(ValueHelper.ToLower("CacheLocation"), this.u.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("CacheMetadata"))) {
-                e.M(ValueHelper.kN("CacheMetadata"), this.D.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("CacheMetadata"))) {
+                e.M(ValueHelper.ToLower("CacheMetadata"), this.D.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("CacheProvider"))) {
-                e.M(ValueHelper.kN("CacheProvider"), o.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("CacheProvider"))) {
+                e.M(ValueHelper.ToLower("CacheProvider"), o.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("CacheTolerance"))) {
-                e.M(ValueHelper.kN("CacheTolerance"), I.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("CacheTolerance"))) {
+                e.M(ValueHelper.ToLower("CacheTolerance"), I.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("CallbackURL"))) {
-                e.M(ValueHelper.kN("CallbackURL"), jwp.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("CallbackURL"))) {
+                e.M(ValueHelper.ToLower("CallbackURL"), jwp.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("CompanyId"))) {
-                e.M(ValueHelper.kN("CompanyId"), m.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("CompanyId"))) {
+                e.M(ValueHelper.ToLower("CompanyId"), m.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("ConnectionLifeTime"))) {
-                e.M(ValueHelper.kN("ConnectionLifeTime"), this.x.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("ConnectionLifeTime"))) {
+                e.M(ValueHelper.ToLower("ConnectionLifeTime"), this.x.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("CountryCode"))) {
-                e.M(ValueHelper.kN("CountryCode"), P.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("CountryCode"))) {
+                e.M(ValueHelper.ToLower("CountryCode"), P.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("FirewallPassword"))) {
-                e.M(ValueHelper.kN("FirewallPassword"), jwq.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("FirewallPassword"))) {
+                e.M(ValueHelper.ToLower("FirewallPassword"), jwq.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("FirewallPort"))) {
-                e.M(ValueHelper.kN("FirewallPort"), v.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("FirewallPort"))) {
+                e.M(ValueHelper.ToLower("FirewallPort"), v.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("FirewallServer"))) {
-                e.M(ValueHelper.kN("FirewallServer"), a.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("FirewallServer"))) {
+                e.M(ValueHelper.ToLower("FirewallServer"), a.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("FirewallType"))) {
-                e.M(ValueHelper.kN("FirewallType"), H.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("FirewallType"))) {
+                e.M(ValueHelper.ToLower("FirewallType"), H.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("FirewallUser"))) {
-                e.M(ValueHelper.kN("FirewallUser"), jwr.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("FirewallUser"))) {
+                e.M(ValueHelper.ToLower("FirewallUser"), jwr.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("HideLineTotals"))) {
-                e.M(ValueHelper.kN("HideLineTotals"), K.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("HideLineTotals"))) {
+                e.M(ValueHelper.ToLower("HideLineTotals"), K.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("IncludeCustomFields"))) {
-                e.M(ValueHelper.kN("IncludeCustomFields"), S.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("IncludeCustomFields"))) {
+                e.M(ValueHelper.ToLower("IncludeCustomFields"), S.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("InitiateOAuth"))) {
-                e.M(ValueHelper.kN("InitiateOAuth"), l.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("InitiateOAuth"))) {
+                e.M(ValueHelper.ToLower("InitiateOAuth"), l.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("Location"))) {
+            if (!e.ContainsKey(ValueHelper.ToLower("Location"))) {
                 // The key uses the run-together form, not the spaced display name returned by
                 // GetSettingNames. For single-word names like this one, the two forms are the
                 // same.
-                e.M(ValueHelper.kN("Location"), this.c.ToString());
+                e.M(ValueHelper.ToLower("Location"), this.c.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("Logfile"))) {
-                e.M(ValueHelper.kN("Logfile"), b.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("Logfile"))) {
+                e.M(ValueHelper.ToLower("Logfile"), b.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("LogModules"))) {
-                e.M(ValueHelper.kN("LogModules"), V.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("LogModules"))) {
+                e.M(ValueHelper.ToLower("LogModules"), V.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("MaxLogFileCount"))) {
-                e.M(ValueHelper.kN("MaxLogFileCount"), jws.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("MaxLogFileCount"))) {
+                e.M(ValueHelper.ToLower("MaxLogFileCount"), jws.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("MaxLogFileSize"))) {
-                e.M(ValueHelper.kN("MaxLogFileSize"), this.R.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("MaxLogFileSize"))) {
+                e.M(ValueHelper.ToLower("MaxLogFileSize"), this.R.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("MaxRows"))) {
-                e.M(ValueHelper.kN("MaxRows"), jwt.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("MaxRows"))) {
+                e.M(ValueHelper.ToLower("MaxRows"), jwt.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("MinorVersion"))) {
-                e.M(ValueHelper.kN("MinorVersion"), N.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("MinorVersion"))) {
+                e.M(ValueHelper.ToLower("MinorVersion"), N.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("OAuthAccessToken"))) {
-                e.M(ValueHelper.kN("OAuthAccessToken"), T.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("OAuthAccessToken"))) {
+                e.M(ValueHelper.ToLower("OAuthAccessToken"), T.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("OAuthClientId"))) {
-                e.M(ValueHelper.kN("OAuthClientId"), G.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("OAuthClientId"))) {
+                e.M(ValueHelper.ToLower("OAuthClientId"), G.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("OAuthClientSecret"))) {
-                e.M(ValueHelper.kN("OAuthClientSecret"), X.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("OAuthClientSecret"))) {
+                e.M(ValueHelper.ToLower("OAuthClientSecret"), X.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("OAuthExpiresIn"))) {
-                e.M(ValueHelper.kN("OAuthExpiresIn"), this.k.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("OAuthExpiresIn"))) {
+                e.M(ValueHelper.ToLower("OAuthExpiresIn"), this.k.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("OAuthRefreshToken"))) {
-                e.M(ValueHelper.kN("OAuthRefreshToken"), w.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("OAuthRefreshToken"))) {
+                e.M(ValueHelper.ToLower("OAuthRefreshToken"), w.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("OAuthSettingsLocation"))) {
-                e.M(ValueHelper.kN("OAuthSettingsLocation"), Q.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("OAuthSettingsLocation"))) {
+                e.M(ValueHelper.ToLower("OAuthSettingsLocation"), Q.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("OAuthTokenTimestamp"))) {
-                e.M(ValueHelper.kN("OAuthTokenTimestamp"), jwu.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("OAuthTokenTimestamp"))) {
+                e.M(ValueHelper.ToLower("OAuthTokenTimestamp"), jwu.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("OAuthVerifier"))) {
-                e.M(ValueHelper.kN("OAuthVerifier"), this.j.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("OAuthVerifier"))) {
+                e.M(ValueHelper.ToLower("OAuthVerifier"), this.j.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("Offline"))) {
-                e.M(ValueHelper.kN("Offline"), q.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("Offline"))) {
+                e.M(ValueHelper.ToLower("Offline"), q.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("Other"))) {
-                e.M(ValueHelper.kN("Other"), z.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("Other"))) {
+                e.M(ValueHelper.ToLower("Other"), z.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("Pagesize"))) {
-                e.M(ValueHelper.kN("Pagesize"), jwv.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("Pagesize"))) {
+                e.M(ValueHelper.ToLower("Pagesize"), jwv.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("PoolIdleTimeout"))) {
-                e.M(ValueHelper.kN("PoolIdleTimeout"), this.O.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("PoolIdleTimeout"))) {
+                e.M(ValueHelper.ToLower("PoolIdleTimeout"), this.O.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("PoolMaxSize"))) {
-                e.M(ValueHelper.kN("PoolMaxSize"), jww.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("PoolMaxSize"))) {
+                e.M(ValueHelper.ToLower("PoolMaxSize"), jww.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("PoolMinSize"))) {
-                e.M(ValueHelper.kN("PoolMinSize"), jwx.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("PoolMinSize"))) {
+                e.M(ValueHelper.ToLower("PoolMinSize"), jwx.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("PoolWaitTime"))) {
-                e.M(ValueHelper.kN("PoolWaitTime"), L.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("PoolWaitTime"))) {
+                e.M(ValueHelper.ToLower("PoolWaitTime"), L.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("ProxyAuthScheme"))) {
-                e.M(ValueHelper.kN("ProxyAuthScheme"), ds.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("ProxyAuthScheme"))) {
+                e.M(ValueHelper.ToLower("ProxyAuthScheme"), ds.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("ProxyAutoDetect"))) {
-                e.M(ValueHelper.kN("ProxyAutoDetect"), this.p.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("ProxyAutoDetect"))) {
+                e.M(ValueHelper.ToLower("ProxyAutoDetect"), this.p.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("ProxyExceptions"))) {
-                e.M(ValueHelper.kN("ProxyExceptions"), dd.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("ProxyExceptions"))) {
+                e.M(ValueHelper.ToLower("ProxyExceptions"), dd.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("ProxyPassword"))) {
-                e.M(ValueHelper.kN("ProxyPassword"), du.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("ProxyPassword"))) {
+                e.M(ValueHelper.ToLower("ProxyPassword"), du.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("ProxyPort"))) {
-                e.M(ValueHelper.kN("ProxyPort"), jwy.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("ProxyPort"))) {
+                e.M(ValueHelper.ToLower("ProxyPort"), jwy.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("ProxyServer"))) {
-                e.M(ValueHelper.kN("ProxyServer"), @do.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("ProxyServer"))) {
+                e.M(ValueHelper.ToLower("ProxyServer"), @do.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("ProxySSLType"))) {
-                e.M(ValueHelper.kN("ProxySSLType"), df.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("ProxySSLType"))) {
+                e.M(ValueHelper.ToLower("ProxySSLType"), df.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("ProxyUser"))) {
-                e.M(ValueHelper.kN("ProxyUser"), dm.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("ProxyUser"))) {
+                e.M(ValueHelper.ToLower("ProxyUser"), dm.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("PseudoColumns"))) {
-                e.M(ValueHelper.kN("PseudoColumns"), dP.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("PseudoColumns"))) {
+                e.M(ValueHelper.ToLower("PseudoColumns"), dP.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("Readonly"))) {
-                e.M(ValueHelper.kN("Readonly"), g.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("Readonly"))) {
+                e.M(ValueHelper.ToLower("Readonly"), g.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("RTK"))) {
-                e.M(ValueHelper.kN("RTK"), dI.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("RTK"))) {
+                e.M(ValueHelper.ToLower("RTK"), dI.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("Scope"))) {
-                e.M(ValueHelper.kN("Scope"), da.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("Scope"))) {
+                e.M(ValueHelper.ToLower("Scope"), da.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("SSLServerCert"))) {
-                e.M(ValueHelper.kN("SSLServerCert"), dH.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("SSLServerCert"))) {
+                e.M(ValueHelper.ToLower("SSLServerCert"), dH.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("Tables"))) {
-                e.M(ValueHelper.kN("Tables"), dY.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("Tables"))) {
+                e.M(ValueHelper.ToLower("Tables"), dY.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("Timeout"))) {
-                e.M(ValueHelper.kN("Timeout"), jwz.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("Timeout"))) {
+                e.M(ValueHelper.ToLower("Timeout"), jwz.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("UseConnectionPooling"))) {
-                e.M(ValueHelper.kN("UseConnectionPooling"), C.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("UseConnectionPooling"))) {
+                e.M(ValueHelper.ToLower("UseConnectionPooling"), C.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("UserDefinedViews"))) {
-                e.M(ValueHelper.kN("UserDefinedViews"), dl.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("UserDefinedViews"))) {
+                e.M(ValueHelper.ToLower("UserDefinedViews"), dl.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("UseSandbox"))) {
-                e.M(ValueHelper.kN("UseSandbox"), jxa.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("UseSandbox"))) {
+                e.M(ValueHelper.ToLower("UseSandbox"), jxa.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("Verbosity"))) {
-                e.M(ValueHelper.kN("Verbosity"), dc.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("Verbosity"))) {
+                e.M(ValueHelper.ToLower("Verbosity"), dc.ToString());
             }
-            if (!e.ContainsKey(ValueHelper.ke("Views"))) {
-                e.M(ValueHelper.kN("Views"), db.ToString());
+            if (!e.ContainsKey(ValueHelper.ToLower("Views"))) {
+                e.M(ValueHelper.ToLower("Views"), db.ToString());
             }
         }
     }

@@ -32,7 +32,7 @@ internal class QueryProcessorBase {
 		ValueHelper.K(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths, FaultPaths.ErrorMessagePaths, FaultPaths.ThrottleErrorCodes, "CONTAINS");
 		Connection=(IConnection)outputRow.xz("connection");
 		OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, Connection);
-		BatchSize=ValueHelper.Cw(Connection.GetConnectionProperty("batchsize"), 0);
+		BatchSize=ValueHelper.ToInt(Connection.GetConnectionProperty("batchsize"), 0);
 		if (BatchSize == 0 || BatchSize > 30) {
 			BatchSize=30;
 		}
@@ -41,24 +41,24 @@ internal class QueryProcessorBase {
 		Parser=(CData.Sql.SqlParser)outputRow.xz("query");
 		if (Parser != null && Parser.GetStatementType() != CData.Sql.StatementType.EXEC) {
 			string t=Parser.GetStatement().GetTableName();
-			if (!ValueHelper.vH(t)) {
+			if (!ValueHelper.IsNullOrEmpty(t)) {
 				TableInfo=AttributeFormatter.Y(outputRow, t,true);
 				KeyColumns=AttributeFormatter.Q(outputRow,t);
 				for (int i=0; i < TableInfo.ListExtraInfoNames().Length; i++) {
-					Parameters.WO(ValueHelper.ke(TableInfo.ListExtraInfoNames()[i], "other:", ""), TableInfo.GetExtraInfo(TableInfo.ListExtraInfoNames()[i]));
+					Parameters.WO(ValueHelper.Replace(TableInfo.ListExtraInfoNames()[i], "other:", ""), TableInfo.GetExtraInfo(TableInfo.ListExtraInfoNames()[i]));
 				}
 				
-				EntityName=(ValueHelper.vH(TableInfo.GetExtraInfo("other:entityname")) ? AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "EntityName") : TableInfo.GetExtraInfo("other:entityname"));
-				SupportsCustomFields=ValueHelper.Cx(Parameters.Ry("supportscustomfield"), false);
-				if (ValueHelper.vH(EntityName)) {
+				EntityName=(ValueHelper.IsNullOrEmpty(TableInfo.GetExtraInfo("other:entityname")) ? AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "EntityName") : TableInfo.GetExtraInfo("other:entityname"));
+				SupportsCustomFields=ValueHelper.ToBool(Parameters.Ry("supportscustomfield"), false);
+				if (ValueHelper.IsNullOrEmpty(EntityName)) {
 					throw ErrorMessages.CreateError("500",  "The EntityName must be specified.");
 				}
 				
 				ObjectType=TableInfo.GetExtraInfo("other:objecttype");
 				LineKey=TableInfo.GetExtraInfo("other:linekey");
-				CollectionIdName=(!ValueHelper.vH(TableInfo.GetExtraInfo("other:collectionidname")) ? TableInfo.GetExtraInfo("other:collectionidname") : "LineId");
+				CollectionIdName=(!ValueHelper.IsNullOrEmpty(TableInfo.GetExtraInfo("other:collectionidname")) ? TableInfo.GetExtraInfo("other:collectionidname") : "LineId");
 				Parameters.WO("collectionidname", CollectionIdName);
-				if (ValueHelper.vH(LineKey) && ObjectType.Equals("LineItem")) {
+				if (ValueHelper.IsNullOrEmpty(LineKey) && ObjectType.Equals("LineItem")) {
 					throw ErrorMessages.CreateError("500",  "LineKey must be specified if the ObjectType is LineItem.");
 				}
 				
@@ -73,7 +73,7 @@ internal class QueryProcessorBase {
 //////////////////////////////////////////////////////
 //// 1. compose query (select list)
 //////////////////////////////////////////////////////
-		string[] fields=ValueHelper.ye(selectedFields, ",");
+		string[] fields=ValueHelper.Split(selectedFields, ",");
 		ColumnList<string> arrayFields=new ColumnList<string>();
 		for (int j=0; j < fields.Length; j++) {
 			arrayFields.Add(fields[j].ToLower());
@@ -112,9 +112,9 @@ internal class QueryProcessorBase {
 		
 		
 //// 1.2 supoort relational fields
-		if (!ValueHelper.vH(TableInfo.GetExtraInfo("other:aggregatecolumns"))) {
-			string[] offset=ValueHelper.ye(TableInfo.GetExtraInfo("other:aggregatecolumns"), ",");
-			string[] supportChildTable=ValueHelper.ye(TableInfo.GetExtraInfo("other:childtables"), ",");
+		if (!ValueHelper.IsNullOrEmpty(TableInfo.GetExtraInfo("other:aggregatecolumns"))) {
+			string[] offset=ValueHelper.Split(TableInfo.GetExtraInfo("other:aggregatecolumns"), ",");
+			string[] supportChildTable=ValueHelper.Split(TableInfo.GetExtraInfo("other:childtables"), ",");
 			for (int counter=0; counter < offset.Length; counter++) {
 				int index=line.ToString().IndexOf("," + offset[counter]);
 				if (index > -1) {
@@ -143,7 +143,7 @@ internal class QueryProcessorBase {
 		foreach (CData.Sql.ColumnInfo info in columnInfoList) {
 //// 1.1 header
 			string cell="";
-			if (ValueHelper.Cx(info.GetExtraInfo("lineItemProperty"), false)) {
+			if (ValueHelper.ToBool(info.GetExtraInfo("lineItemProperty"), false)) {
 				cell=info.GetColumnName();
 			}
 			
@@ -244,11 +244,11 @@ internal class QueryProcessorBase {
 		DataRecord outputRow=doq.Rd();
 		while(output.Uq()) {
 			string value=output.Uj(output.UK(resourceJSONPath));
-			if (ValueHelper.vH(prevTokenId)) {
+			if (ValueHelper.IsNullOrEmpty(prevTokenId)) {
 				prevTokenId=value;
 			}
 			
-			if (ValueHelper.Ch(value, prevTokenId)) {
+			if (ValueHelper.EqualsIgnoreCase(value, prevTokenId)) {
 				itemCount++;
 			} else {
 				outputRow.WO("itemindexcount", ValueHelper.vg(itemCount + 1));
@@ -258,7 +258,7 @@ internal class QueryProcessorBase {
 				prevTokenId=value;
 				if (groupByRowHash.ContainsKey(value)) {
 					ValueHelper.vU(groupByRowHash.k(value), outputRow, false);
-					itemCount=ValueHelper.Cw(outputRow.Ry("itemindexcount"), 1);
+					itemCount=ValueHelper.ToInt(outputRow.Ry("itemindexcount"), 1);
 				}
 				
 			}
@@ -268,7 +268,7 @@ internal class QueryProcessorBase {
 				string fieldName=selectedFields[j];
 				int colNum=output.UK(fieldName);
 				CData.Sql.ColumnInfo info=objectNameInfo.ColumnInfos[output.UK(fieldName)];
-				if (ValueHelper.Cx(info.GetExtraInfo("other:lineItemProperty"), false)) {
+				if (ValueHelper.ToBool(info.GetExtraInfo("other:lineItemProperty"), false)) {
 					outputRow.WO(info.GetColumnName() + "#" + ValueHelper.vg(itemCount), output.Uj(colNum));
 				} else {
 					outputRow.WO(info.GetColumnName(), output.Uj(colNum));
@@ -308,19 +308,19 @@ internal class QueryProcessorBase {
 				}
 				
 				string value=outputRow.Ry(n);
-				if (!ValueHelper.vH(value)) {
+				if (!ValueHelper.IsNullOrEmpty(value)) {
 					n=n.ToLower();
 					try{
 						string[] indexes;
 						if (IsNested) {
-							indexes=ValueHelper.ye(n, "#");
+							indexes=ValueHelper.Split(n, "#");
 						} else {
 							int index=n.LastIndexOf("#");
 							if (index != -1) {
 								n=StringUtil.v(n, 0, index) + "_" + StringUtil.h(n, index + 1);
 							}
 							
-							indexes=ValueHelper.ye(n, "_");
+							indexes=ValueHelper.Split(n, "_");
 						}
 						
 						MaxItemIndex=Math.Max(MaxItemIndex, int.Parse(indexes[indexes.Length - 1]));

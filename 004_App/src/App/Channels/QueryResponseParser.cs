@@ -23,7 +23,7 @@ namespace App.Channels
       bool skip = !language.Equals(ErrorBuilder.S);
       if (!skip) {
         localized = messages.k(message);
-        skip = ValueHelper.vH(localized);
+        skip = ValueHelper.IsNullOrEmpty(localized);
         if (!skip) {
           result = localized;
         }
@@ -82,22 +82,22 @@ namespace App.Channels
       base.Context = context;
       base.Context.Rm().RL(true);
       base.Context.Rm().Rd(attributes);
-      bool skip = ValueHelper.vH(base.Context.xf("limit")) || this.limit != -1;
+      bool skip = ValueHelper.IsNullOrEmpty(base.Context.xf("limit")) || this.limit != -1;
       if (!skip) {
-        this.limit = ValueHelper.kM(base.Context.xf("limit"));
+        this.limit = ValueHelper.ParseInt(base.Context.xf("limit"));
       }
-      skip = ValueHelper.vH(base.Context.xf("chunksize"));
+      skip = ValueHelper.IsNullOrEmpty(base.Context.xf("chunksize"));
       if (!skip) {
-        chunkSize = ValueHelper.kM(base.Context.xf("chunksize"));
+        chunkSize = ValueHelper.ParseInt(base.Context.xf("chunksize"));
       }
-      skip = ValueHelper.vH(base.Context.xf("page"));
+      skip = ValueHelper.IsNullOrEmpty(base.Context.xf("page"));
       if (!skip) {
-        nextPage = ValueHelper.kM(base.Context.xf("page")) + chunkSize;
-        rowCount = ValueHelper.kM(base.Context.xf("page"));
+        nextPage = ValueHelper.ParseInt(base.Context.xf("page")) + chunkSize;
+        rowCount = ValueHelper.ParseInt(base.Context.xf("page"));
       }
-      skip = ValueHelper.vH(base.Context.xf("hidelinetotals"));
+      skip = ValueHelper.IsNullOrEmpty(base.Context.xf("hidelinetotals"));
       if (!skip) {
-        hideLineTotals = ValueHelper.Cx(base.Context.xf("hidelinetotals"), false);
+        hideLineTotals = ValueHelper.ToBool(base.Context.xf("hidelinetotals"), false);
       }
       collectionIdName = base.Context.xf("collectionidname");
     }
@@ -111,7 +111,7 @@ namespace App.Channels
     }
     
     public void BeginParse(String root, String row, String xml) {
-      isBatch = ValueHelper.Cx(base.Context.Rj().Ry("isBatchOperation"), false);
+      isBatch = ValueHelper.ToBool(base.Context.Rj().Ry("isBatchOperation"), false);
       this.StartParsing(root, row);
       this.SetXmlInput(xml);
       bool skip = !isBatch;
@@ -188,11 +188,11 @@ namespace App.Channels
     public void HandleElementStart(String namespaceUri, String name, String element, bool isEmpty) {
       String code = this.Reader.Ab("code");
       String errorElement = this.Reader.Ab("element");
-      bool skip = ValueHelper.vH(code);
+      bool skip = ValueHelper.IsNullOrEmpty(code);
       if (!skip) {
         fields.Add(new TreeNode("ErrorStatusCode", code, attrName, attrType));
       }
-      skip = ValueHelper.vH(errorElement);
+      skip = ValueHelper.IsNullOrEmpty(errorElement);
       if (!skip) {
         fields.Add(new TreeNode("ErrorStatusElement", errorElement, attrName, attrType));
       }
@@ -215,17 +215,17 @@ namespace App.Channels
           for (int i = 0; i < this.Reader.J(); i++) {
             skip = !this.Reader.h(i).Equals("startPosition");
             if (!skip) {
-              startPosition = ValueHelper.kM(this.Reader.Y(i));
+              startPosition = ValueHelper.ParseInt(this.Reader.Y(i));
             }
             else {
               skip = !this.Reader.h(i).Equals("totalCount");
               if (!skip) {
-                totalCount = ValueHelper.kM(this.Reader.Y(i));
+                totalCount = ValueHelper.ParseInt(this.Reader.Y(i));
               }
               else {
                 skip = !this.Reader.h(i).Equals("maxResults");
                 if (!skip) {
-                  maxResults = ValueHelper.kM(this.Reader.Y(i));
+                  maxResults = ValueHelper.ParseInt(this.Reader.Y(i));
                 }
               }
             }
@@ -239,7 +239,7 @@ namespace App.Channels
       skip = !inAggregate || currentPath.Equals(rootPath + "/" + rowElement) || currentPath.StartsWith(aggregatePath);
       if (!skip) {
         String xml = this.SerializeNodes(aggregateNodes, "  ");
-        skip = ValueHelper.vH(xml);
+        skip = ValueHelper.IsNullOrEmpty(xml);
         if (!skip) {
           xml = "<" + aggregateName + "Aggregate>\r\n" + xml + "</" + aggregateName + "Aggregate>";
         }
@@ -249,7 +249,7 @@ namespace App.Channels
         inAggregate = false;
         aggregateName = "";
       }
-      skip = ValueHelper.vH(lineElement) || !currentPath.StartsWith(rootPath + "/" + rowElement);
+      skip = ValueHelper.IsNullOrEmpty(lineElement) || !currentPath.StartsWith(rootPath + "/" + rowElement);
       if (!skip) {
         skip = !currentPath.Equals(rootPath + "/" + rowElement + "/" + lineElement);
         if (!skip) {
@@ -289,7 +289,7 @@ namespace App.Channels
           hasBatchDetail = true;
           batchErrorDetail = text;
         }
-        skip = !ValueHelper.Ch(StringUtil.v(currentPath, 0, currentPath.LastIndexOf("/")), rootPath);
+        skip = !ValueHelper.EqualsIgnoreCase(StringUtil.v(currentPath, 0, currentPath.LastIndexOf("/")), rootPath);
         if (!skip) {
           skip = !hasBatchMessage || !hasBatchDetail;
           if (!skip) {
@@ -320,7 +320,7 @@ namespace App.Channels
               for (int i = 0; i < lineItems.J(); i++) {
                 for (int j = 0; j < fields.Q(); j++) {
                   TreeNode field = fields.w(j);
-                  skip = (!field.Name.Equals("Id") || ValueHelper.vH(lineElement));
+                  skip = (!field.Name.Equals("Id") || ValueHelper.IsNullOrEmpty(lineElement));
                   if (!skip) {
                     String id = field.Value;
                     this.SetColumn(base.Context.xf("entityname") + "Id", id);
@@ -330,11 +330,11 @@ namespace App.Channels
                   }
                   skip = !field.Name.EndsWith("Ref");
                   if (!skip) {
-                    skip = ValueHelper.vH(field.Type);
+                    skip = ValueHelper.IsNullOrEmpty(field.Type);
                     if (!skip) {
                       this.SetColumn(field.Name + "_Name", field.Type);
                     }
-                    skip = ValueHelper.vH(field.Path);
+                    skip = ValueHelper.IsNullOrEmpty(field.Path);
                     if (!skip) {
                       this.SetColumn(field.Name + "_Type", field.Path);
                     }
@@ -354,7 +354,7 @@ namespace App.Channels
             else {
               for (int j = 0; j < fields.Q(); j++) {
                 TreeNode field = fields.w(j);
-                skip = !field.Name.Equals("Id") || ValueHelper.vH(lineElement);
+                skip = !field.Name.Equals("Id") || ValueHelper.IsNullOrEmpty(lineElement);
                 if (!skip) {
                   String id = field.Value;
                   this.SetColumn(base.Context.xf("entityname") + "Id", id);
@@ -364,11 +364,11 @@ namespace App.Channels
                 }
                 skip = !field.Name.EndsWith("Ref");
                 if (!skip) {
-                  skip = ValueHelper.vH(field.Type);
+                  skip = ValueHelper.IsNullOrEmpty(field.Type);
                   if (!skip) {
                     this.SetColumn(field.Name + "_Name", field.Type);
                   }
-                  skip = ValueHelper.vH(field.Path);
+                  skip = ValueHelper.IsNullOrEmpty(field.Path);
                   if (!skip) {
                     this.SetColumn(field.Name + "_Type", field.Path);
                   }
@@ -398,7 +398,7 @@ namespace App.Channels
             faultDetail = text;
             hasFaultDetail = true;
           }
-          skip = !ValueHelper.Ch(StringUtil.v(currentPath, 0, currentPath.LastIndexOf("/")), rootPath);
+          skip = !ValueHelper.EqualsIgnoreCase(StringUtil.v(currentPath, 0, currentPath.LastIndexOf("/")), rootPath);
           if (!skip) {
             skip = !hasFaultMessage || !hasFaultDetail;
             if (!skip) {
@@ -441,11 +441,11 @@ namespace App.Channels
             }
           }
           node.Value = text;
-          skip = ValueHelper.vH(attrName);
+          skip = ValueHelper.IsNullOrEmpty(attrName);
           if (!skip) {
             node.Type = attrName;
           }
-          skip = ValueHelper.vH(attrType);
+          skip = ValueHelper.IsNullOrEmpty(attrType);
           if (!skip) {
             node.Path = attrType;
           }
@@ -453,7 +453,7 @@ namespace App.Channels
         }
       }
       else {
-        if (!ValueHelper.vH(lineElement))
+        if (!ValueHelper.IsNullOrEmpty(lineElement))
           skip = !currentPath.StartsWith(rootPath + "/" + rowElement + "/" + lineElement) && (!currentPath.Equals(rootPath + "/" + rowElement) || !lineElement.Equals(element));
         else {
           skip = true;
@@ -469,12 +469,12 @@ namespace App.Channels
           }
         }
       }
-      skip = !currentPath.Equals(rootPath) || !element.Equals(rowElement) || !ValueHelper.vH(lineElement);
+      skip = !currentPath.Equals(rootPath) || !element.Equals(rowElement) || !ValueHelper.IsNullOrEmpty(lineElement);
       if (!skip) {
         rowPending = true;
       }
       else {
-        skip = (ValueHelper.vH(lineElement) || !currentPath.StartsWith(rootPath) || !lineElement.Equals(element));
+        skip = (ValueHelper.IsNullOrEmpty(lineElement) || !currentPath.StartsWith(rootPath) || !lineElement.Equals(element));
         if (!skip) {
           rowPending = true;
         }
@@ -482,7 +482,7 @@ namespace App.Channels
       skip = !inAggregate || !(depth < this.aggregateDepth - 1);
       if (!skip) {
         String xml = this.SerializeNodes(aggregateNodes, "");
-        skip = ValueHelper.vH(xml);
+        skip = ValueHelper.IsNullOrEmpty(xml);
         if (!skip) {
           xml = "<" + aggregateName + "Aggregate>\r\n" + xml + "</" + aggregateName + "Aggregate>";
         }
@@ -515,7 +515,7 @@ namespace App.Channels
       }
       skip = path.Length <= (rootPath + "/" + rowElement).Length;
       if (!skip) {
-        result = ValueHelper.ke(StringUtil.h(path, (rootPath + "/" + rowElement).Length + 1), "/", "_") + "_" + result;
+        result = ValueHelper.Replace(StringUtil.h(path, (rootPath + "/" + rowElement).Length + 1), "/", "_") + "_" + result;
       }
       column = result;
       return column;
@@ -544,7 +544,7 @@ namespace App.Channels
       try {
         bool skip = error != null;
         if (!skip) {
-          skip = ValueHelper.vH(lineElement);
+          skip = ValueHelper.IsNullOrEmpty(lineElement);
           if (!skip) {
             rowCount++;
             int lineNumber = 1;
@@ -564,11 +564,11 @@ namespace App.Channels
                 SetColumn(field.Name, field.Value);
                 skip = !field.Name.EndsWith("Ref");
                 if (!skip) {
-                  skip = ValueHelper.vH(field.Type);
+                  skip = ValueHelper.IsNullOrEmpty(field.Type);
                   if (!skip) {
                     this.SetColumn(field.Name + "_Name", field.Type);
                   }
-                  skip = ValueHelper.vH(field.Path);
+                  skip = ValueHelper.IsNullOrEmpty(field.Path);
                   if (!skip) {
                     this.SetColumn(field.Name + "_Type", field.Path);
                   }
@@ -578,7 +578,7 @@ namespace App.Channels
                 TreeNode child = line.ChildNodes.w(j);
                 skip = !child.Name.Equals(idElement);
                 if (!skip) {
-                  skip = ValueHelper.vH(lineFilter) || child.Value.Equals(lineFilter);
+                  skip = ValueHelper.IsNullOrEmpty(lineFilter) || child.Value.Equals(lineFilter);
                   if (!skip) {
                     matches = false;
                   }
@@ -589,7 +589,7 @@ namespace App.Channels
                   }
                 }
                 else {
-                  skip = !child.Name.EndsWith("DetailType") || ValueHelper.vH(child.Value);
+                  skip = !child.Name.EndsWith("DetailType") || ValueHelper.IsNullOrEmpty(child.Value);
                   if (!skip) {
                     lineType = child.Value;
                     skip = !lineType.EndsWith("Detail");
@@ -603,11 +603,11 @@ namespace App.Channels
                   this.SetColumn(child.Name, child.Value);
                   skip = (!child.Name.EndsWith("Ref") && !child.Name.Equals("Line_DepositLineDetail_Entity"));
                   if (!skip) {
-                    skip = ValueHelper.vH(child.Type);
+                    skip = ValueHelper.IsNullOrEmpty(child.Type);
                     if (!skip) {
                       this.SetColumn(child.Name + "_Name", child.Type);
                     }
-                    skip = ValueHelper.vH(child.Path);
+                    skip = ValueHelper.IsNullOrEmpty(child.Path);
                     if (!skip) {
                       this.SetColumn(child.Name + "_Type", child.Path);
                     }
@@ -651,11 +651,11 @@ namespace App.Channels
               SetColumn(field.Name, field.Value);
               skip = !field.Name.EndsWith("Ref");
               if (!skip) {
-                skip = ValueHelper.vH(field.Type);
+                skip = ValueHelper.IsNullOrEmpty(field.Type);
                 if (!skip) {
                   this.SetColumn(field.Name + "_Name", field.Type);
                 }
-                skip = ValueHelper.vH(field.Path);
+                skip = ValueHelper.IsNullOrEmpty(field.Path);
                 if (!skip) {
                   this.SetColumn(field.Name + "_Type", field.Path);
                 }
@@ -714,35 +714,35 @@ namespace App.Channels
       RequestBuilder builder = new RequestBuilder();
       for (int i = 0; i < nodes.Q(); i++) {
         TreeNode node = nodes.w(i);
-        bool skip = ValueHelper.vH(node.Name) || !node.Name.Equals("Row") || node.ChildNodes.Q() != 0;
+        bool skip = ValueHelper.IsNullOrEmpty(node.Name) || !node.Name.Equals("Row") || node.ChildNodes.Q() != 0;
         if (!skip) {
           break;
         }
-        skip = ValueHelper.vH(node.Name);
+        skip = ValueHelper.IsNullOrEmpty(node.Name);
         if (!skip) {          
           String tag = node.Name;
-          skip = ValueHelper.vH(node.Type);
+          skip = ValueHelper.IsNullOrEmpty(node.Type);
           if (!skip) {
             tag = tag + " name=\"" + node.Type + "\"";
           }
-          skip = ValueHelper.vH(node.Path);
+          skip = ValueHelper.IsNullOrEmpty(node.Path);
           if (!skip) {
             tag = tag + " type=\"" + node.Path + "\"";
           }
           builder.RB(indent + "<" + tag + ">");
         }
-        skip = ValueHelper.vH(node.Value);
+        skip = ValueHelper.IsNullOrEmpty(node.Value);
         if (!skip) {
           builder.RB(node.Value);
         }
         else {
           String inner = this.SerializeNodes(node.ChildNodes, indent + "  ");
-          skip = ValueHelper.vH(inner);
+          skip = ValueHelper.IsNullOrEmpty(inner);
           if (!skip) {
             builder.RB("\r\n" + inner + indent);
           }
         }
-        skip = ValueHelper.vH(node.Name);
+        skip = ValueHelper.IsNullOrEmpty(node.Name);
         if (!skip) {
           builder.RB("</" + node.Name + ">\r\n");
         }

@@ -18,29 +18,29 @@ namespace App.Channels
       this.t("2.0");
       this.M(Settings.Ry("client_id"));
       this.o(Settings.Ry("client_secret"));
-      this.g(ValueHelper.vH(context.xf("CustomBaseURL")) ? "https://oauth.platform.intuit.com/oauth2/v1/tokens/bearer" : context.xf("CustomBaseURL") + "/oauth2/v1/tokens/bearer");
-      this.gH(ValueHelper.Cv(Settings.Ry("grant_type"), "code"));
-      this.Hp(ValueHelper.Cx(context.xf("iscdataapp"), false));
+      this.g(ValueHelper.IsNullOrEmpty(context.xf("CustomBaseURL")) ? "https://oauth.platform.intuit.com/oauth2/v1/tokens/bearer" : context.xf("CustomBaseURL") + "/oauth2/v1/tokens/bearer");
+      this.gH(ValueHelper.Coalesce(Settings.Ry("grant_type"), "code"));
+      this.Hp(ValueHelper.ToBool(context.xf("iscdataapp"), false));
       String scope = Settings.Ry("scope");
       String authMode;
-      bool isEmpty = ValueHelper.vH(scope);
+      bool isEmpty = ValueHelper.IsNullOrEmpty(scope);
       if (!isEmpty) {
         authParams.M("scope", scope);
       }
-      authParams.M("state", ValueHelper.Cv(Settings.Ry("state"), ValueHelper.SC()));
+      authParams.M("state", ValueHelper.Coalesce(Settings.Ry("state"), ValueHelper.SC()));
       this.gt(authParams);
-      isEmpty = ValueHelper.vH(Settings.Ry("auth_url"));
+      isEmpty = ValueHelper.IsNullOrEmpty(Settings.Ry("auth_url"));
       if (!isEmpty) {
         this.i(Settings.Ry("auth_url"));
       }
       else {
-        this.i(ValueHelper.vH(context.xf("CustomBaseURL")) ? "https://appcenter.intuit.com/connect/oauth2" : context.xf("CustomBaseURL") + "/connect/oauth2");
+        this.i(ValueHelper.IsNullOrEmpty(context.xf("CustomBaseURL")) ? "https://appcenter.intuit.com/connect/oauth2" : context.xf("CustomBaseURL") + "/connect/oauth2");
       }
-      isEmpty = ValueHelper.vH(Settings.Ry("callback_url"));
+      isEmpty = ValueHelper.IsNullOrEmpty(Settings.Ry("callback_url"));
       if (!isEmpty) {
         this.a(Settings.Ry("callback_url"));
       }
-      authMode = ValueHelper.Cv(Settings.Ry("authmode"), "Web").ToUpper();
+      authMode = ValueHelper.Coalesce(Settings.Ry("authmode"), "Web").ToUpper();
       isEmpty = authMode.Equals("APP");
       if (!isEmpty) {
         this.e(Settings.Ry("token"));
@@ -59,29 +59,29 @@ namespace App.Channels
       this.t("2.0");
       this.M(context.xf("client_id"));
       this.o(context.xf("client_secret"));
-      this.g(ValueHelper.vH(context.xf("CustomBaseURL")) ? "https://oauth.platform.intuit.com/oauth2/v1/tokens/bearer" : context.xf("CustomBaseURL") + "/oauth2/v1/tokens/bearer");
-      this.gH(ValueHelper.Cv(context.xf("grant_type"), "code"));
-      this.Hp(ValueHelper.Cx(context.xf("iscdataapp"), false));
+      this.g(ValueHelper.IsNullOrEmpty(context.xf("CustomBaseURL")) ? "https://oauth.platform.intuit.com/oauth2/v1/tokens/bearer" : context.xf("CustomBaseURL") + "/oauth2/v1/tokens/bearer");
+      this.gH(ValueHelper.Coalesce(context.xf("grant_type"), "code"));
+      this.Hp(ValueHelper.ToBool(context.xf("iscdataapp"), false));
       String scope = context.xf("scope");
       String authMode;
-      bool isEmpty = ValueHelper.vH(scope);
+      bool isEmpty = ValueHelper.IsNullOrEmpty(scope);
       if (!isEmpty) {
         authParams.M("scope", scope);
       }
-      authParams.M("state", ValueHelper.Cv(context.xf("state"), ValueHelper.SC()));
+      authParams.M("state", ValueHelper.Coalesce(context.xf("state"), ValueHelper.SC()));
       this.gt(authParams);
-      isEmpty = ValueHelper.vH(context.xf("auth_url"));
+      isEmpty = ValueHelper.IsNullOrEmpty(context.xf("auth_url"));
       if (!isEmpty) {
         this.i(context.xf("auth_url"));
       }
       else {
-        this.i(ValueHelper.vH(context.xf("CustomBaseURL")) ? "https://appcenter.intuit.com/connect/oauth2" : context.xf("CustomBaseURL") + "/connect/oauth2");
+        this.i(ValueHelper.IsNullOrEmpty(context.xf("CustomBaseURL")) ? "https://appcenter.intuit.com/connect/oauth2" : context.xf("CustomBaseURL") + "/connect/oauth2");
       }
-      isEmpty = ValueHelper.vH(context.xf("callback_url"));
+      isEmpty = ValueHelper.IsNullOrEmpty(context.xf("callback_url"));
       if (!isEmpty) {
         this.a(context.xf("callback_url"));
       }
-      authMode = ValueHelper.Cv(context.xf("authmode"), "Web").ToUpper();
+      authMode = ValueHelper.Coalesce(context.xf("authmode"), "Web").ToUpper();
       isEmpty = authMode.Equals("APP");
       if (!isEmpty) {
         this.e(context.xf("token"));
@@ -90,7 +90,7 @@ namespace App.Channels
       }
       this.Hi(context.xf("logfile"));
       this.HJ(context.xf("verbosity"));
-      this.HY(ValueHelper.Cw(context.xf("webservertimeout"), 120));
+      this.HY(ValueHelper.ToInt(context.xf("webservertimeout"), 120));
       this.Hl(context.xf("SSLCert"));
       this.Hx(context.xf("firewall_server"));
       this.Hf(context.xf("firewall_type"));
@@ -133,7 +133,7 @@ namespace App.Channels
         query = StringUtil.c(builder, 0, builder.w() - 1);
       }
       url += query.Length > 0 ? "?" + query : "";
-      skip = ValueHelper.vH(content);
+      skip = ValueHelper.IsNullOrEmpty(content);
       if (!skip) {
         capture.Parser.r(content);
       }
@@ -153,7 +153,7 @@ namespace App.Channels
       String result;
       bool skip;
       try {
-        skip = !ValueHelper.Ch(method, "GET");
+        skip = !ValueHelper.EqualsIgnoreCase(method, "GET");
         if (!skip) {
           capture.Parser.d();
         }
@@ -168,15 +168,15 @@ namespace App.Channels
         skip = !(capture.Parser.T() == 429);
         if (!skip) {
           rateLimit = new RateLimitException("429", "Retry this request");
-          retryAfter = ValueHelper.Cw((String)capture.Parser.l().c((Object)"retry-after"), 60) * 1000;
+          retryAfter = ValueHelper.ToInt((String)capture.Parser.l().c((Object)"retry-after"), 60) * 1000;
           rateLimit.u(retryAfter);
           throw rateLimit;
         }
-        skip = (capture.Parser.T() != 500) || ValueHelper.vH(responseText);
+        skip = (capture.Parser.T() != 500) || ValueHelper.IsNullOrEmpty(responseText);
         if (!skip) {
           throw new LoggingException("QuickBooksOAuthContext", ex.GetMessage() + ": " + responseText);
         }
-        skip = ((capture.Parser.T() != 403) || !ValueHelper.kU(responseText, "ApplicationAuthorizationFailed", true)) && ((capture.Parser.T() != 401) || (!ValueHelper.kU(responseText, "Token expired", true) && !ValueHelper.kU(responseText, "AuthenticationFailed", true)));
+        skip = ((capture.Parser.T() != 403) || !ValueHelper.Contains(responseText, "ApplicationAuthorizationFailed", true)) && ((capture.Parser.T() != 401) || (!ValueHelper.Contains(responseText, "Token expired", true) && !ValueHelper.Contains(responseText, "AuthenticationFailed", true)));
         if (!skip) {
           throw new AuthException("QuickBooksOAuthContext", ex.GetMessage() + ": " + responseText);
         }

@@ -15,7 +15,7 @@ namespace App.Channels
 		public void Execute(OperationContext context)
 		{
 			Context = context;
-			isCustomerBalanceDetail = ValueHelper.Ch(Context.xf("reporttype"), "CustomerBalancedetail");
+			isCustomerBalanceDetail = ValueHelper.EqualsIgnoreCase(Context.xf("reporttype"), "CustomerBalancedetail");
 			XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(Context, Context.Rj());
 			try
 			{
@@ -48,245 +48,245 @@ namespace App.Channels
 			ColumnList<ColumnDefinition> definitions;
 			int childIndex;
 			int index;
-			bool flag = ValueHelper.vH(Context.xf("Account"));
+			bool flag = ValueHelper.IsNullOrEmpty(Context.xf("Account"));
 			if (!flag)
 			{
 				parameters.M("account", ValueHelper.vB(Context.xf("Account")));
 			}
-			flag = ValueHelper.vH(Context.xf("AccountType"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("AccountType"));
 			if (!flag)
 			{
 				parameters.M("account_type", ValueHelper.vB(Context.xf("AccountType")));
 			}
-			flag = ValueHelper.vH(Context.xf("AccountingMethod"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("AccountingMethod"));
 			if (!flag)
 			{
 				parameters.M("accounting_method", ValueHelper.vB(Context.xf("AccountingMethod")));
 			}
-			flag = ValueHelper.vH(Context.xf("AgingMethod"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("AgingMethod"));
 			if (!flag)
 			{
 				parameters.M("aging_method", ValueHelper.vB(Context.xf("AgingMethod")));
 			}
-			flag = ValueHelper.vH(Context.xf("AgingPeriod"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("AgingPeriod"));
 			if (!flag)
 			{
 				parameters.M("aging_period", ValueHelper.vB(Context.xf("AgingPeriod")));
 			}
-			flag = ValueHelper.vH(Context.xf("APPaid"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("APPaid"));
 			if (!flag)
 			{
 				parameters.M("appaid", ValueHelper.vB(Context.xf("APPaid")));
 			}
-			flag = ValueHelper.vH(Context.xf("ARPaid"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("ARPaid"));
 			if (!flag)
 			{
 				parameters.M("arpaid", ValueHelper.vB(Context.xf("ARPaid")));
 			}
-			flag = ValueHelper.vH(Context.xf("BothAmount"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("BothAmount"));
 			if (!flag)
 			{
 				parameters.M("bothamount", ValueHelper.vB(Context.xf("BothAmount")));
 			}
-			flag = ValueHelper.vH(Context.xf("Class"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("Class"));
 			if (!flag)
 			{
 				parameters.M("class", ValueHelper.vB(Context.xf("Class")));
 			}
-			flag = ValueHelper.vH(Context.xf("Cleared"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("Cleared"));
 			if (!flag)
 			{
 				parameters.M("cleared", ValueHelper.vB(Context.xf("Cleared")));
 			}
-			flag = ValueHelper.vH(Context.xf("Columns"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("Columns"));
 			if (!flag)
 			{
 				parameters.M("columns", ValueHelper.vB(Context.xf("Columns")));
 			}
-			flag = ValueHelper.vH(Context.xf("CreateDateMacro"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("CreateDateMacro"));
 			if (!flag)
 			{
 				parameters.M("createdate_macro", ValueHelper.vB(Context.xf("CreateDateMacro")));
 			}
-			flag = ValueHelper.vH(Context.xf("Customer"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("Customer"));
 			if (!flag)
 			{
 				parameters.M("customer", ValueHelper.vB(Context.xf("Customer")));
 			}
-			flag = ValueHelper.vH(Context.xf("DateMacro"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("DateMacro"));
 			if (!flag)
 			{
 				parameters.M("date_macro", ValueHelper.vB(Context.xf("DateMacro")));
 			}
-			flag = ValueHelper.vH(Context.xf("Department"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("Department"));
 			if (!flag)
 			{
 				parameters.M("department", ValueHelper.vB(Context.xf("Department")));
 			}
-			flag = ValueHelper.vH(Context.xf("DocNum"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("DocNum"));
 			if (!flag)
 			{
 				parameters.M("docnum", ValueHelper.vB(Context.xf("DocNum")));
 			}
-			flag = ValueHelper.vH(Context.xf("DueDateMacro"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("DueDateMacro"));
 			if (!flag)
 			{
 				parameters.M("duedate_macro", ValueHelper.vB(Context.xf("DueDateMacro")));
 			}
-			flag = ValueHelper.vH(Context.xf("Employee"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("Employee"));
 			if (!flag)
 			{
 				parameters.M("employee", ValueHelper.vB(Context.xf("Employee")));
 			}
-			flag = ValueHelper.vH(Context.xf("EndCreateDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("EndCreateDate"));
 			if (!flag)
 			{
 				parameters.M("end_createdate", ValueHelper.vB(Context.xf("EndCreateDate")));
 			}
-			flag = ValueHelper.vH(Context.xf("EndDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("EndDate"));
 			if (!flag)
 			{
 				// Start and end dates are normalised to yyyy-MM-dd. The other date-like inputs are
 				// passed through unchanged.
 				parameters.M("end_date", ValueHelper.vB(DateFormatter.F(Context.xf("EndDate"), false, true).An("yyyy-MM-dd")));
 			}
-			flag = ValueHelper.vH(Context.xf("EndDueDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("EndDueDate"));
 			if (!flag)
 			{
 				parameters.M("end_duedate", ValueHelper.vB(Context.xf("EndDueDate")));
 			}
-			flag = ValueHelper.vH(Context.xf("EndModDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("EndModDate"));
 			if (!flag)
 			{
 				parameters.M("end_moddate", ValueHelper.vB(Context.xf("EndModDate")));
 			}
-			flag = ValueHelper.vH(Context.xf("GroupBy"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("GroupBy"));
 			if (!flag)
 			{
 				parameters.M("group_by", ValueHelper.vB(Context.xf("GroupBy")));
 			}
-			flag = ValueHelper.vH(Context.xf("Item"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("Item"));
 			if (!flag)
 			{
 				parameters.M("item", ValueHelper.vB(Context.xf("Item")));
 			}
-			flag = ValueHelper.vH(Context.xf("Memo"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("Memo"));
 			if (!flag)
 			{
 				parameters.M("memo", ValueHelper.vB(Context.xf("Memo")));
 			}
-			flag = ValueHelper.vH(Context.xf("ModDateMacro"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("ModDateMacro"));
 			if (!flag)
 			{
 				parameters.M("moddate_macro", ValueHelper.vB(Context.xf("ModDateMacro")));
 			}
-			flag = ValueHelper.vH(Context.xf("NumPeriods"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("NumPeriods"));
 			if (!flag)
 			{
 				parameters.M("num_periods", ValueHelper.vB(Context.xf("NumPeriods")));
 			}
-			flag = ValueHelper.vH(Context.xf("PastDue"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("PastDue"));
 			if (!flag)
 			{
 				parameters.M("past_due", ValueHelper.vB(Context.xf("PastDue")));
 			}
-			flag = ValueHelper.vH(Context.xf("PaymentMethod"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("PaymentMethod"));
 			if (!flag)
 			{
 				parameters.M("payment_method", ValueHelper.vB(Context.xf("PaymentMethod")));
 			}
-			flag = ValueHelper.vH(Context.xf("Printed"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("Printed"));
 			if (!flag)
 			{
 				parameters.M("printed", ValueHelper.vB(Context.xf("Printed")));
 			}
-			flag = ValueHelper.vH(Context.xf("ReportDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("ReportDate"));
 			if (!flag)
 			{
 				parameters.M("report_date", ValueHelper.vB(Context.xf("ReportDate")));
 			}
-			flag = ValueHelper.vH(Context.xf("ShipVia"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("ShipVia"));
 			if (!flag)
 			{
 				parameters.M("shipvia", ValueHelper.vB(Context.xf("ShipVia")));
 			}
-			flag = ValueHelper.vH(Context.xf("SortBy"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("SortBy"));
 			if (!flag)
 			{
 				parameters.M("sort_by", ValueHelper.vB(Context.xf("SortBy")));
 			}
-			flag = ValueHelper.vH(Context.xf("SortOrder"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("SortOrder"));
 			if (!flag)
 			{
 				parameters.M("sort_order", ValueHelper.vB(Context.xf("SortOrder")));
 			}
-			flag = ValueHelper.vH(Context.xf("SourceAccount"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("SourceAccount"));
 			if (!flag)
 			{
 				parameters.M("source_account", ValueHelper.vB(Context.xf("SourceAccount")));
 			}
-			flag = ValueHelper.vH(Context.xf("SourceAccountType"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("SourceAccountType"));
 			if (!flag)
 			{
 				parameters.M("source_account_type", ValueHelper.vB(Context.xf("SourceAccountType")));
 			}
-			flag = ValueHelper.vH(Context.xf("StartCreateDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("StartCreateDate"));
 			if (!flag)
 			{
 				parameters.M("start_createdate", ValueHelper.vB(Context.xf("StartCreateDate")));
 			}
-			flag = ValueHelper.vH(Context.xf("StartDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("StartDate"));
 			if (!flag)
 			{
 				parameters.M("start_date", ValueHelper.vB(DateFormatter.F(Context.xf("StartDate"), false, true).An("yyyy-MM-dd")));
 			}
-			flag = ValueHelper.vH(Context.xf("StartDueDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("StartDueDate"));
 			if (!flag)
 			{
 				parameters.M("start_duedate", ValueHelper.vB(Context.xf("StartDueDate")));
 			}
-			flag = ValueHelper.vH(Context.xf("StartModDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("StartModDate"));
 			if (!flag)
 			{
 				parameters.M("start_moddate", ValueHelper.vB(Context.xf("StartModDate")));
 			}
-			flag = ValueHelper.vH(Context.xf("SummarizeColumnsBy"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("SummarizeColumnsBy"));
 			if (!flag)
 			{
 				parameters.M("summarize_column_by", ValueHelper.vB(Context.xf("SummarizeColumnsBy")));
 			}
-			flag = ValueHelper.vH(Context.xf("Term"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("Term"));
 			if (!flag)
 			{
 				parameters.M("term", ValueHelper.vB(Context.xf("Term")));
 			}
-			flag = ValueHelper.vH(Context.xf("TransactionType"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("TransactionType"));
 			if (!flag)
 			{
 				parameters.M("transaction_type", ValueHelper.vB(Context.xf("TransactionType")));
 			}
-			flag = ValueHelper.vH(Context.xf("Vendor"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("Vendor"));
 			if (!flag)
 			{
 				parameters.M("vendor", ValueHelper.vB(Context.xf("Vendor")));
 			}
-			flag = ValueHelper.vH(Context.xf("JournalCode"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("JournalCode"));
 			if (!flag)
 			{
 				parameters.M("journal_code", ValueHelper.vB(Context.xf("JournalCode")));
 			}
 			// A non-empty "usesandbox" that parses as true overrides even a custom base URL.
-			baseUrl = (!ValueHelper.vH(Context.xf("CustomBaseURL"))) ? Context.xf("CustomBaseURL") : "https://quickbooks.api.intuit.com";
-			flag = ValueHelper.vH(Context.xf("usesandbox"));
+			baseUrl = (!ValueHelper.IsNullOrEmpty(Context.xf("CustomBaseURL"))) ? Context.xf("CustomBaseURL") : "https://quickbooks.api.intuit.com";
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("usesandbox"));
 			if (!flag)
 			{
-				flag = !ValueHelper.Cx(Context.xf("usesandbox"), false);
+				flag = !ValueHelper.ToBool(Context.xf("usesandbox"), false);
 				if (!flag)
 				{
 					baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 				}
 			}
-			locale = ValueHelper.Cv(Context.xf("locale"), "").ToUpper();
+			locale = ValueHelper.Coalesce(Context.xf("locale"), "").ToUpper();
 			flag = locale.Equals("FR");
 			if (!flag)
 			{
@@ -300,21 +300,21 @@ namespace App.Channels
 			flag = !"".Equals(locale);
 			if (!flag)
 			{
-				parameters.M("minorversion", ValueHelper.Cv(Context.xf("minorversion"), "8"));
+				parameters.M("minorversion", ValueHelper.Coalesce(Context.xf("minorversion"), "8"));
 			}
 			else
 			{
-				parameters.M("minorversion", ValueHelper.Cv(Context.xf("minorversion"), "4"));
+				parameters.M("minorversion", ValueHelper.Coalesce(Context.xf("minorversion"), "4"));
 			}
 			// Rows are pushed by default. Only a PushType of "columns", in any case, switches the
 			// output to column metadata.
 			pushRows = true;
-			flag = ValueHelper.vH(Context.xf("PushType"));
+			flag = ValueHelper.IsNullOrEmpty(Context.xf("PushType"));
 			if (!flag)
 			{
 				pushRows = !Context.xf("PushType").ToLower().Equals("columns");
 			}
-			useJson = ValueHelper.Cx(Context.xf("usejson"), false);
+			useJson = ValueHelper.ToBool(Context.xf("usejson"), false);
 			contentType = useJson ? "application/json" : "application/xml";
 			response = ExecuteWithContentType(capture, "GET", url, parameters, Context.xf("qbedition"), "", TokenRequired, contentType);
 			flag = !useJson;
@@ -402,7 +402,7 @@ namespace App.Channels
 				flag = parser.GetEntities() == null || !(parser.GetEntities().Q() > 2);
 				if (!flag)
 				{
-					indentation = ValueHelper.Cx(Context.xf("Indentation"), false);
+					indentation = ValueHelper.ToBool(Context.xf("Indentation"), false);
 					flag = !pushRows;
 					if (!flag)
 					{
@@ -425,7 +425,7 @@ namespace App.Channels
 						Context.Kp("columnname#", "RowGroup");
 						Context.Kp("columntype#", "RowGroup");
 						// BalanceSheetDetail gets no RowId column in the metadata.
-						flag = ValueHelper.Ch(Context.xf("reporttype"), "BalanceSheetDetail");
+						flag = ValueHelper.EqualsIgnoreCase(Context.xf("reporttype"), "BalanceSheetDetail");
 						if (!flag)
 						{
 							Context.Kp("columnname#", "RowId");
@@ -464,7 +464,7 @@ namespace App.Channels
 						flag = !child.Attributes.w(attributeIndex).Name.Equals("value");
 						if (!flag)
 						{
-							flag = ValueHelper.vH(child.Attributes.w(attributeIndex).Value);
+							flag = ValueHelper.IsNullOrEmpty(child.Attributes.w(attributeIndex).Value);
 							if (!flag)
 							{
 								RequestBuilder text = new RequestBuilder();
@@ -475,7 +475,7 @@ namespace App.Channels
 								flag = !indentation || !(columnIndex == 1);
 								if (!flag)
 								{
-									string[] parts = ValueHelper.ye(prefix, "Row_");
+									string[] parts = ValueHelper.Split(prefix, "Row_");
 									for (int level = 2; level < parts.Length; level++)
 									{
 										text.RB("  ");
@@ -485,7 +485,7 @@ namespace App.Channels
 								// For CustomerBalanceDetail, the first-column text of a header row
 								// is remembered and repeated as ColumnLabel on the rows that
 								// follow, including the header row itself.
-								flag = !ValueHelper.Ch(prefix, "Rows_Row_Header_ColData") || !isCustomerBalanceDetail || !(columnIndex == 1);
+								flag = !ValueHelper.EqualsIgnoreCase(prefix, "Rows_Row_Header_ColData") || !isCustomerBalanceDetail || !(columnIndex == 1);
 								if (!flag)
 								{
 									columnLabel = text.ToString();
@@ -515,7 +515,7 @@ namespace App.Channels
 								// Unless "hasid" is set, every id attribute is written to the same
 								// RowId field, so a later column's id overwrites an earlier one's.
 								// With "hasid" set, each id goes to its own ColumnId field.
-								flag = ValueHelper.Cx(Context.xf("hasid"), false);
+								flag = ValueHelper.ToBool(Context.xf("hasid"), false);
 								if (!flag)
 								{
 									target.Kp("RowId", child.Attributes.M(attributeIndex).Value);
@@ -535,18 +535,18 @@ namespace App.Channels
 					{
 						for (int attributeIndex = 0; attributeIndex < child.Attributes.Q(); attributeIndex++)
 						{
-							flag = child.Attributes.M(attributeIndex) == null || !ValueHelper.Ch(child.Attributes.M(attributeIndex).Name, "type");
+							flag = child.Attributes.M(attributeIndex) == null || !ValueHelper.EqualsIgnoreCase(child.Attributes.M(attributeIndex).Name, "type");
 							if (!flag)
 							{
 								rowType = child.Attributes.M(attributeIndex).Value;
 							}
 							else
 							{
-								flag = child.Attributes.M(attributeIndex) == null || !ValueHelper.Ch(child.Attributes.M(attributeIndex).Name, "group");
+								flag = child.Attributes.M(attributeIndex) == null || !ValueHelper.EqualsIgnoreCase(child.Attributes.M(attributeIndex).Name, "group");
 								if (!flag)
 								{
 									string group = child.Attributes.M(attributeIndex).Value;
-									flag = !ValueHelper.Ch(rowType, "data") || rowGroups.Contains(group);
+									flag = !ValueHelper.EqualsIgnoreCase(rowType, "data") || rowGroups.Contains(group);
 									if (!flag)
 									{
 										groupsSettled = false;
@@ -556,7 +556,7 @@ namespace App.Channels
 									// path is not already as deep as its prefix implies; for
 									// example, "Rows_Row_Rows_Row" splits into 4 parts, so at 2
 									// groups nothing is appended.
-									flag = !ValueHelper.Ch(child.Prefix, "Rows_Row");
+									flag = !ValueHelper.EqualsIgnoreCase(child.Prefix, "Rows_Row");
 									if (!flag)
 									{
 										rowGroups = new ItemList<string>();
@@ -564,7 +564,7 @@ namespace App.Channels
 									}
 									else
 									{
-										flag = rowGroups.Wd() == ValueHelper.ye(child.Prefix, "_").Length - 2;
+										flag = rowGroups.Wd() == ValueHelper.Split(child.Prefix, "_").Length - 2;
 										if (!flag)
 										{
 											rowGroups.Add(group);
@@ -573,7 +573,7 @@ namespace App.Channels
 								}
 							}
 						}
-						flag = !ValueHelper.Ch(rowType, "section");
+						flag = !ValueHelper.EqualsIgnoreCase(rowType, "section");
 						if (!flag)
 						{
 							sectionDepth++;
@@ -619,7 +619,7 @@ namespace App.Channels
 			}
 			// Joins the groups as "a|b|" and writes the text up to the first "|", so RowGroup
 			// holds only the outermost group.
-			flag = ValueHelper.vH(groupText.ToString());
+			flag = ValueHelper.IsNullOrEmpty(groupText.ToString());
 			if (!flag)
 			{
 				target.Kp("RowGroup", StringUtil.c(groupText, 0, groupText.i("|")));
@@ -655,7 +655,7 @@ namespace App.Channels
 			}
 			// Both branches emit only when a value was seen. The header test for
 			// CustomerBalanceDetail does not change that outcome.
-			flag = !isCustomerBalanceDetail || !hasValue || !ValueHelper.Ch(node.Name, "header");
+			flag = !isCustomerBalanceDetail || !hasValue || !ValueHelper.EqualsIgnoreCase(node.Name, "header");
 			if (!flag)
 			{
 				target.Rx();
@@ -689,7 +689,7 @@ namespace App.Channels
 				}
 				else
 				{
-					flag = !child.Name.Equals("ColTitle") || ValueHelper.vH(child.Value);
+					flag = !child.Name.Equals("ColTitle") || ValueHelper.IsNullOrEmpty(child.Value);
 					if (!flag)
 					{
 						flag = title.Length <= 0;
@@ -725,7 +725,7 @@ namespace App.Channels
 			{
 				ColumnDefinition definition = new ColumnDefinition();
 				definition.ColumnType = type;
-				flag = !ValueHelper.vH(title);
+				flag = !ValueHelper.IsNullOrEmpty(title);
 				if (!flag)
 				{
 					definition.ColumnName = type;
@@ -784,7 +784,7 @@ namespace App.Channels
 		{
 			// Both the client id and the client secret must be non-empty before the sign-in
 			// address is built.
-			bool hasClient = !ValueHelper.vH(context.xf("client_id")) && !ValueHelper.vH(context.xf("client_secret"));
+			bool hasClient = !ValueHelper.IsNullOrEmpty(context.xf("client_id")) && !ValueHelper.IsNullOrEmpty(context.xf("client_secret"));
 			if (!hasClient)
 			{
 				throw new OperationNotFoundException("An OAuth Client ID and OAuth Client Secret must be specified.");
@@ -839,7 +839,7 @@ namespace App.Channels
 					rowWriter.e(typeTable);
 					rowWriter.v(capture.Parser.N());
 					rowWriter.Y((IReportSink)this);
-					flag = ValueHelper.vH(context.xf("pushonaggregate"));
+					flag = ValueHelper.IsNullOrEmpty(context.xf("pushonaggregate"));
 					if (!flag)
 					{
 						rowWriter.l(path + "/" + context.xf("pushonaggregate"));
@@ -856,7 +856,7 @@ namespace App.Channels
 					lineReader.Y(false);
 					lineReader.w(this);
 					lineReader.v(capture.Parser.N());
-					flag = ValueHelper.vH(context.xf("pushonaggregate"));
+					flag = ValueHelper.IsNullOrEmpty(context.xf("pushonaggregate"));
 					if (!flag)
 					{
 						ItemList<string> aggregates = new ItemList<string>();
@@ -869,22 +869,22 @@ namespace App.Channels
 					lineReader.SG(columnTable, path, true);
 				}
 				// limit stays -1, meaning no limit, unless "limit" is supplied.
-				flag = ValueHelper.vH(context.xf("limit")) || !(limit == -1);
+				flag = ValueHelper.IsNullOrEmpty(context.xf("limit")) || !(limit == -1);
 				if (!flag)
 				{
-					limit = ValueHelper.kM(context.xf("limit"));
+					limit = ValueHelper.ParseInt(context.xf("limit"));
 				}
-				flag = ValueHelper.vH(context.xf("chunksize"));
+				flag = ValueHelper.IsNullOrEmpty(context.xf("chunksize"));
 				if (!flag)
 				{
-					chunkSize = ValueHelper.kM(context.xf("chunksize"));
+					chunkSize = ValueHelper.ParseInt(context.xf("chunksize"));
 				}
-				flag = ValueHelper.vH(context.xf("page"));
+				flag = ValueHelper.IsNullOrEmpty(context.xf("page"));
 				if (!flag)
 				{
-					rowCount = ValueHelper.kM(context.xf("page"));
+					rowCount = ValueHelper.ParseInt(context.xf("page"));
 				}
-				flag = ValueHelper.vH(context.xf("linekey"));
+				flag = ValueHelper.IsNullOrEmpty(context.xf("linekey"));
 				if (!flag)
 				{
 					lineKey = context.xf("linekey").ToLower();
@@ -894,12 +894,12 @@ namespace App.Channels
 			{
 				queryParser = new QueryResponseParser(context);
 				queryParser.StartParsing(xmlPath, xmlRoot);
-				flag = ValueHelper.vH(context.xf("pushonaggregate"));
+				flag = ValueHelper.IsNullOrEmpty(context.xf("pushonaggregate"));
 				if (!flag)
 				{
 					queryParser.SetFilterElement(context.xf("pushonaggregate"));
 				}
-				flag = ValueHelper.vH(context.xf("linekey"));
+				flag = ValueHelper.IsNullOrEmpty(context.xf("linekey"));
 				if (!flag)
 				{
 					queryParser.SetIdElement(context.xf("linekey"));
@@ -1064,7 +1064,7 @@ namespace App.Channels
 			IRowValues values;
 			int index;
 			IPageProvider provider;
-			bool flag = !ValueHelper.vH(lineKey);
+			bool flag = !ValueHelper.IsNullOrEmpty(lineKey);
 			if (!flag)
 			{
 				this.rowCount++;
@@ -1072,14 +1072,14 @@ namespace App.Channels
 			else
 			{
 				id = context.Rm().Ry("id");
-				flag = ValueHelper.vH(id) || lastId.Equals(id);
+				flag = ValueHelper.IsNullOrEmpty(id) || lastId.Equals(id);
 				if (!flag)
 				{
 					this.rowCount++;
 					lastId = id;
 					this.currentLine = 0;
 				}
-				flag = ValueHelper.vH(context.Rm().Ry("line_grouplinedetail_line_id"));
+				flag = ValueHelper.IsNullOrEmpty(context.Rm().Ry("line_grouplinedetail_line_id"));
 				if (!flag)
 				{
 					line = int.Parse(context.Rm().Ry("line_grouplinedetail_line_id"));
@@ -1091,7 +1091,7 @@ namespace App.Channels
 				}
 				else
 				{
-					flag = ValueHelper.vH(context.Rm().Ry(lineKey));
+					flag = ValueHelper.IsNullOrEmpty(context.Rm().Ry(lineKey));
 					if (!flag)
 					{
 						line = int.Parse(context.Rm().Ry(lineKey));
@@ -1113,15 +1113,15 @@ namespace App.Channels
 			if (!flag)
 			{
 				startPosition = 0;
-				flag = ValueHelper.vH(target.Rm().Ry("maxresults"));
+				flag = ValueHelper.IsNullOrEmpty(target.Rm().Ry("maxresults"));
 				if (!flag)
 				{
-					maxResults = ValueHelper.kM(target.Rm().Ry("maxresults"));
+					maxResults = ValueHelper.ParseInt(target.Rm().Ry("maxresults"));
 				}
-				flag = ValueHelper.vH(target.Rm().Ry("startposition"));
+				flag = ValueHelper.IsNullOrEmpty(target.Rm().Ry("startposition"));
 				if (!flag)
 				{
-					startPosition = ValueHelper.kM(target.Rm().Ry("startposition"));
+					startPosition = ValueHelper.ParseInt(target.Rm().Ry("startposition"));
 				}
 				nextStart = startPosition + maxResults;
 			}

@@ -6,7 +6,7 @@ namespace App.Channels {
     public void Execute(OperationContext context) {
       Parameters = context.Rd();
       Request = context;
-      ValueHelper.kC(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
+      ValueHelper.SetFaultPaths(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
       Connection = (IConnection)context.xz("connection");
       Connection.D(ConnectionSetting.c, "CreateReport");
       OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, Connection);
@@ -16,16 +16,16 @@ namespace App.Channels {
       // get all of our parameter strings and validate them
       string reportType = context.xf("ReportType");
       StreamTarget fileStream = (StreamTarget)context.xz("stream:FileStream");
-      if (ValueHelper.vH(reportName)) {
+      if (ValueHelper.IsNullOrEmpty(reportName)) {
         reportName = reportType;
       }
-      if (ValueHelper.vH(reportDescription)) {
+      if (ValueHelper.IsNullOrEmpty(reportDescription)) {
         reportDescription = "The QuickBooks report " + reportType;
       }
-      bool writeToFile = ValueHelper.Cx(context.xf("WriteToFile"), true);
-      string location = ValueHelper.Cv(Connection.GetConnectionProperty("Location"), "");
+      bool writeToFile = ValueHelper.ToBool(context.xf("WriteToFile"), true);
+      string location = ValueHelper.Coalesce(Connection.GetConnectionProperty("Location"), "");
       if (writeToFile) {
-        if ((ValueHelper.vH(location))) {
+        if ((ValueHelper.IsNullOrEmpty(location))) {
           throw ErrorMessages.CreateError("Connection", "The connection property '{0}' must be specified.", new object[] { "Location" });
         }
         Connection.D(ConnectionSetting.V, Request.xf("OperationName"));
@@ -35,227 +35,227 @@ namespace App.Channels {
           throw ErrorMessages.CreateError("Connection", "The report name '{0}' must name a file inside the folder given by the connection property '{1}'.", new object[] { reportName, "Location" });
         }
       }
-      string account = (ValueHelper.vH(context.xf("Account")) ? "" : context.xf("Account"));
-      string accountType = (ValueHelper.vH(context.xf("AccountType")) ? "" : context.xf("AccountType"));
-      string accountingMethod = (ValueHelper.vH(context.xf("AccountingMethod")) ? "" : context.xf("AccountingMethod"));
-      string agingMethod = (ValueHelper.vH(context.xf("AgingMethod")) ? "" : context.xf("AgingMethod"));
-      string agingPeriod = (ValueHelper.vH(context.xf("AgingPeriod")) ? "" : context.xf("AgingPeriod"));
-      string apPaid = (ValueHelper.vH(context.xf("APPaid")) ? "" : context.xf("APPaid"));
-      string arPaid = (ValueHelper.vH(context.xf("ARPaid")) ? "" : context.xf("ARPaid"));
-      string bothAmount = (ValueHelper.vH(context.xf("BothAmount")) ? "" : context.xf("BothAmount"));
-      string classFilter = (ValueHelper.vH(context.xf("Class")) ? "" : context.xf("Class"));
-      string cleared = (ValueHelper.vH(context.xf("Cleared")) ? "" : context.xf("Cleared"));
-      string columns = (ValueHelper.vH(context.xf("Columns")) ? "" : ValueHelper.ke(context.xf("Columns"), " ", ""));
-      string createDateMacro = (ValueHelper.vH(context.xf("CreateDateMacro")) ? "" : context.xf("CreateDateMacro"));
-      string customer = (ValueHelper.vH(context.xf("Customer")) ? "" : context.xf("Customer"));
-      string dateMacro = (ValueHelper.vH(context.xf("DateMacro")) ? "" : context.xf("DateMacro"));
-      string department = (ValueHelper.vH(context.xf("Department")) ? "" : context.xf("Department"));
-      string docNum = (ValueHelper.vH(context.xf("DocNum")) ? "" : context.xf("DocNum"));
-      string dueDateMacro = (ValueHelper.vH(context.xf("DueDateMacro")) ? "" : context.xf("DueDateMacro"));
-      string employee = (ValueHelper.vH(context.xf("Employee")) ? "" : context.xf("Employee"));
-      string endCreateDate = (ValueHelper.vH(context.xf("EndCreateDate")) ? "" : context.xf("EndCreateDate"));
-      string endDate = (ValueHelper.vH(context.xf("EndDate")) ? "" : context.xf("EndDate"));
-      string endDueDate = (ValueHelper.vH(context.xf("EndDueDate")) ? "" : context.xf("EndDueDate"));
-      string endModDate = (ValueHelper.vH(context.xf("EndModDate")) ? "" : context.xf("EndModDate"));
-      string locale = (ValueHelper.vH(context.xf("Locale")) ? "" : context.xf("Locale").ToUpper());
-      string groupBy = (ValueHelper.vH(context.xf("GroupBy")) ? "" : context.xf("GroupBy"));
-      string item = (ValueHelper.vH(context.xf("Item")) ? "" : context.xf("Item"));
-      string memo = (ValueHelper.vH(context.xf("Memo")) ? "" : context.xf("Memo"));
-      string modDateMacro = (ValueHelper.vH(context.xf("ModDateMacro")) ? "" : context.xf("ModDateMacro"));
-      string numPeriods = (ValueHelper.vH(context.xf("NumPeriods")) ? "" : context.xf("NumPeriods"));
-      string pastDue = (ValueHelper.vH(context.xf("PastDue")) ? "" : context.xf("PastDue"));
-      string paymentMethod = (ValueHelper.vH(context.xf("PaymentMethod")) ? "" : context.xf("PaymentMethod"));
-      string printed = (ValueHelper.vH(context.xf("Printed")) ? "" : context.xf("Printed"));
-      string reportDate = (ValueHelper.vH(context.xf("ReportDate")) ? "" : context.xf("ReportDate"));
-      string shipVia = (ValueHelper.vH(context.xf("ShipVia")) ? "" : context.xf("ShipVia"));
-      string sortBy = (ValueHelper.vH(context.xf("SortBy")) ? "" : context.xf("SortBy"));
-      string sortOrder = (ValueHelper.vH(context.xf("SortOrder")) ? "" : context.xf("SortOrder"));
-      string sourceAccount = (ValueHelper.vH(context.xf("SourceAccount")) ? "" : context.xf("SourceAccount"));
-      string sourceAccountType = (ValueHelper.vH(context.xf("SourceAccountType")) ? "" : context.xf("SourceAccountType"));
-      string startCreateDate = (ValueHelper.vH(context.xf("StartCreateDate")) ? "" : context.xf("StartCreateDate"));
-      string startDate = (ValueHelper.vH(context.xf("StartDate")) ? "" : context.xf("StartDate"));
-      string startDueDate = (ValueHelper.vH(context.xf("StartDueDate")) ? "" : context.xf("StartDueDate"));
-      string startModDate = (ValueHelper.vH(context.xf("StartModDate")) ? "" : context.xf("StartModDate"));
-      string summarizeColumnsBy = (ValueHelper.vH(context.xf("SummarizeColumnsBy")) ? "" : context.xf("SummarizeColumnsBy"));
-      string term = (ValueHelper.vH(context.xf("Term")) ? "" : context.xf("Term"));
-      string transactionType = (ValueHelper.vH(context.xf("TransactionType")) ? "" : context.xf("TransactionType"));
-      string vendor = (ValueHelper.vH(context.xf("Vendor")) ? "" : context.xf("Vendor"));
-      string journalCode = (ValueHelper.vH(context.xf("JournalCode")) ? "" : context.xf("JournalCode"));
-      string indentation = (ValueHelper.vH(context.xf("Indentation")) ? "" : context.xf("Indentation"));
-      bool useJson = ValueHelper.Cx(Request.xf("usejson"), false);
+      string account = (ValueHelper.IsNullOrEmpty(context.xf("Account")) ? "" : context.xf("Account"));
+      string accountType = (ValueHelper.IsNullOrEmpty(context.xf("AccountType")) ? "" : context.xf("AccountType"));
+      string accountingMethod = (ValueHelper.IsNullOrEmpty(context.xf("AccountingMethod")) ? "" : context.xf("AccountingMethod"));
+      string agingMethod = (ValueHelper.IsNullOrEmpty(context.xf("AgingMethod")) ? "" : context.xf("AgingMethod"));
+      string agingPeriod = (ValueHelper.IsNullOrEmpty(context.xf("AgingPeriod")) ? "" : context.xf("AgingPeriod"));
+      string apPaid = (ValueHelper.IsNullOrEmpty(context.xf("APPaid")) ? "" : context.xf("APPaid"));
+      string arPaid = (ValueHelper.IsNullOrEmpty(context.xf("ARPaid")) ? "" : context.xf("ARPaid"));
+      string bothAmount = (ValueHelper.IsNullOrEmpty(context.xf("BothAmount")) ? "" : context.xf("BothAmount"));
+      string classFilter = (ValueHelper.IsNullOrEmpty(context.xf("Class")) ? "" : context.xf("Class"));
+      string cleared = (ValueHelper.IsNullOrEmpty(context.xf("Cleared")) ? "" : context.xf("Cleared"));
+      string columns = (ValueHelper.IsNullOrEmpty(context.xf("Columns")) ? "" : ValueHelper.Replace(context.xf("Columns"), " ", ""));
+      string createDateMacro = (ValueHelper.IsNullOrEmpty(context.xf("CreateDateMacro")) ? "" : context.xf("CreateDateMacro"));
+      string customer = (ValueHelper.IsNullOrEmpty(context.xf("Customer")) ? "" : context.xf("Customer"));
+      string dateMacro = (ValueHelper.IsNullOrEmpty(context.xf("DateMacro")) ? "" : context.xf("DateMacro"));
+      string department = (ValueHelper.IsNullOrEmpty(context.xf("Department")) ? "" : context.xf("Department"));
+      string docNum = (ValueHelper.IsNullOrEmpty(context.xf("DocNum")) ? "" : context.xf("DocNum"));
+      string dueDateMacro = (ValueHelper.IsNullOrEmpty(context.xf("DueDateMacro")) ? "" : context.xf("DueDateMacro"));
+      string employee = (ValueHelper.IsNullOrEmpty(context.xf("Employee")) ? "" : context.xf("Employee"));
+      string endCreateDate = (ValueHelper.IsNullOrEmpty(context.xf("EndCreateDate")) ? "" : context.xf("EndCreateDate"));
+      string endDate = (ValueHelper.IsNullOrEmpty(context.xf("EndDate")) ? "" : context.xf("EndDate"));
+      string endDueDate = (ValueHelper.IsNullOrEmpty(context.xf("EndDueDate")) ? "" : context.xf("EndDueDate"));
+      string endModDate = (ValueHelper.IsNullOrEmpty(context.xf("EndModDate")) ? "" : context.xf("EndModDate"));
+      string locale = (ValueHelper.IsNullOrEmpty(context.xf("Locale")) ? "" : context.xf("Locale").ToUpper());
+      string groupBy = (ValueHelper.IsNullOrEmpty(context.xf("GroupBy")) ? "" : context.xf("GroupBy"));
+      string item = (ValueHelper.IsNullOrEmpty(context.xf("Item")) ? "" : context.xf("Item"));
+      string memo = (ValueHelper.IsNullOrEmpty(context.xf("Memo")) ? "" : context.xf("Memo"));
+      string modDateMacro = (ValueHelper.IsNullOrEmpty(context.xf("ModDateMacro")) ? "" : context.xf("ModDateMacro"));
+      string numPeriods = (ValueHelper.IsNullOrEmpty(context.xf("NumPeriods")) ? "" : context.xf("NumPeriods"));
+      string pastDue = (ValueHelper.IsNullOrEmpty(context.xf("PastDue")) ? "" : context.xf("PastDue"));
+      string paymentMethod = (ValueHelper.IsNullOrEmpty(context.xf("PaymentMethod")) ? "" : context.xf("PaymentMethod"));
+      string printed = (ValueHelper.IsNullOrEmpty(context.xf("Printed")) ? "" : context.xf("Printed"));
+      string reportDate = (ValueHelper.IsNullOrEmpty(context.xf("ReportDate")) ? "" : context.xf("ReportDate"));
+      string shipVia = (ValueHelper.IsNullOrEmpty(context.xf("ShipVia")) ? "" : context.xf("ShipVia"));
+      string sortBy = (ValueHelper.IsNullOrEmpty(context.xf("SortBy")) ? "" : context.xf("SortBy"));
+      string sortOrder = (ValueHelper.IsNullOrEmpty(context.xf("SortOrder")) ? "" : context.xf("SortOrder"));
+      string sourceAccount = (ValueHelper.IsNullOrEmpty(context.xf("SourceAccount")) ? "" : context.xf("SourceAccount"));
+      string sourceAccountType = (ValueHelper.IsNullOrEmpty(context.xf("SourceAccountType")) ? "" : context.xf("SourceAccountType"));
+      string startCreateDate = (ValueHelper.IsNullOrEmpty(context.xf("StartCreateDate")) ? "" : context.xf("StartCreateDate"));
+      string startDate = (ValueHelper.IsNullOrEmpty(context.xf("StartDate")) ? "" : context.xf("StartDate"));
+      string startDueDate = (ValueHelper.IsNullOrEmpty(context.xf("StartDueDate")) ? "" : context.xf("StartDueDate"));
+      string startModDate = (ValueHelper.IsNullOrEmpty(context.xf("StartModDate")) ? "" : context.xf("StartModDate"));
+      string summarizeColumnsBy = (ValueHelper.IsNullOrEmpty(context.xf("SummarizeColumnsBy")) ? "" : context.xf("SummarizeColumnsBy"));
+      string term = (ValueHelper.IsNullOrEmpty(context.xf("Term")) ? "" : context.xf("Term"));
+      string transactionType = (ValueHelper.IsNullOrEmpty(context.xf("TransactionType")) ? "" : context.xf("TransactionType"));
+      string vendor = (ValueHelper.IsNullOrEmpty(context.xf("Vendor")) ? "" : context.xf("Vendor"));
+      string journalCode = (ValueHelper.IsNullOrEmpty(context.xf("JournalCode")) ? "" : context.xf("JournalCode"));
+      string indentation = (ValueHelper.IsNullOrEmpty(context.xf("Indentation")) ? "" : context.xf("Indentation"));
+      bool useJson = ValueHelper.ToBool(Request.xf("usejson"), false);
       bool hasId = false; //identifies if we need to include a Id parameter
 
       // Datetime defaults
-      if (!ValueHelper.vH(endCreateDate)) {
+      if (!ValueHelper.IsNullOrEmpty(endCreateDate)) {
         endCreateDate = DateFormatter.F(endCreateDate, false, true).An("yyyy-MM-dd");
       }
-      if (!ValueHelper.vH(endDate)) {
+      if (!ValueHelper.IsNullOrEmpty(endDate)) {
         endDate = DateFormatter.F(endDate, false, true).An("yyyy-MM-dd");
       }
-      else if (ValueHelper.vH(dateMacro)) {
+      else if (ValueHelper.IsNullOrEmpty(dateMacro)) {
         endDate = DateFormatter.Y().An("yyyy-MM-dd");
       }
-      if (!ValueHelper.vH(endDueDate)) {
+      if (!ValueHelper.IsNullOrEmpty(endDueDate)) {
         endDueDate = DateFormatter.F(endDueDate, false, true).An("yyyy-MM-dd");
       }
-      if (!ValueHelper.vH(endModDate)) {
+      if (!ValueHelper.IsNullOrEmpty(endModDate)) {
         endModDate = DateFormatter.F(endModDate, false, true).An("yyyy-MM-dd");
       }
-      if (!ValueHelper.vH(startCreateDate)) {
+      if (!ValueHelper.IsNullOrEmpty(startCreateDate)) {
         startCreateDate = DateFormatter.F(startCreateDate, false, true).An("yyyy-MM-dd");
       }
-      if (!ValueHelper.vH(startDate)) {
+      if (!ValueHelper.IsNullOrEmpty(startDate)) {
         startDate = DateFormatter.F(startDate, false, true).An("yyyy-MM-dd");
       }
-      else if (ValueHelper.vH(dateMacro)) {
+      else if (ValueHelper.IsNullOrEmpty(dateMacro)) {
         startDate = DateFormatter.F("01-01-1970", false, true).An("yyyy-MM-dd");
       }
-      if (!ValueHelper.vH(startDueDate)) {
+      if (!ValueHelper.IsNullOrEmpty(startDueDate)) {
         startDueDate = DateFormatter.F(startDueDate, false, true).An("yyyy-MM-dd");
       }
-      if (!ValueHelper.vH(startModDate)) {
+      if (!ValueHelper.IsNullOrEmpty(startModDate)) {
         startModDate = DateFormatter.F(startModDate, false, true).An("yyyy-MM-dd");
       }
-      if (!ValueHelper.vH(reportDate)) {
+      if (!ValueHelper.IsNullOrEmpty(reportDate)) {
         reportDate = DateFormatter.F(reportDate, false, true).An("yyyy-MM-dd");
       }
 
-      if (!ValueHelper.vH(account)) {
+      if (!ValueHelper.IsNullOrEmpty(account)) {
         Parameters.WO("Account", account);
       }
-      if (!ValueHelper.vH(accountType)) {
+      if (!ValueHelper.IsNullOrEmpty(accountType)) {
         Parameters.WO("AccountType", accountType);
       }
-      if (!ValueHelper.vH(accountingMethod)) {
+      if (!ValueHelper.IsNullOrEmpty(accountingMethod)) {
         Parameters.WO("AccountingMethod", accountingMethod);
       }
-      if (!ValueHelper.vH(agingMethod)) {
+      if (!ValueHelper.IsNullOrEmpty(agingMethod)) {
         Parameters.WO("AgingMethod", agingMethod);
       }
-      if (!ValueHelper.vH(agingPeriod)) {
+      if (!ValueHelper.IsNullOrEmpty(agingPeriod)) {
         Parameters.WO("AgingPeriod", agingPeriod);
       }
-      if (!ValueHelper.vH(apPaid)) {
+      if (!ValueHelper.IsNullOrEmpty(apPaid)) {
         Parameters.WO("APPaid", apPaid);
       }
-      if (!ValueHelper.vH(arPaid)) {
+      if (!ValueHelper.IsNullOrEmpty(arPaid)) {
         Parameters.WO("ARPaid", arPaid);
       }
-      if (!ValueHelper.vH(bothAmount)) {
+      if (!ValueHelper.IsNullOrEmpty(bothAmount)) {
         Parameters.WO("BothAmount", bothAmount);
       }
-      if (!ValueHelper.vH(classFilter)) {
+      if (!ValueHelper.IsNullOrEmpty(classFilter)) {
         Parameters.WO("Class", classFilter);
       }
-      if (!ValueHelper.vH(cleared)) {
+      if (!ValueHelper.IsNullOrEmpty(cleared)) {
         Parameters.WO("Cleared", cleared);
       }
-      if (!ValueHelper.vH(columns)) {
+      if (!ValueHelper.IsNullOrEmpty(columns)) {
         Parameters.WO("Columns", columns);
       }
-      if (!ValueHelper.vH(createDateMacro)) {
+      if (!ValueHelper.IsNullOrEmpty(createDateMacro)) {
         Parameters.WO("CreateDateMacro", createDateMacro);
       }
-      if (!ValueHelper.vH(customer)) {
+      if (!ValueHelper.IsNullOrEmpty(customer)) {
         Parameters.WO("Customer", customer);
       }
-      if (!ValueHelper.vH(dateMacro)) {
+      if (!ValueHelper.IsNullOrEmpty(dateMacro)) {
         Parameters.WO("DateMacro", dateMacro);
       }
-      if (!ValueHelper.vH(department)) {
+      if (!ValueHelper.IsNullOrEmpty(department)) {
         Parameters.WO("Department", department);
       }
-      if (!ValueHelper.vH(docNum)) {
+      if (!ValueHelper.IsNullOrEmpty(docNum)) {
         Parameters.WO("DocNum", docNum);
       }
-      if (!ValueHelper.vH(dueDateMacro)) {
+      if (!ValueHelper.IsNullOrEmpty(dueDateMacro)) {
         Parameters.WO("DueDateMacro", dueDateMacro);
       }
-      if (!ValueHelper.vH(employee)) {
+      if (!ValueHelper.IsNullOrEmpty(employee)) {
         Parameters.WO("Employee", employee);
       }
-      if (!ValueHelper.vH(endCreateDate)) {
+      if (!ValueHelper.IsNullOrEmpty(endCreateDate)) {
         Parameters.WO("EndCreateDate", endCreateDate);
       }
-      if (!ValueHelper.vH(endDate)) {
+      if (!ValueHelper.IsNullOrEmpty(endDate)) {
         Parameters.WO("EndDate", endDate);
       }
-      if (!ValueHelper.vH(endDueDate)) {
+      if (!ValueHelper.IsNullOrEmpty(endDueDate)) {
         Parameters.WO("EndDueDate", endDueDate);
       }
-      if (!ValueHelper.vH(endModDate)) {
+      if (!ValueHelper.IsNullOrEmpty(endModDate)) {
         Parameters.WO("EndModDate", endModDate);
       }
-      if (!ValueHelper.vH(locale)) {
+      if (!ValueHelper.IsNullOrEmpty(locale)) {
         Parameters.WO("Locale", locale);
       }
-      if (!ValueHelper.vH(groupBy)) {
+      if (!ValueHelper.IsNullOrEmpty(groupBy)) {
         Parameters.WO("GroupBy", groupBy);
       }
-      if (!ValueHelper.vH(item)) {
+      if (!ValueHelper.IsNullOrEmpty(item)) {
         Parameters.WO("Item", item);
       }
-      if (!ValueHelper.vH(memo)) {
+      if (!ValueHelper.IsNullOrEmpty(memo)) {
         Parameters.WO("Memo", memo);
       }
-      if (!ValueHelper.vH(modDateMacro)) {
+      if (!ValueHelper.IsNullOrEmpty(modDateMacro)) {
         Parameters.WO("ModDateMacro", modDateMacro);
       }
-      if (!ValueHelper.vH(numPeriods)) {
+      if (!ValueHelper.IsNullOrEmpty(numPeriods)) {
         Parameters.WO("NumPeriods", numPeriods);
       }
-      if (!ValueHelper.vH(pastDue)) {
+      if (!ValueHelper.IsNullOrEmpty(pastDue)) {
         Parameters.WO("PastDue", pastDue);
       }
-      if (!ValueHelper.vH(paymentMethod)) {
+      if (!ValueHelper.IsNullOrEmpty(paymentMethod)) {
         Parameters.WO("PaymentMethod", paymentMethod);
       }
-      if (!ValueHelper.vH(printed)) {
+      if (!ValueHelper.IsNullOrEmpty(printed)) {
         Parameters.WO("Printed", printed);
       }
-      if (!ValueHelper.vH(reportDate)) {
+      if (!ValueHelper.IsNullOrEmpty(reportDate)) {
         Parameters.WO("ReportDate", reportDate);
       }
-      if (!ValueHelper.vH(shipVia)) {
+      if (!ValueHelper.IsNullOrEmpty(shipVia)) {
         Parameters.WO("ShipVia", shipVia);
       }
-      if (!ValueHelper.vH(sortBy)) {
+      if (!ValueHelper.IsNullOrEmpty(sortBy)) {
         Parameters.WO("SortBy", sortBy);
       }
-      if (!ValueHelper.vH(sortOrder)) {
+      if (!ValueHelper.IsNullOrEmpty(sortOrder)) {
         Parameters.WO("SortOrder", sortOrder);
       }
-      if (!ValueHelper.vH(sourceAccount)) {
+      if (!ValueHelper.IsNullOrEmpty(sourceAccount)) {
         Parameters.WO("SourceAccount", sourceAccount);
       }
-      if (!ValueHelper.vH(sourceAccountType)) {
+      if (!ValueHelper.IsNullOrEmpty(sourceAccountType)) {
         Parameters.WO("SourceAccountType", sourceAccountType);
       }
-      if (!ValueHelper.vH(startCreateDate)) {
+      if (!ValueHelper.IsNullOrEmpty(startCreateDate)) {
         Parameters.WO("StartCreateDate", startCreateDate);
       }
-      if (!ValueHelper.vH(startDate)) {
+      if (!ValueHelper.IsNullOrEmpty(startDate)) {
         Parameters.WO("StartDate", startDate);
       }
-      if (!ValueHelper.vH(startDueDate)) {
+      if (!ValueHelper.IsNullOrEmpty(startDueDate)) {
         Parameters.WO("StartDueDate", startDueDate);
       }
-      if (!ValueHelper.vH(startModDate)) {
+      if (!ValueHelper.IsNullOrEmpty(startModDate)) {
         Parameters.WO("StartModDate", startModDate);
       }
-      if (!ValueHelper.vH(summarizeColumnsBy)) {
+      if (!ValueHelper.IsNullOrEmpty(summarizeColumnsBy)) {
         Parameters.WO("SummarizeColumnsBy", summarizeColumnsBy);
       }
-      if (!ValueHelper.vH(term)) {
+      if (!ValueHelper.IsNullOrEmpty(term)) {
         Parameters.WO("Term", term);
       }
-      if (!ValueHelper.vH(transactionType)) {
+      if (!ValueHelper.IsNullOrEmpty(transactionType)) {
         Parameters.WO("TransactionType", transactionType);
       }
-      if (!ValueHelper.vH(vendor)) {
+      if (!ValueHelper.IsNullOrEmpty(vendor)) {
         Parameters.WO("Vendor", vendor);
       }
-      if (!ValueHelper.vH(journalCode)) {
+      if (!ValueHelper.IsNullOrEmpty(journalCode)) {
         Parameters.WO("JournalCode", journalCode);
       }
       Parameters.WO("reporttype", reportType);
@@ -301,7 +301,7 @@ namespace App.Channels {
         schema.RB(indent).RB("<attr name=\"").RB(EscapeValue(columnName, true)).RB("\" xs:type=\"").RB(type).RB("\"").RB(AttributeFormatter.t(typeCode, typeInfo[0], typeInfo[1], typeInfo[2])).RB(" readonly=\"true\" desc=\"A column for ").RB(EscapeValue(columnName, true)).RB(" containing ").RB(columnType).RB(" data.\"  ").RB("other:isNotAFilter").RB("=\"true\" />\r\n");
 
         // if column can be an id, add it to our metadata.
-        if (ValueHelper.Ch(columnName, "Transaction_Type") || ValueHelper.Ch(columnName, "Name") || ValueHelper.Ch(columnName, "Product_Service") || ValueHelper.Ch(columnName, "CustomerName") || ValueHelper.Ch(columnName, "Account")) {
+        if (ValueHelper.EqualsIgnoreCase(columnName, "Transaction_Type") || ValueHelper.EqualsIgnoreCase(columnName, "Name") || ValueHelper.EqualsIgnoreCase(columnName, "Product_Service") || ValueHelper.EqualsIgnoreCase(columnName, "CustomerName") || ValueHelper.EqualsIgnoreCase(columnName, "Account")) {
           hasId = true;
           typeCode = ColumnTypeResolver.P("integer");
           typeInfo = ColumnTypeResolver.H(Connection, typeCode, null, null, false);
@@ -612,10 +612,10 @@ namespace App.Channels {
       schema.RB("<!-- Operation definitions -->\r\n");
       schema.RB("<api:script method=\"GET\">\r\n");
       schema.RB("\r\n");
-      if (!ValueHelper.vH(columns)) {
+      if (!ValueHelper.IsNullOrEmpty(columns)) {
         schema.RB("  <api:set attr=\"_input.Columns\" value=\"").RB(EscapeValue(columns, true)).RB("\"/>\r\n");
       }
-      if (!ValueHelper.vH(summarizeColumnsBy)) {
+      if (!ValueHelper.IsNullOrEmpty(summarizeColumnsBy)) {
         schema.RB("  <api:set attr=\"_input.SummarizeColumnsBy\" value=\"").RB(EscapeValue(summarizeColumnsBy, true)).RB("\"/>\r\n");
       }
 
@@ -626,10 +626,10 @@ namespace App.Channels {
         string columnName = MapColumnName(metadata[0].Wf("columnname", i));
         columnName = GetUniqueName(usedNames, columnName);
         usedNames.Add(columnName.ToLower());
-        if (ValueHelper.Ch(columnName, "rowgroup") || ValueHelper.Ch(columnName, "rowtype")) {
+        if (ValueHelper.EqualsIgnoreCase(columnName, "rowgroup") || ValueHelper.EqualsIgnoreCase(columnName, "rowtype")) {
           schema.RB("    <api:set attr=\"").RB(EscapeValue(columnName, true)).RB("\" value=\"[").RB(EscapeValue(columnName, true)).RB(" | def()]\" />\r\n");
         }
-        else if (ValueHelper.Ch(columnName, "rowid")) {
+        else if (ValueHelper.EqualsIgnoreCase(columnName, "rowid")) {
           schema.RB("    <api:set attr=\"").RB(EscapeValue(columnName, true)).RB("\" value=\"[").RB(EscapeValue(columnName, true)).RB(" | allownull()]\" />\r\n");
         }
         else {
@@ -637,7 +637,7 @@ namespace App.Channels {
         }
 
         // if column can be an id, add it to our metadata.
-        if (ValueHelper.Ch(columnName, "Transaction_Type") || ValueHelper.Ch(columnName, "Name") || ValueHelper.Ch(columnName, "Product_Service") || ValueHelper.Ch(columnName, "CustomerName") || ValueHelper.Ch(columnName, "Account")) {
+        if (ValueHelper.EqualsIgnoreCase(columnName, "Transaction_Type") || ValueHelper.EqualsIgnoreCase(columnName, "Name") || ValueHelper.EqualsIgnoreCase(columnName, "Product_Service") || ValueHelper.EqualsIgnoreCase(columnName, "CustomerName") || ValueHelper.EqualsIgnoreCase(columnName, "Account")) {
           schema.RB("    <api:set attr=\"").RB(EscapeValue(GetIdBaseName(columnName) + "_Id", true)).RB("\" value=\"[ColumnId").RB(i + 1).RB(" | def()]\" />\r\n");
         }
       }
@@ -677,7 +677,7 @@ namespace App.Channels {
     bool hasCustomerColumn = false;
     private string MapColumnName(string columnName) {
       string result;
-      if (ValueHelper.Ch(columnName, "Customer")) { this.hasCustomerColumn = true; result = "CustomerName"; } else { result = columnName; }
+      if (ValueHelper.EqualsIgnoreCase(columnName, "Customer")) { this.hasCustomerColumn = true; result = "CustomerName"; } else { result = columnName; }
 
 
 
@@ -685,7 +685,7 @@ namespace App.Channels {
     }
     private string GetIdBaseName(string columnName) {
       string result;
-      if (ValueHelper.Ch(columnName, "Customername")) {
+      if (ValueHelper.EqualsIgnoreCase(columnName, "Customername")) {
         result = "Customer";
       }
       else {
@@ -718,7 +718,7 @@ namespace App.Channels {
     }
     private string FormatInput(string format, string value) {
       string result;
-      if (!ValueHelper.vH(value)) {
+      if (!ValueHelper.IsNullOrEmpty(value)) {
           format = string.Format(format, "default=\"" + ValueHelper.vf(value) + "\"");
       } else {
         format = string.Format(format, "");
@@ -729,7 +729,7 @@ namespace App.Channels {
     }
     private string EscapeValue(string value, bool escapeBrackets) {
       string data = "";
-      if (ValueHelper.vH(value)) {
+      if (ValueHelper.IsNullOrEmpty(value)) {
         data = value;
       }
       else {

@@ -36,21 +36,21 @@ namespace App.Channels
 		public void Execute(OperationContext context)
 		{
 			Initialize(context);
-			if (ValueHelper.vH(Parameters.Ry("companyid")))
+			if (ValueHelper.IsNullOrEmpty(Parameters.Ry("companyid")))
 			{
 				throw ErrorMessages.CreateError("500", "The CompanyID must be specified in order to communicate with QuickBooks Online.", new object[0]);
 			}
 			string text = "";
-			string text2 = (!ValueHelper.vH(Parameters.Ry("CustomBaseURL")) ? Parameters.Ry("CustomBaseURL") + "/v3/company/" : ValueHelper.Ch(Parameters.Ry("UseSandbox"), "true") ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/") + Parameters.Ry("realmId") + "/batch";
+			string text2 = (!ValueHelper.IsNullOrEmpty(Parameters.Ry("CustomBaseURL")) ? Parameters.Ry("CustomBaseURL") + "/v3/company/" : ValueHelper.EqualsIgnoreCase(Parameters.Ry("UseSandbox"), "true") ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/") + Parameters.Ry("realmId") + "/batch";
 			CData.Sql.SqlParser parser = (CData.Sql.SqlParser)context.xz("query");
 			string tableName = parser.GetStatement().GetTableName();
 			// A subquery delete reads the rows to delete from the selected table instead of taking
 			// a single Id from the WHERE clause.
 			isSubqueryDelete = parser.GetDelete().GetSelect() != null;
 			string text3 = (isSubqueryDelete ? parser.GetDelete().GetSelect().GetTableName() : "");
-			if (!ValueHelper.vH(LineKey))
+			if (!ValueHelper.IsNullOrEmpty(LineKey))
 			{
-				lineKeyColumn = ValueHelper.ke(LineKey, "_", "");
+				lineKeyColumn = ValueHelper.Replace(LineKey, "_", "");
 			}
 			if (isSubqueryDelete)
 			{
@@ -74,13 +74,13 @@ namespace App.Channels
 						foreach (string text6 in array)
 						{
 							text5 = reader.Uj(reader.UK(text6));
-							if (!ValueHelper.vH(text5))
+							if (!ValueHelper.IsNullOrEmpty(text5))
 							{
 								Parameters.WO(text6, text5);
 							}
 						}
 						text = ResolveDeleteOperation(text);
-						if (ValueHelper.Ch(text, "qbippUpdateObject"))
+						if (ValueHelper.EqualsIgnoreCase(text, "qbippUpdateObject"))
 						{
 							Parameters.WO("isDelete", "true");
 							isLineItemDelete = true;
@@ -99,7 +99,7 @@ namespace App.Channels
 						else
 						{
 							string text7 = Parameters.Ry("synctoken");
-							if (!ValueHelper.vH(text7))
+							if (!ValueHelper.IsNullOrEmpty(text7))
 							{
 								// With a SyncToken the delete body is built here; without one,
 								// DeleteOne builds it, and its result may be an error text instead
@@ -115,14 +115,14 @@ namespace App.Channels
 							// With fewer than three parts the whole text is kept as the message.
 							if (text4.Contains("ErrorBatchDelete"))
 							{
-								string[] array2 = ValueHelper.ye(text4, ".");
+								string[] array2 = ValueHelper.Split(text4, ".");
 								DataRecord dpf4 = context.Rd();
 								hasErrors = true;
 								if (array2.Length >= 3)
 								{
 									if (array2[0].Contains("[") || array2[0].Contains("]"))
 									{
-										dpf4.WO("ErrorStatusCode", ValueHelper.ye(ValueHelper.ye(array2[0], "[")[1], "]")[0]);
+										dpf4.WO("ErrorStatusCode", ValueHelper.Split(ValueHelper.Split(array2[0], "[")[1], "]")[0]);
 									}
 									else
 									{
@@ -195,7 +195,7 @@ namespace App.Channels
 			else
 			{
 				text = ResolveDeleteOperation(text);
-				if (ValueHelper.vH(text))
+				if (ValueHelper.IsNullOrEmpty(text))
 				{
 					throw ErrorMessages.CreateError("500", "The ObjectType must be IPPTransaction, IPPEntity, or IPPLineItem", new object[0]);
 				}
@@ -203,11 +203,11 @@ namespace App.Channels
 				// A direct delete takes the Id from the WHERE clause. If there is none, it uses
 				// the key column that ResolveDeleteOperation found.
 				string text8 = AttributeFormatter.Gx(parser.GetStatement().GetCriteria(), "Id");
-				if (ValueHelper.vH(text8) && !ValueHelper.vH(keyColumnName))
+				if (ValueHelper.IsNullOrEmpty(text8) && !ValueHelper.IsNullOrEmpty(keyColumnName))
 				{
 					text8 = AttributeFormatter.Gx(parser.GetStatement().GetCriteria(), keyColumnName);
 				}
-				if (!ValueHelper.vH(text8))
+				if (!ValueHelper.IsNullOrEmpty(text8))
 				{
 					Parameters.WO("Id", text8);
 				}
@@ -217,7 +217,7 @@ namespace App.Channels
 				// A line item result holds the parent id and the line key instead of id.
 				context.Kp("@affectedrows", "1");
 				context.Rx();
-				if (ValueHelper.Ch(text, "qbippUpdateObject"))
+				if (ValueHelper.EqualsIgnoreCase(text, "qbippUpdateObject"))
 				{
 					context.Kp(Parameters.Ry("entityname") + "id", Parameters.Ry("id"));
 					context.Kp(lineKeyColumn, Parameters.Ry(lineKeyColumn));
@@ -246,17 +246,17 @@ namespace App.Channels
 				{
 					text = Parameters.Ry("id");
 				}
-				else if (ValueHelper.vH(text))
+				else if (ValueHelper.IsNullOrEmpty(text))
 				{
 					keyColumnName = GetKeyColumnName();
-					if (!ValueHelper.vH(keyColumnName))
+					if (!ValueHelper.IsNullOrEmpty(keyColumnName))
 					{
 						text = AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), keyColumnName);
 					}
 				}
 				// In a subquery delete this is checked for each row, so a row without an id stops
 				// the loop; the catch above writes the exception out and throws it again.
-				if (ValueHelper.vH(text))
+				if (ValueHelper.IsNullOrEmpty(text))
 				{
 					throw ErrorMessages.CreateError("500", "Id must be specified to execute a delete.", new object[0]);
 				}
@@ -368,11 +368,11 @@ namespace App.Channels
 			Request = context;
 			string text = context.xf("operationname");
 			Parameters = context.Rd();
-			ValueHelper.kC(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
+			ValueHelper.SetFaultPaths(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
 			ValueHelper.vU(context.Rj(), Parameters, false);
 			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, (IConnection)context.xz("connection"));
 			// If no scope is given, the accounting scope is used.
-			if (ValueHelper.vH(Parameters.Ry("scope")))
+			if (ValueHelper.IsNullOrEmpty(Parameters.Ry("scope")))
 			{
 				Parameters.WO("scope", "com.intuit.quickbooks.accounting");
 			}
@@ -387,7 +387,7 @@ namespace App.Channels
 		/// </summary>
 		private void MarkClientSecretSensitive()
 		{
-			string text = ValueHelper.Cv(Parameters.Ry("sensitiveurlparams"), "");
+			string text = ValueHelper.Coalesce(Parameters.Ry("sensitiveurlparams"), "");
 			if (text.Length > 0)
 			{
 				text += ",";
@@ -424,7 +424,7 @@ namespace App.Channels
 		{
 			Parameters = context.Rd();
 			Request = context;
-			ValueHelper.kC(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
+			ValueHelper.SetFaultPaths(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
 			Connection = (IConnection)context.xz("connection");
 			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, Connection);
 			string text = "";
@@ -438,7 +438,7 @@ namespace App.Channels
 			TableInfo = AttributeFormatter.Y(context, tableName, true);
 			for (int i = 0; i < TableInfo.ListExtraInfoNames().Length; i++)
 			{
-				Parameters.WO(ValueHelper.ke(TableInfo.ListExtraInfoNames()[i], "other:", ""), TableInfo.GetExtraInfo(TableInfo.ListExtraInfoNames()[i]));
+				Parameters.WO(ValueHelper.Replace(TableInfo.ListExtraInfoNames()[i], "other:", ""), TableInfo.GetExtraInfo(TableInfo.ListExtraInfoNames()[i]));
 			}
 			schema = GetTable(Request, tableName);
 			SqlExpression criteria = Parser.GetStatement().GetCriteria();
@@ -494,64 +494,64 @@ namespace App.Channels
 			Parameters.WO("PushType", "rows");
 			// A DateMacro is used only when neither StartDate nor EndDate is filtered; in that
 			// case any StartDate or EndDate values are not sent.
-			if (!ValueHelper.vH(AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "datemacro")) && ValueHelper.vH(AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "startdate")) && ValueHelper.vH(AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "enddate")))
+			if (!ValueHelper.IsNullOrEmpty(AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "datemacro")) && ValueHelper.IsNullOrEmpty(AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "startdate")) && ValueHelper.IsNullOrEmpty(AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "enddate")))
 			{
 				useDateMacro = true;
 			}
-			if (!ValueHelper.vH(text2))
+			if (!ValueHelper.IsNullOrEmpty(text2))
 			{
 				Parameters.WO("EndCreateDate", DateFormatter.F(text2, false, true).An("yyyy-MM-dd"));
 			}
-			if (!ValueHelper.vH(text3) && !useDateMacro)
+			if (!ValueHelper.IsNullOrEmpty(text3) && !useDateMacro)
 			{
 				Parameters.WO("EndDate", DateFormatter.F(text3, false, true).An("yyyy-MM-dd"));
 			}
-			if (!ValueHelper.vH(endDueDate))
+			if (!ValueHelper.IsNullOrEmpty(endDueDate))
 			{
 				Parameters.WO("EndDueDate", DateFormatter.F(endDueDate, false, true).An("yyyy-MM-dd"));
 			}
-			if (!ValueHelper.vH(text6))
+			if (!ValueHelper.IsNullOrEmpty(text6))
 			{
 				Parameters.WO("EndModDate", DateFormatter.F(text6, false, true).An("yyyy-MM-dd"));
 			}
-			if (!ValueHelper.vH(text))
+			if (!ValueHelper.IsNullOrEmpty(text))
 			{
 				Parameters.WO("StartCreateDate", DateFormatter.F(text, false, true).An("yyyy-MM-dd"));
 			}
-			if (!ValueHelper.vH(text4) && !useDateMacro)
+			if (!ValueHelper.IsNullOrEmpty(text4) && !useDateMacro)
 			{
 				Parameters.WO("StartDate", DateFormatter.F(text4, false, true).An("yyyy-MM-dd"));
 			}
-			if (!ValueHelper.vH(startDueDate))
+			if (!ValueHelper.IsNullOrEmpty(startDueDate))
 			{
 				Parameters.WO("StartDueDate", DateFormatter.F(startDueDate, false, true).An("yyyy-MM-dd"));
 			}
-			if (!ValueHelper.vH(text5))
+			if (!ValueHelper.IsNullOrEmpty(text5))
 			{
 				Parameters.WO("StartModDate", DateFormatter.F(text5, false, true).An("yyyy-MM-dd"));
 			}
-			if (!ValueHelper.vH(reportDate))
+			if (!ValueHelper.IsNullOrEmpty(reportDate))
 			{
 				Parameters.WO("ReportDate", DateFormatter.F(reportDate, false, true).An("yyyy-MM-dd"));
 			}
-			if (!ValueHelper.vH(context.xf("Indentation")))
+			if (!ValueHelper.IsNullOrEmpty(context.xf("Indentation")))
 			{
 				Parameters.WO("Indentation", context.xf("Indentation"));
 			}
-			if (!ValueHelper.vH(TableInfo.GetExtraInfo("other:columns")))
+			if (!ValueHelper.IsNullOrEmpty(TableInfo.GetExtraInfo("other:columns")))
 			{
 				Parameters.WO("columns", TableInfo.GetExtraInfo("other:columns"));
 			}
-			if (ValueHelper.Cx(Request.xf("usejson"), false))
+			if (ValueHelper.ToBool(Request.xf("usejson"), false))
 			{
 				Parameters.WO("useJson", "true");
 			}
-			if (ValueHelper.Cx(Request.xf("hasid"), false))
+			if (ValueHelper.ToBool(Request.xf("hasid"), false))
 			{
 				Parameters.WO("hasid", "true");
 			}
 			// A start date with no end date gets an end date of today.
-			if (!ValueHelper.vH(Parameters.Ry("startdate")) && ValueHelper.vH(Parameters.Ry("enddate")))
+			if (!ValueHelper.IsNullOrEmpty(Parameters.Ry("startdate")) && ValueHelper.IsNullOrEmpty(Parameters.Ry("enddate")))
 			{
 				Parameters.WO("enddate", DateFormatter.Y().An("yyyy-MM-dd"));
 			}
@@ -598,9 +598,9 @@ namespace App.Channels
 				}
 				// AccountType is the only column that allows not-equal; it is turned into the list
 				// of all other account types.
-				if (@operator == ComparisonType.EQUAL || (@operator == ComparisonType.NOT_EQUAL && ValueHelper.Ch(column.k, "AccountType")))
+				if (@operator == ComparisonType.EQUAL || (@operator == ComparisonType.NOT_EQUAL && ValueHelper.EqualsIgnoreCase(column.k, "AccountType")))
 				{
-					if (ValueHelper.Ch(column.k, "AccountType"))
+					if (ValueHelper.EqualsIgnoreCase(column.k, "AccountType"))
 					{
 						filterValues.g(column.k.ToLower(), GetAccountTypeFilter(value.nO(), @operator));
 					}
@@ -609,7 +609,7 @@ namespace App.Channels
 						filterValues.g(column.k.ToLower(), value.nO());
 					}
 				}
-				else if ((@operator == ComparisonType.BIGGER || @operator == ComparisonType.BIGGER_EQUAL) && ValueHelper.Ch(column.k, "duedate"))
+				else if ((@operator == ComparisonType.BIGGER || @operator == ComparisonType.BIGGER_EQUAL) && ValueHelper.EqualsIgnoreCase(column.k, "duedate"))
 				{
 					// For DueDate and ReportDate only a flag is stored; the date itself goes into
 					// a field and is formatted in Execute.
@@ -618,12 +618,12 @@ namespace App.Channels
 				}
 				else if (@operator == ComparisonType.SMALLER_EQUAL || @operator == ComparisonType.SMALLER)
 				{
-					if (ValueHelper.Ch(column.k, "duedate"))
+					if (ValueHelper.EqualsIgnoreCase(column.k, "duedate"))
 					{
 						filterValues.g("endduedate", "true");
 						endDueDate = value.k;
 					}
-					else if (ValueHelper.Ch(column.k, "reportdate"))
+					else if (ValueHelper.EqualsIgnoreCase(column.k, "reportdate"))
 					{
 						filterValues.g("reportdate", "true");
 						reportDate = value.k;
@@ -643,7 +643,7 @@ namespace App.Channels
 
 		private bool IsFilterColumn(string columnName)
 		{
-			bool result = !ValueHelper.CO(schema.N(columnName).GetExtraInfo("other:isNotAFilter"), false);
+			bool result = !ValueHelper.ToBool(schema.N(columnName).GetExtraInfo("other:isNotAFilter"), false);
 			return result;
 		}
 
@@ -661,7 +661,7 @@ namespace App.Channels
 				// Removes the type together with its neighbouring comma. For example,
 				// Bank,OtherCurrentAsset,OtherAsset without Bank becomes
 				// OtherCurrentAsset,OtherAsset.
-				text = ((!text.StartsWith(accountType)) ? ValueHelper.ke(text, "," + accountType, "") : ValueHelper.ke(text, accountType + ",", ""));
+				text = ((!text.StartsWith(accountType)) ? ValueHelper.Replace(text, "," + accountType, "") : ValueHelper.Replace(text, accountType + ",", ""));
 				text = ValueHelper.vi(text);
 				return text;
 			}
@@ -681,7 +681,7 @@ namespace App.Channels
 		{
 			Request = context;
 			Parameters = context.Rd();
-			ValueHelper.kC(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
+			ValueHelper.SetFaultPaths(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
 			ValueHelper.vU(context.Rj(), Parameters, false);
 			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, (IConnection)context.xz("connection"));
 			string text = context.xf("operationname");
@@ -702,12 +702,12 @@ namespace App.Channels
 		{
 			Initialize(context);
 			// Without a CompanyID the insert fails before any statement is translated.
-			if (!ValueHelper.vH(Parameters.Ry("companyid")))
+			if (!ValueHelper.IsNullOrEmpty(Parameters.Ry("companyid")))
 			{
 				string tableName = Parser.GetStatement().GetTableName();
 				string operationName = BuildInsertOperation(context, Parser, tableName);
 				ErrorSink = Connection.Gz();
-				if (ValueHelper.vH(operationName))
+				if (ValueHelper.IsNullOrEmpty(operationName))
 				{
 					throw ErrorMessages.CreateError("500", "The ObjectType must be IPPTransaction, IPPEntity, or IPPLineItem", new object[0]);
 				}

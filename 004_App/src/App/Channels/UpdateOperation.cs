@@ -17,7 +17,7 @@ namespace App.Channels
 		{
 			Initialize(context);
 			// A blank or missing companyid stops the statement here, before any request is built.
-			bool @as = ValueHelper.vH(Parameters.Ry("companyid"));
+			bool @as = ValueHelper.IsNullOrEmpty(Parameters.Ry("companyid"));
 			if (@as)
 			{
 				throw ErrorMessages.CreateError("500", "The CompanyID must be specified in order to communicate with QuickBooks Online.");
@@ -28,7 +28,7 @@ namespace App.Channels
 			ErrorSink = Connection.Gz();
 			// CustomBaseURL, when given, is the host; otherwise the UseSandbox flag picks the sandbox
 			// host. realmId is then appended, so the final URL has the form ".../v3/company/{realmId}/batch".
-			batchUrl = !ValueHelper.vH(Parameters.Ry("CustomBaseURL")) ? Parameters.Ry("CustomBaseURL") + "/v3/company/" : (ValueHelper.Ch(Parameters.Ry("UseSandbox"), "true")) ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/";
+			batchUrl = !ValueHelper.IsNullOrEmpty(Parameters.Ry("CustomBaseURL")) ? Parameters.Ry("CustomBaseURL") + "/v3/company/" : (ValueHelper.EqualsIgnoreCase(Parameters.Ry("UseSandbox"), "true")) ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/";
 			batchUrl += Parameters.Ry("realmId") + "/batch";
 			requestedEntity = ValueHelper.wJ(Parameters.Ry("entityname"), "EntityName is required for this operation.");
 			// From here on @as is reused for each branch test, so its earlier meaning is gone.
@@ -40,7 +40,7 @@ namespace App.Channels
 				operationName = "qbippUpdateObject";
 				// Line items are handled apart because each source row may carry several line ids
 				// that must be tracked per parent entity.
-				@as = ValueHelper.Ch(ObjectType, "IPPLineItem");
+				@as = ValueHelper.EqualsIgnoreCase(ObjectType, "IPPLineItem");
 				if (@as)
 				{
 					LineKey = "LineId";
@@ -56,7 +56,7 @@ namespace App.Channels
 						for (int index = 0; index < map.ColumnIndexes.Length; index++)
 						{
 							ColumnInfo column = map.ColumnInfos[index];
-							@as = ValueHelper.Ch(column.GetColumnName(), EntityName + "id");
+							@as = ValueHelper.EqualsIgnoreCase(column.GetColumnName(), EntityName + "id");
 							if (@as)
 							{
 								keyColumn = map.ColumnNames[index];
@@ -118,7 +118,7 @@ namespace App.Channels
 					{
 						// Errors in the batch loop are written to the console and then rethrown, so
 						// the caller learns that the statement did not finish.
-						@as = ValueHelper.Ch(ValueHelper.Uw(ex), "null");
+						@as = ValueHelper.EqualsIgnoreCase(ValueHelper.Uw(ex), "null");
 						if (!@as)
 						{
 							Console.Out.WriteLine(ValueHelper.Uw(ex));
@@ -150,11 +150,11 @@ namespace App.Channels
 								value = reader.Uj(reader.UK(columnName));
 								// Blank source values are skipped, so they never overwrite the
 								// target field.
-								@as = ValueHelper.vH(value);
+								@as = ValueHelper.IsNullOrEmpty(value);
 								if (!@as)
 								{
 									Parameters.WO(columnName, value);
-									@as = ValueHelper.Ch(columnName, "Id");
+									@as = ValueHelper.EqualsIgnoreCase(columnName, "Id");
 									if (@as)
 									{
 										idList = idList + ",'" + value + "'";
@@ -164,7 +164,7 @@ namespace App.Channels
 							}
 							// idList accumulates across rows, so this check fails only when no row
 							// so far has had an Id.
-							@as = ValueHelper.vH(idList);
+							@as = ValueHelper.IsNullOrEmpty(idList);
 							if (@as)
 							{
 								throw ErrorMessages.CreateError("500", "Id must be specified to execute an update.");
@@ -189,7 +189,7 @@ namespace App.Channels
 					}
 					catch (Exception ex)
 					{
-						@as = ValueHelper.Ch(ValueHelper.Uw(ex), "null");
+						@as = ValueHelper.EqualsIgnoreCase(ValueHelper.Uw(ex), "null");
 						if (!@as)
 						{
 							Console.Out.WriteLine(ValueHelper.Uw(ex));
@@ -207,11 +207,11 @@ namespace App.Channels
 					// If the criteria have no "id", the table's key column is tried next, provided
 					// it has a name.
 					string id = AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), "id");
-					@as = ValueHelper.vH(id);
+					@as = ValueHelper.IsNullOrEmpty(id);
 					if (@as)
 					{
 						string keyColumn = this.GetKeyColumnName();
-						@as = ValueHelper.vH(keyColumn);
+						@as = ValueHelper.IsNullOrEmpty(keyColumn);
 						if (!@as)
 						{
 							id = AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), keyColumn);
@@ -221,7 +221,7 @@ namespace App.Channels
 					string collectionId = AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), CollectionIdName);
 					// A line item is addressed by "entityId|collectionId" only when both parts
 					// appear in the criteria.
-					@as = ObjectType.Equals("IPPLineItem") && !ValueHelper.vH(collectionId) && !ValueHelper.vH(entityId);
+					@as = ObjectType.Equals("IPPLineItem") && !ValueHelper.IsNullOrEmpty(collectionId) && !ValueHelper.IsNullOrEmpty(entityId);
 					if (@as)
 					{
 						id = entityId + "|" + collectionId;
@@ -239,14 +239,14 @@ namespace App.Channels
 			}
 			// When LineKey is set, lines whose key is blank or not in lineIds are removed; the
 			// first item, at index 0, is always kept.
-			@as = ValueHelper.vH(LineKey);
+			@as = ValueHelper.IsNullOrEmpty(LineKey);
 			if (!@as)
 			{
 				LineKey = LineKey.ToLower();
 				for (int index = 0; index < Items.Q(); index++)
 				{
 					DataRecord item = Items.w(index);
-					@as = ValueHelper.vH(item.Ry(LineKey));
+					@as = ValueHelper.IsNullOrEmpty(item.Ry(LineKey));
 					if (!@as)
 					{
 						@as = lineIds.Contains(item.Ry(LineKey));
@@ -301,7 +301,7 @@ namespace App.Channels
 			string columns = BuildSelectList(Request, this, "*", tableName);
 			Parameters.WO("includecolumns", columns);
 			Parameters.WO("isUpdate", "true");
-			bool missing = ValueHelper.vH(operationName);
+			bool missing = ValueHelper.IsNullOrEmpty(operationName);
 			if (missing)
 			{
 				throw ErrorMessages.CreateError("500", "The ObjectType must be IPPTransaction, IPPEntity, or IPPLineItem");
@@ -321,13 +321,13 @@ namespace App.Channels
 			bool @as = isSelectUpdate;
 			if (@as)
 			{
-				@as = ValueHelper.vH(LineKey);
+				@as = ValueHelper.IsNullOrEmpty(LineKey);
 				if (!@as)
 				{
 					// A line counts as a match only if its Lineid is among the ids recorded for
 					// its parent entity in Execute.
 					matches = ValueHelper.Ci(lineIdsById.k(record.Ry(EntityName + "id")), record.Ry("Lineid"));
-					@as = ValueHelper.vH(record.Ry(LineKey)) || !matches;
+					@as = ValueHelper.IsNullOrEmpty(record.Ry(LineKey)) || !matches;
 					if (!@as)
 					{
 						record.WO("Success", "true");
@@ -336,7 +336,7 @@ namespace App.Channels
 					}
 					else
 					{
-						@as = ValueHelper.vH(record.Ry(LineKey));
+						@as = ValueHelper.IsNullOrEmpty(record.Ry(LineKey));
 						if (@as)
 						{
 							record.WO("AffectedRows", "1");
@@ -396,7 +396,7 @@ namespace App.Channels
 			{
 				name = "qbippUpdateObject";
 				string id = isSelectUpdate ? Parameters.Ry("id") : AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), "id");
-				matched = ValueHelper.vH(id);
+				matched = ValueHelper.IsNullOrEmpty(id);
 				if (matched)
 				{
 					throw ErrorMessages.CreateError("500", "Id must be specified to execute an update.");
@@ -448,7 +448,7 @@ namespace App.Channels
 			}
 			batchPostData = new UpdateEntityCommand().ProcessRequest(context, batchRecords, Parameters);
 			// An empty post body means there is nothing to send, so no request is made.
-			flag = ValueHelper.vH(batchPostData);
+			flag = ValueHelper.IsNullOrEmpty(batchPostData);
 			if (!flag)
 			{
 				SendBatch(batchUrl, context);

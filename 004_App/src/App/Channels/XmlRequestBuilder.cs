@@ -32,7 +32,7 @@ namespace App.Channels {
           Sender = new QuickBooksOAuthContext(Context);
 
         // A missing token is an error only when no CustomBaseURL is set either.
-        if (ValueHelper.vH(token) && ValueHelper.vH(Context.xf("CustomBaseURL")))
+        if (ValueHelper.IsNullOrEmpty(token) && ValueHelper.IsNullOrEmpty(Context.xf("CustomBaseURL")))
           throw new OperationNotFoundException("A token must be specified.");
       }
       else {
@@ -148,7 +148,7 @@ namespace App.Channels {
                 aNode.Value = lNode.Value;
                 aNode.Comment = lNode.Comment;
               }
-              else if (ValueHelper.vH(lNode.Comment) && !ValueHelper.vH(lNode.Value)) {
+              else if (ValueHelper.IsNullOrEmpty(lNode.Comment) && !ValueHelper.IsNullOrEmpty(lNode.Value)) {
                 aNode.Value = lNode.Value;
               }
               break;
@@ -184,7 +184,7 @@ namespace App.Channels {
                   TreeNode aNodeLineWithId = aNode.ChildNodes.M(0);
                   // Matching by existing Id is skipped when the context marks an insert, so in
                   // that case every row falls through to the next-target or exception branch.
-                  if (!ValueHelper.Cx(Context.xf("IsInsert"), false) && lNodeLineWithId.Name.Equals(aNodeLineWithId.Name) && lNodeLineWithId.Value.Equals(aNodeLineWithId.Value)) {
+                  if (!ValueHelper.ToBool(Context.xf("IsInsert"), false) && lNodeLineWithId.Name.Equals(aNodeLineWithId.Name) && lNodeLineWithId.Value.Equals(aNodeLineWithId.Value)) {
                     MergeNodes(aNode.ChildNodes, lNode.ChildNodes, mode);
                     j = target.Q();
                     match2 = true;
@@ -250,7 +250,7 @@ namespace App.Channels {
             f = nodes.w(j);
           }
         }
-        if (ValueHelper.vH(f.Name)) {
+        if (ValueHelper.IsNullOrEmpty(f.Name)) {
           f = new TreeNode();
           f.Name = path[i];
           // Segments named in KnownEntityNames are marked required, which makes MergeNodes treat
@@ -280,7 +280,7 @@ namespace App.Channels {
       RequestBuilder output = new RequestBuilder();
       /*******************************XMLBuilding START****************************/
       //Includecolumn setting
-      string[] columns = ValueHelper.ye(Parameters.Ry("includecolumns"), ",");
+      string[] columns = ValueHelper.Split(Parameters.Ry("includecolumns"), ",");
 
       RequestBuilder sb = new RequestBuilder();
       for (int i = 0; i < columns.Length; i++) {
@@ -297,20 +297,20 @@ namespace App.Channels {
         sb.RB(columns[i] + ",");
       }
       // Drops the trailing comma left by the loop so the split below gives no empty last column.
-      if (ValueHelper.kv(sb.ToString(), ",", true)) {
+      if (ValueHelper.EndsWith(sb.ToString(), ",", true)) {
         sb.g(sb.w() - 1);
       }
 
-      columns = ValueHelper.ye(sb.ToString(), ",");
+      columns = ValueHelper.Split(sb.ToString(), ",");
 
       ColumnList<TreeNode> column = new ColumnList<TreeNode>();
       for (int i = 0; i < columns.Length; i++) {
         // A column given as "[name]" has its brackets removed before it is split into a path.
-        if (ValueHelper.kk(columns[i], "[", true) && ValueHelper.kv(columns[i], "]", true)) {
+        if (ValueHelper.StartsWith(columns[i], "[", true) && ValueHelper.EndsWith(columns[i], "]", true)) {
           columns[i] = columns[i].Substring(1, columns[i].Length - 2);
         }
         //include a subEntityPrefix if there is one ex. Address_Line1 where Address is the prefix
-        AddPath(column, ValueHelper.ye(columns[i], "_"), "", "");
+        AddPath(column, ValueHelper.Split(columns[i], "_"), "", "");
       }
 
       ColumnList<TreeNode> docsList = !useEntities ? parser.GetEntities() : entities;
@@ -323,7 +323,7 @@ namespace App.Channels {
       for (int j = 0; j < Parameters.RK("property"); j++) {
         string property = Parameters.Wf("property", j);
         string propertyvalue = Parameters.Wf("propertyvalue", j);
-        string propertytype = ValueHelper.Cv(Parameters.Wf("propertytype", j), "string");
+        string propertytype = ValueHelper.Coalesce(Parameters.Wf("propertytype", j), "string");
 
         if (propertytype.ToUpper().Equals("AGGREGATE")) {
           //For a generic aggregate parse property and readjust value to inlcude inner tags
@@ -376,7 +376,7 @@ namespace App.Channels {
         }
 
         if (property.IndexOf("#") > 0) {
-          var parts = ValueHelper.ye(StringUtil.v(property, 0, property.IndexOf("#")), "_");
+          var parts = ValueHelper.Split(StringUtil.v(property, 0, property.IndexOf("#")), "_");
           string modProperty = "";
           for (int i = 0; i < parts.Length; i++) {
             if (i > 0)
@@ -388,10 +388,10 @@ namespace App.Channels {
               // Plain updates drop the "#n" suffix and remember n as lineIndex, which
               // MergeAggregate uses to jump to the n-th matching row. Other updates keep "#n" in
               // the path so each index builds its own group until StripIndices runs.
-              if (!useEntities && !ValueHelper.Cx(Parameters.Ry("isnormalupdate"), false))
+              if (!useEntities && !ValueHelper.ToBool(Parameters.Ry("isnormalupdate"), false))
                 modProperty += StringUtil.h(property, property.IndexOf("#"));
               else
-                lineIndex = ValueHelper.Cw(StringUtil.h(property, property.IndexOf("#") + 1), 0);
+                lineIndex = ValueHelper.ToInt(StringUtil.h(property, property.IndexOf("#") + 1), 0);
               
               AddPath(aggregate, StringUtil.X(modProperty, "_"), "", "aggregate");
             }
@@ -402,13 +402,13 @@ namespace App.Channels {
         if (!propertytype.ToUpper().Equals("AGGREGATE")) {
           // With entities passed in, Line properties merge straight into the existing line rows
           // and not into the property tree.
-          if (useEntities && ValueHelper.kk(property, "Line", true)) { //this is a line item
+          if (useEntities && ValueHelper.StartsWith(property, "Line", true)) { //this is a line item
             ColumnList<TreeNode> lineItem = new ColumnList<TreeNode>();
             AddPath(lineItem, StringUtil.X(property, "_"), propertyvalue, propertytype);
             MergeAggregate(column, lineItem, property);
           }
           else {
-            if (ValueHelper.Cx(Parameters.Ry("isnormalupdate"), false) && ValueHelper.kk(property, "Line", true)) {
+            if (ValueHelper.ToBool(Parameters.Ry("isnormalupdate"), false) && ValueHelper.StartsWith(property, "Line", true)) {
               // On a normal update, properties for the same line index are collected into one tree
               // and matched later by their Id in MergeLineItem.
               ColumnList<TreeNode> lineItem = lineitems.ContainsKey(lineIndex) ? lineitems.k(lineIndex) : new ColumnList<TreeNode>();
@@ -482,7 +482,7 @@ namespace App.Channels {
       /*******************************XMLBuilding START****************************/
       //settings.IncludeColumns
       RequestBuilder xml = new RequestBuilder();
-      string[] columns = ValueHelper.ye(Parameters.Ry("includecolumns"), ",");
+      string[] columns = ValueHelper.Split(Parameters.Ry("includecolumns"), ",");
       RequestBuilder sb = new RequestBuilder();
       for (int i = 0; i < columns.Length; i++) {
         if (columns[i].EndsWith("Aggregate")) {
@@ -498,7 +498,7 @@ namespace App.Channels {
         sb.RB(columns[i] + ",");
       }
 
-      columns = ValueHelper.ye(sb.ToString(), ",");
+      columns = ValueHelper.Split(sb.ToString(), ",");
       ColumnList<TreeNode> column = new ColumnList<TreeNode>();
       for (int x = 0; x < columns.Length; x++) {
         String kind = "";
@@ -509,7 +509,7 @@ namespace App.Channels {
           columns[x] = columns[x].Replace(".", "_");
         }
         //include a subEntityPrefix if there is one ex. Address_Line1 where Address is the prefix
-        AddPath(column, ValueHelper.ye(columns[x], "_"), "", kind);
+        AddPath(column, ValueHelper.Split(columns[x], "_"), "", kind);
       }
       /*******************************XMLBuilding END****************************/
       /*******************************PropBagBuilding START****************************/
@@ -518,9 +518,9 @@ namespace App.Channels {
       for (int j = 0; j < Parameters.RK("property"); j++) {
         string property = Parameters.Wf("property", j);
         string propertyvalue = Parameters.Wf("propertyvalue", j);
-        string propertytype = ValueHelper.Cv(Parameters.Wf("propertytype", j), "string");
+        string propertytype = ValueHelper.Coalesce(Parameters.Wf("propertytype", j), "string");
         //Excluding AutoInvoice as it is specific to Aggregate
-        if (!ValueHelper.Ch(property, "autoinvoice")) {
+        if (!ValueHelper.EqualsIgnoreCase(property, "autoinvoice")) {
           if (propertytype.ToUpper().Equals("GUID")) {
             // For GUID properties only the text before the first "|" is sent, unless the "|" is
             // the last character.
@@ -557,7 +557,7 @@ namespace App.Channels {
           }
 
           if (property.IndexOf("#") > 0) {
-            var parts = ValueHelper.ye(StringUtil.v(property, 0, property.IndexOf("#")), "_");
+            var parts = ValueHelper.Split(StringUtil.v(property, 0, property.IndexOf("#")), "_");
             string modProperty = "";
             for (int i = 0; i < parts.Length; i++) {
               if (i > 0)
@@ -596,7 +596,7 @@ namespace App.Channels {
       for (int i = 0; i < nodes.Q(); i++) {
         RequestBuilder element = new RequestBuilder();
         TreeNode node = nodes.w(i);
-        if (!ValueHelper.vH(node.Name)) {
+        if (!ValueHelper.IsNullOrEmpty(node.Name)) {
           element.RB(indent + "<" + node.Name);
           for (int j = 0; j < node.Attributes.Q(); j++) {
             TreeNode attribute = node.Attributes.w(j);
@@ -604,15 +604,15 @@ namespace App.Channels {
           }
           element.RB(">");
         }
-        if (!ValueHelper.vH(node.Value))
+        if (!ValueHelper.IsNullOrEmpty(node.Value))
           element.RB(ValueHelper.vf(node.Value));
         else {
           string output = WriteXml(node.ChildNodes, indent + "  ");
-          if (!ValueHelper.vH(output))
+          if (!ValueHelper.IsNullOrEmpty(output))
             element.RB("\r\n" + output + indent);
           else element = new RequestBuilder();
         }
-        if (!(ValueHelper.vH(node.Name) || element.w() <= 0)) element.RB("</" + node.Name + ">\r\n");
+        if (!(ValueHelper.IsNullOrEmpty(node.Name) || element.w() <= 0)) element.RB("</" + node.Name + ">\r\n");
         xml.RB(element);
       }
       String result = xml.ToString();
@@ -698,7 +698,7 @@ namespace App.Channels {
     private void ReplaceTaxLines(ColumnList<TreeNode> target, ColumnList<TreeNode> source, int start) {
       bool hasTaxline = false;
       for (int i = 0; i < source.Q(); i++) {
-        if (ValueHelper.Ch(source.w(i).Name, "TaxLine")) {
+        if (ValueHelper.EqualsIgnoreCase(source.w(i).Name, "TaxLine")) {
           hasTaxline = true;
           break;
         }
@@ -706,14 +706,14 @@ namespace App.Channels {
 
       if (hasTaxline) {
         for (int i = start; i < target.Q();) {
-          if (ValueHelper.Ch(target.w(i).Name, "Taxline"))
+          if (ValueHelper.EqualsIgnoreCase(target.w(i).Name, "Taxline"))
             target.F(i);
           else
             i += 1;
         }
 
         for (int i = 0; i < source.Q(); i++) {
-          if (ValueHelper.Ch(source.w(i).Name, "TaxLine"))
+          if (ValueHelper.EqualsIgnoreCase(source.w(i).Name, "TaxLine"))
             target.Add(source.w(i));
         }
       }
@@ -726,7 +726,7 @@ namespace App.Channels {
     private void MergeLineItem(ColumnList<TreeNode> column, ColumnList<TreeNode> lineItem) {
       ColumnList<TreeNode> lineNodes = lineItem.M(0).ChildNodes;
       string lineId = this.FindId(lineNodes);
-      if (!ValueHelper.vH(lineId)) {
+      if (!ValueHelper.IsNullOrEmpty(lineId)) {
         bool match = false;
 
         for (int i = 0; i < column.Q(); i++) {
@@ -769,7 +769,7 @@ namespace App.Channels {
         foreach (TreeNode update in updates) {
           if (cursor.ChildNodes.Q() > 0 && update.ChildNodes.Q() > 0 && ValueHelper.CJ(cursor.Name, update.Name))
             this.CopyValues(cursor.ChildNodes, update.ChildNodes);
-          else if (ValueHelper.CJ(cursor.Name, update.Name) && !ValueHelper.kH(new String[] { "Id", "TxnId" }, cursor.Name, false))
+          else if (ValueHelper.CJ(cursor.Name, update.Name) && !ValueHelper.InArray(new String[] { "Id", "TxnId" }, cursor.Name, false))
             cursor.Value = update.Value;
         }
       }
@@ -781,9 +781,9 @@ namespace App.Channels {
     /// </summary>
     private bool ClaimLineId(ColumnList<TreeNode> nodes) {
       foreach (TreeNode cursor in nodes) {
-        if (ValueHelper.Ch(cursor.Name, "id")) {
+        if (ValueHelper.EqualsIgnoreCase(cursor.Name, "id")) {
           for (int i = 0; i < Parameters.RK("lineid"); i++) {
-            if (!SeenIds.Contains(Parameters.Ry("id") + ":" + cursor.Value) && ValueHelper.Ch(cursor.Value, Parameters.Wf("lineid", i))) {
+            if (!SeenIds.Contains(Parameters.Ry("id") + ":" + cursor.Value) && ValueHelper.EqualsIgnoreCase(cursor.Value, Parameters.Wf("lineid", i))) {
               SeenIds.Add(Parameters.Ry("id") + ":" + cursor.Value);
               return true;
             }

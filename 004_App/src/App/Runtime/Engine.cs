@@ -635,7 +635,7 @@ namespace App.Channels {
   internal class QuickBooksBatchWriter : QueryProcessorBase, IExecutable, IBatchContext {
     public void Execute(OperationContext context) {
       Initialize(context);
-      if (ValueHelper.vH(Parameters.Ry("companyid"))) {
+      if (ValueHelper.IsNullOrEmpty(Parameters.Ry("companyid"))) {
         throw ErrorMessages.CreateError("500", "The CompanyID must be specified in order to communicate with QuickBooks Online.", new object[0]);
       }
       string tableName = Parser.GetStatement().GetTableName();

@@ -64,7 +64,7 @@ namespace App.Channels {
     public HttpRequest(DataRecord record, IConnection connection) {
       string timeout = connection != null ? connection.GetConnectionProperty("Timeout") : null;
       if (string.IsNullOrEmpty(timeout) && record != null) timeout = record.Ry("timeout");
-      if (!string.IsNullOrEmpty(timeout)) Timeout = ValueHelper.Cw(timeout, Timeout);
+      if (!string.IsNullOrEmpty(timeout)) Timeout = ValueHelper.ToInt(timeout, Timeout);
       if (connection == null) return;
       Logger = connection.GetLogger();
       Proxy = ProxyFor(connection.GetConnectionProperty("ProxyServer"), connection.GetConnectionProperty("ProxyPort"),
@@ -74,7 +74,7 @@ namespace App.Channels {
     /// <summary>A proxy at server:port (80 when no port is given) with the user's credentials; null without a server.</summary>
     public static WebProxy ProxyFor(string server, string port, string user, string password) {
       if (string.IsNullOrEmpty(server)) return null;
-      var proxy = new WebProxy(server, ValueHelper.Cw(port, 80));
+      var proxy = new WebProxy(server, ValueHelper.ToInt(port, 80));
       if (!string.IsNullOrEmpty(user)) proxy.Credentials = new NetworkCredential(user, password);
       return proxy;
     }

@@ -26,20 +26,10 @@ namespace App.Channels
 			return string.IsNullOrEmpty(value);
 		}
 
-		public static bool vH(string value)
-		{
-			return IsNullOrEmpty(value);
-		}
-
 		/// <summary>Compares two strings without regard to case; two nulls are equal.</summary>
 		public static bool EqualsIgnoreCase(string left, string right)
 		{
 			return string.Equals(left, right, StringComparison.OrdinalIgnoreCase);
-		}
-
-		public static bool Ch(string left, string right)
-		{
-			return EqualsIgnoreCase(left, right);
 		}
 
 		/// <summary>Compares two strings exactly; two nulls are equal.</summary>
@@ -54,22 +44,12 @@ namespace App.Channels
 			return IsNullOrEmpty(value) ? fallback : value;
 		}
 
-		public static string Cv(string value, string fallback)
-		{
-			return Coalesce(value, fallback);
-		}
-
 		public static bool Contains(string text, string part, bool ignoreCase)
 		{
 			if (text == null || part == null) {
 				return false;
 			}
 			return text.IndexOf(part, ignoreCase ? StringComparison.OrdinalIgnoreCase : StringComparison.Ordinal) >= 0;
-		}
-
-		public static bool kU(string text, string part, bool ignoreCase)
-		{
-			return Contains(text, part, ignoreCase);
 		}
 
 		public static bool StartsWith(string text, string prefix, bool ignoreCase)
@@ -80,22 +60,12 @@ namespace App.Channels
 			return text.StartsWith(prefix, ignoreCase ? StringComparison.OrdinalIgnoreCase : StringComparison.Ordinal);
 		}
 
-		public static bool kk(string text, string prefix, bool ignoreCase)
-		{
-			return StartsWith(text, prefix, ignoreCase);
-		}
-
 		public static bool EndsWith(string text, string suffix, bool ignoreCase)
 		{
 			if (text == null || suffix == null) {
 				return false;
 			}
 			return text.EndsWith(suffix, ignoreCase ? StringComparison.OrdinalIgnoreCase : StringComparison.Ordinal);
-		}
-
-		public static bool kv(string text, string suffix, bool ignoreCase)
-		{
-			return EndsWith(text, suffix, ignoreCase);
 		}
 
 		/// <summary>Replaces every occurrence of a literal text; a null value stays null.</summary>
@@ -112,25 +82,9 @@ namespace App.Channels
 			return Replace(value, oldText, newText);
 		}
 
-		public static string ke(string value, string oldText, string newText)
-		{
-			return Replace(value, oldText, newText);
-		}
-
 		public static string ToLower(string value)
 		{
 			return value == null ? null : value.ToLowerInvariant();
-		}
-
-		/// <summary>A setting's name as a key of a settings table: lower case.</summary>
-		public static string ke(string name)
-		{
-			return ToLower(name);
-		}
-
-		public static string kN(string name)
-		{
-			return ke(name);
 		}
 
 		/// <summary>Splits on a separator, keeping empty parts; null gives no parts.</summary>
@@ -140,11 +94,6 @@ namespace App.Channels
 				return new string[0];
 			}
 			return value.Split(new string[] { separator }, StringSplitOptions.None);
-		}
-
-		public static string[] ye(string value, string separator)
-		{
-			return Split(value, separator);
 		}
 
 		/// <summary>Splits on a separator; with <paramref name="dropEmpty"/> the parts are trimmed and empty ones left out.</summary>
@@ -183,11 +132,6 @@ namespace App.Channels
 		}
 
 		public static bool ContainsValue(string[] values, string value, bool ignoreCase)
-		{
-			return InArray(values, value, ignoreCase);
-		}
-
-		public static bool kH(string[] values, string value, bool ignoreCase)
 		{
 			return InArray(values, value, ignoreCase);
 		}
@@ -278,16 +222,6 @@ namespace App.Channels
 			return ToBool(value, fallback);
 		}
 
-		public static bool Cx(string value, bool fallback)
-		{
-			return ToBool(value, fallback);
-		}
-
-		public static bool CO(string value, bool fallback)
-		{
-			return ToBool(value, fallback);
-		}
-
 		/// <summary>Reads a whole number; a decimal value is cut to its whole part; anything else gives the fallback.</summary>
 		public static int ToInt(string value, int fallback)
 		{
@@ -305,20 +239,10 @@ namespace App.Channels
 			return fallback;
 		}
 
-		public static int Cw(string value, int fallback)
-		{
-			return ToInt(value, fallback);
-		}
-
 		/// <summary>Reads a whole number, 0 when the text is none.</summary>
 		public static int ParseInt(string value)
 		{
 			return ToInt(value, 0);
-		}
-
-		public static int kM(string value)
-		{
-			return ParseInt(value);
 		}
 
 		public static string vg(long value)
@@ -559,11 +483,6 @@ namespace App.Channels
 		public static void SetFaultPaths(DataRecord parameters, string[] faultDetailPaths, string[] errorCodePaths)
 		{
 			K(parameters, faultDetailPaths, errorCodePaths, null, null, null);
-		}
-
-		public static void kC(DataRecord parameters, string[] faultDetailPaths, string[] errorCodePaths)
-		{
-			SetFaultPaths(parameters, faultDetailPaths, errorCodePaths);
 		}
 
 		static void PutAll(DataRecord record, string name, string[] values)

@@ -1136,7 +1136,7 @@ namespace System.Data.CData.QuickBooksOnline {
 				string fixedKey = PropertyManagerInternal.SnE(key);
 				// If this check matches the mapped name, the value is not stored in the base
 				// dictionary, even though the manager has already accepted it.
-				if (ValueHelper.vH(fixedKey)) {
+				if (ValueHelper.IsNullOrEmpty(fixedKey)) {
 					return false;
 				}
 				SetValue(fixedKey, value);
