@@ -1,6 +1,5 @@
 // The settings store behind QuickBooksOnlineConnectionStringBuilder: one typed field per connection
-// property, which its subclass (ConnectionSettings2) resets, reads, writes and names. The builder
-// calls it under short names; each calls the subclass's method of the same meaning.
+// property, which its subclass (ConnectionSettings2) resets, reads, writes and names.
 using System;
 using System.Collections.Generic;
 
@@ -24,14 +23,6 @@ namespace App.Channels
 		public abstract bool TrySetSetting(string key, object value);
 		public abstract string GetCanonicalName(string name);
 		public abstract void AddMissingSettings(AttributeTable table);
-
-		public void SUW() { ResetDefaults(); }
-		public bool SnI(string name) { return ResetSetting(name); }
-		public List<string> SUj() { return GetSettingNames(); }
-		public bool SnT(string name) { return IsKnownSetting(name); }
-		public bool Tz(string key, out object value) { return TryGetSetting(key, out value); }
-		public bool EV(string key, object value) { return TrySetSetting(key, value); }
-		public string SnE(string name) { return GetCanonicalName(name); }
 
 		public bool E;
 		public bool Y;

@@ -18,10 +18,10 @@ namespace App.Channels {
       this.Configure(true);
 
       // endpoint
-      string baseUrl = ValueHelper.IsNullOrEmpty(this.Context.xf("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.xf("CustomBaseURL");
-      if (!ValueHelper.IsNullOrEmpty(this.Context.xf("usesandbox"))) {
+      string baseUrl = ValueHelper.IsNullOrEmpty(this.Context.GetValue("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.GetValue("CustomBaseURL");
+      if (!ValueHelper.IsNullOrEmpty(this.Context.GetValue("usesandbox"))) {
         bool useSandbox;
-        useSandbox = ValueHelper.ToBool(this.Context.xf("usesandbox"), false);
+        useSandbox = ValueHelper.ToBool(this.Context.GetValue("usesandbox"), false);
         if (useSandbox) {
           baseUrl = "https://sandbox-quickbooks.api.intuit.com";
         }
@@ -30,19 +30,19 @@ namespace App.Channels {
       bool signRequest = true;
 
       string realmId, attachmentId;
-      realmId = this.Context.xf("realmid");
-      attachmentId = this.Context.xf("AttachmentId");
+      realmId = this.Context.GetValue("realmid");
+      attachmentId = this.Context.GetValue("AttachmentId");
 
       string downloadFolder;
-      downloadFolder = this.Context.xf("DownloadFolder");
+      downloadFolder = this.Context.GetValue("DownloadFolder");
       baseUrl = baseUrl + "/v3/company/" + realmId;
 
-      StreamTarget stream = (StreamTarget)context.xz("stream:FileStream");
+      StreamTarget stream = (StreamTarget)context.Get("stream:FileStream");
       int target;
       if (!ValueHelper.IsNullOrEmpty(downloadFolder)) {
         target = ToFolder;
         IConnection connection;
-        connection = (IConnection)context.xz("connection");
+        connection = (IConnection)context.Get("connection");
         connection.D(ConnectionSetting.V, "DownloadAttachment");
       } else if (stream != null) {
         target = ToStream;
@@ -69,13 +69,13 @@ namespace App.Channels {
       writer.D(false);
       writer.v(capture.Parser.N());
       writer.X("json");
-      capture.Parser.d();
+      capture.Parser.Get();
 
       writer.e(capture.GetText(), "/json/QueryResponse/Attachable");
 
       byte[] data = new byte[0];
 
-      if (ValueHelper.EqualsIgnoreCase(context.xf("operationname"), "qbippDownloadNote")) {
+      if (ValueHelper.EqualsIgnoreCase(context.GetValue("operationname"), "qbippDownloadNote")) {
         if (ValueHelper.IsNullOrEmpty(this.note)) {
           throw new LoggingException("404", "Note not found in AttachmentId: " + attachmentId);
         }
@@ -84,7 +84,7 @@ namespace App.Channels {
 
         if (target == ToStream) {
           try {
-            stream.xx(data);
+            stream.WriteAll(data);
           } catch (System.IO.IOException ex) {
             throw new OperationNotFoundException(ex);
           }
@@ -100,12 +100,12 @@ namespace App.Channels {
         if (target == ToStream) {
           capture.Stream.cl(stream);
         }
-        capture.Parser.d();
+        capture.Parser.Get();
         data = capture.GetBytes();
       }
 
-      this.Context.Rm().RL(true);
-      this.Context.Rm().Rd(new AttributeTable());
+      this.Context.GetCurrentRow().SetDetached(true);
+      this.Context.GetCurrentRow().SetAttributes(new AttributeTable());
 
       if (target == ToFolder) {
         string filePath = ValueHelper.h(downloadFolder, this.fileName);
@@ -114,11 +114,11 @@ namespace App.Channels {
         }
         ReportFileWriter.N(this.Context, data, filePath, 2);
       } else if (target == ToBase64) {
-        this.Context.Kp("Base64EncodedData", ValueHelper.Ug(data));
+        this.Context.SetAttribute("Base64EncodedData", ValueHelper.Ug(data));
       }
 
-      this.Context.Kp("FileName", this.fileName);
-      context.Rx();
+      this.Context.SetAttribute("FileName", this.fileName);
+      context.CommitRow();
 
     }
     private static bool IsInsideFolder(string folder, string path) {
@@ -133,10 +133,10 @@ namespace App.Channels {
     }
 
     public void ProcessRow(OperationContext context) {
-      DataRecord record = context.Rm();
-      this.fileName = record.Ry("FileName");
-      this.downloadUri = record.Ry("TempDownloadUri");
-      this.note = record.Ry("note");
+      DataRecord record = context.GetCurrentRow();
+      this.fileName = record.Get("FileName");
+      this.downloadUri = record.Get("TempDownloadUri");
+      this.note = record.Get("note");
     }
 
     public void ProcessResults(ItemList<DataRecord> rows) {

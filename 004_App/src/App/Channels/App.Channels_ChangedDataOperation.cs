@@ -8,33 +8,33 @@ namespace App.Channels {
     public void Execute(OperationContext context) {
       this.Context = context;
       string entityName;
-      entityName = this.Context.xf("EntityName");
+      entityName = this.Context.GetValue("EntityName");
       string lookBackTime;
-      lookBackTime = this.Context.xf("LookBackTime");
+      lookBackTime = this.Context.GetValue("LookBackTime");
       Configure(true);
       // endpoint
-      string url = ValueHelper.IsNullOrEmpty(this.Context.xf("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.xf("CustomBaseURL");
-      if (!ValueHelper.IsNullOrEmpty(this.Context.xf("useSandbox"))) {
+      string url = ValueHelper.IsNullOrEmpty(this.Context.GetValue("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.GetValue("CustomBaseURL");
+      if (!ValueHelper.IsNullOrEmpty(this.Context.GetValue("useSandbox"))) {
         bool useSandbox;
-        useSandbox = ValueHelper.ToBool(this.Context.xf("useSandbox"), false);
+        useSandbox = ValueHelper.ToBool(this.Context.GetValue("useSandbox"), false);
         if (useSandbox) {
           url = "https://sandbox-quickbooks.api.intuit.com";
         }
       }
-      url = url + "/v3/company/" + ValueHelper.vi(this.Context.xf("realmId")) + "/cdc?entities=" + entityName + "&changedSince=" + ValueHelper.vi(lookBackTime).ToUpper();
+      url = url + "/v3/company/" + ValueHelper.vi(this.Context.GetValue("realmId")) + "/cdc?entities=" + entityName + "&changedSince=" + ValueHelper.vi(lookBackTime).ToUpper();
       XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(this.Context, context.Rj());
       try {
         string response;
         response = ExecuteWithContentType(capture, "GET", url, null, null, null, TokenRequired, "application/json");
         RowWriter writer = new RowWriter(context);
         writer.k(true);
-        writer.kg(false);
+        writer.SetIndexArrays(false);
         writer.D(false);
         writer.Y(this);
         writer.v(capture.Parser.N());
         writer.w(5000);
         writer.X("json");
-        writer.e(response, context.xf("getDeletedXPath"));
+        writer.e(response, context.GetValue("getDeletedXPath"));
       } finally {
         capture.Complete();
       }
@@ -45,19 +45,19 @@ namespace App.Channels {
       string nextValue = null;
       if (records.Wd() >= 1000) {
         hasMore = true;
-        nextValue = records.Kn(records.Wd() - 1).Ry("MetaData_LastUpdatedTime");
+        nextValue = records.Kn(records.Wd() - 1).Get("MetaData_LastUpdatedTime");
       }
       if (records.Wd() > 0) {
-        Context.Rm().RL(true);
-        Context.Rm().Rd(records.Kn(0).RO());
+        Context.GetCurrentRow().SetDetached(true);
+        Context.GetCurrentRow().SetAttributes(records.Kn(0).GetAttributes());
       }
 
       foreach (DataRecord record in records.e()) {
-        Context.Rm().Rx(record.Rq());
+        Context.GetCurrentRow().SetValues(record.GetValues());
         if (hasMore) {
-          Context.Kp("rows@next", nextValue);
+          Context.SetAttribute("rows@next", nextValue);
         }
-        Context.Rx();
+        Context.CommitRow();
       }
     }
     public void ProcessRow(OperationContext context) { return; }

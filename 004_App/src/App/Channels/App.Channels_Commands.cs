@@ -20,48 +20,48 @@ namespace App.Channels {
 
             // Setting this flag makes the inner UpdateEntityCommand do the update itself on the
             // second call, rather than wrapping itself in another RecordCounterHandler.
-            record.WO(FromRecordCounter, "true");
-            context.Gp(inner, record, this);
+            record.Set(FromRecordCounter, "true");
+            context.RunWith(inner, record, this);
 
             foreach (DataRecord d in records) {
                 // Records with an empty "success" value are skipped, so no output row or log line
                 // is made for them.
-                if (ValueHelper.IsNullOrEmpty(d.Ry("success")))
+                if (ValueHelper.IsNullOrEmpty(d.Get("success")))
                     continue;
 
-                context.Rm().Rj(null);
-                context.Rm().RL(d.Rf());
+                context.GetCurrentRow().Rj(null);
+                context.GetCurrentRow().SetDetached(d.IsDetached());
 
-                foreach (string s in d.RE())
-                    for (int i = 0; i < d.RK(s); i++)
-                        context.Rm().UA(s, d.Wf(s, i), i);
+                foreach (string s in d.GetNames())
+                    for (int i = 0; i < d.GetCount(s); i++)
+                        context.GetCurrentRow().SetAt(s, d.GetAt(s, i), i);
 
                 RequestBuilder builder = new RequestBuilder();
-                if (ValueHelper.EqualsIgnoreCase(d.Ry("success"), "true")) 
+                if (ValueHelper.EqualsIgnoreCase(d.Get("success"), "true")) 
                 {
                     // The affected-row count is set to 1 only for records the service reported as
                     // successful.
-                    context.Rm().WO("@affectedrows", "1");
-                    builder.RB("status: true [id = ").RB(d.Ry("id")).RB("]").RB("\n");
-                } else if (ValueHelper.EqualsIgnoreCase(d.Ry("success"), "false")) 
+                    context.GetCurrentRow().Set("@affectedrows", "1");
+                    builder.RB("status: true [id = ").RB(d.Get("id")).RB("]").RB("\n");
+                } else if (ValueHelper.EqualsIgnoreCase(d.Get("success"), "false")) 
                 {
                     builder.RB("status: ")
-                        .RB(d.Ry("success"))
-                        .RB(" [").RB(d.Ry("errorstatuscode")).RB("] [")
-                        .RB(d.Ry("errorstatuselement")).RB("] ")
-                        .RB(d.Ry("errormessage")).RB(". ")
-                        .RB(d.Ry("errordescription")).RB("\n");
+                        .RB(d.Get("success"))
+                        .RB(" [").RB(d.Get("errorstatuscode")).RB("] [")
+                        .RB(d.Get("errorstatuselement")).RB("] ")
+                        .RB(d.Get("errormessage")).RB(". ")
+                        .RB(d.Get("errordescription")).RB("\n");
                 }
 
                 // A log line is written only when a logfile is set and verbosity is 3 or more. A
                 // failed write is swallowed so the remaining records are still emitted.
-                if (!ValueHelper.IsNullOrEmpty(context.xf("logfile")) && (ValueHelper.ToInt(context.xf("verbosity"), 1) >= 3)) {
+                if (!ValueHelper.IsNullOrEmpty(context.GetValue("logfile")) && (ValueHelper.ToInt(context.GetValue("verbosity"), 1) >= 3)) {
                     try {
-                        ValueHelper.k(context, ValueHelper.UY(builder.ToString()), context.xf("logfile"), false, true);
+                        ValueHelper.k(context, ValueHelper.UY(builder.ToString()), context.GetValue("logfile"), false, true);
                     } catch (Exception) { }
                 }
 
-                context.Rx();
+                context.CommitRow();
             }
         }
         
@@ -122,28 +122,28 @@ namespace App.Channels {
     				"GET",
     				reconnectUri,
     				new AttributeTable (),
-    				Context.xf("qbedition"),
+    				Context.GetValue("qbedition"),
     				"",
     				true);
     		// 15552000 seconds is 180 days (180 × 86400). It is stored before the response is
     		// parsed, so it is set even if parsing then fails.
     		long expiresIn=15552000;//6 months
     
-    		Context.Kp("expiresin",""+expiresIn);
+    		Context.SetAttribute("expiresin",""+expiresIn);
     
     		ErrorResponse reader=new ErrorResponse ();
     		try {
     			reader.Ag(response);
     
     			reader.AX("/ReconnectResponse/OAuthToken");
-    			Context.Kp("oauthaccesstoken",reader.b());
+    			Context.SetAttribute("oauthaccesstoken",reader.b());
     
     			reader.AX("/ReconnectResponse/OAuthTokenSecret");
-    			Context.Kp("oauthaccesstokensecret",reader.b());
+    			Context.SetAttribute("oauthaccesstokensecret",reader.b());
     
     			// Only reached when both the token and the secret were read. Any failure above
     			// moves to the error branch.
-    			Context.Rx();
+    			Context.CommitRow();
     		} catch (Exception) {
     			string errorMessage="";
     			// Both error paths are tried, and a message found under PlatformResponse overrides
@@ -195,20 +195,20 @@ namespace App.Channels {
     			
     			// The sandbox host is picked first, and a non-empty CustomBaseURL then replaces
     			// it.
-    			string baseApiURI=ValueHelper.ToBool(Context.xf("usesandbox"),false)?
+    			string baseApiURI=ValueHelper.ToBool(Context.GetValue("usesandbox"),false)?
     					"https://sandbox-quickbooks.api.intuit.com":
     					"https://quickbooks.api.intuit.com";
     					
-    			baseApiURI = ValueHelper.IsNullOrEmpty( Context.xf("CustomBaseURL") ) ? baseApiURI : Context.xf("CustomBaseURL");
+    			baseApiURI = ValueHelper.IsNullOrEmpty( Context.GetValue("CustomBaseURL") ) ? baseApiURI : Context.GetValue("CustomBaseURL");
     					
     			baseApiURI+=ValueHelper.yZ(
     					"/v3/company/{0}/invoice/{1}/send",
-    					Context.xf("realmid"),Context.xf("InvoiceId"));
+    					Context.GetValue("realmid"),Context.GetValue("InvoiceId"));
     					
     			// The sendTo query parameter is added only when an email address is given. The
     			// value is appended as is.
-    			if(!ValueHelper.IsNullOrEmpty(Context.xf("EmailAddress"))) {
-    				baseApiURI+="?sendTo="+Context.xf("EmailAddress");
+    			if(!ValueHelper.IsNullOrEmpty(Context.GetValue("EmailAddress"))) {
+    				baseApiURI+="?sendTo="+Context.GetValue("EmailAddress");
     			}
     			
     			String result=ExecuteWithContentType(           
@@ -216,15 +216,15 @@ namespace App.Channels {
     					"POST",
     					baseApiURI,
     					new AttributeTable(),
-    					Context.xf("qbedition"),
+    					Context.GetValue("qbedition"),
     					"",
     					true,
     					"application/json"
     			);
     
-    			Context.Kp("status","Success");
+    			Context.SetAttribute("status","Success");
     			
-    			Context.Rx();
+    			Context.CommitRow();
     		} finally {
     			capture.Complete();
     		}
@@ -248,20 +248,20 @@ namespace App.Channels {
     		// The record counter sets FROMRECORDCOUNTER to true before calling back in, so this
     		// branch runs the update, and the else branch below wraps it only once instead of
     		// recursing.
-    		if(ValueHelper.ToBool(context.xf("FROMRECORDCOUNTER"),false)) {
+    		if(ValueHelper.ToBool(context.GetValue("FROMRECORDCOUNTER"),false)) {
     			this.Context=context;
     			ResponseCapture capture=new ResponseCapture (
     					context,
     					context.Rj());
-    			batchOperation=ValueHelper.EqualsIgnoreCase(context.xf("isBatchOperation"),"true");
+    			batchOperation=ValueHelper.EqualsIgnoreCase(context.GetValue("isBatchOperation"),"true");
     			try {
     				// The query-then-batch path is taken only when isNormalUpdate and IsInsert are
     				// both false and isDelete is empty. Every other combination updates a single
     				// entity by id.
     				if(!ValueHelper.ToBool(
-    						context.xf("isNormalUpdate"),false) && !ValueHelper.ToBool(
-    						context.xf("IsInsert"),false) && ValueHelper.IsNullOrEmpty(
-    						context.xf("isDelete"))) {
+    						context.GetValue("isNormalUpdate"),false) && !ValueHelper.ToBool(
+    						context.GetValue("IsInsert"),false) && ValueHelper.IsNullOrEmpty(
+    						context.GetValue("isDelete"))) {
     					QueryAndUpdate(capture,context,null,context.Rj());
     				} else {
     					UpdateEntity(capture);
@@ -273,7 +273,7 @@ namespace App.Channels {
     		// Without the flag, this command is handed to RecordCounterHandler as its inner
     		// command. The handler then calls Execute again with the flag set and logs a status
     		// for each returned record.
-    		context.Kz(
+    		context.RunInline(
     				new RecordCounterHandler(this),
     				context.Rj());
     		}
@@ -289,34 +289,34 @@ namespace App.Channels {
     		
     		// In this method usesandbox, when true, overrides CustomBaseURL. SendInvoiceCommand
     		// and VoidInvoiceCommand do the reverse: CustomBaseURL wins over the sandbox host.
-    		String baseApiUri=ValueHelper.IsNullOrEmpty( Context.xf("CustomBaseURL") ) ? "https://quickbooks.api.intuit.com" : Context.xf("CustomBaseURL");
+    		String baseApiUri=ValueHelper.IsNullOrEmpty( Context.GetValue("CustomBaseURL") ) ? "https://quickbooks.api.intuit.com" : Context.GetValue("CustomBaseURL");
     		
-    		if(!ValueHelper.IsNullOrEmpty(Context.xf("usesandbox")) && ValueHelper.ToBool(Context.xf("usesandbox"),false)) {
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("usesandbox")) && ValueHelper.ToBool(Context.GetValue("usesandbox"),false)) {
     			baseApiUri="https://sandbox-quickbooks.api.intuit.com";
     		}
     				
     		String entityName=ValueHelper.wJ(
-    				Context.xf("entityname"),
+    				Context.GetValue("entityname"),
     				"EntityName is required for this operation.");
     				
     		String entityId=ValueHelper.wJ(
-    				Context.xf("id"),
+    				Context.GetValue("id"),
     				"Id is required for this operation.");
     				
     		String uri=baseApiUri+"/v3/company/"+
-    				ValueHelper.vi(Context.xf("realmid"))+"/"+
+    				ValueHelper.vi(Context.GetValue("realmid"))+"/"+
     				entityName.ToLower()+"/"+
     				ValueHelper.vf(entityId);
     		// If the caller gives no minorversion, "8" is sent. The same table is reused for the
     		// POST below.
     		qoParams.M("minorversion",
-    				ValueHelper.Coalesce(Context.xf("minorversion"),"8"));
+    				ValueHelper.Coalesce(Context.GetValue("minorversion"),"8"));
     		try {
     			result=Execute(capture,
     					"GET",
     					uri,
     					qoParams,
-    					Context.xf("qbedition"),
+    					Context.GetValue("qbedition"),
     					"",
     					TokenRequired);
     		} catch (Exception cx) {
@@ -346,7 +346,7 @@ namespace App.Channels {
     		}
     		
     		uri=baseApiUri+"/v3/company/"+
-    				ValueHelper.vi(Context.xf("realmid"))+"/"+
+    				ValueHelper.vi(Context.GetValue("realmid"))+"/"+
     				entityName.ToLower();
     		
     		String postData="";    		
@@ -354,12 +354,12 @@ namespace App.Channels {
     		// If either deleteelement or lineid is empty, the whole entity is rebuilt from the
     		// read-back. Only when both are given are the rows matching lineid/linekey removed
     		// instead.
-    		if(ValueHelper.IsNullOrEmpty(Context.xf("deleteelement")) || ValueHelper.IsNullOrEmpty(Context.xf("lineid"))) {
+    		if(ValueHelper.IsNullOrEmpty(Context.GetValue("deleteelement")) || ValueHelper.IsNullOrEmpty(Context.GetValue("lineid"))) {
 			    postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+BuildUpdateXml(rdr,null,false)+"</"+entityName+">\r\n";
     			capture.Stream.wv("application/xml");
     			Sender.gf("application/xml");
     		} else {
-    			postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+RemoveMatchingRows(rdr,Context.xf("lineid"),Context.xf("linekey"))+"</"+entityName+">\r\n";
+    			postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+RemoveMatchingRows(rdr,Context.GetValue("lineid"),Context.GetValue("linekey"))+"</"+entityName+">\r\n";
     			capture.Stream.wv("application/xml");
     			Sender.gf("application/xml");
     		}
@@ -370,15 +370,15 @@ namespace App.Channels {
     				"POST",
     				uri,
     				qoParams,
-    				Context.xf("qbedition"),
+    				Context.GetValue("qbedition"),
     				postData,
     				TokenRequired);
     		QueryResponseParser qoRDR=new QueryResponseParser (Context);
-    		if(!ValueHelper.IsNullOrEmpty(Context.xf("pushonaggregate"))) {
-    			qoRDR.SetFilterElement(Context.xf("pushonaggregate"));
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("pushonaggregate"))) {
+    			qoRDR.SetFilterElement(Context.GetValue("pushonaggregate"));
     		}
-    		if(!ValueHelper.IsNullOrEmpty(Context.xf("linekey"))) {
-    			qoRDR.SetIdElement(Context.xf("linekey"));
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("linekey"))) {
+    			qoRDR.SetIdElement(Context.GetValue("linekey"));
     		}
     		qoRDR.BeginParse("/IntuitResponse",entityName,result);
     	}
@@ -392,27 +392,27 @@ namespace App.Channels {
     		
     		AttributeTable qoParams=new AttributeTable ();
     		
-			String qbUri=ValueHelper.IsNullOrEmpty(Parameters.Ry("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : Parameters.Ry("CustomBaseURL");
+			String qbUri=ValueHelper.IsNullOrEmpty(Parameters.Get("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : Parameters.Get("CustomBaseURL");
     		
-    		if(!ValueHelper.IsNullOrEmpty(Parameters.Ry("usesandbox")) && ValueHelper.ToBool(Parameters.Ry("usesandbox"),false)) {
+    		if(!ValueHelper.IsNullOrEmpty(Parameters.Get("usesandbox")) && ValueHelper.ToBool(Parameters.Get("usesandbox"),false)) {
     			qbUri="https://sandbox-quickbooks.api.intuit.com";
     		}
     				
     		String entityName=ValueHelper.wJ(
-    				Parameters.Ry("entityname"),
+    				Parameters.Get("entityname"),
     				"EntityName is required for this operation.");
     				
     		
     		requestUri=qbUri+"/v3/company/"+
-    				ValueHelper.vi(Parameters.Ry("realmid"))+"/query";
+    				ValueHelper.vi(Parameters.Get("realmid"))+"/query";
     		
 			// The query text is passed to the service as the "query" parameter of the /query
 			// endpoint.
-			String qoQueryStr=ValueHelper.vB(Parameters.Ry("query"));
+			String qoQueryStr=ValueHelper.vB(Parameters.Get("query"));
 
     		qoParams.M("query",qoQueryStr);
     		qoParams.M("minorversion",
-    				ValueHelper.Coalesce(Parameters.Ry("minorversion"),"8"));
+    				ValueHelper.Coalesce(Parameters.Get("minorversion"),"8"));
     				
     		try {
     			// In batch mode the query GET is skipped, and any error from it is ignored. The
@@ -422,7 +422,7 @@ namespace App.Channels {
     					"GET",
     					requestUri,
     					qoParams,
-    					Parameters.Ry("qbedition"),
+    					Parameters.Get("qbedition"),
     					"",
     					TokenRequired);
     			}
@@ -438,7 +438,7 @@ namespace App.Channels {
     		rdr.Parse("/IntuitResponse","QueryResponse",result);
     		
     		requestUri=qbUri+"/v3/company/"+
-    				ValueHelper.vi(Parameters.Ry("realmid"))+"/"+
+    				ValueHelper.vi(Parameters.Get("realmid"))+"/"+
     				entityName.ToLower();
     		
     		postData="";
@@ -450,7 +450,7 @@ namespace App.Channels {
     			// Parameters becomes the record whose Id equals the entity's first child value. If
     			// no record matches, the previous Parameters stay in effect for this entity.
     			if(records != null) foreach(DataRecord record in records) {
-    			   if(ValueHelper.EqualsIgnoreCase(entity.ChildNodes.M(0).Value,record.Ry("Id"))) {
+    			   if(ValueHelper.EqualsIgnoreCase(entity.ChildNodes.M(0).Value,record.Get("Id"))) {
     			   	Parameters=record;
     			   	break;
     			   }
@@ -458,14 +458,14 @@ namespace App.Channels {
     			// Ids of entities that are inactive (and not being set Active) are collected and
     			// stored on the context as "inactiveids".
     			if(IsInactive(entity.ChildNodes,entityName)) {
-    				inactiveIds.Add(Parameters.Ry("id"));
+    				inactiveIds.Add(Parameters.Get("id"));
     				AttributeFormatter.e(AttributeFormatter.cl(context),"inactiveids",inactiveIds);
     			}
-    			if(ValueHelper.IsNullOrEmpty(Parameters.Ry("deleteelement")) || ValueHelper.IsNullOrEmpty(Parameters.Ry("lineid"))) {
+    			if(ValueHelper.IsNullOrEmpty(Parameters.Get("deleteelement")) || ValueHelper.IsNullOrEmpty(Parameters.Get("lineid"))) {
     				postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+BuildUpdateXml(null,entity.ChildNodes,true)+"</"+entityName+">\r\n";
     			}
     			else {
-    				postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+RemoveMatchingRows(rdr,Parameters.Ry("lineid"),Parameters.Ry("linekey"))+"</"+entityName+">\r\n";
+    				postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+RemoveMatchingRows(rdr,Parameters.Get("lineid"),Parameters.Get("linekey"))+"</"+entityName+">\r\n";
     			}
     			++counter;
     			if(counter==size) {
@@ -481,8 +481,8 @@ namespace App.Channels {
     		}
     		
     		} else {
-    			requestUri=Parameters.Ry("batchUrl");
-    			postData=Parameters.Ry("postDataBatch");
+    			requestUri=Parameters.Get("batchUrl");
+    			postData=Parameters.Get("postDataBatch");
     		}
     		capture.Stream.wv("application/xml");
     		Sender.gf("application/xml");
@@ -492,15 +492,15 @@ namespace App.Channels {
     				"POST",
     				requestUri,
     				qoParams,
-    				Parameters.Ry("qbedition"),
+    				Parameters.Get("qbedition"),
     				postData,
     				TokenRequired);
     		QueryResponseParser qoRDR=new QueryResponseParser (context);
-    		if(!ValueHelper.IsNullOrEmpty(Parameters.Ry("pushonaggregate"))) {
-    			qoRDR.SetFilterElement(Parameters.Ry("pushonaggregate"));
+    		if(!ValueHelper.IsNullOrEmpty(Parameters.Get("pushonaggregate"))) {
+    			qoRDR.SetFilterElement(Parameters.Get("pushonaggregate"));
     		}
-    		if(!ValueHelper.IsNullOrEmpty(Parameters.Ry("linekey"))) {
-    			qoRDR.SetIdElement(Parameters.Ry("linekey"));
+    		if(!ValueHelper.IsNullOrEmpty(Parameters.Get("linekey"))) {
+    			qoRDR.SetIdElement(Parameters.Get("linekey"));
     		}
     		// Batch replies are parsed from BatchItemResponse elements rather than from the entity
     		// element.
@@ -548,9 +548,9 @@ namespace App.Channels {
     	private bool IsInactive(ColumnList<TreeNode> nodes,string entityName) {
     		foreach(TreeNode node in nodes) {
     			if(ValueHelper.EqualsIgnoreCase(node.Name,"Active") && ValueHelper.EqualsIgnoreCase(node.Value,"false")) {
-    				for(int i=0;i<Parameters.RK("property");i++) {
-    					string property=Parameters.Wf("property",i);
-    					string propertyValue=Parameters.Wf("propertyValue",i);
+    				for(int i=0;i<Parameters.GetCount("property");i++) {
+    					string property=Parameters.GetAt("property",i);
+    					string propertyValue=Parameters.GetAt("propertyValue",i);
     					if(ValueHelper.EqualsIgnoreCase(property,"Active") && ValueHelper.EqualsIgnoreCase(propertyValue,"true")) {
     						return false;
     					}
@@ -587,18 +587,18 @@ namespace App.Channels {
     	public void Execute(OperationContext p) {
     		Context=p;
     		Configure(true);
-    		String baseApiURI=ValueHelper.IsNullOrEmpty( Context.xf("CustomBaseURL") ) ? "https://quickbooks.api.intuit.com" : Context.xf("CustomBaseURL");
+    		String baseApiURI=ValueHelper.IsNullOrEmpty( Context.GetValue("CustomBaseURL") ) ? "https://quickbooks.api.intuit.com" : Context.GetValue("CustomBaseURL");
     		
-    		if(!ValueHelper.IsNullOrEmpty(Context.xf("usesandbox")) && ValueHelper.ToBool(Context.xf("usesandbox"),false)) {
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("usesandbox")) && ValueHelper.ToBool(Context.GetValue("usesandbox"),false)) {
     			baseApiURI="https://sandbox-quickbooks.api.intuit.com";
     		}
     		
     		// The content can come from a stream set on the context, a FilePath, or FileData.
-    		StreamTarget attachment=(StreamTarget)p.xz("stream:content");
-    		String realmId=Context.xf("realmid");
+    		StreamTarget attachment=(StreamTarget)p.Get("stream:content");
+    		String realmId=Context.GetValue("realmid");
     		String uploadUri=ValueHelper.yZ("{0}/v3/company/{1}/upload",baseApiURI,realmId);
-    		String filePath=Context.xf("FilePath");
-    		String fileName=Context.xf("FileName");
+    		String filePath=Context.GetValue("FilePath");
+    		String fileName=Context.GetValue("FileName");
     		
     		// A stream needs a FileName, and without a stream a FilePath is required.
     		if((attachment==null && ValueHelper.IsNullOrEmpty(filePath))||(attachment != null && ValueHelper.IsNullOrEmpty(fileName))) {
@@ -608,11 +608,11 @@ namespace App.Channels {
     		
     		byte[] fileContent=new byte[0];
     		
-    		IConnection httpProcessor=(IConnection)p.xz("connection");
+    		IConnection httpProcessor=(IConnection)p.Get("connection");
     		// Precedence is FileData first, then FilePath, then the stream. When a path is used
     		// without a FileName, the name is taken from the path.
-    		if(!ValueHelper.IsNullOrEmpty(Context.xf("FileData"))) {
-    			fileContent=ValueHelper.UU(Context.xf("FileData"));
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("FileData"))) {
+    			fileContent=ValueHelper.UU(Context.GetValue("FileData"));
     		}
     		else if(!ValueHelper.IsNullOrEmpty(filePath)) {
     			httpProcessor.D(ConnectionSetting.V,"UploadAttachment");
@@ -630,7 +630,7 @@ namespace App.Channels {
     		
     		// An explicit ContentType wins; otherwise it is derived from the file name's
     		// extension.
-    		String contentType=ValueHelper.Coalesce(Context.xf("ContentType"),ValueHelper.X(ValueHelper.N(fileName)));
+    		String contentType=ValueHelper.Coalesce(Context.GetValue("ContentType"),ValueHelper.X(ValueHelper.N(fileName)));
     		
     		// When the connection property HTTPTestFile is set, the fixed boundary is used so the
     		// request body is repeatable. Otherwise a new one is generated.
@@ -645,16 +645,16 @@ namespace App.Channels {
     		qoQueryData.F("/Attachable/Size",fileContent.Length+"");
     		qoQueryData.F("/Attachable/","");
     		
-    		if(!ValueHelper.IsNullOrEmpty(Context.xf("ContentType"))) {qoQueryData.F("/Attachable/ContentType",Context.xf("ContentType"));}
-    		if(!ValueHelper.IsNullOrEmpty(Context.xf("Category"))) {qoQueryData.F("/Attachable/Category",Context.xf("Category"));}
-    		if(!ValueHelper.IsNullOrEmpty(Context.xf("lat"))) {qoQueryData.F("/Attachable/Lat",Context.xf("lat"));}
-    		if(!ValueHelper.IsNullOrEmpty(Context.xf("long"))) {qoQueryData.F("/Attachable/Long",Context.xf("long"));}
-    		if(!ValueHelper.IsNullOrEmpty(p.xf("PlaceName"))) {qoQueryData.F("/Attachable/PlaceName",p.xf("PlaceName"));}
-    		if(!ValueHelper.IsNullOrEmpty(Context.xf("Note"))) {qoQueryData.F("/Attachable/Note",Context.xf("Note"));}
-    		if(!ValueHelper.IsNullOrEmpty(Context.xf("Tag"))) {qoQueryData.F("/Attachable/Tag",Context.xf("Tag"));}
-    		if(!ValueHelper.IsNullOrEmpty(Context.xf("AttachableRef_EntityRef_Value")) && !ValueHelper.IsNullOrEmpty(Context.xf("AttachableRef_EntityRef_Type"))) {
-    			qoQueryData.F("/Attachable/AttachableRef/EntityRef@type",Context.xf("AttachableRef_EntityRef_Type"));
-    			qoQueryData.F("/Attachable/AttachableRef/EntityRef",Context.xf("AttachableRef_EntityRef_Value"));
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("ContentType"))) {qoQueryData.F("/Attachable/ContentType",Context.GetValue("ContentType"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("Category"))) {qoQueryData.F("/Attachable/Category",Context.GetValue("Category"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("lat"))) {qoQueryData.F("/Attachable/Lat",Context.GetValue("lat"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("long"))) {qoQueryData.F("/Attachable/Long",Context.GetValue("long"));}
+    		if(!ValueHelper.IsNullOrEmpty(p.GetValue("PlaceName"))) {qoQueryData.F("/Attachable/PlaceName",p.GetValue("PlaceName"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("Note"))) {qoQueryData.F("/Attachable/Note",Context.GetValue("Note"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("Tag"))) {qoQueryData.F("/Attachable/Tag",Context.GetValue("Tag"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("AttachableRef_EntityRef_Value")) && !ValueHelper.IsNullOrEmpty(Context.GetValue("AttachableRef_EntityRef_Type"))) {
+    			qoQueryData.F("/Attachable/AttachableRef/EntityRef@type",Context.GetValue("AttachableRef_EntityRef_Type"));
+    			qoQueryData.F("/Attachable/AttachableRef/EntityRef",Context.GetValue("AttachableRef_EntityRef_Value"));
     		}
     		
     		sR pref=new sR (); 
@@ -723,15 +723,15 @@ namespace App.Channels {
         /// Success, and emits it.
         /// </summary>
         public void ProcessRow(OperationContext context) {
-        	DataRecord record = context.Rd();
-        	record.RL(true);
+        	DataRecord record = context.CreateRecord();
+        	record.SetDetached(true);
             foreach(string field in AttachableFields) {
-                record.WO(field, context.Rm().Ry(field));
+                record.Set(field, context.GetCurrentRow().Get(field));
             }
-            record.WO("Result", "Success");
-            context.Rm().Rd(record.RO());
-            context.Rm().Rx(record.Rq());
-            context.Rx();
+            record.Set("Result", "Success");
+            context.GetCurrentRow().SetAttributes(record.GetAttributes());
+            context.GetCurrentRow().SetValues(record.GetValues());
+            context.CommitRow();
             
         }
         
@@ -778,13 +778,13 @@ namespace App.Channels {
     				Context,
     				Context.Rj());
     		try {
-    			String baseApiURI=ValueHelper.ToBool(Context.xf("usesandbox"),false)?
+    			String baseApiURI=ValueHelper.ToBool(Context.GetValue("usesandbox"),false)?
     					"https://sandbox-quickbooks.api.intuit.com":
     					"https://quickbooks.api.intuit.com";
     					
-    			baseApiURI = ValueHelper.IsNullOrEmpty( Context.xf("CustomBaseURL") ) ? baseApiURI : Context.xf("CustomBaseURL");
+    			baseApiURI = ValueHelper.IsNullOrEmpty( Context.GetValue("CustomBaseURL") ) ? baseApiURI : Context.GetValue("CustomBaseURL");
     					
-    			baseApiURI+="/v3/company/"+Context.xf("realmid")+"/invoice?operation=void";
+    			baseApiURI+="/v3/company/"+Context.GetValue("realmid")+"/invoice?operation=void";
     					
     			// The void request is a JSON body with SyncToken and Id, plus BillEmail only when
     			// one is given.
@@ -792,16 +792,16 @@ namespace App.Channels {
     			Configure(true);
     			JsonWriter jsonHolder=new JsonWriter ();
     			jsonHolder.F("JSON/SyncToken",
-    					Context.xf("SyncToken"),
+    					Context.GetValue("SyncToken"),
     					ColumnTypes<ColumnType>.ahp);
     					
     			jsonHolder.F("JSON/Id",
-    					Context.xf("InvoiceId"),
+    					Context.GetValue("InvoiceId"),
     					ColumnTypes<ColumnType>.ahp);
     					
-    			if(!ValueHelper.IsNullOrEmpty( Context.xf("BillEmail") )) {
+    			if(!ValueHelper.IsNullOrEmpty( Context.GetValue("BillEmail") )) {
     				jsonHolder.F("JSON/BillEmail",
-    					Context.xf("BillEmail"),
+    					Context.GetValue("BillEmail"),
     					ColumnTypes<ColumnType>.ahp);
     			}
     			
@@ -809,15 +809,15 @@ namespace App.Channels {
     					"POST",
     					baseApiURI,
     					new AttributeTable (),
-    					Context.xf("qbedition"),
+    					Context.GetValue("qbedition"),
     					jsonHolder.ToString(),
     					true,
     					"application/json"
     			);
     
-    			Context.Kp("status","Success");
+    			Context.SetAttribute("status","Success");
     			
-    			Context.Rx();
+    			Context.CommitRow();
     		} finally {
     			capture.Complete();
     		}

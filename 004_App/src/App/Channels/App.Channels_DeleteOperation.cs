@@ -8,21 +8,21 @@ namespace App.Channels {
     private bool isBatchOperation = false;
     public void Execute(OperationContext context) {
       bool fromRecordCounter;
-      fromRecordCounter = ValueHelper.ToBool(context.xf("FROMRECORDCOUNTER"), false);
+      fromRecordCounter = ValueHelper.ToBool(context.GetValue("FROMRECORDCOUNTER"), false);
       if (!fromRecordCounter) {
         context.xH(new RecordCounterHandler(this));
         return;
       }
 
       this.Context = context;
-      this.Parameters = context.Rd();
+      this.Parameters = context.CreateRecord();
       ValueHelper.vU(context.Rj(), this.Parameters, false);
       XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(this.Context, this.Context.Rj());
-      this.isBatchOperation = ValueHelper.EqualsIgnoreCase(Parameters.Ry("isBatchOperation"), "true");
+      this.isBatchOperation = ValueHelper.EqualsIgnoreCase(Parameters.Get("isBatchOperation"), "true");
       try {
         DeleteEntity(capture, context, this.Parameters, false);
       } finally {
-        capture.Parser.B();
+        capture.Parser.Close();
       }
     }
 
@@ -41,31 +41,31 @@ namespace App.Channels {
       AttributeTable query = new AttributeTable();
 
       // endpoint
-      string baseUrl = ValueHelper.IsNullOrEmpty(this.Parameters.Ry("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Parameters.Ry("CustomBaseURL");
-      if (!ValueHelper.IsNullOrEmpty(this.Parameters.Ry("usesandbox"))) {
+      string baseUrl = ValueHelper.IsNullOrEmpty(this.Parameters.Get("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Parameters.Get("CustomBaseURL");
+      if (!ValueHelper.IsNullOrEmpty(this.Parameters.Get("usesandbox"))) {
         bool useSandbox;
-        useSandbox = ValueHelper.ToBool(this.Parameters.Ry("usesandbox"), false);
+        useSandbox = ValueHelper.ToBool(this.Parameters.Get("usesandbox"), false);
         if (useSandbox) {
           baseUrl = "https://sandbox-quickbooks.api.intuit.com";
         }
       }
 
-      string entityName = ValueHelper.wJ(this.Parameters.Ry("entityname"), "EntityName is required for this operation.");
-      string id = ValueHelper.wJ(this.Parameters.Ry("id"), "Id is required for this operation.");
+      string entityName = ValueHelper.wJ(this.Parameters.Get("entityname"), "EntityName is required for this operation.");
+      string id = ValueHelper.wJ(this.Parameters.Get("id"), "Id is required for this operation.");
 
       // build url
       string url;
-      url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Ry("realmid")) + "/" + entityName.ToLower() + "/" + ValueHelper.vf(id);
+      url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Get("realmid")) + "/" + entityName.ToLower() + "/" + ValueHelper.vf(id);
 
-      query.M("minorversion", ValueHelper.Coalesce(this.Parameters.Ry("minorversion"), "8"));
+      query.M("minorversion", ValueHelper.Coalesce(this.Parameters.Get("minorversion"), "8"));
 
       string requestBody = "";
-      string syncToken = this.Parameters.Ry("synctoken");
+      string syncToken = this.Parameters.Get("synctoken");
       if (ValueHelper.IsNullOrEmpty(syncToken) && !this.isBatchOperation) {
         try {
           // get entity from server first to include get sync token
           string entityXml;
-          entityXml = this.Execute(capture, "GET", url, query, this.Parameters.Ry("qbedition"), "", this.TokenRequired);
+          entityXml = this.Execute(capture, "GET", url, query, this.Parameters.Get("qbedition"), "", this.TokenRequired);
           InvoiceResponseParser entityParser = new InvoiceResponseParser(this.Context);
           entityParser.Parse("/IntuitResponse", entityName, entityXml);
           if (entityParser.GetEntities().Q() < 1) {
@@ -94,7 +94,7 @@ namespace App.Channels {
       } else if (!this.isBatchOperation) {
         requestBody = "<" + entityName + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n" +
           "  <Id>" + ValueHelper.vf(id) + "</Id>\r\n" +
-          "  <SyncToken>" + ValueHelper.vf(Parameters.Ry("synctoken")) + "</SyncToken>\r\n" +
+          "  <SyncToken>" + ValueHelper.vf(Parameters.Get("synctoken")) + "</SyncToken>\r\n" +
           "</" + entityName + ">\r\n";
         if (bodyOnly) {
           return requestBody;
@@ -103,18 +103,18 @@ namespace App.Channels {
 
       query.M("operation", "delete");
 
-      url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Ry("realmid")) + "/" + entityName.ToLower();
+      url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Get("realmid")) + "/" + entityName.ToLower();
 
       capture.Stream.wv("application/xml");
       Sender.gf("application/xml");
 
       if (this.isBatchOperation) { // batch operation
-        url = this.Parameters.Ry("batchUrl");
-        requestBody = this.Parameters.Ry("postDataBatch");
+        url = this.Parameters.Get("batchUrl");
+        requestBody = this.Parameters.Get("postDataBatch");
       }
 
       capture.Reset();
-      response = this.Execute(capture, "POST", url, query, this.Parameters.Ry("qbedition"), requestBody, this.TokenRequired);
+      response = this.Execute(capture, "POST", url, query, this.Parameters.Get("qbedition"), requestBody, this.TokenRequired);
 
       QueryResponseParser parser = new QueryResponseParser(this.Context);
       if (this.isBatchOperation) { // batch operation

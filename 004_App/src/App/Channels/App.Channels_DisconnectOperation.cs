@@ -14,12 +14,12 @@ namespace App.Channels {
           Disconnect(capture);
         } catch (Exception ex) {
           if (ValueHelper.Uw(ex).Contains("400")) { // For disconnect operation only
-            ILogger logger = ((IConnection)Context.xz("connection")).GetLogger();
+            ILogger logger = ((IConnection)Context.Get("connection")).GetLogger();
             if (logger != null) {
               logger.LogException(2, "300", ex);
             }
-            Context.Kp("success", "false");
-            Context.Rx();
+            Context.SetAttribute("success", "false");
+            Context.CommitRow();
           } else {
             throw new OperationNotFoundException(ValueHelper.Uw(ex));
           }
@@ -36,12 +36,12 @@ namespace App.Channels {
 
       string appCenterUrl = "https://appcenter.intuit.com";
 
-      if (!ValueHelper.IsNullOrEmpty(this.Context.xf("secret_key"))) {
+      if (!ValueHelper.IsNullOrEmpty(this.Context.GetValue("secret_key"))) {
         string url = null;
         bool tokenRequired = true;
 
         url = appCenterUrl + "/api/v1/connection/disconnect";
-        response = Execute(capture, "GET", url, new AttributeTable(), this.Context.xf("qbedition"), "", tokenRequired);
+        response = Execute(capture, "GET", url, new AttributeTable(), this.Context.GetValue("qbedition"), "", tokenRequired);
 
         // parse response
         ErrorResponse errorResponse = new ErrorResponse();
@@ -60,17 +60,17 @@ namespace App.Channels {
       } else {
         // Oauth 2.0 API for revoke
         string url = null;
-        url = ValueHelper.IsNullOrEmpty(this.Context.xf("CustomBaseURL")) ? "https://developer.api.intuit.com/v2/oauth2/tokens/revoke" : this.Context.xf("CustomBaseURL") + "/oauth2/v1/tokens/revoke";
+        url = ValueHelper.IsNullOrEmpty(this.Context.GetValue("CustomBaseURL")) ? "https://developer.api.intuit.com/v2/oauth2/tokens/revoke" : this.Context.GetValue("CustomBaseURL") + "/oauth2/v1/tokens/revoke";
 
-        capture.Stream.ww("Basic " + ValueHelper.vz(this.Context.xf("client_id") + ":" + this.Context.xf("client_secret")));
+        capture.Stream.ww("Basic " + ValueHelper.vz(this.Context.GetValue("client_id") + ":" + this.Context.GetValue("client_secret")));
         capture.Stream.wv("application/json");
         capture.Stream.TS(url);
-        capture.Parser.r("{ \"token\": \"" + Context.xf("token") + "\" }");
+        capture.Parser.r("{ \"token\": \"" + Context.GetValue("token") + "\" }");
         capture.Parser.M();
       }
 
-      Context.Kp("success", "true");
-      Context.Rx();
+      Context.SetAttribute("success", "true");
+      Context.CommitRow();
     }
 
     public string GetBody() {

@@ -16,13 +16,13 @@ namespace App.Channels {
         ValueHelper.wL(context, null);
       }
 
-      if (ValueHelper.IsNullOrEmpty(context.xf("client_id")) || ValueHelper.IsNullOrEmpty(context.xf("client_secret"))) {
+      if (ValueHelper.IsNullOrEmpty(context.GetValue("client_id")) || ValueHelper.IsNullOrEmpty(context.GetValue("client_secret"))) {
         throw new OperationNotFoundException("OAuth Client ID and OAuth Client Secret must be specified.");
       }
 
       QuickBooksOAuthContext oauth = new QuickBooksOAuthContext(context);
       string authMode;
-      authMode = ValueHelper.Coalesce(context.xf("authmode"), "Web").ToUpper();
+      authMode = ValueHelper.Coalesce(context.GetValue("authmode"), "Web").ToUpper();
 
       oauth.gz("QuickBooks Authorization Successful!");
       oauth.HC("QuickBooks Authorization Failed!");
@@ -45,23 +45,23 @@ namespace App.Channels {
         throw;
       }
 
-      context.Kp("expiresin", ValueHelper.vg(oauth.JE()));
-      context.Kp("oauthaccesstoken", oauth.g());
-      context.Kp("oauthrefreshtoken", oauth.JQ());
+      context.SetAttribute("expiresin", ValueHelper.vg(oauth.JE()));
+      context.SetAttribute("oauthaccesstoken", oauth.g());
+      context.SetAttribute("oauthrefreshtoken", oauth.JQ());
 
       if (oauth.wr().ContainsKey("realmId")) {
         string companyId = (string)oauth.wr().c("realmId");
         if ("https://oauth.example/oauth/".Equals(oauth.l())) {
           companyId = ValueHelper.Uv(companyId);
         }
-        context.Kp("companyid", companyId);
+        context.SetAttribute("companyid", companyId);
       } else {
-        if (!ValueHelper.IsNullOrEmpty(context.xf("companyid"))) {
-          context.Kp("companyid", context.xf("companyid"));
+        if (!ValueHelper.IsNullOrEmpty(context.GetValue("companyid"))) {
+          context.SetAttribute("companyid", context.GetValue("companyid"));
         }
       }
 
-      context.Rx();
+      context.CommitRow();
     }
 
     private static void ThrowResponseError(OperationContext context, string responseBody, string contentType) {
@@ -81,10 +81,10 @@ namespace App.Channels {
       if (parsed && records != null && records.Wd() > 0) {
         DataRecord record = records.Kn(0);
         string message = "";
-        if (record.Ry("error") != null) {
-          message += record.Ry("error");
-          if (record.Ry("error_description") != null) {
-            message += " => " + record.Ry("error_description");
+        if (record.Get("error") != null) {
+          message += record.Get("error");
+          if (record.Get("error_description") != null) {
+            message += " => " + record.Get("error_description");
           }
         }
 

@@ -14,30 +14,30 @@ namespace App.Channels {
 
       Configure(true);
 
-      StreamTarget stream = (StreamTarget)context.xz("stream:FileStream");
+      StreamTarget stream = (StreamTarget)context.Get("stream:FileStream");
 
       string txnId, txnType, filePath;
-      txnId = this.Context.xf("");
+      txnId = this.Context.GetValue("");
       if (ValueHelper.IsNullOrEmpty(txnId)) {
         throw new LoggingException("QBOnlineDownloadPDF", "TxnId must be set");
       }
-      if (ValueHelper.IsNullOrEmpty(this.Context.xf("TxnType"))) {
+      if (ValueHelper.IsNullOrEmpty(this.Context.GetValue("TxnType"))) {
         throw new LoggingException("QBOnlineDownloadPDF", "TxnType must be set");
       }
-      txnType = this.Context.xf("TxnType").ToLower();
+      txnType = this.Context.GetValue("TxnType").ToLower();
       if (!(txnType.Equals("invoice") || txnType.Equals("salesreceipt") ||
         txnType.Equals("estimate"))) {
         throw new LoggingException("QBOnlineDownloadPDF", "Invalid TxnType. Options are invoice, estimate or salesreceipt");
       }
 
-      filePath = this.Context.xf("DownloadFolder") + "/" + txnType + txnId + ".pdf";
+      filePath = this.Context.GetValue("DownloadFolder") + "/" + txnType + txnId + ".pdf";
 
       string baseUrl, realmId;
-      baseUrl = ValueHelper.IsNullOrEmpty(this.Context.xf("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.xf("CustomBaseURL");
+      baseUrl = ValueHelper.IsNullOrEmpty(this.Context.GetValue("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.GetValue("CustomBaseURL");
 
-      if (!ValueHelper.IsNullOrEmpty(this.Context.xf("usesandbox"))) {
+      if (!ValueHelper.IsNullOrEmpty(this.Context.GetValue("usesandbox"))) {
         bool useSandbox;
-        useSandbox = ValueHelper.ToBool(this.Context.xf("usesandbox"), false);
+        useSandbox = ValueHelper.ToBool(this.Context.GetValue("usesandbox"), false);
         if (useSandbox) {
           baseUrl = "https://sandbox-quickbooks.api.intuit.com";
         }
@@ -45,15 +45,15 @@ namespace App.Channels {
 
       bool signRequest = true;
 
-      realmId = this.Context.xf("realmid");
+      realmId = this.Context.GetValue("realmid");
 
       baseUrl = baseUrl + "/v3/company/" + realmId + "/";
 
       int target;
-      if (!ValueHelper.IsNullOrEmpty(this.Context.xf("DownloadFolder"))) {
+      if (!ValueHelper.IsNullOrEmpty(this.Context.GetValue("DownloadFolder"))) {
         target = ToFolder;
         IConnection connection;
-        connection = (IConnection)context.xz("connection");
+        connection = (IConnection)context.Get("connection");
         connection.D(ConnectionSetting.V, "DownloadPDF");
       } else if (stream != null) {
         target = ToStream;
@@ -78,20 +78,20 @@ namespace App.Channels {
       if (target == ToStream) {
         capture.Stream.cl(stream);
       }
-      capture.Parser.d();
+      capture.Parser.Get();
 
-      this.Context.Rm().RL(true);
-      this.Context.Rm().Rd(new AttributeTable());
+      this.Context.GetCurrentRow().SetDetached(true);
+      this.Context.GetCurrentRow().SetAttributes(new AttributeTable());
 
       if (target == ToFolder) {
         ReportFileWriter.N(this.Context, capture.GetBytes(), filePath, 2);
-        this.Context.Kp("pdffile", filePath);
+        this.Context.SetAttribute("pdffile", filePath);
       } else if (target == ToBase64) {
-        this.Context.Kp("Base64EncodedData", ValueHelper.Ug(capture.GetBytes()));
+        this.Context.SetAttribute("Base64EncodedData", ValueHelper.Ug(capture.GetBytes()));
       }
 
-      this.Context.Kp("result", "Success");
-      context.Rx();
+      this.Context.SetAttribute("result", "Success");
+      context.CommitRow();
     }
 
     public string GetBody() {

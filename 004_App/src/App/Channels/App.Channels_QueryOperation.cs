@@ -20,12 +20,12 @@ namespace App.Channels {
 
       AttributeTable parameters = new AttributeTable();
 
-      string entityName = ValueHelper.wJ(this.Context.xf("entityname"), "EntityName is required for this operation.");
+      string entityName = ValueHelper.wJ(this.Context.GetValue("entityname"), "EntityName is required for this operation.");
 
       string format = "xml";
 
-      if (!ValueHelper.IsNullOrEmpty(this.Context.xf("format"))) {
-        format = this.Context.xf("format");
+      if (!ValueHelper.IsNullOrEmpty(this.Context.GetValue("format"))) {
+        format = this.Context.GetValue("format");
       }
 
       string rowXPath = "/IntuitResponse/QueryResponse/" + entityName;
@@ -46,38 +46,38 @@ namespace App.Channels {
           rowXPath = "/EntitlementsResponse/Thresholds/threshold";
         }
 
-        url = "https://qbo.sbfinance.intuit.com/manage/entitlements/v3/" + ValueHelper.vi(this.Context.xf("realmid"));
-        if (!ValueHelper.IsNullOrEmpty(this.Context.xf("usesandbox"))) {
+        url = "https://qbo.sbfinance.intuit.com/manage/entitlements/v3/" + ValueHelper.vi(this.Context.GetValue("realmid"));
+        if (!ValueHelper.IsNullOrEmpty(this.Context.GetValue("usesandbox"))) {
           bool useSandbox;
-          useSandbox = ValueHelper.ToBool(this.Context.xf("usesandbox"), false);
+          useSandbox = ValueHelper.ToBool(this.Context.GetValue("usesandbox"), false);
           if (useSandbox) {
             throw new LoggingException("500", "Entitlements are only available to production accounts.");
           }
         }
       } else {
-        url = ValueHelper.IsNullOrEmpty(this.Context.xf("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.xf("CustomBaseURL");
-        if (!ValueHelper.IsNullOrEmpty(this.Context.xf("usesandbox"))) {
+        url = ValueHelper.IsNullOrEmpty(this.Context.GetValue("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Context.GetValue("CustomBaseURL");
+        if (!ValueHelper.IsNullOrEmpty(this.Context.GetValue("usesandbox"))) {
           bool useSandbox;
-          useSandbox = ValueHelper.ToBool(this.Context.xf("usesandbox"), false);
+          useSandbox = ValueHelper.ToBool(this.Context.GetValue("usesandbox"), false);
           if (useSandbox) {
             url = "https://sandbox-quickbooks.api.intuit.com";
           }
         }
 
-        url = url + "/v3/company/" + ValueHelper.vi(this.Context.xf("realmid")) + "/query";
-        query = ValueHelper.vB(this.Context.xf("query"));
+        url = url + "/v3/company/" + ValueHelper.vi(this.Context.GetValue("realmid")) + "/query";
+        query = ValueHelper.vB(this.Context.GetValue("query"));
 
         parameters.M("query", query);
-        string minorVersion = ValueHelper.Coalesce(this.Context.xf("minorversion"), "8");
+        string minorVersion = ValueHelper.Coalesce(this.Context.GetValue("minorversion"), "8");
         parameters.M("minorversion", minorVersion);
 
-        if (ValueHelper.EqualsIgnoreCase(this.Context.xf("tablename"), "invoices")) {
+        if (ValueHelper.EqualsIgnoreCase(this.Context.GetValue("tablename"), "invoices")) {
           parameters.M("include", "invoiceLink");
         }
       }
 
       string xpath = rowXPath;
-      xpath = xpath + (!ValueHelper.IsNullOrEmpty(this.Context.xf("xpath")) ? this.Context.xf("xpath") : "");
+      xpath = xpath + (!ValueHelper.IsNullOrEmpty(this.Context.GetValue("xpath")) ? this.Context.GetValue("xpath") : "");
 
       AttributeTable pageAttributes = new AttributeTable();
       AttributeTable aggregates = new AttributeTable();
@@ -106,16 +106,16 @@ namespace App.Channels {
           }
         }
 
-        for (int i = 0; i < this.Context.xE("aggregatename"); i++) {
-          aggregates.M(xpath + "/" + this.Context.KH("aggregatexpath", i), this.Context.KH("aggregatename", i));
+        for (int i = 0; i < this.Context.GetValueCount("aggregatename"); i++) {
+          aggregates.M(xpath + "/" + this.Context.GetValueAt("aggregatexpath", i), this.Context.GetValueAt("aggregatename", i));
         }
       }
 
-      xpath = ValueHelper.IsNullOrEmpty(this.Context.xf("xpath")) ? xpath : this.Context.xf("xpath");
+      xpath = ValueHelper.IsNullOrEmpty(this.Context.GetValue("xpath")) ? xpath : this.Context.GetValue("xpath");
 
       PagedReportReader reader = new PagedReportReader(this.Context, xpath, rowXPath, entityName, capture, pageAttributes, aggregates, true, format);
 
-      this.ExecuteWithTimeout(capture, "GET", url, parameters, this.Context.xf("qbedition"), "", this.TokenRequired, format.Equals("json") ? "application/json" : "application/xml", 10000);
+      this.ExecuteWithTimeout(capture, "GET", url, parameters, this.Context.GetValue("qbedition"), "", this.TokenRequired, format.Equals("json") ? "application/json" : "application/xml", 10000);
 
       if (reader.GetError() != null) {
         throw reader.GetError();
@@ -123,10 +123,10 @@ namespace App.Channels {
 
       reader.Finish();
 
-      if (ValueHelper.EqualsIgnoreCase(this.Context.xf("tablename"), "AttachableRefs")) {
+      if (ValueHelper.EqualsIgnoreCase(this.Context.GetValue("tablename"), "AttachableRefs")) {
         if (!reader.IsComplete() && reader.GetTotalCount() > 4096) {
-          IPageProvider pageProvider = (IPageProvider)this.Context.xz("PageProvider");
-          pageProvider.AK(ValueHelper.vg(ValueHelper.ToInt(this.Context.xf("page"), 0) + ValueHelper.ToInt(this.Context.xf("pagesize"), 0)));
+          IPageProvider pageProvider = (IPageProvider)this.Context.Get("PageProvider");
+          pageProvider.AK(ValueHelper.vg(ValueHelper.ToInt(this.Context.GetValue("page"), 0) + ValueHelper.ToInt(this.Context.GetValue("pagesize"), 0)));
         }
       }
     }

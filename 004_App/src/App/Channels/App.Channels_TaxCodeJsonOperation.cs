@@ -6,7 +6,7 @@ namespace App.Channels {
 
     public void Execute(OperationContext context) {
       this.Context = context;
-      this.Parameters = context.Rd();
+      this.Parameters = context.CreateRecord();
       ValueHelper.vU(context.Rj(), this.Parameters, false);
       XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(Context, this.Parameters);
       try {
@@ -31,9 +31,9 @@ namespace App.Channels {
       AttributeTable query = new AttributeTable();
 
       // endpoint
-      string baseUrl = ValueHelper.IsNullOrEmpty(this.Parameters.Ry("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Parameters.Ry("CustomBaseURL");
+      string baseUrl = ValueHelper.IsNullOrEmpty(this.Parameters.Get("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Parameters.Get("CustomBaseURL");
       bool production;
-      production = ValueHelper.IsNullOrEmpty(this.Parameters.Ry("usesandbox")) || !ValueHelper.ToBool(this.Parameters.Ry("usesandbox"), false);
+      production = ValueHelper.IsNullOrEmpty(this.Parameters.Get("usesandbox")) || !ValueHelper.ToBool(this.Parameters.Get("usesandbox"), false);
       if (!production) {
         baseUrl = "https://sandbox-quickbooks.api.intuit.com";
       }
@@ -41,19 +41,19 @@ namespace App.Channels {
 
       // build url
       string url;
-      url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Ry("realmid")) + "/taxservice/taxcode";
-      query.M("minorversion", ValueHelper.Coalesce(this.Parameters.Ry("minorversion"), "8"));
+      url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Get("realmid")) + "/taxservice/taxcode";
+      query.M("minorversion", ValueHelper.Coalesce(this.Parameters.Get("minorversion"), "8"));
       string result;
-      result = ExecuteWithContentType(capture, "POST", url, query, this.Parameters.Ry("qbedition"), BuildBody(), true, "application/json");
+      result = ExecuteWithContentType(capture, "POST", url, query, this.Parameters.Get("qbedition"), BuildBody(), true, "application/json");
 
       return result;
     }
 
     private string BuildBody() {
-      string[] properties = new string[Parameters.RK("property")];
+      string[] properties = new string[Parameters.GetCount("property")];
       int index = 0;
       while (index < properties.Length) {
-        properties[index] = Parameters.Wf("property", index);
+        properties[index] = Parameters.GetAt("property", index);
         index++;
       }
 
@@ -64,7 +64,7 @@ namespace App.Channels {
         }
       }
 
-      TableSchema schema = AttributeFormatter.P(Context, this.Parameters.Ry("entityname") + "s");
+      TableSchema schema = AttributeFormatter.P(Context, this.Parameters.Get("entityname") + "s");
 
       JsonWriter writer = new JsonWriter();
       index = 0;
@@ -80,9 +80,9 @@ namespace App.Channels {
         }
 
         if (!ValueHelper.IsNullOrEmpty(column.GetExtraInfo("other:parentarray"))) {
-          writer.F("JSON/" + column.GetExtraInfo("other:parentarray") + "[0]/" + column.GetExtraInfo("other:insertname"), this.Parameters.Wf("propertyvalue", index), valueType);
+          writer.F("JSON/" + column.GetExtraInfo("other:parentarray") + "[0]/" + column.GetExtraInfo("other:insertname"), this.Parameters.GetAt("propertyvalue", index), valueType);
         } else {
-          writer.F("JSON/" + column.GetExtraInfo("other:insertname"), this.Parameters.Wf("propertyvalue", index), valueType);
+          writer.F("JSON/" + column.GetExtraInfo("other:insertname"), this.Parameters.GetAt("propertyvalue", index), valueType);
         }
 
         index++;

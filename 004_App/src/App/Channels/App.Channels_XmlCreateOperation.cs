@@ -10,16 +10,16 @@ namespace App.Channels {
       Context = context;
 
       bool fromRecordCounter;
-      fromRecordCounter = ValueHelper.ToBool(Context.xf("FROMRECORDCOUNTER"), false);
+      fromRecordCounter = ValueHelper.ToBool(Context.GetValue("FROMRECORDCOUNTER"), false);
       if (!fromRecordCounter) {
-        Context.Kz(new RecordCounterHandler(this), Context.Rj());
+        Context.RunInline(new RecordCounterHandler(this), Context.Rj());
         return;
       }
 
-      this.Parameters = context.Rd();
+      this.Parameters = context.CreateRecord();
       ValueHelper.vU(context.Rj(), this.Parameters, false);
       XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(Context, Context.Rj());
-      this.isBatchOperation = ValueHelper.EqualsIgnoreCase(Parameters.Ry("isBatchOperation"), "true");
+      this.isBatchOperation = ValueHelper.EqualsIgnoreCase(Parameters.Get("isBatchOperation"), "true");
       try {
         ProcessResponse(capture);
       } finally {
@@ -43,7 +43,7 @@ namespace App.Channels {
       this.Parameters = parameters;
 
       string body;
-      body = "<" + Parameters.Ry("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n" + BuildQueryXml() + "</" + Parameters.Ry("entityname") + ">\r\n"; // Request Content
+      body = "<" + Parameters.Get("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n" + BuildQueryXml() + "</" + Parameters.Get("entityname") + ">\r\n"; // Request Content
 
       if (bodyOnly) {
         return body;
@@ -56,10 +56,10 @@ namespace App.Channels {
       AttributeTable query = new AttributeTable();
 
       // endpoint
-      string baseUrl = ValueHelper.IsNullOrEmpty(this.Parameters.Ry("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Parameters.Ry("CustomBaseURL");
-      if (!ValueHelper.IsNullOrEmpty(this.Parameters.Ry("usesandbox"))) {
+      string baseUrl = ValueHelper.IsNullOrEmpty(this.Parameters.Get("CustomBaseURL")) ? "https://quickbooks.api.intuit.com" : this.Parameters.Get("CustomBaseURL");
+      if (!ValueHelper.IsNullOrEmpty(this.Parameters.Get("usesandbox"))) {
         bool useSandbox;
-        useSandbox = ValueHelper.ToBool(this.Parameters.Ry("usesandbox"), false);
+        useSandbox = ValueHelper.ToBool(this.Parameters.Get("usesandbox"), false);
         if (useSandbox) {
           baseUrl = "https://sandbox-quickbooks.api.intuit.com";
         }
@@ -67,17 +67,17 @@ namespace App.Channels {
 
       // build url
       string url;
-      url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Ry("realmid")) + "/" + this.Parameters.Ry("entityname").ToLower();
-      query.M("minorversion", ValueHelper.Coalesce(this.Context.xf("minorversion"), "8"));
+      url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Get("realmid")) + "/" + this.Parameters.Get("entityname").ToLower();
+      query.M("minorversion", ValueHelper.Coalesce(this.Context.GetValue("minorversion"), "8"));
 
       if (this.isBatchOperation) { // batch operation
-        url = this.Parameters.Ry("batchUrl");
-        body = this.Parameters.Ry("postDataBatch");
+        url = this.Parameters.Get("batchUrl");
+        body = this.Parameters.Get("postDataBatch");
       }
 
       capture.Stream.wv("application/xml");
       Sender.gf("application/xml");
-      response = Execute(capture, "POST", url, query, this.Parameters.Ry("qbedition"), body, TokenRequired);
+      response = Execute(capture, "POST", url, query, this.Parameters.Get("qbedition"), body, TokenRequired);
 
       return response;
     }
@@ -88,16 +88,16 @@ namespace App.Channels {
 
       QueryResponseParser parser = new QueryResponseParser(Context);
 
-      if (!ValueHelper.IsNullOrEmpty(this.Parameters.Ry("pushonaggregate"))) {
-        parser.SetFilterElement(this.Parameters.Ry("pushonaggregate"));
+      if (!ValueHelper.IsNullOrEmpty(this.Parameters.Get("pushonaggregate"))) {
+        parser.SetFilterElement(this.Parameters.Get("pushonaggregate"));
       }
-      if (!ValueHelper.IsNullOrEmpty(this.Parameters.Ry("linekey"))) {
-        parser.SetIdElement(this.Parameters.Ry("linekey"));
+      if (!ValueHelper.IsNullOrEmpty(this.Parameters.Get("linekey"))) {
+        parser.SetIdElement(this.Parameters.Get("linekey"));
       }
       if (this.isBatchOperation) { // batch operation
-        parser.BeginParse("/IntuitResponse/BatchItemResponse", this.Parameters.Ry("entityname"), response);
+        parser.BeginParse("/IntuitResponse/BatchItemResponse", this.Parameters.Get("entityname"), response);
       } else {
-        parser.BeginParse("/IntuitResponse", this.Parameters.Ry("entityname"), response);
+        parser.BeginParse("/IntuitResponse", this.Parameters.Get("entityname"), response);
       }
     }
 

@@ -4,31 +4,31 @@ internal class ChangeDataHandler : QueryProcessorBase, IExecutable, IBatchContex
 	private string nextPage;
 	public virtual void Execute(OperationContext rs) {
 		Initialize(rs);
-		Parameters.WO("EntityName", EntityName);
-		isLineItem=ValueHelper.EqualsIgnoreCase(Parameters.Ry("objecttype"), "IPPLineItem");
+		Parameters.Set("EntityName", EntityName);
+		isLineItem=ValueHelper.EqualsIgnoreCase(Parameters.Get("objecttype"), "IPPLineItem");
 		SetLookBackTime();
-		Parameters.WO("format", "json");
-		Parameters.WO("getDeletedXPath", "/json/CDCResponse/QueryResponse/" + EntityName);
-		rs.Gp(new ChangedDataOperation(), Parameters, this);
-		while(!reported && !ValueHelper.IsNullOrEmpty(nextPage) && !ValueHelper.EqualsIgnoreCase(Parameters.Ry("lookBackTime"), nextPage)) {
-			Parameters.WO("lookBackTime", nextPage);
+		Parameters.Set("format", "json");
+		Parameters.Set("getDeletedXPath", "/json/CDCResponse/QueryResponse/" + EntityName);
+		rs.RunWith(new ChangedDataOperation(), Parameters, this);
+		while(!reported && !ValueHelper.IsNullOrEmpty(nextPage) && !ValueHelper.EqualsIgnoreCase(Parameters.Get("lookBackTime"), nextPage)) {
+			Parameters.Set("lookBackTime", nextPage);
 			ResetIndexes();
-			rs.Gp(new ChangedDataOperation(), Parameters, this);
+			rs.RunWith(new ChangedDataOperation(), Parameters, this);
 		}
 		
 	}
 
 	public void RunForEntity(OperationContext rs, string objectName) {
 		queriedEntity=objectName;
-		Parameters.WO("EntityName", objectName);
+		Parameters.Set("EntityName", objectName);
 		SetLookBackTime();
-		Parameters.WO("format", "json");
-		Parameters.WO("getDeletedXPath", "/json/CDCResponse/QueryResponse/" + objectName);
-		rs.Gp(new ChangedDataOperation(), Parameters, this);
-		while(!reported && !ValueHelper.IsNullOrEmpty(nextPage) && !ValueHelper.EqualsIgnoreCase(Parameters.Ry("lookBackTime"), nextPage)) {
-			Parameters.WO("lookBackTime", nextPage);
+		Parameters.Set("format", "json");
+		Parameters.Set("getDeletedXPath", "/json/CDCResponse/QueryResponse/" + objectName);
+		rs.RunWith(new ChangedDataOperation(), Parameters, this);
+		while(!reported && !ValueHelper.IsNullOrEmpty(nextPage) && !ValueHelper.EqualsIgnoreCase(Parameters.Get("lookBackTime"), nextPage)) {
+			Parameters.Set("lookBackTime", nextPage);
 			ResetIndexes();
-			rs.Gp(new ChangedDataOperation(), Parameters, this);
+			rs.RunWith(new ChangedDataOperation(), Parameters, this);
 		}
 		
 	}
@@ -46,42 +46,42 @@ internal class ChangeDataHandler : QueryProcessorBase, IExecutable, IBatchContex
 	}
 
 	void SetLookBackTime() {
-		if (!ValueHelper.IsNullOrEmpty(Parameters.Ry("rows@next"))) {
-			Parameters.WO("lookBackTime", Parameters.Ry("rows@next"));
+		if (!ValueHelper.IsNullOrEmpty(Parameters.Get("rows@next"))) {
+			Parameters.Set("lookBackTime", Parameters.Get("rows@next"));
 		} else {
 			ParseCriteria(Parser.GetStatement().GetCriteria());
 			if (ValueHelper.EqualsIgnoreCase(lookBackTime, "2000-01-01")) {
 				lookBackTime=DateFormatter.w(lookBackTime).An("");
 			}
 			
-			Parameters.WO("lookBackTime", lookBackTime);
+			Parameters.Set("lookBackTime", lookBackTime);
 		}
 		
 	}
 
 	public void ProcessRecord(DataRecord resultNodeList) {
 		if (activeColumn == -1) {
-			activeColumn=resultNodeList.RR("active");
-			idColumn=resultNodeList.RR("id");
-			nextPage=resultNodeList.Ry("rows@next");
+			activeColumn=resultNodeList.IndexOf("active");
+			idColumn=resultNodeList.IndexOf("id");
+			nextPage=resultNodeList.Get("rows@next");
 		}
 		
-		bool active=(activeColumn != -1 && !ValueHelper.ToBool(resultNodeList.Ry(activeColumn), false));
-		bool deleted=ValueHelper.EqualsIgnoreCase(resultNodeList.Ry("status"), "Deleted");
+		bool active=(activeColumn != -1 && !ValueHelper.ToBool(resultNodeList.Get(activeColumn), false));
+		bool deleted=ValueHelper.EqualsIgnoreCase(resultNodeList.Get("status"), "Deleted");
 		if (active || deleted || isLineItem) {
-			string id=resultNodeList.Ry(idColumn);
+			string id=resultNodeList.Get(idColumn);
 			if (isLineItem) {
 				string keyField=EntityName + "Id";
-				Request.Kp("deleteby", keyField);
-				Request.Kp(keyField, id);
+				Request.SetAttribute("deleteby", keyField);
+				Request.SetAttribute(keyField, id);
 			}
 			
 			if (!processedIds.Contains(id)) {
 				reported=true;
 				processedIds.Add(id);
-				Request.Kp("EntityName", queriedEntity);
-				Request.Kp("DeletedTime", resultNodeList.Ry("metadata_lastupdatedtime"));
-				Request.Rx();
+				Request.SetAttribute("EntityName", queriedEntity);
+				Request.SetAttribute("DeletedTime", resultNodeList.Get("metadata_lastupdatedtime"));
+				Request.CommitRow();
 			}
 			
 		}

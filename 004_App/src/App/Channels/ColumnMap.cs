@@ -28,7 +28,7 @@ internal class ColumnMap {
 		ColumnIndexes=new int[outputColumns.Size()];
 		for (int i=0; i < queryColumns.Size(); i++) {
 			ColumnNames[i]=queryColumns.Get(i).GetColumnName();
-			ColumnIndexes[i]=nativeTable.UK(ColumnNames[i].ToLower());
+			ColumnIndexes[i]=nativeTable.GetOrdinal(ColumnNames[i].ToLower());
 			LowerNames[i]=outputColumns.Get(i).GetColumnName().ToLower();
 			if (tableDef != null) {
 				ColumnInfos[i]=tableDef.N(StripIndex(LowerNames[i]));

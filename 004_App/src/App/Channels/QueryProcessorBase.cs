@@ -27,10 +27,10 @@ internal class QueryProcessorBase {
 	protected internal int BatchSize=0;
 	protected internal void Initialize(OperationContext outputRow) {
 		Request=outputRow;
-		Parameters=outputRow.Rd();
+		Parameters=outputRow.CreateRecord();
 		ValueHelper.vU(outputRow.Rj(), Parameters, false);
 		ValueHelper.K(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths, FaultPaths.ErrorMessagePaths, FaultPaths.ThrottleErrorCodes, "CONTAINS");
-		Connection=(IConnection)outputRow.xz("connection");
+		Connection=(IConnection)outputRow.Get("connection");
 		OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, Connection);
 		BatchSize=ValueHelper.ToInt(Connection.GetConnectionProperty("batchsize"), 0);
 		if (BatchSize == 0 || BatchSize > 30) {
@@ -38,18 +38,18 @@ internal class QueryProcessorBase {
 		}
 		
 		IncludeCustomFields=Connection.AE("IncludeCustomFields", false);
-		Parser=(CData.Sql.SqlParser)outputRow.xz("query");
+		Parser=(CData.Sql.SqlParser)outputRow.Get("query");
 		if (Parser != null && Parser.GetStatementType() != CData.Sql.StatementType.EXEC) {
 			string t=Parser.GetStatement().GetTableName();
 			if (!ValueHelper.IsNullOrEmpty(t)) {
 				TableInfo=AttributeFormatter.Y(outputRow, t,true);
 				KeyColumns=AttributeFormatter.Q(outputRow,t);
 				for (int i=0; i < TableInfo.ListExtraInfoNames().Length; i++) {
-					Parameters.WO(ValueHelper.Replace(TableInfo.ListExtraInfoNames()[i], "other:", ""), TableInfo.GetExtraInfo(TableInfo.ListExtraInfoNames()[i]));
+					Parameters.Set(ValueHelper.Replace(TableInfo.ListExtraInfoNames()[i], "other:", ""), TableInfo.GetExtraInfo(TableInfo.ListExtraInfoNames()[i]));
 				}
 				
 				EntityName=(ValueHelper.IsNullOrEmpty(TableInfo.GetExtraInfo("other:entityname")) ? AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "EntityName") : TableInfo.GetExtraInfo("other:entityname"));
-				SupportsCustomFields=ValueHelper.ToBool(Parameters.Ry("supportscustomfield"), false);
+				SupportsCustomFields=ValueHelper.ToBool(Parameters.Get("supportscustomfield"), false);
 				if (ValueHelper.IsNullOrEmpty(EntityName)) {
 					throw ErrorMessages.CreateError("500",  "The EntityName must be specified.");
 				}
@@ -57,7 +57,7 @@ internal class QueryProcessorBase {
 				ObjectType=TableInfo.GetExtraInfo("other:objecttype");
 				LineKey=TableInfo.GetExtraInfo("other:linekey");
 				CollectionIdName=(!ValueHelper.IsNullOrEmpty(TableInfo.GetExtraInfo("other:collectionidname")) ? TableInfo.GetExtraInfo("other:collectionidname") : "LineId");
-				Parameters.WO("collectionidname", CollectionIdName);
+				Parameters.Set("collectionidname", CollectionIdName);
 				if (ValueHelper.IsNullOrEmpty(LineKey) && ObjectType.Equals("LineItem")) {
 					throw ErrorMessages.CreateError("500",  "LineKey must be specified if the ObjectType is LineItem.");
 				}
@@ -187,7 +187,7 @@ internal class QueryProcessorBase {
 	}
 
 	public void ProcessCounts(bool batch) {
-		CData.Sql.SqlParser queryParser=(CData.Sql.SqlParser)Request.xz("query");
+		CData.Sql.SqlParser queryParser=(CData.Sql.SqlParser)Request.Get("query");
 		ItemList<string> crit=new ItemList<string>();
 		if (queryParser != null && queryParser.GetStatement() != null) {
 			crit=AttributeFormatter.Y("count", queryParser.GetStatement());
@@ -200,11 +200,11 @@ internal class QueryProcessorBase {
 	}
 
 	public void RunCountRequest(bool batch, DataRecord reqNode, ItemList<string> crit) {
-		Request.Rm().RL(true);
-		Request.Rm().Rx(reqNode.Rq());
-		Request.Rm().Rd(reqNode.RO());
-		AttributeFormatter.t(crit, reqNode.Ry("count"), Request.Rm());
-		Request.Rx();
+		Request.GetCurrentRow().SetDetached(true);
+		Request.GetCurrentRow().SetValues(reqNode.GetValues());
+		Request.GetCurrentRow().SetAttributes(reqNode.GetAttributes());
+		AttributeFormatter.t(crit, reqNode.Get("count"), Request.GetCurrentRow());
+		Request.CommitRow();
 		if (ErrorSink != null) {
 			ItemList<CData.Sql.ColumnInfo> pseudoColumns=new ItemList<CData.Sql.ColumnInfo>();
 			pseudoColumns.Add(new CData.Sql.ColumnInfo("ErrorStatusElement", "ErrorStatusElement"));
@@ -241,9 +241,9 @@ internal class QueryProcessorBase {
 		int itemCount=0;
 		SafeDictionary<string, DataRecord> groupByRowHash=new SafeDictionary<string, DataRecord>();
 		string prevTokenId="";
-		DataRecord outputRow=doq.Rd();
-		while(output.Uq()) {
-			string value=output.Uj(output.UK(resourceJSONPath));
+		DataRecord outputRow=doq.CreateRecord();
+		while(output.Read()) {
+			string value=output.GetString(output.GetOrdinal(resourceJSONPath));
 			if (ValueHelper.IsNullOrEmpty(prevTokenId)) {
 				prevTokenId=value;
 			}
@@ -251,27 +251,27 @@ internal class QueryProcessorBase {
 			if (ValueHelper.EqualsIgnoreCase(value, prevTokenId)) {
 				itemCount++;
 			} else {
-				outputRow.WO("itemindexcount", ValueHelper.vg(itemCount + 1));
+				outputRow.Set("itemindexcount", ValueHelper.vg(itemCount + 1));
 				groupByRowHash.g(prevTokenId, outputRow);
-				outputRow=doq.Rd();
+				outputRow=doq.CreateRecord();
 				itemCount=1;
 				prevTokenId=value;
 				if (groupByRowHash.ContainsKey(value)) {
 					ValueHelper.vU(groupByRowHash.k(value), outputRow, false);
-					itemCount=ValueHelper.ToInt(outputRow.Ry("itemindexcount"), 1);
+					itemCount=ValueHelper.ToInt(outputRow.Get("itemindexcount"), 1);
 				}
 				
 			}
 			
-			string[] selectedFields=output.UH();
+			string[] selectedFields=output.GetColumnNames();
 			for (int j=0; j < selectedFields.Length; j++) {
 				string fieldName=selectedFields[j];
-				int colNum=output.UK(fieldName);
-				CData.Sql.ColumnInfo info=objectNameInfo.ColumnInfos[output.UK(fieldName)];
+				int colNum=output.GetOrdinal(fieldName);
+				CData.Sql.ColumnInfo info=objectNameInfo.ColumnInfos[output.GetOrdinal(fieldName)];
 				if (ValueHelper.ToBool(info.GetExtraInfo("other:lineItemProperty"), false)) {
-					outputRow.WO(info.GetColumnName() + "#" + ValueHelper.vg(itemCount), output.Uj(colNum));
+					outputRow.Set(info.GetColumnName() + "#" + ValueHelper.vg(itemCount), output.GetString(colNum));
 				} else {
-					outputRow.WO(info.GetColumnName(), output.Uj(colNum));
+					outputRow.Set(info.GetColumnName(), output.GetString(colNum));
 				}
 				
 			}
@@ -292,12 +292,12 @@ internal class QueryProcessorBase {
 	}
 
 	protected internal void RegisterRowColumns(DataRecord outputRow) {
-		string[] names=outputRow.RE();
+		string[] names=outputRow.GetNames();
 		for (int i=0; i < names.Length; i++) {
 			string name=names[i];
-			for (int j=0; j < outputRow.RK(name); j++) {
+			for (int j=0; j < outputRow.GetCount(name); j++) {
 				string n;
-				if (outputRow.RK(name) > 1) {
+				if (outputRow.GetCount(name) > 1) {
 					n=name + "#" + ValueHelper.vg(j + 1);
 				} else {
 					n=name;
@@ -307,7 +307,7 @@ internal class QueryProcessorBase {
 					Columns.Add((CData.Sql.SqlColumn)new CData.Sql.SqlGeneralColumn(n, n));
 				}
 				
-				string value=outputRow.Ry(n);
+				string value=outputRow.Get(n);
 				if (!ValueHelper.IsNullOrEmpty(value)) {
 					n=n.ToLower();
 					try{
@@ -325,7 +325,7 @@ internal class QueryProcessorBase {
 						
 						MaxItemIndex=Math.Max(MaxItemIndex, int.Parse(indexes[indexes.Length - 1]));
 					}catch(Exception e){}
-					Parameters.WO(n, value);
+					Parameters.Set(n, value);
 				}
 				
 			}
@@ -364,13 +364,13 @@ internal class QueryProcessorBase {
 			this.operation=operation;
 			this.parameters=parameters;
 			this.batchContext=batchContext;
-			this.connection=(CData.Sql.IDataConnection)context.xz("connection");
+			this.connection=(CData.Sql.IDataConnection)context.Get("connection");
 		}
 
 		public void Execute() {
 			try{
 				TokenFetcher fetcher=new TokenFetcher(connection, this);
-				fetcher.yd();
+				fetcher.Run();
 				ItemList<RateLimitException> errors=fetcher.Y();
 				if (errors.Wd() > 0) {
 					throw errors.Kn(errors.Wd() - 1);
@@ -382,8 +382,8 @@ internal class QueryProcessorBase {
 		}
 
 		public void PrepareRequest() {
-			parameters.WO("token", connection.GetConnectionProperty("oauthaccesstoken"));
-			context.Gp(operation, parameters, batchContext);
+			parameters.Set("token", connection.GetConnectionProperty("oauthaccesstoken"));
+			context.RunWith(operation, parameters, batchContext);
 		}
 
 		public ItemList<DataRecord> TakeResults() {

@@ -80,26 +80,26 @@ namespace App.Channels
     
     public QueryResponseParser(OperationContext context) {
       base.Context = context;
-      base.Context.Rm().RL(true);
-      base.Context.Rm().Rd(attributes);
-      bool skip = ValueHelper.IsNullOrEmpty(base.Context.xf("limit")) || this.limit != -1;
+      base.Context.GetCurrentRow().SetDetached(true);
+      base.Context.GetCurrentRow().SetAttributes(attributes);
+      bool skip = ValueHelper.IsNullOrEmpty(base.Context.GetValue("limit")) || this.limit != -1;
       if (!skip) {
-        this.limit = ValueHelper.ParseInt(base.Context.xf("limit"));
+        this.limit = ValueHelper.ParseInt(base.Context.GetValue("limit"));
       }
-      skip = ValueHelper.IsNullOrEmpty(base.Context.xf("chunksize"));
+      skip = ValueHelper.IsNullOrEmpty(base.Context.GetValue("chunksize"));
       if (!skip) {
-        chunkSize = ValueHelper.ParseInt(base.Context.xf("chunksize"));
+        chunkSize = ValueHelper.ParseInt(base.Context.GetValue("chunksize"));
       }
-      skip = ValueHelper.IsNullOrEmpty(base.Context.xf("page"));
+      skip = ValueHelper.IsNullOrEmpty(base.Context.GetValue("page"));
       if (!skip) {
-        nextPage = ValueHelper.ParseInt(base.Context.xf("page")) + chunkSize;
-        rowCount = ValueHelper.ParseInt(base.Context.xf("page"));
+        nextPage = ValueHelper.ParseInt(base.Context.GetValue("page")) + chunkSize;
+        rowCount = ValueHelper.ParseInt(base.Context.GetValue("page"));
       }
-      skip = ValueHelper.IsNullOrEmpty(base.Context.xf("hidelinetotals"));
+      skip = ValueHelper.IsNullOrEmpty(base.Context.GetValue("hidelinetotals"));
       if (!skip) {
-        hideLineTotals = ValueHelper.ToBool(base.Context.xf("hidelinetotals"), false);
+        hideLineTotals = ValueHelper.ToBool(base.Context.GetValue("hidelinetotals"), false);
       }
-      collectionIdName = base.Context.xf("collectionidname");
+      collectionIdName = base.Context.GetValue("collectionidname");
     }
     
     public void StartParsing(String root, String row) {
@@ -111,7 +111,7 @@ namespace App.Channels
     }
     
     public void BeginParse(String root, String row, String xml) {
-      isBatch = ValueHelper.ToBool(base.Context.Rj().Ry("isBatchOperation"), false);
+      isBatch = ValueHelper.ToBool(base.Context.Rj().Get("isBatchOperation"), false);
       this.StartParsing(root, row);
       this.SetXmlInput(xml);
       bool skip = !isBatch;
@@ -140,14 +140,14 @@ namespace App.Channels
       }
       skip = rowWritten || (rowCount >= this.limit && this.limit >= 1 || maxResults != chunkSize);
       if (!skip) {
-        base.Context.Kp("nextpageoverride", String.Concat(nextPage));
+        base.Context.SetAttribute("nextpageoverride", String.Concat(nextPage));
         skip = attributeCount >= attributes.s();
         if (!skip) {
           ValueHelper.g(attributes);
           attributeCount = attributes.s();
         }
-        base.Context.Rx();
-        base.Context.Rm().Rd(attributes);
+        base.Context.CommitRow();
+        base.Context.GetCurrentRow().SetAttributes(attributes);
       }
     }
 
@@ -323,7 +323,7 @@ namespace App.Channels
                   skip = (!field.Name.Equals("Id") || ValueHelper.IsNullOrEmpty(lineElement));
                   if (!skip) {
                     String id = field.Value;
-                    this.SetColumn(base.Context.xf("entityname") + "Id", id);
+                    this.SetColumn(base.Context.GetValue("entityname") + "Id", id);
                   }
                   else {
                     this.SetColumn(field.Name, field.Value);
@@ -346,7 +346,7 @@ namespace App.Channels
                   skip = !child.Name.Equals(idElement);
                   if (!skip) {
                     this.WriteValue(collectionIdName, child.Value, false);
-                    base.Context.Rx();
+                    base.Context.CommitRow();
                   }
                 }
               }
@@ -357,7 +357,7 @@ namespace App.Channels
                 skip = !field.Name.Equals("Id") || ValueHelper.IsNullOrEmpty(lineElement);
                 if (!skip) {
                   String id = field.Value;
-                  this.SetColumn(base.Context.xf("entityname") + "Id", id);
+                  this.SetColumn(base.Context.GetValue("entityname") + "Id", id);
                 }
                 else {
                   this.SetColumn(field.Name, field.Value);
@@ -374,7 +374,7 @@ namespace App.Channels
                   }
                 }
               }
-              base.Context.Rx();
+              base.Context.CommitRow();
             }
             aggregateNodes.Clear();
             lineItems.Clear();
@@ -413,7 +413,7 @@ namespace App.Channels
               TreeNode field = fields.w(j);
               this.SetColumn(field.Name, field.Value);
             }
-            base.Context.Rx();
+            base.Context.CommitRow();
           }
         }
         catch (LoggingException ex) {
@@ -533,7 +533,7 @@ namespace App.Channels
           if (!skip) {
             value = ValueHelper.vl(value);
           }
-          base.Context.Kp(name, value);
+          base.Context.SetAttribute(name, value);
         }
       } catch (System.Exception ex) {
         error = ex;
@@ -559,7 +559,7 @@ namespace App.Channels
                 skip = !field.Name.Equals("Id");
                 if (!skip) {
                   id = field.Value;
-                  this.SetColumn(base.Context.xf("entityname") + "Id", id);
+                  this.SetColumn(base.Context.GetValue("entityname") + "Id", id);
                 }
                 SetColumn(field.Name, field.Value);
                 skip = !field.Name.EndsWith("Ref");
@@ -625,23 +625,23 @@ namespace App.Channels
                 if (!skip) {
                   skip = rowCount >= this.limit && this.limit >= 1 || maxResults < chunkSize;
                   if (!skip) {
-                    base.Context.Kp("rows@next", String.Concat(nextPage));
+                    base.Context.SetAttribute("rows@next", String.Concat(nextPage));
                   }
                   skip = attributeCount >= attributes.s();
                   if (!skip) {
                     ValueHelper.g(attributes);
                     attributeCount = attributes.s();
                   }
-                  base.Context.Rx();
-                  base.Context.Rm().Rd(attributes);
+                  base.Context.CommitRow();
+                  base.Context.GetCurrentRow().SetAttributes(attributes);
                   rowWritten = true;
                 }
                 else {
-                  base.Context.Rm().Rq().Clear();
+                  base.Context.GetCurrentRow().GetValues().Clear();
                 }
               }
               else {
-                base.Context.Rm().Rq().Clear();
+                base.Context.GetCurrentRow().GetValues().Clear();
               }
             }
           }
@@ -666,19 +666,19 @@ namespace App.Channels
               rowCount++;
               skip = rowCount >= this.limit && this.limit >= 1 || maxResults < chunkSize;
               if (!skip) {
-                base.Context.Kp("rows@next", String.Concat(nextPage));
+                base.Context.SetAttribute("rows@next", String.Concat(nextPage));
               }
               skip = attributeCount >= attributes.s();
               if (!skip) {
                 ValueHelper.g(attributes);
                 attributeCount = attributes.s();
               }
-              base.Context.Rx();
-              base.Context.Rm().Rd(attributes);
+              base.Context.CommitRow();
+              base.Context.GetCurrentRow().SetAttributes(attributes);
               rowWritten = true;
             }
             else {
-              base.Context.Rm().Rq().Clear();
+              base.Context.GetCurrentRow().GetValues().Clear();
             }
           }
         }

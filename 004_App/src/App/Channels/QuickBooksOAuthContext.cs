@@ -16,39 +16,39 @@ namespace App.Channels
 
       this.Hk(context);
       this.t("2.0");
-      this.M(Settings.Ry("client_id"));
-      this.o(Settings.Ry("client_secret"));
-      this.g(ValueHelper.IsNullOrEmpty(context.xf("CustomBaseURL")) ? "https://oauth.platform.intuit.com/oauth2/v1/tokens/bearer" : context.xf("CustomBaseURL") + "/oauth2/v1/tokens/bearer");
-      this.gH(ValueHelper.Coalesce(Settings.Ry("grant_type"), "code"));
-      this.Hp(ValueHelper.ToBool(context.xf("iscdataapp"), false));
-      String scope = Settings.Ry("scope");
+      this.M(Settings.Get("client_id"));
+      this.o(Settings.Get("client_secret"));
+      this.g(ValueHelper.IsNullOrEmpty(context.GetValue("CustomBaseURL")) ? "https://oauth.platform.intuit.com/oauth2/v1/tokens/bearer" : context.GetValue("CustomBaseURL") + "/oauth2/v1/tokens/bearer");
+      this.gH(ValueHelper.Coalesce(Settings.Get("grant_type"), "code"));
+      this.Hp(ValueHelper.ToBool(context.GetValue("iscdataapp"), false));
+      String scope = Settings.Get("scope");
       String authMode;
       bool isEmpty = ValueHelper.IsNullOrEmpty(scope);
       if (!isEmpty) {
         authParams.M("scope", scope);
       }
-      authParams.M("state", ValueHelper.Coalesce(Settings.Ry("state"), ValueHelper.SC()));
+      authParams.M("state", ValueHelper.Coalesce(Settings.Get("state"), ValueHelper.SC()));
       this.gt(authParams);
-      isEmpty = ValueHelper.IsNullOrEmpty(Settings.Ry("auth_url"));
+      isEmpty = ValueHelper.IsNullOrEmpty(Settings.Get("auth_url"));
       if (!isEmpty) {
-        this.i(Settings.Ry("auth_url"));
+        this.i(Settings.Get("auth_url"));
       }
       else {
-        this.i(ValueHelper.IsNullOrEmpty(context.xf("CustomBaseURL")) ? "https://appcenter.intuit.com/connect/oauth2" : context.xf("CustomBaseURL") + "/connect/oauth2");
+        this.i(ValueHelper.IsNullOrEmpty(context.GetValue("CustomBaseURL")) ? "https://appcenter.intuit.com/connect/oauth2" : context.GetValue("CustomBaseURL") + "/connect/oauth2");
       }
-      isEmpty = ValueHelper.IsNullOrEmpty(Settings.Ry("callback_url"));
+      isEmpty = ValueHelper.IsNullOrEmpty(Settings.Get("callback_url"));
       if (!isEmpty) {
-        this.a(Settings.Ry("callback_url"));
+        this.a(Settings.Get("callback_url"));
       }
-      authMode = ValueHelper.Coalesce(Settings.Ry("authmode"), "Web").ToUpper();
+      authMode = ValueHelper.Coalesce(Settings.Get("authmode"), "Web").ToUpper();
       isEmpty = authMode.Equals("APP");
       if (!isEmpty) {
-        this.e(Settings.Ry("token"));
-        this.HH(Settings.Ry("refresh_token"));
-        this.J(Settings.Ry("verifier"));
+        this.e(Settings.Get("token"));
+        this.HH(Settings.Get("refresh_token"));
+        this.J(Settings.Get("verifier"));
       }
-      this.Hi(Settings.Ry("logfile"));
-      this.HJ(Settings.Ry("verbosity"));
+      this.Hi(Settings.Get("logfile"));
+      this.HJ(Settings.Get("verbosity"));
     }
 
     internal QuickBooksOAuthContext(OperationContext context) {
@@ -57,57 +57,57 @@ namespace App.Channels
 
       this.Hk(context);
       this.t("2.0");
-      this.M(context.xf("client_id"));
-      this.o(context.xf("client_secret"));
-      this.g(ValueHelper.IsNullOrEmpty(context.xf("CustomBaseURL")) ? "https://oauth.platform.intuit.com/oauth2/v1/tokens/bearer" : context.xf("CustomBaseURL") + "/oauth2/v1/tokens/bearer");
-      this.gH(ValueHelper.Coalesce(context.xf("grant_type"), "code"));
-      this.Hp(ValueHelper.ToBool(context.xf("iscdataapp"), false));
-      String scope = context.xf("scope");
+      this.M(context.GetValue("client_id"));
+      this.o(context.GetValue("client_secret"));
+      this.g(ValueHelper.IsNullOrEmpty(context.GetValue("CustomBaseURL")) ? "https://oauth.platform.intuit.com/oauth2/v1/tokens/bearer" : context.GetValue("CustomBaseURL") + "/oauth2/v1/tokens/bearer");
+      this.gH(ValueHelper.Coalesce(context.GetValue("grant_type"), "code"));
+      this.Hp(ValueHelper.ToBool(context.GetValue("iscdataapp"), false));
+      String scope = context.GetValue("scope");
       String authMode;
       bool isEmpty = ValueHelper.IsNullOrEmpty(scope);
       if (!isEmpty) {
         authParams.M("scope", scope);
       }
-      authParams.M("state", ValueHelper.Coalesce(context.xf("state"), ValueHelper.SC()));
+      authParams.M("state", ValueHelper.Coalesce(context.GetValue("state"), ValueHelper.SC()));
       this.gt(authParams);
-      isEmpty = ValueHelper.IsNullOrEmpty(context.xf("auth_url"));
+      isEmpty = ValueHelper.IsNullOrEmpty(context.GetValue("auth_url"));
       if (!isEmpty) {
-        this.i(context.xf("auth_url"));
+        this.i(context.GetValue("auth_url"));
       }
       else {
-        this.i(ValueHelper.IsNullOrEmpty(context.xf("CustomBaseURL")) ? "https://appcenter.intuit.com/connect/oauth2" : context.xf("CustomBaseURL") + "/connect/oauth2");
+        this.i(ValueHelper.IsNullOrEmpty(context.GetValue("CustomBaseURL")) ? "https://appcenter.intuit.com/connect/oauth2" : context.GetValue("CustomBaseURL") + "/connect/oauth2");
       }
-      isEmpty = ValueHelper.IsNullOrEmpty(context.xf("callback_url"));
+      isEmpty = ValueHelper.IsNullOrEmpty(context.GetValue("callback_url"));
       if (!isEmpty) {
-        this.a(context.xf("callback_url"));
+        this.a(context.GetValue("callback_url"));
       }
-      authMode = ValueHelper.Coalesce(context.xf("authmode"), "Web").ToUpper();
+      authMode = ValueHelper.Coalesce(context.GetValue("authmode"), "Web").ToUpper();
       isEmpty = authMode.Equals("APP");
       if (!isEmpty) {
-        this.e(context.xf("token"));
-        this.HH(context.xf("refresh_token"));
-        this.J(context.xf("verifier"));
+        this.e(context.GetValue("token"));
+        this.HH(context.GetValue("refresh_token"));
+        this.J(context.GetValue("verifier"));
       }
-      this.Hi(context.xf("logfile"));
-      this.HJ(context.xf("verbosity"));
-      this.HY(ValueHelper.ToInt(context.xf("webservertimeout"), 120));
-      this.Hl(context.xf("SSLCert"));
-      this.Hx(context.xf("firewall_server"));
-      this.Hf(context.xf("firewall_type"));
-      this.Hu(context.xf("firewall_user"));
-      this.Hq(context.xf("firewall_password"));
-      this.Hn(context.xf("firewall_port"));
-      this.HW(context.xf("proxy_auto"));
-      this.HM(context.xf(""));
-      this.Ho(context.xf("proxy_ssltype"));
-      this.HD(context.xf("proxy_server"));
-      this.Ha(context.xf("proxy_user"));
-      this.Hs(context.xf("proxy_password"));
-      this.HR(context.xf("proxy_port"));
+      this.Hi(context.GetValue("logfile"));
+      this.HJ(context.GetValue("verbosity"));
+      this.HY(ValueHelper.ToInt(context.GetValue("webservertimeout"), 120));
+      this.Hl(context.GetValue("SSLCert"));
+      this.Hx(context.GetValue("firewall_server"));
+      this.Hf(context.GetValue("firewall_type"));
+      this.Hu(context.GetValue("firewall_user"));
+      this.Hq(context.GetValue("firewall_password"));
+      this.Hn(context.GetValue("firewall_port"));
+      this.HW(context.GetValue("proxy_auto"));
+      this.HM(context.GetValue(""));
+      this.Ho(context.GetValue("proxy_ssltype"));
+      this.HD(context.GetValue("proxy_server"));
+      this.Ha(context.GetValue("proxy_user"));
+      this.Hs(context.GetValue("proxy_password"));
+      this.HR(context.GetValue("proxy_port"));
     }
 
     public void PrepareRequest(XmlRequestBuilder.ResponseCapture capture, String method, String url, AttributeTable parameters, String data, String content, bool authorize, String headers) {
-      capture.Stream.wf("UserAgent=EvdeFen Data Provider Engine - www.dataprovider.example - Accepts: gzip");
+      capture.Stream.Configure("UserAgent=EvdeFen Data Provider Engine - www.dataprovider.example - Accepts: gzip");
       capture.Stream.r(headers);
       String query = "";
       RequestBuilder builder;
@@ -155,7 +155,7 @@ namespace App.Channels
       try {
         skip = !ValueHelper.EqualsIgnoreCase(method, "GET");
         if (!skip) {
-          capture.Parser.d();
+          capture.Parser.Get();
         }
         else {
           skip = !method.Equals("POST");

@@ -15,7 +15,7 @@ namespace App.Channels
 		public void Execute(OperationContext context)
 		{
 			Context = context;
-			isCustomerBalanceDetail = ValueHelper.EqualsIgnoreCase(Context.xf("reporttype"), "CustomerBalancedetail");
+			isCustomerBalanceDetail = ValueHelper.EqualsIgnoreCase(Context.GetValue("reporttype"), "CustomerBalancedetail");
 			XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(Context, Context.Rj());
 			try
 			{
@@ -48,245 +48,245 @@ namespace App.Channels
 			ColumnList<ColumnDefinition> definitions;
 			int childIndex;
 			int index;
-			bool flag = ValueHelper.IsNullOrEmpty(Context.xf("Account"));
+			bool flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Account"));
 			if (!flag)
 			{
-				parameters.M("account", ValueHelper.vB(Context.xf("Account")));
+				parameters.M("account", ValueHelper.vB(Context.GetValue("Account")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("AccountType"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("AccountType"));
 			if (!flag)
 			{
-				parameters.M("account_type", ValueHelper.vB(Context.xf("AccountType")));
+				parameters.M("account_type", ValueHelper.vB(Context.GetValue("AccountType")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("AccountingMethod"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("AccountingMethod"));
 			if (!flag)
 			{
-				parameters.M("accounting_method", ValueHelper.vB(Context.xf("AccountingMethod")));
+				parameters.M("accounting_method", ValueHelper.vB(Context.GetValue("AccountingMethod")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("AgingMethod"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("AgingMethod"));
 			if (!flag)
 			{
-				parameters.M("aging_method", ValueHelper.vB(Context.xf("AgingMethod")));
+				parameters.M("aging_method", ValueHelper.vB(Context.GetValue("AgingMethod")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("AgingPeriod"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("AgingPeriod"));
 			if (!flag)
 			{
-				parameters.M("aging_period", ValueHelper.vB(Context.xf("AgingPeriod")));
+				parameters.M("aging_period", ValueHelper.vB(Context.GetValue("AgingPeriod")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("APPaid"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("APPaid"));
 			if (!flag)
 			{
-				parameters.M("appaid", ValueHelper.vB(Context.xf("APPaid")));
+				parameters.M("appaid", ValueHelper.vB(Context.GetValue("APPaid")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("ARPaid"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("ARPaid"));
 			if (!flag)
 			{
-				parameters.M("arpaid", ValueHelper.vB(Context.xf("ARPaid")));
+				parameters.M("arpaid", ValueHelper.vB(Context.GetValue("ARPaid")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("BothAmount"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("BothAmount"));
 			if (!flag)
 			{
-				parameters.M("bothamount", ValueHelper.vB(Context.xf("BothAmount")));
+				parameters.M("bothamount", ValueHelper.vB(Context.GetValue("BothAmount")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("Class"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Class"));
 			if (!flag)
 			{
-				parameters.M("class", ValueHelper.vB(Context.xf("Class")));
+				parameters.M("class", ValueHelper.vB(Context.GetValue("Class")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("Cleared"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Cleared"));
 			if (!flag)
 			{
-				parameters.M("cleared", ValueHelper.vB(Context.xf("Cleared")));
+				parameters.M("cleared", ValueHelper.vB(Context.GetValue("Cleared")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("Columns"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Columns"));
 			if (!flag)
 			{
-				parameters.M("columns", ValueHelper.vB(Context.xf("Columns")));
+				parameters.M("columns", ValueHelper.vB(Context.GetValue("Columns")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("CreateDateMacro"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("CreateDateMacro"));
 			if (!flag)
 			{
-				parameters.M("createdate_macro", ValueHelper.vB(Context.xf("CreateDateMacro")));
+				parameters.M("createdate_macro", ValueHelper.vB(Context.GetValue("CreateDateMacro")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("Customer"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Customer"));
 			if (!flag)
 			{
-				parameters.M("customer", ValueHelper.vB(Context.xf("Customer")));
+				parameters.M("customer", ValueHelper.vB(Context.GetValue("Customer")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("DateMacro"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("DateMacro"));
 			if (!flag)
 			{
-				parameters.M("date_macro", ValueHelper.vB(Context.xf("DateMacro")));
+				parameters.M("date_macro", ValueHelper.vB(Context.GetValue("DateMacro")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("Department"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Department"));
 			if (!flag)
 			{
-				parameters.M("department", ValueHelper.vB(Context.xf("Department")));
+				parameters.M("department", ValueHelper.vB(Context.GetValue("Department")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("DocNum"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("DocNum"));
 			if (!flag)
 			{
-				parameters.M("docnum", ValueHelper.vB(Context.xf("DocNum")));
+				parameters.M("docnum", ValueHelper.vB(Context.GetValue("DocNum")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("DueDateMacro"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("DueDateMacro"));
 			if (!flag)
 			{
-				parameters.M("duedate_macro", ValueHelper.vB(Context.xf("DueDateMacro")));
+				parameters.M("duedate_macro", ValueHelper.vB(Context.GetValue("DueDateMacro")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("Employee"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Employee"));
 			if (!flag)
 			{
-				parameters.M("employee", ValueHelper.vB(Context.xf("Employee")));
+				parameters.M("employee", ValueHelper.vB(Context.GetValue("Employee")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("EndCreateDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("EndCreateDate"));
 			if (!flag)
 			{
-				parameters.M("end_createdate", ValueHelper.vB(Context.xf("EndCreateDate")));
+				parameters.M("end_createdate", ValueHelper.vB(Context.GetValue("EndCreateDate")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("EndDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("EndDate"));
 			if (!flag)
 			{
 				// Start and end dates are normalised to yyyy-MM-dd. The other date-like inputs are
 				// passed through unchanged.
-				parameters.M("end_date", ValueHelper.vB(DateFormatter.F(Context.xf("EndDate"), false, true).An("yyyy-MM-dd")));
+				parameters.M("end_date", ValueHelper.vB(DateFormatter.F(Context.GetValue("EndDate"), false, true).An("yyyy-MM-dd")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("EndDueDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("EndDueDate"));
 			if (!flag)
 			{
-				parameters.M("end_duedate", ValueHelper.vB(Context.xf("EndDueDate")));
+				parameters.M("end_duedate", ValueHelper.vB(Context.GetValue("EndDueDate")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("EndModDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("EndModDate"));
 			if (!flag)
 			{
-				parameters.M("end_moddate", ValueHelper.vB(Context.xf("EndModDate")));
+				parameters.M("end_moddate", ValueHelper.vB(Context.GetValue("EndModDate")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("GroupBy"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("GroupBy"));
 			if (!flag)
 			{
-				parameters.M("group_by", ValueHelper.vB(Context.xf("GroupBy")));
+				parameters.M("group_by", ValueHelper.vB(Context.GetValue("GroupBy")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("Item"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Item"));
 			if (!flag)
 			{
-				parameters.M("item", ValueHelper.vB(Context.xf("Item")));
+				parameters.M("item", ValueHelper.vB(Context.GetValue("Item")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("Memo"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Memo"));
 			if (!flag)
 			{
-				parameters.M("memo", ValueHelper.vB(Context.xf("Memo")));
+				parameters.M("memo", ValueHelper.vB(Context.GetValue("Memo")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("ModDateMacro"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("ModDateMacro"));
 			if (!flag)
 			{
-				parameters.M("moddate_macro", ValueHelper.vB(Context.xf("ModDateMacro")));
+				parameters.M("moddate_macro", ValueHelper.vB(Context.GetValue("ModDateMacro")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("NumPeriods"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("NumPeriods"));
 			if (!flag)
 			{
-				parameters.M("num_periods", ValueHelper.vB(Context.xf("NumPeriods")));
+				parameters.M("num_periods", ValueHelper.vB(Context.GetValue("NumPeriods")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("PastDue"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("PastDue"));
 			if (!flag)
 			{
-				parameters.M("past_due", ValueHelper.vB(Context.xf("PastDue")));
+				parameters.M("past_due", ValueHelper.vB(Context.GetValue("PastDue")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("PaymentMethod"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("PaymentMethod"));
 			if (!flag)
 			{
-				parameters.M("payment_method", ValueHelper.vB(Context.xf("PaymentMethod")));
+				parameters.M("payment_method", ValueHelper.vB(Context.GetValue("PaymentMethod")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("Printed"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Printed"));
 			if (!flag)
 			{
-				parameters.M("printed", ValueHelper.vB(Context.xf("Printed")));
+				parameters.M("printed", ValueHelper.vB(Context.GetValue("Printed")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("ReportDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("ReportDate"));
 			if (!flag)
 			{
-				parameters.M("report_date", ValueHelper.vB(Context.xf("ReportDate")));
+				parameters.M("report_date", ValueHelper.vB(Context.GetValue("ReportDate")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("ShipVia"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("ShipVia"));
 			if (!flag)
 			{
-				parameters.M("shipvia", ValueHelper.vB(Context.xf("ShipVia")));
+				parameters.M("shipvia", ValueHelper.vB(Context.GetValue("ShipVia")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("SortBy"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("SortBy"));
 			if (!flag)
 			{
-				parameters.M("sort_by", ValueHelper.vB(Context.xf("SortBy")));
+				parameters.M("sort_by", ValueHelper.vB(Context.GetValue("SortBy")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("SortOrder"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("SortOrder"));
 			if (!flag)
 			{
-				parameters.M("sort_order", ValueHelper.vB(Context.xf("SortOrder")));
+				parameters.M("sort_order", ValueHelper.vB(Context.GetValue("SortOrder")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("SourceAccount"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("SourceAccount"));
 			if (!flag)
 			{
-				parameters.M("source_account", ValueHelper.vB(Context.xf("SourceAccount")));
+				parameters.M("source_account", ValueHelper.vB(Context.GetValue("SourceAccount")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("SourceAccountType"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("SourceAccountType"));
 			if (!flag)
 			{
-				parameters.M("source_account_type", ValueHelper.vB(Context.xf("SourceAccountType")));
+				parameters.M("source_account_type", ValueHelper.vB(Context.GetValue("SourceAccountType")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("StartCreateDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("StartCreateDate"));
 			if (!flag)
 			{
-				parameters.M("start_createdate", ValueHelper.vB(Context.xf("StartCreateDate")));
+				parameters.M("start_createdate", ValueHelper.vB(Context.GetValue("StartCreateDate")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("StartDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("StartDate"));
 			if (!flag)
 			{
-				parameters.M("start_date", ValueHelper.vB(DateFormatter.F(Context.xf("StartDate"), false, true).An("yyyy-MM-dd")));
+				parameters.M("start_date", ValueHelper.vB(DateFormatter.F(Context.GetValue("StartDate"), false, true).An("yyyy-MM-dd")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("StartDueDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("StartDueDate"));
 			if (!flag)
 			{
-				parameters.M("start_duedate", ValueHelper.vB(Context.xf("StartDueDate")));
+				parameters.M("start_duedate", ValueHelper.vB(Context.GetValue("StartDueDate")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("StartModDate"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("StartModDate"));
 			if (!flag)
 			{
-				parameters.M("start_moddate", ValueHelper.vB(Context.xf("StartModDate")));
+				parameters.M("start_moddate", ValueHelper.vB(Context.GetValue("StartModDate")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("SummarizeColumnsBy"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("SummarizeColumnsBy"));
 			if (!flag)
 			{
-				parameters.M("summarize_column_by", ValueHelper.vB(Context.xf("SummarizeColumnsBy")));
+				parameters.M("summarize_column_by", ValueHelper.vB(Context.GetValue("SummarizeColumnsBy")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("Term"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Term"));
 			if (!flag)
 			{
-				parameters.M("term", ValueHelper.vB(Context.xf("Term")));
+				parameters.M("term", ValueHelper.vB(Context.GetValue("Term")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("TransactionType"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("TransactionType"));
 			if (!flag)
 			{
-				parameters.M("transaction_type", ValueHelper.vB(Context.xf("TransactionType")));
+				parameters.M("transaction_type", ValueHelper.vB(Context.GetValue("TransactionType")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("Vendor"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Vendor"));
 			if (!flag)
 			{
-				parameters.M("vendor", ValueHelper.vB(Context.xf("Vendor")));
+				parameters.M("vendor", ValueHelper.vB(Context.GetValue("Vendor")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("JournalCode"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("JournalCode"));
 			if (!flag)
 			{
-				parameters.M("journal_code", ValueHelper.vB(Context.xf("JournalCode")));
+				parameters.M("journal_code", ValueHelper.vB(Context.GetValue("JournalCode")));
 			}
 			// A non-empty "usesandbox" that parses as true overrides even a custom base URL.
-			baseUrl = (!ValueHelper.IsNullOrEmpty(Context.xf("CustomBaseURL"))) ? Context.xf("CustomBaseURL") : "https://quickbooks.api.intuit.com";
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("usesandbox"));
+			baseUrl = (!ValueHelper.IsNullOrEmpty(Context.GetValue("CustomBaseURL"))) ? Context.GetValue("CustomBaseURL") : "https://quickbooks.api.intuit.com";
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("usesandbox"));
 			if (!flag)
 			{
-				flag = !ValueHelper.ToBool(Context.xf("usesandbox"), false);
+				flag = !ValueHelper.ToBool(Context.GetValue("usesandbox"), false);
 				if (!flag)
 				{
 					baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 				}
 			}
-			locale = ValueHelper.Coalesce(Context.xf("locale"), "").ToUpper();
+			locale = ValueHelper.Coalesce(Context.GetValue("locale"), "").ToUpper();
 			flag = locale.Equals("FR");
 			if (!flag)
 			{
@@ -294,37 +294,37 @@ namespace App.Channels
 			}
 			// A FR locale is appended directly to the report name, so the FR report endpoint is
 			// requested. Any other locale is dropped.
-			url = baseUrl + "/v3/company/" + ValueHelper.vi(Context.xf("realmid")) + "/reports/" + ValueHelper.vi(Context.xf("reporttype")) + locale;
+			url = baseUrl + "/v3/company/" + ValueHelper.vi(Context.GetValue("realmid")) + "/reports/" + ValueHelper.vi(Context.GetValue("reporttype")) + locale;
 			// The default minorversion depends on the endpoint: 8 for the standard reports and 4
 			// for FR. A caller-supplied "minorversion" overrides either default.
 			flag = !"".Equals(locale);
 			if (!flag)
 			{
-				parameters.M("minorversion", ValueHelper.Coalesce(Context.xf("minorversion"), "8"));
+				parameters.M("minorversion", ValueHelper.Coalesce(Context.GetValue("minorversion"), "8"));
 			}
 			else
 			{
-				parameters.M("minorversion", ValueHelper.Coalesce(Context.xf("minorversion"), "4"));
+				parameters.M("minorversion", ValueHelper.Coalesce(Context.GetValue("minorversion"), "4"));
 			}
 			// Rows are pushed by default. Only a PushType of "columns", in any case, switches the
 			// output to column metadata.
 			pushRows = true;
-			flag = ValueHelper.IsNullOrEmpty(Context.xf("PushType"));
+			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("PushType"));
 			if (!flag)
 			{
-				pushRows = !Context.xf("PushType").ToLower().Equals("columns");
+				pushRows = !Context.GetValue("PushType").ToLower().Equals("columns");
 			}
-			useJson = ValueHelper.ToBool(Context.xf("usejson"), false);
+			useJson = ValueHelper.ToBool(Context.GetValue("usejson"), false);
 			contentType = useJson ? "application/json" : "application/xml";
-			response = ExecuteWithContentType(capture, "GET", url, parameters, Context.xf("qbedition"), "", TokenRequired, contentType);
+			response = ExecuteWithContentType(capture, "GET", url, parameters, Context.GetValue("qbedition"), "", TokenRequired, contentType);
 			flag = !useJson;
 			if (!flag)
 			{
 				columnRecord = ReportFactory.w();
-				columnRecord.RL(true);
+				columnRecord.SetDetached(true);
 				writer = new RowWriter(Context);
 				writer.k(true);
-				writer.kg(true);
+				writer.SetIndexArrays(true);
 				flag = pushRows;
 				if (!flag)
 				{
@@ -335,11 +335,11 @@ namespace App.Channels
 					AddColumn("RowType", "RowType");
 					AddColumn("RowGroup", "RowGroup");
 					AddColumn("RowId", "RowId");
-					PushRecord((AttributeTable)columnRecord.RO(), (IRowValues)columnRecord.Rq());
+					PushRecord((AttributeTable)columnRecord.GetAttributes(), (IRowValues)columnRecord.GetValues());
 				}
 				else
 				{
-					writer.kv(true);
+					writer.SetCollectOnly(true);
 					writer.g((AttributeTable)null, "/json/Rows/Row", true);
 					writer.g(response);
 					records = writer.s();
@@ -349,7 +349,7 @@ namespace App.Channels
 						// Only the first record's attribute table is renamed. Every record is then
 						// pushed with that same table, so all rows share the first row's column
 						// names.
-						columns = (AttributeTable)records.Kn(0).RO();
+						columns = (AttributeTable)records.Kn(0).GetAttributes();
 						valueCount = 0;
 						// Renames the zero-based coldata_N_value keys to the one-based
 						// columnvalueN+1 keys, stopping at the first gap. For example,
@@ -378,7 +378,7 @@ namespace App.Channels
 							while (enumerator.MoveNext())
 							{
 								record = enumerator.Current;
-								PushRecord(columns, (IRowValues)record.Rq());
+								PushRecord(columns, (IRowValues)record.GetValues());
 							}
 						}
 						finally
@@ -402,7 +402,7 @@ namespace App.Channels
 				flag = parser.GetEntities() == null || !(parser.GetEntities().Q() > 2);
 				if (!flag)
 				{
-					indentation = ValueHelper.ToBool(Context.xf("Indentation"), false);
+					indentation = ValueHelper.ToBool(Context.GetValue("Indentation"), false);
 					flag = !pushRows;
 					if (!flag)
 					{
@@ -417,21 +417,21 @@ namespace App.Channels
 						}
 						for (index = 0; index < definitions.Q(); index++)
 						{
-							Context.Kp("columnname#", definitions.M(index).ColumnName);
-							Context.Kp("columntype#", definitions.M(index).ColumnType);
+							Context.SetAttribute("columnname#", definitions.M(index).ColumnName);
+							Context.SetAttribute("columntype#", definitions.M(index).ColumnType);
 						}
-						Context.Kp("columnname#", "RowType");
-						Context.Kp("columntype#", "RowType");
-						Context.Kp("columnname#", "RowGroup");
-						Context.Kp("columntype#", "RowGroup");
+						Context.SetAttribute("columnname#", "RowType");
+						Context.SetAttribute("columntype#", "RowType");
+						Context.SetAttribute("columnname#", "RowGroup");
+						Context.SetAttribute("columntype#", "RowGroup");
 						// BalanceSheetDetail gets no RowId column in the metadata.
-						flag = ValueHelper.EqualsIgnoreCase(Context.xf("reporttype"), "BalanceSheetDetail");
+						flag = ValueHelper.EqualsIgnoreCase(Context.GetValue("reporttype"), "BalanceSheetDetail");
 						if (!flag)
 						{
-							Context.Kp("columnname#", "RowId");
-							Context.Kp("columntype#", "RowId");
+							Context.SetAttribute("columnname#", "RowId");
+							Context.SetAttribute("columntype#", "RowId");
 						}
-						Context.Rx();
+						Context.CommitRow();
 					}
 				}
 				else
@@ -493,12 +493,12 @@ namespace App.Channels
 								flag = !isCustomerBalanceDetail || !(columnIndex == 1);
 								if (!flag)
 								{
-									target.Kp("ColumnLabel", columnLabel);
-									target.Kp("ColumnValue" + columnIndex, text.ToString());
+									target.SetAttribute("ColumnLabel", columnLabel);
+									target.SetAttribute("ColumnValue" + columnIndex, text.ToString());
 								}
 								else
 								{
-									target.Kp("ColumnValue" + columnIndex, text.ToString());
+									target.SetAttribute("ColumnValue" + columnIndex, text.ToString());
 								}
 							}
 							flag = hasValue;
@@ -515,14 +515,14 @@ namespace App.Channels
 								// Unless "hasid" is set, every id attribute is written to the same
 								// RowId field, so a later column's id overwrites an earlier one's.
 								// With "hasid" set, each id goes to its own ColumnId field.
-								flag = ValueHelper.ToBool(Context.xf("hasid"), false);
+								flag = ValueHelper.ToBool(Context.GetValue("hasid"), false);
 								if (!flag)
 								{
-									target.Kp("RowId", child.Attributes.M(attributeIndex).Value);
+									target.SetAttribute("RowId", child.Attributes.M(attributeIndex).Value);
 								}
 								else
 								{
-									target.Kp("ColumnId" + columnIndex, child.Attributes.M(attributeIndex).Value);
+									target.SetAttribute("ColumnId" + columnIndex, child.Attributes.M(attributeIndex).Value);
 								}
 							}
 						}
@@ -597,7 +597,7 @@ namespace App.Channels
 			}
 			// RowType is written and then cleared even when no row is emitted, so a node without
 			// values does not pass its type on to its siblings.
-			target.Kp("RowType", rowType);
+			target.SetAttribute("RowType", rowType);
 			rowType = "";
 			RequestBuilder groupText = new RequestBuilder();
 			ItemEnumerator<string> enumerator = rowGroups.e();
@@ -622,7 +622,7 @@ namespace App.Channels
 			flag = ValueHelper.IsNullOrEmpty(groupText.ToString());
 			if (!flag)
 			{
-				target.Kp("RowGroup", StringUtil.c(groupText, 0, groupText.i("|")));
+				target.SetAttribute("RowGroup", StringUtil.c(groupText, 0, groupText.i("|")));
 			}
 			// When a Summary closes a section, the depth drops by one and inner groups are popped
 			// until the path length equals the new depth. Index 0, the top-level group, is never
@@ -658,14 +658,14 @@ namespace App.Channels
 			flag = !isCustomerBalanceDetail || !hasValue || !ValueHelper.EqualsIgnoreCase(node.Name, "header");
 			if (!flag)
 			{
-				target.Rx();
+				target.CommitRow();
 			}
 			else
 			{
 				flag = !hasValue;
 				if (!flag)
 				{
-					target.Rx();
+					target.CommitRow();
 				}
 			}
 		}
@@ -744,22 +744,22 @@ namespace App.Channels
 		}
 		public void ProcessRow(OperationContext context)
 		{
-			AddColumn(context.Rm().Ry("coltitle"), context.Rm().Ry("coltype"));
+			AddColumn(context.GetCurrentRow().Get("coltitle"), context.GetCurrentRow().Get("coltype"));
 		}
 		public void ProcessResults(ItemList<DataRecord> records)
 		{
 		}
 		private void AddColumn(string title, string type)
 		{
-			columnRecord.UA("columnname", ValueHelper.vO(title), columnRecord.RK("columnname"));
-			columnRecord.UA("columntype", type, columnRecord.RK("columntype"));
+			columnRecord.SetAt("columnname", ValueHelper.vO(title), columnRecord.GetCount("columnname"));
+			columnRecord.SetAt("columntype", type, columnRecord.GetCount("columntype"));
 		}
 		private void PushRecord(AttributeTable attributes, IRowValues values)
 		{
-			Context.Rm().RL(true);
-			Context.Rm().Rd(attributes);
-			Context.Rm().Rx(values);
-			Context.Rx();
+			Context.GetCurrentRow().SetDetached(true);
+			Context.GetCurrentRow().SetAttributes(attributes);
+			Context.GetCurrentRow().SetValues(values);
+			Context.CommitRow();
 		}
 		private string columnLabel = null;
 		private string rowType = null;
@@ -784,7 +784,7 @@ namespace App.Channels
 		{
 			// Both the client id and the client secret must be non-empty before the sign-in
 			// address is built.
-			bool hasClient = !ValueHelper.IsNullOrEmpty(context.xf("client_id")) && !ValueHelper.IsNullOrEmpty(context.xf("client_secret"));
+			bool hasClient = !ValueHelper.IsNullOrEmpty(context.GetValue("client_id")) && !ValueHelper.IsNullOrEmpty(context.GetValue("client_secret"));
 			if (!hasClient)
 			{
 				throw new OperationNotFoundException("An OAuth Client ID and OAuth Client Secret must be specified.");
@@ -793,8 +793,8 @@ namespace App.Channels
 			{
 				QuickBooksOAuthContext authContext = new QuickBooksOAuthContext(context);
 				string url = UrlBuilder.h(authContext, context, true);
-				context.Kp("url", url);
-				context.Rx();
+				context.SetAttribute("url", url);
+				context.CommitRow();
 			}
 			return;
 		}
@@ -833,16 +833,16 @@ namespace App.Channels
 				{
 					rowWriter = new RowWriter(context);
 					rowWriter.k(true);
-					rowWriter.kg(false);
-					rowWriter.kk(false);
+					rowWriter.SetIndexArrays(false);
+					rowWriter.SetIncludeNulls(false);
 					rowWriter.X(RowWriter.aei);
 					rowWriter.e(typeTable);
 					rowWriter.v(capture.Parser.N());
 					rowWriter.Y((IReportSink)this);
-					flag = ValueHelper.IsNullOrEmpty(context.xf("pushonaggregate"));
+					flag = ValueHelper.IsNullOrEmpty(context.GetValue("pushonaggregate"));
 					if (!flag)
 					{
-						rowWriter.l(path + "/" + context.xf("pushonaggregate"));
+						rowWriter.l(path + "/" + context.GetValue("pushonaggregate"));
 					}
 					rowWriter.g(columnTable, path, true);
 				}
@@ -856,53 +856,53 @@ namespace App.Channels
 					lineReader.Y(false);
 					lineReader.w(this);
 					lineReader.v(capture.Parser.N());
-					flag = ValueHelper.IsNullOrEmpty(context.xf("pushonaggregate"));
+					flag = ValueHelper.IsNullOrEmpty(context.GetValue("pushonaggregate"));
 					if (!flag)
 					{
 						ItemList<string> aggregates = new ItemList<string>();
-						aggregates.Add(path + "/" + context.xf("pushonaggregate"));
+						aggregates.Add(path + "/" + context.GetValue("pushonaggregate"));
 						// Both the aggregate element and its nested GroupLineDetail lines are
 						// pushed, so grouped lines come through as rows of their own.
-						aggregates.Add(path + "/" + context.xf("pushonaggregate") + "/GroupLineDetail/Line");
+						aggregates.Add(path + "/" + context.GetValue("pushonaggregate") + "/GroupLineDetail/Line");
 						lineReader.D(aggregates);
 					}
-					lineReader.SG(columnTable, path, true);
+					lineReader.Start(columnTable, path, true);
 				}
 				// limit stays -1, meaning no limit, unless "limit" is supplied.
-				flag = ValueHelper.IsNullOrEmpty(context.xf("limit")) || !(limit == -1);
+				flag = ValueHelper.IsNullOrEmpty(context.GetValue("limit")) || !(limit == -1);
 				if (!flag)
 				{
-					limit = ValueHelper.ParseInt(context.xf("limit"));
+					limit = ValueHelper.ParseInt(context.GetValue("limit"));
 				}
-				flag = ValueHelper.IsNullOrEmpty(context.xf("chunksize"));
+				flag = ValueHelper.IsNullOrEmpty(context.GetValue("chunksize"));
 				if (!flag)
 				{
-					chunkSize = ValueHelper.ParseInt(context.xf("chunksize"));
+					chunkSize = ValueHelper.ParseInt(context.GetValue("chunksize"));
 				}
-				flag = ValueHelper.IsNullOrEmpty(context.xf("page"));
+				flag = ValueHelper.IsNullOrEmpty(context.GetValue("page"));
 				if (!flag)
 				{
-					rowCount = ValueHelper.ParseInt(context.xf("page"));
+					rowCount = ValueHelper.ParseInt(context.GetValue("page"));
 				}
-				flag = ValueHelper.IsNullOrEmpty(context.xf("linekey"));
+				flag = ValueHelper.IsNullOrEmpty(context.GetValue("linekey"));
 				if (!flag)
 				{
-					lineKey = context.xf("linekey").ToLower();
+					lineKey = context.GetValue("linekey").ToLower();
 				}
 			}
 			else
 			{
 				queryParser = new QueryResponseParser(context);
 				queryParser.StartParsing(xmlPath, xmlRoot);
-				flag = ValueHelper.IsNullOrEmpty(context.xf("pushonaggregate"));
+				flag = ValueHelper.IsNullOrEmpty(context.GetValue("pushonaggregate"));
 				if (!flag)
 				{
-					queryParser.SetFilterElement(context.xf("pushonaggregate"));
+					queryParser.SetFilterElement(context.GetValue("pushonaggregate"));
 				}
-				flag = ValueHelper.IsNullOrEmpty(context.xf("linekey"));
+				flag = ValueHelper.IsNullOrEmpty(context.GetValue("linekey"));
 				if (!flag)
 				{
-					queryParser.SetIdElement(context.xf("linekey"));
+					queryParser.SetIdElement(context.GetValue("linekey"));
 				}
 			}
 			capture.SetListener(this);
@@ -1035,9 +1035,9 @@ namespace App.Channels
 				while (enumerator.MoveNext())
 				{
 					record = enumerator.Current;
-					context.Rm().RL(true);
-					context.Rm().Rd(record.RO());
-					context.Rm().Rx(record.Rq());
+					context.GetCurrentRow().SetDetached(true);
+					context.GetCurrentRow().SetAttributes(record.GetAttributes());
+					context.GetCurrentRow().SetValues(record.GetValues());
 					PushRow(context);
 				}
 			}
@@ -1071,7 +1071,7 @@ namespace App.Channels
 			}
 			else
 			{
-				id = context.Rm().Ry("id");
+				id = context.GetCurrentRow().Get("id");
 				flag = ValueHelper.IsNullOrEmpty(id) || lastId.Equals(id);
 				if (!flag)
 				{
@@ -1079,10 +1079,10 @@ namespace App.Channels
 					lastId = id;
 					this.currentLine = 0;
 				}
-				flag = ValueHelper.IsNullOrEmpty(context.Rm().Ry("line_grouplinedetail_line_id"));
+				flag = ValueHelper.IsNullOrEmpty(context.GetCurrentRow().Get("line_grouplinedetail_line_id"));
 				if (!flag)
 				{
-					line = int.Parse(context.Rm().Ry("line_grouplinedetail_line_id"));
+					line = int.Parse(context.GetCurrentRow().Get("line_grouplinedetail_line_id"));
 					flag = line <= this.currentLine;
 					if (!flag)
 					{
@@ -1091,10 +1091,10 @@ namespace App.Channels
 				}
 				else
 				{
-					flag = ValueHelper.IsNullOrEmpty(context.Rm().Ry(lineKey));
+					flag = ValueHelper.IsNullOrEmpty(context.GetCurrentRow().Get(lineKey));
 					if (!flag)
 					{
-						line = int.Parse(context.Rm().Ry(lineKey));
+						line = int.Parse(context.GetCurrentRow().Get(lineKey));
 						flag = line <= this.currentLine;
 						if (!flag)
 						{
@@ -1103,7 +1103,7 @@ namespace App.Channels
 					}
 					else
 					{
-						target.Kp(lineKey, ""+(this.currentLine = this.currentLine + 1));
+						target.SetAttribute(lineKey, ""+(this.currentLine = this.currentLine + 1));
 					}
 				}
 			}
@@ -1113,23 +1113,23 @@ namespace App.Channels
 			if (!flag)
 			{
 				startPosition = 0;
-				flag = ValueHelper.IsNullOrEmpty(target.Rm().Ry("maxresults"));
+				flag = ValueHelper.IsNullOrEmpty(target.GetCurrentRow().Get("maxresults"));
 				if (!flag)
 				{
-					maxResults = ValueHelper.ParseInt(target.Rm().Ry("maxresults"));
+					maxResults = ValueHelper.ParseInt(target.GetCurrentRow().Get("maxresults"));
 				}
-				flag = ValueHelper.IsNullOrEmpty(target.Rm().Ry("startposition"));
+				flag = ValueHelper.IsNullOrEmpty(target.GetCurrentRow().Get("startposition"));
 				if (!flag)
 				{
-					startPosition = ValueHelper.ParseInt(target.Rm().Ry("startposition"));
+					startPosition = ValueHelper.ParseInt(target.GetCurrentRow().Get("startposition"));
 				}
 				nextStart = startPosition + maxResults;
 			}
 			// For the XML line reader, literal "null" strings are turned into real nulls.
-			flag = lineReader == null || !target.Rm().Rf();
+			flag = lineReader == null || !target.GetCurrentRow().IsDetached();
 			if (!flag)
 			{
-				values = (IRowValues)target.Rm().Rq();
+				values = (IRowValues)target.GetCurrentRow().GetValues();
 				for (index = 0; index < values.J(); index++)
 				{
 					flag = values.b(index) == null || !values.b(index).Equals((object)"null");
@@ -1146,11 +1146,11 @@ namespace App.Channels
 			flag = complete || ((this.rowCount >= limit || nextStart >= limit) && limit >= 1 || maxResults < chunkSize);
 			if (!flag)
 			{
-				provider = (IPageProvider)context.xz("PageProvider");
+				provider = (IPageProvider)context.Get("PageProvider");
 				provider.AK(ValueHelper.vg(nextStart));
 				complete = true;
 			}
-			target.Rx();
+			target.CommitRow();
 		}
 	}
 	/// <summary>

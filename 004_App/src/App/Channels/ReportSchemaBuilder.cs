@@ -4,85 +4,85 @@ using System.IO;
 namespace App.Channels {
   class ReportSchemaBuilder : QueryProcessorBase, IExecutable {
     public void Execute(OperationContext context) {
-      Parameters = context.Rd();
+      Parameters = context.CreateRecord();
       Request = context;
       ValueHelper.SetFaultPaths(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
-      Connection = (IConnection)context.xz("connection");
+      Connection = (IConnection)context.Get("connection");
       Connection.D(ConnectionSetting.c, "CreateReport");
       OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, Connection);
-      string reportName = context.xf("ReportName");
-      string reportDescription = context.xf("ReportDescription");
+      string reportName = context.GetValue("ReportName");
+      string reportDescription = context.GetValue("ReportDescription");
 
       // get all of our parameter strings and validate them
-      string reportType = context.xf("ReportType");
-      StreamTarget fileStream = (StreamTarget)context.xz("stream:FileStream");
+      string reportType = context.GetValue("ReportType");
+      StreamTarget fileStream = (StreamTarget)context.Get("stream:FileStream");
       if (ValueHelper.IsNullOrEmpty(reportName)) {
         reportName = reportType;
       }
       if (ValueHelper.IsNullOrEmpty(reportDescription)) {
         reportDescription = "The QuickBooks report " + reportType;
       }
-      bool writeToFile = ValueHelper.ToBool(context.xf("WriteToFile"), true);
+      bool writeToFile = ValueHelper.ToBool(context.GetValue("WriteToFile"), true);
       string location = ValueHelper.Coalesce(Connection.GetConnectionProperty("Location"), "");
       if (writeToFile) {
         if ((ValueHelper.IsNullOrEmpty(location))) {
           throw ErrorMessages.CreateError("Connection", "The connection property '{0}' must be specified.", new object[] { "Location" });
         }
-        Connection.D(ConnectionSetting.V, Request.xf("OperationName"));
+        Connection.D(ConnectionSetting.V, Request.GetValue("OperationName"));
         string folder = location;
         location = ValueHelper.h(location, reportName + ".rsd");
         if (!IsInsideFolder(folder, location)) {
           throw ErrorMessages.CreateError("Connection", "The report name '{0}' must name a file inside the folder given by the connection property '{1}'.", new object[] { reportName, "Location" });
         }
       }
-      string account = (ValueHelper.IsNullOrEmpty(context.xf("Account")) ? "" : context.xf("Account"));
-      string accountType = (ValueHelper.IsNullOrEmpty(context.xf("AccountType")) ? "" : context.xf("AccountType"));
-      string accountingMethod = (ValueHelper.IsNullOrEmpty(context.xf("AccountingMethod")) ? "" : context.xf("AccountingMethod"));
-      string agingMethod = (ValueHelper.IsNullOrEmpty(context.xf("AgingMethod")) ? "" : context.xf("AgingMethod"));
-      string agingPeriod = (ValueHelper.IsNullOrEmpty(context.xf("AgingPeriod")) ? "" : context.xf("AgingPeriod"));
-      string apPaid = (ValueHelper.IsNullOrEmpty(context.xf("APPaid")) ? "" : context.xf("APPaid"));
-      string arPaid = (ValueHelper.IsNullOrEmpty(context.xf("ARPaid")) ? "" : context.xf("ARPaid"));
-      string bothAmount = (ValueHelper.IsNullOrEmpty(context.xf("BothAmount")) ? "" : context.xf("BothAmount"));
-      string classFilter = (ValueHelper.IsNullOrEmpty(context.xf("Class")) ? "" : context.xf("Class"));
-      string cleared = (ValueHelper.IsNullOrEmpty(context.xf("Cleared")) ? "" : context.xf("Cleared"));
-      string columns = (ValueHelper.IsNullOrEmpty(context.xf("Columns")) ? "" : ValueHelper.Replace(context.xf("Columns"), " ", ""));
-      string createDateMacro = (ValueHelper.IsNullOrEmpty(context.xf("CreateDateMacro")) ? "" : context.xf("CreateDateMacro"));
-      string customer = (ValueHelper.IsNullOrEmpty(context.xf("Customer")) ? "" : context.xf("Customer"));
-      string dateMacro = (ValueHelper.IsNullOrEmpty(context.xf("DateMacro")) ? "" : context.xf("DateMacro"));
-      string department = (ValueHelper.IsNullOrEmpty(context.xf("Department")) ? "" : context.xf("Department"));
-      string docNum = (ValueHelper.IsNullOrEmpty(context.xf("DocNum")) ? "" : context.xf("DocNum"));
-      string dueDateMacro = (ValueHelper.IsNullOrEmpty(context.xf("DueDateMacro")) ? "" : context.xf("DueDateMacro"));
-      string employee = (ValueHelper.IsNullOrEmpty(context.xf("Employee")) ? "" : context.xf("Employee"));
-      string endCreateDate = (ValueHelper.IsNullOrEmpty(context.xf("EndCreateDate")) ? "" : context.xf("EndCreateDate"));
-      string endDate = (ValueHelper.IsNullOrEmpty(context.xf("EndDate")) ? "" : context.xf("EndDate"));
-      string endDueDate = (ValueHelper.IsNullOrEmpty(context.xf("EndDueDate")) ? "" : context.xf("EndDueDate"));
-      string endModDate = (ValueHelper.IsNullOrEmpty(context.xf("EndModDate")) ? "" : context.xf("EndModDate"));
-      string locale = (ValueHelper.IsNullOrEmpty(context.xf("Locale")) ? "" : context.xf("Locale").ToUpper());
-      string groupBy = (ValueHelper.IsNullOrEmpty(context.xf("GroupBy")) ? "" : context.xf("GroupBy"));
-      string item = (ValueHelper.IsNullOrEmpty(context.xf("Item")) ? "" : context.xf("Item"));
-      string memo = (ValueHelper.IsNullOrEmpty(context.xf("Memo")) ? "" : context.xf("Memo"));
-      string modDateMacro = (ValueHelper.IsNullOrEmpty(context.xf("ModDateMacro")) ? "" : context.xf("ModDateMacro"));
-      string numPeriods = (ValueHelper.IsNullOrEmpty(context.xf("NumPeriods")) ? "" : context.xf("NumPeriods"));
-      string pastDue = (ValueHelper.IsNullOrEmpty(context.xf("PastDue")) ? "" : context.xf("PastDue"));
-      string paymentMethod = (ValueHelper.IsNullOrEmpty(context.xf("PaymentMethod")) ? "" : context.xf("PaymentMethod"));
-      string printed = (ValueHelper.IsNullOrEmpty(context.xf("Printed")) ? "" : context.xf("Printed"));
-      string reportDate = (ValueHelper.IsNullOrEmpty(context.xf("ReportDate")) ? "" : context.xf("ReportDate"));
-      string shipVia = (ValueHelper.IsNullOrEmpty(context.xf("ShipVia")) ? "" : context.xf("ShipVia"));
-      string sortBy = (ValueHelper.IsNullOrEmpty(context.xf("SortBy")) ? "" : context.xf("SortBy"));
-      string sortOrder = (ValueHelper.IsNullOrEmpty(context.xf("SortOrder")) ? "" : context.xf("SortOrder"));
-      string sourceAccount = (ValueHelper.IsNullOrEmpty(context.xf("SourceAccount")) ? "" : context.xf("SourceAccount"));
-      string sourceAccountType = (ValueHelper.IsNullOrEmpty(context.xf("SourceAccountType")) ? "" : context.xf("SourceAccountType"));
-      string startCreateDate = (ValueHelper.IsNullOrEmpty(context.xf("StartCreateDate")) ? "" : context.xf("StartCreateDate"));
-      string startDate = (ValueHelper.IsNullOrEmpty(context.xf("StartDate")) ? "" : context.xf("StartDate"));
-      string startDueDate = (ValueHelper.IsNullOrEmpty(context.xf("StartDueDate")) ? "" : context.xf("StartDueDate"));
-      string startModDate = (ValueHelper.IsNullOrEmpty(context.xf("StartModDate")) ? "" : context.xf("StartModDate"));
-      string summarizeColumnsBy = (ValueHelper.IsNullOrEmpty(context.xf("SummarizeColumnsBy")) ? "" : context.xf("SummarizeColumnsBy"));
-      string term = (ValueHelper.IsNullOrEmpty(context.xf("Term")) ? "" : context.xf("Term"));
-      string transactionType = (ValueHelper.IsNullOrEmpty(context.xf("TransactionType")) ? "" : context.xf("TransactionType"));
-      string vendor = (ValueHelper.IsNullOrEmpty(context.xf("Vendor")) ? "" : context.xf("Vendor"));
-      string journalCode = (ValueHelper.IsNullOrEmpty(context.xf("JournalCode")) ? "" : context.xf("JournalCode"));
-      string indentation = (ValueHelper.IsNullOrEmpty(context.xf("Indentation")) ? "" : context.xf("Indentation"));
-      bool useJson = ValueHelper.ToBool(Request.xf("usejson"), false);
+      string account = (ValueHelper.IsNullOrEmpty(context.GetValue("Account")) ? "" : context.GetValue("Account"));
+      string accountType = (ValueHelper.IsNullOrEmpty(context.GetValue("AccountType")) ? "" : context.GetValue("AccountType"));
+      string accountingMethod = (ValueHelper.IsNullOrEmpty(context.GetValue("AccountingMethod")) ? "" : context.GetValue("AccountingMethod"));
+      string agingMethod = (ValueHelper.IsNullOrEmpty(context.GetValue("AgingMethod")) ? "" : context.GetValue("AgingMethod"));
+      string agingPeriod = (ValueHelper.IsNullOrEmpty(context.GetValue("AgingPeriod")) ? "" : context.GetValue("AgingPeriod"));
+      string apPaid = (ValueHelper.IsNullOrEmpty(context.GetValue("APPaid")) ? "" : context.GetValue("APPaid"));
+      string arPaid = (ValueHelper.IsNullOrEmpty(context.GetValue("ARPaid")) ? "" : context.GetValue("ARPaid"));
+      string bothAmount = (ValueHelper.IsNullOrEmpty(context.GetValue("BothAmount")) ? "" : context.GetValue("BothAmount"));
+      string classFilter = (ValueHelper.IsNullOrEmpty(context.GetValue("Class")) ? "" : context.GetValue("Class"));
+      string cleared = (ValueHelper.IsNullOrEmpty(context.GetValue("Cleared")) ? "" : context.GetValue("Cleared"));
+      string columns = (ValueHelper.IsNullOrEmpty(context.GetValue("Columns")) ? "" : ValueHelper.Replace(context.GetValue("Columns"), " ", ""));
+      string createDateMacro = (ValueHelper.IsNullOrEmpty(context.GetValue("CreateDateMacro")) ? "" : context.GetValue("CreateDateMacro"));
+      string customer = (ValueHelper.IsNullOrEmpty(context.GetValue("Customer")) ? "" : context.GetValue("Customer"));
+      string dateMacro = (ValueHelper.IsNullOrEmpty(context.GetValue("DateMacro")) ? "" : context.GetValue("DateMacro"));
+      string department = (ValueHelper.IsNullOrEmpty(context.GetValue("Department")) ? "" : context.GetValue("Department"));
+      string docNum = (ValueHelper.IsNullOrEmpty(context.GetValue("DocNum")) ? "" : context.GetValue("DocNum"));
+      string dueDateMacro = (ValueHelper.IsNullOrEmpty(context.GetValue("DueDateMacro")) ? "" : context.GetValue("DueDateMacro"));
+      string employee = (ValueHelper.IsNullOrEmpty(context.GetValue("Employee")) ? "" : context.GetValue("Employee"));
+      string endCreateDate = (ValueHelper.IsNullOrEmpty(context.GetValue("EndCreateDate")) ? "" : context.GetValue("EndCreateDate"));
+      string endDate = (ValueHelper.IsNullOrEmpty(context.GetValue("EndDate")) ? "" : context.GetValue("EndDate"));
+      string endDueDate = (ValueHelper.IsNullOrEmpty(context.GetValue("EndDueDate")) ? "" : context.GetValue("EndDueDate"));
+      string endModDate = (ValueHelper.IsNullOrEmpty(context.GetValue("EndModDate")) ? "" : context.GetValue("EndModDate"));
+      string locale = (ValueHelper.IsNullOrEmpty(context.GetValue("Locale")) ? "" : context.GetValue("Locale").ToUpper());
+      string groupBy = (ValueHelper.IsNullOrEmpty(context.GetValue("GroupBy")) ? "" : context.GetValue("GroupBy"));
+      string item = (ValueHelper.IsNullOrEmpty(context.GetValue("Item")) ? "" : context.GetValue("Item"));
+      string memo = (ValueHelper.IsNullOrEmpty(context.GetValue("Memo")) ? "" : context.GetValue("Memo"));
+      string modDateMacro = (ValueHelper.IsNullOrEmpty(context.GetValue("ModDateMacro")) ? "" : context.GetValue("ModDateMacro"));
+      string numPeriods = (ValueHelper.IsNullOrEmpty(context.GetValue("NumPeriods")) ? "" : context.GetValue("NumPeriods"));
+      string pastDue = (ValueHelper.IsNullOrEmpty(context.GetValue("PastDue")) ? "" : context.GetValue("PastDue"));
+      string paymentMethod = (ValueHelper.IsNullOrEmpty(context.GetValue("PaymentMethod")) ? "" : context.GetValue("PaymentMethod"));
+      string printed = (ValueHelper.IsNullOrEmpty(context.GetValue("Printed")) ? "" : context.GetValue("Printed"));
+      string reportDate = (ValueHelper.IsNullOrEmpty(context.GetValue("ReportDate")) ? "" : context.GetValue("ReportDate"));
+      string shipVia = (ValueHelper.IsNullOrEmpty(context.GetValue("ShipVia")) ? "" : context.GetValue("ShipVia"));
+      string sortBy = (ValueHelper.IsNullOrEmpty(context.GetValue("SortBy")) ? "" : context.GetValue("SortBy"));
+      string sortOrder = (ValueHelper.IsNullOrEmpty(context.GetValue("SortOrder")) ? "" : context.GetValue("SortOrder"));
+      string sourceAccount = (ValueHelper.IsNullOrEmpty(context.GetValue("SourceAccount")) ? "" : context.GetValue("SourceAccount"));
+      string sourceAccountType = (ValueHelper.IsNullOrEmpty(context.GetValue("SourceAccountType")) ? "" : context.GetValue("SourceAccountType"));
+      string startCreateDate = (ValueHelper.IsNullOrEmpty(context.GetValue("StartCreateDate")) ? "" : context.GetValue("StartCreateDate"));
+      string startDate = (ValueHelper.IsNullOrEmpty(context.GetValue("StartDate")) ? "" : context.GetValue("StartDate"));
+      string startDueDate = (ValueHelper.IsNullOrEmpty(context.GetValue("StartDueDate")) ? "" : context.GetValue("StartDueDate"));
+      string startModDate = (ValueHelper.IsNullOrEmpty(context.GetValue("StartModDate")) ? "" : context.GetValue("StartModDate"));
+      string summarizeColumnsBy = (ValueHelper.IsNullOrEmpty(context.GetValue("SummarizeColumnsBy")) ? "" : context.GetValue("SummarizeColumnsBy"));
+      string term = (ValueHelper.IsNullOrEmpty(context.GetValue("Term")) ? "" : context.GetValue("Term"));
+      string transactionType = (ValueHelper.IsNullOrEmpty(context.GetValue("TransactionType")) ? "" : context.GetValue("TransactionType"));
+      string vendor = (ValueHelper.IsNullOrEmpty(context.GetValue("Vendor")) ? "" : context.GetValue("Vendor"));
+      string journalCode = (ValueHelper.IsNullOrEmpty(context.GetValue("JournalCode")) ? "" : context.GetValue("JournalCode"));
+      string indentation = (ValueHelper.IsNullOrEmpty(context.GetValue("Indentation")) ? "" : context.GetValue("Indentation"));
+      bool useJson = ValueHelper.ToBool(Request.GetValue("usejson"), false);
       bool hasId = false; //identifies if we need to include a Id parameter
 
       // Datetime defaults
@@ -121,151 +121,151 @@ namespace App.Channels {
       }
 
       if (!ValueHelper.IsNullOrEmpty(account)) {
-        Parameters.WO("Account", account);
+        Parameters.Set("Account", account);
       }
       if (!ValueHelper.IsNullOrEmpty(accountType)) {
-        Parameters.WO("AccountType", accountType);
+        Parameters.Set("AccountType", accountType);
       }
       if (!ValueHelper.IsNullOrEmpty(accountingMethod)) {
-        Parameters.WO("AccountingMethod", accountingMethod);
+        Parameters.Set("AccountingMethod", accountingMethod);
       }
       if (!ValueHelper.IsNullOrEmpty(agingMethod)) {
-        Parameters.WO("AgingMethod", agingMethod);
+        Parameters.Set("AgingMethod", agingMethod);
       }
       if (!ValueHelper.IsNullOrEmpty(agingPeriod)) {
-        Parameters.WO("AgingPeriod", agingPeriod);
+        Parameters.Set("AgingPeriod", agingPeriod);
       }
       if (!ValueHelper.IsNullOrEmpty(apPaid)) {
-        Parameters.WO("APPaid", apPaid);
+        Parameters.Set("APPaid", apPaid);
       }
       if (!ValueHelper.IsNullOrEmpty(arPaid)) {
-        Parameters.WO("ARPaid", arPaid);
+        Parameters.Set("ARPaid", arPaid);
       }
       if (!ValueHelper.IsNullOrEmpty(bothAmount)) {
-        Parameters.WO("BothAmount", bothAmount);
+        Parameters.Set("BothAmount", bothAmount);
       }
       if (!ValueHelper.IsNullOrEmpty(classFilter)) {
-        Parameters.WO("Class", classFilter);
+        Parameters.Set("Class", classFilter);
       }
       if (!ValueHelper.IsNullOrEmpty(cleared)) {
-        Parameters.WO("Cleared", cleared);
+        Parameters.Set("Cleared", cleared);
       }
       if (!ValueHelper.IsNullOrEmpty(columns)) {
-        Parameters.WO("Columns", columns);
+        Parameters.Set("Columns", columns);
       }
       if (!ValueHelper.IsNullOrEmpty(createDateMacro)) {
-        Parameters.WO("CreateDateMacro", createDateMacro);
+        Parameters.Set("CreateDateMacro", createDateMacro);
       }
       if (!ValueHelper.IsNullOrEmpty(customer)) {
-        Parameters.WO("Customer", customer);
+        Parameters.Set("Customer", customer);
       }
       if (!ValueHelper.IsNullOrEmpty(dateMacro)) {
-        Parameters.WO("DateMacro", dateMacro);
+        Parameters.Set("DateMacro", dateMacro);
       }
       if (!ValueHelper.IsNullOrEmpty(department)) {
-        Parameters.WO("Department", department);
+        Parameters.Set("Department", department);
       }
       if (!ValueHelper.IsNullOrEmpty(docNum)) {
-        Parameters.WO("DocNum", docNum);
+        Parameters.Set("DocNum", docNum);
       }
       if (!ValueHelper.IsNullOrEmpty(dueDateMacro)) {
-        Parameters.WO("DueDateMacro", dueDateMacro);
+        Parameters.Set("DueDateMacro", dueDateMacro);
       }
       if (!ValueHelper.IsNullOrEmpty(employee)) {
-        Parameters.WO("Employee", employee);
+        Parameters.Set("Employee", employee);
       }
       if (!ValueHelper.IsNullOrEmpty(endCreateDate)) {
-        Parameters.WO("EndCreateDate", endCreateDate);
+        Parameters.Set("EndCreateDate", endCreateDate);
       }
       if (!ValueHelper.IsNullOrEmpty(endDate)) {
-        Parameters.WO("EndDate", endDate);
+        Parameters.Set("EndDate", endDate);
       }
       if (!ValueHelper.IsNullOrEmpty(endDueDate)) {
-        Parameters.WO("EndDueDate", endDueDate);
+        Parameters.Set("EndDueDate", endDueDate);
       }
       if (!ValueHelper.IsNullOrEmpty(endModDate)) {
-        Parameters.WO("EndModDate", endModDate);
+        Parameters.Set("EndModDate", endModDate);
       }
       if (!ValueHelper.IsNullOrEmpty(locale)) {
-        Parameters.WO("Locale", locale);
+        Parameters.Set("Locale", locale);
       }
       if (!ValueHelper.IsNullOrEmpty(groupBy)) {
-        Parameters.WO("GroupBy", groupBy);
+        Parameters.Set("GroupBy", groupBy);
       }
       if (!ValueHelper.IsNullOrEmpty(item)) {
-        Parameters.WO("Item", item);
+        Parameters.Set("Item", item);
       }
       if (!ValueHelper.IsNullOrEmpty(memo)) {
-        Parameters.WO("Memo", memo);
+        Parameters.Set("Memo", memo);
       }
       if (!ValueHelper.IsNullOrEmpty(modDateMacro)) {
-        Parameters.WO("ModDateMacro", modDateMacro);
+        Parameters.Set("ModDateMacro", modDateMacro);
       }
       if (!ValueHelper.IsNullOrEmpty(numPeriods)) {
-        Parameters.WO("NumPeriods", numPeriods);
+        Parameters.Set("NumPeriods", numPeriods);
       }
       if (!ValueHelper.IsNullOrEmpty(pastDue)) {
-        Parameters.WO("PastDue", pastDue);
+        Parameters.Set("PastDue", pastDue);
       }
       if (!ValueHelper.IsNullOrEmpty(paymentMethod)) {
-        Parameters.WO("PaymentMethod", paymentMethod);
+        Parameters.Set("PaymentMethod", paymentMethod);
       }
       if (!ValueHelper.IsNullOrEmpty(printed)) {
-        Parameters.WO("Printed", printed);
+        Parameters.Set("Printed", printed);
       }
       if (!ValueHelper.IsNullOrEmpty(reportDate)) {
-        Parameters.WO("ReportDate", reportDate);
+        Parameters.Set("ReportDate", reportDate);
       }
       if (!ValueHelper.IsNullOrEmpty(shipVia)) {
-        Parameters.WO("ShipVia", shipVia);
+        Parameters.Set("ShipVia", shipVia);
       }
       if (!ValueHelper.IsNullOrEmpty(sortBy)) {
-        Parameters.WO("SortBy", sortBy);
+        Parameters.Set("SortBy", sortBy);
       }
       if (!ValueHelper.IsNullOrEmpty(sortOrder)) {
-        Parameters.WO("SortOrder", sortOrder);
+        Parameters.Set("SortOrder", sortOrder);
       }
       if (!ValueHelper.IsNullOrEmpty(sourceAccount)) {
-        Parameters.WO("SourceAccount", sourceAccount);
+        Parameters.Set("SourceAccount", sourceAccount);
       }
       if (!ValueHelper.IsNullOrEmpty(sourceAccountType)) {
-        Parameters.WO("SourceAccountType", sourceAccountType);
+        Parameters.Set("SourceAccountType", sourceAccountType);
       }
       if (!ValueHelper.IsNullOrEmpty(startCreateDate)) {
-        Parameters.WO("StartCreateDate", startCreateDate);
+        Parameters.Set("StartCreateDate", startCreateDate);
       }
       if (!ValueHelper.IsNullOrEmpty(startDate)) {
-        Parameters.WO("StartDate", startDate);
+        Parameters.Set("StartDate", startDate);
       }
       if (!ValueHelper.IsNullOrEmpty(startDueDate)) {
-        Parameters.WO("StartDueDate", startDueDate);
+        Parameters.Set("StartDueDate", startDueDate);
       }
       if (!ValueHelper.IsNullOrEmpty(startModDate)) {
-        Parameters.WO("StartModDate", startModDate);
+        Parameters.Set("StartModDate", startModDate);
       }
       if (!ValueHelper.IsNullOrEmpty(summarizeColumnsBy)) {
-        Parameters.WO("SummarizeColumnsBy", summarizeColumnsBy);
+        Parameters.Set("SummarizeColumnsBy", summarizeColumnsBy);
       }
       if (!ValueHelper.IsNullOrEmpty(term)) {
-        Parameters.WO("Term", term);
+        Parameters.Set("Term", term);
       }
       if (!ValueHelper.IsNullOrEmpty(transactionType)) {
-        Parameters.WO("TransactionType", transactionType);
+        Parameters.Set("TransactionType", transactionType);
       }
       if (!ValueHelper.IsNullOrEmpty(vendor)) {
-        Parameters.WO("Vendor", vendor);
+        Parameters.Set("Vendor", vendor);
       }
       if (!ValueHelper.IsNullOrEmpty(journalCode)) {
-        Parameters.WO("JournalCode", journalCode);
+        Parameters.Set("JournalCode", journalCode);
       }
-      Parameters.WO("reporttype", reportType);
-      Parameters.WO("PushType", "columns");
+      Parameters.Set("reporttype", reportType);
+      Parameters.Set("PushType", "columns");
       if (useJson) {
-        Parameters.WO("useJson", "true");
+        Parameters.Set("useJson", "true");
       }
 
       // get the report metadata which gets us column info
-      DataRecord[] metadata = ((BatchSink)context).WS(new ReportRequestHandler(), Parameters);
+      DataRecord[] metadata = ((BatchSink)context).RunAndCollect(new ReportRequestHandler(), Parameters);
       if (((metadata == null) || (metadata.Length == 0))) {
         throw ErrorMessages.CreateError("500", "A problem was encountered while creating the report schema. Unable to retrieve column metadata.", new object[0]);
       }
@@ -280,10 +280,10 @@ namespace App.Channels {
       // list to store the column names already in the schema
       // aliases can conflict if you have the column name "Name" and alias "Name" so we have to validate the names
       ColumnList<string> usedNames = new ColumnList<string>();
-      for (int i = 0; i < metadata[0].RK("columnname"); i++) {
+      for (int i = 0; i < metadata[0].GetCount("columnname"); i++) {
         // go through our metadata pulling out our columns
-        string columnName = MapColumnName(metadata[0].Wf("columnname", i));
-        string columnType = metadata[0].Wf("columntype", i);
+        string columnName = MapColumnName(metadata[0].GetAt("columnname", i));
+        string columnType = metadata[0].GetAt("columntype", i);
         columnName = GetUniqueName(usedNames, columnName);
         usedNames.Add(columnName.ToLower());
         string type = "string";
@@ -622,8 +622,8 @@ namespace App.Channels {
       schema.RB("  <api:call op=\"quickbooksonlineadoOnlineExecuteReport\">\r\n");
 
       usedNames = new ColumnList<string>();
-      for (int i = 0; i < metadata[0].RK("columnname"); i++) {
-        string columnName = MapColumnName(metadata[0].Wf("columnname", i));
+      for (int i = 0; i < metadata[0].GetCount("columnname"); i++) {
+        string columnName = MapColumnName(metadata[0].GetAt("columnname", i));
         columnName = GetUniqueName(usedNames, columnName);
         usedNames.Add(columnName.ToLower());
         if (ValueHelper.EqualsIgnoreCase(columnName, "rowgroup") || ValueHelper.EqualsIgnoreCase(columnName, "rowtype")) {
@@ -651,26 +651,26 @@ namespace App.Channels {
 
       if (writeToFile) {
         ReportFileWriter.X(context, schema.ToString(), location, 2, false);
-        context.Kp("schemafile", location);
+        context.SetAttribute("schemafile", location);
       }
       else {
         location = "";
         if (fileStream != null) {
           try {
-            fileStream.xx(ValueHelper.UY(schema.ToString()));
+            fileStream.WriteAll(ValueHelper.UY(schema.ToString()));
           }
           catch (System.IO.IOException ex) {
             throw new OperationNotFoundException(ex);
           }
         }
         else {
-          context.Kp("filedata", ValueHelper.vz(schema.ToString()));
+          context.SetAttribute("filedata", ValueHelper.vz(schema.ToString()));
         }
       }
 
-      context.Kp("result", "success");
-      context.Kp("columns", "" + metadata[0].RK("columnname"));
-      context.KB("Schema: " + reportName + ".rsd", "The schema " + location + " was created.");
+      context.SetAttribute("result", "success");
+      context.SetAttribute("columns", "" + metadata[0].GetCount("columnname"));
+      context.Complete("Schema: " + reportName + ".rsd", "The schema " + location + " was created.");
 
 
     }

@@ -36,13 +36,13 @@ namespace App.Channels
 		public void Execute(OperationContext context)
 		{
 			Initialize(context);
-			if (ValueHelper.IsNullOrEmpty(Parameters.Ry("companyid")))
+			if (ValueHelper.IsNullOrEmpty(Parameters.Get("companyid")))
 			{
 				throw ErrorMessages.CreateError("500", "The CompanyID must be specified in order to communicate with QuickBooks Online.", new object[0]);
 			}
 			string text = "";
-			string text2 = (!ValueHelper.IsNullOrEmpty(Parameters.Ry("CustomBaseURL")) ? Parameters.Ry("CustomBaseURL") + "/v3/company/" : ValueHelper.EqualsIgnoreCase(Parameters.Ry("UseSandbox"), "true") ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/") + Parameters.Ry("realmId") + "/batch";
-			CData.Sql.SqlParser parser = (CData.Sql.SqlParser)context.xz("query");
+			string text2 = (!ValueHelper.IsNullOrEmpty(Parameters.Get("CustomBaseURL")) ? Parameters.Get("CustomBaseURL") + "/v3/company/" : ValueHelper.EqualsIgnoreCase(Parameters.Get("UseSandbox"), "true") ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/") + Parameters.Get("realmId") + "/batch";
+			CData.Sql.SqlParser parser = (CData.Sql.SqlParser)context.Get("query");
 			string tableName = parser.GetStatement().GetTableName();
 			// A subquery delete reads the rows to delete from the selected table instead of taking
 			// a single Id from the WHERE clause.
@@ -58,53 +58,53 @@ namespace App.Channels
 				failedBatches = new SafeDictionary<int, bool>();
 				try
 				{
-					DataReader reader = ErrorSink.UC(CData.Sql.SqlTable.CreateBuilder(text3).Build());
+					DataReader reader = ErrorSink.Open(CData.Sql.SqlTable.CreateBuilder(text3).Build());
 					string text4 = "";
 					int num = 1;
-					DataRecord baseParameters = context.Rd();
+					DataRecord baseParameters = context.CreateRecord();
 					// Keeps a copy of the starting parameters so each row starts from the same
 					// base values and none carry over from the previous row.
 					ValueHelper.vU(Parameters, baseParameters, false);
-					while (reader.Uq())
+					while (reader.Read())
 					{
 						Parameters.Rj(null);
 						ValueHelper.vU(baseParameters, Parameters, false);
 						string text5 = "";
-						string[] array = reader.UH();
+						string[] array = reader.GetColumnNames();
 						foreach (string text6 in array)
 						{
-							text5 = reader.Uj(reader.UK(text6));
+							text5 = reader.GetString(reader.GetOrdinal(text6));
 							if (!ValueHelper.IsNullOrEmpty(text5))
 							{
-								Parameters.WO(text6, text5);
+								Parameters.Set(text6, text5);
 							}
 						}
 						text = ResolveDeleteOperation(text);
 						if (ValueHelper.EqualsIgnoreCase(text, "qbippUpdateObject"))
 						{
-							Parameters.WO("isDelete", "true");
+							Parameters.Set("isDelete", "true");
 							isLineItemDelete = true;
-							context.Gp(Cache.g(text), Parameters, this);
-							DataRecord dpf3 = context.Rd();
-							dpf3.WO(Parameters.Ry("entityname") + "id", Parameters.Ry("id"));
-							dpf3.WO(lineKeyColumn, Parameters.Ry(lineKeyColumn));
-							dpf3.WO("BatchNumber", ValueHelper.vg(nextBatchNumber++));
-							dpf3.WO("Success", "true");
-							dpf3.WO("ErrorStatusCode", null);
-							dpf3.WO("ErrorMessage", null);
-							dpf3.WO("ErrorDescription", null);
-							dpf3.WO("AffectedRows", "1");
+							context.RunWith(Cache.g(text), Parameters, this);
+							DataRecord dpf3 = context.CreateRecord();
+							dpf3.Set(Parameters.Get("entityname") + "id", Parameters.Get("id"));
+							dpf3.Set(lineKeyColumn, Parameters.Get(lineKeyColumn));
+							dpf3.Set("BatchNumber", ValueHelper.vg(nextBatchNumber++));
+							dpf3.Set("Success", "true");
+							dpf3.Set("ErrorStatusCode", null);
+							dpf3.Set("ErrorMessage", null);
+							dpf3.Set("ErrorDescription", null);
+							dpf3.Set("AffectedRows", "1");
 							Items.Add(dpf3);
 						}
 						else
 						{
-							string text7 = Parameters.Ry("synctoken");
+							string text7 = Parameters.Get("synctoken");
 							if (!ValueHelper.IsNullOrEmpty(text7))
 							{
 								// With a SyncToken the delete body is built here; without one,
 								// DeleteOne builds it, and its result may be an error text instead
 								// of XML.
-								text4 = "<" + Parameters.Ry("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n  <Id>" + ValueHelper.vf(Parameters.Ry("id")) + "</Id>\r\n  <SyncToken>" + ValueHelper.vf(Parameters.Ry("synctoken")) + "</SyncToken>\r\n</" + Parameters.Ry("entityname") + ">\r\n";
+								text4 = "<" + Parameters.Get("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n  <Id>" + ValueHelper.vf(Parameters.Get("id")) + "</Id>\r\n  <SyncToken>" + ValueHelper.vf(Parameters.Get("synctoken")) + "</SyncToken>\r\n</" + Parameters.Get("entityname") + ">\r\n";
 							}
 							else
 							{
@@ -116,32 +116,32 @@ namespace App.Channels
 							if (text4.Contains("ErrorBatchDelete"))
 							{
 								string[] array2 = ValueHelper.Split(text4, ".");
-								DataRecord dpf4 = context.Rd();
+								DataRecord dpf4 = context.CreateRecord();
 								hasErrors = true;
 								if (array2.Length >= 3)
 								{
 									if (array2[0].Contains("[") || array2[0].Contains("]"))
 									{
-										dpf4.WO("ErrorStatusCode", ValueHelper.Split(ValueHelper.Split(array2[0], "[")[1], "]")[0]);
+										dpf4.Set("ErrorStatusCode", ValueHelper.Split(ValueHelper.Split(array2[0], "[")[1], "]")[0]);
 									}
 									else
 									{
-										dpf4.WO("ErrorStatusCode", null);
+										dpf4.Set("ErrorStatusCode", null);
 									}
-									dpf4.WO("ErrorMessage", array2[1]);
-									dpf4.WO("ErrorDescription", array2[2]);
+									dpf4.Set("ErrorMessage", array2[1]);
+									dpf4.Set("ErrorDescription", array2[2]);
 								}
 								else
 								{
-									dpf4.WO("ErrorStatusCode", null);
-									dpf4.WO("ErrorMessage", text4);
-									dpf4.WO("ErrorDescription", null);
+									dpf4.Set("ErrorStatusCode", null);
+									dpf4.Set("ErrorMessage", text4);
+									dpf4.Set("ErrorDescription", null);
 								}
-								dpf4.WO("Success", "false");
-								dpf4.WO("AffectedRows", "0");
+								dpf4.Set("Success", "false");
+								dpf4.Set("AffectedRows", "0");
 								// The error row takes the current row's position, so sorting by
 								// BatchNumber later puts it back among the successful rows.
-								dpf4.WO("BatchNumber", ValueHelper.vg(currentBatchNumber));
+								dpf4.Set("BatchNumber", ValueHelper.vg(currentBatchNumber));
 								failedBatches.g(currentBatchNumber, true);
 								Items.Add(dpf4);
 							}
@@ -209,24 +209,24 @@ namespace App.Channels
 				}
 				if (!ValueHelper.IsNullOrEmpty(text8))
 				{
-					Parameters.WO("Id", text8);
+					Parameters.Set("Id", text8);
 				}
-				Parameters.WO("isDelete", "true");
-				context.Gp(Cache.g(text), Parameters, this);
+				Parameters.Set("isDelete", "true");
+				context.RunWith(Cache.g(text), Parameters, this);
 				// One delete gives a single result row with one affected row and the deleted key.
 				// A line item result holds the parent id and the line key instead of id.
-				context.Kp("@affectedrows", "1");
-				context.Rx();
+				context.SetAttribute("@affectedrows", "1");
+				context.CommitRow();
 				if (ValueHelper.EqualsIgnoreCase(text, "qbippUpdateObject"))
 				{
-					context.Kp(Parameters.Ry("entityname") + "id", Parameters.Ry("id"));
-					context.Kp(lineKeyColumn, Parameters.Ry(lineKeyColumn));
+					context.SetAttribute(Parameters.Get("entityname") + "id", Parameters.Get("id"));
+					context.SetAttribute(lineKeyColumn, Parameters.Get(lineKeyColumn));
 				}
 				else
 				{
-					context.Kp("id", Parameters.Ry("id"));
+					context.SetAttribute("id", Parameters.Get("id"));
 				}
-				context.Rx();
+				context.CommitRow();
 			}
 		}
 
@@ -244,7 +244,7 @@ namespace App.Channels
 				string text = AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "id");
 				if (isSubqueryDelete)
 				{
-					text = Parameters.Ry("id");
+					text = Parameters.Get("id");
 				}
 				else if (ValueHelper.IsNullOrEmpty(text))
 				{
@@ -264,13 +264,13 @@ namespace App.Channels
 			else if (ObjectType.Equals("IPPLineItem"))
 			{
 				operationName = "qbippUpdateObject";
-				string text2 = Parameters.Ry("entityname");
-				Parameters.WO("id", isSubqueryDelete ? Parameters.Ry(text2 + "id") : AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), text2 + "id"));
+				string text2 = Parameters.Get("entityname");
+				Parameters.Set("id", isSubqueryDelete ? Parameters.Get(text2 + "id") : AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), text2 + "id"));
 				if (!isSubqueryDelete)
 				{
-					Parameters.WO("lineid", AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "lineid"));
+					Parameters.Set("lineid", AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "lineid"));
 				}
-				Parameters.WO("deleteelement", Parameters.Ry("linekey"));
+				Parameters.Set("deleteelement", Parameters.Get("linekey"));
 			}
 			return operationName;
 		}
@@ -295,9 +295,9 @@ namespace App.Channels
 
 		private void SendBatch(string batchUrl, OperationContext context)
 		{
-			Parameters.WO("postDataBatch", batchXml.ToString());
-			Parameters.WO("batchUrl", batchUrl);
-			Parameters.WO("isBatchOperation", "true");
+			Parameters.Set("postDataBatch", batchXml.ToString());
+			Parameters.Set("batchUrl", batchUrl);
+			Parameters.Set("isBatchOperation", "true");
 			batchXml = null;
 			new TokenRequest(context, new DeleteOperation(), Parameters, this).Execute();
 		}
@@ -322,8 +322,8 @@ namespace App.Channels
 				{
 					nextBatchNumber++;
 				}
-				row.WO("BatchNumber", ValueHelper.vg(nextBatchNumber++));
-				row.WO("AffectedRows", "1");
+				row.Set("BatchNumber", ValueHelper.vg(nextBatchNumber++));
+				row.Set("AffectedRows", "1");
 				Items.Add(row);
 			}
 		}
@@ -339,8 +339,8 @@ namespace App.Channels
 		{
 			try
 			{
-				int num = int.Parse(((DataRecord)left).Ry("BatchNumber"));
-				int num2 = int.Parse(((DataRecord)right).Ry("BatchNumber"));
+				int num = int.Parse(((DataRecord)left).Get("BatchNumber"));
+				int num2 = int.Parse(((DataRecord)right).Get("BatchNumber"));
 				if (num2 < num)
 				{
 					return 1;
@@ -366,19 +366,19 @@ namespace App.Channels
 		public void Execute(OperationContext context)
 		{
 			Request = context;
-			string text = context.xf("operationname");
-			Parameters = context.Rd();
+			string text = context.GetValue("operationname");
+			Parameters = context.CreateRecord();
 			ValueHelper.SetFaultPaths(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
 			ValueHelper.vU(context.Rj(), Parameters, false);
-			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, (IConnection)context.xz("connection"));
+			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, (IConnection)context.Get("connection"));
 			// If no scope is given, the accounting scope is used.
-			if (ValueHelper.IsNullOrEmpty(Parameters.Ry("scope")))
+			if (ValueHelper.IsNullOrEmpty(Parameters.Get("scope")))
 			{
-				Parameters.WO("scope", "com.intuit.quickbooks.accounting");
+				Parameters.Set("scope", "com.intuit.quickbooks.accounting");
 			}
 			Items.Clear();
 			MarkClientSecretSensitive();
-			((BatchSink)(object)context).Kz(Cache.g(text), Parameters);
+			((BatchSink)(object)context).RunInline(Cache.g(text), Parameters);
 		}
 
 		/// <summary>
@@ -387,14 +387,14 @@ namespace App.Channels
 		/// </summary>
 		private void MarkClientSecretSensitive()
 		{
-			string text = ValueHelper.Coalesce(Parameters.Ry("sensitiveurlparams"), "");
+			string text = ValueHelper.Coalesce(Parameters.Get("sensitiveurlparams"), "");
 			if (text.Length > 0)
 			{
 				text += ",";
 			}
 			text += "client_secret";
-			Parameters.WO("encodingsensitivepostdata", "true");
-			Parameters.WO("sensitiveurlparams", text);
+			Parameters.Set("encodingsensitivepostdata", "true");
+			Parameters.Set("sensitiveurlparams", text);
 		}
 
 		public string GetFormatName()
@@ -422,10 +422,10 @@ namespace App.Channels
 
 		public void Execute(OperationContext context)
 		{
-			Parameters = context.Rd();
+			Parameters = context.CreateRecord();
 			Request = context;
 			ValueHelper.SetFaultPaths(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
-			Connection = (IConnection)context.xz("connection");
+			Connection = (IConnection)context.Get("connection");
 			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, Connection);
 			string text = "";
 			string text2 = "";
@@ -433,12 +433,12 @@ namespace App.Channels
 			string text4 = "";
 			string text5 = "";
 			string text6 = "";
-			Parser = (CData.Sql.SqlParser)context.xz("query");
+			Parser = (CData.Sql.SqlParser)context.Get("query");
 			tableName = Parser.GetStatement().GetTableName();
 			TableInfo = AttributeFormatter.Y(context, tableName, true);
 			for (int i = 0; i < TableInfo.ListExtraInfoNames().Length; i++)
 			{
-				Parameters.WO(ValueHelper.Replace(TableInfo.ListExtraInfoNames()[i], "other:", ""), TableInfo.GetExtraInfo(TableInfo.ListExtraInfoNames()[i]));
+				Parameters.Set(ValueHelper.Replace(TableInfo.ListExtraInfoNames()[i], "other:", ""), TableInfo.GetExtraInfo(TableInfo.ListExtraInfoNames()[i]));
 			}
 			schema = GetTable(Request, tableName);
 			SqlExpression criteria = Parser.GetStatement().GetCriteria();
@@ -490,8 +490,8 @@ namespace App.Channels
 				"Vendor",
 				"JournalCode"
 			});
-			Parameters.WO("reporttype", (context.xf("reporttype") == null) ? TableInfo.GetExtraInfo("other:reporttype") : context.xf("reporttype"));
-			Parameters.WO("PushType", "rows");
+			Parameters.Set("reporttype", (context.GetValue("reporttype") == null) ? TableInfo.GetExtraInfo("other:reporttype") : context.GetValue("reporttype"));
+			Parameters.Set("PushType", "rows");
 			// A DateMacro is used only when neither StartDate nor EndDate is filtered; in that
 			// case any StartDate or EndDate values are not sent.
 			if (!ValueHelper.IsNullOrEmpty(AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "datemacro")) && ValueHelper.IsNullOrEmpty(AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "startdate")) && ValueHelper.IsNullOrEmpty(AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "enddate")))
@@ -500,62 +500,62 @@ namespace App.Channels
 			}
 			if (!ValueHelper.IsNullOrEmpty(text2))
 			{
-				Parameters.WO("EndCreateDate", DateFormatter.F(text2, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("EndCreateDate", DateFormatter.F(text2, false, true).An("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(text3) && !useDateMacro)
 			{
-				Parameters.WO("EndDate", DateFormatter.F(text3, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("EndDate", DateFormatter.F(text3, false, true).An("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(endDueDate))
 			{
-				Parameters.WO("EndDueDate", DateFormatter.F(endDueDate, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("EndDueDate", DateFormatter.F(endDueDate, false, true).An("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(text6))
 			{
-				Parameters.WO("EndModDate", DateFormatter.F(text6, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("EndModDate", DateFormatter.F(text6, false, true).An("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(text))
 			{
-				Parameters.WO("StartCreateDate", DateFormatter.F(text, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("StartCreateDate", DateFormatter.F(text, false, true).An("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(text4) && !useDateMacro)
 			{
-				Parameters.WO("StartDate", DateFormatter.F(text4, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("StartDate", DateFormatter.F(text4, false, true).An("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(startDueDate))
 			{
-				Parameters.WO("StartDueDate", DateFormatter.F(startDueDate, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("StartDueDate", DateFormatter.F(startDueDate, false, true).An("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(text5))
 			{
-				Parameters.WO("StartModDate", DateFormatter.F(text5, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("StartModDate", DateFormatter.F(text5, false, true).An("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(reportDate))
 			{
-				Parameters.WO("ReportDate", DateFormatter.F(reportDate, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("ReportDate", DateFormatter.F(reportDate, false, true).An("yyyy-MM-dd"));
 			}
-			if (!ValueHelper.IsNullOrEmpty(context.xf("Indentation")))
+			if (!ValueHelper.IsNullOrEmpty(context.GetValue("Indentation")))
 			{
-				Parameters.WO("Indentation", context.xf("Indentation"));
+				Parameters.Set("Indentation", context.GetValue("Indentation"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(TableInfo.GetExtraInfo("other:columns")))
 			{
-				Parameters.WO("columns", TableInfo.GetExtraInfo("other:columns"));
+				Parameters.Set("columns", TableInfo.GetExtraInfo("other:columns"));
 			}
-			if (ValueHelper.ToBool(Request.xf("usejson"), false))
+			if (ValueHelper.ToBool(Request.GetValue("usejson"), false))
 			{
-				Parameters.WO("useJson", "true");
+				Parameters.Set("useJson", "true");
 			}
-			if (ValueHelper.ToBool(Request.xf("hasid"), false))
+			if (ValueHelper.ToBool(Request.GetValue("hasid"), false))
 			{
-				Parameters.WO("hasid", "true");
+				Parameters.Set("hasid", "true");
 			}
 			// A start date with no end date gets an end date of today.
-			if (!ValueHelper.IsNullOrEmpty(Parameters.Ry("startdate")) && ValueHelper.IsNullOrEmpty(Parameters.Ry("enddate")))
+			if (!ValueHelper.IsNullOrEmpty(Parameters.Get("startdate")) && ValueHelper.IsNullOrEmpty(Parameters.Get("enddate")))
 			{
-				Parameters.WO("enddate", DateFormatter.Y().An("yyyy-MM-dd"));
+				Parameters.Set("enddate", DateFormatter.Y().An("yyyy-MM-dd"));
 			}
-			((BatchSink)(object)context).Kz(new ReportRequestHandler(), Parameters);
+			((BatchSink)(object)context).RunInline(new ReportRequestHandler(), Parameters);
 		}
 
 		/// <summary>
@@ -567,12 +567,12 @@ namespace App.Channels
 			string[] array = parameterNames;
 			foreach (string text in array)
 			{
-				string text2 = context.xf(text);
+				string text2 = context.GetValue(text);
 				if (filterValues.ContainsKey(text.ToLower()))
 				{
 					text2 = filterValues.k(text.ToLower());
 				}
-				Parameters.WO(text, text2);
+				Parameters.Set(text, text2);
 			}
 		}
 
@@ -680,13 +680,13 @@ namespace App.Channels
 		public void Execute(OperationContext context)
 		{
 			Request = context;
-			Parameters = context.Rd();
+			Parameters = context.CreateRecord();
 			ValueHelper.SetFaultPaths(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
 			ValueHelper.vU(context.Rj(), Parameters, false);
-			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, (IConnection)context.xz("connection"));
-			string text = context.xf("operationname");
+			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, (IConnection)context.Get("connection"));
+			string text = context.GetValue("operationname");
 			Items.Clear();
-			((BatchSink)(object)context).Kz(Cache.g(text), Parameters);
+			((BatchSink)(object)context).RunInline(Cache.g(text), Parameters);
 		}
 
 		public string GetFormatName()
@@ -702,7 +702,7 @@ namespace App.Channels
 		{
 			Initialize(context);
 			// Without a CompanyID the insert fails before any statement is translated.
-			if (!ValueHelper.IsNullOrEmpty(Parameters.Ry("companyid")))
+			if (!ValueHelper.IsNullOrEmpty(Parameters.Get("companyid")))
 			{
 				string tableName = Parser.GetStatement().GetTableName();
 				string operationName = BuildInsertOperation(context, Parser, tableName);
@@ -711,9 +711,9 @@ namespace App.Channels
 				{
 					throw ErrorMessages.CreateError("500", "The ObjectType must be IPPTransaction, IPPEntity, or IPPLineItem", new object[0]);
 				}
-				Parameters.WO("isInsert", "true");
+				Parameters.Set("isInsert", "true");
 				Items.Clear();
-				context.Gp(Cache.g(operationName), Parameters, this);
+				context.RunWith(Cache.g(operationName), Parameters, this);
 				ProcessCounts(false);
 				return;
 			}
@@ -748,7 +748,7 @@ namespace App.Channels
 		/// </summary>
 		public void ProcessRecord(DataRecord row)
 		{
-			row.WO("@affectedrows", "1");
+			row.Set("@affectedrows", "1");
 			Items.Add(row);
 		}
 	}

@@ -17,7 +17,7 @@ namespace App.Channels
 		{
 			Initialize(context);
 			// A blank or missing companyid stops the statement here, before any request is built.
-			bool @as = ValueHelper.IsNullOrEmpty(Parameters.Ry("companyid"));
+			bool @as = ValueHelper.IsNullOrEmpty(Parameters.Get("companyid"));
 			if (@as)
 			{
 				throw ErrorMessages.CreateError("500", "The CompanyID must be specified in order to communicate with QuickBooks Online.");
@@ -28,9 +28,9 @@ namespace App.Channels
 			ErrorSink = Connection.Gz();
 			// CustomBaseURL, when given, is the host; otherwise the UseSandbox flag picks the sandbox
 			// host. realmId is then appended, so the final URL has the form ".../v3/company/{realmId}/batch".
-			batchUrl = !ValueHelper.IsNullOrEmpty(Parameters.Ry("CustomBaseURL")) ? Parameters.Ry("CustomBaseURL") + "/v3/company/" : (ValueHelper.EqualsIgnoreCase(Parameters.Ry("UseSandbox"), "true")) ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/";
-			batchUrl += Parameters.Ry("realmId") + "/batch";
-			requestedEntity = ValueHelper.wJ(Parameters.Ry("entityname"), "EntityName is required for this operation.");
+			batchUrl = !ValueHelper.IsNullOrEmpty(Parameters.Get("CustomBaseURL")) ? Parameters.Get("CustomBaseURL") + "/v3/company/" : (ValueHelper.EqualsIgnoreCase(Parameters.Get("UseSandbox"), "true")) ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/";
+			batchUrl += Parameters.Get("realmId") + "/batch";
+			requestedEntity = ValueHelper.wJ(Parameters.Get("entityname"), "EntityName is required for this operation.");
 			// From here on @as is reused for each branch test, so its earlier meaning is gone.
 			@as = isSelectUpdate;
 			if (@as)
@@ -48,7 +48,7 @@ namespace App.Channels
 					string keyColumn = "";
 					try
 					{
-						DataReader reader = ErrorSink.UC(SqlTable.CreateBuilder(sourceTableName).Build());
+						DataReader reader = ErrorSink.Open(SqlTable.CreateBuilder(sourceTableName).Build());
 						string targetTable = base.Parser.GetUpdate().GetTableName();
 						ColumnMap map = new ColumnMap(reader, base.Parser.GetUpdate().GetSelect().GetColumns(), base.Parser.GetUpdate().GetColumns(), SqlTable.CreateBuilder(targetTable).Build(), Connection);
 						// The key column is the first mapped column named EntityName + "id"; if
@@ -68,35 +68,35 @@ namespace App.Channels
 						int count = 0;
 						foreach (DataRecord row in rows)
 						{
-							DataRecord batchRecord = context.Rd();
+							DataRecord batchRecord = context.CreateRecord();
 							// Every line id in the row is added to lineIds so that the filter
 							// after the branches keeps those lines.
-							for (int index = 0; index < row.RK(LineKey); index++)
+							for (int index = 0; index < row.GetCount(LineKey); index++)
 							{
-								lineIds.Add(row.Wf(LineKey, index));
+								lineIds.Add(row.GetAt(LineKey, index));
 							}
 							// Columns are reset for each row so the translator sees only that
 							// row's values.
 							base.Columns = new SqlCollection<SqlColumn>();
 							RegisterRowColumns(row);
-							Parameters.WO("id", row.Ry(EntityName + "id"));
-							Parameters.WO("isBatchOperation", "false");
+							Parameters.Set("id", row.Get(EntityName + "id"));
+							Parameters.Set("isBatchOperation", "false");
 							// Each id is added with a leading comma; FlushBatch strips the first
 							// character before closing the IN list.
-							idList = idList + ",'" + Parameters.Ry("id") + "'";
+							idList = idList + ",'" + Parameters.Get("id") + "'";
 							count++;
 							translator = new SqlQueryTranslator(base.Columns, true);
 							PrepareRequest();
 							// Sized with "LineId" but the loop bound reads "Lineid"; both must
 							// give the same count or the loop fails.
-							string[] lineValues = new string[Parameters.RK("LineId")];
-							for (int index = 0; index < Parameters.RK("Lineid"); index++)
+							string[] lineValues = new string[Parameters.GetCount("LineId")];
+							for (int index = 0; index < Parameters.GetCount("Lineid"); index++)
 							{
-								lineValues[index] = Parameters.Wf("LineId", index);
+								lineValues[index] = Parameters.GetAt("LineId", index);
 							}
 							// Stores this entity's line ids under its id, so ProcessRecord can
 							// check whether a returned line was one that was asked for.
-							lineIdsById.g(Parameters.Ry("id"), lineValues);
+							lineIdsById.g(Parameters.Get("id"), lineValues);
 							ValueHelper.vU(Parameters, batchRecord, false);
 							batchRecords.Add(batchRecord);
 							// When count reaches BatchSize the batch is sent and counting starts
@@ -130,30 +130,30 @@ namespace App.Channels
 				{
 					try
 					{
-						DataReader reader = ErrorSink.UC(SqlTable.CreateBuilder(sourceTableName).Build());
+						DataReader reader = ErrorSink.Open(SqlTable.CreateBuilder(sourceTableName).Build());
 						// A snapshot of the starting parameters; every row starts again from it so
 						// values from one row never carry into the next.
-						DataRecord baseParameters = context.Rd();
+						DataRecord baseParameters = context.CreateRecord();
 						ValueHelper.vU(Parameters, baseParameters, false);
 						idQuery = "Select * from " + requestedEntity.ToLower() + " Where Id IN (";
 						int count = 0;
-						while (reader.Uq())
+						while (reader.Read())
 						{
-							DataRecord batchRecord = context.Rd();
+							DataRecord batchRecord = context.CreateRecord();
 							// Passing null clears every parameter before the snapshot is copied
 							// back in.
 							Parameters.Rj(null);
 							ValueHelper.vU(baseParameters, Parameters, false);
 							string value = "";
-							foreach (string columnName in reader.UH())
+							foreach (string columnName in reader.GetColumnNames())
 							{
-								value = reader.Uj(reader.UK(columnName));
+								value = reader.GetString(reader.GetOrdinal(columnName));
 								// Blank source values are skipped, so they never overwrite the
 								// target field.
 								@as = ValueHelper.IsNullOrEmpty(value);
 								if (!@as)
 								{
-									Parameters.WO(columnName, value);
+									Parameters.Set(columnName, value);
 									@as = ValueHelper.EqualsIgnoreCase(columnName, "Id");
 									if (@as)
 									{
@@ -227,15 +227,15 @@ namespace App.Channels
 						id = entityId + "|" + collectionId;
 						lineIds.Add(AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), LineKey));
 					}
-					Parameters.WO("id", id);
+					Parameters.Set("id", id);
 					translator = new SqlQueryTranslator();
 					translator.SetTableInfo(TableInfo);
 					PrepareRequest();
 				}
 				// Results collected earlier are cleared so Items holds only this request's output.
 				Items.Clear();
-				Parameters.WO("isNormalUpdate", "true");
-				((BatchSink)(object)context).Gp(QueryProcessorBase.Cache.g(operationName), Parameters, (IBatchContext)this);
+				Parameters.Set("isNormalUpdate", "true");
+				((BatchSink)(object)context).RunWith(QueryProcessorBase.Cache.g(operationName), Parameters, (IBatchContext)this);
 			}
 			// When LineKey is set, lines whose key is blank or not in lineIds are removed; the
 			// first item, at index 0, is always kept.
@@ -246,10 +246,10 @@ namespace App.Channels
 				for (int index = 0; index < Items.Q(); index++)
 				{
 					DataRecord item = Items.w(index);
-					@as = ValueHelper.IsNullOrEmpty(item.Ry(LineKey));
+					@as = ValueHelper.IsNullOrEmpty(item.Get(LineKey));
 					if (!@as)
 					{
-						@as = lineIds.Contains(item.Ry(LineKey));
+						@as = lineIds.Contains(item.Get(LineKey));
 						if (!@as)
 						{
 							@as = index > 0;
@@ -299,8 +299,8 @@ namespace App.Channels
 			translator.SetTableInfo(TableInfo);
 			translator.ExecuteStatement(base.Parser, Parameters, Request, isSelectUpdate);
 			string columns = BuildSelectList(Request, this, "*", tableName);
-			Parameters.WO("includecolumns", columns);
-			Parameters.WO("isUpdate", "true");
+			Parameters.Set("includecolumns", columns);
+			Parameters.Set("isUpdate", "true");
 			bool missing = ValueHelper.IsNullOrEmpty(operationName);
 			if (missing)
 			{
@@ -326,20 +326,20 @@ namespace App.Channels
 				{
 					// A line counts as a match only if its Lineid is among the ids recorded for
 					// its parent entity in Execute.
-					matches = ValueHelper.Ci(lineIdsById.k(record.Ry(EntityName + "id")), record.Ry("Lineid"));
-					@as = ValueHelper.IsNullOrEmpty(record.Ry(LineKey)) || !matches;
+					matches = ValueHelper.Ci(lineIdsById.k(record.Get(EntityName + "id")), record.Get("Lineid"));
+					@as = ValueHelper.IsNullOrEmpty(record.Get(LineKey)) || !matches;
 					if (!@as)
 					{
-						record.WO("Success", "true");
-						record.WO("AffectedRows", "1");
+						record.Set("Success", "true");
+						record.Set("AffectedRows", "1");
 						Items.Add(record);
 					}
 					else
 					{
-						@as = ValueHelper.IsNullOrEmpty(record.Ry(LineKey));
+						@as = ValueHelper.IsNullOrEmpty(record.Get(LineKey));
 						if (@as)
 						{
-							record.WO("AffectedRows", "1");
+							record.Set("AffectedRows", "1");
 							Items.Add(record);
 						}
 					}
@@ -352,13 +352,13 @@ namespace App.Channels
 					if (@as)
 					{
 						ItemList<string> inactiveIds = (ItemList<string>)AttributeFormatter.Gd(AttributeFormatter.cl(Request), "inactiveids");
-						@as = ValueHelper.CG(inactiveIds, record.Ry("id"));
+						@as = ValueHelper.CG(inactiveIds, record.Get("id"));
 						if (@as)
 						{
 							DataRecord failure = ReportFactory.w();
-							failure.WO("id", record.Ry("id"));
-							failure.WO("success", "false");
-							failure.WO("ErrorMessage", "Inactive entitiy cannot be updated.");
+							failure.Set("id", record.Get("id"));
+							failure.Set("success", "false");
+							failure.Set("ErrorMessage", "Inactive entitiy cannot be updated.");
 							Items.Add(failure);
 						}
 						else
@@ -379,9 +379,9 @@ namespace App.Channels
 		}
 		private void SendBatch(string url, OperationContext context)
 		{
-			Parameters.WO("postDataBatch", batchPostData);
-			Parameters.WO("batchUrl", url);
-			Parameters.WO("isBatchOperation", "true");
+			Parameters.Set("postDataBatch", batchPostData);
+			Parameters.Set("batchUrl", url);
+			Parameters.Set("isBatchOperation", "true");
 			QueryProcessorBase.TokenRequest request = new QueryProcessorBase.TokenRequest(context, new UpdateEntityCommand(), Parameters, this);
 			request.Execute();
 		}
@@ -395,7 +395,7 @@ namespace App.Channels
 			if (matched)
 			{
 				name = "qbippUpdateObject";
-				string id = isSelectUpdate ? Parameters.Ry("id") : AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), "id");
+				string id = isSelectUpdate ? Parameters.Get("id") : AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), "id");
 				matched = ValueHelper.IsNullOrEmpty(id);
 				if (matched)
 				{
@@ -408,14 +408,14 @@ namespace App.Channels
 				if (matched)
 				{
 					name = "qbippUpdateObject";
-					string entity = Parameters.Ry("entityname");
-					Parameters.WO("id", isSelectUpdate ? Parameters.Ry(entity + "id") : AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), entity + "id"));
+					string entity = Parameters.Get("entityname");
+					Parameters.Set("id", isSelectUpdate ? Parameters.Get(entity + "id") : AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), entity + "id"));
 					matched = isSelectUpdate;
 					if (!matched)
 					{
-						Parameters.WO("lineid", AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), "lineid"));
+						Parameters.Set("lineid", AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), "lineid"));
 					}
-					Parameters.WO("updateelement", Parameters.Ry("linekey"));
+					Parameters.Set("updateelement", Parameters.Get("linekey"));
 				}
 			}
 			string result = name;
@@ -438,10 +438,10 @@ namespace App.Channels
 			// batch is still built below.
 			try
 			{
-				Parameters.WO("query", idQuery);
-				Parameters.WO("isBatchOperation", "false");
+				Parameters.Set("query", idQuery);
+				Parameters.Set("isBatchOperation", "false");
 				operationName = ResolveOperationName(operationName);
-				Parameters.WO("operationName", operationName);
+				Parameters.Set("operationName", operationName);
 			}
 			catch (Exception)
 			{

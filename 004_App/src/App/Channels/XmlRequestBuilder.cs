@@ -22,17 +22,17 @@ namespace App.Channels {
     protected internal void ConfigureTransport(bool useToken, bool useParameters) {
       string token;
       if (useToken && TokenRequired) {
-        token = Context.xf("token");
+        token = Context.GetValue("token");
         // When parameters are used, the token from the parameters replaces the one from the
         // context.
-        if (useParameters) token = Parameters.Ry("token");
+        if (useParameters) token = Parameters.Get("token");
         if (useParameters)
           Sender = new QuickBooksOAuthContext(Context, Parameters);
         else
           Sender = new QuickBooksOAuthContext(Context);
 
         // A missing token is an error only when no CustomBaseURL is set either.
-        if (ValueHelper.IsNullOrEmpty(token) && ValueHelper.IsNullOrEmpty(Context.xf("CustomBaseURL")))
+        if (ValueHelper.IsNullOrEmpty(token) && ValueHelper.IsNullOrEmpty(Context.GetValue("CustomBaseURL")))
           throw new OperationNotFoundException("A token must be specified.");
       }
       else {
@@ -184,7 +184,7 @@ namespace App.Channels {
                   TreeNode aNodeLineWithId = aNode.ChildNodes.M(0);
                   // Matching by existing Id is skipped when the context marks an insert, so in
                   // that case every row falls through to the next-target or exception branch.
-                  if (!ValueHelper.ToBool(Context.xf("IsInsert"), false) && lNodeLineWithId.Name.Equals(aNodeLineWithId.Name) && lNodeLineWithId.Value.Equals(aNodeLineWithId.Value)) {
+                  if (!ValueHelper.ToBool(Context.GetValue("IsInsert"), false) && lNodeLineWithId.Name.Equals(aNodeLineWithId.Name) && lNodeLineWithId.Value.Equals(aNodeLineWithId.Value)) {
                     MergeNodes(aNode.ChildNodes, lNode.ChildNodes, mode);
                     j = target.Q();
                     match2 = true;
@@ -280,7 +280,7 @@ namespace App.Channels {
       RequestBuilder output = new RequestBuilder();
       /*******************************XMLBuilding START****************************/
       //Includecolumn setting
-      string[] columns = ValueHelper.Split(Parameters.Ry("includecolumns"), ",");
+      string[] columns = ValueHelper.Split(Parameters.Get("includecolumns"), ",");
 
       RequestBuilder sb = new RequestBuilder();
       for (int i = 0; i < columns.Length; i++) {
@@ -292,7 +292,7 @@ namespace App.Channels {
             subEntityPrefix = StringUtil.v(template, 0, template.LastIndexOf("_") + 1);
             template = StringUtil.v(template, template.LastIndexOf("_") + 1, template.Length);
           }
-          columns[i] = BuildColumnList(Context.xf("entityname"), template, subEntityPrefix);
+          columns[i] = BuildColumnList(Context.GetValue("entityname"), template, subEntityPrefix);
         }
         sb.RB(columns[i] + ",");
       }
@@ -320,10 +320,10 @@ namespace App.Channels {
       ColumnList<TreeNode> aggregate = new ColumnList<TreeNode>();
       SafeDictionary<int, ColumnList<TreeNode>> lineitems = new SafeDictionary<int, ColumnList<TreeNode>>();
       //Selecting the field for update or Insert operations in the flatview 
-      for (int j = 0; j < Parameters.RK("property"); j++) {
-        string property = Parameters.Wf("property", j);
-        string propertyvalue = Parameters.Wf("propertyvalue", j);
-        string propertytype = ValueHelper.Coalesce(Parameters.Wf("propertytype", j), "string");
+      for (int j = 0; j < Parameters.GetCount("property"); j++) {
+        string property = Parameters.GetAt("property", j);
+        string propertyvalue = Parameters.GetAt("propertyvalue", j);
+        string propertytype = ValueHelper.Coalesce(Parameters.GetAt("propertytype", j), "string");
 
         if (propertytype.ToUpper().Equals("AGGREGATE")) {
           //For a generic aggregate parse property and readjust value to inlcude inner tags
@@ -388,7 +388,7 @@ namespace App.Channels {
               // Plain updates drop the "#n" suffix and remember n as lineIndex, which
               // MergeAggregate uses to jump to the n-th matching row. Other updates keep "#n" in
               // the path so each index builds its own group until StripIndices runs.
-              if (!useEntities && !ValueHelper.ToBool(Parameters.Ry("isnormalupdate"), false))
+              if (!useEntities && !ValueHelper.ToBool(Parameters.Get("isnormalupdate"), false))
                 modProperty += StringUtil.h(property, property.IndexOf("#"));
               else
                 lineIndex = ValueHelper.ToInt(StringUtil.h(property, property.IndexOf("#") + 1), 0);
@@ -408,7 +408,7 @@ namespace App.Channels {
             MergeAggregate(column, lineItem, property);
           }
           else {
-            if (ValueHelper.ToBool(Parameters.Ry("isnormalupdate"), false) && ValueHelper.StartsWith(property, "Line", true)) {
+            if (ValueHelper.ToBool(Parameters.Get("isnormalupdate"), false) && ValueHelper.StartsWith(property, "Line", true)) {
               // On a normal update, properties for the same line index are collected into one tree
               // and matched later by their Id in MergeLineItem.
               ColumnList<TreeNode> lineItem = lineitems.ContainsKey(lineIndex) ? lineitems.k(lineIndex) : new ColumnList<TreeNode>();
@@ -482,7 +482,7 @@ namespace App.Channels {
       /*******************************XMLBuilding START****************************/
       //settings.IncludeColumns
       RequestBuilder xml = new RequestBuilder();
-      string[] columns = ValueHelper.Split(Parameters.Ry("includecolumns"), ",");
+      string[] columns = ValueHelper.Split(Parameters.Get("includecolumns"), ",");
       RequestBuilder sb = new RequestBuilder();
       for (int i = 0; i < columns.Length; i++) {
         if (columns[i].EndsWith("Aggregate")) {
@@ -493,7 +493,7 @@ namespace App.Channels {
             subEntityPrefix = StringUtil.v(template, 0, template.LastIndexOf("_") + 1);
             template = StringUtil.v(template, template.LastIndexOf("_") + 1, template.Length);
           }
-          columns[i] = BuildColumnList(Parameters.Ry("entityname"), template, subEntityPrefix);
+          columns[i] = BuildColumnList(Parameters.Get("entityname"), template, subEntityPrefix);
         }
         sb.RB(columns[i] + ",");
       }
@@ -515,10 +515,10 @@ namespace App.Channels {
       /*******************************PropBagBuilding START****************************/
       ColumnList<TreeNode> aggregate = new ColumnList<TreeNode>();
       //Selecting the field for update or Insert operations in the flatview 
-      for (int j = 0; j < Parameters.RK("property"); j++) {
-        string property = Parameters.Wf("property", j);
-        string propertyvalue = Parameters.Wf("propertyvalue", j);
-        string propertytype = ValueHelper.Coalesce(Parameters.Wf("propertytype", j), "string");
+      for (int j = 0; j < Parameters.GetCount("property"); j++) {
+        string property = Parameters.GetAt("property", j);
+        string propertyvalue = Parameters.GetAt("propertyvalue", j);
+        string propertytype = ValueHelper.Coalesce(Parameters.GetAt("propertytype", j), "string");
         //Excluding AutoInvoice as it is specific to Aggregate
         if (!ValueHelper.EqualsIgnoreCase(property, "autoinvoice")) {
           if (propertytype.ToUpper().Equals("GUID")) {
@@ -659,7 +659,7 @@ namespace App.Channels {
           }
           else {
             //Verify if the aggregate object is for a line item
-            if (!(Parameters.RK("lineid") > 0 && !lineMatched && !ClaimLineId(aNode.ChildNodes))) {
+            if (!(Parameters.GetCount("lineid") > 0 && !lineMatched && !ClaimLineId(aNode.ChildNodes))) {
               l = aNode.ChildNodes;
               lineMatched = true;
             }
@@ -782,9 +782,9 @@ namespace App.Channels {
     private bool ClaimLineId(ColumnList<TreeNode> nodes) {
       foreach (TreeNode cursor in nodes) {
         if (ValueHelper.EqualsIgnoreCase(cursor.Name, "id")) {
-          for (int i = 0; i < Parameters.RK("lineid"); i++) {
-            if (!SeenIds.Contains(Parameters.Ry("id") + ":" + cursor.Value) && ValueHelper.EqualsIgnoreCase(cursor.Value, Parameters.Wf("lineid", i))) {
-              SeenIds.Add(Parameters.Ry("id") + ":" + cursor.Value);
+          for (int i = 0; i < Parameters.GetCount("lineid"); i++) {
+            if (!SeenIds.Contains(Parameters.Get("id") + ":" + cursor.Value) && ValueHelper.EqualsIgnoreCase(cursor.Value, Parameters.GetAt("lineid", i))) {
+              SeenIds.Add(Parameters.Get("id") + ":" + cursor.Value);
               return true;
             }
           }
@@ -850,7 +850,7 @@ namespace App.Channels {
       /// Errors raised while buffering are stored and rethrown here, after the executor finishes.
       /// </summary>
       public void Complete() {
-        Parser.B();
+        Parser.Close();
 
         if (error != null) {
           throw error;

@@ -132,7 +132,7 @@ namespace App.Channels {
 
     /// <summary>The store of the context's connection (of the context itself when it has none).</summary>
     public static Dictionary<string, object> GetSharedValues(OperationContext context) {
-      object owner = context.xz("connection") ?? context;
+      object owner = context.Get("connection") ?? context;
       return stores.GetValue(owner, k => new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase));
     }
 
@@ -163,7 +163,7 @@ namespace App.Channels {
 
     /// <summary>The connection an operation's HTTP request takes its proxy, firewall and timeout settings from.</summary>
     public static IConnection GetRequestConnection(OperationContext context) {
-      return context.xz("connection") as IConnection;
+      return context.Get("connection") as IConnection;
     }
 
     public static IConnection cN(OperationContext context) {

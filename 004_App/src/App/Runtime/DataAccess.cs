@@ -373,7 +373,7 @@ namespace App.Channels {
 
     /// <summary>An emitted row's value of a name (the readers name values in lower case).</summary>
     static string Emitted(DataRecord record, string name) {
-      return record.Ry(name) ?? record.Ry(name.ToLowerInvariant());
+      return record.Get(name) ?? record.Get(name.ToLowerInvariant());
     }
 
     // ---------------- EXECUTE ----------------
@@ -412,7 +412,7 @@ namespace App.Channels {
       }
       if (names.Count == 0) {
         foreach (DataRecord record in records) {
-          foreach (string attribute in record.RE()) {
+          foreach (string attribute in record.GetNames()) {
             if (attribute.StartsWith("@") || names.Exists(n => n.Equals(attribute, StringComparison.OrdinalIgnoreCase))) continue;
             names.Add(attribute);
             types.Add(ColumnTypeResolver.STRING);
@@ -464,8 +464,8 @@ namespace App.Channels {
     /// </summary>
     List<DataRecord> RunOnce(Type type, SqlParser query, List<KeyValuePair<string, string>> inputs, string tableName, QueryPager pager, string pageToken) {
       DataRecord input = ReportFactory.CreateRecord();
-      foreach (KeyValuePair<string, string> entry in inputs) input.WO(entry.Key, entry.Value);
-      if (pageToken != null) input.WO("rows@next", pageToken);
+      foreach (KeyValuePair<string, string> entry in inputs) input.Set(entry.Key, entry.Value);
+      if (pageToken != null) input.Set("rows@next", pageToken);
       OperationContext context = new OperationContext(input);
       context.SetObject("connection", connection);
       context.SetObject("query", query);

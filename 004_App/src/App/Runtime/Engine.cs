@@ -7,7 +7,7 @@
 // How the data-access layer runs an operation:
 //
 //   DataRecord input = ReportFactory.CreateRecord();          // the operation's input values
-//   input.WO("entityname", "Account");                         // (names are matched in any case)
+//   input.Set("entityname", "Account");                        // (names are matched in any case)
 //   OperationContext context = new OperationContext(input);
 //   context.SetObject("connection", connection);               // IConnection + CData.Sql.IDataConnection
 //   context.SetObject("query", parser);                        // the parsed statement (SqlParser), or null
@@ -16,13 +16,13 @@
 //   context.Run(operation);                                    // operation.Execute(context)
 //   List<DataRecord> rows = context.GetOutputRows();           // every row the operation emitted
 //
-// An operation reads its inputs with xf/GetValue (the input record: Rj/GetParameters), its objects
-// with xz/Get, fills the current output row (Rm, Kp/SetAttribute) and emits it with Rx/CommitRow;
+// An operation reads its inputs with GetValue (the input record: Rj/GetParameters), its objects
+// with Get, fills the current output row (GetCurrentRow, SetAttribute) and emits it with CommitRow;
 // after each emit the current row starts empty again (no names, no values). One operation runs another through the
-// BatchSink members: Gp/ExecuteNext (the other's rows go to an IBatchContext, one ProcessRecord call a
-// row, while it runs), Kz/ExecuteDirect/xH (its rows are emitted as this operation's own) and
-// WS/ExecuteSubquery (its rows are returned). A sub-operation sees the objects and properties of the
-// context it was started from, and the given record as its input. KB/Complete ends an operation with
+// BatchSink members: ExecuteNext (the other's rows go to an IBatchContext, one ProcessRecord call a
+// row, while it runs), ExecuteDirect/xH (its rows are emitted as this operation's own) and
+// ExecuteSubquery (its rows are returned). A sub-operation sees the objects and properties of the
+// context it was started from, and the given record as its input. Complete ends an operation with
 // a message (GetMessages on the outermost context) and emits the outputs set before it.
 using System;
 using System.Collections;
@@ -38,7 +38,7 @@ namespace App.Channels {
     void Execute(OperationContext context);
   }
 
-  /// <summary>Receives the rows of an operation another operation runs for it (BatchSink.Gp), one at a time.</summary>
+  /// <summary>Receives the rows of an operation another operation runs for it (BatchSink.RunWith), one at a time.</summary>
   internal partial interface IBatchContext {
     void ProcessRecord(DataRecord record);
   }
@@ -54,18 +54,12 @@ namespace App.Channels {
     /// <summary>Runs the operation with parameters as its input and returns the rows it emitted.</summary>
     public abstract DataRecord[] RunAndCollect(IExecutable operation, DataRecord parameters);
 
-    public void Gp(IExecutable operation, DataRecord parameters, IBatchContext receiver) { RunWith(operation, parameters, receiver); }
-
     /// <summary>As RunWith; callerInput is the calling operation's own input the parameters were made from.</summary>
     public void Execute(IExecutable operation, DataRecord parameters, IBatchContext receiver, DataRecord callerInput) { RunWith(operation, parameters, receiver); }
 
     public void ExecuteNext(IExecutable operation, DataRecord parameters, IBatchContext receiver) { RunWith(operation, parameters, receiver); }
 
-    public void Kz(IExecutable operation, DataRecord parameters) { RunInline(operation, parameters); }
-
     public void ExecuteDirect(IExecutable operation, DataRecord parameters) { RunInline(operation, parameters); }
-
-    public DataRecord[] WS(IExecutable operation, DataRecord parameters) { return RunAndCollect(operation, parameters); }
   }
 
   /// <summary>
@@ -110,7 +104,7 @@ namespace App.Channels {
     /// <summary>The rows emitted so far (outermost context).</summary>
     public List<DataRecord> GetOutputRows() { return output; }
 
-    /// <summary>The messages operations added (KB), on the outermost context.</summary>
+    /// <summary>The messages operations added (Complete), on the outermost context.</summary>
     public List<string> GetMessages() { return parent != null ? parent.GetMessages() : messages; }
 
     // ---- read by the operation
@@ -122,8 +116,6 @@ namespace App.Channels {
       return parent != null ? parent.Get(name) : null;
     }
 
-    public object xz(string name) { return Get(name); }
-
     /// <summary>The operation's input record.</summary>
     public DataRecord GetParameters() { return input; }
 
@@ -134,17 +126,11 @@ namespace App.Channels {
     /// <summary>An input value (the first when it has several), or null.</summary>
     public string GetValue(string name) { return input.Get(name); }
 
-    public string xf(string name) { return GetValue(name); }
-
     /// <summary>How many values an input has.</summary>
     public int GetValueCount(string name) { return input.GetCount(name); }
 
-    public int xE(string name) { return GetValueCount(name); }
-
     /// <summary>The index-th value of an input.</summary>
     public string GetValueAt(string name, int index) { return input.GetAt(name, index); }
-
-    public string KH(string name, int index) { return GetValueAt(name, index); }
 
     /// <summary>The statement's properties (e.g. "tableName").</summary>
     public DataRecord GetProperties() { return properties; }
@@ -154,14 +140,10 @@ namespace App.Channels {
     /// <summary>A new empty record.</summary>
     public DataRecord CreateRecord() { return new DataRecord(); }
 
-    public DataRecord Rd() { return CreateRecord(); }
-
     // ---- output
 
     /// <summary>The row being filled; emitted by CommitRow.</summary>
     public DataRecord GetCurrentRow() { return current; }
-
-    public DataRecord Rm() { return GetCurrentRow(); }
 
     /// <summary>Sets a value of the current output row; a name ending in '#' adds one more value to that name.</summary>
     public void SetAttribute(string name, string value) {
@@ -171,8 +153,6 @@ namespace App.Channels {
       } else current.Set(name, value);
     }
 
-    public void Kp(string name, string value) { SetAttribute(name, value); }
-
     /// <summary>Emits the current row and starts an empty one (detached as the emitted one was).</summary>
     public void CommitRow() {
       DataRecord row = current;
@@ -180,8 +160,6 @@ namespace App.Channels {
       current.SetDetached(row.IsDetached());
       emit(row);
     }
-
-    public void Rx() { CommitRow(); }
 
     /// <summary>
     /// Ends the operation's output with a message for the caller (e.g. "Schema: X.rsd", "The schema ...
@@ -192,8 +170,6 @@ namespace App.Channels {
       GetMessages().Add(string.IsNullOrEmpty(title) ? text : title + ": " + text);
       if (current.GetNames().Length > 0) CommitRow();
     }
-
-    public void KB(string title, string text) { Complete(title, text); }
 
     // ---- running other operations
 
@@ -237,8 +213,6 @@ namespace App.Channels {
       return index is int ? (int)index : -1;
     }
 
-    public int RR(string name) { return IndexOf(name); }
-
     /// <summary>The names that hold a value, in the table's order.</summary>
     public string[] GetNames() {
       List<string> names = new List<string>();
@@ -249,8 +223,6 @@ namespace App.Channels {
       }
       return names.ToArray();
     }
-
-    public string[] RE() { return GetNames(); }
 
     public string[] GetColumnNames() { return GetNames(); }
 
@@ -298,17 +270,11 @@ namespace App.Channels {
 
     public string GetValue(string name) { return Get(name); }
 
-    public string Ry(string name) { return Get(name); }
-
     /// <summary>The (first) value at a value index as text, or null.</summary>
     public string Get(int index) { return GetAt(index, 0); }
 
-    public string Ry(int index) { return Get(index); }
-
     /// <summary>The index-th value of a name as text, or null.</summary>
     public string GetAt(string name, int index) { return GetAt(IndexOf(name), index); }
-
-    public string Wf(string name, int index) { return GetAt(name, index); }
 
     /// <summary>How many values a name has (0 when it has none).</summary>
     public int GetCount(string name) {
@@ -317,8 +283,6 @@ namespace App.Channels {
       IRowValues list = slot as IRowValues;
       return list != null ? list.Count() : 1;
     }
-
-    public int RK(string name) { return GetCount(name); }
 
     string GetAt(int slotIndex, int index) {
       object slot = Slot(slotIndex);
@@ -338,8 +302,6 @@ namespace App.Channels {
 
     public void SetValue(string name, string value) { Set(name, value); }
 
-    public void WO(string name, string value) { Set(name, value); }
-
     /// <summary>Sets the index-th value of a name; index equal to the count adds one more value.</summary>
     public void SetAt(string name, string value, int index) {
       int slotIndex = Allocate(name);
@@ -354,8 +316,6 @@ namespace App.Channels {
       while (list.Count() <= index) list.Add(null);
       list.Set(value, index);
     }
-
-    public void UA(string name, string value, int index) { SetAt(name, value, index); }
 
     /// <summary>Removes a name's values (null: all names); a shared name table is not changed.</summary>
     public void Remove(string name) {
@@ -401,29 +361,17 @@ namespace App.Channels {
     /// <summary>The name table (name to value index).</summary>
     public AttributeTable GetAttributes() { return attributes; }
 
-    public AttributeTable RO() { return GetAttributes(); }
-
     public void SetAttributes(AttributeTable table) { attributes = table ?? new AttributeTable(); }
-
-    public void Rd(AttributeTable table) { SetAttributes(table); }
 
     /// <summary>The value list.</summary>
     public IRowValues GetValues() { return values; }
 
-    public IRowValues Rq() { return GetValues(); }
-
     public void SetValues(IRowValues list) { values = list ?? new IRowValues(); }
-
-    public void Rx(IRowValues list) { SetValues(list); }
 
     /// <summary>Whether the record holds a row of its own (not the reader's current row).</summary>
     public bool IsDetached() { return detached; }
 
-    public bool Rf() { return IsDetached(); }
-
     public void SetDetached(bool value) { detached = value; }
-
-    public void RL(bool value) { SetDetached(value); }
   }
 
   /// <summary>The values of a row, or the several values of one name (a list of objects).</summary>
@@ -501,8 +449,6 @@ namespace App.Channels {
     public DataReader Open(SqlTable table) {
       return new DataReader(new DataTable(table.GetName()));
     }
-
-    public DataReader UC(SqlTable table) { return Open(table); }
   }
 
   // ---- logging (ForwardingLogger writes through a LogTarget)
@@ -635,7 +581,7 @@ namespace App.Channels {
   internal class QuickBooksBatchWriter : QueryProcessorBase, IExecutable, IBatchContext {
     public void Execute(OperationContext context) {
       Initialize(context);
-      if (ValueHelper.IsNullOrEmpty(Parameters.Ry("companyid"))) {
+      if (ValueHelper.IsNullOrEmpty(Parameters.Get("companyid"))) {
         throw ErrorMessages.CreateError("500", "The CompanyID must be specified in order to communicate with QuickBooks Online.", new object[0]);
       }
       string tableName = Parser.GetStatement().GetTableName();
@@ -648,15 +594,15 @@ namespace App.Channels {
         translator.SetContext(ErrorSink);
       }
       translator.ExecuteStatement(Parser, Parameters, context, false);
-      Parameters.WO("isInsert", "true");
+      Parameters.Set("isInsert", "true");
       Items.Clear();
-      context.Gp(Cache.g("qbippAddObject"), Parameters, this);
+      context.RunWith(Cache.g("qbippAddObject"), Parameters, this);
       ProcessCounts(false);
     }
 
     /// <summary>Each returned row stands for one inserted record.</summary>
     public void ProcessRecord(DataRecord row) {
-      row.WO("@affectedrows", "1");
+      row.Set("@affectedrows", "1");
       Items.Add(row);
     }
   }

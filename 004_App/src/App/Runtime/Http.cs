@@ -63,7 +63,7 @@ namespace App.Channels {
     /// <summary>Takes the timeout, proxy and logger of the connection (else the record's timeout).</summary>
     public HttpRequest(DataRecord record, IConnection connection) {
       string timeout = connection != null ? connection.GetConnectionProperty("Timeout") : null;
-      if (string.IsNullOrEmpty(timeout) && record != null) timeout = record.Ry("timeout");
+      if (string.IsNullOrEmpty(timeout) && record != null) timeout = record.Get("timeout");
       if (!string.IsNullOrEmpty(timeout)) Timeout = ValueHelper.ToInt(timeout, Timeout);
       if (connection == null) return;
       Logger = connection.GetLogger();
@@ -86,7 +86,6 @@ namespace App.Channels {
       if (name.Trim().Equals("UserAgent", StringComparison.OrdinalIgnoreCase)) UserAgent = value;
     }
 
-    public void wf(string setting) { Configure(setting); }
     public void r(string accept) { Accept = accept; }
     public void wv(string contentType) { ContentType = contentType; }
     public void ww(string authorization) { Authorization = authorization; }
@@ -181,7 +180,7 @@ namespace App.Channels {
         while ((n = s.Read(buffer, 0, buffer.Length)) > 0) {
           byte[] chunk = new byte[n];
           Array.Copy(buffer, chunk, n);
-          if (request.Output != null) request.Output.xx(chunk);
+          if (request.Output != null) request.Output.WriteAll(chunk);
           else if (chunks != null) chunks.OnBinaryChunk(1, offset, n, chunk);
           offset += n;
         }
@@ -195,9 +194,7 @@ namespace App.Channels {
     public void b(IAuthHandler handler) { SetHandler(handler); }
     public void r(string text) { SetBody(text); }
     public void Y(byte[] data) { SetBody(data); }
-    public void d() { Get(); }
     public void M() { Post(); }
-    public void B() { Close(); }
     public int T() { return StatusCode; }
     public AttributeTable l() { return ResponseHeaders; }
     /// <summary>The logger the readers of the response write to.</summary>
@@ -476,7 +473,6 @@ namespace App.Channels {
       return true;
     }
 
-    public void yd() { Run(); }
     public ItemList<RateLimitException> Y() { return errors; }
   }
 }

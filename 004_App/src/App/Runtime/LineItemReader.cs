@@ -214,7 +214,6 @@ namespace App.Channels {
     public void w(IReportSink sink) { SetSink(sink); }
     public void v(object source) { SetResponseSource(source); }
     public void D(ItemList<string> paths) { SetPushPaths(paths); }
-    public void SG(AttributeTable rowColumns, string path, bool push) { Start(rowColumns, path, push); }
     public void g(string textSoFar) { Receive(textSoFar); }
     public void F() { Finish(); }
   }

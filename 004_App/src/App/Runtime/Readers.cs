@@ -105,11 +105,6 @@ namespace App.Channels {
       }
       return Convert.ToString(value, System.Globalization.CultureInfo.InvariantCulture);
     }
-
-    public bool Uq() { return Read(); }
-    public string[] UH() { return GetColumnNames(); }
-    public int UK(string name) { return GetOrdinal(name); }
-    public string Uj(int index) { return GetString(index); }
   }
 
   /// <summary>Reads the rows of a temp table (#TEMP...) into records, as the statements that insert
@@ -120,7 +115,7 @@ namespace App.Channels {
     /// the rows themselves are the whole temp table. withNulls keeps null values as empty
     /// strings.</summary>
     public static DataRecord[] ReadRows(ErrorHandler2 handler, string tempTable, string column, string childTable, bool skipEmpty, bool withNulls) {
-      DataReader reader = handler.UC(CData.Sql.SqlTable.CreateBuilder(tempTable).Build());
+      DataReader reader = handler.Open(CData.Sql.SqlTable.CreateBuilder(tempTable).Build());
       List<DataRecord> records = new List<DataRecord>();
       if (reader == null) {
         return records.ToArray();
@@ -136,7 +131,7 @@ namespace App.Channels {
           if (value == null || (skipEmpty && value.Length == 0)) {
             continue;
           }
-          record.WO(names[i], value);
+          record.Set(names[i], value);
         }
         records.Add(record);
       }
@@ -211,7 +206,5 @@ namespace App.Channels {
         Write(data, 0, data.Length);
       }
     }
-
-    public void xx(byte[] data) { WriteAll(data); }
   }
 }

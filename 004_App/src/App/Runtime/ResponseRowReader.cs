@@ -156,12 +156,12 @@ namespace App.Channels {
             sink.ProcessResults(done);
           }
         } else {
-          Fill(context.Rm(), values);
+          Fill(context.GetCurrentRow(), values);
           sink.ProcessRow(context);
         }
       } else if (pushToContext && !collectOnly) {
-        Fill(context.Rm(), values);
-        context.Rx();
+        Fill(context.GetCurrentRow(), values);
+        context.CommitRow();
       } else {
         records.Add(NewRecord(values));
       }
@@ -174,9 +174,9 @@ namespace App.Channels {
     }
 
     private void Fill(DataRecord record, IRowValues values) {
-      record.RL(true);
-      record.Rd(columns);
-      record.Rx(values);
+      record.SetDetached(true);
+      record.SetAttributes(columns);
+      record.SetValues(values);
     }
 
     /// <summary>The value index of a column name in the shared table, added at the end when new.</summary>

@@ -188,9 +188,6 @@ namespace App.Channels {
     }
 
     public void k(bool value) { SetPushToContext(value); }
-    public void kg(bool value) { SetIndexArrays(value); }
-    public void kk(bool value) { SetIncludeNulls(value); }
-    public void kv(bool value) { SetCollectOnly(value); }
     public void D(bool value) { SetLowerCaseNames(value); }
     public void X(string rootName) { SetRootName(rootName); }
     public void Y(IReportSink sink) { SetSink(sink); }

@@ -342,7 +342,7 @@ namespace App.Channels {
     /// <summary>The Location of a connection (IConnection, IDataConnection), an OperationContext's connection, or the text itself.</summary>
     internal static string LocationOf(object source) {
       var ctx = source as OperationContext;
-      if (ctx != null) source = ctx.xz("connection");
+      if (ctx != null) source = ctx.Get("connection");
       var c = source as IConnection;
       if (c != null) return c.GetConnectionProperty("Location");
       var d = source as IDataConnection;
@@ -352,7 +352,7 @@ namespace App.Channels {
 
     static void NamesOf(object source, out string catalog, out string schema) {
       var ctx = source as OperationContext;
-      if (ctx != null) source = ctx.xz("connection");
+      if (ctx != null) source = ctx.Get("connection");
       catalog = null; schema = null;
       var c = source as IConnection;
       if (c != null) { catalog = c.GetCatalogName(); schema = c.GetSchemaName(); return; }

@@ -431,8 +431,8 @@ namespace App.Channels
 			DataRecord input = context == null ? null : context.Rj();
 			StringBuilder sb = new StringBuilder(label ?? "input");
 			if (input != null) {
-				foreach (string name in input.RE()) {
-					sb.Append(' ').Append(name).Append('=').Append(input.Ry(name));
+				foreach (string name in input.GetNames()) {
+					sb.Append(' ').Append(name).Append('=').Append(input.Get(name));
 				}
 			}
 			System.Diagnostics.Debug.WriteLine(sb.ToString());
@@ -449,11 +449,11 @@ namespace App.Channels
 			if (source == null || target == null) {
 				return;
 			}
-			foreach (string name in source.RE()) {
-				int offset = append ? target.RK(name) : 0;
-				int count = source.RK(name);
+			foreach (string name in source.GetNames()) {
+				int offset = append ? target.GetCount(name) : 0;
+				int count = source.GetCount(name);
 				for (int i = 0; i < count; i++) {
-					target.UA(name, source.Wf(name, i), offset + i);
+					target.SetAt(name, source.GetAt(name, i), offset + i);
 				}
 			}
 		}
@@ -461,7 +461,7 @@ namespace App.Channels
 		/// <summary>The record's names joined with ",": says which entity a record's columns come from.</summary>
 		public static string GetRecordKey(DataRecord record)
 		{
-			return record == null ? "" : string.Join(",", record.RE());
+			return record == null ? "" : string.Join(",", record.GetNames());
 		}
 
 		/// <summary>
@@ -476,7 +476,7 @@ namespace App.Channels
 			PutAll(parameters, "errormessagepaths", errorMessagePaths);
 			PutAll(parameters, "throttleerrorcodes", throttleCodes);
 			if (throttleMatch != null) {
-				parameters.WO("throttlematch", throttleMatch);
+				parameters.Set("throttlematch", throttleMatch);
 			}
 		}
 
@@ -491,7 +491,7 @@ namespace App.Channels
 				return;
 			}
 			for (int i = 0; i < values.Length; i++) {
-				record.UA(name, values[i], i);
+				record.SetAt(name, values[i], i);
 			}
 		}
 

@@ -953,7 +953,7 @@ namespace System.Data.CData.QuickBooksOnline {
         /// are recreated empty the next time they are used.
         /// </summary>
         public override void Clear() {
-            PropertyManagerInternal.SUW(); _undocumentedProperties = null; _userInputProperties = null;
+            PropertyManagerInternal.ResetDefaults(); _undocumentedProperties = null; _userInputProperties = null;
         }
 
         /// <summary>
@@ -963,7 +963,7 @@ namespace System.Data.CData.QuickBooksOnline {
         public override System.Collections.ICollection Keys {
             get {
                 if (_validKeyWords == null) {
-                    List<string> validKeyWords = PropertyManagerInternal.SUj();
+                    List<string> validKeyWords = PropertyManagerInternal.GetSettingNames();
                     _validKeyWords = new ReadOnlyCollection<string>(validKeyWords.ToArray());
                 }
                 return _validKeyWords;
@@ -975,7 +975,7 @@ namespace System.Data.CData.QuickBooksOnline {
         /// removal. The base entry is removed before the manager is asked.
         /// </summary>
         public override bool Remove(string key) {
-            if (base.Remove(key) && PropertyManagerInternal.SnI(key)) {
+            if (base.Remove(key) && PropertyManagerInternal.ResetSetting(key)) {
                 return true;
             }
             return false;
@@ -986,7 +986,7 @@ namespace System.Data.CData.QuickBooksOnline {
         /// the base dictionary holds no entry for them.
         /// </summary>
         public override bool ContainsKey(string keyword) {
-            if (PropertyManagerInternal.SnT(keyword)) {
+            if (PropertyManagerInternal.IsKnownSetting(keyword)) {
                 return true;
             }
             return base.ContainsKey(keyword);
@@ -1055,7 +1055,7 @@ namespace System.Data.CData.QuickBooksOnline {
 		public override bool TryGetValue(string key, out object value) {
 			key = regex.Replace(key, string.Empty).ToLowerInvariant();
 			value = null;
-			if (PropertyManagerInternal.Tz(key, out value)) {
+			if (PropertyManagerInternal.TryGetSetting(key, out value)) {
 				return true;
 			} else if (ProviderUndocumentedPropertyList.Contains(key)) {
 				if (UndocumentedProperties.ContainsKey(key)) {
@@ -1130,10 +1130,10 @@ namespace System.Data.CData.QuickBooksOnline {
 		/// </summary>
 		private bool TrySetValue(string key, object value) {
 			key = regex.Replace(key, string.Empty).ToLowerInvariant();
-			if (PropertyManagerInternal.EV(key, value)) {
+			if (PropertyManagerInternal.TrySetSetting(key, value)) {
 				// The manager maps the normalized key to the name used for storage, and that name
 				// is then passed to SetValue.
-				string fixedKey = PropertyManagerInternal.SnE(key);
+				string fixedKey = PropertyManagerInternal.GetCanonicalName(key);
 				// If this check matches the mapped name, the value is not stored in the base
 				// dictionary, even though the manager has already accepted it.
 				if (ValueHelper.IsNullOrEmpty(fixedKey)) {
