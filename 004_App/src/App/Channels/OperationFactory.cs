@@ -15,96 +15,82 @@ namespace App.Channels
 		public IExecutable ResolveOperation(string operationName)
 		{
 			IExecutable operation = null;
-			bool matched = operationName.StartsWith("qbipp");
-			if (matched)
+			if (operationName.StartsWith("qbipp"))
 			{
-				matched = operationName.Equals("qbippAddObject");
-				if (matched)
+				if (operationName.Equals("qbippAddObject"))
 				{
 					operation = new XmlCreateOperation();
 				}
 				else
 				{
-					matched = operationName.Equals("qbippAddJsonObject");
-					if (matched)
+					if (operationName.Equals("qbippAddJsonObject"))
 					{
 						operation = new TaxCodeJsonOperation();
 					}
 					else
 					{
-						matched = operationName.Equals("qbippAuth");
-						if (matched)
+						if (operationName.Equals("qbippAuth"))
 						{
 							operation = new OAuthAuthorizeOperation();
 						}
 						else
 						{
-							matched = operationName.Equals("qbippDeleteObject");
-							if (matched)
+							if (operationName.Equals("qbippDeleteObject"))
 							{
 								operation = new DeleteOperation();
 							}
 							else
 							{
-								matched = operationName.Equals("qbippDisconnect");
-								if (matched)
+								if (operationName.Equals("qbippDisconnect"))
 								{
 									operation = new DisconnectOperation();
 								}
 								else
 								{
-									matched = operationName.Equals("qbippGetObject");
-									if (matched)
+									if (operationName.Equals("qbippGetObject"))
 									{
 										operation = new QueryOperation();
 									}
 									else
 									{
-										matched = operationName.Equals("qbippGetUserAuthorizationURL");
-										if (matched)
+										if (operationName.Equals("qbippGetUserAuthorizationURL"))
 										{
 											operation = new OAuthUrlHandler();
 										}
 										else
 										{
-											matched = operationName.Equals("qbippUpdateObject");
-											if (matched)
+											if (operationName.Equals("qbippUpdateObject"))
 											{
 												operation = new UpdateEntityCommand();
 											}
 											else
 											{
-												matched = operationName.Equals("qbippUploadAttachment");
-												if (matched)
+												if (operationName.Equals("qbippUploadAttachment"))
 												{
 													operation = new UploadAttachmentCommand();
 												}
 												else
 												{
 													// Attachments and notes share one download handler.
-													matched = operationName.Equals("qbippDownloadAttachment") || operationName.Equals("qbippDownloadNote");
-													if (matched)
+													if (operationName.Equals("qbippDownloadAttachment") || operationName.Equals("qbippDownloadNote"))
 													{
 														operation = new AttachmentDownloadOperation();
 													}
 													else
 													{
-														matched = operationName.Equals("qbippDownloadPDF");
-														if (matched)
+														if (operationName.Equals("qbippDownloadPDF"))
 														{
 															operation = new PdfDownloadOperation();
 														}
 														else
 														{
-															matched = operationName.Equals("qbippVoidInvoice");
-															if (matched)
+															if (operationName.Equals("qbippVoidInvoice"))
 															{
 																operation = new VoidInvoiceCommand();
 															}
 															else
 															{
-																matched = operationName.Equals("qbippSendInvoice");
-																if (matched)
+																if (operationName.Equals("qbippSendInvoice"))
 																{
 																	operation = new SendInvoiceCommand();
 																}
@@ -121,8 +107,7 @@ namespace App.Channels
 					}
 				}
 			}
-			matched = operation == null;
-			if (matched)
+			if (operation == null)
 			{
 				throw new OperationNotFoundException("Unable to resolve an operation for " + operationName + ".");
 			}

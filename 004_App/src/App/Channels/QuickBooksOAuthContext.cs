@@ -23,26 +23,22 @@ namespace App.Channels
       this.Hp(ValueHelper.ToBool(context.GetValue("iscdataapp"), false));
       String scope = Settings.Get("scope");
       String authMode;
-      bool isEmpty = ValueHelper.IsNullOrEmpty(scope);
-      if (!isEmpty) {
+      if (!ValueHelper.IsNullOrEmpty(scope)) {
         authParams.M("scope", scope);
       }
       authParams.M("state", ValueHelper.Coalesce(Settings.Get("state"), ValueHelper.SC()));
       this.gt(authParams);
-      isEmpty = ValueHelper.IsNullOrEmpty(Settings.Get("auth_url"));
-      if (!isEmpty) {
+      if (!ValueHelper.IsNullOrEmpty(Settings.Get("auth_url"))) {
         this.i(Settings.Get("auth_url"));
       }
       else {
         this.i(ValueHelper.IsNullOrEmpty(context.GetValue("CustomBaseURL")) ? "https://appcenter.intuit.com/connect/oauth2" : context.GetValue("CustomBaseURL") + "/connect/oauth2");
       }
-      isEmpty = ValueHelper.IsNullOrEmpty(Settings.Get("callback_url"));
-      if (!isEmpty) {
+      if (!ValueHelper.IsNullOrEmpty(Settings.Get("callback_url"))) {
         this.a(Settings.Get("callback_url"));
       }
       authMode = ValueHelper.Coalesce(Settings.Get("authmode"), "Web").ToUpper();
-      isEmpty = authMode.Equals("APP");
-      if (!isEmpty) {
+      if (!authMode.Equals("APP")) {
         this.e(Settings.Get("token"));
         this.HH(Settings.Get("refresh_token"));
         this.J(Settings.Get("verifier"));
@@ -64,26 +60,22 @@ namespace App.Channels
       this.Hp(ValueHelper.ToBool(context.GetValue("iscdataapp"), false));
       String scope = context.GetValue("scope");
       String authMode;
-      bool isEmpty = ValueHelper.IsNullOrEmpty(scope);
-      if (!isEmpty) {
+      if (!ValueHelper.IsNullOrEmpty(scope)) {
         authParams.M("scope", scope);
       }
       authParams.M("state", ValueHelper.Coalesce(context.GetValue("state"), ValueHelper.SC()));
       this.gt(authParams);
-      isEmpty = ValueHelper.IsNullOrEmpty(context.GetValue("auth_url"));
-      if (!isEmpty) {
+      if (!ValueHelper.IsNullOrEmpty(context.GetValue("auth_url"))) {
         this.i(context.GetValue("auth_url"));
       }
       else {
         this.i(ValueHelper.IsNullOrEmpty(context.GetValue("CustomBaseURL")) ? "https://appcenter.intuit.com/connect/oauth2" : context.GetValue("CustomBaseURL") + "/connect/oauth2");
       }
-      isEmpty = ValueHelper.IsNullOrEmpty(context.GetValue("callback_url"));
-      if (!isEmpty) {
+      if (!ValueHelper.IsNullOrEmpty(context.GetValue("callback_url"))) {
         this.a(context.GetValue("callback_url"));
       }
       authMode = ValueHelper.Coalesce(context.GetValue("authmode"), "Web").ToUpper();
-      isEmpty = authMode.Equals("APP");
-      if (!isEmpty) {
+      if (!authMode.Equals("APP")) {
         this.e(context.GetValue("token"));
         this.HH(context.GetValue("refresh_token"));
         this.J(context.GetValue("verifier"));
@@ -112,8 +104,7 @@ namespace App.Channels
       String query = "";
       RequestBuilder builder;
       System.Collections.DictionaryEntry entry;
-      bool skip = parameters == null || parameters.s() == 0;
-      if (!skip) {
+      if (!(parameters == null || parameters.s() == 0)) {
         builder = new RequestBuilder();
         System.Collections.IDictionaryEnumerator enumerator = parameters.GetEnumerator();
         try {
@@ -125,21 +116,18 @@ namespace App.Channels
           }
         } finally {
           System.IDisposable disposable = (System.Object)enumerator as System.IDisposable;
-          skip = disposable == null;
-          if (!skip) {
+          if (!(disposable == null)) {
             disposable.Dispose();
           }
         }
         query = StringUtil.c(builder, 0, builder.w() - 1);
       }
       url += query.Length > 0 ? "?" + query : "";
-      skip = ValueHelper.IsNullOrEmpty(content);
-      if (!skip) {
+      if (!ValueHelper.IsNullOrEmpty(content)) {
         capture.Parser.r(content);
       }
       method = method.ToUpper();
-      skip = !authorize;
-      if (!skip) {
+      if (authorize) {
         capture.Stream.ww(UrlBuilder.r(this, method, url));
       }
       capture.Stream.TS(url);
@@ -151,33 +139,27 @@ namespace App.Channels
       RateLimitException rateLimit;
       int retryAfter;
       String result;
-      bool skip;
       try {
-        skip = !ValueHelper.EqualsIgnoreCase(method, "GET");
-        if (!skip) {
+        if (ValueHelper.EqualsIgnoreCase(method, "GET")) {
           capture.Parser.Get();
         }
         else {
-          skip = !method.Equals("POST");
-          if (!skip) {
+          if (method.Equals("POST")) {
             capture.Parser.M();
           }
         }
       } catch (LoggingException ex) {
         responseText = capture.GetText();
-        skip = !(capture.Parser.T() == 429);
-        if (!skip) {
+        if (capture.Parser.T() == 429) {
           rateLimit = new RateLimitException("429", "Retry this request");
           retryAfter = ValueHelper.ToInt((String)capture.Parser.l().c((Object)"retry-after"), 60) * 1000;
           rateLimit.u(retryAfter);
           throw rateLimit;
         }
-        skip = (capture.Parser.T() != 500) || ValueHelper.IsNullOrEmpty(responseText);
-        if (!skip) {
+        if (!((capture.Parser.T() != 500) || ValueHelper.IsNullOrEmpty(responseText))) {
           throw new LoggingException("QuickBooksOAuthContext", ex.GetMessage() + ": " + responseText);
         }
-        skip = ((capture.Parser.T() != 403) || !ValueHelper.Contains(responseText, "ApplicationAuthorizationFailed", true)) && ((capture.Parser.T() != 401) || (!ValueHelper.Contains(responseText, "Token expired", true) && !ValueHelper.Contains(responseText, "AuthenticationFailed", true)));
-        if (!skip) {
+        if (!(((capture.Parser.T() != 403) || !ValueHelper.Contains(responseText, "ApplicationAuthorizationFailed", true)) && ((capture.Parser.T() != 401) || (!ValueHelper.Contains(responseText, "Token expired", true) && !ValueHelper.Contains(responseText, "AuthenticationFailed", true))))) {
           throw new AuthException("QuickBooksOAuthContext", ex.GetMessage() + ": " + responseText);
         }
         throw;

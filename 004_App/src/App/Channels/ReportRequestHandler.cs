@@ -48,247 +48,199 @@ namespace App.Channels
 			ColumnList<ColumnDefinition> definitions;
 			int childIndex;
 			int index;
-			bool flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Account"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Account")))
 			{
 				parameters.M("account", ValueHelper.vB(Context.GetValue("Account")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("AccountType"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("AccountType")))
 			{
 				parameters.M("account_type", ValueHelper.vB(Context.GetValue("AccountType")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("AccountingMethod"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("AccountingMethod")))
 			{
 				parameters.M("accounting_method", ValueHelper.vB(Context.GetValue("AccountingMethod")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("AgingMethod"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("AgingMethod")))
 			{
 				parameters.M("aging_method", ValueHelper.vB(Context.GetValue("AgingMethod")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("AgingPeriod"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("AgingPeriod")))
 			{
 				parameters.M("aging_period", ValueHelper.vB(Context.GetValue("AgingPeriod")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("APPaid"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("APPaid")))
 			{
 				parameters.M("appaid", ValueHelper.vB(Context.GetValue("APPaid")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("ARPaid"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("ARPaid")))
 			{
 				parameters.M("arpaid", ValueHelper.vB(Context.GetValue("ARPaid")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("BothAmount"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("BothAmount")))
 			{
 				parameters.M("bothamount", ValueHelper.vB(Context.GetValue("BothAmount")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Class"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Class")))
 			{
 				parameters.M("class", ValueHelper.vB(Context.GetValue("Class")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Cleared"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Cleared")))
 			{
 				parameters.M("cleared", ValueHelper.vB(Context.GetValue("Cleared")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Columns"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Columns")))
 			{
 				parameters.M("columns", ValueHelper.vB(Context.GetValue("Columns")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("CreateDateMacro"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("CreateDateMacro")))
 			{
 				parameters.M("createdate_macro", ValueHelper.vB(Context.GetValue("CreateDateMacro")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Customer"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Customer")))
 			{
 				parameters.M("customer", ValueHelper.vB(Context.GetValue("Customer")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("DateMacro"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("DateMacro")))
 			{
 				parameters.M("date_macro", ValueHelper.vB(Context.GetValue("DateMacro")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Department"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Department")))
 			{
 				parameters.M("department", ValueHelper.vB(Context.GetValue("Department")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("DocNum"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("DocNum")))
 			{
 				parameters.M("docnum", ValueHelper.vB(Context.GetValue("DocNum")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("DueDateMacro"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("DueDateMacro")))
 			{
 				parameters.M("duedate_macro", ValueHelper.vB(Context.GetValue("DueDateMacro")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Employee"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Employee")))
 			{
 				parameters.M("employee", ValueHelper.vB(Context.GetValue("Employee")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("EndCreateDate"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("EndCreateDate")))
 			{
 				parameters.M("end_createdate", ValueHelper.vB(Context.GetValue("EndCreateDate")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("EndDate"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("EndDate")))
 			{
 				// Start and end dates are normalised to yyyy-MM-dd. The other date-like inputs are
 				// passed through unchanged.
 				parameters.M("end_date", ValueHelper.vB(DateFormatter.F(Context.GetValue("EndDate"), false, true).An("yyyy-MM-dd")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("EndDueDate"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("EndDueDate")))
 			{
 				parameters.M("end_duedate", ValueHelper.vB(Context.GetValue("EndDueDate")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("EndModDate"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("EndModDate")))
 			{
 				parameters.M("end_moddate", ValueHelper.vB(Context.GetValue("EndModDate")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("GroupBy"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("GroupBy")))
 			{
 				parameters.M("group_by", ValueHelper.vB(Context.GetValue("GroupBy")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Item"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Item")))
 			{
 				parameters.M("item", ValueHelper.vB(Context.GetValue("Item")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Memo"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Memo")))
 			{
 				parameters.M("memo", ValueHelper.vB(Context.GetValue("Memo")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("ModDateMacro"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("ModDateMacro")))
 			{
 				parameters.M("moddate_macro", ValueHelper.vB(Context.GetValue("ModDateMacro")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("NumPeriods"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("NumPeriods")))
 			{
 				parameters.M("num_periods", ValueHelper.vB(Context.GetValue("NumPeriods")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("PastDue"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("PastDue")))
 			{
 				parameters.M("past_due", ValueHelper.vB(Context.GetValue("PastDue")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("PaymentMethod"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("PaymentMethod")))
 			{
 				parameters.M("payment_method", ValueHelper.vB(Context.GetValue("PaymentMethod")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Printed"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Printed")))
 			{
 				parameters.M("printed", ValueHelper.vB(Context.GetValue("Printed")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("ReportDate"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("ReportDate")))
 			{
 				parameters.M("report_date", ValueHelper.vB(Context.GetValue("ReportDate")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("ShipVia"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("ShipVia")))
 			{
 				parameters.M("shipvia", ValueHelper.vB(Context.GetValue("ShipVia")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("SortBy"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("SortBy")))
 			{
 				parameters.M("sort_by", ValueHelper.vB(Context.GetValue("SortBy")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("SortOrder"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("SortOrder")))
 			{
 				parameters.M("sort_order", ValueHelper.vB(Context.GetValue("SortOrder")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("SourceAccount"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("SourceAccount")))
 			{
 				parameters.M("source_account", ValueHelper.vB(Context.GetValue("SourceAccount")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("SourceAccountType"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("SourceAccountType")))
 			{
 				parameters.M("source_account_type", ValueHelper.vB(Context.GetValue("SourceAccountType")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("StartCreateDate"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("StartCreateDate")))
 			{
 				parameters.M("start_createdate", ValueHelper.vB(Context.GetValue("StartCreateDate")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("StartDate"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("StartDate")))
 			{
 				parameters.M("start_date", ValueHelper.vB(DateFormatter.F(Context.GetValue("StartDate"), false, true).An("yyyy-MM-dd")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("StartDueDate"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("StartDueDate")))
 			{
 				parameters.M("start_duedate", ValueHelper.vB(Context.GetValue("StartDueDate")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("StartModDate"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("StartModDate")))
 			{
 				parameters.M("start_moddate", ValueHelper.vB(Context.GetValue("StartModDate")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("SummarizeColumnsBy"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("SummarizeColumnsBy")))
 			{
 				parameters.M("summarize_column_by", ValueHelper.vB(Context.GetValue("SummarizeColumnsBy")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Term"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Term")))
 			{
 				parameters.M("term", ValueHelper.vB(Context.GetValue("Term")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("TransactionType"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("TransactionType")))
 			{
 				parameters.M("transaction_type", ValueHelper.vB(Context.GetValue("TransactionType")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("Vendor"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Vendor")))
 			{
 				parameters.M("vendor", ValueHelper.vB(Context.GetValue("Vendor")));
 			}
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("JournalCode"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("JournalCode")))
 			{
 				parameters.M("journal_code", ValueHelper.vB(Context.GetValue("JournalCode")));
 			}
 			// A non-empty "usesandbox" that parses as true overrides even a custom base URL.
 			baseUrl = (!ValueHelper.IsNullOrEmpty(Context.GetValue("CustomBaseURL"))) ? Context.GetValue("CustomBaseURL") : "https://quickbooks.api.intuit.com";
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("usesandbox"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("usesandbox")))
 			{
-				flag = !ValueHelper.ToBool(Context.GetValue("usesandbox"), false);
-				if (!flag)
+				if (ValueHelper.ToBool(Context.GetValue("usesandbox"), false))
 				{
 					baseUrl = "https://sandbox-quickbooks.api.intuit.com";
 				}
 			}
 			locale = ValueHelper.Coalesce(Context.GetValue("locale"), "").ToUpper();
-			flag = locale.Equals("FR");
-			if (!flag)
+			if (!locale.Equals("FR"))
 			{
 				locale = "";
 			}
@@ -297,8 +249,7 @@ namespace App.Channels
 			url = baseUrl + "/v3/company/" + ValueHelper.vi(Context.GetValue("realmid")) + "/reports/" + ValueHelper.vi(Context.GetValue("reporttype")) + locale;
 			// The default minorversion depends on the endpoint: 8 for the standard reports and 4
 			// for FR. A caller-supplied "minorversion" overrides either default.
-			flag = !"".Equals(locale);
-			if (!flag)
+			if ("".Equals(locale))
 			{
 				parameters.M("minorversion", ValueHelper.Coalesce(Context.GetValue("minorversion"), "8"));
 			}
@@ -309,24 +260,21 @@ namespace App.Channels
 			// Rows are pushed by default. Only a PushType of "columns", in any case, switches the
 			// output to column metadata.
 			pushRows = true;
-			flag = ValueHelper.IsNullOrEmpty(Context.GetValue("PushType"));
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("PushType")))
 			{
 				pushRows = !Context.GetValue("PushType").ToLower().Equals("columns");
 			}
 			useJson = ValueHelper.ToBool(Context.GetValue("usejson"), false);
 			contentType = useJson ? "application/json" : "application/xml";
 			response = ExecuteWithContentType(capture, "GET", url, parameters, Context.GetValue("qbedition"), "", TokenRequired, contentType);
-			flag = !useJson;
-			if (!flag)
+			if (useJson)
 			{
 				columnRecord = ReportFactory.w();
 				columnRecord.SetDetached(true);
 				writer = new RowWriter(Context);
 				writer.k(true);
 				writer.SetIndexArrays(true);
-				flag = pushRows;
-				if (!flag)
+				if (!pushRows)
 				{
 					writer.Y((IReportSink)this);
 					writer.e(response, "/json/Columns/Column");
@@ -343,8 +291,7 @@ namespace App.Channels
 					writer.g((AttributeTable)null, "/json/Rows/Row", true);
 					writer.g(response);
 					records = writer.s();
-					flag = records.Wd() <= 0;
-					if (!flag)
+					if (!(records.Wd() <= 0))
 					{
 						// Only the first record's attribute table is renamed. Every record is then
 						// pushed with that same table, so all rows share the first row's column
@@ -365,8 +312,7 @@ namespace App.Channels
 						// value, so a trailing id with no matching value is renamed too.
 						for (idIndex = 0; idIndex <= valueCount; idIndex++)
 						{
-							flag = !columns.ContainsKey((object)("coldata_" + idIndex + "_id"));
-							if (!flag)
+							if (columns.ContainsKey((object)("coldata_" + idIndex + "_id")))
 							{
 								columns.M("columnid" + (idIndex + 1), columns.c((object)("coldata_" + idIndex + "_id")));
 								columns.Remove("coldata_" + idIndex + "_id");
@@ -383,8 +329,7 @@ namespace App.Channels
 						}
 						finally
 						{
-							flag = enumerator == null;
-							if (!flag)
+							if (!(enumerator == null))
 							{
 								((System.IDisposable)enumerator).Dispose();
 							}
@@ -399,12 +344,10 @@ namespace App.Channels
 				// The XML branch expects at least three top-level entities. Index 1 holds the
 				// column definitions and index 2 holds the rows; with fewer, the report is treated
 				// as missing.
-				flag = parser.GetEntities() == null || !(parser.GetEntities().Q() > 2);
-				if (!flag)
+				if (!(parser.GetEntities() == null || !(parser.GetEntities().Q() > 2)))
 				{
 					indentation = ValueHelper.ToBool(Context.GetValue("Indentation"), false);
-					flag = !pushRows;
-					if (!flag)
+					if (pushRows)
 					{
 						PushRows(parser.GetEntities().w(2), Context);
 					}
@@ -425,8 +368,7 @@ namespace App.Channels
 						Context.SetAttribute("columnname#", "RowGroup");
 						Context.SetAttribute("columntype#", "RowGroup");
 						// BalanceSheetDetail gets no RowId column in the metadata.
-						flag = ValueHelper.EqualsIgnoreCase(Context.GetValue("reporttype"), "BalanceSheetDetail");
-						if (!flag)
+						if (!ValueHelper.EqualsIgnoreCase(Context.GetValue("reporttype"), "BalanceSheetDetail"))
 						{
 							Context.SetAttribute("columnname#", "RowId");
 							Context.SetAttribute("columntype#", "RowId");
@@ -451,29 +393,24 @@ namespace App.Channels
 		{
 			bool hasValue = false;
 			int columnIndex = 0;
-			bool flag;
 			for (int childIndex = 0; childIndex < node.ChildNodes.Q(); childIndex++)
 			{
 				TreeNode child = node.ChildNodes.w(childIndex);
-				flag = !child.Name.Equals("ColData");
-				if (!flag)
+				if (child.Name.Equals("ColData"))
 				{
 					columnIndex++;
 					for (int attributeIndex = 0; attributeIndex < child.Attributes.Q(); attributeIndex++)
 					{
-						flag = !child.Attributes.w(attributeIndex).Name.Equals("value");
-						if (!flag)
+						if (child.Attributes.w(attributeIndex).Name.Equals("value"))
 						{
-							flag = ValueHelper.IsNullOrEmpty(child.Attributes.w(attributeIndex).Value);
-							if (!flag)
+							if (!ValueHelper.IsNullOrEmpty(child.Attributes.w(attributeIndex).Value))
 							{
 								RequestBuilder text = new RequestBuilder();
 								string prefix = child.Prefix;
 								// Indentation applies only to the first column: two spaces are
 								// added for each "Row_" level beyond the first, so a prefix that
 								// splits into 4 parts gets 4 spaces.
-								flag = !indentation || !(columnIndex == 1);
-								if (!flag)
+								if (!(!indentation || !(columnIndex == 1)))
 								{
 									string[] parts = ValueHelper.Split(prefix, "Row_");
 									for (int level = 2; level < parts.Length; level++)
@@ -485,13 +422,11 @@ namespace App.Channels
 								// For CustomerBalanceDetail, the first-column text of a header row
 								// is remembered and repeated as ColumnLabel on the rows that
 								// follow, including the header row itself.
-								flag = !ValueHelper.EqualsIgnoreCase(prefix, "Rows_Row_Header_ColData") || !isCustomerBalanceDetail || !(columnIndex == 1);
-								if (!flag)
+								if (!(!ValueHelper.EqualsIgnoreCase(prefix, "Rows_Row_Header_ColData") || !isCustomerBalanceDetail || !(columnIndex == 1)))
 								{
 									columnLabel = text.ToString();
 								}
-								flag = !isCustomerBalanceDetail || !(columnIndex == 1);
-								if (!flag)
+								if (!(!isCustomerBalanceDetail || !(columnIndex == 1)))
 								{
 									target.SetAttribute("ColumnLabel", columnLabel);
 									target.SetAttribute("ColumnValue" + columnIndex, text.ToString());
@@ -501,22 +436,19 @@ namespace App.Channels
 									target.SetAttribute("ColumnValue" + columnIndex, text.ToString());
 								}
 							}
-							flag = hasValue;
-							if (!flag)
+							if (!hasValue)
 							{
 								hasValue = true;
 							}
 						}
 						else
 						{
-							flag = !child.Attributes.w(attributeIndex).Name.Equals("id");
-							if (!flag)
+							if (child.Attributes.w(attributeIndex).Name.Equals("id"))
 							{
 								// Unless "hasid" is set, every id attribute is written to the same
 								// RowId field, so a later column's id overwrites an earlier one's.
 								// With "hasid" set, each id goes to its own ColumnId field.
-								flag = ValueHelper.ToBool(Context.GetValue("hasid"), false);
-								if (!flag)
+								if (!ValueHelper.ToBool(Context.GetValue("hasid"), false))
 								{
 									target.SetAttribute("RowId", child.Attributes.M(attributeIndex).Value);
 								}
@@ -530,24 +462,20 @@ namespace App.Channels
 				}
 				else
 				{
-					flag = !child.Name.Equals("Row");
-					if (!flag)
+					if (child.Name.Equals("Row"))
 					{
 						for (int attributeIndex = 0; attributeIndex < child.Attributes.Q(); attributeIndex++)
 						{
-							flag = child.Attributes.M(attributeIndex) == null || !ValueHelper.EqualsIgnoreCase(child.Attributes.M(attributeIndex).Name, "type");
-							if (!flag)
+							if (!(child.Attributes.M(attributeIndex) == null || !ValueHelper.EqualsIgnoreCase(child.Attributes.M(attributeIndex).Name, "type")))
 							{
 								rowType = child.Attributes.M(attributeIndex).Value;
 							}
 							else
 							{
-								flag = child.Attributes.M(attributeIndex) == null || !ValueHelper.EqualsIgnoreCase(child.Attributes.M(attributeIndex).Name, "group");
-								if (!flag)
+								if (!(child.Attributes.M(attributeIndex) == null || !ValueHelper.EqualsIgnoreCase(child.Attributes.M(attributeIndex).Name, "group")))
 								{
 									string group = child.Attributes.M(attributeIndex).Value;
-									flag = !ValueHelper.EqualsIgnoreCase(rowType, "data") || rowGroups.Contains(group);
-									if (!flag)
+									if (!(!ValueHelper.EqualsIgnoreCase(rowType, "data") || rowGroups.Contains(group)))
 									{
 										groupsSettled = false;
 									}
@@ -556,16 +484,14 @@ namespace App.Channels
 									// path is not already as deep as its prefix implies; for
 									// example, "Rows_Row_Rows_Row" splits into 4 parts, so at 2
 									// groups nothing is appended.
-									flag = !ValueHelper.EqualsIgnoreCase(child.Prefix, "Rows_Row");
-									if (!flag)
+									if (ValueHelper.EqualsIgnoreCase(child.Prefix, "Rows_Row"))
 									{
 										rowGroups = new ItemList<string>();
 										rowGroups.Add(group);
 									}
 									else
 									{
-										flag = rowGroups.Wd() == ValueHelper.Split(child.Prefix, "_").Length - 2;
-										if (!flag)
+										if (!(rowGroups.Wd() == ValueHelper.Split(child.Prefix, "_").Length - 2))
 										{
 											rowGroups.Add(group);
 										}
@@ -573,8 +499,7 @@ namespace App.Channels
 								}
 							}
 						}
-						flag = !ValueHelper.EqualsIgnoreCase(rowType, "section");
-						if (!flag)
+						if (ValueHelper.EqualsIgnoreCase(rowType, "section"))
 						{
 							sectionDepth++;
 						}
@@ -582,8 +507,7 @@ namespace App.Channels
 					}
 					else
 					{
-						flag = !child.Name.Equals("Summary");
-						if (!flag)
+						if (child.Name.Equals("Summary"))
 						{
 							inSummary = true;
 							PushRows(child, target);
@@ -611,31 +535,27 @@ namespace App.Channels
 			}
 			finally
 			{
-				flag = enumerator == null;
-				if (!flag)
+				if (!(enumerator == null))
 				{
 					((System.IDisposable)enumerator).Dispose();
 				}
 			}
 			// Joins the groups as "a|b|" and writes the text up to the first "|", so RowGroup
 			// holds only the outermost group.
-			flag = ValueHelper.IsNullOrEmpty(groupText.ToString());
-			if (!flag)
+			if (!ValueHelper.IsNullOrEmpty(groupText.ToString()))
 			{
 				target.SetAttribute("RowGroup", StringUtil.c(groupText, 0, groupText.i("|")));
 			}
 			// When a Summary closes a section, the depth drops by one and inner groups are popped
 			// until the path length equals the new depth. Index 0, the top-level group, is never
 			// removed here.
-			flag = !inSummary;
-			if (!flag)
+			if (inSummary)
 			{
 				sectionDepth--;
 				int groupIndex = rowGroups.Wd() - 1;
 				while (groupIndex > 0)
 				{
-					flag = !(rowGroups.Wd() == sectionDepth);
-					if (!flag)
+					if (rowGroups.Wd() == sectionDepth)
 					{
 						break;
 					}
@@ -646,8 +566,7 @@ namespace App.Channels
 			}
 			else
 			{
-				flag = groupsSettled;
-				if (!flag)
+				if (!groupsSettled)
 				{
 					rowGroups.Remove(rowGroups.Kn(rowGroups.Wd() - 1));
 					groupsSettled = true;
@@ -655,15 +574,13 @@ namespace App.Channels
 			}
 			// Both branches emit only when a value was seen. The header test for
 			// CustomerBalanceDetail does not change that outcome.
-			flag = !isCustomerBalanceDetail || !hasValue || !ValueHelper.EqualsIgnoreCase(node.Name, "header");
-			if (!flag)
+			if (!(!isCustomerBalanceDetail || !hasValue || !ValueHelper.EqualsIgnoreCase(node.Name, "header")))
 			{
 				target.CommitRow();
 			}
 			else
 			{
-				flag = !hasValue;
-				if (!flag)
+				if (hasValue)
 				{
 					target.CommitRow();
 				}
@@ -678,22 +595,18 @@ namespace App.Channels
 		{
 			TreeNode columnsNode = null;
 			string type = "";
-			bool flag;
 			for (int index = 0; index < node.ChildNodes.Q(); index++)
 			{
 				TreeNode child = node.ChildNodes.w(index);
-				flag = !child.Name.Equals("Columns");
-				if (!flag)
+				if (child.Name.Equals("Columns"))
 				{
 					columnsNode = child;
 				}
 				else
 				{
-					flag = !child.Name.Equals("ColTitle") || ValueHelper.IsNullOrEmpty(child.Value);
-					if (!flag)
+					if (!(!child.Name.Equals("ColTitle") || ValueHelper.IsNullOrEmpty(child.Value)))
 					{
-						flag = title.Length <= 0;
-						if (!flag)
+						if (!(title.Length <= 0))
 						{
 							title += "_";
 						}
@@ -701,21 +614,18 @@ namespace App.Channels
 					}
 					else
 					{
-						flag = !child.Name.Equals("ColType");
-						if (!flag)
+						if (child.Name.Equals("ColType"))
 						{
 							type = ValueHelper.vl(child.Value);
 						}
 					}
 				}
 			}
-			flag = columnsNode == null;
-			if (!flag)
+			if (!(columnsNode == null))
 			{
 				for (int index = 0; index < columnsNode.ChildNodes.Q(); index++)
 				{
-					flag = !columnsNode.ChildNodes.w(index).Name.Equals("Column");
-					if (!flag)
+					if (columnsNode.ChildNodes.w(index).Name.Equals("Column"))
 					{
 						CollectColumns(columnsNode.ChildNodes.w(index), definitions, title);
 					}
@@ -725,8 +635,7 @@ namespace App.Channels
 			{
 				ColumnDefinition definition = new ColumnDefinition();
 				definition.ColumnType = type;
-				flag = !ValueHelper.IsNullOrEmpty(title);
-				if (!flag)
+				if (ValueHelper.IsNullOrEmpty(title))
 				{
 					definition.ColumnName = type;
 				}
@@ -825,11 +734,9 @@ namespace App.Channels
 		internal PagedReportReader(OperationContext context, string path, string xmlPath, string xmlRoot, XmlRequestBuilder.ResponseCapture capture, AttributeTable columnTable, AttributeTable typeTable, bool streaming, string format)
 		{
 			this.context = context;
-			bool flag = !streaming;
-			if (!flag)
+			if (streaming)
 			{
-				flag = !format.Equals("json");
-				if (!flag)
+				if (format.Equals("json"))
 				{
 					rowWriter = new RowWriter(context);
 					rowWriter.k(true);
@@ -839,8 +746,7 @@ namespace App.Channels
 					rowWriter.e(typeTable);
 					rowWriter.v(capture.Parser.N());
 					rowWriter.Y((IReportSink)this);
-					flag = ValueHelper.IsNullOrEmpty(context.GetValue("pushonaggregate"));
-					if (!flag)
+					if (!ValueHelper.IsNullOrEmpty(context.GetValue("pushonaggregate")))
 					{
 						rowWriter.l(path + "/" + context.GetValue("pushonaggregate"));
 					}
@@ -856,8 +762,7 @@ namespace App.Channels
 					lineReader.Y(false);
 					lineReader.w(this);
 					lineReader.v(capture.Parser.N());
-					flag = ValueHelper.IsNullOrEmpty(context.GetValue("pushonaggregate"));
-					if (!flag)
+					if (!ValueHelper.IsNullOrEmpty(context.GetValue("pushonaggregate")))
 					{
 						ItemList<string> aggregates = new ItemList<string>();
 						aggregates.Add(path + "/" + context.GetValue("pushonaggregate"));
@@ -869,23 +774,19 @@ namespace App.Channels
 					lineReader.Start(columnTable, path, true);
 				}
 				// limit stays -1, meaning no limit, unless "limit" is supplied.
-				flag = ValueHelper.IsNullOrEmpty(context.GetValue("limit")) || !(limit == -1);
-				if (!flag)
+				if (!(ValueHelper.IsNullOrEmpty(context.GetValue("limit")) || !(limit == -1)))
 				{
 					limit = ValueHelper.ParseInt(context.GetValue("limit"));
 				}
-				flag = ValueHelper.IsNullOrEmpty(context.GetValue("chunksize"));
-				if (!flag)
+				if (!ValueHelper.IsNullOrEmpty(context.GetValue("chunksize")))
 				{
 					chunkSize = ValueHelper.ParseInt(context.GetValue("chunksize"));
 				}
-				flag = ValueHelper.IsNullOrEmpty(context.GetValue("page"));
-				if (!flag)
+				if (!ValueHelper.IsNullOrEmpty(context.GetValue("page")))
 				{
 					rowCount = ValueHelper.ParseInt(context.GetValue("page"));
 				}
-				flag = ValueHelper.IsNullOrEmpty(context.GetValue("linekey"));
-				if (!flag)
+				if (!ValueHelper.IsNullOrEmpty(context.GetValue("linekey")))
 				{
 					lineKey = context.GetValue("linekey").ToLower();
 				}
@@ -894,13 +795,11 @@ namespace App.Channels
 			{
 				queryParser = new QueryResponseParser(context);
 				queryParser.StartParsing(xmlPath, xmlRoot);
-				flag = ValueHelper.IsNullOrEmpty(context.GetValue("pushonaggregate"));
-				if (!flag)
+				if (!ValueHelper.IsNullOrEmpty(context.GetValue("pushonaggregate")))
 				{
 					queryParser.SetFilterElement(context.GetValue("pushonaggregate"));
 				}
-				flag = ValueHelper.IsNullOrEmpty(context.GetValue("linekey"));
-				if (!flag)
+				if (!ValueHelper.IsNullOrEmpty(context.GetValue("linekey")))
 				{
 					queryParser.SetIdElement(context.GetValue("linekey"));
 				}
@@ -915,15 +814,13 @@ namespace App.Channels
 		}
 		public void Finish()
 		{
-			bool flag = rowWriter == null;
-			if (!flag)
+			if (!(rowWriter == null))
 			{
 				rowWriter.F();
 			}
 			else
 			{
-				flag = lineReader == null;
-				if (!flag)
+				if (!(lineReader == null))
 				{
 					lineReader.F();
 				}
@@ -989,22 +886,19 @@ namespace App.Channels
 		/// </summary>
 		public void ReceiveChunk(int kind, long offset, int length, byte[] data)
 		{
-			bool flag = !(kind == 1);
-			if (!flag)
+			if (kind == 1)
 			{
 				try
 				{
 					buffer.h(data);
 					totalCount = buffer.X();
-					flag = rowWriter == null;
-					if (!flag)
+					if (!(rowWriter == null))
 					{
 						rowWriter.g(buffer.P());
 					}
 					else
 					{
-						flag = lineReader == null;
-						if (!flag)
+						if (!(lineReader == null))
 						{
 							lineReader.g(buffer.P());
 						}
@@ -1029,7 +923,6 @@ namespace App.Channels
 		{
 			DataRecord record;
 			ItemEnumerator<DataRecord> enumerator = records.e();
-			bool flag;
 			try
 			{
 				while (enumerator.MoveNext())
@@ -1043,8 +936,7 @@ namespace App.Channels
 			}
 			finally
 			{
-				flag = enumerator == null;
-				if (!flag)
+				if (!(enumerator == null))
 				{
 					((System.IDisposable)enumerator).Dispose();
 				}
@@ -1064,39 +956,33 @@ namespace App.Channels
 			IRowValues values;
 			int index;
 			IPageProvider provider;
-			bool flag = !ValueHelper.IsNullOrEmpty(lineKey);
-			if (!flag)
+			if (ValueHelper.IsNullOrEmpty(lineKey))
 			{
 				this.rowCount++;
 			}
 			else
 			{
 				id = context.GetCurrentRow().Get("id");
-				flag = ValueHelper.IsNullOrEmpty(id) || lastId.Equals(id);
-				if (!flag)
+				if (!(ValueHelper.IsNullOrEmpty(id) || lastId.Equals(id)))
 				{
 					this.rowCount++;
 					lastId = id;
 					this.currentLine = 0;
 				}
-				flag = ValueHelper.IsNullOrEmpty(context.GetCurrentRow().Get("line_grouplinedetail_line_id"));
-				if (!flag)
+				if (!ValueHelper.IsNullOrEmpty(context.GetCurrentRow().Get("line_grouplinedetail_line_id")))
 				{
 					line = int.Parse(context.GetCurrentRow().Get("line_grouplinedetail_line_id"));
-					flag = line <= this.currentLine;
-					if (!flag)
+					if (!(line <= this.currentLine))
 					{
 						this.currentLine = line;
 					}
 				}
 				else
 				{
-					flag = ValueHelper.IsNullOrEmpty(context.GetCurrentRow().Get(lineKey));
-					if (!flag)
+					if (!ValueHelper.IsNullOrEmpty(context.GetCurrentRow().Get(lineKey)))
 					{
 						line = int.Parse(context.GetCurrentRow().Get(lineKey));
-						flag = line <= this.currentLine;
-						if (!flag)
+						if (!(line <= this.currentLine))
 						{
 							this.currentLine = line;
 						}
@@ -1109,31 +995,26 @@ namespace App.Channels
 			}
 			// maxResults and startposition are read once, from the first row. For example,
 			// startposition 1 with maxresults 500 gives nextStart 501.
-			flag = !(maxResults == 0);
-			if (!flag)
+			if (maxResults == 0)
 			{
 				startPosition = 0;
-				flag = ValueHelper.IsNullOrEmpty(target.GetCurrentRow().Get("maxresults"));
-				if (!flag)
+				if (!ValueHelper.IsNullOrEmpty(target.GetCurrentRow().Get("maxresults")))
 				{
 					maxResults = ValueHelper.ParseInt(target.GetCurrentRow().Get("maxresults"));
 				}
-				flag = ValueHelper.IsNullOrEmpty(target.GetCurrentRow().Get("startposition"));
-				if (!flag)
+				if (!ValueHelper.IsNullOrEmpty(target.GetCurrentRow().Get("startposition")))
 				{
 					startPosition = ValueHelper.ParseInt(target.GetCurrentRow().Get("startposition"));
 				}
 				nextStart = startPosition + maxResults;
 			}
 			// For the XML line reader, literal "null" strings are turned into real nulls.
-			flag = lineReader == null || !target.GetCurrentRow().IsDetached();
-			if (!flag)
+			if (!(lineReader == null || !target.GetCurrentRow().IsDetached()))
 			{
 				values = (IRowValues)target.GetCurrentRow().GetValues();
 				for (index = 0; index < values.J(); index++)
 				{
-					flag = values.b(index) == null || !values.b(index).Equals((object)"null");
-					if (!flag)
+					if (!(values.b(index) == null || !values.b(index).Equals((object)"null")))
 					{
 						values.Y(index);
 						values.b(index, (object)null);
@@ -1143,8 +1024,7 @@ namespace App.Channels
 			// Requests at most one more page, and only when no limit has been reached and the page
 			// came back full (maxResults >= chunkSize). With the default chunkSize of 500, a page
 			// of 499 rows ends the paging.
-			flag = complete || ((this.rowCount >= limit || nextStart >= limit) && limit >= 1 || maxResults < chunkSize);
-			if (!flag)
+			if (!(complete || ((this.rowCount >= limit || nextStart >= limit) && limit >= 1 || maxResults < chunkSize)))
 			{
 				provider = (IPageProvider)context.Get("PageProvider");
 				provider.AK(ValueHelper.vg(nextStart));

@@ -125,8 +125,7 @@ namespace App.Channels
 					selectAll = true;
 					break;
 				}
-				bool flag3 = current is SqlFormulaColumn;
-				if (flag3)
+				if (current is SqlFormulaColumn)
 				{
 					SqlCollection<SqlExpression> parameters = ((SqlFormulaColumn)(object)current).GetParameters();
 					using (SqlCollectionEnum<SqlExpression> enumerator2 = parameters.GetEnumerator())
@@ -142,8 +141,7 @@ namespace App.Channels
 						}
 					}
 					string columnName = current.GetColumnName().ToLower();
-					bool flag5 = columnName.StartsWith("count_") || columnName.Equals("count");
-					if (flag5)
+					if (columnName.StartsWith("count_") || columnName.Equals("count"))
 					{
 						countClause = "COUNT(*)";
 					}
@@ -154,15 +152,13 @@ namespace App.Channels
 					}
 				}
 			}
-			bool flag6 = selectAll;
-			if (flag6)
+			if (selectAll)
 			{
 				builder.Append("*");
 			}
 			else
 			{
-				bool flag7 = countClause.Equals("COUNT(*)");
-				if (flag7)
+				if (countClause.Equals("COUNT(*)"))
 				{
 					builder.Append(countClause);
 				}
@@ -181,17 +177,14 @@ namespace App.Channels
 					SqlGeneralColumn sqlGeneralColumn = (SqlGeneralColumn)(object)item.GetExpr();
 					ColumnInfo column = AttributeFormatter.GetColumnInfo(sqlGeneralColumn.GetColumnName(), this.schema);
 					bool flag2 = ValueHelper.ToBool(column.GetExtraInfo("other:orderby"), false);
-					bool flag3 = !flag2;
-					if (flag3)
+					if (!flag2)
 					{
 						throw new LoggingException("", "qbo:Can't sort by column " + column.GetColumnName() + ".");
 					}
 					bool flag4 = column.GetExtraInfo("other:countrycode").Contains(this.countryCode.ToUpper());
-					bool flag5 = flag2 && flag4;
-					if (flag5)
+					if (flag2 && flag4)
 					{
-						bool flag6 = builder.Length() > 0;
-						if (flag6)
+						if (builder.Length() > 0)
 						{
 							builder.Append(", ");
 						}
@@ -223,8 +216,7 @@ namespace App.Channels
 				SqlCondition sqlCondition = (SqlCondition)(object)expression;
 				RequestBuilder leftBuilder = new RequestBuilder();
 				RequestBuilder rightBuilder = new RequestBuilder();
-				bool flag3 = sqlCondition.GetLogicOp() == SqlLogicalOperator.And;
-				if (flag3)
+				if (sqlCondition.GetLogicOp() == SqlLogicalOperator.And)
 				{
 					bool left = this.BuildCriteria(statement, leftBuilder, sqlCondition.GetLeft());
 					bool right = this.BuildCriteria(statement, rightBuilder, sqlCondition.GetRight());
@@ -235,15 +227,13 @@ namespace App.Channels
 					}
 					else
 					{
-						bool flag5 = !left;
-						if (flag5)
+						if (!left)
 						{
 							builder.Append(leftBuilder);
 						}
 						else
 						{
-							bool flag6 = !right;
-							if (flag6)
+							if (!right)
 							{
 								builder.Append(rightBuilder);
 							}
@@ -256,8 +246,7 @@ namespace App.Channels
 				}
 				else
 				{
-					bool flag7 = sqlCondition.GetLogicOp() == SqlLogicalOperator.Or;
-					if (flag7)
+					if (sqlCondition.GetLogicOp() == SqlLogicalOperator.Or)
 					{
 						flag = true;
 					}
@@ -265,41 +254,35 @@ namespace App.Channels
 			}
 			else
 			{
-				bool flag8 = expression is SqlCriteria;
-				if (flag8)
+				if (expression is SqlCriteria)
 				{
 					SqlCriteria sqlCriteria = (SqlCriteria)(object)expression;
 					Bound leftBound = new Bound();
 					Bound rightBound = new Bound();
-					bool flag9 = sqlCriteria.GetLeft() is SqlGeneralColumn;
-					if (flag9)
+					if (sqlCriteria.GetLeft() is SqlGeneralColumn)
 					{
 						leftBound = this.BindColumn((SqlGeneralColumn)(object)sqlCriteria.GetLeft());
 					}
 					else
 					{
-						bool flag10 = sqlCriteria.GetLeft() is SqlValueExpression;
-						if (flag10)
+						if (sqlCriteria.GetLeft() is SqlValueExpression)
 						{
 							leftBound = (Bound)(object)AttributeFormatter.BindValue((SqlValueExpression)(object)sqlCriteria.GetLeft(), new Bound());
 						}
 					}
-					bool flag11 = sqlCriteria.GetRight() is SqlGeneralColumn;
-					if (flag11)
+					if (sqlCriteria.GetRight() is SqlGeneralColumn)
 					{
 						rightBound = this.BindColumn((SqlGeneralColumn)(object)sqlCriteria.GetRight());
 					}
 					else
 					{
-						bool flag12 = sqlCriteria.GetRight() is SqlValueExpression;
-						if (flag12)
+						if (sqlCriteria.GetRight() is SqlValueExpression)
 						{
 							rightBound = (Bound)(object)AttributeFormatter.BindValue((SqlValueExpression)(object)sqlCriteria.GetRight(), new Bound());
 						}
 						else
 						{
-							bool flag13 = sqlCriteria.GetRight() is SqlExpressionList;
-							if (flag13)
+							if (sqlCriteria.GetRight() is SqlExpressionList)
 							{
 								rightBound = (Bound)(object)AttributeFormatter.BindValueList((SqlExpressionList)(object)sqlCriteria.GetRight(), new Bound());
 							}
@@ -307,42 +290,34 @@ namespace App.Channels
 					}
 					string op = "=";
 					op = this.GetOperator(sqlCriteria, rightBound.Value);
-					bool flag14 = op.Equals("skipcriteria");
-					if (flag14)
+					if (op.Equals("skipcriteria"))
 					{
 						flag = true;
 					}
 					else
 					{
-						bool flag15 = !(sqlCriteria.GetLeft() is SqlGeneralColumn) || !(sqlCriteria.GetRight() is SqlValueExpression);
-						if (flag15)
+						if (!(sqlCriteria.GetLeft() is SqlGeneralColumn) || !(sqlCriteria.GetRight() is SqlValueExpression))
 						{
-							bool flag16 = !(sqlCriteria.GetRight() is SqlGeneralColumn) || !(sqlCriteria.GetLeft() is SqlValueExpression);
-							if (flag16)
+							if (!(sqlCriteria.GetRight() is SqlGeneralColumn) || !(sqlCriteria.GetLeft() is SqlValueExpression))
 							{
-								bool flag17 = !(sqlCriteria.GetLeft() is SqlGeneralColumn) || !(sqlCriteria.GetRight() is SqlExpressionList);
-								if (flag17)
+								if (!(sqlCriteria.GetLeft() is SqlGeneralColumn) || !(sqlCriteria.GetRight() is SqlExpressionList))
 								{
 									flag = true;
 								}
 							}
 						}
 					}
-					bool flag18 = (leftBound.Kind == AttributeFormatter.BoundKind.COLUMN && ValueHelper.ToBool(leftBound.Column.GetExtraInfo("other:whereclause"), false)) || (rightBound.Kind == AttributeFormatter.BoundKind.COLUMN && ValueHelper.ToBool(rightBound.Column.GetExtraInfo("other:whereclause"), false));
-					if (!flag18)
+					if (!((leftBound.Kind == AttributeFormatter.BoundKind.COLUMN && ValueHelper.ToBool(leftBound.Column.GetExtraInfo("other:whereclause"), false)) || (rightBound.Kind == AttributeFormatter.BoundKind.COLUMN && ValueHelper.ToBool(rightBound.Column.GetExtraInfo("other:whereclause"), false))))
 					{
 						flag = true;
 					}
-					bool flag19 = rightBound.Value == null;
-					if (flag19)
+					if (rightBound.Value == null)
 					{
 						flag = true;
 					}
-					bool flag20 = flag;
-					if (!flag20)
+					if (!flag)
 					{
-						bool flag21 = rightBound.Kind == AttributeFormatter.BoundKind.COLUMN;
-						if (flag21)
+						if (rightBound.Kind == AttributeFormatter.BoundKind.COLUMN)
 						{
 							Bound swap = leftBound;
 							leftBound = rightBound;
@@ -350,14 +325,12 @@ namespace App.Channels
 							op = this.ReverseOperator(op);
 						}
 						int dataType = this.GetDataType(leftBound, rightBound);
-						bool flag22 = this.isExchangeRates && !this.asOfDateApplied && ValueHelper.EqualsIgnoreCase(leftBound.Value, "AsOfDate");
-						if (flag22)
+						if (this.isExchangeRates && !this.asOfDateApplied && ValueHelper.EqualsIgnoreCase(leftBound.Value, "AsOfDate"))
 						{
 							this.asOfDateApplied = true;
 						}
 						string condition = "";
-						bool flag23 = op.Equals("IN") && leftBound.Kind == AttributeFormatter.BoundKind.COLUMN && rightBound.Values != null;
-						if (flag23)
+						if (op.Equals("IN") && leftBound.Kind == AttributeFormatter.BoundKind.COLUMN && rightBound.Values != null)
 						{
 							RequestBuilder listBuilder = new RequestBuilder();
 							for (int i = 0; i < rightBound.Values.Size(); i++)
@@ -368,13 +341,11 @@ namespace App.Channels
 						}
 						condition = leftBound.Value + " " + op + " " + ((rightBound.Values == null) ? this.FormatValue(rightBound.Value, dataType) : rightBound.Value);
 						builder.Append(condition);
-						bool flag24 = rightBound.Value != null && op.Equals("=");
-						if (flag24)
+						if (rightBound.Value != null && op.Equals("="))
 						{
 							this.filterValues.Put(leftBound.GetColumn().GetColumnName().ToLower(), rightBound.Value);
 						}
-						bool flag25 = rightBound.Value == null;
-						if (flag25)
+						if (rightBound.Value == null)
 						{
 							flag = true;
 						}
@@ -385,8 +356,7 @@ namespace App.Channels
 					flag = true;
 				}
 			}
-			bool flag26 = flag;
-			if (flag26)
+			if (flag)
 			{
 				this.filterFullyApplied = false;
 			}
@@ -435,8 +405,7 @@ namespace App.Channels
 				}
 				else
 				{
-					bool flag3 = criteria.GetOperator() == ComparisonType.BIGGER;
-					if (flag3)
+					if (criteria.GetOperator() == ComparisonType.BIGGER)
 					{
 						text = ">";
 					}
@@ -449,36 +418,31 @@ namespace App.Channels
 						}
 						else
 						{
-							bool flag5 = criteria.GetOperator() == ComparisonType.SMALLER;
-							if (flag5)
+							if (criteria.GetOperator() == ComparisonType.SMALLER)
 							{
 								text = "<";
 							}
 							else
 							{
-								bool flag6 = criteria.GetOperator() == ComparisonType.SMALLER_EQUAL;
-								if (flag6)
+								if (criteria.GetOperator() == ComparisonType.SMALLER_EQUAL)
 								{
 									text = "<=";
 								}
 								else
 								{
-									bool flag7 = criteria.GetOperator() == ComparisonType.LIKE;
-									if (flag7)
+									if (criteria.GetOperator() == ComparisonType.LIKE)
 									{
 										text = "LIKE";
 									}
 									else
 									{
-										bool flag8 = criteria.GetOperator() == ComparisonType.IN;
-										if (flag8)
+										if (criteria.GetOperator() == ComparisonType.IN)
 										{
 											text = "IN";
 										}
 										else
 										{
-											bool flag9 = criteria.GetOperator() == ComparisonType.CONTAINS;
-											if (flag9)
+											if (criteria.GetOperator() == ComparisonType.CONTAINS)
 											{
 												text = "CONTAINS";
 											}
@@ -535,8 +499,7 @@ namespace App.Channels
 				{
 					bound.Value = column.GetExtraInfo("other:selectname");
 				}
-				bool flag3 = bound.Value.Equals("*");
-				if (flag3)
+				if (bound.Value.Equals("*"))
 				{
 					bound.Value = sqlColumn.GetColumnName().Replace('_', '.');
 				}
@@ -573,8 +536,7 @@ namespace App.Channels
 					string columnName = current.GetColumnName();
 					string originalName = columnName;
 					int itemIndex = 1;
-					bool flag3 = columnName.IndexOf('#') > 0;
-					if (flag3)
+					if (columnName.IndexOf('#') > 0)
 					{
 						itemIndex = ValueHelper.ToInt(StringUtil.SubstringFrom(columnName, columnName.IndexOf('#') + 1), 1);
 						columnName = StringUtil.SubstringRange(columnName, 0, columnName.IndexOf('#'));
@@ -585,18 +547,15 @@ namespace App.Channels
 					{
 						string propertyName = column.GetColumnName();
 						string propertyType = column.GetExtraInfo("other:datasourcedatatype");
-						bool flag5 = column.GetIsKey();
-						if (flag5)
+						if (column.GetIsKey())
 						{
-							bool flag6 = ValueHelper.EqualsIgnoreCase(column.GetExtraInfo("other:selectname"), "id");
-							if (flag6)
+							if (ValueHelper.EqualsIgnoreCase(column.GetExtraInfo("other:selectname"), "id"))
 							{
 								propertyName = column.GetExtraInfo("other:selectname");
 							}
 							else
 							{
-								bool flag7 = ValueHelper.EqualsIgnoreCase(propertyName, "lineid") && !ValueHelper.EqualsIgnoreCase(propertyName, record.Get("linekey"));
-								if (flag7)
+								if (ValueHelper.EqualsIgnoreCase(propertyName, "lineid") && !ValueHelper.EqualsIgnoreCase(propertyName, record.Get("linekey")))
 								{
 									propertyName = record.Get("linekey");
 								}
@@ -609,26 +568,22 @@ namespace App.Channels
 								"Latitude",
 								"Longitude"
 							};
-							bool flag8 = ValueHelper.ContainsValue(coordinates, propertyName, true);
-							if (flag8)
+							if (ValueHelper.ContainsValue(coordinates, propertyName, true))
 							{
 								propertyName = column.GetExtraInfo("other:selectname");
 							}
 						}
 						for (int i = 0; i < array.Length; i++)
 						{
-							bool flag9 = array[i].Equals(column.GetColumnName());
-							if (flag9)
+							if (array[i].Equals(column.GetColumnName()))
 							{
 								propertyType = "aggregate";
 							}
 						}
 						string propertyValue = null;
-						bool flag10 = useRecordValues;
-						if (flag10)
+						if (useRecordValues)
 						{
-							bool flag11 = originalName.IndexOf('#') > 0 && !this.keepColumnNames;
-							if (flag11)
+							if (originalName.IndexOf('#') > 0 && !this.keepColumnNames)
 							{
 								propertyValue = record.Get(ValueHelper.ReplaceAll(originalName, "#", "_"));
 							}
@@ -637,14 +592,12 @@ namespace App.Channels
 								propertyValue = record.Get(originalName);
 							}
 						}
-						bool flag12 = current.GetValueExpr() != null;
-						if (flag12)
+						if (current.GetValueExpr() != null)
 						{
 							try
 							{
 								SqlValue value = current.GetValueExpr().Evaluate();
-								bool flag13 = value.GetValueType() != SqlValueType.NULL;
-								if (flag13)
+								if (value.GetValueType() != SqlValueType.NULL)
 								{
 									propertyValue = current.GetValueExpr().Evaluate().GetValueAsString("");
 								}
@@ -654,18 +607,15 @@ namespace App.Channels
 								throw new OperationNotFoundException(ex);
 							}
 						}
-						bool flag14 = propertyValue == null;
-						if (flag14)
+						if (propertyValue == null)
 						{
 							propertyValue = "";
 						}
 						else
 						{
-							bool flag15 = ValueHelper.StartsWith(propertyValue, "#TEMP", true) && this.errorHandler != null;
-							if (flag15)
+							if (ValueHelper.StartsWith(propertyValue, "#TEMP", true) && this.errorHandler != null)
 							{
-								bool flag16 = ValueHelper.EqualsIgnoreCase(context.GetInput().Get("_opname"), "quickbooksonlineadoOnlineJsonAdd");
-								if (flag16)
+								if (ValueHelper.EqualsIgnoreCase(context.GetInput().Get("_opname"), "quickbooksonlineadoOnlineJsonAdd"))
 								{
 									propertyValue = this.BuildJsonValue(context, column, propertyValue);
 								}
@@ -676,14 +626,12 @@ namespace App.Channels
 							}
 						}
 						SqlQueryTranslator.LineItemValue lineItem = new SqlQueryTranslator.LineItemValue();
-						bool flag17 = ValueHelper.ToBool(column.GetExtraInfo("lineItemProperty"), false);
-						if (flag17)
+						if (ValueHelper.ToBool(column.GetExtraInfo("lineItemProperty"), false))
 						{
 							propertyName = propertyName + "#" + itemIndex;
 							lineItem.Index = itemIndex;
 						}
-						bool flag18 = ValueHelper.EqualsIgnoreCase(propertyName, "lineaggregate") && ValueHelper.ToBool(record.Get("autoinvoice"), false);
-						if (flag18)
+						if (ValueHelper.EqualsIgnoreCase(propertyName, "lineaggregate") && ValueHelper.ToBool(record.Get("autoinvoice"), false))
 						{
 							lineItem.LineNumber = lineNumber++;
 						}
@@ -696,16 +644,14 @@ namespace App.Channels
 					}
 					else
 					{
-						bool flag19 = column.GetIsReadonly() && !ValueHelper.EqualsIgnoreCase(column.GetColumnName(), "id") && !ValueHelper.EqualsIgnoreCase(column.GetColumnName(), "lineid") && !ValueHelper.EqualsIgnoreCase(column.GetColumnName(), "CreditMemo_Id");
-						if (flag19)
+						if (column.GetIsReadonly() && !ValueHelper.EqualsIgnoreCase(column.GetColumnName(), "id") && !ValueHelper.EqualsIgnoreCase(column.GetColumnName(), "lineid") && !ValueHelper.EqualsIgnoreCase(column.GetColumnName(), "CreditMemo_Id"))
 						{
 							readOnlyColumns.Append(column.GetColumnName()).Append(",");
 						}
 					}
 				}
 			}
-			bool flag20 = readOnlyColumns.Length() > 0;
-			if (flag20)
+			if (readOnlyColumns.Length() > 0)
 			{
 				readOnlyColumns.SetLength(readOnlyColumns.Length() - 1);
 				string code = "500";
@@ -717,14 +663,12 @@ namespace App.Channels
 			string entityName = record.Get("entityname");
 			string lineKey = record.Get("linekey");
 			string collectionIdName = record.Get("collectionidname");
-			bool flag21 = collectionIdName == null;
-			if (flag21)
+			if (collectionIdName == null)
 			{
 				collectionIdName = "LineId";
 			}
 			ColumnInfo lineKeyColumn = null;
-			bool flag22 = this.schema.HasColumn(lineKey);
-			if (flag22)
+			if (this.schema.HasColumn(lineKey))
 			{
 				lineKeyColumn = AttributeFormatter.GetColumnInfo(lineKey, this.schema);
 			}
@@ -732,24 +676,20 @@ namespace App.Channels
 			string lineId = "";
 			entityId = AttributeFormatter.GetCriteriaValue(statement.GetCriteria(), entityName + "id");
 			lineId = AttributeFormatter.GetCriteriaValue(statement.GetCriteria(), collectionIdName);
-			bool flag23 = ValueHelper.IsNullOrEmpty(entityId);
-			if (flag23)
+			if (ValueHelper.IsNullOrEmpty(entityId))
 			{
 				entityId = AttributeFormatter.GetColumnValue(statement.GetColumns(), entityName + "id");
 			}
-			bool flag24 = ValueHelper.IsNullOrEmpty(lineId);
-			if (flag24)
+			if (ValueHelper.IsNullOrEmpty(lineId))
 			{
 				lineId = AttributeFormatter.GetColumnValue(statement.GetColumns(), collectionIdName);
 			}
-			bool flag25 = !ValueHelper.IsNullOrEmpty(entityId);
-			if (flag25)
+			if (!ValueHelper.IsNullOrEmpty(entityId))
 			{
 				record.Set("id", entityId);
 				record.Set(entityName + "id", entityId);
 			}
-			bool flag26 = lineKeyColumn != null && !ValueHelper.IsNullOrEmpty(lineKey) && !ValueHelper.IsNullOrEmpty(entityId) && !ValueHelper.IsNullOrEmpty(lineId) && !lineKeyColumn.GetIsReadonly();
-			if (flag26)
+			if (lineKeyColumn != null && !ValueHelper.IsNullOrEmpty(lineKey) && !ValueHelper.IsNullOrEmpty(entityId) && !ValueHelper.IsNullOrEmpty(lineId) && !lineKeyColumn.GetIsReadonly())
 			{
 				record.SetAt("property", "Id", index);
 				record.SetAt("propertytype", "guid", index);
@@ -766,27 +706,23 @@ namespace App.Channels
 			{
 				object obj = array4[j];
 				SqlQueryTranslator.LineItemValue lineItem = (SqlQueryTranslator.LineItemValue)obj;
-				bool flag27 = ValueHelper.IsNullOrEmpty(lineItem.Value) && !this.isUpdate && !ValueHelper.EqualsIgnoreCase(lineItem.Name, "ParentRef");
-				if (!flag27)
+				if (!(ValueHelper.IsNullOrEmpty(lineItem.Value) && !this.isUpdate && !ValueHelper.EqualsIgnoreCase(lineItem.Name, "ParentRef")))
 				{
 					record.SetAt("property", lineItem.Name, index);
 					record.SetAt("propertytype", lineItem.Type, index);
-					bool flag28 = lineItem.Type.Equals("date");
-					if (flag28)
+					if (lineItem.Type.Equals("date"))
 					{
 						record.SetAt("propertyvalue", QueryProcessorBase.FormatDate(lineItem.Value), index);
 					}
 					else
 					{
-						bool flag29 = lineItem.Type.Equals("datetime");
-						if (flag29)
+						if (lineItem.Type.Equals("datetime"))
 						{
 							record.SetAt("propertyvalue", QueryProcessorBase.FormatDateTime(lineItem.Value), index);
 						}
 						else
 						{
-							bool flag30 = lineItem.DataType == 3;
-							if (flag30)
+							if (lineItem.DataType == 3)
 							{
 								record.SetAt("propertyvalue", lineItem.Value.ToLower(), index);
 							}
@@ -795,13 +731,11 @@ namespace App.Channels
 								string tagName = lineItem.Name;
 								string itemName = lineItem.Name;
 								string itemValue = lineItem.Value;
-								bool flag31 = itemName.IndexOf('_') > 0;
-								if (flag31)
+								if (itemName.IndexOf('_') > 0)
 								{
 									tagName = StringUtil.SubstringFrom(itemName, itemName.IndexOf('_') + 1);
 								}
-								bool flag32 = lineItem.Type.Equals("aggregate") && lineItem.Value.ToLower().StartsWith("<" + tagName.ToLower() + ">") && lineItem.Value.ToLower().EndsWith("</" + tagName.ToLower() + ">");
-								if (flag32)
+								if (lineItem.Type.Equals("aggregate") && lineItem.Value.ToLower().StartsWith("<" + tagName.ToLower() + ">") && lineItem.Value.ToLower().EndsWith("</" + tagName.ToLower() + ">"))
 								{
 									lineItem.Value = StringUtil.SubstringRange(itemValue, tagName.Length + 2, lineItem.Value.Length - tagName.Length - 3);
 								}
@@ -809,8 +743,7 @@ namespace App.Channels
 							}
 						}
 					}
-					bool flag33 = ValueHelper.IsNullOrEmpty(lineItem.Value) && ValueHelper.EqualsIgnoreCase(lineItem.Name, "ParentRef") && this.isUpdate && ValueHelper.EqualsIgnoreCase(entityName, "Account");
-					if (flag33)
+					if (ValueHelper.IsNullOrEmpty(lineItem.Value) && ValueHelper.EqualsIgnoreCase(lineItem.Name, "ParentRef") && this.isUpdate && ValueHelper.EqualsIgnoreCase(entityName, "Account"))
 					{
 						index++;
 						record.SetAt("property", "SubAccount", index);
@@ -899,8 +832,7 @@ namespace App.Channels
 						{
 							string name = array3[j];
 							ColumnInfo childColumn = tableSchema.GetColumn(name);
-							bool flag3 = childColumn.GetIsReadonly();
-							if (flag3)
+							if (childColumn.GetIsReadonly())
 							{
 								string code = "500";
 								string message = "Column [{0}] could not be updated. This column is read-only.";
@@ -917,8 +849,7 @@ namespace App.Channels
 							}
 							else
 							{
-								bool flag5 = dataType == 6;
-								if (flag5)
+								if (dataType == 6)
 								{
 									value = DateFormatter.Parse(value, false).Format("");
 								}
@@ -954,8 +885,7 @@ namespace App.Channels
 				}
 				else
 				{
-					bool flag3 = dataType == 5;
-					if (flag3)
+					if (dataType == 5)
 					{
 						DateFormatter date = DateFormatter.ParseDate(value, false, true);
 						value = "'" + date.Format("yyyy-MM-dd") + "'";
@@ -971,11 +901,9 @@ namespace App.Channels
 						}
 						else
 						{
-							bool flag5 = !ValueHelper.IsNullOrEmpty(value);
-							if (flag5)
+							if (!ValueHelper.IsNullOrEmpty(value))
 							{
-								bool flag6 = value.Equals("");
-								if (flag6)
+								if (value.Equals(""))
 								{
 									value = "' '";
 								}
@@ -1029,8 +957,7 @@ namespace App.Channels
 					bool flag2 = first.Name.Contains("#") && second.Name.Contains("#");
 					if (flag2)
 					{
-						bool flag3 = first.Index == second.Index;
-						if (flag3)
+						if (first.Index == second.Index)
 						{
 							result = 0;
 						}
@@ -1045,15 +972,13 @@ namespace App.Channels
 						bool flag4 = num == 0;
 						if (flag4)
 						{
-							bool flag5 = first.LineNumber > second.LineNumber;
-							if (flag5)
+							if (first.LineNumber > second.LineNumber)
 							{
 								result = 1;
 							}
 							else
 							{
-								bool flag6 = first.LineNumber < second.LineNumber;
-								if (flag6)
+								if (first.LineNumber < second.LineNumber)
 								{
 									result = -1;
 								}

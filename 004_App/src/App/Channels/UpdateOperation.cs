@@ -17,8 +17,7 @@ namespace App.Channels
 		{
 			Initialize(context);
 			// A blank or missing companyid stops the statement here, before any request is built.
-			bool @as = ValueHelper.IsNullOrEmpty(Parameters.Get("companyid"));
-			if (@as)
+			if (ValueHelper.IsNullOrEmpty(Parameters.Get("companyid")))
 			{
 				throw ErrorMessages.CreateError("500", "The CompanyID must be specified in order to communicate with QuickBooks Online.");
 			}
@@ -31,17 +30,14 @@ namespace App.Channels
 			batchUrl = !ValueHelper.IsNullOrEmpty(Parameters.Get("CustomBaseURL")) ? Parameters.Get("CustomBaseURL") + "/v3/company/" : (ValueHelper.EqualsIgnoreCase(Parameters.Get("UseSandbox"), "true")) ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/";
 			batchUrl += Parameters.Get("realmId") + "/batch";
 			requestedEntity = ValueHelper.wJ(Parameters.Get("entityname"), "EntityName is required for this operation.");
-			// From here on @as is reused for each branch test, so its earlier meaning is gone.
-			@as = isSelectUpdate;
-			if (@as)
+			if (isSelectUpdate)
 			{
 				lineFlags = new SafeDictionary<int, bool>();
 				batchCounter = 1;
 				operationName = "qbippUpdateObject";
 				// Line items are handled apart because each source row may carry several line ids
 				// that must be tracked per parent entity.
-				@as = ValueHelper.EqualsIgnoreCase(ObjectType, "IPPLineItem");
-				if (@as)
+				if (ValueHelper.EqualsIgnoreCase(ObjectType, "IPPLineItem"))
 				{
 					LineKey = "LineId";
 					this.IsNested = true;
@@ -56,8 +52,7 @@ namespace App.Channels
 						for (int index = 0; index < map.ColumnIndexes.Length; index++)
 						{
 							ColumnInfo column = map.ColumnInfos[index];
-							@as = ValueHelper.EqualsIgnoreCase(column.GetColumnName(), EntityName + "id");
-							if (@as)
+							if (ValueHelper.EqualsIgnoreCase(column.GetColumnName(), EntityName + "id"))
 							{
 								keyColumn = map.ColumnNames[index];
 								break;
@@ -101,15 +96,13 @@ namespace App.Channels
 							batchRecords.Add(batchRecord);
 							// When count reaches BatchSize the batch is sent and counting starts
 							// over; rows left at the end go out in the final flush.
-							@as = count == BatchSize;
-							if (@as)
+							if (count == BatchSize)
 							{
 								this.FlushBatch(context, false);
 								count = 0;
 							}
 						}
-						@as = count > 0;
-						if (@as)
+						if (count > 0)
 						{
 							this.FlushBatch(context, true);
 						}
@@ -118,8 +111,7 @@ namespace App.Channels
 					{
 						// Errors in the batch loop are written to the console and then rethrown, so
 						// the caller learns that the statement did not finish.
-						@as = ValueHelper.EqualsIgnoreCase(ValueHelper.Uw(ex), "null");
-						if (!@as)
+						if (!ValueHelper.EqualsIgnoreCase(ValueHelper.Uw(ex), "null"))
 						{
 							Console.Out.WriteLine(ValueHelper.Uw(ex));
 						}
@@ -150,12 +142,10 @@ namespace App.Channels
 								value = reader.GetString(reader.GetOrdinal(columnName));
 								// Blank source values are skipped, so they never overwrite the
 								// target field.
-								@as = ValueHelper.IsNullOrEmpty(value);
-								if (!@as)
+								if (!ValueHelper.IsNullOrEmpty(value))
 								{
 									Parameters.Set(columnName, value);
-									@as = ValueHelper.EqualsIgnoreCase(columnName, "Id");
-									if (@as)
+									if (ValueHelper.EqualsIgnoreCase(columnName, "Id"))
 									{
 										idList = idList + ",'" + value + "'";
 										count++;
@@ -164,8 +154,7 @@ namespace App.Channels
 							}
 							// idList accumulates across rows, so this check fails only when no row
 							// so far has had an Id.
-							@as = ValueHelper.IsNullOrEmpty(idList);
-							if (@as)
+							if (ValueHelper.IsNullOrEmpty(idList))
 							{
 								throw ErrorMessages.CreateError("500", "Id must be specified to execute an update.");
 							}
@@ -174,23 +163,20 @@ namespace App.Channels
 							PrepareRequest();
 							ValueHelper.vU(Parameters, batchRecord, false);
 							batchRecords.Add(batchRecord);
-							@as = count == BatchSize;
-							if (@as)
+							if (count == BatchSize)
 							{
 								this.FlushBatch(context, false);
 								count = 0;
 							}
 						}
-						@as = count > 0;
-						if (@as)
+						if (count > 0)
 						{
 							this.FlushBatch(context, true);
 						}
 					}
 					catch (Exception ex)
 					{
-						@as = ValueHelper.EqualsIgnoreCase(ValueHelper.Uw(ex), "null");
-						if (!@as)
+						if (!ValueHelper.EqualsIgnoreCase(ValueHelper.Uw(ex), "null"))
 						{
 							Console.Out.WriteLine(ValueHelper.Uw(ex));
 						}
@@ -200,19 +186,16 @@ namespace App.Channels
 			}
 			else
 			{
-				@as = ObjectType.Equals("IPPTransaction") || ObjectType.Equals("IPPEntity") || ObjectType.Equals("IPPLineItem");
-				if (@as)
+				if (ObjectType.Equals("IPPTransaction") || ObjectType.Equals("IPPEntity") || ObjectType.Equals("IPPLineItem"))
 				{
 					operationName = "qbippUpdateObject";
 					// If the criteria have no "id", the table's key column is tried next, provided
 					// it has a name.
 					string id = AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), "id");
-					@as = ValueHelper.IsNullOrEmpty(id);
-					if (@as)
+					if (ValueHelper.IsNullOrEmpty(id))
 					{
 						string keyColumn = this.GetKeyColumnName();
-						@as = ValueHelper.IsNullOrEmpty(keyColumn);
-						if (!@as)
+						if (!ValueHelper.IsNullOrEmpty(keyColumn))
 						{
 							id = AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), keyColumn);
 						}
@@ -221,8 +204,7 @@ namespace App.Channels
 					string collectionId = AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), CollectionIdName);
 					// A line item is addressed by "entityId|collectionId" only when both parts
 					// appear in the criteria.
-					@as = ObjectType.Equals("IPPLineItem") && !ValueHelper.IsNullOrEmpty(collectionId) && !ValueHelper.IsNullOrEmpty(entityId);
-					if (@as)
+					if (ObjectType.Equals("IPPLineItem") && !ValueHelper.IsNullOrEmpty(collectionId) && !ValueHelper.IsNullOrEmpty(entityId))
 					{
 						id = entityId + "|" + collectionId;
 						lineIds.Add(AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), LineKey));
@@ -239,21 +221,17 @@ namespace App.Channels
 			}
 			// When LineKey is set, lines whose key is blank or not in lineIds are removed; the
 			// first item, at index 0, is always kept.
-			@as = ValueHelper.IsNullOrEmpty(LineKey);
-			if (!@as)
+			if (!ValueHelper.IsNullOrEmpty(LineKey))
 			{
 				LineKey = LineKey.ToLower();
 				for (int index = 0; index < Items.Q(); index++)
 				{
 					DataRecord item = Items.w(index);
-					@as = ValueHelper.IsNullOrEmpty(item.Get(LineKey));
-					if (!@as)
+					if (!ValueHelper.IsNullOrEmpty(item.Get(LineKey)))
 					{
-						@as = lineIds.Contains(item.Get(LineKey));
-						if (!@as)
+						if (!lineIds.Contains(item.Get(LineKey)))
 						{
-							@as = index > 0;
-							if (@as)
+							if (index > 0)
 							{
 								Items.F(index);
 								// Stepping back one keeps the loop from skipping the item that
@@ -264,8 +242,7 @@ namespace App.Channels
 					}
 					else
 					{
-						@as = index > 0;
-						if (@as)
+						if (index > 0)
 						{
 							Items.F(index);
 							index--;
@@ -273,8 +250,7 @@ namespace App.Channels
 					}
 				}
 			}
-			@as = isSelectUpdate;
-			if (@as)
+			if (isSelectUpdate)
 			{
 				SetBatchColumns(context, tableName, sourceTableName);
 			}
@@ -318,17 +294,14 @@ namespace App.Channels
 		public void ProcessRecord(DataRecord record)
 		{
 			bool matches;
-			bool @as = isSelectUpdate;
-			if (@as)
+			if (isSelectUpdate)
 			{
-				@as = ValueHelper.IsNullOrEmpty(LineKey);
-				if (!@as)
+				if (!ValueHelper.IsNullOrEmpty(LineKey))
 				{
 					// A line counts as a match only if its Lineid is among the ids recorded for
 					// its parent entity in Execute.
 					matches = ValueHelper.Ci(lineIdsById.k(record.Get(EntityName + "id")), record.Get("Lineid"));
-					@as = ValueHelper.IsNullOrEmpty(record.Get(LineKey)) || !matches;
-					if (!@as)
+					if (!(ValueHelper.IsNullOrEmpty(record.Get(LineKey)) || !matches))
 					{
 						record.Set("Success", "true");
 						record.Set("AffectedRows", "1");
@@ -336,8 +309,7 @@ namespace App.Channels
 					}
 					else
 					{
-						@as = ValueHelper.IsNullOrEmpty(record.Get(LineKey));
-						if (@as)
+						if (ValueHelper.IsNullOrEmpty(record.Get(LineKey)))
 						{
 							record.Set("AffectedRows", "1");
 							Items.Add(record);
@@ -348,12 +320,10 @@ namespace App.Channels
 				{
 					// The "inactiveids" list on the request marks entities reported inactive;
 					// those get a failure row and are not passed through as successes.
-					@as = AttributeFormatter.Gd(AttributeFormatter.cl(Request), "inactiveids") !=  null;
-					if (@as)
+					if (AttributeFormatter.Gd(AttributeFormatter.cl(Request), "inactiveids") !=  null)
 					{
 						ItemList<string> inactiveIds = (ItemList<string>)AttributeFormatter.Gd(AttributeFormatter.cl(Request), "inactiveids");
-						@as = ValueHelper.CG(inactiveIds, record.Get("id"));
-						if (@as)
+						if (ValueHelper.CG(inactiveIds, record.Get("id")))
 						{
 							DataRecord failure = ReportFactory.w();
 							failure.Set("id", record.Get("id"));
@@ -391,27 +361,23 @@ namespace App.Channels
 		/// </summary>
 		private string ResolveOperationName(string name)
 		{
-			bool matched = ObjectType.Equals("IPPTransaction") || ObjectType.Equals("IPPEntity");
-			if (matched)
+			if (ObjectType.Equals("IPPTransaction") || ObjectType.Equals("IPPEntity"))
 			{
 				name = "qbippUpdateObject";
 				string id = isSelectUpdate ? Parameters.Get("id") : AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), "id");
-				matched = ValueHelper.IsNullOrEmpty(id);
-				if (matched)
+				if (ValueHelper.IsNullOrEmpty(id))
 				{
 					throw ErrorMessages.CreateError("500", "Id must be specified to execute an update.");
 				}
 			}
 			else
 			{
-				matched = ObjectType.Equals("IPPLineItem");
-				if (matched)
+				if (ObjectType.Equals("IPPLineItem"))
 				{
 					name = "qbippUpdateObject";
 					string entity = Parameters.Get("entityname");
 					Parameters.Set("id", isSelectUpdate ? Parameters.Get(entity + "id") : AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), entity + "id"));
-					matched = isSelectUpdate;
-					if (!matched)
+					if (!isSelectUpdate)
 					{
 						Parameters.Set("lineid", AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), "lineid"));
 					}
