@@ -115,7 +115,7 @@ namespace App.Channels
             builder.RB("&");
           }
         } finally {
-          System.IDisposable disposable = (System.Object)enumerator as System.IDisposable;
+          System.IDisposable disposable = enumerator as System.IDisposable;
           if (!(disposable == null)) {
             disposable.Dispose();
           }

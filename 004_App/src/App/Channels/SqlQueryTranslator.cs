@@ -127,7 +127,7 @@ namespace App.Channels
 				}
 				if (current is SqlFormulaColumn)
 				{
-					SqlCollection<SqlExpression> parameters = ((SqlFormulaColumn)(object)current).GetParameters();
+					SqlCollection<SqlExpression> parameters = ((SqlFormulaColumn)current).GetParameters();
 					using (SqlCollectionEnum<SqlExpression> enumerator2 = parameters.GetEnumerator())
 					{
 						while (enumerator2.MoveNext())
@@ -136,7 +136,7 @@ namespace App.Channels
 							bool flag4 = current2 is SqlGeneralColumn && !(current2 is SqlWildcardColumn);
 							if (flag4)
 							{
-								ColumnInfo column = AttributeFormatter.GetColumnInfo(((SqlGeneralColumn)(object)current2).GetColumnName(), this.schema);
+								ColumnInfo column = AttributeFormatter.GetColumnInfo(((SqlGeneralColumn)current2).GetColumnName(), this.schema);
 							}
 						}
 					}
@@ -174,7 +174,7 @@ namespace App.Channels
 				bool flag = item.GetExpr() is SqlGeneralColumn;
 				if (flag)
 				{
-					SqlGeneralColumn sqlGeneralColumn = (SqlGeneralColumn)(object)item.GetExpr();
+					SqlGeneralColumn sqlGeneralColumn = (SqlGeneralColumn)item.GetExpr();
 					ColumnInfo column = AttributeFormatter.GetColumnInfo(sqlGeneralColumn.GetColumnName(), this.schema);
 					bool flag2 = ValueHelper.ToBool(column.GetExtraInfo("other:orderby"), false);
 					if (!flag2)
@@ -213,7 +213,7 @@ namespace App.Channels
 			bool flag2 = expression is SqlCondition;
 			if (flag2)
 			{
-				SqlCondition sqlCondition = (SqlCondition)(object)expression;
+				SqlCondition sqlCondition = (SqlCondition)expression;
 				RequestBuilder leftBuilder = new RequestBuilder();
 				RequestBuilder rightBuilder = new RequestBuilder();
 				if (sqlCondition.GetLogicOp() == SqlLogicalOperator.And)
@@ -256,35 +256,35 @@ namespace App.Channels
 			{
 				if (expression is SqlCriteria)
 				{
-					SqlCriteria sqlCriteria = (SqlCriteria)(object)expression;
+					SqlCriteria sqlCriteria = (SqlCriteria)expression;
 					Bound leftBound = new Bound();
 					Bound rightBound = new Bound();
 					if (sqlCriteria.GetLeft() is SqlGeneralColumn)
 					{
-						leftBound = this.BindColumn((SqlGeneralColumn)(object)sqlCriteria.GetLeft());
+						leftBound = this.BindColumn((SqlGeneralColumn)sqlCriteria.GetLeft());
 					}
 					else
 					{
 						if (sqlCriteria.GetLeft() is SqlValueExpression)
 						{
-							leftBound = (Bound)(object)AttributeFormatter.BindValue((SqlValueExpression)(object)sqlCriteria.GetLeft(), new Bound());
+							leftBound = AttributeFormatter.BindValue((SqlValueExpression)sqlCriteria.GetLeft(), new Bound());
 						}
 					}
 					if (sqlCriteria.GetRight() is SqlGeneralColumn)
 					{
-						rightBound = this.BindColumn((SqlGeneralColumn)(object)sqlCriteria.GetRight());
+						rightBound = this.BindColumn((SqlGeneralColumn)sqlCriteria.GetRight());
 					}
 					else
 					{
 						if (sqlCriteria.GetRight() is SqlValueExpression)
 						{
-							rightBound = (Bound)(object)AttributeFormatter.BindValue((SqlValueExpression)(object)sqlCriteria.GetRight(), new Bound());
+							rightBound = AttributeFormatter.BindValue((SqlValueExpression)sqlCriteria.GetRight(), new Bound());
 						}
 						else
 						{
 							if (sqlCriteria.GetRight() is SqlExpressionList)
 							{
-								rightBound = (Bound)(object)AttributeFormatter.BindValueList((SqlExpressionList)(object)sqlCriteria.GetRight(), new Bound());
+								rightBound = AttributeFormatter.BindValueList((SqlExpressionList)sqlCriteria.GetRight(), new Bound());
 							}
 						}
 					}

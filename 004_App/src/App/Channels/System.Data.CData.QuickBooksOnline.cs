@@ -378,7 +378,7 @@ namespace App.Channels
 			}
 			Items.Clear();
 			MarkClientSecretSensitive();
-			((BatchSink)(object)context).RunInline(Cache.g(text), Parameters);
+			context.RunInline(Cache.g(text), Parameters);
 		}
 
 		/// <summary>
@@ -555,7 +555,7 @@ namespace App.Channels
 			{
 				Parameters.Set("enddate", DateFormatter.Y().An("yyyy-MM-dd"));
 			}
-			((BatchSink)(object)context).RunInline(new ReportRequestHandler(), Parameters);
+			context.RunInline(new ReportRequestHandler(), Parameters);
 		}
 
 		/// <summary>
@@ -686,7 +686,7 @@ namespace App.Channels
 			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, (IConnection)context.Get("connection"));
 			string text = context.GetValue("operationname");
 			Items.Clear();
-			((BatchSink)(object)context).RunInline(Cache.g(text), Parameters);
+			context.RunInline(Cache.g(text), Parameters);
 		}
 
 		public string GetFormatName()
