@@ -225,8 +225,8 @@ Partial Public Class InteropUserControl
 21388:                  .Fields("Summary").Value = True
 21390:                  .Fields("Period").Value = rsttblPersistent.Fields("BegPeriod").Value
 21392:                  .Fields("PeriodMatch").Value = rsttblPersistent.Fields("BegPeriod").Value
-21394:                  .Fields("Date").Value = CDate(xdate)
-21396:                  .Fields("dtperiod").Value = CDate(xdate)
+21394:                  .Fields("Date").Value = xdate
+21396:                  .Fields("dtperiod").Value = xdate
 21398:                  .Fields("Amount").Value = rsttblPersistent.Fields("begbalance").Value
 21400:                  .Fields("amountreport").Value = rsttblPersistent.Fields("begbalance").Value
 21402:                  .Fields("levelfld").Value = 6
@@ -239,8 +239,8 @@ Partial Public Class InteropUserControl
 21414:              With xrst
 21416:                  .Fields("Period").Value = rsttblPersistent.Fields("BegPeriod").Value
 21418:                  .Fields("PeriodMatch").Value = rsttblPersistent.Fields("BegPeriod").Value
-21420:                  .Fields("Date").Value = CDate(xdate)
-21422:                  .Fields("dtperiod").Value = CDate(xdate)
+21420:                  .Fields("Date").Value = xdate
+21422:                  .Fields("dtperiod").Value = xdate
 21424:                  .Fields("amount").Value = rsttblPersistent.Fields("begbalance").Value
 21426:                  .Fields("amountreport").Value = rsttblPersistent.Fields("begbalance").Value
 21428:                  .Update()

@@ -298,7 +298,7 @@ Partial Public Class frmMainNET
                             If strPassword Is DBNull.Value Or Len(strPassword) < 1 Then
                                 Exit Sub
                             End If
-                            If (CStr(strPassword) = CStr("ONLINE")) Then
+                            If (strPassword = "ONLINE") Then
                                 'OK - proceed
                             Else
                                 Exit Sub

@@ -660,7 +660,7 @@ Partial Public Class frmQuickBooksOnline
                         ' "1010 Operating". An empty prefix gives just "Operating" because of the
                         ' Trim. The comparison is exact and case-sensitive, so any difference in
                         ' spacing or case drops every row.
-                        findaccount = Trim(CStr(strBankAcctNumPrefix & " " & findaccountname))
+                        findaccount = Trim(strBankAcctNumPrefix & " " & findaccountname)
 
                         If String.Equals(strcheckaccountname, findaccount) Then
                         Else
