@@ -251,25 +251,25 @@ Partial Public Class frmCategorizeRecordsvb
             ' The numbers are the codes stored in fldCatInt06, not positions in the list. There is
             ' no 5, so Text6 is stored as 6, not 5. Keep each name on its number when editing this
             ' list.
-            vlList.ValueListItems.Add(CInt(0), "Description")
+            vlList.ValueListItems.Add(0, "Description")
             intCounter = 292
-            vlList.ValueListItems.Add(CInt(1), "Text1")
+            vlList.ValueListItems.Add(1, "Text1")
             intCounter = 294
-            vlList.ValueListItems.Add(CInt(2), "Text2")
+            vlList.ValueListItems.Add(2, "Text2")
             intCounter = 296
-            vlList.ValueListItems.Add(CInt(3), "Text3")
+            vlList.ValueListItems.Add(3, "Text3")
             intCounter = 298
-            vlList.ValueListItems.Add(CInt(4), "Text4")
+            vlList.ValueListItems.Add(4, "Text4")
             intCounter = 300
-            vlList.ValueListItems.Add(CInt(6), "Text6")
+            vlList.ValueListItems.Add(6, "Text6")
             intCounter = 302
-            vlList.ValueListItems.Add(CInt(7), "Text7")
+            vlList.ValueListItems.Add(7, "Text7")
             intCounter = 304
-            vlList.ValueListItems.Add(CInt(8), "Text8")
+            vlList.ValueListItems.Add(8, "Text8")
             intCounter = 306
-            vlList.ValueListItems.Add(CInt(9), "Text9")
+            vlList.ValueListItems.Add(9, "Text9")
             intCounter = 308
-            vlList.ValueListItems.Add(CInt(10), "Text10")
+            vlList.ValueListItems.Add(10, "Text10")
 
             intCounter = 310
             Dim uGridColumn As Infragistics.Win.UltraWinGrid.UltraGridColumn
@@ -289,11 +289,11 @@ Partial Public Class frmCategorizeRecordsvb
             intCounter = 320
             ' These codes are stored in fldCatInt03. The "Copy Start Pt (Middle)" caption on
             ' fldCatInt05 refers to the Middle choice, code 1.
-            vlCopyList.ValueListItems.Add(CInt(0), "Leftmost")
+            vlCopyList.ValueListItems.Add(0, "Leftmost")
             intCounter = 322
-            vlCopyList.ValueListItems.Add(CInt(1), "Middle")
+            vlCopyList.ValueListItems.Add(1, "Middle")
             intCounter = 324
-            vlCopyList.ValueListItems.Add(CInt(2), "Rightmost")
+            vlCopyList.ValueListItems.Add(2, "Rightmost")
             intCounter = 326
             uGridColumn = Me.ugCCBank.DisplayLayout.Bands(0).Columns("fldCatInt03")
             intCounter = 328
@@ -309,13 +309,13 @@ Partial Public Class frmCategorizeRecordsvb
             intCounter = 336
             ' These codes are stored in fldCatInt02. The copy settings they refer to sit in the
             ' Copy group, which shows only when its checkbox is ticked.
-            vlActionList.ValueListItems.Add(CInt(0), "None")
+            vlActionList.ValueListItems.Add(0, "None")
             intCounter = 338
-            vlActionList.ValueListItems.Add(CInt(1), "Copy Segment")
+            vlActionList.ValueListItems.Add(1, "Copy Segment")
             intCounter = 340
-            vlActionList.ValueListItems.Add(CInt(2), "Classify only")
+            vlActionList.ValueListItems.Add(2, "Classify only")
             intCounter = 342
-            vlActionList.ValueListItems.Add(CInt(3), "Copy and Classify")
+            vlActionList.ValueListItems.Add(3, "Copy and Classify")
             intCounter = 344
             uGridColumn = Me.ugCCBank.DisplayLayout.Bands(0).Columns("fldCatInt02")
             intCounter = 346
@@ -332,29 +332,29 @@ Partial Public Class frmCategorizeRecordsvb
             ' This is the same set of field codes as the copy-target list, plus 11 Amount and 12
             ' Check Number. Those two can be tested but not chosen as a copy target. The 2nd and
             ' 3rd condition field lists repeat this set and must be kept in step with it.
-            vlcoseList.ValueListItems.Add(CInt(0), "Description")
+            vlcoseList.ValueListItems.Add(0, "Description")
             intCounter = 356
-            vlcoseList.ValueListItems.Add(CInt(1), "Text1")
+            vlcoseList.ValueListItems.Add(1, "Text1")
             intCounter = 358
-            vlcoseList.ValueListItems.Add(CInt(2), "Text2")
+            vlcoseList.ValueListItems.Add(2, "Text2")
             intCounter = 360
-            vlcoseList.ValueListItems.Add(CInt(3), "Text3")
+            vlcoseList.ValueListItems.Add(3, "Text3")
             intCounter = 362
-            vlcoseList.ValueListItems.Add(CInt(4), "Text4")
+            vlcoseList.ValueListItems.Add(4, "Text4")
             intCounter = 364
-            vlcoseList.ValueListItems.Add(CInt(6), "Text6")
+            vlcoseList.ValueListItems.Add(6, "Text6")
             intCounter = 366
-            vlcoseList.ValueListItems.Add(CInt(7), "Text7")
+            vlcoseList.ValueListItems.Add(7, "Text7")
             intCounter = 368
-            vlcoseList.ValueListItems.Add(CInt(8), "Text8")
+            vlcoseList.ValueListItems.Add(8, "Text8")
             intCounter = 370
-            vlcoseList.ValueListItems.Add(CInt(9), "Text9")
+            vlcoseList.ValueListItems.Add(9, "Text9")
             intCounter = 372
-            vlcoseList.ValueListItems.Add(CInt(10), "Text10")
+            vlcoseList.ValueListItems.Add(10, "Text10")
             intCounter = 374
-            vlcoseList.ValueListItems.Add(CInt(11), "Amount")
+            vlcoseList.ValueListItems.Add(11, "Amount")
             intCounter = 376
-            vlcoseList.ValueListItems.Add(CInt(12), "Check Number")
+            vlcoseList.ValueListItems.Add(12, "Check Number")
 
 
             intCounter = 378
@@ -376,61 +376,61 @@ Partial Public Class frmCategorizeRecordsvb
             ' spacer and a heading for each block, but they are still ordinary values that a user
             ' can pick and save. Codes are not contiguous. The number is what gets stored, so an
             ' entry keeps its code if it is moved.
-            vlTestType1List.ValueListItems.Add(CInt(0), "None")
+            vlTestType1List.ValueListItems.Add(0, "None")
 
             intCounter = 390
-            vlTestType1List.ValueListItems.Add(CInt(2), "Anywhere in Field")
+            vlTestType1List.ValueListItems.Add(2, "Anywhere in Field")
 
             intCounter = 392
-            vlTestType1List.ValueListItems.Add(CInt(3), "Starts With ...")
+            vlTestType1List.ValueListItems.Add(3, "Starts With ...")
 
             intCounter = 394
-            vlTestType1List.ValueListItems.Add(CInt(4), "Exact text match")
+            vlTestType1List.ValueListItems.Add(4, "Exact text match")
 
             intCounter = 396
-            vlTestType1List.ValueListItems.Add(CInt(5), "Not anywhere in field")
+            vlTestType1List.ValueListItems.Add(5, "Not anywhere in field")
 
             intCounter = 398
-            vlTestType1List.ValueListItems.Add(CInt(6), "Doesn't start with")
+            vlTestType1List.ValueListItems.Add(6, "Doesn't start with")
 
             intCounter = 400
-            vlTestType1List.ValueListItems.Add(CInt(7), "Not exact text match")
+            vlTestType1List.ValueListItems.Add(7, "Not exact text match")
 
             intCounter = 402
-            vlTestType1List.ValueListItems.Add(CInt(98), " ")
+            vlTestType1List.ValueListItems.Add(98, " ")
 
             intCounter = 404
-            vlTestType1List.ValueListItems.Add(CInt(99), "<<Length of Field>>")
+            vlTestType1List.ValueListItems.Add(99, "<<Length of Field>>")
             intCounter = 406
-            vlTestType1List.ValueListItems.Add(CInt(10), "If Length > Value")
+            vlTestType1List.ValueListItems.Add(10, "If Length > Value")
             intCounter = 408
-            vlTestType1List.ValueListItems.Add(CInt(11), "If Length < Value")
+            vlTestType1List.ValueListItems.Add(11, "If Length < Value")
             intCounter = 410
-            vlTestType1List.ValueListItems.Add(CInt(12), "If Length = Value")
+            vlTestType1List.ValueListItems.Add(12, "If Length = Value")
             intCounter = 412
-            vlTestType1List.ValueListItems.Add(CInt(13), "If Length <> Value")
+            vlTestType1List.ValueListItems.Add(13, "If Length <> Value")
             intCounter = 414
-            vlTestType1List.ValueListItems.Add(CInt(15), "If Length >= Value")
+            vlTestType1List.ValueListItems.Add(15, "If Length >= Value")
             intCounter = 416
-            vlTestType1List.ValueListItems.Add(CInt(16), "If Length <= Value")
+            vlTestType1List.ValueListItems.Add(16, "If Length <= Value")
 
             intCounter = 418
-            vlTestType1List.ValueListItems.Add(CInt(96), " ")
+            vlTestType1List.ValueListItems.Add(96, " ")
             intCounter = 420
-            vlTestType1List.ValueListItems.Add(CInt(97), "<<Numeric>>")
+            vlTestType1List.ValueListItems.Add(97, "<<Numeric>>")
 
             intCounter = 422
-            vlTestType1List.ValueListItems.Add(CInt(30), "If Field > Value")
+            vlTestType1List.ValueListItems.Add(30, "If Field > Value")
             intCounter = 424
-            vlTestType1List.ValueListItems.Add(CInt(31), "If Field < Value")
+            vlTestType1List.ValueListItems.Add(31, "If Field < Value")
             intCounter = 426
-            vlTestType1List.ValueListItems.Add(CInt(32), "If Field = Value")
+            vlTestType1List.ValueListItems.Add(32, "If Field = Value")
             intCounter = 428
-            vlTestType1List.ValueListItems.Add(CInt(33), "If Field <> Value")
+            vlTestType1List.ValueListItems.Add(33, "If Field <> Value")
             intCounter = 430
-            vlTestType1List.ValueListItems.Add(CInt(35), "If Field >= Value")
+            vlTestType1List.ValueListItems.Add(35, "If Field >= Value")
             intCounter = 432
-            vlTestType1List.ValueListItems.Add(CInt(36), "If Field <= Value")
+            vlTestType1List.ValueListItems.Add(36, "If Field <= Value")
 
             intCounter = 434
             uGridColumn = Me.ugCCBank.DisplayLayout.Bands(0).Columns("fldCatInt08")
@@ -449,60 +449,60 @@ Partial Public Class frmCategorizeRecordsvb
             ' in all three lists.
             vlTestType2List = Me.ugCCBank.DisplayLayout.ValueLists.Add()
             intCounter = 444
-            vlTestType2List.ValueListItems.Add(CInt(0), "None")
+            vlTestType2List.ValueListItems.Add(0, "None")
 
             intCounter = 446
-            vlTestType2List.ValueListItems.Add(CInt(2), "Anywhere in Field")
+            vlTestType2List.ValueListItems.Add(2, "Anywhere in Field")
 
             intCounter = 448
-            vlTestType2List.ValueListItems.Add(CInt(3), "Starts With ...")
+            vlTestType2List.ValueListItems.Add(3, "Starts With ...")
 
             intCounter = 450
-            vlTestType2List.ValueListItems.Add(CInt(4), "Exact text match")
+            vlTestType2List.ValueListItems.Add(4, "Exact text match")
 
             intCounter = 452
-            vlTestType2List.ValueListItems.Add(CInt(5), "Not anywhere in field")
+            vlTestType2List.ValueListItems.Add(5, "Not anywhere in field")
 
             intCounter = 454
-            vlTestType2List.ValueListItems.Add(CInt(6), "Doesn't start with")
+            vlTestType2List.ValueListItems.Add(6, "Doesn't start with")
 
             intCounter = 456
-            vlTestType2List.ValueListItems.Add(CInt(7), "Not exact text match")
+            vlTestType2List.ValueListItems.Add(7, "Not exact text match")
 
             intCounter = 458
-            vlTestType2List.ValueListItems.Add(CInt(98), " ")
+            vlTestType2List.ValueListItems.Add(98, " ")
             intCounter = 460
-            vlTestType2List.ValueListItems.Add(CInt(99), "<<Length of Field>>")
+            vlTestType2List.ValueListItems.Add(99, "<<Length of Field>>")
             intCounter = 462
-            vlTestType2List.ValueListItems.Add(CInt(10), "If Length > Value")
+            vlTestType2List.ValueListItems.Add(10, "If Length > Value")
             intCounter = 464
-            vlTestType2List.ValueListItems.Add(CInt(11), "If Length < Value")
+            vlTestType2List.ValueListItems.Add(11, "If Length < Value")
             intCounter = 466
-            vlTestType2List.ValueListItems.Add(CInt(12), "If Length = Value")
+            vlTestType2List.ValueListItems.Add(12, "If Length = Value")
             intCounter = 468
-            vlTestType2List.ValueListItems.Add(CInt(13), "If Length <> Value")
+            vlTestType2List.ValueListItems.Add(13, "If Length <> Value")
             intCounter = 470
-            vlTestType2List.ValueListItems.Add(CInt(15), "If Length >= Value")
+            vlTestType2List.ValueListItems.Add(15, "If Length >= Value")
             intCounter = 472
-            vlTestType2List.ValueListItems.Add(CInt(16), "If Length <= Value")
+            vlTestType2List.ValueListItems.Add(16, "If Length <= Value")
 
             intCounter = 474
-            vlTestType2List.ValueListItems.Add(CInt(96), " ")
+            vlTestType2List.ValueListItems.Add(96, " ")
             intCounter = 476
-            vlTestType2List.ValueListItems.Add(CInt(97), "<<Numeric>>")
+            vlTestType2List.ValueListItems.Add(97, "<<Numeric>>")
 
             intCounter = 478
-            vlTestType2List.ValueListItems.Add(CInt(30), "If Field > Value")
+            vlTestType2List.ValueListItems.Add(30, "If Field > Value")
             intCounter = 480
-            vlTestType2List.ValueListItems.Add(CInt(31), "If Field < Value")
+            vlTestType2List.ValueListItems.Add(31, "If Field < Value")
             intCounter = 482
-            vlTestType2List.ValueListItems.Add(CInt(32), "If Field = Value")
+            vlTestType2List.ValueListItems.Add(32, "If Field = Value")
             intCounter = 484
-            vlTestType2List.ValueListItems.Add(CInt(33), "If Field <> Value")
+            vlTestType2List.ValueListItems.Add(33, "If Field <> Value")
             intCounter = 486
-            vlTestType2List.ValueListItems.Add(CInt(35), "If Field >= Value")
+            vlTestType2List.ValueListItems.Add(35, "If Field >= Value")
             intCounter = 488
-            vlTestType2List.ValueListItems.Add(CInt(36), "If Field <= Value")
+            vlTestType2List.ValueListItems.Add(36, "If Field <= Value")
 
             intCounter = 490
             uGridColumn = Me.ugCCBank.DisplayLayout.Bands(0).Columns("fldCatInt09")
@@ -519,29 +519,29 @@ Partial Public Class frmCategorizeRecordsvb
             ' 3rd condition has another copy, so the three stay in step only by editing each one.
             vl2ndList = Me.ugCCBank.DisplayLayout.ValueLists.Add()
             intCounter = 500
-            vl2ndList.ValueListItems.Add(CInt(0), "Description")
+            vl2ndList.ValueListItems.Add(0, "Description")
             intCounter = 502
-            vl2ndList.ValueListItems.Add(CInt(1), "Text1")
+            vl2ndList.ValueListItems.Add(1, "Text1")
             intCounter = 504
-            vl2ndList.ValueListItems.Add(CInt(2), "Text2")
+            vl2ndList.ValueListItems.Add(2, "Text2")
             intCounter = 506
-            vl2ndList.ValueListItems.Add(CInt(3), "Text3")
+            vl2ndList.ValueListItems.Add(3, "Text3")
             intCounter = 508
-            vl2ndList.ValueListItems.Add(CInt(4), "Text4")
+            vl2ndList.ValueListItems.Add(4, "Text4")
             intCounter = 510
-            vl2ndList.ValueListItems.Add(CInt(6), "Text6")
+            vl2ndList.ValueListItems.Add(6, "Text6")
             intCounter = 512
-            vl2ndList.ValueListItems.Add(CInt(7), "Text7")
+            vl2ndList.ValueListItems.Add(7, "Text7")
             intCounter = 514
-            vl2ndList.ValueListItems.Add(CInt(8), "Text8")
+            vl2ndList.ValueListItems.Add(8, "Text8")
             intCounter = 516
-            vl2ndList.ValueListItems.Add(CInt(9), "Text9")
+            vl2ndList.ValueListItems.Add(9, "Text9")
             intCounter = 518
-            vl2ndList.ValueListItems.Add(CInt(10), "Text10")
+            vl2ndList.ValueListItems.Add(10, "Text10")
             intCounter = 520
-            vl2ndList.ValueListItems.Add(CInt(11), "Amount")
+            vl2ndList.ValueListItems.Add(11, "Amount")
             intCounter = 522
-            vl2ndList.ValueListItems.Add(CInt(12), "Check Number")
+            vl2ndList.ValueListItems.Add(12, "Check Number")
             intCounter = 524
             uGridColumn = Me.ugCCBank.DisplayLayout.Bands(0).Columns("fldCatInt11")
             intCounter = 526
@@ -556,60 +556,60 @@ Partial Public Class frmCategorizeRecordsvb
             intCounter = 532
             vl2ndTest = Me.ugCCBank.DisplayLayout.ValueLists.Add()
             intCounter = 534
-            vl2ndTest.ValueListItems.Add(CInt(0), "None")
+            vl2ndTest.ValueListItems.Add(0, "None")
 
             intCounter = 536
-            vl2ndTest.ValueListItems.Add(CInt(2), "Anywhere in Field")
+            vl2ndTest.ValueListItems.Add(2, "Anywhere in Field")
 
             intCounter = 538
-            vl2ndTest.ValueListItems.Add(CInt(3), "Starts With ...")
+            vl2ndTest.ValueListItems.Add(3, "Starts With ...")
 
             intCounter = 540
-            vl2ndTest.ValueListItems.Add(CInt(4), "Exact text match")
+            vl2ndTest.ValueListItems.Add(4, "Exact text match")
 
             intCounter = 542
-            vl2ndTest.ValueListItems.Add(CInt(5), "Not anywhere in field")
+            vl2ndTest.ValueListItems.Add(5, "Not anywhere in field")
 
             intCounter = 544
-            vl2ndTest.ValueListItems.Add(CInt(6), "Doesn't start with")
+            vl2ndTest.ValueListItems.Add(6, "Doesn't start with")
 
             intCounter = 546
-            vl2ndTest.ValueListItems.Add(CInt(7), "Not exact text match")
+            vl2ndTest.ValueListItems.Add(7, "Not exact text match")
 
             intCounter = 548
-            vl2ndTest.ValueListItems.Add(CInt(98), " ")
+            vl2ndTest.ValueListItems.Add(98, " ")
             intCounter = 550
-            vl2ndTest.ValueListItems.Add(CInt(99), "<<Length of Field>>")
+            vl2ndTest.ValueListItems.Add(99, "<<Length of Field>>")
             intCounter = 552
-            vl2ndTest.ValueListItems.Add(CInt(10), "If Length > Value")
+            vl2ndTest.ValueListItems.Add(10, "If Length > Value")
             intCounter = 554
-            vl2ndTest.ValueListItems.Add(CInt(11), "If Length < Value")
+            vl2ndTest.ValueListItems.Add(11, "If Length < Value")
             intCounter = 556
-            vl2ndTest.ValueListItems.Add(CInt(12), "If Length = Value")
+            vl2ndTest.ValueListItems.Add(12, "If Length = Value")
             intCounter = 558
-            vl2ndTest.ValueListItems.Add(CInt(13), "If Length <> Value")
+            vl2ndTest.ValueListItems.Add(13, "If Length <> Value")
             intCounter = 560
-            vl2ndTest.ValueListItems.Add(CInt(15), "If Length >= Value")
+            vl2ndTest.ValueListItems.Add(15, "If Length >= Value")
             intCounter = 562
-            vl2ndTest.ValueListItems.Add(CInt(16), "If Length <= Value")
+            vl2ndTest.ValueListItems.Add(16, "If Length <= Value")
 
             intCounter = 564
-            vl2ndTest.ValueListItems.Add(CInt(96), " ")
+            vl2ndTest.ValueListItems.Add(96, " ")
             intCounter = 566
-            vl2ndTest.ValueListItems.Add(CInt(97), "<<Numeric>>")
+            vl2ndTest.ValueListItems.Add(97, "<<Numeric>>")
 
             intCounter = 568
-            vl2ndTest.ValueListItems.Add(CInt(30), "If Field > Value")
+            vl2ndTest.ValueListItems.Add(30, "If Field > Value")
             intCounter = 570
-            vl2ndTest.ValueListItems.Add(CInt(31), "If Field < Value")
+            vl2ndTest.ValueListItems.Add(31, "If Field < Value")
             intCounter = 572
-            vl2ndTest.ValueListItems.Add(CInt(32), "If Field = Value")
+            vl2ndTest.ValueListItems.Add(32, "If Field = Value")
             intCounter = 574
-            vl2ndTest.ValueListItems.Add(CInt(33), "If Field <> Value")
+            vl2ndTest.ValueListItems.Add(33, "If Field <> Value")
             intCounter = 576
-            vl2ndTest.ValueListItems.Add(CInt(35), "If Field >= Value")
+            vl2ndTest.ValueListItems.Add(35, "If Field >= Value")
             intCounter = 578
-            vl2ndTest.ValueListItems.Add(CInt(36), "If Field <= Value")
+            vl2ndTest.ValueListItems.Add(36, "If Field <= Value")
 
             intCounter = 580
             uGridColumn = Me.ugCCBank.DisplayLayout.Bands(0).Columns("fldCatInt10")
@@ -624,29 +624,29 @@ Partial Public Class frmCategorizeRecordsvb
             intCounter = 588
             vl3rdList = Me.ugCCBank.DisplayLayout.ValueLists.Add()
             intCounter = 590
-            vl3rdList.ValueListItems.Add(CInt(0), "Description")
+            vl3rdList.ValueListItems.Add(0, "Description")
             intCounter = 592
-            vl3rdList.ValueListItems.Add(CInt(1), "Text1")
+            vl3rdList.ValueListItems.Add(1, "Text1")
             intCounter = 594
-            vl3rdList.ValueListItems.Add(CInt(2), "Text2")
+            vl3rdList.ValueListItems.Add(2, "Text2")
             intCounter = 596
-            vl3rdList.ValueListItems.Add(CInt(3), "Text3")
+            vl3rdList.ValueListItems.Add(3, "Text3")
             intCounter = 598
-            vl3rdList.ValueListItems.Add(CInt(4), "Text4")
+            vl3rdList.ValueListItems.Add(4, "Text4")
             intCounter = 600
-            vl3rdList.ValueListItems.Add(CInt(6), "Text6")
+            vl3rdList.ValueListItems.Add(6, "Text6")
             intCounter = 602
-            vl3rdList.ValueListItems.Add(CInt(7), "Text7")
+            vl3rdList.ValueListItems.Add(7, "Text7")
             intCounter = 604
-            vl3rdList.ValueListItems.Add(CInt(8), "Text8")
+            vl3rdList.ValueListItems.Add(8, "Text8")
             intCounter = 606
-            vl3rdList.ValueListItems.Add(CInt(9), "Text9")
+            vl3rdList.ValueListItems.Add(9, "Text9")
             intCounter = 608
-            vl3rdList.ValueListItems.Add(CInt(10), "Text10")
+            vl3rdList.ValueListItems.Add(10, "Text10")
             intCounter = 610
-            vl3rdList.ValueListItems.Add(CInt(11), "Amount")
+            vl3rdList.ValueListItems.Add(11, "Amount")
             intCounter = 612
-            vl3rdList.ValueListItems.Add(CInt(12), "Check Number")
+            vl3rdList.ValueListItems.Add(12, "Check Number")
 
             intCounter = 614
             uGridColumn = Me.ugCCBank.DisplayLayout.Bands(0).Columns("fldCatInt12")
@@ -665,17 +665,17 @@ Partial Public Class frmCategorizeRecordsvb
             ' condition's field and Description starts at 1, so Text1 is stored as 1 in "Field to
             ' test" but as 2 in "Copy From (Source)". Codes from these two columns cannot be
             ' compared directly. Only Description through Text4 are offered as copy sources.
-            vlPulldownList.ValueListItems.Add(CInt(0), "Field to Test (1st Test)")
+            vlPulldownList.ValueListItems.Add(0, "Field to Test (1st Test)")
             intCounter = 626
-            vlPulldownList.ValueListItems.Add(CInt(1), "Description")
+            vlPulldownList.ValueListItems.Add(1, "Description")
             intCounter = 628
-            vlPulldownList.ValueListItems.Add(CInt(2), "Text1")
+            vlPulldownList.ValueListItems.Add(2, "Text1")
             intCounter = 630
-            vlPulldownList.ValueListItems.Add(CInt(3), "Text2")
+            vlPulldownList.ValueListItems.Add(3, "Text2")
             intCounter = 632
-            vlPulldownList.ValueListItems.Add(CInt(4), "Text3")
+            vlPulldownList.ValueListItems.Add(4, "Text3")
             intCounter = 634
-            vlPulldownList.ValueListItems.Add(CInt(5), "Text4")
+            vlPulldownList.ValueListItems.Add(5, "Text4")
             intCounter = 636
             uGridColumn = Me.ugCCBank.DisplayLayout.Bands(0).Columns("fldCatInt13")
             intCounter = 638
