@@ -460,7 +460,7 @@ Partial Public Class InteropUserControl
 
 16766:
 16768:
-                Dim Start1 As String = SaveFileDialog1.FileName.ToString
+                Dim Start1 As String = SaveFileDialog1.FileName
 16770:
                 Process.Start(Start1)
 16772:

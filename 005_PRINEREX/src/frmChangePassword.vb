@@ -349,7 +349,7 @@ Public Class frmChangePassword
 466:            cmdTSPWDUpdate.ExecuteNonQuery()
 468:
             Catch ex As Exception
-470:            MessageBox.Show(ex.Message.ToString)
+470:            MessageBox.Show(ex.Message)
 472:            intpwdattemptcounter += 1
 474:            Exit Sub
             End Try

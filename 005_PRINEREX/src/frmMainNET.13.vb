@@ -109,7 +109,7 @@ Partial Public Class frmMainNET
     Public Function NETGETDOMAINNAME()
 7722:
         Try
-7724:       strdomainname = Environment.UserDomainName.ToString
+7724:       strdomainname = Environment.UserDomainName
 
 7726:
         Catch ex As Exception

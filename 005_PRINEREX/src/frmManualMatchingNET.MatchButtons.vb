@@ -515,7 +515,7 @@ Partial Class frmManualMatchingNET
 
 1738:                   sqlTrans.Commit()
 1740:               Catch ex As Exception
-1742:                   MessageBox.Show(ex.Message.ToString)
+1742:                   MessageBox.Show(ex.Message)
 
 1744:                   sqlTrans.Rollback()
 

@@ -690,9 +690,9 @@ Public Class frmSQLConfigurationNET
                     ' This compares the first five characters of the server message,
                     ' case-sensitively. A message that does not begin exactly with "Login" is
                     ' reported as "Server not found", even when the credentials were the problem.
-                    If Microsoft.VisualBasic.Left(sX.Message.ToString, 5) = "Login" Then
+                    If Microsoft.VisualBasic.Left(sX.Message, 5) = "Login" Then
                         intError = 468
-                        MessageBox.Show("Either the username or password was entered incorrectly.  Please check and try again." & vbNewLine & vbNewLine & sX.Message.ToString, "Login Failed")
+                        MessageBox.Show("Either the username or password was entered incorrectly.  Please check and try again." & vbNewLine & vbNewLine & sX.Message, "Login Failed")
                         intError = 470
                         bolTestedConnection = False
                         intError = 472
@@ -703,7 +703,7 @@ Public Class frmSQLConfigurationNET
                         Exit Sub
                     Else
                         intError = 480
-                        MessageBox.Show("Connection error to the Server specified.  Please check the selection and try again." & vbNewLine & vbNewLine & sX.Message.ToString, "Server not found")
+                        MessageBox.Show("Connection error to the Server specified.  Please check the selection and try again." & vbNewLine & vbNewLine & sX.Message, "Server not found")
                         intError = 482
                         bolTestedConnection = False
                         intError = 484
@@ -713,7 +713,7 @@ Public Class frmSQLConfigurationNET
                     End If
                 Else
                     intError = 494
-                    MessageBox.Show("We were unable to connect to the server." & vbNewLine & vbNewLine & "Please check the server name and/or login credentials entered: " & vbNewLine & vbNewLine & sX.Message.ToString, "Error Occurred")
+                    MessageBox.Show("We were unable to connect to the server." & vbNewLine & vbNewLine & "Please check the server name and/or login credentials entered: " & vbNewLine & vbNewLine & sX.Message, "Error Occurred")
                     intError = 496
                     bolTestedConnection = False
                     intError = 498

@@ -111,7 +111,7 @@ Partial Public Class frmSecurity
                             ' name keeps its spaces, so it matches this lookup. This insert sets
                             ' no fldAdministrator value.
                             Dim AdminUser As String
-3326:                       AdminUser = Environment.UserName.ToString
+3326:                       AdminUser = Environment.UserName
 3328:                       cmdturnonsecurityBRD.CommandText = "Insert into ztblppSampleData (fldUser, fldPassword, fldRole, fldGroup) VALUES ('" & AdminUser.Replace("'", "''") & "', '" & "Ced4502jEw" & "', '" & "Admin" & "', '" & "1" & "')"
 3330:                       cmdturnonsecurityBRD.ExecuteNonQuery()
 3332:
@@ -130,7 +130,7 @@ Partial Public Class frmSecurity
                             ' are doubled for the SQL literal. The password column starts empty,
                             ' and the message and dialog below ask for one.
                             Dim AdminUser As String
-3346:                       AdminUser = Environment.UserName.ToString
+3346:                       AdminUser = Environment.UserName
 3348:                       AdminUser = AdminUser.Replace(" ", "")
 3350:                       cmdturnonsecurityBRD.CommandText = "Insert into ztblppSampleData (fldUser, fldPassword, fldRole, fldGroup) VALUES ('" & AdminUser.Replace("'", "''") & "', '" & strpwd1 & "', '" & "Admin" & "', '" & "1" & "')"
 3352:                       cmdturnonsecurityBRD.ExecuteNonQuery()
@@ -306,7 +306,7 @@ Partial Public Class frmSecurity
                                 ' to 1. The name is stored with its spaces so that it matches the
                                 ' lookup above.
                                 Dim AdminUser As String
-3574:                           AdminUser = Environment.UserName.ToString
+3574:                           AdminUser = Environment.UserName
 3576:                           cmdturnonsecurity.CommandText = "Insert into ztblppSampleData (fldUser, fldPassword, fldRole, fldGroup, fldAdministrator) VALUES ('" & AdminUser.Replace("'", "''") & "', '" & "Ced4502jEw" & "', '" & "Admin" & "', '" & "1" & "', 1)"
 3578:                           cmdturnonsecurity.ExecuteNonQuery()
 3580:
@@ -325,7 +325,7 @@ Partial Public Class frmSecurity
                             ' Same as the cnnhomebrd path, plus fldAdministrator = 1 on the new
                             ' row.
                             Dim AdminUser As String
-3596:                       AdminUser = Environment.UserName.ToString
+3596:                       AdminUser = Environment.UserName
 3598:                       AdminUser = AdminUser.Replace(" ", "")
 3600:                       cmdturnonsecurity.CommandText = "Insert into ztblppSampleData (fldUser, fldPassword, fldRole, fldGroup, fldAdministrator) VALUES ('" & AdminUser.Replace("'", "''") & "', '" & strpwd1 & "', '" & "Admin" & "', '" & "1" & "', 1)"
 3602:                       cmdturnonsecurity.ExecuteNonQuery()
