@@ -561,19 +561,18 @@ Partial Public Class frmMainNET
                             ' started, so that case gets the restart and reboot advice instead of
                             ' the bad-address text.
                             If InStr(Err.Description, "CO_E_SERVER_EXEC_FAILURE") > 0 Then
-                                msgReturn = MsgBox("If this is the first time you are using Outlook integration - or if you have just updated Ledgerwise:" & vbCrLf & vbCrLf & "Please exit and re-start Ledgerwise to complete." & vbCrLf & vbCrLf & "If the issue persists, please reboot to fully re-initialize." & vbCrLf & vbCrLf & vbCrLf & "Click Ok to continue. Cancel for more details", 1, "Outlook Integration issue")
+                                msgReturn = MsgBox("If this is the first time you are using Outlook integration - or if you have just updated Ledgerwise:" & vbCrLf & vbCrLf & "Please exit and re-start Ledgerwise to complete." & vbCrLf & vbCrLf & "If the issue persists, please reboot to fully re-initialize." & vbCrLf & vbCrLf & vbCrLf & "Click Ok to continue. Cancel for more details", MsgBoxStyle.OkCancel, "Outlook Integration issue")
                             Else
                                 msgReturn = MsgBox("If this is the first time you are using Outlook integration:" & vbCrLf & "Please exit and re-start Ledgerwise to complete." & vbCrLf & vbCrLf & _
                                         "Otherwise, the email address below may be bad:" & vbCrLf & _
                                         "Name: " & recADOBoth.Fields("Description").Value & vbCrLf & _
                        "To: " & strRecipient & vbCrLf & _
                        "CC: " & strCCRecipient & vbCrLf & vbCrLf & vbCrLf & _
-                                        "Click Ok to continue. Cancel for more details", 1, "Outlook Integration issue")
+                                        "Click Ok to continue. Cancel for more details", MsgBoxStyle.OkCancel, "Outlook Integration issue")
                             End If
 
-                            ' MsgBox style 1 shows OK and Cancel. A return of 2 means Cancel,
-                            ' which opens the detailed support message.
-                            If msgReturn = 2 Then
+                            ' Cancel opens the detailed support message.
+                            If msgReturn = MsgBoxResult.Cancel Then
                                 MessageBox.Show("If you receive this message more than once, please make sure that all Windows Updates are complete and that you have rebooted." & vbCrLf & vbCrLf & "Reminder: Outlook and Ledgerwise should be running with the same priveleges - either both as non-admin, or both as admin." & vbCrLf & vbCrLf & _
                                         "Contact support with the following information:" & vbCrLf & _
                                         "" & Err.Description & vbCrLf & _

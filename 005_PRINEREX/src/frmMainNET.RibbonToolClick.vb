@@ -313,11 +313,11 @@ Partial Public Class frmMainNET
             Case "AppOptions"
 358:            frmOptionsNet30.ShowDialog()
 
-            ' MsgBox returns 1 for OK, so only OK deletes the sample database. Cancel or closing
+            ' Only OK deletes the sample database. Cancel or closing
             ' the box leaves it as is.
             Case "DeleteSampleAccount"
 360:            msgReturn = MsgBox("This will permanently delete the Sample database." & vbNewLine & vbNewLine & "Click OK to continue, Cancel to stop the process", MsgBoxStyle.OkCancel, "Delete Sample database")
-362:            If msgReturn = 1 Then
+362:            If msgReturn = MsgBoxResult.Ok Then
 364:                RaiseEvent frmMainEvent2(0, "DELETESAMPLEACCOUNT", "")
                 End If
             Case "Reset2Desktop"
@@ -976,7 +976,7 @@ Partial Public Class frmMainNET
 
 962:                If bolKeyBoolean01 = False Then
 964:                    msgReturn = MsgBox("The system will perform a one-time update to secure the QuickBooks Online data into your 'My Documents' folder." & vbNewLine & vbNewLine & "Cancel - If using QuickBooks Pro, Premier or Enterprise click 'Cancel'.", MsgBoxStyle.OkCancel Or MsgBoxStyle.DefaultButton2, "Ok to configure for QuickBooks Online?")
-966:                    If msgReturn = 2 Then
+966:                    If msgReturn = MsgBoxResult.Cancel Then
 968:                        Exit Sub
                         End If
 

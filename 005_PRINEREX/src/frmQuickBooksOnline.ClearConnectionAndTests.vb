@@ -15,7 +15,7 @@ Partial Public Class frmQuickBooksOnline
     Public Sub lblClearConnectionInfo_LinkClicked(sender As Object, e As Infragistics.Win.FormattedLinkLabel.LinkClickedEventArgs) Handles lblClearConnectionInfo.LinkClicked
 8564:   Try
 8566:       msgReturn = MsgBox("This will clear your current QuickBooks connection information.  Click Ok to continue", MsgBoxStyle.OkCancel, "Reset QuickBooks connection information?")
-8568:       If msgReturn = 1 Then
+8568:       If msgReturn = MsgBoxResult.Ok Then
 8570:
             Else
 8572:           Exit Sub

@@ -75,7 +75,7 @@ Partial Public Class frmQuickBooksOnline
                 msgReturn = MsgBox("The system needs to Authenticate with QuickBooks.  Ok to do so?" + vbCrLf + vbCrLf + "Click" + vbCrLf + "--Yes to authenticate (recommended/typical), or " + vbCrLf + "--No (check the settings tab).", MsgBoxStyle.YesNo, "Authenticate?")
                 intEventID = 3830
                 ' 6 is the value MsgBox returns for Yes.
-                If msgReturn = 6 Then 'yes
+                If msgReturn = MsgBoxResult.Yes Then
                     intEventID = 3832
                     cmdAuthenticate2_Click_1(Nothing, EventArgs.Empty)
                     intEventID = 3834
@@ -101,7 +101,7 @@ Partial Public Class frmQuickBooksOnline
                 intEventID = 3852
                 msgReturn = MsgBox("The system needs to Authenticate with QuickBooks.  Ok to do so?" + vbCrLf + vbCrLf + "Click" + vbCrLf + "--Yes to authenticate (recommended/typical), or " + vbCrLf + "--No (check the settings tab).", MsgBoxStyle.YesNo, "Authenticate?")
                 intEventID = 3854
-                If msgReturn = 6 Then 'yes
+                If msgReturn = MsgBoxResult.Yes Then
                     intEventID = 3856
                     cmdAuthenticate2_Click_1(Nothing, EventArgs.Empty)
                     intEventID = 3858

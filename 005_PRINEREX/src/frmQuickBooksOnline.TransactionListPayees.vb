@@ -28,7 +28,7 @@ Partial Public Class frmQuickBooksOnline
             bolStopTransactionProcess = True
             msgReturn = MsgBox("The system needs to Authenticate with QuickBooks.  Ok to do so?" & vbCrLf & vbCrLf & "Click" & vbCrLf & "--Yes to authenticate (recommended/typical), or " & vbCrLf & "--No (check the settings tab).", vbYesNo, "Authenticate?")
             ' 6 is the Yes result of MsgBox.
-            If msgReturn = 6 Then
+            If msgReturn = MsgBoxResult.Yes Then
                 cmdAuthenticate2_Click_1(Nothing, System.EventArgs.Empty)
             Else
 
@@ -44,7 +44,7 @@ Partial Public Class frmQuickBooksOnline
         If Len(rsttblPersistent3.Fields("fldPers3Text42").Value) < 4 Then
             bolStopTransactionProcess = True
             msgReturn = MsgBox("The system needs to Authenticate with QuickBooks.  Ok to do so?" & vbCrLf & vbCrLf & "Click" & vbCrLf & "--Yes to authenticate (recommended/typical), or " & vbCrLf & "--No (check the settings tab).", vbYesNo, "Authenticate?")
-            If msgReturn = 6 Then
+            If msgReturn = MsgBoxResult.Yes Then
                 cmdAuthenticate2_Click_1(Nothing, System.EventArgs.Empty)
             Else
 
