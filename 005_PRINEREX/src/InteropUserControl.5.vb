@@ -781,8 +781,7 @@ Partial Public Class InteropUserControl
                 e = 1034
             End If
             e = 1036
-            ' A State of 1 means the recordset is open.
-            If rsttblPersistent.State = 1 Then
+            If rsttblPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then
                 e = 1038
                 If rsttblPersistent.Fields("fldonCC").Value Is DBNull.Value Then
                     e = 1040

@@ -27,7 +27,7 @@ Public Class frmFTP
 
     Private Sub frmFTP_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
         If Not Me.Visible Or txtLocalFile.Text <> "" Then Exit Sub
-        If rsttblPersistent.State = 1 Then txtLocalFile.Text = rsttblPersistent.Fields("PosPayDefIssueFileName").Value & ""
+        If rsttblPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then txtLocalFile.Text = rsttblPersistent.Fields("PosPayDefIssueFileName").Value & ""
     End Sub
 
     Private Sub cmdBrowse_Click(sender As Object, e As EventArgs) Handles cmdBrowse.Click

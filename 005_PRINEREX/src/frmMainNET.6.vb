@@ -124,10 +124,10 @@ Partial Public Class frmMainNET
                     frmtransmitNET2.cmdChangeFileLocation_Click(senderx, e)
                 Case "LASTFILECREATED"
                     Dim strfinalpath As String = ""
-                    ' A State of 1 is adStateOpen. If the recordset is closed or the field is
+                    ' If the recordset is closed or the field is
                     ' null, strfinalpath stays empty, File.Exists returns False and the message is
                     ' shown.
-                    If rsttblPersistent.State = 1 Then
+                    If rsttblPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then
                         If rsttblPersistent.Fields("PosPayDefIssueFileName").Value Is DBNull.Value Then
                         Else
                             strfinalpath = CStr(rsttblPersistent.Fields("PosPayDefIssueFileName").Value)

@@ -406,19 +406,19 @@ Partial Public Class frmMainNET
 450:                UltraToolbarsManager1.Ribbon.IsMinimized = True
                 End If
             ' fldSysPersLong04 stores 1 when the quick access bar is suppressed and 2 when it is
-            ' shown. It is written only when the recordset is open (State 1); otherwise the toggle
+            ' shown. It is written only when the recordset is open; otherwise the toggle
             ' lasts only for this session. bolShowViewTabonRestart is True only for the
             ' updatemenus call.
             Case "QuickAccessNavigation"
 452:            If bolSuppressQAT Then
 454:                bolSuppressQAT = False
-456:                If rsttblSystemPersistent.State = 1 Then
+456:                If rsttblSystemPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then
 458:                    rsttblSystemPersistent.Fields("fldSysPersLong04").Value = 2
 460:                    rsttblSystemPersistent.Update()
                     End If
                 Else
 462:                bolSuppressQAT = True
-464:                If rsttblSystemPersistent.State = 1 Then
+464:                If rsttblSystemPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then
 466:                    rsttblSystemPersistent.Fields("fldSysPersLong04").Value = 1
 468:                    rsttblSystemPersistent.Update()
                     End If
@@ -434,13 +434,13 @@ Partial Public Class frmMainNET
             Case "DisplayMainMenu"
 476:            If bolShowRegularMenu Then
 478:                bolShowRegularMenu = False
-480:                If rsttblSystemPersistent.State = 1 Then
+480:                If rsttblSystemPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then
 482:                    rsttblSystemPersistent.Fields("fldSysPersLong02").Value = 2
 484:                    rsttblSystemPersistent.Update()
                     End If
                 Else
 486:                bolShowRegularMenu = True
-488:                If rsttblSystemPersistent.State = 1 Then
+488:                If rsttblSystemPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then
 490:                    rsttblSystemPersistent.Fields("fldSysPersLong02").Value = 1
 492:                    rsttblSystemPersistent.Update()
                     End If
@@ -457,7 +457,7 @@ Partial Public Class frmMainNET
 500:            bolShowRibbonBar = False
 502:            bolShowRegularMenu = True
 504:            bolShowLeftsideShortcut = False
-506:            If rsttblSystemPersistent.State = 1 Then
+506:            If rsttblSystemPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then
 508:                rsttblSystemPersistent.Fields("fldSysPersLong01").Value = 2
 510:                rsttblSystemPersistent.Fields("fldSysPersLong02").Value = 1
 512:                rsttblSystemPersistent.Fields("fldSysPersLong03").Value = 1
@@ -517,7 +517,7 @@ Partial Public Class frmMainNET
                     End Select
 566:                bolShowViewTabonRestart = False
 
-568:                If rsttblSystemPersistent.State = 1 Then
+568:                If rsttblSystemPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then
 570:                    rsttblSystemPersistent.Fields("fldSysPersLong03").Value = 2
 572:                    rsttblSystemPersistent.Update()
                     End If
@@ -538,7 +538,7 @@ Partial Public Class frmMainNET
                             End If
 
                     End Select
-590:                If rsttblSystemPersistent.State = 1 Then
+590:                If rsttblSystemPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then
 592:                    rsttblSystemPersistent.Fields("fldSysPersLong03").Value = 1
 594:                    rsttblSystemPersistent.Update()
                     End If
@@ -855,7 +855,7 @@ Partial Public Class frmMainNET
 850:            Dim strPosPayDefIssueFileName As String
 852:            strPosPayDefIssueFileName = ""
 
-854:            If rsttblPersistent.State = 1 Then
+854:            If rsttblPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then
 856:                If rsttblPersistent.Fields("PosPayDefIssueFileName").Value Is System.DBNull.Value Then
                     Else
 858:                    strPosPayDefIssueFileName = rsttblPersistent.Fields("PosPayDefIssueFileName").Value

@@ -302,9 +302,9 @@ UI_ErrorHandler:
             bolShowRibbonBar = True
             bolShowRegularMenu = False
             bolShowLeftsideShortcut = False
-            ' ADODB state 1 is adStateOpen. When the recordset is not open, the layout is changed
+            ' When the recordset is not open, the layout is changed
             ' only for this session and nothing is saved.
-            If rsttblSystemPersistent.State <> 1 Then
+            If rsttblSystemPersistent.State <> ADODB.ObjectStateEnum.adStateOpen Then
                 'Do nothing!
             Else
                 Try

@@ -48,7 +48,7 @@ Public Class frmTransmitNET
 
     Private Function GetFileLocation() As String
         GetFileLocation = ""
-        If rsttblPersistent.State = 1 Then
+        If rsttblPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then
             If Not rsttblPersistent.Fields("PosPayDefIssueFileName").Value Is DBNull.Value Then GetFileLocation = CStr(rsttblPersistent.Fields("PosPayDefIssueFileName").Value)
         End If
     End Function
@@ -65,7 +65,7 @@ Public Class frmTransmitNET
                 dlg.FileName = System.IO.Path.GetFileName(strOld)
             End If
             If dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
-            If rsttblPersistent.State = 1 Then
+            If rsttblPersistent.State = ADODB.ObjectStateEnum.adStateOpen Then
                 rsttblPersistent.Fields("PosPayDefIssueFileName").Value = dlg.FileName
                 rsttblPersistent.Update()
             End If
