@@ -71,11 +71,11 @@ Partial Public Class InteropUserControl
 21502:              Me.Cursor = Cursors.WaitCursor
 
 21504:              cmddeskACHhold.Connection = cnnhomebrd
-21506:              cmddeskACHhold.CommandType = 1
+21506:              cmddeskACHhold.CommandType = CommandType.Text
 21508:              cmddeskACHhold.CommandText = "Update tblmasterboth SET ACH_Status = 3 WHERE importno = " & intimportholdno & ""
 21510:              cmddeskACHhold.ExecuteNonQuery()
 
-21512:              commandbrd.CommandType = 1
+21512:              commandbrd.CommandType = CommandType.Text
 21514:              commandbrd.CommandText = "Update tblimportlogbank SET fldACHorBRBPPImport = 3 WHERE importno = " & intimportholdno & ""
 21516:              commandbrd.ExecuteNonQuery()
 
@@ -92,11 +92,11 @@ Partial Public Class InteropUserControl
 
 21528:              Me.Cursor = Cursors.WaitCursor
 
-21530:              command2.CommandType = 1
+21530:              command2.CommandType = CommandType.Text
 21532:              command2.CommandText = "Update tblmasterboth SET ACH_Status = 3 WHERE importno = " & intimportholdno & ""
 21534:              command2.ExecuteNonQuery()
 
-21536:              command2.CommandType = 1
+21536:              command2.CommandType = CommandType.Text
 21538:              command2.CommandText = "Update tblimportlogbank SET fldACHorBRBPPImport = 3 WHERE importno = " & intimportholdno & ""
 21540:              command2.ExecuteNonQuery()
 
@@ -165,11 +165,11 @@ Partial Public Class InteropUserControl
 21602:              Me.Cursor = Cursors.WaitCursor
 
 21604:              cmddeskACHhold.Connection = cnnhomebrd
-21606:              cmddeskACHhold.CommandType = 1
+21606:              cmddeskACHhold.CommandType = CommandType.Text
 21608:              cmddeskACHhold.CommandText = "Update tblmasterboth SET ACH_Status = 1 WHERE importno = " & intimportholdno & ""
 21610:              cmddeskACHhold.ExecuteNonQuery()
 
-21612:              commandbrd.CommandType = 1
+21612:              commandbrd.CommandType = CommandType.Text
 21614:              commandbrd.CommandText = "Update tblimportlogbank SET fldACHorBRBPPImport = 1 WHERE importno = " & intimportholdno & ""
 21616:              commandbrd.ExecuteNonQuery()
 
@@ -186,11 +186,11 @@ Partial Public Class InteropUserControl
 
 21628:              Me.Cursor = Cursors.WaitCursor
 
-21630:              command2.CommandType = 1
+21630:              command2.CommandType = CommandType.Text
 21632:              command2.CommandText = "Update tblmasterboth SET ACH_Status = 1 WHERE importno = " & intimportholdno & ""
 21634:              command2.ExecuteNonQuery()
 
-21636:              command2.CommandType = 1
+21636:              command2.CommandType = CommandType.Text
 21638:              command2.CommandText = "Update tblimportlogbank SET fldACHorBRBPPImport = 1 WHERE importno = " & intimportholdno & ""
 21640:              command2.ExecuteNonQuery()
 
@@ -295,7 +295,7 @@ Partial Public Class InteropUserControl
                 Case 1
 
 21702:              cmdBRPeriodCalc.Connection = cnnhomebrd
-21704:              cmdBRPeriodCalc.CommandType = 1
+21704:              cmdBRPeriodCalc.CommandType = CommandType.Text
 21706:              cmdBRPeriodCalc.CommandText = "SELECT period, month, bankstmt, glstmt FROM tblPeriods ORDER BY Period"
 21708:              daBRPeriodCalc.SelectCommand = cmdBRPeriodCalc
 
@@ -307,7 +307,7 @@ Partial Public Class InteropUserControl
                 Case 2
 
 21714:              cmdBRPeriodCalcSQL.Connection = cnnhome
-21716:              cmdBRPeriodCalcSQL.CommandType = 1
+21716:              cmdBRPeriodCalcSQL.CommandType = CommandType.Text
 21718:              cmdBRPeriodCalcSQL.CommandText = "SELECT period, month, bankstmt, glstmt FROM tblPeriods ORDER BY Period"
 21720:              daBRPeriodCalcSQL.SelectCommand = cmdBRPeriodCalcSQL
 21722:              daBRPeriodCalcSQL.Fill(dsBRPeriodCalc)
@@ -416,7 +416,7 @@ Partial Public Class InteropUserControl
                     ' 0; zero rows means the query itself failed.
                     Case 1
 
-21844:                  cmdBRPeriodCalc.CommandType = 1
+21844:                  cmdBRPeriodCalc.CommandType = CommandType.Text
 21846:                  cmdBRPeriodCalc.CommandText = "SELECT Sum(tblmasterboth.Amount) AS SumOfAmount From tblmasterboth WHERE (((tblmasterboth.Summary)=False) AND ((tblmasterboth.BankorGL)='b') AND ((tblmasterboth.Period)=" & CStr(lngPeriod) & "))"
 21848:                  daBRPeriodCalc.SelectCommand = cmdBRPeriodCalc
 21850:                  daBRPeriodCalc.Fill(dsBRPeriodCalc)
@@ -425,7 +425,7 @@ Partial Public Class InteropUserControl
                     ' and sets CommandTimeout from intcommandtimeout.
                     Case 2
 
-21854:                  cmdBRPeriodCalcSQL.CommandType = 1
+21854:                  cmdBRPeriodCalcSQL.CommandType = CommandType.Text
 21856:                  cmdBRPeriodCalcSQL.CommandText = "SELECT Sum(tblmasterboth.Amount) AS SumOfAmount From tblmasterboth WHERE (((tblmasterboth.Summary)=0) AND ((tblmasterboth.BankorGL)='b') AND ((tblmasterboth.Period)=" & CStr(lngPeriod) & "))"
 21858:                  cmdBRPeriodCalcSQL.CommandTimeout = intcommandtimeout
 21860:                  daBRPeriodCalcSQL.SelectCommand = cmdBRPeriodCalcSQL
@@ -467,14 +467,14 @@ Partial Public Class InteropUserControl
                     ' of being formatted like the bank total.
                     Case 1
 
-21902:                  cmdBRPeriodCalc.CommandType = 1
+21902:                  cmdBRPeriodCalc.CommandType = CommandType.Text
 21904:                  cmdBRPeriodCalc.CommandText = "SELECT Sum(tblmasterboth.Amount) AS SumOfAmount From tblmasterboth WHERE (((tblmasterboth.Summary)=False) AND ((tblmasterboth.BankorGL)='g') AND ((tblmasterboth.Period)=" & CStr(lngPeriod) & "))"
 21906:                  daBRPeriodCalc.SelectCommand = cmdBRPeriodCalc
 21908:                  daBRPeriodCalc.Fill(dsBRPeriodCalc)
 21910:
                     Case 2
 
-21912:                  cmdBRPeriodCalcSQL.CommandType = 1
+21912:                  cmdBRPeriodCalcSQL.CommandType = CommandType.Text
 21914:                  cmdBRPeriodCalcSQL.CommandText = "SELECT Sum(tblmasterboth.Amount) AS SumOfAmount From tblmasterboth WHERE (((tblmasterboth.Summary)=0) AND ((tblmasterboth.BankorGL)='g') AND ((tblmasterboth.Period)=" & CStr(lngPeriod) & "))"
 21916:                  cmdBRPeriodCalcSQL.CommandTimeout = intcommandtimeout
 21918:                  daBRPeriodCalcSQL.SelectCommand = cmdBRPeriodCalcSQL
