@@ -128,7 +128,7 @@ Partial Public Class InteropUserControl
                     ' day/month/year.
                     If bolisnotUSdate Then
 
-                        datDate = FormatDateTime(datDate, 2)
+                        datDate = FormatDateTime(datDate, DateFormat.ShortDate)
                     End If
 
 
@@ -168,7 +168,7 @@ Partial Public Class InteropUserControl
                               lngRecPeriod & ", " & _
                               lngPeriodmatch & ", " & _
                               dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
-                              "convert(datetime,'" & FormatDateTime(datDate, 2) & "',103)" & ", " & _
+                              "convert(datetime,'" & FormatDateTime(datDate, DateFormat.ShortDate) & "',103)" & ", " & _
                               dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                               dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", 1, '" & _
                               strBankOrGL & "', " & _
@@ -253,7 +253,7 @@ Partial Public Class InteropUserControl
 
                     If bolisnotUSdate Then
 
-                        datDate = FormatDateTime(datDate, 2)
+                        datDate = FormatDateTime(datDate, DateFormat.ShortDate)
                     End If
 
                     Select Case intDatabase
@@ -289,7 +289,7 @@ Partial Public Class InteropUserControl
                               lngRecPeriod & ", " & _
                               lngPeriodmatch & ", " & _
                               dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
-                              "convert(datetime,'" & FormatDateTime(datDate, 2) & "',103)" & ", " & _
+                              "convert(datetime,'" & FormatDateTime(datDate, DateFormat.ShortDate) & "',103)" & ", " & _
                               dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                               dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", 1, '" & _
                               strBankOrGL & "', " & _
@@ -368,7 +368,7 @@ Partial Public Class InteropUserControl
 
                     If bolisnotUSdate Then
 
-                        datDate = FormatDateTime(datDate, 2)
+                        datDate = FormatDateTime(datDate, DateFormat.ShortDate)
                     End If
 
                     Select Case intDatabase
@@ -404,7 +404,7 @@ Partial Public Class InteropUserControl
                               lngRecPeriod & ", " & _
                               lngPeriodmatch & ", " & _
                               dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
-                              "convert(datetime,'" & FormatDateTime(datDate, 2) & "',103)" & ", " & _
+                              "convert(datetime,'" & FormatDateTime(datDate, DateFormat.ShortDate) & "',103)" & ", " & _
                               dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                               dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", 1, '" & _
                               strBankOrGL & "', " & _
@@ -495,7 +495,7 @@ Partial Public Class InteropUserControl
 
                     If bolisnotUSdate Then
 
-                        datDate = FormatDateTime(datDate, 2)
+                        datDate = FormatDateTime(datDate, DateFormat.ShortDate)
                     End If
 
 
@@ -531,7 +531,7 @@ Partial Public Class InteropUserControl
                               lngRecPeriod & ", " & _
                               lngPeriodmatch & ", " & _
                               dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
-                              "convert(datetime,'" & FormatDateTime(datDate, 2) & "',103)" & ", " & _
+                              "convert(datetime,'" & FormatDateTime(datDate, DateFormat.ShortDate) & "',103)" & ", " & _
                               dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                               dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",1, '" & _
                               strBankOrGL & "', " & _
@@ -606,7 +606,7 @@ Partial Public Class InteropUserControl
 
                     If bolisnotUSdate Then
 
-                        datDate = FormatDateTime(datDate, 2)
+                        datDate = FormatDateTime(datDate, DateFormat.ShortDate)
                     End If
 
                     Select Case intDatabase
@@ -642,7 +642,7 @@ Partial Public Class InteropUserControl
                               lngRecPeriod & ", " & _
                               lngPeriodmatch & ", " & _
                               dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
-                              "convert(datetime,'" & FormatDateTime(datDate, 2) & "',103)" & ", " & _
+                              "convert(datetime,'" & FormatDateTime(datDate, DateFormat.ShortDate) & "',103)" & ", " & _
                               dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                               dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",1, '" & _
                               strBankOrGL & "', " & _
@@ -718,7 +718,7 @@ Partial Public Class InteropUserControl
 
                     If bolisnotUSdate Then
 
-                        datDate = FormatDateTime(datDate, 2)
+                        datDate = FormatDateTime(datDate, DateFormat.ShortDate)
                     End If
 
                     Select Case intDatabase
@@ -754,7 +754,7 @@ Partial Public Class InteropUserControl
                               lngRecPeriod & ", " & _
                               lngPeriodmatch & ", " & _
                               dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
-                              "convert(datetime,'" & FormatDateTime(datDate, 2) & "',103)" & ", " & _
+                              "convert(datetime,'" & FormatDateTime(datDate, DateFormat.ShortDate) & "',103)" & ", " & _
                               dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                               dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",1, '" & _
                               strBankOrGL & "', " & _
@@ -881,7 +881,7 @@ Partial Public Class InteropUserControl
 
                     If bolisnotUSdate Then
 
-                        datDate = FormatDateTime(datDate, 2)
+                        datDate = FormatDateTime(datDate, DateFormat.ShortDate)
                     End If
 
 
@@ -917,7 +917,7 @@ Partial Public Class InteropUserControl
                               lngRecPeriod & ", " & _
                               lngPeriodmatch & ", " & _
                               dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
-                              "convert(datetime,'" & FormatDateTime(datDate, 2) & "',103)" & ", " & _
+                              "convert(datetime,'" & FormatDateTime(datDate, DateFormat.ShortDate) & "',103)" & ", " & _
                               dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                               dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",1, '" & _
                               strBankOrGL & "', " & _
@@ -1000,7 +1000,7 @@ Partial Public Class InteropUserControl
 
                     If bolisnotUSdate Then
 
-                        datDate = FormatDateTime(datDate, 2)
+                        datDate = FormatDateTime(datDate, DateFormat.ShortDate)
                     End If
 
 
@@ -1036,7 +1036,7 @@ Partial Public Class InteropUserControl
                               lngRecPeriod & ", " & _
                               lngPeriodmatch & ", " & _
                               dblAmount.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & _
-                              "convert(datetime,'" & FormatDateTime(datDate, 2) & "',103)" & ", " & _
+                              "convert(datetime,'" & FormatDateTime(datDate, DateFormat.ShortDate) & "',103)" & ", " & _
                               dblAmountReport.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & _
                               dblAmountBankPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",1, '" & _
                               strBankOrGL & "', " & _
