@@ -397,9 +397,9 @@ Partial Public Class frmCategorizeRecordsvb
             ' report.
             Select Case Err.Number
                 Case 5
-                    MsgBox("There was an earlier Excel export which did not complete.  Please close this form - and then re-open it.  You will then be able to export to Excel.", 0 + 0, "Close and re-open this form")
+                    MsgBox("There was an earlier Excel export which did not complete.  Please close this form - and then re-open it.  You will then be able to export to Excel.", MsgBoxStyle.OkOnly, "Close and re-open this form")
                 Case 57
-                    MsgBox("A previous copy of the file is still open in Excel.  Please close that copy in Excel.", 0 + 0, "An earlier copy is open in Excel")
+                    MsgBox("A previous copy of the file is still open in Excel.  Please close that copy in Excel.", MsgBoxStyle.OkOnly, "An earlier copy is open in Excel")
                 Case Else
                     MsgBox(strGlobalErrorString & vbNewLine & _
                      "Procedure: PRINEREX.frmCategorizeRecordsvb.cmdExportToExcelBank_Click " & vbNewLine & _
@@ -429,9 +429,9 @@ Partial Public Class frmCategorizeRecordsvb
         Catch ex As Exception
             Select Case Err.Number
                 Case 5
-                    MsgBox("There was an earlier Excel export which did not complete.  Please close this form - and then re-open it.  You will then be able to export to Excel.", 0 + 0, "Close and re-open this form")
+                    MsgBox("There was an earlier Excel export which did not complete.  Please close this form - and then re-open it.  You will then be able to export to Excel.", MsgBoxStyle.OkOnly, "Close and re-open this form")
                 Case 57
-                    MsgBox("A previous copy of the file is still open in Excel.  Please close that copy in Excel.", 0 + 0, "An earlier copy is open in Excel")
+                    MsgBox("A previous copy of the file is still open in Excel.  Please close that copy in Excel.", MsgBoxStyle.OkOnly, "An earlier copy is open in Excel")
                 Case Else
                     MsgBox(strGlobalErrorString & vbNewLine & _
                      "Procedure: PRINEREX.frmCategorizeRecordsvb.cmdExportToExcelGL_Click " & vbNewLine & _
