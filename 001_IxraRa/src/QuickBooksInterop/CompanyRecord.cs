@@ -249,10 +249,10 @@ namespace QuickBooksInterop
 			this.OwnerId = "";
 			this.FileId = "";
 			// Only the OwnerID under the first DataExtRet is read.
-			if (@as.DU("/[1]/DataExtRet/OwnerID"))
+			if (@as.XPathExists("/[1]/DataExtRet/OwnerID"))
 			{
-				@as.DR("/[1]/DataExtRet/OwnerID");
-				OwnerId = @as.An();
+				@as.SetXPath("/[1]/DataExtRet/OwnerID");
+				OwnerId = @as.GetXText();
 			}
 			// FileID is looked up only when an OwnerID came back; otherwise FileId stays "".
 			if (OwnerId != null && OwnerId.Length > 0)

@@ -26,10 +26,6 @@ namespace QuickBooksInterop
 		internal string Source = "";
 		public string GetTagName() { return Name; }
 		public string GetName() { return Name; }
-		public string p() { return Name; }
-		public string w() { return Name; }
-		public ItemList K() { return Children; }
-		public int m() { return Children.Count; }
 		public int GetChildCount() { return Children.Count; }
 		public int GetNodeType() { return 0; }
 		/// <summary>The content: decoded text for a leaf, the inner XML otherwise.</summary>
@@ -50,7 +46,6 @@ namespace QuickBooksInterop
 		public XmlDocumentReader(object owner, object syncRoot) { handler = owner as ResponseHandlerBase; }
 
 		public void Reset() { source = null; bcf = null; current = null; currentPath = "/"; }
-		public void AB() { Reset(); }
 		public void SetBuildDom(bool value) { }
 		public void SetBuildTree(bool value) { }
 		public void Dq(bool value) { }
@@ -110,7 +105,6 @@ namespace QuickBooksInterop
 				current = bcf;
 			}
 		}
-		public void Dl(string text) { Parse(text); }
 		public void Input(string text) { Parse(text); }
 		public void PutDataBuffer(string text) { Parse(text); }
 
@@ -191,14 +185,10 @@ namespace QuickBooksInterop
 			if (node == null) throw new EngineException(102, "XPath not found: " + path);
 			current = node; currentPath = path;
 		}
-		public void DR(string path) { SetXPath(path); }
 		public bool XPathExists(string path) { return Resolve(path) != null; }
-		public bool DU(string path) { return XPathExists(path); }
-		public bool Dp(string path) { return XPathExists(path); }
 		public bool CheckElementExists(string path) { return XPathExists(path); }
 		/// <summary>Moves to the path when it exists and tells whether it did.</summary>
 		public bool TryXPath(string path) { QbRequestItem node = Resolve(path); if (node == null) return false; current = node; currentPath = path; return true; }
-		public bool DO(string path) { return TryXPath(path); }
 		public bool SelectPath(string path) { return TryXPath(path); }
 		public void FindElement(string path) { SetXPath(path); }
 		public QbRequestItem FindNode(string path) { return Resolve(path); }
@@ -207,26 +197,19 @@ namespace QuickBooksInterop
 		public string Aw() { return currentPath; }
 		/// <summary>The current element's local name (without a namespace prefix).</summary>
 		public string GetXElement() { string n = Current.Name; int c = n.IndexOf(':'); return c < 0 ? n : n.Substring(c + 1); }
-		public string Ae() { return GetXElement(); }
 		public string GetXText() { return Current == bcf ? source : Current.GetText(); }
-		public string An() { return GetXText(); }
 		/// <summary>The inner XML of the current element.</summary>
 		public string AF() { QbRequestItem c = Current; return source.Substring(c.ContentStart, c.ContentEnd - c.ContentStart); }
 		public ItemList GetXChildren() { return Current.Children; }
 		public ItemList GetChildren() { return Current.Children; }
 		public ItemList GetChildElements() { return Current.Children; }
 		public ItemList GetItems() { return Current.Children; }
-		public ItemList Ah() { return Current.Children; }
 		public int GetChildCount() { return Current.Children.Count; }
-		public int At() { return GetChildCount(); }
 		public int GetXAttrCount() { return Current.Attributes.Count; }
-		public int y() { return GetXAttrCount(); }
 		public string GetXAttrName(int i) { return ((XmlAttribute)Current.Attributes[i]).GetName(); }
-		public string U(int i) { return GetXAttrName(i); }
 		public string t(int i) { return ((XmlAttribute)Current.Attributes[i]).GetValue(); }
 		/// <summary>The value of the current element's attribute; "" when it has none of that name.</summary>
 		public string GetAttribute(string name) { foreach (XmlAttribute a in Current.Attributes) if (a.GetName() == name) return a.GetValue(); return ""; }
-		public string DY(string name) { return GetAttribute(name); }
 		protected string Slice(int start, int end) { return source.Substring(start, end - start); }
 	}
 }

@@ -1045,7 +1045,7 @@ namespace QuickBooksInterop
 				// The item lines are rendered, wrapped in a single root element so the codec sees
 				// one document, and then parsed back into a list keyed on the "...LineMod" element
 				// for the current group type, turning stored lines into modify elements.
-				codec.Dl("<Dummy>" + ItemLines.K(1) + "</Dummy>");
+				codec.Parse("<Dummy>" + ItemLines.K(1) + "</Dummy>");
 
 				switch (IsExtendedRegion())
 				{
@@ -1096,36 +1096,36 @@ namespace QuickBooksInterop
 		{
 			XmlTextCodec codec = new XmlTextCodec();
 			codec.Dq(true);
-			codec.Dl(xml);
-			codec.DR("/[1]");
+			codec.Parse(xml);
+			codec.SetXPath("/[1]");
 			QbRequestItem root = codec.bcf;
 			// Only the root element's direct children are read; any other child name is skipped
 			// without error.
-			String rootName = root.p();		//root name
-			ItemList children = root.K();
+			String rootName = root.GetName();		//root name
+			ItemList children = root.Children;
 			for (int index = 0; index < children.Count; index++)
 			{
 				QbRequestItem child = (QbRequestItem)children[index];
-				String name = child.p();
+				String name = child.GetName();
 				if (name.Equals("TxnLineID"))
 				{
-					BuildGetQuery(child.w());
+					BuildGetQuery(child.GetName());
 				}
 				else if (name.Equals("Quantity"))
 				{
-					Quantity.AddItem(child.w());
+					Quantity.AddItem(child.GetName());
 				}
 				else if (name.Equals("UnitOfMeasure"))
 				{
-					UnitOfMeasure = child.w();
+					UnitOfMeasure = child.GetName();
 				}
 				else if (name.Equals("TotalAmount"))
 				{
-					TotalAmount = child.w();
+					TotalAmount = child.GetName();
 				}
 				else if (name.Equals("Desc"))
 				{
-					SetDescription(child.w());
+					SetDescription(child.GetName());
 				}
 				else if (name.Equals("ItemGroupRef"))
 				{

@@ -82,7 +82,7 @@ namespace QuickBooksInterop
             base.AddItem(xmlText);
             XmlTextCodec codec = new XmlTextCodec();
             codec.Dq(true);
-            codec.Dl("<DummyTag>" + xmlText + "</DummyTag>");
+            codec.Parse("<DummyTag>" + xmlText + "</DummyTag>");
             earnings.LoadFromResponse(codec);
         }
 

@@ -1181,13 +1181,13 @@ namespace QuickBooksInterop
             EngineException error = null;
             XmlTextCodec xml = new XmlTextCodec();
             try {
-                xml.AB();
+                xml.Reset();
                 xml.Dq ( true );
-                xml.Dl ( response );
+                xml.Parse ( response );
                 error = CheckResponseStatus ( xml, 0, "/" + GetProductName() + "/SignonMsgsRs/SignonDesktopRs" );
                 if ( error == null ) {
-                    xml.DR ( "/" + GetProductName() + "/SignonMsgsRs/SignonDesktopRs/SessionTicket" );
-                    finalSessionTicket = xml.An();
+                    xml.SetXPath ( "/" + GetProductName() + "/SignonMsgsRs/SignonDesktopRs/SessionTicket" );
+                    finalSessionTicket = xml.GetXText();
                     // Saved into the connection string so that the next parse keeps the ticket.
                     SetConnectionStringItem ( "QBOEFinalSessionTicket", finalSessionTicket );
                 }
@@ -1274,7 +1274,7 @@ namespace QuickBooksInterop
         protected internal QbStatusException CheckResponseStatus ( XmlTextCodec xml, int mode, String path )
         {
             try {
-                xml.DR ( path );
+                xml.SetXPath ( path );
                 // The first attribute is taken as the status code and the second as the message.
                 String statusCode = xml.t ( 0 );
                 int code = int.Parse ( statusCode );
@@ -1615,18 +1615,18 @@ namespace QuickBooksInterop
             String response = SendRequestMessage ( request, 0 );
             try {
                 XmlTextCodec xml = new XmlTextCodec();
-                xml.AB();
+                xml.Reset();
                 xml.Dq ( true );
-                xml.Dl ( response );
-                xml.DR ( "/" + GetProductName() + "/" + GetProductName() + "MsgsRs" );
+                xml.Parse ( response );
+                xml.SetXPath ( "/" + GetProductName() + "/" + GetProductName() + "MsgsRs" );
                 // An empty response element means the request was never processed.
-                if ( xml.At() == 0 )
+                if ( xml.GetChildCount() == 0 )
                     return "Request not processed.";
 
-                xml.DR ( "/" + GetProductName() + "/" + GetProductName() + "MsgsRs/[1]" );
+                xml.SetXPath ( "/" + GetProductName() + "/" + GetProductName() + "MsgsRs/[1]" );
                 String statusCode = "";
                 int i;
-                for ( i = 0; i < xml.y() ; i++ ) if ( xml.U ( i ).Equals ( "statusCode" ) )
+                for ( i = 0; i < xml.GetXAttrCount() ; i++ ) if ( xml.GetXAttrName ( i ).Equals ( "statusCode" ) )
                         statusCode = xml.t ( i );
                 if ( statusCode.Equals ( "" ) )
                     return "Request not processed.";
@@ -1635,7 +1635,7 @@ namespace QuickBooksInterop
                 String statusMessage = "";
                 try {
                     code = int.Parse ( statusCode );
-                    for ( i = 0; i < xml.y() ; i++ ) if ( xml.U ( i ).Equals ( "statusMessage" ) )
+                    for ( i = 0; i < xml.GetXAttrCount() ; i++ ) if ( xml.GetXAttrName ( i ).Equals ( "statusMessage" ) )
                             statusMessage = xml.t ( i );
                 }
                 catch ( Exception ) {

@@ -44,13 +44,13 @@ namespace QuickBooksInterop
 			{
 				XmlTextCodec codec = new XmlTextCodec();
 				codec.Dq(true);
-				codec.Dl("<SubscribedServices>" + b + "</SubscribedServices>");
-				codec.DR("/SubscribedServices");
-				ItemList nodes = codec.Ah();
+				codec.Parse("<SubscribedServices>" + b + "</SubscribedServices>");
+				codec.SetXPath("/SubscribedServices");
+				ItemList nodes = codec.GetXChildren();
 
 				for (int i = 0; i < nodes.Count; i++)
 				{
-					ItemList children = ((QbRequestItem)nodes[i]).K();
+					ItemList children = ((QbRequestItem)nodes[i]).Children;
 					string name = "";
 					string domain = "";
 					string status = "";
@@ -61,12 +61,12 @@ namespace QuickBooksInterop
 
 						// Unknown children are ignored. A repeated child overwrites the earlier
 						// value, and a missing one stays "".
-						if (child.p().Equals("Name"))
-							name = child.w();
-						else if (child.p().Equals("Domain"))
-							domain = child.w();
-						else if (child.p().Equals("ServiceStatus"))
-							status = child.w();
+						if (child.GetName().Equals("Name"))
+							name = child.GetName();
+						else if (child.GetName().Equals("Domain"))
+							domain = child.GetName();
+						else if (child.GetName().Equals("ServiceStatus"))
+							status = child.GetName();
 					}
 
 					// On EngineException, services added before the failure are kept.

@@ -381,12 +381,12 @@ namespace QuickBooksInterop {
       // The operation is the local name of the first child of the SOAP Body, for example
       // "authenticate".
       reader.Dq(true);
-      reader.Dl(request);
-      bool found=reader.DO("/Envelope/Body/[1]");
+      reader.Parse(request);
+      bool found=reader.TryXPath("/Envelope/Body/[1]");
 
       if (!found) throw new QbStatusException(827,"Request data is invalid.");
 
-      string operation=reader.Ae();
+      string operation=reader.GetXElement();
       this.responseData="";
 
       if (operation.Equals("authenticate"))
@@ -840,12 +840,12 @@ namespace QuickBooksInterop {
     private string ReadNodeValue(string path)
     {
       string value="";
-      bool exists=reader.Dp(path);
+      bool exists=reader.XPathExists(path);
 
       if (exists)
       {
-        reader.DR(path);
-        value=reader.An();
+        reader.SetXPath(path);
+        value=reader.GetXText();
       }
 
       return value;

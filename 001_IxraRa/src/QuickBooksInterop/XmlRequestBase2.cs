@@ -179,7 +179,7 @@ namespace QuickBooksInterop
 			ExtraFieldValues = new ItemList( );
 			appendAfterNames = new ItemList( );
 			appendAfterValues = new ItemList( );
-			XmlParser.AB();
+			XmlParser.Reset();
 			RequestMode=0;
 		}
         /// <summary>
@@ -391,26 +391,26 @@ namespace QuickBooksInterop
 				importAttributeNames=new ItemList();
 				importAttributeValues=new ItemList();
 				XmlTextCodec xp = new XmlTextCodec();
-				xp.AB();
+				xp.Reset();
 				xp.Dq(true);
-				xp.Dl(b);
+				xp.Parse(b);
 				// Only children of the /AcctSync-Export root are read; SenderName and
 				// SenderAddress are optional, and any other element that is not this object's
 				// element fails the whole import.
-				xp.DR("/AcctSync-Export");
+				xp.SetXPath("/AcctSync-Export");
 				xp.fixEncoding=DecodeResponses;
-				for(int i=0;i<xp.y();++i)
+				for(int i=0;i<xp.GetXAttrCount();++i)
 				{
-					importAttributeNames.Add(xp.U(i));
+					importAttributeNames.Add(xp.GetXAttrName(i));
 					importAttributeValues.Add(xp.t(i));
 				}
 
-				ItemList children = xp.Ah();
+				ItemList children = xp.GetXChildren();
 				int importCount = 0;
 				for(int i=0;i<children.Count;++i)
 				{
 					QbRequestItem n = (QbRequestItem)children[i];
-					string tag=n.p();
+					string tag=n.GetName();
 					if(tag.Equals("SenderName"))
 						this.m_senderName = xp.FixCharacterEncoding(n);
 					else if(tag.Equals("SenderAddress"))
@@ -489,17 +489,17 @@ namespace QuickBooksInterop
 		protected internal void MapResponseFields(XmlTextCodec b, bool @as) {
 			// Reads the children of the first element under the current root, which is the single
 			// returned record.
-			b.DR("/[1]");
-			ItemList bb = b.Ah();
+			b.SetXPath("/[1]");
+			ItemList bb = b.GetXChildren();
 			int be = bb.Count;
 			string[] bi = new string[be];
 			string[] bp = new string[be];
 			for(int by=0;by<be;++by) {
 				QbRequestItem cc=(QbRequestItem)bb[by];
-				bi[by]=cc.p();
+				bi[by]=cc.GetName();
 				// Elements with no children give their text; those with children give their inner
 				// XML, so a nested reference or DataExtRet keeps its markup.
-				if(cc.m()==0)
+				if(cc.GetChildCount()==0)
 					bp[by]=b.FixCharacterEncoding(cc);
 				else
 					bp[by]=b.GetSecondaryText(cc);
@@ -545,7 +545,7 @@ namespace QuickBooksInterop
 		protected internal virtual void ParseIntoObject(string b,bool @as) {
 			XmlTextCodec bb=new XmlTextCodec();
 			bb.Dq(true);
-			bb.Dl(b);
+			bb.Parse(b);
 			bb.fixEncoding=DecodeResponses;
 			MapResponseFields(bb,@as);
 			OnResponseParsed(bb);
@@ -557,27 +557,27 @@ namespace QuickBooksInterop
 		protected internal string ParseReturnedObject(string b,int @as) {
 			QbStatusException qfError=null;
 			try {
-				XmlParser.AB();
+				XmlParser.Reset();
 				XmlParser.Dq(true);
-				XmlParser.Dl(b);
+				XmlParser.Parse(b);
 				// The sign-on status is checked only when a session ticket exists, meaning an
 				// online session has been opened.
 				if(!finalSessionTicket.Equals(""))
 					qfError=CheckResponseStatus(XmlParser,@as,"/"+base.GetProductName()+"/"+"SignonMsgsRs/SignonTicketRs");
 				if(qfError ==null) {
-					XmlParser.DR("/"+base.GetProductName()+"/"+base.GetProductName()+"MsgsRs");
-					int i=XmlParser.y();
+					XmlParser.SetXPath("/"+base.GetProductName()+"/"+base.GetProductName()+"MsgsRs");
+					int i=XmlParser.GetXAttrCount();
 					for(int n=0;n<i;++n)
-						if(XmlParser.U(n).Equals("messageSetStatusCode")) {
+						if(XmlParser.GetXAttrName(n).Equals("messageSetStatusCode")) {
 							qfError = new QbStatusException(511, "The QBRequestId has been used previously for another request. Please use a different Id.");
 						}
 				}
 				if(qfError ==null) {
-					XmlParser.DR("/"+base.GetProductName()+"/"+base.GetProductName()+"MsgsRs/[1]");
+					XmlParser.SetXPath("/"+base.GetProductName()+"/"+base.GetProductName()+"MsgsRs/[1]");
 					// The first response under the message set decides the outcome; a statusCode
 					// that is not a number ends as error 901 through the FormatException handler.
-					int i2=int.Parse(XmlParser.DY("statusCode"));
-					qfError = CreateStatusError(i2,XmlTextCodec.DecodeXmlEntities(XmlParser.DY("statusMessage")),@as);
+					int i2=int.Parse(XmlParser.GetAttribute("statusCode"));
+					qfError = CreateStatusError(i2,XmlTextCodec.DecodeXmlEntities(XmlParser.GetAttribute("statusMessage")),@as);
 					// A zero status returns the inner XML of the response element, so callers get
 					// the record itself without its status wrapper.
 					if(qfError.GetCode()==0)
@@ -1230,7 +1230,7 @@ namespace QuickBooksInterop
 		/// Internal - Called by ZenviRio,FixerUpper.
 		/// </summary>
 		public void IsVersionCompatible(string b) {
-			this.XmlParser.DR(b);
+			this.XmlParser.SetXPath(b);
 		}
 		
 		/// <summary>
@@ -1244,28 +1244,28 @@ namespace QuickBooksInterop
 		/// Internal - Called by Bridge.
 		/// </summary>
 		public int GetConnectionString() {
-			return this.XmlParser.At();
+			return this.XmlParser.GetChildCount();
 		}
 		
 		/// <summary>
 		/// Internal - Called by Bridge.
 		/// </summary>
 		public string GetXElement() {
-			return this.XmlParser.Ae();
+			return this.XmlParser.GetXElement();
 		}
 		
 		/// <summary>
 		/// Internal - Called by Bridge.
 		/// </summary>
 		public string GetXText() {
-			return this.XmlParser.An();
+			return this.XmlParser.GetXText();
 		}
 		
 		/// <summary>
 		/// Internal - Called by Bridge.
 		/// </summary>
 		public bool HasXPath(string b) {
-			return this.XmlParser.DU(b);
+			return this.XmlParser.XPathExists(b);
 		}
 		
 		/// <summary>
