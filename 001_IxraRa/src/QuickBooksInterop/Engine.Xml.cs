@@ -194,12 +194,12 @@ namespace QuickBooksInterop
 		public QbRequestItem FindNode(string path) { return Resolve(path); }
 
 		private QbRequestItem Current { get { if (current == null) throw new EngineException(102, "No XML document."); return current; } }
-		public string Aw() { return currentPath; }
+		public string GetXPath() { return currentPath; }
 		/// <summary>The current element's local name (without a namespace prefix).</summary>
 		public string GetXElement() { string n = Current.Name; int c = n.IndexOf(':'); return c < 0 ? n : n.Substring(c + 1); }
 		public string GetXText() { return Current == bcf ? source : Current.GetText(); }
 		/// <summary>The inner XML of the current element.</summary>
-		public string AF() { QbRequestItem c = Current; return source.Substring(c.ContentStart, c.ContentEnd - c.ContentStart); }
+		public string GetInnerXml() { QbRequestItem c = Current; return source.Substring(c.ContentStart, c.ContentEnd - c.ContentStart); }
 		public ItemList GetXChildren() { return Current.Children; }
 		public ItemList GetChildren() { return Current.Children; }
 		public ItemList GetChildElements() { return Current.Children; }
@@ -207,7 +207,7 @@ namespace QuickBooksInterop
 		public int GetChildCount() { return Current.Children.Count; }
 		public int GetXAttrCount() { return Current.Attributes.Count; }
 		public string GetXAttrName(int i) { return ((XmlAttribute)Current.Attributes[i]).GetName(); }
-		public string t(int i) { return ((XmlAttribute)Current.Attributes[i]).GetValue(); }
+		public string GetXAttrValue(int i) { return ((XmlAttribute)Current.Attributes[i]).GetValue(); }
 		/// <summary>The value of the current element's attribute; "" when it has none of that name.</summary>
 		public string GetAttribute(string name) { foreach (XmlAttribute a in Current.Attributes) if (a.GetName() == name) return a.GetValue(); return ""; }
 		protected string Slice(int start, int end) { return source.Substring(start, end - start); }

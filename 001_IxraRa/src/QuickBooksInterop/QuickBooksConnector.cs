@@ -1276,9 +1276,9 @@ namespace QuickBooksInterop
             try {
                 xml.SetXPath ( path );
                 // The first attribute is taken as the status code and the second as the message.
-                String statusCode = xml.t ( 0 );
+                String statusCode = xml.GetXAttrValue ( 0 );
                 int code = int.Parse ( statusCode );
-                String message = "QuickBooks Online login failed: " + XmlTextCodec.DecodeXmlEntities ( xml.t ( 1 ) );
+                String message = "QuickBooks Online login failed: " + XmlTextCodec.DecodeXmlEntities ( xml.GetXAttrValue ( 1 ) );
                 QbStatusException error = CreateStatusError ( code, message, mode );
                 // A result with code 0 means success or a warning that has already been raised, so
                 // no error is returned.
@@ -1627,7 +1627,7 @@ namespace QuickBooksInterop
                 String statusCode = "";
                 int i;
                 for ( i = 0; i < xml.GetXAttrCount() ; i++ ) if ( xml.GetXAttrName ( i ).Equals ( "statusCode" ) )
-                        statusCode = xml.t ( i );
+                        statusCode = xml.GetXAttrValue ( i );
                 if ( statusCode.Equals ( "" ) )
                     return "Request not processed.";
 
@@ -1636,7 +1636,7 @@ namespace QuickBooksInterop
                 try {
                     code = int.Parse ( statusCode );
                     for ( i = 0; i < xml.GetXAttrCount() ; i++ ) if ( xml.GetXAttrName ( i ).Equals ( "statusMessage" ) )
-                            statusMessage = xml.t ( i );
+                            statusMessage = xml.GetXAttrValue ( i );
                 }
                 catch ( Exception ) {
                     throw new QbStatusException ( 901, "Failed to parse status in CheckRequestStatus." );

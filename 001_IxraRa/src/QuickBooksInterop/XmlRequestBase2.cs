@@ -402,7 +402,7 @@ namespace QuickBooksInterop
 				for(int i=0;i<xp.GetXAttrCount();++i)
 				{
 					importAttributeNames.Add(xp.GetXAttrName(i));
-					importAttributeValues.Add(xp.t(i));
+					importAttributeValues.Add(xp.GetXAttrValue(i));
 				}
 
 				ItemList children = xp.GetXChildren();
@@ -581,7 +581,7 @@ namespace QuickBooksInterop
 					// A zero status returns the inner XML of the response element, so callers get
 					// the record itself without its status wrapper.
 					if(qfError.GetCode()==0)
-						return XmlParser.AF();
+						return XmlParser.GetInnerXml();
 					// Warning codes that are set to be ignored are raised as warnings and yield an
 					// empty result, so the caller parses nothing.
 					if(IsWarningCodeIgnored(i2)) {
@@ -1237,7 +1237,7 @@ namespace QuickBooksInterop
 		/// Internal - Called by Bridge.
 		/// </summary>
 		public string GetXPathValue() {
-			return this.XmlParser.Aw();
+			return this.XmlParser.GetXPath();
 		}
 		
 		/// <summary>
