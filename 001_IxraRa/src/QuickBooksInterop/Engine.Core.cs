@@ -308,16 +308,11 @@ namespace QuickBooksInterop
 	{
 		private static readonly System.Text.Encoding Latin1 = System.Text.Encoding.GetEncoding("iso-8859-1");
 		public static string Substring(string s, int start, int end) { if (end > s.Length) end = s.Length; if (start > end) return ""; return s.Substring(start, end - start); }
-		public static string S(string s, int start, int end) { return Substring(s, start, end); }
 		public static string GetFromRange(string s, int start, int end) { return Substring(s, start, end); }
 		public static string SubstringFrom(string s, int start) { return start >= s.Length ? "" : s.Substring(start); }
-		public static string d(string s, int start) { return SubstringFrom(s, start); }
 		public static bool EqualsIgnoreCase(string a, string b) { return string.Equals(a, b, StringComparison.OrdinalIgnoreCase); }
-		public static bool m(string a, string b) { return EqualsIgnoreCase(a, b); }
 		public static bool IsEmpty(string s) { return string.IsNullOrEmpty(s); }
-		public static bool En(string s) { return IsEmpty(s); }
 		public static string[] Split(string s, string separator) { return s.Length == 0 ? new string[0] : s.Split(new string[] { separator }, StringSplitOptions.None); }
-		public static string[] s(string s, string separator) { return Split(s, separator); }
 		public static string[] G(string s, string separator, bool trim) { string[] parts = Split(s, separator); if (trim) for (int i = 0; i < parts.Length; i++) parts[i] = parts[i].Trim(); return parts; }
 		public static int a(string s) { int v; return int.TryParse((s ?? "").Trim(), out v) ? v : 0; }
 		public static string EQ(int code) { return code.ToString(); }
@@ -326,15 +321,12 @@ namespace QuickBooksInterop
 		public static string Normalize(int mode, string text) { return text == null ? null : XmlTextCodec.DecodeXmlEntities(text); }
 		public static int CompareText(string a, string b) { return string.Compare(a, b, StringComparison.OrdinalIgnoreCase); }
 		public static byte[] ToBytes(string s) { return Latin1.GetBytes(s ?? ""); }
-		public static byte[] Et(string s) { return ToBytes(s); }
 		public static string FromBytes(byte[] b) { return b == null ? "" : Latin1.GetString(b); }
-		public static string EO(byte[] b) { return FromBytes(b); }
-		public static string v(byte[] b, int offset, int count) { return Latin1.GetString(b, offset, count); }
 		public static byte[] GetBytes(string s) { return System.Text.Encoding.UTF8.GetBytes(s ?? ""); }
 		public static string GetString(byte[] b) { return b == null ? "" : System.Text.Encoding.UTF8.GetString(b); }
 		public static string GetString(byte[] b, int offset, int count) { return System.Text.Encoding.UTF8.GetString(b, offset, count); }
 		public static string GetPosString(byte[] b) { return FromBytes(b); }
-		public static string GetPosString(byte[] b, int offset, int count) { return v(b, offset, count); }
+		public static string GetPosString(byte[] b, int offset, int count) { return Latin1.GetString(b, offset, count); }
 		public static byte[] DecodeBase64(byte[] b) { return Convert.FromBase64String(FromBytes(b)); }
 		public static string ToHex(byte[] b) { return BitConverter.ToString(b ?? new byte[0]).Replace("-", "").ToLowerInvariant(); }
 		public static bool BytesEqual(byte[] a, byte[] b) { if (a == null || b == null || a.Length != b.Length) return false; for (int i = 0; i < a.Length; i++) if (a[i] != b[i]) return false; return true; }

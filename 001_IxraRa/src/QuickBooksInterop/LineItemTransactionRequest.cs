@@ -44,11 +44,11 @@ namespace QuickBooksInterop {
       // With no secondary list, modname is empty, so only the four fixed names match.
       modname = (GetSecondaryLinkIndex()==-1?"": Fields[GetSecondaryLinkIndex()].jh());
 
-      if (StringUtil.m(name,"LineItem") ||
-          StringUtil.m(name,"LineItems") ||
-          StringUtil.m(name,"Items") ||
-          StringUtil.m(name,"Item") ||
-          StringUtil.m(name,modname))
+      if (StringUtil.EqualsIgnoreCase(name,"LineItem") ||
+          StringUtil.EqualsIgnoreCase(name,"LineItems") ||
+          StringUtil.EqualsIgnoreCase(name,"Items") ||
+          StringUtil.EqualsIgnoreCase(name,"Item") ||
+          StringUtil.EqualsIgnoreCase(name,modname))
       {
         if (GetLineItemCollection()==null) throw new QbStatusException(303,"No LineItems collection present.");
         // The index is not range checked here, so an out-of-range index fails inside the
@@ -64,11 +64,11 @@ namespace QuickBooksInterop {
       string modname;
       modname = (GetSecondaryLinkIndex()==-1?"": Fields[GetSecondaryLinkIndex()].jh());
 
-      if (StringUtil.m(name,"LineItem") ||
-          StringUtil.m(name,"LineItems") ||
-          StringUtil.m(name,"Items") ||
-          StringUtil.m(name,"Item") ||
-          StringUtil.m(name,modname))
+      if (StringUtil.EqualsIgnoreCase(name,"LineItem") ||
+          StringUtil.EqualsIgnoreCase(name,"LineItems") ||
+          StringUtil.EqualsIgnoreCase(name,"Items") ||
+          StringUtil.EqualsIgnoreCase(name,"Item") ||
+          StringUtil.EqualsIgnoreCase(name,modname))
       {
         if (GetLineItemCollection()==null) throw new QbStatusException(303,"No LineItems collection present.");
         ((CompositeField) GetLineItemCollection()[index]).SetChildValue(field,value);

@@ -429,7 +429,7 @@ namespace QuickBooksInterop
                     	return "<?xml version=\"1.0\" ?>\n<?qbxml version=\"" + qbXmlVersion + "\"?>\n<QBXML>";
 
                     else if ( qbXmlVersion.StartsWith ( "CA", StringComparison.Ordinal ) || qbXmlVersion.StartsWith ( "OZ", StringComparison.Ordinal ) || qbXmlVersion.StartsWith ( "AU", StringComparison.Ordinal ) || qbXmlVersion.StartsWith ( "UK", StringComparison.Ordinal ) )
-                        return "<?xml version=\"1.0\" ?>\n<?qbxml version=\"" + StringUtil.d ( qbXmlVersion, 2 ) + "\"?>\n<QBXML>";
+                        return "<?xml version=\"1.0\" ?>\n<?qbxml version=\"" + StringUtil.SubstringFrom ( qbXmlVersion, 2 ) + "\"?>\n<QBXML>";
 
                     else
                         return "<?xml version=\"1.0\" ?>\n<?qbxml version=\"" + qbXmlVersion + "\"?>\n<QBXML>";
@@ -483,18 +483,18 @@ namespace QuickBooksInterop
             int currentMajor, currentMinor, requestedMajor, requestedMinor;
             String current = qbXmlVersion;
             if ( current.StartsWith ( "CA", StringComparison.Ordinal ) || current.StartsWith ( "OZ", StringComparison.Ordinal ) || current.StartsWith ( "AU", StringComparison.Ordinal ) || current.StartsWith ( "UK", StringComparison.Ordinal ) )
-                current = StringUtil.d ( current, 2 );
+                current = StringUtil.SubstringFrom ( current, 2 );
 
             if ( version.StartsWith ( "CA", StringComparison.Ordinal ) || version.StartsWith ( "OZ", StringComparison.Ordinal ) || version.StartsWith ( "AU", StringComparison.Ordinal ) || version.StartsWith ( "UK", StringComparison.Ordinal ) )
-                version = StringUtil.d ( version, 2 );
+                version = StringUtil.SubstringFrom ( version, 2 );
 
             try {
             	int dot = current.IndexOf ( ".", StringComparison.Ordinal );
-            	currentMajor = int.Parse ( StringUtil.S ( current, 0, dot ) );
-            	currentMinor = int.Parse ( StringUtil.d ( current, dot+1 ) );
+            	currentMajor = int.Parse ( StringUtil.Substring ( current, 0, dot ) );
+            	currentMinor = int.Parse ( StringUtil.SubstringFrom ( current, dot+1 ) );
             	dot = version.IndexOf ( ".", StringComparison.Ordinal );
-            	requestedMajor = int.Parse ( StringUtil.S ( version, 0, dot ) );
-            	requestedMinor = int.Parse ( StringUtil.d ( version, dot+1 ) );
+            	requestedMajor = int.Parse ( StringUtil.Substring ( version, 0, dot ) );
+            	requestedMinor = int.Parse ( StringUtil.SubstringFrom ( version, dot+1 ) );
             }
             catch ( Exception ) {
                 return true;
@@ -524,15 +524,15 @@ namespace QuickBooksInterop
 
             if ( minimum.StartsWith ( "CA", StringComparison.Ordinal ) || minimum.StartsWith ( "OZ", StringComparison.Ordinal ) || minimum.StartsWith ( "AU", StringComparison.Ordinal ) || minimum.StartsWith ( "UK", StringComparison.Ordinal ) ) {
                 if ( version.StartsWith ( "CA", StringComparison.Ordinal ) || version.StartsWith ( "OZ", StringComparison.Ordinal ) || version.StartsWith ( "AU", StringComparison.Ordinal ) || version.StartsWith ( "UK", StringComparison.Ordinal ) ) {
-                    version = StringUtil.d ( version, 2 );
+                    version = StringUtil.SubstringFrom ( version, 2 );
 
-                    minimum = StringUtil.d ( minimum, 2 );
+                    minimum = StringUtil.SubstringFrom ( minimum, 2 );
                 } else
                     return false;
             }
 
             if ( version.StartsWith ( "CA", StringComparison.Ordinal ) || version.StartsWith ( "OZ", StringComparison.Ordinal ) || version.StartsWith ( "AU", StringComparison.Ordinal ) || version.StartsWith ( "UK", StringComparison.Ordinal ) ) {
-                version = StringUtil.d ( version, 2 );
+                version = StringUtil.SubstringFrom ( version, 2 );
             }
 
             // Both strings need a dot before they can be split into major and minor parts.
@@ -543,14 +543,14 @@ namespace QuickBooksInterop
             if ( dot == -1 )
                 return false;
 
-            int versionMajor = int.Parse ( StringUtil.S ( version, 0, dot ) );
-            int versionMinor = int.Parse ( StringUtil.d ( version, dot + 1 ) );
+            int versionMajor = int.Parse ( StringUtil.Substring ( version, 0, dot ) );
+            int versionMinor = int.Parse ( StringUtil.SubstringFrom ( version, dot + 1 ) );
             dot = minimum.IndexOf ( ".", StringComparison.Ordinal );
             if ( dot == -1 )
                 return false;
 
-            int minimumMajor = int.Parse ( StringUtil.S ( minimum, 0, dot ) );
-            int minimumMinor = int.Parse ( StringUtil.d ( minimum, dot + 1 ) );
+            int minimumMajor = int.Parse ( StringUtil.Substring ( minimum, 0, dot ) );
+            int minimumMinor = int.Parse ( StringUtil.SubstringFrom ( minimum, dot + 1 ) );
             if ( versionMajor > minimumMajor )
                 return true;
 
@@ -669,7 +669,7 @@ namespace QuickBooksInterop
                 // value is the text between a pair of double quotes. For example, a="1" b="2"
                 // gives names [a, b] and values [1, 2]. Names are trimmed and lower-cased, but
                 // values are kept exactly.
-                byte[] chars = StringUtil.Et ( connectionString );
+                byte[] chars = StringUtil.ToBytes ( connectionString );
                 int start, i;
                 bool inQuotes = false;
                 for ( i = start = 0; i < chars.Length; i++ ) {
@@ -680,13 +680,13 @@ namespace QuickBooksInterop
                             break;
                         }
 
-                        names.C ( StringUtil.v ( chars, start, i - start ).Trim().ToLower ( CultureInfo.InvariantCulture ) );
+                        names.C ( StringUtil.GetPosString ( chars, start, i - start ).Trim().ToLower ( CultureInfo.InvariantCulture ) );
                         start = i + 1;
                         inQuotes = false;
                         break;
                     case '"':
                         if ( inQuotes ) {
-                            values.C ( StringUtil.v ( chars, start, i - start ) );
+                            values.C ( StringUtil.GetPosString ( chars, start, i - start ) );
                         }
                         start = i + 1;
                         inQuotes = !inQuotes;
@@ -841,17 +841,17 @@ namespace QuickBooksInterop
                 	int doubleQuote = connectionString.IndexOf ( "\"", index, StringComparison.Ordinal );
                 	if ( singleQuote != -1 && ( doubleQuote == -1 || singleQuote < doubleQuote ) ) {
                 		int end = connectionString.IndexOf ( "'", singleQuote + 1, StringComparison.Ordinal );
-                		result = StringUtil.S ( connectionString, 0, index );
+                		result = StringUtil.Substring ( connectionString, 0, index );
                 		if ( end < connectionString.Length )
-                			result += StringUtil.d ( connectionString, end + 1 );
+                			result += StringUtil.SubstringFrom ( connectionString, end + 1 );
 
                 		connectionString = result;
                 	}
                 	else if ( doubleQuote != -1 ) {
                 		int end = connectionString.IndexOf ( "\"", doubleQuote + 1, StringComparison.Ordinal );
-                		result = StringUtil.S ( connectionString, 0, index );
+                		result = StringUtil.Substring ( connectionString, 0, index );
                 		if ( end < connectionString.Length )
-                			result += StringUtil.d ( connectionString, end + 1 );
+                			result += StringUtil.SubstringFrom ( connectionString, end + 1 );
 
                 		connectionString = result;
                 	}
@@ -1224,18 +1224,18 @@ namespace QuickBooksInterop
             http.SA ( 0L );
             http.J ( url );
             byte[] data = http.uf();
-            String text = StringUtil.EO ( data );
+            String text = StringUtil.FromBytes ( data );
             // The reply is a three-character status followed by the ticket. For example, "000ABC"
             // gives status "000" and ticket "ABC". Anything shorter than four characters is a
             // failure.
             if ( text.Length < 4 )
                 throw new QbStatusException ( 651, "Unable to connect to QuickBooks Online. (Could not obtain final session ticket.)" );
 
-            String status = StringUtil.S ( text, 0, 3 );
+            String status = StringUtil.Substring ( text, 0, 3 );
             if ( !status.Equals ( "000" ) )
                 throw new QbStatusException ( 651, "Unable to connect to QuickBooks Online. (Could not obtain final session ticket.)" );
 
-            finalSessionTicket = StringUtil.d ( text, 3 );
+            finalSessionTicket = StringUtil.SubstringFrom ( text, 3 );
             SetConnectionStringItem ( "QBOEFinalSessionTicket", finalSessionTicket );
         }
 
@@ -1665,9 +1665,9 @@ namespace QuickBooksInterop
             }
             else if ( field.q ( "sslacceptservercert" ) ) {
                 if ( !field.h() )
-                    sslCertificate = StringUtil.Et ( field.s() );
+                    sslCertificate = StringUtil.ToBytes ( field.s() );
                 else
-                    return StringUtil.EO ( sslCertificate );
+                    return StringUtil.FromBytes ( sslCertificate );
             }
             else {
                 if ( field.q ( "QBOpenCompanyFile" ) ) {
@@ -1769,7 +1769,7 @@ namespace QuickBooksInterop
                         // The version list has one version per line, highest last. A single-line
                         // list is returned whole.
                         int lastLine = versions.LastIndexOf ( "\n", StringComparison.Ordinal );
-                        return StringUtil.d ( versions, lastLine + 1 );
+                        return StringUtil.SubstringFrom ( versions, lastLine + 1 );
                     }
 
                     if ( field.q ( "GetRequestProcessorDLLVersion" ) ) {
@@ -1991,12 +1991,12 @@ namespace QuickBooksInterop
             if ( response.Length < 6 )
                 return;
 
-            if ( StringUtil.S ( response, 0, 6 ).Equals ( "Error:" ) ) {
+            if ( StringUtil.Substring ( response, 0, 6 ).Equals ( "Error:" ) ) {
                 int code;
                 EngineException error;
                 try {
                     // The code starts after "Error: ". Text that is not a number gives error 777.
-                    code = int.Parse ( StringUtil.d ( response, 7 ) );
+                    code = int.Parse ( StringUtil.SubstringFrom ( response, 7 ) );
                 }
                 catch ( Exception ) {
                     throw new QbStatusException ( 777, "parsing error" );
@@ -2018,7 +2018,7 @@ namespace QuickBooksInterop
             if ( response.Length < 6 )
                 return;
 
-            if ( StringUtil.S ( response, 0, 6 ).Equals ( "Error:" ) ) {
+            if ( StringUtil.Substring ( response, 0, 6 ).Equals ( "Error:" ) ) {
                 int code;
                 String message = "";
                 try {
@@ -2026,12 +2026,12 @@ namespace QuickBooksInterop
                     // optional. Code -4 becomes 660 with the backend's last error.
                     int space = response.IndexOf ( " ", 7, StringComparison.Ordinal );
                     if ( space == -1 ) {
-                        code = int.Parse ( StringUtil.d ( response, 7 ) );
+                        code = int.Parse ( StringUtil.SubstringFrom ( response, 7 ) );
                         message = "Unknown error.";
                     }
                     else {
-                        code = int.Parse ( StringUtil.S ( response, 7, space ) );
-                        message = StringUtil.d ( response, space + 1 );
+                        code = int.Parse ( StringUtil.Substring ( response, 7, space ) );
+                        message = StringUtil.SubstringFrom ( response, space + 1 );
                     }
 
                     if ( code == -4 ) {

@@ -235,16 +235,16 @@ namespace QuickBooksInterop
 				// CreditCardTxnInputInfo/ and CreditCardTxnResultInfo/ prefixes, leaving only the
 				// child name.
 				if (!reader.h())
-					CreditCardInfo.SetChildValue(StringUtil.d(reader.C(), 41), reader.e());
+					CreditCardInfo.SetChildValue(StringUtil.SubstringFrom(reader.C(), 41), reader.e());
 				else
-					return CreditCardInfo.GetChildValue(StringUtil.d(reader.C(), 41));
+					return CreditCardInfo.GetChildValue(StringUtil.SubstringFrom(reader.C(), 41));
 			}
 			else if (reader.C().StartsWith("CreditCardTxnInfo/CreditCardTxnResultInfo/", System.StringComparison.Ordinal))
 			{
 				if (!reader.h())
-					CreditCardInfo.SetChildValue(StringUtil.d(reader.C(), 42), reader.e());
+					CreditCardInfo.SetChildValue(StringUtil.SubstringFrom(reader.C(), 42), reader.e());
 				else
-					return CreditCardInfo.GetChildValue(StringUtil.d(reader.C(), 42));
+					return CreditCardInfo.GetChildValue(StringUtil.SubstringFrom(reader.C(), 42));
 			}
 			else if (reader.q("TotalAmountInHomeCurrency") && reader.h())
 			{

@@ -1202,15 +1202,15 @@ namespace QuickBooksInterop
 			// Five spaces are appended so the substring and k[c + d] reads below stay in range
 			// near the end of short input. The lowercase copy makes "MR" match "mr".
 			String k = b.ToLower(CultureInfo.InvariantCulture) + "     ";
-			if (StringUtil.S(k, c, c + 3).Equals("mrs"))
+			if (StringUtil.Substring(k, c, c + 3).Equals("mrs"))
 				d = 3;
-			else if (StringUtil.S(k, c, c + 2).Equals("ms"))
+			else if (StringUtil.Substring(k, c, c + 2).Equals("ms"))
 				d = 2;
-			else if (StringUtil.S(k, c, c + 2).Equals("dr"))
+			else if (StringUtil.Substring(k, c, c + 2).Equals("dr"))
 				d = 2;
-			else if (StringUtil.S(k, c, c + 2).Equals("mr"))
+			else if (StringUtil.Substring(k, c, c + 2).Equals("mr"))
 				d = 2;
-			else if (StringUtil.S(k, c, c + 4).Equals("miss"))
+			else if (StringUtil.Substring(k, c, c + 4).Equals("miss"))
 				d = 4;
 			// A prefix counts only if it is followed by '.' or a space, and that character is
 			// included in the length. "Dr. Lee" gives 3, while "Drew" gives 0.
@@ -1281,7 +1281,7 @@ namespace QuickBooksInterop
 			{
 				throw new NameParseException();
 			}
-			d.AddToken(StringUtil.S(b, c, c + k));
+			d.AddToken(StringUtil.Substring(b, c, c + k));
 			c = c + k;
 			do
 			{
@@ -1289,7 +1289,7 @@ namespace QuickBooksInterop
 				k = FindWordLength(b, c);
 				if (k > 0)
 				{
-					d.AddToken(StringUtil.S(b, c, c + k));
+					d.AddToken(StringUtil.Substring(b, c, c + k));
 					c = c + k;
 				}
 			} while (k > 0);
@@ -1300,7 +1300,7 @@ namespace QuickBooksInterop
 			int k = FindSalutationLength(b, c);
 			if (k > 0)
 			{
-				salutationPart = StringUtil.S(b, c, c + k);
+				salutationPart = StringUtil.Substring(b, c, c + k);
 				c = c + k;
 				c = c + FindWhiteSpaceLength(b, c);
 			}
@@ -1317,11 +1317,11 @@ namespace QuickBooksInterop
 				ParsePart(b, 0, c);
 			else
 			{
-				Tokenize(StringUtil.S(b, 0, k), 0, d);
+				Tokenize(StringUtil.Substring(b, 0, k), 0, d);
 				// The whitespace offset is measured in the full string from k + 1. That equals the
 				// leading blank count of the text after the comma, so it works as an index into
 				// the substring.
-				ParsePart(StringUtil.d(b, k + 1), FindWhiteSpaceLength(b, k + 1), c);
+				ParsePart(StringUtil.SubstringFrom(b, k + 1), FindWhiteSpaceLength(b, k + 1), c);
 			}
 		} // end parseFullName()
 
@@ -1867,7 +1867,7 @@ namespace QuickBooksInterop
 			{
 				// The truncated text is stored before the exception is thrown, so the field keeps
 				// it. With a limit of 5, "abcdefg" leaves "abcde" and raises 101.
-				Value = StringUtil.S(b, 0, MaxLength2);
+				Value = StringUtil.Substring(b, 0, MaxLength2);
 				throw new QbStatusException(101, "String " + b + " too long. Maximum length: " + MaxLength2);
 			}
 		} // end SetValue()

@@ -306,7 +306,7 @@ namespace QuickBooksInterop {
           }
           length=buffer.g();
           if (length > 0) {
-             request=StringUtil.EO(buffer.q());
+             request=StringUtil.FromBytes(buffer.q());
           }
         }
         catch (System.IO.IOException ex)
@@ -351,7 +351,7 @@ namespace QuickBooksInterop {
         }
 
         response.ContentType="text/xml";
-        output.Rl(StringUtil.Et(this.responseData));
+        output.Rl(StringUtil.ToBytes(this.responseData));
         output.RS();
         response.Flush();
 
@@ -448,7 +448,7 @@ namespace QuickBooksInterop {
       {
         try
         {
-          responseStream.Rl(StringUtil.Et(responseData));
+          responseStream.Rl(StringUtil.ToBytes(responseData));
         }
         catch (System.IO.IOException ex)
         {
@@ -791,15 +791,15 @@ namespace QuickBooksInterop {
         int start=hcpResponse.IndexOf("<HostRet",System.StringComparison.Ordinal);
         int end=hcpResponse.IndexOf("</HostRet>",System.StringComparison.Ordinal);
         if (start != -1 && end != -1)
-          hostRet=StringUtil.S(hcpResponse,start,end+10); // substring
+          hostRet=StringUtil.Substring(hcpResponse,start,end+10); // substring
         start=hcpResponse.IndexOf("<CompanyRet",System.StringComparison.Ordinal);
         end=hcpResponse.IndexOf("</CompanyRet>",System.StringComparison.Ordinal);
         if (start != -1 && end != -1)
-          companyRet=StringUtil.S(hcpResponse,start,end+13);
+          companyRet=StringUtil.Substring(hcpResponse,start,end+13);
         start=hcpResponse.IndexOf("<PreferencesRet",System.StringComparison.Ordinal);
         end=hcpResponse.IndexOf("</PreferencesRet>",System.StringComparison.Ordinal);
         if (start != -1 && end != -1)
-          preferencesRet=StringUtil.S(hcpResponse,start,end+17);
+          preferencesRet=StringUtil.Substring(hcpResponse,start,end+17);
       }
 
       FireSendRequest(ticket, // In: string

@@ -196,10 +196,10 @@ namespace QuickBooksInterop
             // from the first lookup and ValueAccess.
             if (b.EndsWith("Name", StringComparison.Ordinal)) {
                 bb = FullNameAccess;
-                @as = this.FindFieldIndex(StringUtil.S(b, 0, b.Length - 4));
+                @as = this.FindFieldIndex(StringUtil.Substring(b, 0, b.Length - 4));
             } else if (b.EndsWith("Id", StringComparison.Ordinal)) {
                 bb = ListIdAccess;
-                @as = this.FindFieldIndex(StringUtil.S(b, 0, b.Length - 2));
+                @as = this.FindFieldIndex(StringUtil.Substring(b, 0, b.Length - 2));
             }
             return new IndexRange(@as, bb);
         }
@@ -211,7 +211,7 @@ namespace QuickBooksInterop
         protected internal int FindFieldIndex(string b) {
 			for (int @as = 0; @as < FieldCount; @as++) {
 				string bb = Fields[@as].jh();
-                if (StringUtil.m(bb, b))
+                if (StringUtil.EqualsIgnoreCase(bb, b))
                     return @as;
             }
 			// Callers test only for a negative index, so any value below zero means "not found";
@@ -471,8 +471,8 @@ namespace QuickBooksInterop
 				// The offsets 13 and 14 are the lengths of "<DataExtName>" and "<DataExtValue>";
 				// for "<DataExtName>Color</DataExtName>" at index 0 the name starts at 13 and ends
 				// at 18, giving "Color".
-				string n3=XmlTextCodec.DecodeXmlEntities(StringUtil.S(b,i+13,n));
-				string n4=XmlTextCodec.DecodeXmlEntities(StringUtil.S(b,i2+14,n2));
+				string n3=XmlTextCodec.DecodeXmlEntities(StringUtil.Substring(b,i+13,n));
+				string n4=XmlTextCodec.DecodeXmlEntities(StringUtil.Substring(b,i2+14,n2));
 				DataExtNames.Add(n3);
 				DataExtValues.Add(n4);
 			}
@@ -657,7 +657,7 @@ namespace QuickBooksInterop
                 string s2 = "";
                 // The list is split on commas with no trimming, so spaces around a name end up
                 // inside the element.
-                string[] @as = StringUtil.s(IncludeRetElements, ",");
+                string[] @as = StringUtil.Split(IncludeRetElements, ",");
                 if (@as != null)
                 {
                     for (int i = 0; i < @as.Length; ++i)
@@ -679,12 +679,12 @@ namespace QuickBooksInterop
 			if (i != -1) {
 				i=b.IndexOf(">",i, StringComparison.Ordinal);
 				if (i != -1) {
-					b = StringUtil.d(b, i + 1);
+					b = StringUtil.SubstringFrom(b, i + 1);
 				}
 			}
 			i = b.IndexOf(base.GetMessageEnd(), StringComparison.Ordinal);
 			if (i != -1) {
-				b = StringUtil.S(b, 0, i);
+				b = StringUtil.Substring(b, 0, i);
 			}
 			return b;
 		}
@@ -861,15 +861,15 @@ namespace QuickBooksInterop
 				i=b.y();
 				if(n==-1)
 					throw new QbStatusException(112,"Incorrect special field syntax.");
-				a=StringUtil.S(name,0,n);
-				c=StringUtil.d(name,n+1);
+				a=StringUtil.Substring(name,0,n);
+				c=StringUtil.SubstringFrom(name,n+1);
 
 				if(c.EndsWith("Name", StringComparison.Ordinal)) {
-					c=StringUtil.S(c,0,c.Length-4);
+					c=StringUtil.Substring(c,0,c.Length-4);
 					value="<FullName>"+value+"</FullName>";
 				}
 				else if(c.EndsWith("Id", StringComparison.Ordinal)) {
-					c=StringUtil.S(c,0,c.Length-2);
+					c=StringUtil.Substring(c,0,c.Length-2);
 					value="<ListID>"+value+"</ListID>";
 				}
 			}
@@ -891,16 +891,16 @@ namespace QuickBooksInterop
 				i=b.y();
 				if(n==-1)
 					throw new QbStatusException(112,"Incorrect special field syntax.");
-				a=StringUtil.S(name,0,n);
-				c=StringUtil.d(name,n+1);
+				a=StringUtil.Substring(name,0,n);
+				c=StringUtil.SubstringFrom(name,n+1);
 
 				string nameType="";
 				if(c.EndsWith("Name", StringComparison.Ordinal)) {
-					c=StringUtil.S(c,0,c.Length-4);
+					c=StringUtil.Substring(c,0,c.Length-4);
 					nameType="Name";
 				}
 				else if(c.EndsWith("Id", StringComparison.Ordinal) && !c.Equals("TransactionId") && !c.Equals("LineId")) {
-					c=StringUtil.S(c,0,c.Length-2);
+					c=StringUtil.Substring(c,0,c.Length-2);
 					nameType="Id";
 				}
 				string st=GetSpecialField(a,c,i);
@@ -1098,7 +1098,7 @@ namespace QuickBooksInterop
 				DecodeResponses=b.B();
 			}
 			else if(b.C().StartsWith("import-", StringComparison.Ordinal) && b.h()) {
-				string s=StringUtil.d(b.C(),7);
+				string s=StringUtil.SubstringFrom(b.C(),7);
 				int i=0;
 				for(i=0;i<importAttributeNames.Count;++i) {
 					if(s.Equals(importAttributeNames[i])) {
@@ -1131,7 +1131,7 @@ namespace QuickBooksInterop
 				return "";
 			} else if(b.C().ToLower(System.Globalization.CultureInfo.InvariantCulture).StartsWith("appendafter:",StringComparison.Ordinal)) {
 				if(!b.h()) {
-					string b1=StringUtil.d(b.C(),12).Trim();
+					string b1=StringUtil.SubstringFrom(b.C(),12).Trim();
 					appendAfterNames.Add(b1);
 					appendAfterValues.Add(b.e());
 					return "";
@@ -1148,7 +1148,7 @@ namespace QuickBooksInterop
 				// A "ro-" prefix lets a read-only field be written, for example when filling in
 				// values that came back from QuickBooks.
 				if(b.C().StartsWith("ro-", StringComparison.Ordinal)) {
-					s=StringUtil.d(b.C(),3);
+					s=StringUtil.SubstringFrom(b.C(),3);
 					ro=false;	/* Allow read-only properties */
 				}
 				else {
@@ -1272,7 +1272,7 @@ namespace QuickBooksInterop
 		/// Throws if the value is not supported.
 		/// </summary>
 		public void CheckSupported(string b) {
-			if(!StringUtil.En(b)) {
+			if(!StringUtil.IsEmpty(b)) {
 				throw new EngineException(702, "Not yet implemented.");
 			}
 		}
@@ -1281,7 +1281,7 @@ namespace QuickBooksInterop
 		/// Throws if the value is not supported.
 		/// </summary>
 		public void CheckSupportedValue(string b) {
-			if(!StringUtil.En(b)) {
+			if(!StringUtil.IsEmpty(b)) {
 				throw new EngineException(702, "Not yet implemented.");
 			}
 		}
