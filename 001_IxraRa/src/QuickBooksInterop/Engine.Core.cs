@@ -314,9 +314,9 @@ namespace QuickBooksInterop
 		public static bool IsEmpty(string s) { return string.IsNullOrEmpty(s); }
 		public static string[] Split(string s, string separator) { return s.Length == 0 ? new string[0] : s.Split(new string[] { separator }, StringSplitOptions.None); }
 		public static string[] G(string s, string separator, bool trim) { string[] parts = Split(s, separator); if (trim) for (int i = 0; i < parts.Length; i++) parts[i] = parts[i].Trim(); return parts; }
-		public static int a(string s) { int v; return int.TryParse((s ?? "").Trim(), out v) ? v : 0; }
-		public static string EQ(int code) { return code.ToString(); }
-		public static string q(int mode, string text) { return text == null ? null : XmlTextCodec.EncodeXmlEntities(text); }
+		public static int ToInt(string s) { int v; return int.TryParse((s ?? "").Trim(), out v) ? v : 0; }
+		public static string IntToString(int code) { return code.ToString(); }
+		public static string EncodeXmlEntities(int mode, string text) { return text == null ? null : XmlTextCodec.EncodeXmlEntities(text); }
 		/// <summary>Text as read from XML, with its entities decoded.</summary>
 		public static string Normalize(int mode, string text) { return text == null ? null : XmlTextCodec.DecodeXmlEntities(text); }
 		public static int CompareText(string a, string b) { return string.Compare(a, b, StringComparison.OrdinalIgnoreCase); }

@@ -1589,7 +1589,7 @@ namespace QuickBooksInterop
                 }
 
                 // Only the fallback cases get the raw code and the backend's last error appended.
-                message = message + " (Error: " + StringUtil.EQ ( code );
+                message = message + " (Error: " + StringUtil.IntToString ( code );
                 if ( backend.LastError.Length > 0 ) {
                     message = message + " - " + backend.LastError;
                 }
@@ -1902,7 +1902,7 @@ namespace QuickBooksInterop
                 absoluteLoginUrl = value;
             }
             else if ( name.ToLower ( CultureInfo.InvariantCulture ).Equals ( "qbconnectionmode" ) ) {
-                SetConnectionMode ( StringUtil.a ( value ) );
+                SetConnectionMode ( StringUtil.ToInt ( value ) );
             }
             else
                 throw new QbStatusException ( 401, name + " may not be accessed by SetSpecialField" );

@@ -812,9 +812,9 @@ namespace QuickBooksInterop {
       minorVersion, // In: int
       requestXml); // Out: string
       string response="<sendRequestXMLResponse xmlns=\"http://developer.intuit.com/\"><sendRequestXMLResult>";
-      // The request XML is passed through StringUtil.q(9, ...) before being put into the SOAP
+      // The request XML is passed through StringUtil.EncodeXmlEntities(9, ...) before being put into the SOAP
       // result.
-      response=response+NullToEmpty(StringUtil.q(9,requestXml[0]));
+      response=response+NullToEmpty(StringUtil.EncodeXmlEntities(9,requestXml[0]));
       response=response+"</sendRequestXMLResult></sendRequestXMLResponse>";
       return response;
     }
