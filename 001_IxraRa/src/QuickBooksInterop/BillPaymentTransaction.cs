@@ -416,9 +416,9 @@ namespace QuickBooksInterop
 
 		protected internal override string HandleSpecialField(RequestReader b)
 		{
-			if (b.q("AppliedToAggregate"))
+			if (b.Matches("AppliedToAggregate"))
 			{
-				int bb = b.y();
+				int bb = b.GetIndex();
 
 				// An index outside 0..Count-1 yields "" instead of throwing.
 				if (bb < 0 || (bb >= this.appliedToTxns.t().Count))
@@ -427,7 +427,7 @@ namespace QuickBooksInterop
 				// The cast assumes every entry in appliedToTxns is an AppliedToTxnLine.
 				AppliedToTxnLine be = (AppliedToTxnLine)this.appliedToTxns.t()[bb];
 
-				if (b.h())
+				if (b.IsGet())
 				{
 					return be.RenderText();
 				}
@@ -435,10 +435,10 @@ namespace QuickBooksInterop
 				{
 					// Stores the text as the line's raw XML, which from then on replaces its
 					// field-based output.
-					be.SetValue(b.e());
+					be.SetValue(b.GetValue());
 				}
 			}
-				else if (b.q("AmountInHomeCurrency") && b.h())
+				else if (b.Matches("AmountInHomeCurrency") && b.IsGet())
 			{
 				return this.GetAmountInHomeCurrency();
 			}

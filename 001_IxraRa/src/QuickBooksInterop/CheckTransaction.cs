@@ -198,19 +198,19 @@ namespace QuickBooksInterop
 		/// </summary>
 		protected internal override string HandleSpecialField(RequestReader @as)
 		{
-			if (@as.q("ApplyCheckToTxnId"))
+			if (@as.Matches("ApplyCheckToTxnId"))
 			{
-				if (@as.h())
+				if (@as.IsGet())
 					return ApplyCheckToTxn.GetChildValue("TxnID");
 				else
-					ApplyCheckToTxn.SetChildValue("TxnID", @as.e());
+					ApplyCheckToTxn.SetChildValue("TxnID", @as.GetValue());
 			}
-			else if (@as.q("ApplyCheckToTxnAmount"))
+			else if (@as.Matches("ApplyCheckToTxnAmount"))
 			{
-				if (@as.h())
+				if (@as.IsGet())
 					return ApplyCheckToTxn.GetChildValue("Amount");
 				else
-					ApplyCheckToTxn.SetChildValue("Amount", @as.e());
+					ApplyCheckToTxn.SetChildValue("Amount", @as.GetValue());
 			}
 			else
 				return base.HandleSpecialField(@as);

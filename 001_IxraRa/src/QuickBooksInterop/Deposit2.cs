@@ -224,18 +224,18 @@ namespace QuickBooksInterop
 		{
 			// CashBackItemsAggregate works in both directions: a read returns the built cash-back
 			// XML, a write loads XML into it.
-			if (reader.q("CashBackItemsAggregate"))
+			if (reader.Matches("CashBackItemsAggregate"))
 			{
-				if (reader.h())
+				if (reader.IsGet())
 					return cashBackInfo.BuildText();
-				cashBackInfo.AddItem(reader.e());
+				cashBackInfo.AddItem(reader.GetValue());
 			}
-			else if (reader.q("TxnType"))
+			else if (reader.Matches("TxnType"))
 			{
 				// TxnType is read-only and indexed by deposit line; an index out of range throws
 				// from the item list.
-				int index = reader.y();
-				if (reader.h())
+				int index = reader.GetIndex();
+				if (reader.IsGet())
 				{
 					return ((DepositLine)IsQbpos()[index]).GetTxnType();
 				}

@@ -524,64 +524,64 @@ namespace QuickBooksInterop
         {
             // A write with true clears the earnings; a read returns the flag as "True" or "False",
             // not whether any earnings exist.
-            if (reader.q("ClearEarningsFlag"))
+            if (reader.Matches("ClearEarningsFlag"))
             {
-                if (!reader.h())
-                    payrollDetails.ClearEarningsIfSet(reader.B());
+                if (!reader.IsGet())
+                    payrollDetails.ClearEarningsIfSet(reader.GetBool());
                 else
                     return (payrollDetails.HasEarnings() ? "True" : "False");
             }
-            else if (reader.q("JobTitle"))
+            else if (reader.Matches("JobTitle"))
             {
-                if (!reader.h())
-                    SetJobTitle(reader.e());
+                if (!reader.IsGet())
+                    SetJobTitle(reader.GetValue());
                 else
                     return IsQbpos();
             }
-            else if (reader.q("USCitizen"))
+            else if (reader.Matches("USCitizen"))
             {
                 // ToString on an int is never null, so the ?? "" never applies.
-                if (reader.h())
+                if (reader.IsGet())
                     return (GetUsCitizen().ToString() ?? "");
-                SetUsCitizen(reader.n());
+                SetUsCitizen(reader.GetInt());
             }
-            else if (reader.q("Ethnicity"))
+            else if (reader.Matches("Ethnicity"))
             {
-                if (reader.h())
+                if (reader.IsGet())
                     return (GetEthnicity().ToString() ?? "");
-                SetEthnicity(reader.n());
+                SetEthnicity(reader.GetInt());
             }
-            else if (reader.q("Disabled"))
+            else if (reader.Matches("Disabled"))
             {
-                if (reader.h())
+                if (reader.IsGet())
                     return (GetDisabled().ToString() ?? "");
-                SetDisabled(reader.n());
+                SetDisabled(reader.GetInt());
             }
-            else if (reader.q("DisabilityDesc"))
+            else if (reader.Matches("DisabilityDesc"))
             {
-                if (reader.h())
+                if (reader.IsGet())
                     return NameQuerySuffix();
                 // DisabilityDesc is written from reader.s(), the other fields here from
                 // reader.n().
-                SetDisabilityDesc(reader.s());
+                SetDisabilityDesc(reader.GetValue());
             }
-            else if (reader.q("OnFile"))
+            else if (reader.Matches("OnFile"))
             {
-                if (reader.h())
+                if (reader.IsGet())
                     return (GetOnFile().ToString() ?? "");
-                SetOnFile(reader.n());
+                SetOnFile(reader.GetInt());
             }
-            else if (reader.q("USVeteran"))
+            else if (reader.Matches("USVeteran"))
             {
-                if (reader.h())
+                if (reader.IsGet())
                     return (GetUsVeteran().ToString() ?? "");
-                SetUsVeteran(reader.n());
+                SetUsVeteran(reader.GetInt());
             }
-            else if (reader.q("MilitaryStatus"))
+            else if (reader.Matches("MilitaryStatus"))
             {
-                if (reader.h())
+                if (reader.IsGet())
                     return (GetMilitaryStatus().ToString() ?? "");
-                SetMilitaryStatus(reader.n());
+                SetMilitaryStatus(reader.GetInt());
             }
             else
                 return base.HandleSpecialField(reader);

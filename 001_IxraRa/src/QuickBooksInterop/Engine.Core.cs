@@ -220,31 +220,23 @@ namespace QuickBooksInterop
 			}
 		}
 		public bool Matches(string field) { return string.Equals(plainName, field, StringComparison.OrdinalIgnoreCase); }
-		public bool q(string field) { return Matches(field); }
 		public bool Is(string field) { return Matches(field); }
 		public bool IsField(string field) { return Matches(field); }
 		public bool IsGet() { return isGet; }
-		public bool h() { return isGet; }
 		public bool IsRead() { return isGet; }
 		public bool Hold() { return isGet; }
 		public bool Func() { return isGet; }
 		public string GetFieldName() { return name; }
-		public string C() { return name; }
 		public int GetIndex() { return index < 0 ? 0 : index; }
-		public int y() { return GetIndex(); }
 		public int ConnIdx() { return GetIndex(); }
 		public string GetValue() { return value; }
-		public string e() { return value; }
-		public string s() { return value; }
 		public string String() { return value; }
 		public string GetString() { return value; }
 		public int GetInt() { int v; if (!int.TryParse(value, out v)) throw new EngineException(-1, "Invalid number for " + name + ": " + value); return v; }
-		public int n() { return GetInt(); }
 		public int Number() { return GetInt(); }
 		public int GetIntValue() { return GetInt(); }
 		public int GetNumeric() { return GetInt(); }
 		public bool GetBool() { return string.Equals(value, "true", StringComparison.OrdinalIgnoreCase) || value == "1"; }
-		public bool B() { return GetBool(); }
 		public bool Bool() { return GetBool(); }
 		public bool GetBoolValue() { return GetBool(); }
 	}

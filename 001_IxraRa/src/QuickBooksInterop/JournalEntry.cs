@@ -1162,98 +1162,98 @@ namespace QuickBooksInterop
 		{
 			// InvoicedAmount is read-only here; on a write the request falls through to the checks
 			// below and then to the base handler.
-			if (query.q("LineItems.InvoicedAmount") && query.h())
+			if (query.Matches("LineItems.InvoicedAmount") && query.IsGet())
 			{
-				return ((ItemLine3)ItemLines.GetItems()[query.y()]).GetInvoicedAmount();
+				return ((ItemLine3)ItemLines.GetItems()[query.GetIndex()]).GetInvoicedAmount();
 			}
 
-			if (query.q("ItemLineInventorySiteName") || query.q("LineItems.InventorySiteName"))
+			if (query.Matches("ItemLineInventorySiteName") || query.Matches("LineItems.InventorySiteName"))
 			{
-				var index = query.y();
+				var index = query.GetIndex();
 				// An index outside the line list is ignored: a read gets "" and a write changes
 				// nothing.
 				if (index >= 0 && index < ItemLines.GetItems().Count)
 				{
 					var line = (ItemLine2)ItemLines.GetItems()[index];
-					if (query.h())
+					if (query.IsGet())
 						return line.GetInventorySiteName();
 
-					line.SetInventorySiteName(query.e());
+					line.SetInventorySiteName(query.GetValue());
 				}
 
 				return "";
 			}
 
-			if (query.q("ItemLineInventorySiteId") || query.q("LineItems.InventorySiteId"))
+			if (query.Matches("ItemLineInventorySiteId") || query.Matches("LineItems.InventorySiteId"))
 			{
-				var index = query.y();
+				var index = query.GetIndex();
 				if (index >= 0 && index < ItemLines.GetItems().Count)
 				{
 					var line = (ItemLine2)ItemLines.GetItems()[index];
-					if (query.h())
+					if (query.IsGet())
 						return line.GetInventorySiteRef();
 
-					line.SetInventorySiteRef(query.e());
+					line.SetInventorySiteRef(query.GetValue());
 				}
 
 				return "";
 			}
 
-			if (query.q("ItemLineInventorySiteLocationName") || query.q("LineItems.InventorySiteLocationName"))
+			if (query.Matches("ItemLineInventorySiteLocationName") || query.Matches("LineItems.InventorySiteLocationName"))
 			{
-				var index = query.y();
+				var index = query.GetIndex();
 				if (index >= 0 && index < ItemLines.GetItems().Count)
 				{
 					var line = (ItemLine2)ItemLines.GetItems()[index];
-					if (query.h())
+					if (query.IsGet())
 						return line.K();
 
-					line.SetNote(query.e());
+					line.SetNote(query.GetValue());
 				}
 
 				return "";
 			}
 
-			if (query.q("ItemLineInventorySiteLocationId") || query.q("LineItems.InventorySiteLocationId"))
+			if (query.Matches("ItemLineInventorySiteLocationId") || query.Matches("LineItems.InventorySiteLocationId"))
 			{
-				var index = query.y();
+				var index = query.GetIndex();
 				if (index >= 0 && index < ItemLines.GetItems().Count)
 				{
 					var line = (ItemLine2)ItemLines.GetItems()[index];
-					if (query.h())
+					if (query.IsGet())
 						return line.BuildXmlText();
 
-					line.X(query.e());
+					line.X(query.GetValue());
 				}
 
 				return "";
 			}
 
-			if (query.q("ItemLineSerialNumber") || query.q("LineItems.SerialNumber"))
+			if (query.Matches("ItemLineSerialNumber") || query.Matches("LineItems.SerialNumber"))
 			{
-				var index = query.y();
+				var index = query.GetIndex();
 				if (index >= 0 && index < ItemLines.GetItems().Count)
 				{
 					var line = (ItemLine2)ItemLines.GetItems()[index];
-					if (query.h())
+					if (query.IsGet())
 						return line.eo();
 
-					line.Rp(query.e());
+					line.Rp(query.GetValue());
 				}
 
 				return "";
 			}
 
-			if (query.q("ItemLineLotNumber") || query.q("LineItems.LotNumber"))
+			if (query.Matches("ItemLineLotNumber") || query.Matches("LineItems.LotNumber"))
 			{
-				var index = query.y();
+				var index = query.GetIndex();
 				if (index >= 0 && index < ItemLines.GetItems().Count)
 				{
 					var line = (ItemLine2)ItemLines.GetItems()[index];
-					if (query.h())
+					if (query.IsGet())
 						return line.eC();
 
-					line.Ri(query.e());
+					line.Ri(query.GetValue());
 				}
 
 				return "";
@@ -1262,9 +1262,9 @@ namespace QuickBooksInterop
 			// Part number and received quantity can only be read; they are taken by parsing the
 			// line's own text as a purchase-order line, and a write falls through to the base
 			// handler.
-			if ((query.q("ItemLinePartNumber") || query.q("LineItems.PartNumber")) && query.h())
+			if ((query.Matches("ItemLinePartNumber") || query.Matches("LineItems.PartNumber")) && query.IsGet())
 			{
-				var index = query.y();
+				var index = query.GetIndex();
 				if (index >= 0 && index < ItemLines.GetItems().Count)
 				{
 					var purchaseLine = new PurchaseOrderLine(((ItemLine2)ItemLines.GetItems()[index]).GetValue());
@@ -1274,9 +1274,9 @@ namespace QuickBooksInterop
 				return "";
 			}
 
-			if ((query.q("ItemLineReceivedQuantity") || query.q("LineItems.ReceivedQuantity")) && query.h())
+			if ((query.Matches("ItemLineReceivedQuantity") || query.Matches("LineItems.ReceivedQuantity")) && query.IsGet())
 			{
-				var index = query.y();
+				var index = query.GetIndex();
 				if (index >= 0 && index < ItemLines.GetItems().Count)
 				{
 					var purchaseLine = new PurchaseOrderLine(((ItemLine2)ItemLines.GetItems()[index]).GetValue());

@@ -79,15 +79,15 @@ namespace QuickBooksInterop {
 
     protected internal override string HandleSpecialField(RequestReader reader)
     {
-      if (reader.q("ExpenseLineAggregate"))
+      if (reader.Matches("ExpenseLineAggregate"))
       {
-        int index=reader.y();
+        int index=reader.GetIndex();
         // A missing expense line yields an empty string for both reads and writes instead of an
         // error.
         ExpenseLine line=this.ParentRequest.GetExpenseLine(index);
         if (line == null) return "";
-        if (reader.h()) return line.Render(this);
-        ((XmlRequestBase) line).SetValue(reader.e());
+        if (reader.IsGet()) return line.Render(this);
+        ((XmlRequestBase) line).SetValue(reader.GetValue());
         return "";
       }
       else

@@ -1657,113 +1657,113 @@ namespace QuickBooksInterop
         {
             // Each field either returns its current value or applies a new one. After a set, the
             // method falls through to return "".
-            if ( field.q ( "IgnoreQBOEWarnings" ) || field.q ( "QBOEIgnoreUnsupportedFields" ) ) {
-                if ( !field.h() )
-                    ignoreWarnings = field.B();
+            if ( field.Matches ( "IgnoreQBOEWarnings" ) || field.Matches ( "QBOEIgnoreUnsupportedFields" ) ) {
+                if ( !field.IsGet() )
+                    ignoreWarnings = field.GetBool();
                 else
                     return ignoreWarnings + "";
             }
-            else if ( field.q ( "sslacceptservercert" ) ) {
-                if ( !field.h() )
-                    sslCertificate = StringUtil.ToBytes ( field.s() );
+            else if ( field.Matches ( "sslacceptservercert" ) ) {
+                if ( !field.IsGet() )
+                    sslCertificate = StringUtil.ToBytes ( field.GetValue() );
                 else
                     return StringUtil.FromBytes ( sslCertificate );
             }
             else {
-                if ( field.q ( "QBOpenCompanyFile" ) ) {
+                if ( field.Matches ( "QBOpenCompanyFile" ) ) {
                     return GetOpenCompanyFile();
                 }
 
-                if ( field.q ( "sslacceptservercertfile" ) ) {
-                    if ( !field.h() )
-                        LoadSslCertificate ( field.s() );
+                if ( field.Matches ( "sslacceptservercertfile" ) ) {
+                    if ( !field.IsGet() )
+                        LoadSslCertificate ( field.GetValue() );
 
                     else
                         return "";
                 }
-                else if ( field.q ( "SSLAcceptServerCertStoreType" ) ) {
-                    if ( field.h() )
+                else if ( field.Matches ( "SSLAcceptServerCertStoreType" ) ) {
+                    if ( field.IsGet() )
                         return sslCertStoreType + "";
 
-                    sslCertStoreType = field.n();
+                    sslCertStoreType = field.GetInt();
                     LoadCertificateFromStore();
                     return "";
                 }
-                else if ( field.q ( "SSLAcceptServerCertStore" ) ) {
-                    if ( field.h() )
+                else if ( field.Matches ( "SSLAcceptServerCertStore" ) ) {
+                    if ( field.IsGet() )
                         return sslCertStore;
 
-                    sslCertStore = field.e();
+                    sslCertStore = field.GetValue();
                     LoadCertificateFromStore();
                     return "";
                 }
-                else if ( field.q ( "SSLAcceptServerCertStorePassword" ) ) {
-                    if ( field.h() )
+                else if ( field.Matches ( "SSLAcceptServerCertStorePassword" ) ) {
+                    if ( field.IsGet() )
                         return sslCertStorePassword;
 
-                    sslCertStorePassword = field.e();
+                    sslCertStorePassword = field.GetValue();
                     LoadCertificateFromStore();
                     return "";
                 }
-                else if ( field.q ( "SSLAcceptServerCertSubject" ) ) {
-                    if ( field.h() )
+                else if ( field.Matches ( "SSLAcceptServerCertSubject" ) ) {
+                    if ( field.IsGet() )
                         return sslCertSubject;
 
-                    sslCertSubject = field.e();
+                    sslCertSubject = field.GetValue();
                     LoadCertificateFromStore();
                     return "";
                 }
-                else if ( field.q ( "DebugTrace" ) ) {
-                    if ( !field.h() )
-                        SetDebugTrace ( field.B() );
+                else if ( field.Matches ( "DebugTrace" ) ) {
+                    if ( !field.IsGet() )
+                        SetDebugTrace ( field.GetBool() );
 
                     else
                         return GetDebugTrace() ? "True" : "False";
                 }
-                else if ( field.q ( "EnforceMaxLength" ) ) {
-                    if ( !field.h() )
-                        SetEnforceMaxLength ( field.B() );
+                else if ( field.Matches ( "EnforceMaxLength" ) ) {
+                    if ( !field.IsGet() )
+                        SetEnforceMaxLength ( field.GetBool() );
 
                     else
                         return GetEnforceMaxLength() ? "True" : "False";
                 }
-                else if ( field.q ( "qboeposturl" ) ) {
-                    if ( !field.h() )
-                        postUrl = field.e();
+                else if ( field.Matches ( "qboeposturl" ) ) {
+                    if ( !field.IsGet() )
+                        postUrl = field.GetValue();
 
                     else
                         return postUrl;
                 }
-                else if ( field.q ( "qboeloginurl" ) ) {
-                    if ( !field.h() )
-                        loginUrl = field.e();
+                else if ( field.Matches ( "qboeloginurl" ) ) {
+                    if ( !field.IsGet() )
+                        loginUrl = field.GetValue();
 
                     else
                         return loginUrl;
                 }
-                else if ( field.q ( "qboeabsoluteloginurl" ) ) {
-                    if ( !field.h() )
-                        absoluteLoginUrl = field.e();
+                else if ( field.Matches ( "qboeabsoluteloginurl" ) ) {
+                    if ( !field.IsGet() )
+                        absoluteLoginUrl = field.GetValue();
 
                     else
                         return absoluteLoginUrl;
                 }
-                else if ( field.q ( "qbconnectionmode" ) ) {
-                    if ( !field.h() )
-                        SetConnectionMode ( field.n() );
+                else if ( field.Matches ( "qbconnectionmode" ) ) {
+                    if ( !field.IsGet() )
+                        SetConnectionMode ( field.GetInt() );
 
                     else
                         return GetConnectionMode() + "";
                 }
-                else if ( field.q ( "UseNewRateUpdatePriority" ) ) {
-                    if ( !field.h() )
-                        useNewRateUpdatePriority = field.B();
+                else if ( field.Matches ( "UseNewRateUpdatePriority" ) ) {
+                    if ( !field.IsGet() )
+                        useNewRateUpdatePriority = field.GetBool();
 
                     else
                         return useNewRateUpdatePriority ? "True" : "False";
                 }
                 else {
-                    if ( field.q ( "GetHighestVersion" ) ) {
+                    if ( field.Matches ( "GetHighestVersion" ) ) {
                         String versions = GetSupportedVersionList();
                         versions = versions.Trim();
                         // The version list has one version per line, highest last. A single-line
@@ -1772,111 +1772,111 @@ namespace QuickBooksInterop
                         return StringUtil.SubstringFrom ( versions, lastLine + 1 );
                     }
 
-                    if ( field.q ( "GetRequestProcessorDLLVersion" ) ) {
+                    if ( field.Matches ( "GetRequestProcessorDLLVersion" ) ) {
                         return GetDllVersion();
                     }
 
-                    if ( field.q ( "GetSupportedVersions" ) ) {
+                    if ( field.Matches ( "GetSupportedVersions" ) ) {
                         return GetSupportedVersionList();
                     }
 
-                    if ( field.q ( "AuthFlags" ) ) {
-                        if ( field.h() )
+                    if ( field.Matches ( "AuthFlags" ) ) {
+                        if ( field.IsGet() )
                             return backend.GetAuthFlags() + "";
 
-                        backend.SetAuthFlags ( field.n() );
+                        backend.SetAuthFlags ( field.GetInt() );
                         return "";
                     }
-                    else if ( field.q ( "IsReadOnly" ) ) {
-                        if ( field.h() )
+                    else if ( field.Matches ( "IsReadOnly" ) ) {
+                        if ( field.IsGet() )
                             return backend.IsUnattended() ? "True" : "False";
 
-                        backend.SetUnattended ( field.B() );
+                        backend.SetUnattended ( field.GetBool() );
                         return "";
                     }
-                    else if ( field.q ( "UnattendedModePref" ) ) {
-                        if ( field.h() )
+                    else if ( field.Matches ( "UnattendedModePref" ) ) {
+                        if ( field.IsGet() )
                             return backend.GetUmpMode();
 
-                        backend.SetUmpMode ( field.e() );
+                        backend.SetUmpMode ( field.GetValue() );
                         return "";
                     }
-                    else if ( field.q ( "PersonalDataPref" ) ) {
-                        if ( field.h() )
+                    else if ( field.Matches ( "PersonalDataPref" ) ) {
+                        if ( field.IsGet() )
                             return backend.GetPdpMode();
 
-                        backend.SetPdpMode ( field.e() );
+                        backend.SetPdpMode ( field.GetValue() );
                         return "";
                     }
-                    else if ( field.q ( "StopOnError" ) ) {
-                        if ( field.h() )
+                    else if ( field.Matches ( "StopOnError" ) ) {
+                        if ( field.IsGet() )
                             return stopOnError ? "True" : "False";
 
-                        stopOnError = field.B();
+                        stopOnError = field.GetBool();
                         return "";
                     }
-                    else if ( field.q ( "RecordToFile" ) ) {
-                        if ( field.h() )
+                    else if ( field.Matches ( "RecordToFile" ) ) {
+                        if ( field.IsGet() )
                             return backend.GetRecordFile();
 
                         // Point-of-sale and record settings go to the session manager. Only the
                         // final ticket is also written into the connection string.
-                        backend.SetRecordFile ( field.e() );
+                        backend.SetRecordFile ( field.GetValue() );
                     }
-                    else if ( field.q ( "QBOEFinalSessionTicket" ) ) {
-                        if ( field.h() )
+                    else if ( field.Matches ( "QBOEFinalSessionTicket" ) ) {
+                        if ( field.IsGet() )
                             return finalSessionTicket;
 
-                        finalSessionTicket = field.e();
+                        finalSessionTicket = field.GetValue();
                         SetConnectionStringItem ( "QBOEFinalSessionTicket", finalSessionTicket );
                     }
-                    else if ( field.q ( "QBPOS" ) ) {
-                        if ( field.h() )
+                    else if ( field.Matches ( "QBPOS" ) ) {
+                        if ( field.IsGet() )
                             return IsQbpos() + "";
 
-                        SetQbposMode ( field.B() );
+                        SetQbposMode ( field.GetBool() );
                     }
-                    else if ( field.q ( "QBPOSVersion" ) ) {
-                        if ( field.h() )
+                    else if ( field.Matches ( "QBPOSVersion" ) ) {
+                        if ( field.IsGet() )
                             return backend.GetPosVersion() ?? "";
 
-                        backend.SetPosVersion ( field.e() );
+                        backend.SetPosVersion ( field.GetValue() );
                     }
-                    else if ( field.q ( "QBPOSPractice" ) ) {
-                        if ( field.h() )
+                    else if ( field.Matches ( "QBPOSPractice" ) ) {
+                        if ( field.IsGet() )
                             return backend.IsPosPractice() + "";
 
-                        backend.SetPosPractice ( field.B() );
+                        backend.SetPosPractice ( field.GetBool() );
                     }
-                    else if ( field.q ( "DelayAfterOpen" ) ) {
-                        if ( field.h() )
+                    else if ( field.Matches ( "DelayAfterOpen" ) ) {
+                        if ( field.IsGet() )
                             return backend.GetDelayAfterOpen() + "";
 
-                        backend.SetDelayAfterOpen ( field.n() );
+                        backend.SetDelayAfterOpen ( field.GetInt() );
                     }
-                    else if ( field.q ( "AllowForceClose" ) ) {
-                        if ( field.h() )
+                    else if ( field.Matches ( "AllowForceClose" ) ) {
+                        if ( field.IsGet() )
                             return backend.GetAllowForceClose() + "";
 
-                        backend.SetAllowForceClose ( field.B() );
+                        backend.SetAllowForceClose ( field.GetBool() );
                     }
-                    else if ( field.q ( "UserAgent" ) ) {
-                        if ( field.h() )
+                    else if ( field.Matches ( "UserAgent" ) ) {
+                        if ( field.IsGet() )
                             return backend.GetAgentName();
 
-                        backend.SetAgentName ( field.e() );
+                        backend.SetAgentName ( field.GetValue() );
                     }
-                    else if ( field.q ( "UseHKCU" ) ) {
-                        if ( field.h() )
+                    else if ( field.Matches ( "UseHKCU" ) ) {
+                        if ( field.IsGet() )
                             return useHkcu ? "True" : "False";
 
-                        useHkcu = field.B();
+                        useHkcu = field.GetBool();
                     }
-                    else if ( field.q ( "WarningCodes" ) ) {
-                        if ( field.h() )
+                    else if ( field.Matches ( "WarningCodes" ) ) {
+                        if ( field.IsGet() )
                             return warningCodes;
 
-                        warningCodes = field.e();
+                        warningCodes = field.GetValue();
                     }
                     else
                         return base.HandleSpecialField ( field );

@@ -222,52 +222,52 @@ namespace QuickBooksInterop
 		protected internal override string HandleSpecialField(RequestReader reader)
 		{
 			// Special Fields
-			if (reader.q("CreditCardTxnInfo") || reader.q("CCAggregate"))
+			if (reader.Matches("CreditCardTxnInfo") || reader.Matches("CCAggregate"))
 			{
-				if (!reader.h())
-					SetCreditCardInfo(reader.e());
+				if (!reader.IsGet())
+					SetCreditCardInfo(reader.GetValue());
 				else
 					return GetCreditCardInfo();
 			}
-			else if (reader.C().StartsWith("CreditCardTxnInfo/CreditCardTxnInputInfo/", System.StringComparison.Ordinal))
+			else if (reader.GetFieldName().StartsWith("CreditCardTxnInfo/CreditCardTxnInputInfo/", System.StringComparison.Ordinal))
 			{
 				// The 41 and 42 passed to StringUtil.d are the lengths of the
 				// CreditCardTxnInputInfo/ and CreditCardTxnResultInfo/ prefixes, leaving only the
 				// child name.
-				if (!reader.h())
-					CreditCardInfo.SetChildValue(StringUtil.SubstringFrom(reader.C(), 41), reader.e());
+				if (!reader.IsGet())
+					CreditCardInfo.SetChildValue(StringUtil.SubstringFrom(reader.GetFieldName(), 41), reader.GetValue());
 				else
-					return CreditCardInfo.GetChildValue(StringUtil.SubstringFrom(reader.C(), 41));
+					return CreditCardInfo.GetChildValue(StringUtil.SubstringFrom(reader.GetFieldName(), 41));
 			}
-			else if (reader.C().StartsWith("CreditCardTxnInfo/CreditCardTxnResultInfo/", System.StringComparison.Ordinal))
+			else if (reader.GetFieldName().StartsWith("CreditCardTxnInfo/CreditCardTxnResultInfo/", System.StringComparison.Ordinal))
 			{
-				if (!reader.h())
-					CreditCardInfo.SetChildValue(StringUtil.SubstringFrom(reader.C(), 42), reader.e());
+				if (!reader.IsGet())
+					CreditCardInfo.SetChildValue(StringUtil.SubstringFrom(reader.GetFieldName(), 42), reader.GetValue());
 				else
-					return CreditCardInfo.GetChildValue(StringUtil.SubstringFrom(reader.C(), 42));
+					return CreditCardInfo.GetChildValue(StringUtil.SubstringFrom(reader.GetFieldName(), 42));
 			}
-			else if (reader.q("TotalAmountInHomeCurrency") && reader.h())
+			else if (reader.Matches("TotalAmountInHomeCurrency") && reader.IsGet())
 			{
 				// This value is only read, looked up among the extra fields kept from a response;
 				// a name not found yields an empty string.
 				ItemList names = ExtraFieldNames;
-				int position = names.IndexOf(reader.C());
+				int position = names.IndexOf(reader.GetFieldName());
 				if (position != -1)
 					return (string)ExtraFieldValues[position];
 				return "";
 			}
-			else if (reader.q("AppliedToAggregate"))
+			else if (reader.Matches("AppliedToAggregate"))
 			{
-				int index = reader.y();
+				int index = reader.GetIndex();
 				// An index outside the AppliedTo list returns an empty string rather than
 				// throwing, for reads and writes alike.
 				if (index < 0 || !(index < AppliedTo.GetItems().Count))
 					return "";
 
 				AppliedToTxnLine line = (AppliedToTxnLine)AppliedTo.GetItems()[index];
-				if (reader.h())
+				if (reader.IsGet())
 					return line.RenderText();
-				line.SetValue(reader.e());
+				line.SetValue(reader.GetValue());
 			}
 			else
 				return base.HandleSpecialField(reader);

@@ -188,71 +188,71 @@ namespace QuickBooksInterop
 		protected internal override string HandleSpecialField(RequestReader reader)
 		{
 			// Special Fields
-			if (reader.q("LineItems.InventorySiteId"))
+			if (reader.Matches("LineItems.InventorySiteId"))
 			{
 				// Line indexes from the reader are not range checked; a bad index throws from the
 				// list.
-				int index = reader.y();
-				if (reader.h())
+				int index = reader.GetIndex();
+				if (reader.IsGet())
 					return ((SalesOrderLine)Lines.GetItems()[index]).GetInventorySiteRef();
-				((SalesOrderLine)Lines.GetItems()[index]).SetInventorySiteRef(reader.e());
+				((SalesOrderLine)Lines.GetItems()[index]).SetInventorySiteRef(reader.GetValue());
 			}
-			else if (reader.q("LineItems.InventorySiteName"))
+			else if (reader.Matches("LineItems.InventorySiteName"))
 			{
-				int index = reader.y();
-				if (reader.h())
+				int index = reader.GetIndex();
+				if (reader.IsGet())
 					return ((SalesOrderLine)Lines.GetItems()[index]).GetInventorySiteName();
-				((SalesOrderLine)Lines.GetItems()[index]).SetInventorySiteName(reader.e());
+				((SalesOrderLine)Lines.GetItems()[index]).SetInventorySiteName(reader.GetValue());
 			}
-			else if (reader.q("LineItems.SerialNumber"))
+			else if (reader.Matches("LineItems.SerialNumber"))
 			{
-				int index = reader.y();
-				if (reader.h())
+				int index = reader.GetIndex();
+				if (reader.IsGet())
 					return ((SalesOrderLine)Lines.GetItems()[index]).eo();
-				((SalesOrderLine)Lines.GetItems()[index]).Rp(reader.e());
+				((SalesOrderLine)Lines.GetItems()[index]).Rp(reader.GetValue());
 			}
-			else if (reader.q("LineItems.LotNumber"))
+			else if (reader.Matches("LineItems.LotNumber"))
 			{
-				int index = reader.y();
-				if (reader.h())
+				int index = reader.GetIndex();
+				if (reader.IsGet())
 					return ((SalesOrderLine)Lines.GetItems()[index]).eC();
-				((SalesOrderLine)Lines.GetItems()[index]).Ri(reader.e());
+				((SalesOrderLine)Lines.GetItems()[index]).Ri(reader.GetValue());
 			}
-			else if (reader.q("LineItems.OverrideUOMSetName"))
+			else if (reader.Matches("LineItems.OverrideUOMSetName"))
 			{
-				int index = reader.y();
-				if (reader.h())
+				int index = reader.GetIndex();
+				if (reader.IsGet())
 					return ((SalesOrderLine)Lines.GetItems()[index]).GetOverrideUOMSet();
-				((SalesOrderLine)Lines.GetItems()[index]).SetOverrideUOMSetRef(reader.e());
+				((SalesOrderLine)Lines.GetItems()[index]).SetOverrideUOMSetRef(reader.GetValue());
 			}
-			else if (reader.q("LineItems.OverrideUOMSetId"))
+			else if (reader.Matches("LineItems.OverrideUOMSetId"))
 			{
-				int index = reader.y();
-				if (reader.h())
+				int index = reader.GetIndex();
+				if (reader.IsGet())
 					return ((SalesOrderLine)Lines.GetItems()[index]).GetOverrideUOMSetRef();
-				((SalesOrderLine)Lines.GetItems()[index]).SetContactName(reader.e());
+				((SalesOrderLine)Lines.GetItems()[index]).SetContactName(reader.GetValue());
 			}
-			else if (reader.q("LineItems.ResetRate") && reader.h())
+			else if (reader.Matches("LineItems.ResetRate") && reader.IsGet())
 			{
-				((SalesOrderLine)Lines.GetItems()[reader.y()]).GetSalesTaxCode();
+				((SalesOrderLine)Lines.GetItems()[reader.GetIndex()]).GetSalesTaxCode();
 			}
-			else if (reader.q("LineItems.ResetRatePercent") && reader.h())
+			else if (reader.Matches("LineItems.ResetRatePercent") && reader.IsGet())
 			{
-				((SalesOrderLine)Lines.GetItems()[reader.y()]).GetForceFullAddress();
+				((SalesOrderLine)Lines.GetItems()[reader.GetIndex()]).GetForceFullAddress();
 			}
-			else if (reader.q("LineItems.Rate"))
+			else if (reader.Matches("LineItems.Rate"))
 			{
-				int index = reader.y();
-				if (reader.h())
+				int index = reader.GetIndex();
+				if (reader.IsGet())
 					return ((SalesOrderLine)Lines.GetItems()[index]).GetNameIdentifier();
-				((SalesOrderLine)Lines.GetItems()[index]).SetRate(reader.e());
+				((SalesOrderLine)Lines.GetItems()[index]).SetRate(reader.GetValue());
 			}
-			else if (reader.q("LineItems.RatePercent"))
+			else if (reader.Matches("LineItems.RatePercent"))
 			{
-				int index = reader.y();
-				if (reader.h())
+				int index = reader.GetIndex();
+				if (reader.IsGet())
 					return ((SalesOrderLine)Lines.GetItems()[index]).GetDefaultValue();
-				((SalesOrderLine)Lines.GetItems()[index]).SetRatePercent(reader.e());
+				((SalesOrderLine)Lines.GetItems()[index]).SetRatePercent(reader.GetValue());
 			}
 			else
 				return base.HandleSpecialField(reader);

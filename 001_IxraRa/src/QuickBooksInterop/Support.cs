@@ -160,19 +160,19 @@ namespace QuickBooksInterop
 		protected internal override string HandleSpecialField(RequestReader reader)
 		{
 			// Special Fields
-			if (reader.q("IsToBeEmailed"))
+			if (reader.Matches("IsToBeEmailed"))
 			{
-				if (reader.h())
+				if (reader.IsGet())
 					return GetIsToBeEmailed() ? "True" : "False";
-				SetIsToBeEmailed(reader.B());
+				SetIsToBeEmailed(reader.GetBool());
 			}
-			else if (reader.q("TaxItem.AlteredByUser"))
+			else if (reader.Matches("TaxItem.AlteredByUser"))
 			{
 				// Reports whether the tax item ref has pending children, and a write sets whether
 				// it is assigned even when already used.
-				if (reader.h())
+				if (reader.IsGet())
 					return TaxItem.HasPendingChildren() ? "True" : "False";
-				TaxItem.SetAssignEvenIfUsed(reader.B());
+				TaxItem.SetAssignEvenIfUsed(reader.GetBool());
 			}
 			else
 				return base.HandleSpecialField(reader);

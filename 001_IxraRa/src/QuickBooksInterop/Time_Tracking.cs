@@ -871,125 +871,125 @@ namespace QuickBooksInterop
 		{
 			// For each name, h() true means read and returns the value. Otherwise the value from
 			// e() is written and "" is returned.
-			if (bA.q("ShipAddress"))
+			if (bA.Matches("ShipAddress"))
 			{
-				if(!bA.h())
-					SetShipAddress(bA.e());
+				if(!bA.IsGet())
+					SetShipAddress(bA.GetValue());
 				else
 					return BuildIncludeRetElements();
 			}
-			else if (bA.q("PrefillAccountCount"))
+			else if (bA.Matches("PrefillAccountCount"))
 			{
-				if (bA.h())
+				if (bA.IsGet())
 					return (PrefillAccounts.GetCount()).ToString();
 				else
 				{
-					PrefillAccounts.ResizeTo(bA.n());
+					PrefillAccounts.ResizeTo(bA.GetInt());
 					return "";
 				}
 			}
-			else if (bA.q("PrefillAccountId"))
+			else if (bA.Matches("PrefillAccountId"))
 			{
-				int a = bA.y();
-				if (bA.h())
+				int a = bA.GetIndex();
+				if (bA.IsGet())
 				{
 					return PrefillAccounts.GetNameAt(a);
 				}
 				else
 				{
-					PrefillAccounts.SetNameAt(a, bA.e());
+					PrefillAccounts.SetNameAt(a, bA.GetValue());
 					return "";
 				}
 			}
-			else if (bA.q("PrefillAccountName"))
+			else if (bA.Matches("PrefillAccountName"))
 			{
-				int a = bA.y();
-				if (bA.h())
+				int a = bA.GetIndex();
+				if (bA.IsGet())
 				{
 					return PrefillAccounts.GetRefAt(a);
 				}
 				else
 				{
-					PrefillAccounts.SetRefAt(a, bA.e());
+					PrefillAccounts.SetRefAt(a, bA.GetValue());
 					return "";
 				}
 			}
 				//begin AdditionalContactRef
-			else if (bA.q("AdditionalContactRefCount"))
+			else if (bA.Matches("AdditionalContactRefCount"))
 			{
-				if (bA.h())
+				if (bA.IsGet())
 					return (GetAdditionalContactRefCount()).ToString();
 				else
 				{
-					SetAdditionalContactRefCount(bA.n());
+					SetAdditionalContactRefCount(bA.GetInt());
 					return "";
 				}
 			}
-			else if (bA.q("AdditionalContactRefContactName"))
+			else if (bA.Matches("AdditionalContactRefContactName"))
 			{
-				int a = bA.y();
+				int a = bA.GetIndex();
 				// An index outside 0 to count-1 is ignored and "" is returned, for both read and
 				// write.
 				if (a >= 0 && (a < GetAdditionalContactRefCount()))
 				{
-					if (bA.h())
+					if (bA.IsGet())
 						return BuildMessage(a);
 					else
 					{
-						SetAdditionalContactRefName(a, bA.e());
+						SetAdditionalContactRefName(a, bA.GetValue());
 						return "";
 					}
 				}
 				return "";
 			}
-			else if (bA.q("AdditionalContactRefContactValue"))
+			else if (bA.Matches("AdditionalContactRefContactValue"))
 			{
-				int a = bA.y();
+				int a = bA.GetIndex();
 				if (a >= 0 && (a < GetAdditionalContactRefCount()))
 				{
-					if (bA.h())
+					if (bA.IsGet())
 						return GetAdditionalContactRefValue(a);
 					else
 					{
-						SetAdditionalContactRefValue(a, bA.e());
+						SetAdditionalContactRefValue(a, bA.GetValue());
 						return "";
 					}
 				}
 				return "";
 			}//end AdditionalContactRef
 				//begin ContactsRet
-			else if (bA.q("ContactsRetCount"))
+			else if (bA.Matches("ContactsRetCount"))
 			{
-				if (bA.h())
+				if (bA.IsGet())
 					return (GetContactsRetCount()).ToString();
 				else
 				{
-					SetContactsRetCount(bA.n());
+					SetContactsRetCount(bA.GetInt());
 					return "";
 				}
 			}
-			else if (bA.q("ContactsRetAggregate"))
+			else if (bA.Matches("ContactsRetAggregate"))
 			{
-				int a = bA.y();
+				int a = bA.GetIndex();
 				if (a >= 0 && (a < GetContactsRetCount()))
 				{
-					if (bA.h())
+					if (bA.IsGet())
 						return GetContactsRetAggregate(a);
 					else
 					{
-						SetContactsRetAggregate(a, bA.e());
+						SetContactsRetAggregate(a, bA.GetValue());
 						return "";
 					}
 				}
 				return "";
 			}
-			else if (bA.q("SendContactsRet"))
+			else if (bA.Matches("SendContactsRet"))
 			{
-				if (bA.h())
+				if (bA.IsGet())
 					return (ContactsRet.HasPendingChildren()).ToString();
 				else
 				{
-					ContactsRet.SetAssignEvenIfUsed(bA.B());
+					ContactsRet.SetAssignEvenIfUsed(bA.GetBool());
 					return "";
 				}
 			} //end ContactsRet

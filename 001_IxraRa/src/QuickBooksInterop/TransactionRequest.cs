@@ -143,41 +143,41 @@ namespace QuickBooksInterop {
     {
       // TransactionId is mapped onto the base Id field. A reader with h() true is a read;
       // otherwise the value from e() is carried over to the Id field.
-      if (reader.q("TransactionId"))
+      if (reader.Matches("TransactionId"))
       {
-        if (reader.h())
+        if (reader.IsGet())
         {
           reader = new RequestReader("Id");
           return base.HandleSpecialField(reader);
         }
         else
         {
-          reader = new RequestReader("Id=" + reader.e());
+          reader = new RequestReader("Id=" + reader.GetValue());
           return base.HandleSpecialField(reader);
         }
       }
-      else if (reader.q("ro-TransactionId"))
+      else if (reader.Matches("ro-TransactionId"))
       {
-        if (reader.h())
+        if (reader.IsGet())
         {
           reader = new RequestReader("ro-Id");
           return base.HandleSpecialField(reader);
         }
         else
         {
-          reader = new RequestReader("ro-Id=" + reader.e());
+          reader = new RequestReader("ro-Id=" + reader.GetValue());
           return base.HandleSpecialField(reader);
         }
       }
-      else if (reader.q("ExchangeRate"))
+      else if (reader.Matches("ExchangeRate"))
       {
         // Reads return the stored rate. A write also forwards the raw text to RateListener when
         // one is set, and returns an empty string.
-        if (reader.h()) return ExchangeRateField.GetValue();
-        ExchangeRateField.SetFloatValue(reader.e());
+        if (reader.IsGet()) return ExchangeRateField.GetValue();
+        ExchangeRateField.SetFloatValue(reader.GetValue());
         if (RateListener!=null)
         {
-          RateListener.y(reader.e());
+          RateListener.y(reader.GetValue());
         }
         return "";
       }

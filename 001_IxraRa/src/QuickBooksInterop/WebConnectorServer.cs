@@ -991,21 +991,21 @@ namespace QuickBooksInterop {
     /// </summary>
     protected internal override string HandleSpecialField(RequestReader field)
     {
-      if (field.q("QBType"))
+      if (field.Matches("QBType"))
       {
-        if (field.h())
+        if (field.IsGet())
         {
           return fileInfo.GetQbType().ToString();
         }
-        fileInfo.SetQbType(field.n());
+        fileInfo.SetQbType(field.GetInt());
       }
-      else if (field.q("Style"))
+      else if (field.Matches("Style"))
       {
-        if (field.h())
+        if (field.IsGet())
         {
           return fileInfo.GetStyle();
         }
-        fileInfo.SetStyle(field.e());
+        fileInfo.SetStyle(field.GetValue());
       }
       else
       {

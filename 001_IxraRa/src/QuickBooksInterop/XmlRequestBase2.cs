@@ -852,13 +852,13 @@ namespace QuickBooksInterop
 		private void SetNestedField(RequestReader b) {
 			string a,c,name,value;
 			int i=-1;
-			name=b.C();
-			value=b.e();
+			name=b.GetFieldName();
+			value=b.GetValue();
 			try {
 				// The setting name has the form "Parent.Child"; a trailing Name or Id on the child
 				// wraps the value in FullName or ListID elements.
 				int n=name.IndexOf(".", StringComparison.Ordinal);
-				i=b.y();
+				i=b.GetIndex();
 				if(n==-1)
 					throw new QbStatusException(112,"Incorrect special field syntax.");
 				a=StringUtil.Substring(name,0,n);
@@ -885,10 +885,10 @@ namespace QuickBooksInterop
 		private string GetNestedField(RequestReader b) {
 			string a,c,name;
 			int i=-1;
-			name=b.C();
+			name=b.GetFieldName();
 			try {
 				int n=name.IndexOf(".", StringComparison.Ordinal);
-				i=b.y();
+				i=b.GetIndex();
 				if(n==-1)
 					throw new QbStatusException(112,"Incorrect special field syntax.");
 				a=StringUtil.Substring(name,0,n);
@@ -1026,79 +1026,79 @@ namespace QuickBooksInterop
 			bool ro=true;
 			// A dot in the name always means a nested special field; reading returns its value,
 			// writing returns an empty string.
-			if(b.C().IndexOf('.')!=-1) {
-				if(!b.h())
+			if(b.GetFieldName().IndexOf('.')!=-1) {
+				if(!b.IsGet())
 					SetNestedField(b);
 				else return GetNestedField(b);
 				return "";
 			}
-			else if(b.q("FullRequest") || b.q("IncludeXMLProlog")) {
-				if(!b.h())
-					UseFullRequest=b.B();
+			else if(b.Matches("FullRequest") || b.Matches("IncludeXMLProlog")) {
+				if(!b.IsGet())
+					UseFullRequest=b.GetBool();
 				else return UseFullRequest.ToString();
 				return "";
 			}
-			else if(b.q("xpath")) {
-				if(!b.h())
-					IsVersionCompatible(b.e());
+			else if(b.Matches("xpath")) {
+				if(!b.IsGet())
+					IsVersionCompatible(b.GetValue());
 				else return GetXPathValue();
 				return "";
 			}
-			else if(b.q("HasXPath")) {
-				return HasXPath(b.e())?"True":"False";
+			else if(b.Matches("HasXPath")) {
+				return HasXPath(b.GetValue())?"True":"False";
 			}
-			else if(b.q("XChildren")) {
-				if(b.h())
+			else if(b.Matches("XChildren")) {
+				if(b.IsGet())
 					return GetConnectionString().ToString();
 			}
-			else if(b.q("XElement")) {
-				if(b.h())
+			else if(b.Matches("XElement")) {
+				if(b.IsGet())
 					return GetXElement();
 			}
-			else if(b.q("XText")) {
-				if(b.h())
+			else if(b.Matches("XText")) {
+				if(b.IsGet())
 					return GetXText();
 			}
-			else if(b.q("Get")) {
-				if(b.h())
+			else if(b.Matches("Get")) {
+				if(b.IsGet())
                     return "";
                 else
-                    return BuildGetQuery(b.e());
+                    return BuildGetQuery(b.GetValue());
 			}
-			else if(b.q("sendername")) {
-				if(!b.h())
-					m_senderName=b.e();
+			else if(b.Matches("sendername")) {
+				if(!b.IsGet())
+					m_senderName=b.GetValue();
 				else
 					return m_senderName;
 				return "";
 			}
-			else if(b.q("senderaddress")) {
-				if(!b.h())
-					m_senderAddress=b.e();
+			else if(b.Matches("senderaddress")) {
+				if(!b.IsGet())
+					m_senderAddress=b.GetValue();
 				else
 					return m_senderAddress;
 				return "";
 			}
-			else if(b.q("sendrawxml")) {
-				if(b.h())
+			else if(b.Matches("sendrawxml")) {
+				if(b.IsGet())
 					throw new EngineException(401, "SendRawXML is a write-only configuration setting.");
-				return SendRequestMessage(b.e().Trim(),0);
+				return SendRequestMessage(b.GetValue().Trim(),0);
 			}
-			else if(b.q("sendauthorize") && b.h()) {
+			else if(b.Matches("sendauthorize") && b.IsGet()) {
 				// With a dot as the message, codes 105 and 106 send the authorize and file status
 				// requests; both can only be read.
 				return SendRequestMessage(".",105);
 			}
-			else if(b.q("QBFileStatus") && b.h()) {
+			else if(b.Matches("QBFileStatus") && b.IsGet()) {
 				return SendRequestMessage(".",106);
 			}
-			else if(b.q("AutoDecode")) {
-				if(b.h())
+			else if(b.Matches("AutoDecode")) {
+				if(b.IsGet())
 					return DecodeResponses.ToString();
-				DecodeResponses=b.B();
+				DecodeResponses=b.GetBool();
 			}
-			else if(b.C().StartsWith("import-", StringComparison.Ordinal) && b.h()) {
-				string s=StringUtil.SubstringFrom(b.C(),7);
+			else if(b.GetFieldName().StartsWith("import-", StringComparison.Ordinal) && b.IsGet()) {
+				string s=StringUtil.SubstringFrom(b.GetFieldName(),7);
 				int i=0;
 				for(i=0;i<importAttributeNames.Count;++i) {
 					if(s.Equals(importAttributeNames[i])) {
@@ -1109,54 +1109,54 @@ namespace QuickBooksInterop
 					return (string)importAttributeValues[i];
 				}
 				else
-					throw new QbStatusException(401,b.C()+" may not be accessed by a Config query");
+					throw new QbStatusException(401,b.GetFieldName()+" may not be accessed by a Config query");
 			}
-			else if(b.q("acctsync-import") && !b.h()) {
-				ImportXml(b.e());
+			else if(b.Matches("acctsync-import") && !b.IsGet()) {
+				ImportXml(b.GetValue());
 			}
-			else if(b.q("AXMImport") && !b.h()) {
-				ImportXml(b.e());
+			else if(b.Matches("AXMImport") && !b.IsGet()) {
+				ImportXml(b.GetValue());
 			}
-			else if(b.q("AXMExport")) {
+			else if(b.Matches("AXMExport")) {
                 return BuildExportXml();
 			}
-			else if(b.q("WebExport")) {
+			else if(b.Matches("WebExport")) {
 				ExportOverWeb();
 				return "";
 			}
-			else if(b.q("forcelineitemupdate")) {
-				if(!b.h())
-					m_forceLineItemUpdate=b.B();
+			else if(b.Matches("forcelineitemupdate")) {
+				if(!b.IsGet())
+					m_forceLineItemUpdate=b.GetBool();
 				else return m_forceLineItemUpdate?"True":"False";
 				return "";
-			} else if(b.C().ToLower(System.Globalization.CultureInfo.InvariantCulture).StartsWith("appendafter:",StringComparison.Ordinal)) {
-				if(!b.h()) {
-					string b1=StringUtil.SubstringFrom(b.C(),12).Trim();
+			} else if(b.GetFieldName().ToLower(System.Globalization.CultureInfo.InvariantCulture).StartsWith("appendafter:",StringComparison.Ordinal)) {
+				if(!b.IsGet()) {
+					string b1=StringUtil.SubstringFrom(b.GetFieldName(),12).Trim();
 					appendAfterNames.Add(b1);
-					appendAfterValues.Add(b.e());
+					appendAfterValues.Add(b.GetValue());
 					return "";
 				}
 			}
-			else if(b.q("IncludeRetElements")) {
-				if(b.h())
+			else if(b.Matches("IncludeRetElements")) {
+				if(b.IsGet())
 					return IncludeRetElements;
-				IncludeRetElements = b.e();
+				IncludeRetElements = b.GetValue();
 				return "";
 			}
 			else {
 				string s;
 				// A "ro-" prefix lets a read-only field be written, for example when filling in
 				// values that came back from QuickBooks.
-				if(b.C().StartsWith("ro-", StringComparison.Ordinal)) {
-					s=StringUtil.SubstringFrom(b.C(),3);
+				if(b.GetFieldName().StartsWith("ro-", StringComparison.Ordinal)) {
+					s=StringUtil.SubstringFrom(b.GetFieldName(),3);
 					ro=false;	/* Allow read-only properties */
 				}
 				else {
-					s=b.C();
+					s=b.GetFieldName();
 				}
 				s.Trim();
 				IndexRange sfData=ResolveField(s);
-				if(b.h()) {
+				if(b.IsGet()) {
 					if(sfData.Start >= 0) {
 						// A default value of 1 marks a write-only field, and 0 a read-only one.
 						if(Fields[sfData.Start].GetDefaultValue()==1)
@@ -1176,10 +1176,10 @@ namespace QuickBooksInterop
 					}
 					// Names that match no field are looked up first in the custom fields, then in
 					// the unmatched returned elements, before the base class is asked.
-					string t=GetCustomField(b.C());
+					string t=GetCustomField(b.GetFieldName());
 					if(!t.Equals(""))
 						return t;
-					int i=ExtraFieldNames.IndexOf(b.C());
+					int i=ExtraFieldNames.IndexOf(b.GetFieldName());
 					if(i!=-1)
 						return (string)ExtraFieldValues[i];
 					return base.HandleSpecialField(b);
@@ -1193,7 +1193,7 @@ namespace QuickBooksInterop
 					// current value.
 					Fields[sfData.Start].SetAssignEvenIfUsed(true);
 					if(sfData.End==ValueAccess)
-						Fields[sfData.Start].AddItem(b.e());
+						Fields[sfData.Start].AddItem(b.GetValue());
 					else {
 						ListOrNameRefField z;
 						try {
@@ -1203,9 +1203,9 @@ namespace QuickBooksInterop
 							throw new QbStatusException(999, "Error parsing special field name.");
 						}
 						if(sfData.End==ListIdAccess)
-							z.SetListId(b.e());
+							z.SetListId(b.GetValue());
 						else if(sfData.End==FullNameAccess)
-							z.SetFullName(b.e());
+							z.SetFullName(b.GetValue());
 					}
 					return "";
 				}
@@ -1554,9 +1554,9 @@ namespace QuickBooksInterop
 		protected internal override string HandleSpecialField(RequestReader b) {
 			// GetByName can only be written; it returns the query XML, and reading it gives an
 			// empty string.
-			if(b.q("GetByName")) {
-				if(!b.h())
-					return this.AddDataExt(b.e());
+			if(b.Matches("GetByName")) {
+				if(!b.IsGet())
+					return this.AddDataExt(b.GetValue());
 				else return "";
 			}
 			else return base.HandleSpecialField(b);
