@@ -117,33 +117,33 @@ namespace QuickBooksInterop
 			// are skipped for it.
 			if (this.rawXml.Length > 0)
 			{
-				q.IS(this.rawXml);
+				q.Append(this.rawXml);
 			}
 			else
 			{
 				// When ctb is 1 the modify tags are used; any other value uses the add tags.
 				if (this.ctb == 1)
-					q.IS(this.GetOpenModTag());
+					q.Append(this.GetOpenModTag());
 				else
-					q.IS(this.GetOpenTag());
+					q.Append(this.GetOpenTag());
 
 				// TxnID is mandatory. The line throws status 201 rather than emit an element
 				// without it.
 				if (!this.txnId.HasItems())
 					throw new QbStatusException(201, "You must set a RefId for each AppliedTo line.");
 
-				q.IS(this.txnId.BuildText());
+				q.Append(this.txnId.BuildText());
 
 				// In the modify form with no PaymentAmount set, the Amount value is written under
 				// the PaymentAmount tag. If neither is set, no payment amount is written.
 				if (this.ctb == 1 && !this.paymentAmount.HasItems())
 				{
 					if (this.amount.HasItems())
-						q.IS("<PaymentAmount>" + this.amount.RenderText() + "</PaymentAmount>");
+						q.Append("<PaymentAmount>" + this.amount.RenderText() + "</PaymentAmount>");
 				}
 				else
 				{
-					q.IS(this.paymentAmount.SetState(this.ctb));
+					q.Append(this.paymentAmount.SetState(this.ctb));
 				}
 
 				// The credit memo id and its applied amount go out together in one SetCredit
@@ -153,22 +153,22 @@ namespace QuickBooksInterop
 					if (!(this.creditMemoId.HasItems() && this.creditMemoAppliedAmount.HasItems()))
 						throw new QbStatusException(201, "CreditMemoId and CreditMemoAppliedAmount must either both be present, or neither be present in an AppliedTo line.");
 
-					q.IS("<SetCredit>");
-					q.IS(this.creditMemoId.BuildText());
-					q.IS(this.creditMemoAppliedAmount.BuildText());
-					q.IS("</SetCredit>");
+					q.Append("<SetCredit>");
+					q.Append(this.creditMemoId.BuildText());
+					q.Append(this.creditMemoAppliedAmount.BuildText());
+					q.Append("</SetCredit>");
 				}
 
-				q.IS(this.discountAmount.SetState(this.ctb));
-				q.IS(this.discountAccount.SetState(this.ctb));
+				q.Append(this.discountAmount.SetState(this.ctb));
+				q.Append(this.discountAccount.SetState(this.ctb));
 
 				if (this.ctb == 1)
-					q.IS(this.GetCloseModTag());
+					q.Append(this.GetCloseModTag());
 				else
-					q.IS(this.GetCloseTag());
+					q.Append(this.GetCloseTag());
 			}
 
-			return q.K();
+			return q.GetResult();
 		}
 
 		#region qbXML Property Get Accessors

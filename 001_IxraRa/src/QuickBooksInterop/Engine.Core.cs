@@ -14,7 +14,6 @@ namespace QuickBooksInterop
 		public object GetItem(int index) { return this[index]; }
 		public object ItemAt(int index) { return this[index]; }
 		public void SetAt(object value, int index) { this[index] = value; }
-		public void q(object value, int index) { this[index] = value; }
 	}
 
 	/// <summary>Waits and wakes on a shared lock (the worker thread and its caller hand over with it).</summary>
@@ -23,14 +22,12 @@ namespace QuickBooksInterop
 		public static void Pulse(object o) { System.Threading.Monitor.Pulse(o); }
 		public static void PulseAll(object o) { System.Threading.Monitor.PulseAll(o); }
 		public static bool Wait(object o, int ms) { return System.Threading.Monitor.Wait(o, ms); }
-		public static bool l(object o, int ms) { return Wait(o, ms); }
 		public static bool SleepWithoutMessageDispatch(object o, int ms) { return Wait(o, ms); }
 	}
 
 	internal static class ListHelper
 	{
 		public static object Last(IList list) { return list.Count == 0 ? null : list[list.Count - 1]; }
-		public static object r(IList list) { return Last(list); }
 	}
 
 	/// <summary>Marks a component or engine part that takes part in a connection.</summary>
@@ -263,9 +260,7 @@ namespace QuickBooksInterop
 	{
 		private System.Text.StringBuilder sb = new System.Text.StringBuilder();
 		public void IS(char c) { sb.Append(c); }
-		public void IS(string text) { sb.Append(text); }
 		public void Append(string text) { sb.Append(text); }
-		public string K() { return sb.ToString(); }
 		public string GetResult() { return sb.ToString(); }
 		public string GetText() { return sb.ToString(); }
 	}
@@ -281,7 +276,6 @@ namespace QuickBooksInterop
 		public void WriteText(string text) { Append(StringUtil.ToBytes(text)); }
 		public int g() { return (int)ms.Length; }
 		public byte[] ToArray() { return ms.ToArray(); }
-		public byte[] q() { return ms.ToArray(); }
 		public string ToText() { return StringUtil.FromBytes(ms.ToArray()); }
 	}
 

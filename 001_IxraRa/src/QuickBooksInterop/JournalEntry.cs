@@ -781,10 +781,10 @@ namespace QuickBooksInterop
 			// The new line is tagged with the group's current list, target and context names, so a
 			// change to GroupType only affects lines made after it.
 			Items.Add(new ItemLine3(text));
-			((AddModAggregate)ListHelper.r(Items)).SetBaseTagName(ListName);
-			((ItemLine3)ListHelper.r(Items)).SetValue(TargetName);
-			((AddModAggregate)ListHelper.r(Items)).SetAltTagName(ContextName);
-			((AddModAggregate)ListHelper.r(Items)).SetExtraTag(ContextId);
+			((AddModAggregate)ListHelper.Last(Items)).SetBaseTagName(ListName);
+			((ItemLine3)ListHelper.Last(Items)).SetValue(TargetName);
+			((AddModAggregate)ListHelper.Last(Items)).SetAltTagName(ContextName);
+			((AddModAggregate)ListHelper.Last(Items)).SetExtraTag(ContextId);
 		}
 	}
 

@@ -938,7 +938,7 @@ namespace QuickBooksInterop
                     }
                 }
 
-                connectionString = builder.K();
+                connectionString = builder.GetResult();
             }
         }
 

@@ -306,7 +306,7 @@ namespace QuickBooksInterop {
           }
           length=buffer.g();
           if (length > 0) {
-             request=StringUtil.FromBytes(buffer.q());
+             request=StringUtil.FromBytes(buffer.ToArray());
           }
         }
         catch (System.IO.IOException ex)

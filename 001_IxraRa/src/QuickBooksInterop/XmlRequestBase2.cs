@@ -967,7 +967,7 @@ namespace QuickBooksInterop
 				DataExtValues.Add(b);
 			}
 			else if(!b.Equals(""))
-				DataExtValues.q(b,i);
+				DataExtValues.SetAt(b,i);
 			else {
 				DataExtNames.RemoveAt(i);
 				DataExtValues.RemoveAt(i);

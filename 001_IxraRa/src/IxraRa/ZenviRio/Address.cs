@@ -408,7 +408,7 @@ namespace IxraRa.ZenviRio
 
 				while (!finished)
 					// Yield to the other thread
-					QuickBooksInterop.ThreadWaiter.l(syncObj, 10);
+					QuickBooksInterop.ThreadWaiter.Wait(syncObj, 10);
 				if (handlerError != null) throw handlerError;
 			}
 		}

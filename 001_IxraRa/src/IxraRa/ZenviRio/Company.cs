@@ -355,7 +355,7 @@ namespace IxraRa.ZenviRio
 				}, null);
 
 				while (!finished) 
-					QuickBooksInterop.ThreadWaiter.l(syncObj, 10);
+					QuickBooksInterop.ThreadWaiter.Wait(syncObj, 10);
 				if (handlerError != null) throw handlerError;
 			}
 		}

@@ -940,7 +940,7 @@ namespace IxraRa.ZenviRio
 				// invoker's thread must therefore be free to process posted work while this thread
 				// waits.
 				while (!finished)
-					QuickBooksInterop.ThreadWaiter.l(syncObj, 10);
+					QuickBooksInterop.ThreadWaiter.Wait(syncObj, 10);
 				if (handlerError != null) throw handlerError;
 			}
 		}

@@ -684,7 +684,7 @@ namespace IxraRa.ZenviRio {
 					}
 				 }, null);
 				while (!finished) {
-					ThreadWaiter.l(syncObj, 10);
+					ThreadWaiter.Wait(syncObj, 10);
 				}
 				if (handlerError != null) throw handlerError;
 			}

@@ -509,7 +509,7 @@ namespace IxraRa.ZenviRio
             catch (Exception ex) { handlerError = (ex is System.Reflection.TargetInvocationException && ex.InnerException != null) ? ex.InnerException : ex; }
             finally { finished = true; } }, null);
         while (!finished) {
-          ThreadWaiter.l(syncObj, 10);
+          ThreadWaiter.Wait(syncObj, 10);
         }
         if (handlerError != null) throw handlerError;
       }
