@@ -185,11 +185,9 @@ namespace QuickBooksInterop
 		public void SetLocalPort(int v) { localPort = v; }
 		public void SetPostData(byte[] data) { postData = data; }
 		public void SetStartByte(long v) { startByte = v; }
-		public void SA(long v) { SetStartByte(v); }
 		public FirewallSettings GetFirewall() { return firewall; }
 		public ProxySettings GetProxy() { return proxy; }
 		public byte[] GetTransferredData() { return transferred; }
-		public byte[] uf() { return transferred; }
 
 		public string Config(string setting)
 		{

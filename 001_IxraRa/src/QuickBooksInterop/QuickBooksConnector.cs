@@ -1221,9 +1221,9 @@ namespace QuickBooksInterop
             if ( !absoluteLoginUrl.Equals ( "" ) )
                 url = absoluteLoginUrl;
 
-            http.SA ( 0L );
+            http.SetStartByte ( 0L );
             http.J ( url );
-            byte[] data = http.uf();
+            byte[] data = http.GetTransferredData();
             String text = StringUtil.FromBytes ( data );
             // The reply is a three-character status followed by the ticket. For example, "000ABC"
             // gives status "000" and ticket "ABC". Anything shorter than four characters is a
