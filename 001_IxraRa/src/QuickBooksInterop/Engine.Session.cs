@@ -197,7 +197,7 @@ namespace QuickBooksInterop
 		}
 
 		public void Post(string url) { Send(url, "POST"); }
-		public void J(string url) { Send(url, "GET"); }
+		public void Get(string url) { Send(url, "GET"); }
 
 		private void Send(string url, string method)
 		{

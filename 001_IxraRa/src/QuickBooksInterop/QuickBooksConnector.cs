@@ -1222,7 +1222,7 @@ namespace QuickBooksInterop
                 url = absoluteLoginUrl;
 
             http.SetStartByte ( 0L );
-            http.J ( url );
+            http.Get ( url );
             byte[] data = http.GetTransferredData();
             String text = StringUtil.FromBytes ( data );
             // The reply is a three-character status followed by the ticket. For example, "000ABC"
