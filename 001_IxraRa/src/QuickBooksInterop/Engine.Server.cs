@@ -323,9 +323,9 @@ namespace QuickBooksInterop
 		protected System.IO.Stream inner;
 		public ProxyStream(System.IO.Stream inner) { this.inner = inner; }
 		/// <summary>Reads into the buffer; -1 at the end.</summary>
-		public int Rx(byte[] buffer) { int n = inner.Read(buffer, 0, buffer.Length); return n == 0 ? -1 : n; }
-		public void Rl(byte[] data) { inner.Write(data, 0, data.Length); }
-		public void RS() { inner.Flush(); }
+		public int Read(byte[] buffer) { int n = inner.Read(buffer, 0, buffer.Length); return n == 0 ? -1 : n; }
+		public void Write(byte[] data) { inner.Write(data, 0, data.Length); }
+		public void Flush() { inner.Flush(); }
 		public static explicit operator ProxyStream(System.IO.Stream s) { return s == null ? null : new ProxyStream(s); }
 		public static explicit operator System.IO.Stream(ProxyStream s) { return s == null ? null : s.inner; }
 	}
@@ -335,13 +335,13 @@ namespace QuickBooksInterop
 	{
 		private readonly string path;
 		public QwcFile(string path) { this.path = path; }
-		public string F() { return path; }
-		public bool g() { return System.IO.File.Exists(path); }
-		public bool t() { using (System.IO.File.Create(path)) { } return true; }
+		public string GetPath() { return path; }
+		public bool Exists() { return System.IO.File.Exists(path); }
+		public bool Create() { using (System.IO.File.Create(path)) { } return true; }
 	}
 
 	internal sealed class QwcFileStream : ProxyStream
 	{
-		public QwcFileStream(QwcFile file, bool append) : base(new System.IO.FileStream(file.F(), append ? System.IO.FileMode.Append : System.IO.FileMode.Create, System.IO.FileAccess.Write)) { }
+		public QwcFileStream(QwcFile file, bool append) : base(new System.IO.FileStream(file.GetPath(), append ? System.IO.FileMode.Append : System.IO.FileMode.Create, System.IO.FileAccess.Write)) { }
 	}
 }

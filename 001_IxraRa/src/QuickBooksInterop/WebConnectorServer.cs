@@ -161,12 +161,12 @@ namespace QuickBooksInterop {
 
       // A new file is created first. An existing file is replaced only when overwrite is true;
       // otherwise 825 is thrown.
-      if (!file.g())   // check if file exists
+      if (!file.Exists())   // check if file exists
       {
         bool created = false;
         try
         {
-          created = file.t(); // create the file
+          created = file.Create(); // create the file
         }
         catch (System.IO.IOException ex)
         {
@@ -300,7 +300,7 @@ namespace QuickBooksInterop {
           byte[] chunk=new byte[1024];
           int count;
           // Reads 1024-byte chunks until Rx returns -1. A return of 0 does not end the loop.
-          while ((count=requestStream.Rx(chunk))>-1)
+          while ((count=requestStream.Read(chunk))>-1)
           {
             buffer.q(chunk,0,count);
           }
@@ -351,8 +351,8 @@ namespace QuickBooksInterop {
         }
 
         response.ContentType="text/xml";
-        output.Rl(StringUtil.ToBytes(this.responseData));
-        output.RS();
+        output.Write(StringUtil.ToBytes(this.responseData));
+        output.Flush();
         response.Flush();
 
         try
@@ -448,7 +448,7 @@ namespace QuickBooksInterop {
       {
         try
         {
-          responseStream.Rl(StringUtil.ToBytes(responseData));
+          responseStream.Write(StringUtil.ToBytes(responseData));
         }
         catch (System.IO.IOException ex)
         {
