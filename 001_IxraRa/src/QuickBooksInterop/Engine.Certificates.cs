@@ -11,9 +11,9 @@ namespace QuickBooksInterop
 	{
 		private FileStream stream;
 		public CertificateFileReader(string fileName) { stream = new FileStream(fileName, FileMode.Open, FileAccess.Read); }
-		public int RP() { return (int)stream.Length; }
-		public int d(byte[] buffer, int offset, int count) { int total = 0, n; while (total < count && (n = stream.Read(buffer, offset + total, count - total)) > 0) total += n; return total; }
-		public void RW() { stream.Dispose(); }
+		public int GetLength() { return (int)stream.Length; }
+		public int Read(byte[] buffer, int offset, int count) { int total = 0, n; while (total < count && (n = stream.Read(buffer, offset + total, count - total)) > 0) total += n; return total; }
+		public void Close() { stream.Dispose(); }
 	}
 
 	/// <summary>Finds a certificate by subject in a store: type 0 user store, 1 machine store, 2 PFX file.</summary>
@@ -39,6 +39,6 @@ namespace QuickBooksInterop
 				if (string.IsNullOrEmpty(subject) || subject == "*" || c.Subject.IndexOf(subject, StringComparison.OrdinalIgnoreCase) >= 0) { cert = c; break; }
 			if (cert == null) throw new EngineException(281, "Certificate not found: " + subject);
 		}
-		public byte[] Z() { return cert.RawData; }
+		public byte[] GetRawData() { return cert.RawData; }
 	}
 }

@@ -648,9 +648,9 @@ namespace QuickBooksInterop
             try {
                 CertificateFileReader reader = new CertificateFileReader ( fileName );
                 // The whole file is read into a buffer sized to the reader's reported length.
-                sslCertificate = new byte[reader.RP()];
-                reader.d ( sslCertificate, 0, sslCertificate.Length );
-                reader.RW();
+                sslCertificate = new byte[reader.GetLength()];
+                reader.Read ( sslCertificate, 0, sslCertificate.Length );
+                reader.Close();
             }
             catch ( System.IO.IOException ) {
                 // On an I/O failure the certificate is cleared, so no earlier certificate stays in
@@ -1247,7 +1247,7 @@ namespace QuickBooksInterop
         {
             try {
                 CertificateStoreLoader loader = new CertificateStoreLoader ( sslCertStoreType, sslCertStore, sslCertStorePassword, sslCertSubject );
-                sslCertificate = loader.Z();
+                sslCertificate = loader.GetRawData();
             }
             catch ( EngineException ) {
             }
