@@ -41,7 +41,7 @@ namespace QuickBooksInterop
 		{
 			// Same setup as the string constructor. The field-based build path is used until
 			// SetValue stores raw XML.
-			this.y("AppliedToTxn", 0, 1, 2);
+			this.Reset("AppliedToTxn", 0, 1, 2);
 		}
 
 		/// <summary>
@@ -49,7 +49,7 @@ namespace QuickBooksInterop
 		/// </summary>
 		public AppliedToTxnLine(string c)
 		{
-			this.y("AppliedToTxn", 0, 1, 2);
+			this.Reset("AppliedToTxn", 0, 1, 2);
             this.AddItem(c);
 		}
 

@@ -401,7 +401,7 @@ namespace QuickBooksInterop
 
 		public ItemList GetAppliedToTxns()
 		{
-			return this.appliedToTxns.t();
+			return this.appliedToTxns.GetItems();
 		}
 
 		/// <summary>
@@ -409,7 +409,7 @@ namespace QuickBooksInterop
 		/// </summary>
 		protected internal override void OnResponseParsed(XmlTextCodec b)
 		{
-			this.appliedToTxns.y(b);
+			this.appliedToTxns.LoadFromResponse(b);
 
 			base.OnResponseParsed(b);
 		}
@@ -421,11 +421,11 @@ namespace QuickBooksInterop
 				int bb = b.GetIndex();
 
 				// An index outside 0..Count-1 yields "" instead of throwing.
-				if (bb < 0 || (bb >= this.appliedToTxns.t().Count))
+				if (bb < 0 || (bb >= this.appliedToTxns.GetItems().Count))
 					return "";
 
 				// The cast assumes every entry in appliedToTxns is an AppliedToTxnLine.
-				AppliedToTxnLine be = (AppliedToTxnLine)this.appliedToTxns.t()[bb];
+				AppliedToTxnLine be = (AppliedToTxnLine)this.appliedToTxns.GetItems()[bb];
 
 				if (b.IsGet())
 				{

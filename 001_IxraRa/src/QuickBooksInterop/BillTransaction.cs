@@ -150,14 +150,14 @@ namespace QuickBooksInterop
 
         public ItemList GetEnforceMaxLength()
         {
-            return this.Parent.t();
+            return this.Parent.GetItems();
         }
 
         #region qbXML Property Set Accessors
 
 		public void SetDueDate(String b)
 		{
-			this.DueDate.y(b);
+			this.DueDate.SetValue(b);
 		}
 
 		public void ImportXml(String b)
@@ -172,7 +172,7 @@ namespace QuickBooksInterop
 
 		public void BuildGetQuery(String b)
 		{
-			this.LinkToTxnId.y(b);
+			this.LinkToTxnId.SetValue(b);
 		}
 
 		#endregion

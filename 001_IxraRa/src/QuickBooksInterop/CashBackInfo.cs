@@ -80,7 +80,7 @@ namespace QuickBooksInterop
 
         public void SetMemo(String value)
         {
-            memo.y(value);
+            memo.SetValue(value);
         }
 
         public void SetAmount(String value)

@@ -155,12 +155,12 @@ namespace QuickBooksInterop
 
 		public void SetTransactionDate(string value)
 		{
-			txnDate.y(value);
+			txnDate.SetValue(value);
 		}
 
 		public void SetMemo(string value)
 		{
-			memo.y(value);
+			memo.SetValue(value);
 		}
 
 		public void CheckSupported(string value)

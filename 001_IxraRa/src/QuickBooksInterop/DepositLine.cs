@@ -148,14 +148,14 @@ namespace QuickBooksInterop
 		/// </summary>
 		public void SetValue(string value)
 		{
-			memo.y(value);
-			overrideMemo.y(value);
+			memo.SetValue(value);
+			overrideMemo.SetValue(value);
 		}
 
 		public void SetCheckNumber(string value)
 		{
-			checkNumber.y(value);
-			overrideCheckNumber.y(value);
+			checkNumber.SetValue(value);
+			overrideCheckNumber.SetValue(value);
 		}
 
 		public void SetPaymentMethodRef(string value)
@@ -185,11 +185,11 @@ namespace QuickBooksInterop
 		}
 		public void SetPaymentTxnId(string value)
 		{
-			paymentTxnId.y(value);
+			paymentTxnId.SetValue(value);
 		}
 		public void SetPaymentTxnLineId(string value)
 		{
-			paymentTxnLineId.y(value);
+			paymentTxnLineId.SetValue(value);
 		}
 
 		public string GetTxnType()

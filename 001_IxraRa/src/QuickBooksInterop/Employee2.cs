@@ -359,7 +359,7 @@ namespace QuickBooksInterop
 
         public void SetJobTitle(string value)
         {
-            jobTitle.y(value);
+            jobTitle.SetValue(value);
         }
 
         public void ImportXml(string value)
@@ -369,22 +369,22 @@ namespace QuickBooksInterop
 
         public void SetPhone(string value)
         {
-            phone.y(value);
+            phone.SetValue(value);
         }
 
         public void FindFieldIndex(string value)
         {
-            altPhone.y(value);
+            altPhone.SetValue(value);
         }
 
         public void IsVersionCompatible(string value)
         {
-            ssn.y(value);
+            ssn.SetValue(value);
         }
 
         public void SetEmail(string value)
         {
-            email.y(value);
+            email.SetValue(value);
         }
 
         public void SetEmployeeType(int value)
@@ -399,17 +399,17 @@ namespace QuickBooksInterop
 
         public void CheckSupported(string value)
         {
-            hiredDate.y(value);
+            hiredDate.SetValue(value);
         }
 
         public void BuildGetQuery(string value)
         {
-            releasedDate.y(value);
+            releasedDate.SetValue(value);
         }
         
         public void SetAccountNumber(string value)
         {
-            accountNumber.y(value);
+            accountNumber.SetValue(value);
         }
 
         public void SetUsCitizen(int value)
@@ -429,7 +429,7 @@ namespace QuickBooksInterop
 
         public void SetDisabilityDesc(string value)
         {
-            disabilityDesc.y(value);
+            disabilityDesc.SetValue(value);
         }
 
         public void SetOnFile(int value)

@@ -21,17 +21,13 @@ namespace QuickBooksInterop
 		internal int Operation { get { return aggregateIndex; } set { aggregateIndex = value; } }
 		internal int ctb { get { return aggregateIndex; } set { aggregateIndex = value; } }
 		internal int MessageMode { get { return aggregateIndex; } set { aggregateIndex = value; } }
-		internal string K(int operation) { return SetState(operation); }
 		internal string BuildXml(int operation) { return SetState(operation); }
 		internal string BuildForMode(int operation) { return SetState(operation); }
-		internal string jh() { return GetLabel(); }
 		internal string GetPropertyName() { return GetLabel(); }
 		internal void SetParent(object parent) { SetApplication(parent); }
-		internal void w(object parent) { SetApplication(parent); }
 		internal void Include() { ClearChanged(); }
 		/// <summary>Marks a field that is not sent when an online record is modified.</summary>
 		internal void SetReferenceOnly() { MarkTimeSet(); }
-		internal bool jp() { return IsTimeSet(); }
 		internal int GetStatus() { return GetMode(); }
 		internal void SetStatus(int mode) { SetMode(mode); }
 	}
@@ -40,7 +36,6 @@ namespace QuickBooksInterop
 	{
 		internal void SetText(string value) { SetValue(value); }
 		internal void Render(string value) { SetValue(value); }
-		internal void y(string value) { SetValue(value); }
 	}
 
 	internal sealed partial class AddressBlock
@@ -77,14 +72,11 @@ namespace QuickBooksInterop
 
 	internal partial class XmlRequestBase
 	{
-		internal void y(string xmlTag, int parentType, int type, int limiter) { Reset(xmlTag, parentType, type, limiter); }
 	}
 
 	internal partial class RequestListBase
 	{
-		public ItemList t() { return GetItems(); }
 		internal new ItemList f { get { return Items; } set { Items = value; } }
-		internal void y(XmlTextCodec response) { LoadFromResponse(response); }
 	}
 
 	/// <summary>The line fields under the names the line classes use for them.</summary>
@@ -92,30 +84,18 @@ namespace QuickBooksInterop
 	{
 		protected internal ListOrNameRefField ItemRef { get { return Item; } set { Item = value; } }
 		protected internal ListOrNameRefField itemRef { get { return Item; } set { Item = value; } }
-		protected internal ListOrNameRefField r { get { return Item; } set { Item = value; } }
 		protected internal ListOrNameRefField LineId { get { return Item; } set { Item = value; } }
 		protected internal StringField Quantity { get { return Description; } set { Description = value; } }
 		protected internal StringField quantity { get { return Description; } set { Description = value; } }
-		protected internal StringField crd { get { return Description; } set { Description = value; } }
 		protected internal ListOrNameRefField classRef { get { return ClassRef; } set { ClassRef = value; } }
-		protected internal ListOrNameRefField u { get { return ClassRef; } set { ClassRef = value; } }
 		protected internal CurrencyField amount { get { return Amount; } set { Amount = value; } }
-		protected internal CurrencyField Y { get { return Amount; } set { Amount = value; } }
 		protected internal ListOrNameRefField inventorySiteLocation { get { return InventorySiteLocation; } set { InventorySiteLocation = value; } }
-		protected internal ListOrNameRefField k { get { return InventorySiteLocation; } set { InventorySiteLocation = value; } }
 		protected internal StringField serialNumber { get { return SerialNumber; } set { SerialNumber = value; } }
-		protected internal StringField V { get { return SerialNumber; } set { SerialNumber = value; } }
 		protected internal StringField lotNumber { get { return LotNumber; } set { LotNumber = value; } }
-		protected internal StringField cra { get { return LotNumber; } set { LotNumber = value; } }
 		protected internal ListOrNameRefField SalesTaxCodeRef { get { return SalesTaxCode; } set { SalesTaxCode = value; } }
 		protected internal ListOrNameRefField salesTaxCode { get { return SalesTaxCode; } set { SalesTaxCode = value; } }
-		protected internal ListOrNameRefField crc { get { return SalesTaxCode; } set { SalesTaxCode = value; } }
 		protected internal ListOrNameRefField CustomerRef { get { return Customer; } set { Customer = value; } }
 		protected internal ListOrNameRefField OverrideItemAccountRef { get { return OverrideItemAccount; } set { OverrideItemAccount = value; } }
-		protected internal ListOrNameRefField crf { get { return OverrideItemAccount; } set { OverrideItemAccount = value; } }
-		protected internal ListOrNameRefField cre { get { return InventorySiteRef; } set { InventorySiteRef = value; } }
-		protected internal CurrencyField crb { get { return Cost; } set { Cost = value; } }
-		protected internal TxnLinkRequest I { get { return LinkToTxn; } set { LinkToTxn = value; } }
 		internal string GetGroupId() { return listRef.GetListId(); }
 		internal void SetGroupId(string value) { listRef.SetListId(value); }
 		internal void SetGroupName(string value) { listRef.SetFullName(value); }
@@ -123,12 +103,6 @@ namespace QuickBooksInterop
 		internal void SetOverrideAccountName(string value) { SetOverrideItemAccountName(value); }
 		internal string GetTaxCodeId() { return SalesTaxCode.GetListId(); }
 		internal void SetTaxCodeName(string value) { SetSalesTaxCodeName(value); }
-		internal string K() { return GetInventorySiteLocationName(); }
-		internal void X(string value) { SetInventorySiteLocationId(value); }
-		internal string eo() { return GetSerialNumber(); }
-		internal void Rp(string value) { SetSerialNumber(value); }
-		internal string eC() { return GetLotNumber(); }
-		internal void Ri(string value) { SetLotNumber(value); }
 		protected internal new EnumeratedIntegerField f { get { return BillableStatus; } set { BillableStatus = value; } }
 	}
 	/// <summary>A wrapper with no descriptive properties, always serialized, with nothing to dispose.</summary>

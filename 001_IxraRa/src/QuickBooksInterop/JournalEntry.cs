@@ -245,7 +245,7 @@ namespace QuickBooksInterop
 
 		public void SetApAccountListId(String value)
 		{
-			LinkToTxnId.y(value);
+			LinkToTxnId.SetValue(value);
 		}
 
 		public String GetXPathValue()
@@ -403,12 +403,12 @@ namespace QuickBooksInterop
 
 		public void SetTransactionDate(String value)
 		{
-			TransactionDate.y(value);
+			TransactionDate.SetValue(value);
 		}
 
 		public void CheckSupported(String value)
 		{
-			RefNumber.y(value);
+			RefNumber.SetValue(value);
 		}
 
 		protected internal override void OnResponseParsed(XmlTextCodec codec)
@@ -639,7 +639,7 @@ namespace QuickBooksInterop
 
 		public void SetValue(String value)
 		{
-			Memo.y(value);
+			Memo.SetValue(value);
 		}
 
 		public void SetEntityId(String value)
@@ -725,30 +725,30 @@ namespace QuickBooksInterop
 			// IsManuallyClosed are placed among the base fields by position.
 			Children = new QbField[26];
 			Children[ChildCount++] = identifier;
-			Children[ChildCount++] = this.r;
+			Children[ChildCount++] = this.Item;
 			Children[ChildCount++] = listRef;
-			Children[ChildCount++] = crd;
+			Children[ChildCount++] = Description;
 			Children[ChildCount++] = ratio;
 			Children[ChildCount++] = note;
 			Children[ChildCount++] = OverrideUOMSet;
 			Children[ChildCount++] = Rate;
 			Children[ChildCount++] = RatePercent;
 			Children[ChildCount++] = PriceLevel;
-			Children[ChildCount++] = cre;
-			Children[ChildCount++] = crb;
-			Children[ChildCount++] = u;
-			Children[ChildCount++] = this.Y;
+			Children[ChildCount++] = InventorySiteRef;
+			Children[ChildCount++] = Cost;
+			Children[ChildCount++] = ClassRef;
+			Children[ChildCount++] = this.Amount;
 			Children[ChildCount++] = ServiceDate;
-			Children[ChildCount++] = crc;
-			Children[ChildCount++] = crf;
-			Children[ChildCount++] = I;
+			Children[ChildCount++] = SalesTaxCode;
+			Children[ChildCount++] = OverrideItemAccount;
+			Children[ChildCount++] = LinkToTxn;
 			Children[ChildCount++] = Other1;
 			Children[ChildCount++] = Other2;
 			Children[ChildCount++] = InvoicedAmount;
 			Children[ChildCount++] = f;
-			Children[ChildCount++] = cra;
-			Children[ChildCount++] = this.k;
-			Children[ChildCount++] = this.V;
+			Children[ChildCount++] = LotNumber;
+			Children[ChildCount++] = this.InventorySiteLocation;
+			Children[ChildCount++] = this.SerialNumber;
 			Children[ChildCount++] = IsManuallyClosed;
 		}
 
@@ -1045,44 +1045,44 @@ namespace QuickBooksInterop
 				// The item lines are rendered, wrapped in a single root element so the codec sees
 				// one document, and then parsed back into a list keyed on the "...LineMod" element
 				// for the current group type, turning stored lines into modify elements.
-				codec.Parse("<Dummy>" + ItemLines.K(1) + "</Dummy>");
+				codec.Parse("<Dummy>" + ItemLines.BuildXml(1) + "</Dummy>");
 
 				switch (IsExtendedRegion())
 				{
 					case 4:
 						var purchaseOrderLines = new PurchaseOrderLineList(this, "PurchaseOrderLine", "", "PurchaseOrderLineMod", "", 1, 1, 2);
 						purchaseOrderLines.LoadFromResponse(codec);
-						xml += purchaseOrderLines.K(1);
+						xml += purchaseOrderLines.BuildXml(1);
 						break;
 					case 2:
 						var estimateLines = new EstimateLineCollection(this, "EstimateLine", "", "EstimateLineMod", "", 1, 1, 2);
 						estimateLines.LoadFromResponse(codec);
-						xml += estimateLines.K(1);
+						xml += estimateLines.BuildXml(1);
 						break;
 					case 5:
 						var salesOrderLines = new SalesOrderLineList(this, "SalesOrderLine", "", "SalesOrderLineMod", "", 1, 1, 2);
 						salesOrderLines.LoadFromResponse(codec);
-						xml += salesOrderLines.K(1);
+						xml += salesOrderLines.BuildXml(1);
 						break;
 					case 6:
 						var salesReceiptLines = new ReferenceRequestList(this, "SalesReceiptLine", "", "SalesReceiptLineMod", "", 1, 1, 2);
 						salesReceiptLines.LoadFromResponse(codec);
-						xml += salesReceiptLines.K(1);
+						xml += salesReceiptLines.BuildXml(1);
 						break;
 					case 3:
 						var invoiceLines = new ReferenceRequestList(this, "InvoiceLine", "", "InvoiceLineMod", "", 1, 1, 2);
 						invoiceLines.LoadFromResponse(codec);
-						xml += invoiceLines.K(1);
+						xml += invoiceLines.BuildXml(1);
 						break;
 					case 1:
 						var creditMemoLines = new ReferenceRequestList(this, "CreditMemoLine", "", "CreditMemoLineMod", "", 1, 1, 2);
 						creditMemoLines.LoadFromResponse(codec);
-						xml += creditMemoLines.K(1);
+						xml += creditMemoLines.BuildXml(1);
 						break;
 					default:
 						var itemLines = new KeyedRequestList(this, "ItemLine", "", "ItemLineMod", "", 1, 1, 2);
 						itemLines.LoadFromResponse(codec);
-						xml += itemLines.K(1);
+						xml += itemLines.BuildXml(1);
 						break;
 				}
 
@@ -1206,7 +1206,7 @@ namespace QuickBooksInterop
 				{
 					var line = (ItemLine2)ItemLines.GetItems()[index];
 					if (query.IsGet())
-						return line.K();
+						return line.GetInventorySiteLocationName();
 
 					line.SetNote(query.GetValue());
 				}
@@ -1223,7 +1223,7 @@ namespace QuickBooksInterop
 					if (query.IsGet())
 						return line.BuildXmlText();
 
-					line.X(query.GetValue());
+					line.SetInventorySiteLocationId(query.GetValue());
 				}
 
 				return "";
@@ -1236,9 +1236,9 @@ namespace QuickBooksInterop
 				{
 					var line = (ItemLine2)ItemLines.GetItems()[index];
 					if (query.IsGet())
-						return line.eo();
+						return line.GetSerialNumber();
 
-					line.Rp(query.GetValue());
+					line.SetSerialNumber(query.GetValue());
 				}
 
 				return "";
@@ -1251,9 +1251,9 @@ namespace QuickBooksInterop
 				{
 					var line = (ItemLine2)ItemLines.GetItems()[index];
 					if (query.IsGet())
-						return line.eC();
+						return line.GetLotNumber();
 
-					line.Ri(query.GetValue());
+					line.SetLotNumber(query.GetValue());
 				}
 
 				return "";

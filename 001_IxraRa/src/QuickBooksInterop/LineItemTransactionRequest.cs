@@ -42,7 +42,7 @@ namespace QuickBooksInterop {
     {
       string modname;
       // With no secondary list, modname is empty, so only the four fixed names match.
-      modname = (GetSecondaryLinkIndex()==-1?"": Fields[GetSecondaryLinkIndex()].jh());
+      modname = (GetSecondaryLinkIndex()==-1?"": Fields[GetSecondaryLinkIndex()].GetPropertyName());
 
       if (StringUtil.EqualsIgnoreCase(name,"LineItem") ||
           StringUtil.EqualsIgnoreCase(name,"LineItems") ||
@@ -62,7 +62,7 @@ namespace QuickBooksInterop {
     internal override void SetSpecialField(string name,string field,string value,int index)
     {
       string modname;
-      modname = (GetSecondaryLinkIndex()==-1?"": Fields[GetSecondaryLinkIndex()].jh());
+      modname = (GetSecondaryLinkIndex()==-1?"": Fields[GetSecondaryLinkIndex()].GetPropertyName());
 
       if (StringUtil.EqualsIgnoreCase(name,"LineItem") ||
           StringUtil.EqualsIgnoreCase(name,"LineItems") ||

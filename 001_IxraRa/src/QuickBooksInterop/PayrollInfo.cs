@@ -188,14 +188,14 @@ namespace QuickBooksInterop
         internal override  string BuildText()
         {
             if (sickHours != null)
-                sickHours.w(IsAssembly());
+                sickHours.SetParent(IsAssembly());
             if (vacationHours != null)
-                vacationHours.w(IsAssembly());
+                vacationHours.SetParent(IsAssembly());
             string text = base.BuildText();
             if (sickHours != null)
-                sickHours.w(null);
+                sickHours.SetParent(null);
             if (vacationHours != null)
-                vacationHours.w(null);
+                vacationHours.SetParent(null);
             return text;
         }
 

@@ -192,7 +192,7 @@ namespace QuickBooksInterop
 		}
 		public void SetMemo(string value)
 		{
-			Memo.y(value);
+			Memo.SetValue(value);
 		}
 		public void SetTotalAmount(string value)
 		{

@@ -130,7 +130,7 @@ namespace QuickBooksInterop
 		}
 		public void SetShipMethodName(string value)
 		{
-			PoNumber.y(value);
+			PoNumber.SetValue(value);
 		}
 		public void SetCustomerId(string value)
 		{
@@ -146,7 +146,7 @@ namespace QuickBooksInterop
 		}
 		public void SetOther(string value)
 		{
-			Other.y(value);
+			Other.SetValue(value);
 		}
 		public string GetXPathValue()
 		{
@@ -208,15 +208,15 @@ namespace QuickBooksInterop
 			{
 				int index = reader.GetIndex();
 				if (reader.IsGet())
-					return ((SalesOrderLine)Lines.GetItems()[index]).eo();
-				((SalesOrderLine)Lines.GetItems()[index]).Rp(reader.GetValue());
+					return ((SalesOrderLine)Lines.GetItems()[index]).GetSerialNumber();
+				((SalesOrderLine)Lines.GetItems()[index]).SetSerialNumber(reader.GetValue());
 			}
 			else if (reader.Matches("LineItems.LotNumber"))
 			{
 				int index = reader.GetIndex();
 				if (reader.IsGet())
-					return ((SalesOrderLine)Lines.GetItems()[index]).eC();
-				((SalesOrderLine)Lines.GetItems()[index]).Ri(reader.GetValue());
+					return ((SalesOrderLine)Lines.GetItems()[index]).GetLotNumber();
+				((SalesOrderLine)Lines.GetItems()[index]).SetLotNumber(reader.GetValue());
 			}
 			else if (reader.Matches("LineItems.OverrideUOMSetName"))
 			{
@@ -287,21 +287,21 @@ namespace QuickBooksInterop
 			ChildCount = 0;
 			this.Children = new QbField[20];
 			this.Children[ChildCount++] = identifier;
-			this.Children[ChildCount++] = r;
+			this.Children[ChildCount++] = Item;
 			this.Children[ChildCount++] = listRef;
-			this.Children[ChildCount++] = crd;
+			this.Children[ChildCount++] = Description;
 			this.Children[ChildCount++] = ratio;
 			this.Children[ChildCount++] = note;
 			this.Children[ChildCount++] = OverrideUOMSet;
 			this.Children[ChildCount++] = Rate;
 			this.Children[ChildCount++] = RatePercent;
 			this.Children[ChildCount++] = PriceLevel;
-			this.Children[ChildCount++] = u;
-			this.Children[ChildCount++] = Y;
+			this.Children[ChildCount++] = ClassRef;
+			this.Children[ChildCount++] = Amount;
 			this.Children[ChildCount++] = InventorySite;
-			this.Children[ChildCount++] = k;
-			this.Children[ChildCount++] = V;
-			this.Children[ChildCount++] = crc;
+			this.Children[ChildCount++] = InventorySiteLocation;
+			this.Children[ChildCount++] = SerialNumber;
+			this.Children[ChildCount++] = SalesTaxCode;
 			this.Children[ChildCount++] = invoicedAmount;
 			this.Children[ChildCount++] = isManuallyClosed;
 			this.Children[ChildCount++] = Other1;

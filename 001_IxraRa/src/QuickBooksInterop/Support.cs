@@ -136,17 +136,17 @@ namespace QuickBooksInterop
 		/// Setters that go through y keep the field's length limit, so RefNumber stays within 20
 		/// characters and Memo within 4095.
 		/// </summary>
-		public void FindFieldIndex(string value) { RefNumber.y(value); }
-		public void BuildGetQuery(string value) { TransactionDate.y(value); }
-		public void SetShipDate(string value) { ShipDate.y(value); }
+		public void FindFieldIndex(string value) { RefNumber.SetValue(value); }
+		public void BuildGetQuery(string value) { TransactionDate.SetValue(value); }
+		public void SetShipDate(string value) { ShipDate.SetValue(value); }
 		public void HasXPath(string value) { ShipMethod.SetFullName(value); }
 		public void SetShipMethodName(string value) { ShipMethod.SetListId(value); }
-		public void AddDataExt(string value) { DueDate.y(value); }
+		public void AddDataExt(string value) { DueDate.SetValue(value); }
 		public void SetShippingAddress(string value) { ShippingAddress.SetFromXmlText(value); }
 		public void IsVersionCompatible(string value) { BillingAddress.SetFromXmlText(value); }
 		public void StripEnvelope(string value) { TaxItem.SetFullName(value); }
 		public void SetTaxItemName(string value) { TaxItem.SetListId(value); }
-		public void SetMemo(string value) { Memo.y(value); }
+		public void SetMemo(string value) { Memo.SetValue(value); }
 		public void SetCustomerMessageId(string value) { CustomerMessage.SetFullName(value); }
 		public void SetIsToBePrinted(bool value) { IsToBePrinted.SetFlagAndMark(value); }
 		public void SetIsToBeEmailed(bool value) { IsToBeEmailed.SetFlagAndMark(value); }
@@ -211,7 +211,7 @@ namespace QuickBooksInterop
 		public bool GetEnforceMaxLength() { return IsPending.GetFlag(); }
 		public void SetCustomerId(string value) { ArAccount.SetFullName(value); }
 		public void SetCustomerName(string value) { ArAccount.SetListId(value); }
-		public void FindFieldIndex(string value) { PoNumber.y(value); }
+		public void FindFieldIndex(string value) { PoNumber.SetValue(value); }
 		public void BuildGetQuery(string value) { Terms.SetListId(value); }
 		public void SetShipDate(string value) { Terms.SetFullName(value); }
 		public void SetIsPending(bool value) { IsPending.SetFlagAndMark(value); }

@@ -177,7 +177,7 @@ namespace QuickBooksInterop {
         ExchangeRateField.SetFloatValue(reader.GetValue());
         if (RateListener!=null)
         {
-          RateListener.y(reader.GetValue());
+          RateListener.SetValue(reader.GetValue());
         }
         return "";
       }

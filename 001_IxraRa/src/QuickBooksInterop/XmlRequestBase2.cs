@@ -210,7 +210,7 @@ namespace QuickBooksInterop
         /// </summary>
         protected internal int FindFieldIndex(string b) {
 			for (int @as = 0; @as < FieldCount; @as++) {
-				string bb = Fields[@as].jh();
+				string bb = Fields[@as].GetPropertyName();
                 if (StringUtil.EqualsIgnoreCase(bb, b))
                     return @as;
             }
@@ -266,7 +266,7 @@ namespace QuickBooksInterop
 				// both kinds of connection.
 				if ((HasConnectionInfo() && Fields[i].GetHoursAccrued()) || (!HasConnectionInfo() && Fields[i].GetSalesTaxCode()))
 					continue;
-				if (b == 1 && HasConnectionInfo() && Fields[i].jp())
+				if (b == 1 && HasConnectionInfo() && Fields[i].IsTimeSet())
 					continue;
 				int usage = Fields[i].GetApplyType(b);
 				bool special = usage == 3;
@@ -277,18 +277,18 @@ namespace QuickBooksInterop
 				// Usage 2 marks a field that is never sent for this operation, so a value the
 				// caller set on an update is dropped with warning 801 rather than an error.
 				if (usage == 2 && Fields[i].HasPendingChildren() && b == 1)
-					RaiseWarning(801, "User-set value of " + Fields[i].jh() + ": " + Fields[i].RenderText() + " cannot be set for this operation. Ignoring.");
+					RaiseWarning(801, "User-set value of " + Fields[i].GetPropertyName() + ": " + Fields[i].RenderText() + " cannot be set for this operation. Ignoring.");
 				// The non-short-circuit & is harmless here, since both sides are plain booleans;
 				// the required-field error for a special field is raised before the general one so
 				// the message names the context.
 				if ((usage == 0 && !Fields[i].HasItems()) & special)
-					throw new QbStatusException(201, "Field " + Fields[i].jh() + " is required in this context.");
+					throw new QbStatusException(201, "Field " + Fields[i].GetPropertyName() + " is required in this context.");
 				if (usage == 0 && !Fields[i].HasItems())
-					throw new QbStatusException(201, "Required field " + Fields[i].jh() + " not specified.");
+					throw new QbStatusException(201, "Required field " + Fields[i].GetPropertyName() + " not specified.");
 				// A field with usage 2 is never written, but any XML appended after it is still
 				// written.
 				if (usage != 2 && Fields[i].IsFirstIndex(b))
-					xml += Fields[i].K(b);
+					xml += Fields[i].BuildXml(b);
 				int append = appendAfterNames.IndexOf(Fields[i].GetXmlName());
 				if (append != -1)
 					xml += appendAfterValues[append];
@@ -323,7 +323,7 @@ namespace QuickBooksInterop
         private bool HasIdValue()
         {
             for(int b = 0; b < FieldCount; ++b)
-                if (Fields[b] != null && Fields[b].jh().Equals("Id") && Fields[b].HasItems())
+                if (Fields[b] != null && Fields[b].GetPropertyName().Equals("Id") && Fields[b].HasItems())
                     return true;
             return false;
         }
@@ -1416,7 +1416,7 @@ namespace QuickBooksInterop
 		/// Mutator for CreditCardAddress.
 		/// </summary>
 		public void SetCardAddress(string b) {
-			cardAddress.y(b);
+			cardAddress.SetValue(b);
 		}
 		/// <summary>
 		/// Mutator for ExpirationMonth.
@@ -1434,19 +1434,19 @@ namespace QuickBooksInterop
 		/// Mutator for NameOnCard.
 		/// </summary>
 		public void SetNameOnCard(string b) {
-			nameOnCard.y(b);
+			nameOnCard.SetValue(b);
 		}
 		/// <summary>
 		/// Mutator for CreditCardNumber.
 		/// </summary>
 		public void SetCardNumber(string b) {
-			cardNumber.y(b);
+			cardNumber.SetValue(b);
 		}
 		/// <summary>
 		/// Mutator for CreditCardPostalCode.
 		/// </summary>
 		public void SetCardPostalCode(string b) {
-			this.cardPostalCode.y(b);
+			this.cardPostalCode.SetValue(b);
 		}
 	}
 
