@@ -121,8 +121,8 @@ namespace QuickBooksInterop
 			}
 			else
 			{
-				// When ctb is 1 the modify tags are used; any other value uses the add tags.
-				if (this.ctb == 1)
+				// When RenderMode is 1 the modify tags are used; any other value uses the add tags.
+				if (this.RenderMode == 1)
 					q.Append(this.GetOpenModTag());
 				else
 					q.Append(this.GetOpenTag());
@@ -136,14 +136,14 @@ namespace QuickBooksInterop
 
 				// In the modify form with no PaymentAmount set, the Amount value is written under
 				// the PaymentAmount tag. If neither is set, no payment amount is written.
-				if (this.ctb == 1 && !this.paymentAmount.HasItems())
+				if (this.RenderMode == 1 && !this.paymentAmount.HasItems())
 				{
 					if (this.amount.HasItems())
 						q.Append("<PaymentAmount>" + this.amount.RenderText() + "</PaymentAmount>");
 				}
 				else
 				{
-					q.Append(this.paymentAmount.SetState(this.ctb));
+					q.Append(this.paymentAmount.SetState(this.RenderMode));
 				}
 
 				// The credit memo id and its applied amount go out together in one SetCredit
@@ -159,10 +159,10 @@ namespace QuickBooksInterop
 					q.Append("</SetCredit>");
 				}
 
-				q.Append(this.discountAmount.SetState(this.ctb));
-				q.Append(this.discountAccount.SetState(this.ctb));
+				q.Append(this.discountAmount.SetState(this.RenderMode));
+				q.Append(this.discountAccount.SetState(this.RenderMode));
 
-				if (this.ctb == 1)
+				if (this.RenderMode == 1)
 					q.Append(this.GetCloseModTag());
 				else
 					q.Append(this.GetCloseTag());

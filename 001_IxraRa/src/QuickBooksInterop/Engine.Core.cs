@@ -179,7 +179,6 @@ namespace QuickBooksInterop
 		public void FireException(Exception ex) { ReportError(ex); }
 		/// <summary>Gives up the shared lock for up to ms milliseconds so the worker thread can run.</summary>
 		public void ProcessEvents(int ms) { ThreadWaiter.Wait(GetSyncRoot(), ms); }
-		public int h(string text) { int v; return int.TryParse((text ?? "").Trim(), out v) ? v : 0; }
 		/// <summary>Compares two strings without regard to case; 0 when they are equal.</summary>
 		protected static int y(string s) { return s == null ? 0 : s.Length; }
 		protected int D(string a, string b) { return string.Compare(a ?? "", b ?? "", StringComparison.OrdinalIgnoreCase); }

@@ -19,7 +19,6 @@ namespace QuickBooksInterop
 		internal int RenderMode { get { return aggregateIndex; } set { aggregateIndex = value; } }
 		internal int RequestType { get { return aggregateIndex; } set { aggregateIndex = value; } }
 		internal int Operation { get { return aggregateIndex; } set { aggregateIndex = value; } }
-		internal int ctb { get { return aggregateIndex; } set { aggregateIndex = value; } }
 		internal int MessageMode { get { return aggregateIndex; } set { aggregateIndex = value; } }
 		internal string BuildXml(int operation) { return SetState(operation); }
 		internal string BuildForMode(int operation) { return SetState(operation); }

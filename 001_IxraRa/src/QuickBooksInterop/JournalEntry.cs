@@ -710,8 +710,8 @@ namespace QuickBooksInterop
 
 		internal override String BuildText()
 		{
-			// Sets ctb before the base builds the text; ctb is read only by the base class.
-			ctb = 1;
+			// Sets RenderMode before the base builds the text; RenderMode is read only by the base class.
+			RenderMode = 1;
 			return base.BuildText();
 		}
 

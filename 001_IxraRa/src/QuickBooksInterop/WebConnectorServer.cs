@@ -774,8 +774,8 @@ namespace QuickBooksInterop {
       string hcpResponse=ReadNodeValue("/Envelope/Body/sendRequestXML/strHCPResponse");
       string companyFileName=ReadNodeValue("/Envelope/Body/sendRequestXML/strCompanyFileName");
       string country=ReadNodeValue("/Envelope/Body/sendRequestXML/qbXMLCountry");
-      int majorVersion=base.h(ReadNodeValue("/Envelope/Body/sendRequestXML/qbXMLMajorVers"));
-      int minorVersion=base.h(ReadNodeValue("/Envelope/Body/sendRequestXML/qbXMLMinorVers"));
+      int majorVersion=StringUtil.ToInt(ReadNodeValue("/Envelope/Body/sendRequestXML/qbXMLMajorVers"));
+      int minorVersion=StringUtil.ToInt(ReadNodeValue("/Envelope/Body/sendRequestXML/qbXMLMinorVers"));
       // out
       string[] requestXml;
       requestXml=new string[2];
