@@ -233,7 +233,7 @@ namespace QuickBooksInterop
 			System.String @as = base.BuildIncludeRetElements();
 			if ((System.Object) OwnerId == null || OwnerId.Length == 0)
 			{
-				return (y(@as) > 0 ? "<CompanyQueryRq>" + @as + "</CompanyQueryRq>" : "<CompanyQueryRq />");
+				return (LengthOf(@as) > 0 ? "<CompanyQueryRq>" + @as + "</CompanyQueryRq>" : "<CompanyQueryRq />");
 			}
 			else
 			{

@@ -179,9 +179,9 @@ namespace QuickBooksInterop
 		public void FireException(Exception ex) { ReportError(ex); }
 		/// <summary>Gives up the shared lock for up to ms milliseconds so the worker thread can run.</summary>
 		public void ProcessEvents(int ms) { ThreadWaiter.Wait(GetSyncRoot(), ms); }
+		protected static int LengthOf(string s) { return s == null ? 0 : s.Length; }
 		/// <summary>Compares two strings without regard to case; 0 when they are equal.</summary>
-		protected static int y(string s) { return s == null ? 0 : s.Length; }
-		protected int D(string a, string b) { return string.Compare(a ?? "", b ?? "", StringComparison.OrdinalIgnoreCase); }
+		protected int CompareIgnoreCase(string a, string b) { return string.Compare(a ?? "", b ?? "", StringComparison.OrdinalIgnoreCase); }
 	}
 
 	/// <summary>
@@ -258,7 +258,7 @@ namespace QuickBooksInterop
 	internal class XmlBuilder
 	{
 		private System.Text.StringBuilder sb = new System.Text.StringBuilder();
-		public void IS(char c) { sb.Append(c); }
+		public void AppendChar(char c) { sb.Append(c); }
 		public void Append(string text) { sb.Append(text); }
 		public string GetResult() { return sb.ToString(); }
 		public string GetText() { return sb.ToString(); }
@@ -270,10 +270,10 @@ namespace QuickBooksInterop
 		private System.IO.MemoryStream ms = new System.IO.MemoryStream();
 		public void Append(byte[] data) { ms.Write(data, 0, data.Length); }
 		public void Write(byte[] data) { Append(data); }
-		public void q(byte[] data, int offset, int count) { ms.Write(data, offset, count); }
+		public void WriteBytes(byte[] data, int offset, int count) { ms.Write(data, offset, count); }
 		public void WriteByte(byte b) { ms.WriteByte(b); }
 		public void WriteText(string text) { Append(StringUtil.ToBytes(text)); }
-		public int g() { return (int)ms.Length; }
+		public int GetLength() { return (int)ms.Length; }
 		public byte[] ToArray() { return ms.ToArray(); }
 		public string ToText() { return StringUtil.FromBytes(ms.ToArray()); }
 	}
@@ -282,10 +282,10 @@ namespace QuickBooksInterop
 	internal class ConnectionStringItems
 	{
 		private ArrayList items = new ArrayList();
-		public void C(string value) { items.Add(value); }
-		public int J(string value) { return items.IndexOf(value); }
-		public int m() { return items.Count; }
-		public string y(int index) { return (string)items[index]; }
+		public void Add(string value) { items.Add(value); }
+		public int IndexOf(string value) { return items.IndexOf(value); }
+		public int GetCount() { return items.Count; }
+		public string GetItem(int index) { return (string)items[index]; }
 	}
 
 	/// <summary>String and byte helpers. Text goes to bytes as Latin-1 unless said otherwise.</summary>

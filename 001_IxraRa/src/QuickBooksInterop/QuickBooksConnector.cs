@@ -680,13 +680,13 @@ namespace QuickBooksInterop
                             break;
                         }
 
-                        names.C ( StringUtil.GetPosString ( chars, start, i - start ).Trim().ToLower ( CultureInfo.InvariantCulture ) );
+                        names.Add ( StringUtil.GetPosString ( chars, start, i - start ).Trim().ToLower ( CultureInfo.InvariantCulture ) );
                         start = i + 1;
                         inQuotes = false;
                         break;
                     case '"':
                         if ( inQuotes ) {
-                            values.C ( StringUtil.GetPosString ( chars, start, i - start ) );
+                            values.Add ( StringUtil.GetPosString ( chars, start, i - start ) );
                         }
                         start = i + 1;
                         inQuotes = !inQuotes;
@@ -695,7 +695,7 @@ namespace QuickBooksInterop
                 }
                 // Every name needs exactly one quoted value. An unquoted value or an unclosed
                 // quote makes the counts differ.
-                if ( names.m() != values.m() )
+                if ( names.GetCount() != values.GetCount() )
                     throw new QbStatusException ( 110, "Invalid value for QBConnectionString." );
 
                 applicationName = GetItemValue ( names, values, "applicationname" );
@@ -710,7 +710,7 @@ namespace QuickBooksInterop
                 password = GetItemValue ( names, values, "password" );
                 timeout = GetItemInt ( names, values, "timeout" );
                 delayAfterClose = GetItemInt ( names, values, "delayafterclose" );
-                userDs = D ( GetItemValue ( names, values, "userds" ), "true") == 0;
+                userDs = CompareIgnoreCase ( GetItemValue ( names, values, "userds" ), "true") == 0;
                 sessionTicket = GetItemValue ( names, values, "qboesessionticket" );
                 finalSessionTicket = GetItemValue ( names, values, "qboefinalsessionticket" );
                 connectionTicket = GetItemValue ( names, values, "qboeconnectionticket" );
@@ -748,7 +748,7 @@ namespace QuickBooksInterop
                 // A local connection overrides any user, password and URL given in the string. It
                 // uses the connector's registry settings and starts its service before the parse
                 // is marked complete.
-                if ( D ( GetItemValue ( names, values, "uselocalconnection" ), "true" ) == 0 ) {
+                if ( CompareIgnoreCase ( GetItemValue ( names, values, "uselocalconnection" ), "true" ) == 0 ) {
                     user = "\\localuser\\";
                     password = GetLocalAuth ( useHkcu );
                     connectionUrl = ( IsSslEnabled ( useHkcu ) ? "https://localhost:" : "http://localhost:" ) + GetPort ( useHkcu ).ToString();
@@ -780,11 +780,11 @@ namespace QuickBooksInterop
 
         private String GetItemValue ( ConnectionStringItems names, ConnectionStringItems values, String name )
         {
-            int index = names.J ( name );
+            int index = names.IndexOf ( name );
             if ( index == -1 )
                 return "";
 
-            return values.y ( index );
+            return values.GetItem ( index );
         }
 
         /// <summary>
@@ -893,12 +893,12 @@ namespace QuickBooksInterop
                     case '\'':
                         switch ( state ) {
                         case 0:
-                            builder.IS ( '"' );
+                            builder.AppendChar ( '"' );
                             state = 1;
                             break;
                         case 1:
                             if ( i == value.Length - 1 || value [ i + 1 ] == ' ' ) {
-                                builder.IS ( '"' );
+                                builder.AppendChar ( '"' );
                                 state = 0;
                             }
                             else {
@@ -906,7 +906,7 @@ namespace QuickBooksInterop
                             }
                             break;
                         default:
-                            builder.IS ( value [ i ] );
+                            builder.AppendChar ( value [ i ] );
                             break;
                         }
 
@@ -914,12 +914,12 @@ namespace QuickBooksInterop
                     case '"':
                         switch ( state ) {
                         case 0:
-                            builder.IS ( '"' );
+                            builder.AppendChar ( '"' );
                             state = 2;
                             break;
                         case 2:
                             if ( i == value.Length - 1 || value [ i + 1 ] == ' ' ) {
-                                builder.IS ( '"' );
+                                builder.AppendChar ( '"' );
                                 state = 0;
                             }
                             else {
@@ -927,13 +927,13 @@ namespace QuickBooksInterop
                             }
                             break;
                         default:
-                            builder.IS ( value [ i ] );
+                            builder.AppendChar ( value [ i ] );
                             break;
                         }
 
                         break;
                     default:
-                        builder.IS ( value [ i ] );
+                        builder.AppendChar ( value [ i ] );
                         break;
                     }
                 }

@@ -302,9 +302,9 @@ namespace QuickBooksInterop {
           // Reads 1024-byte chunks until Rx returns -1. A return of 0 does not end the loop.
           while ((count=requestStream.Read(chunk))>-1)
           {
-            buffer.q(chunk,0,count);
+            buffer.WriteBytes(chunk,0,count);
           }
-          length=buffer.g();
+          length=buffer.GetLength();
           if (length > 0) {
              request=StringUtil.FromBytes(buffer.ToArray());
           }
@@ -586,15 +586,15 @@ namespace QuickBooksInterop {
 
       // Error beats warning beats OK. The result is "E:", "W:" or "O:" plus the text, or empty
       // when none is set.
-      if (y(errorText[0]) != 0)
+      if (LengthOf(errorText[0]) != 0)
       {
         response=response+"E:"+NullToEmpty(errorText[0]);
       }
-      else if (y(warningText[0]) != 0)
+      else if (LengthOf(warningText[0]) != 0)
       {
         response=response+"W:"+NullToEmpty(warningText[0]);
       }
-      else if (y(okText[0]) != 0)
+      else if (LengthOf(okText[0]) != 0)
       {
         response=response+"O:"+okText[0];
       }
@@ -638,7 +638,7 @@ namespace QuickBooksInterop {
       string response="<connectionErrorResponse xmlns=\"http://developer.intuit.com/\"><connectionErrorResult>";
 
       // An empty host result becomes "DONE".
-      if (y(result[0])==0)
+      if (LengthOf(result[0])==0)
         response=response+"DONE";
       else
         response=response+NullToEmpty(result[0]);
@@ -752,7 +752,7 @@ namespace QuickBooksInterop {
       percentComplete[0]=100;
 
       // succeeded is true when the hresult text is empty, that is, when no HResult was sent.
-      bool succeeded=y(hresult) == 0;
+      bool succeeded=LengthOf(hresult) == 0;
       FireReceiveResponse(ticket, // in
       xmlResponse, // In: Response
       hresult, // In: HResult

@@ -651,7 +651,7 @@ namespace QuickBooksInterop
         {
             // IncludeRetElement needs QBXML 4.0 or later; on older versions, or when the list is
             // empty, nothing is added, so every element is returned.
-            if (!IsVersionSupported("4.0") || y(IncludeRetElements) == 0) return "";
+            if (!IsVersionSupported("4.0") || LengthOf(IncludeRetElements) == 0) return "";
             else
             {
                 string s2 = "";
