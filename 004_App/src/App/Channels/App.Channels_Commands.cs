@@ -459,7 +459,7 @@ namespace App.Channels {
     			// stored on the context as "inactiveids".
     			if(IsInactive(entity.ChildNodes,entityName)) {
     				inactiveIds.Add(Parameters.Get("id"));
-    				AttributeFormatter.e(AttributeFormatter.cl(context),"inactiveids",inactiveIds);
+    				AttributeFormatter.SetSharedValue(AttributeFormatter.GetSharedValues(context),"inactiveids",inactiveIds);
     			}
     			if(ValueHelper.IsNullOrEmpty(Parameters.Get("deleteelement")) || ValueHelper.IsNullOrEmpty(Parameters.Get("lineid"))) {
     				postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+BuildUpdateXml(null,entity.ChildNodes,true)+"</"+entityName+">\r\n";

@@ -64,7 +64,7 @@ namespace App.Channels {
         }
       }
 
-      TableSchema schema = AttributeFormatter.P(Context, this.Parameters.Get("entityname") + "s");
+      TableSchema schema = AttributeFormatter.GetTableSchema(Context, this.Parameters.Get("entityname") + "s");
 
       JsonWriter writer = new JsonWriter();
       index = 0;
@@ -76,7 +76,7 @@ namespace App.Channels {
         if (ValueHelper.ToBool(column.GetExtraInfo("other:aggregate"), false)) {
           valueType = ColumnTypes<ColumnType>.x;
         } else {
-          valueType = AttributeFormatter.Go(column.GetDataType(), ColumnTypes<ColumnType>.ahp);
+          valueType = AttributeFormatter.ToColumnType(column.GetDataType(), ColumnTypes<ColumnType>.ahp);
         }
 
         if (!ValueHelper.IsNullOrEmpty(column.GetExtraInfo("other:parentarray"))) {

@@ -101,7 +101,7 @@ internal class ChangeDataHandler : QueryProcessorBase, IExecutable, IBatchContex
 			CData.Sql.ComparisonType opType=criteria.GetOperator();
 			Bound leftPair=new Bound();
 			Bound rightPair=new Bound();
-			AttributeFormatter.E(criteria, (IBoundTarget)leftPair, (IBoundTarget)rightPair, QueryProcessorBase.GetTable(Request, Parser.GetStatement().GetTableName()), opType, null);
+			AttributeFormatter.TryParseComparison(criteria, leftPair, rightPair, QueryProcessorBase.GetTable(Request, Parser.GetStatement().GetTableName()), opType, null);
 			if (ValueHelper.EqualsIgnoreCase(leftPair.k, "MetaData_LastUpdatedTime")) {
 				if (opType == CData.Sql.ComparisonType.BIGGER_EQUAL) {
 					DateFormatter metaData=DateFormatter.w(rightPair.k);

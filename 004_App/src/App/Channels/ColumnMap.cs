@@ -15,7 +15,7 @@ internal class ColumnMap {
 	public ColumnMap(DataReader nativeTable, CData.Sql.SqlCollection<CData.Sql.SqlColumn> queryColumns, CData.Sql.SqlCollection<CData.Sql.SqlColumn> outputColumns, CData.Sql.SqlTable table, CData.Sql.IDataConnection dc) {
 		TableSchema tableDef=null;
 		if (table != null) {
-			tableDef=AttributeFormatter.a(dc, table.GetCatalog(), table.GetSchema(), table.GetName());
+			tableDef=AttributeFormatter.GetEntityType(dc, table.GetName());
 		}
 		
 		if (outputColumns.Size() == 0 && tableDef != null) {

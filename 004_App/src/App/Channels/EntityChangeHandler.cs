@@ -3,7 +3,7 @@ internal class EntityChangeHandler : ChangeDataHandler {
 	public override void Execute(OperationContext rs) {
 		Initialize(rs);
 		CData.Sql.SqlStatement query= Parser.GetStatement();
-		string queryByType=AttributeFormatter.Gx(query.GetCriteria(), "EntityName");
+		string queryByType=AttributeFormatter.GetCriteriaValue(query.GetCriteria(), "EntityName");
 		RunForEntity(rs, queryByType);
 	}
 }

@@ -42,13 +42,13 @@ internal class QueryProcessorBase {
 		if (Parser != null && Parser.GetStatementType() != CData.Sql.StatementType.EXEC) {
 			string t=Parser.GetStatement().GetTableName();
 			if (!ValueHelper.IsNullOrEmpty(t)) {
-				TableInfo=AttributeFormatter.Y(outputRow, t,true);
-				KeyColumns=AttributeFormatter.Q(outputRow,t);
+				TableInfo=AttributeFormatter.GetTableInfo(outputRow, t,true);
+				KeyColumns=AttributeFormatter.GetTableColumns(outputRow,t);
 				for (int i=0; i < TableInfo.ListExtraInfoNames().Length; i++) {
 					Parameters.Set(ValueHelper.Replace(TableInfo.ListExtraInfoNames()[i], "other:", ""), TableInfo.GetExtraInfo(TableInfo.ListExtraInfoNames()[i]));
 				}
 				
-				EntityName=(ValueHelper.IsNullOrEmpty(TableInfo.GetExtraInfo("other:entityname")) ? AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "EntityName") : TableInfo.GetExtraInfo("other:entityname"));
+				EntityName=(ValueHelper.IsNullOrEmpty(TableInfo.GetExtraInfo("other:entityname")) ? AttributeFormatter.GetCriteriaValue(Parser.GetStatement().GetCriteria(), "EntityName") : TableInfo.GetExtraInfo("other:entityname"));
 				SupportsCustomFields=ValueHelper.ToBool(Parameters.Get("supportscustomfield"), false);
 				if (ValueHelper.IsNullOrEmpty(EntityName)) {
 					throw ErrorMessages.CreateError("500",  "The EntityName must be specified.");
@@ -164,13 +164,13 @@ internal class QueryProcessorBase {
 
 	protected internal static CData.Sql.ColumnInfo[] GetColumns2(OperationContext queryRow, string objectName) {
 		CData.Sql.ColumnInfo[] returnVar;
-		returnVar=AttributeFormatter.Q(queryRow, objectName);
+		returnVar=AttributeFormatter.GetTableColumns(queryRow, objectName);
 		return returnVar;
 	}
 
 	protected internal static TableSchema GetTable(OperationContext outputRow, string objectName) {
 		TableSchema returnVar;
-		returnVar=AttributeFormatter.P(outputRow, objectName);
+		returnVar=AttributeFormatter.GetTableSchema(outputRow, objectName);
 		return returnVar;
 	}
 
@@ -190,7 +190,7 @@ internal class QueryProcessorBase {
 		CData.Sql.SqlParser queryParser=(CData.Sql.SqlParser)Request.Get("query");
 		ItemList<string> crit=new ItemList<string>();
 		if (queryParser != null && queryParser.GetStatement() != null) {
-			crit=AttributeFormatter.Y("count", queryParser.GetStatement());
+			crit=AttributeFormatter.GetExtraInfoValues("count", queryParser.GetStatement());
 		}
 		
 		for (int i=0; i < Items.Q(); i++) {
@@ -203,22 +203,22 @@ internal class QueryProcessorBase {
 		Request.GetCurrentRow().SetDetached(true);
 		Request.GetCurrentRow().SetValues(reqNode.GetValues());
 		Request.GetCurrentRow().SetAttributes(reqNode.GetAttributes());
-		AttributeFormatter.t(crit, reqNode.Get("count"), Request.GetCurrentRow());
+		AttributeFormatter.SetCountValues(crit, reqNode.Get("count"), Request.GetCurrentRow());
 		Request.CommitRow();
 		if (ErrorSink != null) {
 			ItemList<CData.Sql.ColumnInfo> pseudoColumns=new ItemList<CData.Sql.ColumnInfo>();
 			pseudoColumns.Add(new CData.Sql.ColumnInfo("ErrorStatusElement", "ErrorStatusElement"));
-			AttributeFormatter.a(pseudoColumns.Y(), ErrorSink, Items);
+			AttributeFormatter.FillPseudoColumns(pseudoColumns.Y(), ErrorSink, Items);
 		}
 		
 	}
 
 	internal void SetBatchColumns(OperationContext outputRow, string tableName, string key) {
-		if (AttributeFormatter.Gd(AttributeFormatter.cl(Request), "inactiveids") != null) {
-			AttributeFormatter.e(AttributeFormatter.cl(Request), "inactiveids", (object)null);
+		if (AttributeFormatter.GetSharedValue(AttributeFormatter.GetSharedValues(Request), "inactiveids") != null) {
+			AttributeFormatter.SetSharedValue(AttributeFormatter.GetSharedValues(Request), "inactiveids", (object)null);
 		}
 		
-		TableSchema outputTableDefine=AttributeFormatter.P(outputRow, tableName);
+		TableSchema outputTableDefine=AttributeFormatter.GetTableSchema(outputRow, tableName);
 		ItemList<CData.Sql.ColumnInfo> pseudoColumns=new ItemList<CData.Sql.ColumnInfo>();
 		pseudoColumns.Add(new CData.Sql.ColumnInfo("BatchNumber", "BatchNumber"));
 		pseudoColumns.Add(new CData.Sql.ColumnInfo("ErrorStatusElement", "ErrorStatusElement"));
@@ -230,7 +230,7 @@ internal class QueryProcessorBase {
 			
 		}
 		
-		AttributeFormatter.a(pseudoColumns.Y(), ErrorSink, Items);
+		AttributeFormatter.FillPseudoColumns(pseudoColumns.Y(), ErrorSink, Items);
 	}
 
 //////////////////////////////////////////////////////////////////////

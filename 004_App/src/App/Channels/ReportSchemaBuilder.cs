@@ -298,14 +298,14 @@ namespace App.Channels {
         }
         int typeCode = ColumnTypeResolver.P(type);
         int[] typeInfo = ColumnTypeResolver.H(Connection, typeCode, null, null, false);
-        schema.RB(indent).RB("<attr name=\"").RB(EscapeValue(columnName, true)).RB("\" xs:type=\"").RB(type).RB("\"").RB(AttributeFormatter.t(typeCode, typeInfo[0], typeInfo[1], typeInfo[2])).RB(" readonly=\"true\" desc=\"A column for ").RB(EscapeValue(columnName, true)).RB(" containing ").RB(columnType).RB(" data.\"  ").RB("other:isNotAFilter").RB("=\"true\" />\r\n");
+        schema.RB(indent).RB("<attr name=\"").RB(EscapeValue(columnName, true)).RB("\" xs:type=\"").RB(type).RB("\"").RB(AttributeFormatter.FormatSizeAttributes(typeCode, typeInfo[0], typeInfo[1], typeInfo[2])).RB(" readonly=\"true\" desc=\"A column for ").RB(EscapeValue(columnName, true)).RB(" containing ").RB(columnType).RB(" data.\"  ").RB("other:isNotAFilter").RB("=\"true\" />\r\n");
 
         // if column can be an id, add it to our metadata.
         if (ValueHelper.EqualsIgnoreCase(columnName, "Transaction_Type") || ValueHelper.EqualsIgnoreCase(columnName, "Name") || ValueHelper.EqualsIgnoreCase(columnName, "Product_Service") || ValueHelper.EqualsIgnoreCase(columnName, "CustomerName") || ValueHelper.EqualsIgnoreCase(columnName, "Account")) {
           hasId = true;
           typeCode = ColumnTypeResolver.P("integer");
           typeInfo = ColumnTypeResolver.H(Connection, typeCode, null, null, false);
-          schema.RB(indent).RB("<attr name=\"").RB(EscapeValue(GetIdBaseName(columnName) + "_Id", true)).RB("\" xs:type=\"").RB("integer").RB("\"").RB(AttributeFormatter.t(typeCode, typeInfo[0], typeInfo[1], typeInfo[2])).RB(" readonly=\"true\" desc=\"A column for ").RB(EscapeValue(columnName + "_Id", true)).RB(" containing ").RB(columnType).RB(" data.\"  ").RB("other:isNotAFilter").RB("=\"true\" />\r\n");
+          schema.RB(indent).RB("<attr name=\"").RB(EscapeValue(GetIdBaseName(columnName) + "_Id", true)).RB("\" xs:type=\"").RB("integer").RB("\"").RB(AttributeFormatter.FormatSizeAttributes(typeCode, typeInfo[0], typeInfo[1], typeInfo[2])).RB(" readonly=\"true\" desc=\"A column for ").RB(EscapeValue(columnName + "_Id", true)).RB(" containing ").RB(columnType).RB(" data.\"  ").RB("other:isNotAFilter").RB("=\"true\" />\r\n");
         }
       }
 

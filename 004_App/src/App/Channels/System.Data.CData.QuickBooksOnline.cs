@@ -202,10 +202,10 @@ namespace App.Channels
 				Items.Clear();
 				// A direct delete takes the Id from the WHERE clause. If there is none, it uses
 				// the key column that ResolveDeleteOperation found.
-				string text8 = AttributeFormatter.Gx(parser.GetStatement().GetCriteria(), "Id");
+				string text8 = AttributeFormatter.GetCriteriaValue(parser.GetStatement().GetCriteria(), "Id");
 				if (ValueHelper.IsNullOrEmpty(text8) && !ValueHelper.IsNullOrEmpty(keyColumnName))
 				{
-					text8 = AttributeFormatter.Gx(parser.GetStatement().GetCriteria(), keyColumnName);
+					text8 = AttributeFormatter.GetCriteriaValue(parser.GetStatement().GetCriteria(), keyColumnName);
 				}
 				if (!ValueHelper.IsNullOrEmpty(text8))
 				{
@@ -241,7 +241,7 @@ namespace App.Channels
 			if (ObjectType.Equals("IPPTransaction") || ObjectType.Equals("IPPEntity"))
 			{
 				operationName = "qbippDeleteObject";
-				string text = AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "id");
+				string text = AttributeFormatter.GetCriteriaValue(Parser.GetStatement().GetCriteria(), "id");
 				if (isSubqueryDelete)
 				{
 					text = Parameters.Get("id");
@@ -251,7 +251,7 @@ namespace App.Channels
 					keyColumnName = GetKeyColumnName();
 					if (!ValueHelper.IsNullOrEmpty(keyColumnName))
 					{
-						text = AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), keyColumnName);
+						text = AttributeFormatter.GetCriteriaValue(Parser.GetStatement().GetCriteria(), keyColumnName);
 					}
 				}
 				// In a subquery delete this is checked for each row, so a row without an id stops
@@ -265,10 +265,10 @@ namespace App.Channels
 			{
 				operationName = "qbippUpdateObject";
 				string text2 = Parameters.Get("entityname");
-				Parameters.Set("id", isSubqueryDelete ? Parameters.Get(text2 + "id") : AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), text2 + "id"));
+				Parameters.Set("id", isSubqueryDelete ? Parameters.Get(text2 + "id") : AttributeFormatter.GetCriteriaValue(Parser.GetStatement().GetCriteria(), text2 + "id"));
 				if (!isSubqueryDelete)
 				{
-					Parameters.Set("lineid", AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "lineid"));
+					Parameters.Set("lineid", AttributeFormatter.GetCriteriaValue(Parser.GetStatement().GetCriteria(), "lineid"));
 				}
 				Parameters.Set("deleteelement", Parameters.Get("linekey"));
 			}
@@ -435,7 +435,7 @@ namespace App.Channels
 			string text6 = "";
 			Parser = (CData.Sql.SqlParser)context.Get("query");
 			tableName = Parser.GetStatement().GetTableName();
-			TableInfo = AttributeFormatter.Y(context, tableName, true);
+			TableInfo = AttributeFormatter.GetTableInfo(context, tableName, true);
 			for (int i = 0; i < TableInfo.ListExtraInfoNames().Length; i++)
 			{
 				Parameters.Set(ValueHelper.Replace(TableInfo.ListExtraInfoNames()[i], "other:", ""), TableInfo.GetExtraInfo(TableInfo.ListExtraInfoNames()[i]));
@@ -494,7 +494,7 @@ namespace App.Channels
 			Parameters.Set("PushType", "rows");
 			// A DateMacro is used only when neither StartDate nor EndDate is filtered; in that
 			// case any StartDate or EndDate values are not sent.
-			if (!ValueHelper.IsNullOrEmpty(AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "datemacro")) && ValueHelper.IsNullOrEmpty(AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "startdate")) && ValueHelper.IsNullOrEmpty(AttributeFormatter.Gx(Parser.GetStatement().GetCriteria(), "enddate")))
+			if (!ValueHelper.IsNullOrEmpty(AttributeFormatter.GetCriteriaValue(Parser.GetStatement().GetCriteria(), "datemacro")) && ValueHelper.IsNullOrEmpty(AttributeFormatter.GetCriteriaValue(Parser.GetStatement().GetCriteria(), "startdate")) && ValueHelper.IsNullOrEmpty(AttributeFormatter.GetCriteriaValue(Parser.GetStatement().GetCriteria(), "enddate")))
 			{
 				useDateMacro = true;
 			}
@@ -591,7 +591,7 @@ namespace App.Channels
 				ComparisonType @operator = sqlCriteria.GetOperator();
 				Bound column = new Bound();
 				Bound value = new Bound();
-				AttributeFormatter.E(sqlCriteria, column, value, schema, @operator, null);
+				AttributeFormatter.TryParseComparison(sqlCriteria, column, value, schema, @operator, null);
 				if (!IsFilterColumn(column.k))
 				{
 					return;

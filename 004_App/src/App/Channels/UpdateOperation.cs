@@ -191,23 +191,23 @@ namespace App.Channels
 					operationName = "qbippUpdateObject";
 					// If the criteria have no "id", the table's key column is tried next, provided
 					// it has a name.
-					string id = AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), "id");
+					string id = AttributeFormatter.GetCriteriaValue(base.Parser.GetStatement().GetCriteria(), "id");
 					if (ValueHelper.IsNullOrEmpty(id))
 					{
 						string keyColumn = this.GetKeyColumnName();
 						if (!ValueHelper.IsNullOrEmpty(keyColumn))
 						{
-							id = AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), keyColumn);
+							id = AttributeFormatter.GetCriteriaValue(base.Parser.GetStatement().GetCriteria(), keyColumn);
 						}
 					}
-					string entityId = AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), EntityName + "id");
-					string collectionId = AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), CollectionIdName);
+					string entityId = AttributeFormatter.GetCriteriaValue(base.Parser.GetStatement().GetCriteria(), EntityName + "id");
+					string collectionId = AttributeFormatter.GetCriteriaValue(base.Parser.GetStatement().GetCriteria(), CollectionIdName);
 					// A line item is addressed by "entityId|collectionId" only when both parts
 					// appear in the criteria.
 					if (ObjectType.Equals("IPPLineItem") && !ValueHelper.IsNullOrEmpty(collectionId) && !ValueHelper.IsNullOrEmpty(entityId))
 					{
 						id = entityId + "|" + collectionId;
-						lineIds.Add(AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), LineKey));
+						lineIds.Add(AttributeFormatter.GetCriteriaValue(base.Parser.GetStatement().GetCriteria(), LineKey));
 					}
 					Parameters.Set("id", id);
 					translator = new SqlQueryTranslator();
@@ -320,9 +320,9 @@ namespace App.Channels
 				{
 					// The "inactiveids" list on the request marks entities reported inactive;
 					// those get a failure row and are not passed through as successes.
-					if (AttributeFormatter.Gd(AttributeFormatter.cl(Request), "inactiveids") !=  null)
+					if (AttributeFormatter.GetSharedValue(AttributeFormatter.GetSharedValues(Request), "inactiveids") !=  null)
 					{
-						ItemList<string> inactiveIds = (ItemList<string>)AttributeFormatter.Gd(AttributeFormatter.cl(Request), "inactiveids");
+						ItemList<string> inactiveIds = (ItemList<string>)AttributeFormatter.GetSharedValue(AttributeFormatter.GetSharedValues(Request), "inactiveids");
 						if (ValueHelper.CG(inactiveIds, record.Get("id")))
 						{
 							DataRecord failure = ReportFactory.w();
@@ -364,7 +364,7 @@ namespace App.Channels
 			if (ObjectType.Equals("IPPTransaction") || ObjectType.Equals("IPPEntity"))
 			{
 				name = "qbippUpdateObject";
-				string id = isSelectUpdate ? Parameters.Get("id") : AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), "id");
+				string id = isSelectUpdate ? Parameters.Get("id") : AttributeFormatter.GetCriteriaValue(base.Parser.GetStatement().GetCriteria(), "id");
 				if (ValueHelper.IsNullOrEmpty(id))
 				{
 					throw ErrorMessages.CreateError("500", "Id must be specified to execute an update.");
@@ -376,10 +376,10 @@ namespace App.Channels
 				{
 					name = "qbippUpdateObject";
 					string entity = Parameters.Get("entityname");
-					Parameters.Set("id", isSelectUpdate ? Parameters.Get(entity + "id") : AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), entity + "id"));
+					Parameters.Set("id", isSelectUpdate ? Parameters.Get(entity + "id") : AttributeFormatter.GetCriteriaValue(base.Parser.GetStatement().GetCriteria(), entity + "id"));
 					if (!isSelectUpdate)
 					{
-						Parameters.Set("lineid", AttributeFormatter.Gx(base.Parser.GetStatement().GetCriteria(), "lineid"));
+						Parameters.Set("lineid", AttributeFormatter.GetCriteriaValue(base.Parser.GetStatement().GetCriteria(), "lineid"));
 					}
 					Parameters.Set("updateelement", Parameters.Get("linekey"));
 				}

@@ -836,7 +836,7 @@ namespace App.Channels {
       private LoggingException error;
 
       public ResponseCapture(OperationContext context, DataRecord record, IAuthHandler handler) {
-        Stream = new HttpRequest(record, AttributeFormatter.cN(context));
+        Stream = new HttpRequest(record, AttributeFormatter.GetRequestConnection(context));
         Parser = new RequestExecutor(Stream);
         Parser.b(this);
         this.listener = handler;

@@ -17,10 +17,6 @@ namespace App.Channels {
       return t == null ? null : t.Info;
     }
 
-    public static TableInfo Y(OperationContext context, string tableName, bool required) {
-      return GetTableInfo(context, tableName, required);
-    }
-
     /// <summary>The same through the connection (the query evaluator's Schema); catalog and schema are the connection's own.</summary>
     public static TableInfo GetTableInfo(IDataConnection connection, string catalog, string schema, string tableName, bool required, bool viewsOnly) {
       TableSchema t = required ? TableSchema.Get(connection, tableName) : TableSchema.Find(connection, tableName);
@@ -33,26 +29,14 @@ namespace App.Channels {
       return TableSchema.Get(connection, tableName);
     }
 
-    public static TableSchema a(IDataConnection connection, string catalog, string schema, string tableName) {
-      return GetEntityType(connection, tableName);
-    }
-
     /// <summary>A table's TableSchema through an operation's context; a LoggingException if there is none.</summary>
     public static TableSchema GetTableSchema(OperationContext context, string tableName) {
       return TableSchema.Get(context, tableName);
     }
 
-    public static TableSchema P(OperationContext context, string tableName) {
-      return GetTableSchema(context, tableName);
-    }
-
     /// <summary>A table's columns through an operation's context.</summary>
     public static ColumnInfo[] GetTableColumns(OperationContext context, string tableName) {
       return TableSchema.Get(context, tableName).GetColumns();
-    }
-
-    public static ColumnInfo[] Q(OperationContext context, string tableName) {
-      return GetTableColumns(context, tableName);
     }
 
     /// <summary>A table's columns through the connection.</summary>
@@ -97,7 +81,7 @@ namespace App.Channels {
     /// keys), empty where the row has no value, so that the rows written to the error handler's
     /// table all carry them.
     /// </summary>
-    public static void a(ColumnInfo[] pseudoColumns, ErrorHandler2 errorHandler, ColumnList<DataRecord> rows) {
+    public static void FillPseudoColumns(ColumnInfo[] pseudoColumns, ErrorHandler2 errorHandler, ColumnList<DataRecord> rows) {
       if (pseudoColumns == null || rows == null) return;
       for (int i = 0; i < rows.Count(); i++) {
         DataRecord row = rows.Get(i);
@@ -122,10 +106,6 @@ namespace App.Channels {
       }
     }
 
-    public static int Go(int dataType, int fallback) {
-      return ToColumnType(dataType, fallback);
-    }
-
     // ---- the values one operation leaves for another on the same connection (e.g. "inactiveids")
 
     static readonly ConditionalWeakTable<object, Dictionary<string, object>> stores = new ConditionalWeakTable<object, Dictionary<string, object>>();
@@ -136,18 +116,10 @@ namespace App.Channels {
       return stores.GetValue(owner, k => new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase));
     }
 
-    public static Dictionary<string, object> cl(OperationContext context) {
-      return GetSharedValues(context);
-    }
-
     /// <summary>A stored value, or null.</summary>
     public static object GetSharedValue(Dictionary<string, object> store, string name) {
       object value;
       lock (store) return store.TryGetValue(name, out value) ? value : null;
-    }
-
-    public static object Gd(Dictionary<string, object> store, string name) {
-      return GetSharedValue(store, name);
     }
 
     /// <summary>Stores a value; null removes it.</summary>
@@ -157,17 +129,9 @@ namespace App.Channels {
       }
     }
 
-    public static void e(Dictionary<string, object> store, string name, object value) {
-      SetSharedValue(store, name, value);
-    }
-
     /// <summary>The connection an operation's HTTP request takes its proxy, firewall and timeout settings from.</summary>
     public static IConnection GetRequestConnection(OperationContext context) {
       return context.Get("connection") as IConnection;
-    }
-
-    public static IConnection cN(OperationContext context) {
-      return GetRequestConnection(context);
     }
   }
 }

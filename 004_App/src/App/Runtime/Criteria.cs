@@ -1,13 +1,12 @@
 // The criteria side of AttributeFormatter: binding the two sides of a WHERE comparison to a schema column
 // and a value (Bound), reading "column = value" out of a WHERE, the COUNT columns of a select list.
-// The short names (E, Gx, Y, t) are the names other files call; each calls its clear twin.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
 using CData.Sql;
 
 namespace App.Channels {
-	/// <summary>A side of a comparison that AttributeFormatter.E binds (Bound).</summary>
+	/// <summary>A side of a comparison that AttributeFormatter.TryParseComparison binds (Bound).</summary>
 	internal partial interface IBoundTarget { }
 
 	/// <summary>
@@ -84,10 +83,6 @@ namespace App.Channels {
 			return left.Column != null && right.Kind != BoundKind.COLUMN;
 		}
 
-		public static bool E(SqlCriteria criteria, IBoundTarget left, IBoundTarget right, TableSchema schema, ComparisonType op, object context) {
-			return TryParseComparison(criteria, (Bound)left, (Bound)right, schema, op, context);
-		}
-
 		/// <summary>
 		/// Whether a comparison is in a column's "other:supportedoperators" list, e.g. "=,IN,<,>,<=,>=,LIKE"
 		/// (operators by symbol or by name, separated by commas or spaces).
@@ -122,10 +117,6 @@ namespace App.Channels {
 			return r.Evaluate().GetValueAsString(null);
 		}
 
-		public static string Gx(SqlExpression criteria, string columnName) {
-			return GetCriteriaValue(criteria, columnName);
-		}
-
 		/// <summary>The value an INSERT/UPDATE sets the named column to, or null.</summary>
 		public static string GetColumnValue(SqlCollection<SqlColumn> columns, string columnName) {
 			if (columns == null) return null;
@@ -146,18 +137,10 @@ namespace App.Channels {
 			return names;
 		}
 
-		public static ItemList<string> Y(string function, SqlStatement statement) {
-			return GetExtraInfoValues(function, statement);
-		}
-
 		/// <summary>Sets each COUNT column of the row to the count the service returned.</summary>
 		public static void SetCountValues(ItemList<string> countColumns, string count, DataRecord row) {
 			if (countColumns == null || count == null) return;
 			for (int i = 0; i < countColumns.Wd(); i++) row.Set(countColumns.Kn(i), count);
-		}
-
-		public static void t(ItemList<string> countColumns, string count, DataRecord row) {
-			SetCountValues(countColumns, count, row);
 		}
 
 		/// <summary>The size attributes of a schema column: columnsize, precision and scale where given (above 0).</summary>
@@ -167,10 +150,6 @@ namespace App.Channels {
 			if (precision > 0) s += " precision=\"" + precision.ToString(CultureInfo.InvariantCulture) + "\"";
 			if (scale > 0) s += " scale=\"" + scale.ToString(CultureInfo.InvariantCulture) + "\"";
 			return s;
-		}
-
-		public static string t(int dataType, int columnSize, int precision, int scale) {
-			return FormatSizeAttributes(dataType, columnSize, precision, scale);
 		}
 	}
 }
