@@ -50,7 +50,7 @@ namespace App.Channels {
         target = ToBase64;
       }
 
-      DataRecord record = this.Context.Rj();
+      DataRecord record = this.Context.GetInput();
       XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(this.Context, record);
       string query;
       query = ValueHelper.vi("SELECT * FROM Attachable WHERE Id = '" + (attachmentId ?? "").Replace("\\", "\\\\").Replace("'", "\\'") + "'").Replace("*", "%2A").Replace("%3d", "%3D");

@@ -22,7 +22,7 @@ namespace App.Channels {
         }
       }
       url = url + "/v3/company/" + ValueHelper.vi(this.Context.GetValue("realmId")) + "/cdc?entities=" + entityName + "&changedSince=" + ValueHelper.vi(lookBackTime).ToUpper();
-      XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(this.Context, context.Rj());
+      XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(this.Context, context.GetInput());
       try {
         string response;
         response = ExecuteWithContentType(capture, "GET", url, null, null, null, TokenRequired, "application/json");

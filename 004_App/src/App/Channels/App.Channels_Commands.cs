@@ -16,7 +16,7 @@ namespace App.Channels {
         public void Execute(OperationContext context) { 
             DataRecord record = ReportFactory.w();
 
-            ValueHelper.vU(context.Rj(), record, false);
+            ValueHelper.vU(context.GetInput(), record, false);
 
             // Setting this flag makes the inner UpdateEntityCommand do the update itself on the
             // second call, rather than wrapping itself in another RecordCounterHandler.
@@ -103,7 +103,7 @@ namespace App.Channels {
     		Context=p;
     		ResponseCapture capture=new ResponseCapture (
     				Context,
-    				Context.Rj());
+    				Context.GetInput());
     		try {
     			Reconnect(capture);
     		} finally {
@@ -190,7 +190,7 @@ namespace App.Channels {
     		
     		ResponseCapture capture=new ResponseCapture (
     				Context,
-    				Context.Rj());
+    				Context.GetInput());
     		try {
     			
     			// The sandbox host is picked first, and a non-empty CustomBaseURL then replaces
@@ -252,7 +252,7 @@ namespace App.Channels {
     			this.Context=context;
     			ResponseCapture capture=new ResponseCapture (
     					context,
-    					context.Rj());
+    					context.GetInput());
     			batchOperation=ValueHelper.EqualsIgnoreCase(context.GetValue("isBatchOperation"),"true");
     			try {
     				// The query-then-batch path is taken only when isNormalUpdate and IsInsert are
@@ -262,7 +262,7 @@ namespace App.Channels {
     						context.GetValue("isNormalUpdate"),false) && !ValueHelper.ToBool(
     						context.GetValue("IsInsert"),false) && ValueHelper.IsNullOrEmpty(
     						context.GetValue("isDelete"))) {
-    					QueryAndUpdate(capture,context,null,context.Rj());
+    					QueryAndUpdate(capture,context,null,context.GetInput());
     				} else {
     					UpdateEntity(capture);
     				}
@@ -275,13 +275,13 @@ namespace App.Channels {
     		// for each returned record.
     		context.RunInline(
     				new RecordCounterHandler(this),
-    				context.Rj());
+    				context.GetInput());
     		}
     	}
     	public void UpdateEntity(ResponseCapture capture) {
     		String result="";
     
-    		Parameters=Context.Rj();
+    		Parameters=Context.GetInput();
     
     		Configure(true);
     
@@ -680,7 +680,7 @@ namespace App.Channels {
     			false,
     			"multipart/form-data",Boundary);
     			
-    		ResponseCapture users=new ResponseCapture (Context,Context.Rj());
+    		ResponseCapture users=new ResponseCapture (Context,Context.GetInput());
     		users.Stream.TS(uploadUri);
     		users.Stream.wv( Content_Type );
     		users.Parser.Y(strContentBuilder.s());
@@ -776,7 +776,7 @@ namespace App.Channels {
     		Context=p;
     		ResponseCapture capture=new ResponseCapture (
     				Context,
-    				Context.Rj());
+    				Context.GetInput());
     		try {
     			String baseApiURI=ValueHelper.ToBool(Context.GetValue("usesandbox"),false)?
     					"https://sandbox-quickbooks.api.intuit.com":

@@ -16,8 +16,8 @@ namespace App.Channels {
 
       this.Context = context;
       this.Parameters = context.CreateRecord();
-      ValueHelper.vU(context.Rj(), this.Parameters, false);
-      XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(this.Context, this.Context.Rj());
+      ValueHelper.vU(context.GetInput(), this.Parameters, false);
+      XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(this.Context, this.Context.GetInput());
       this.isBatchOperation = ValueHelper.EqualsIgnoreCase(Parameters.Get("isBatchOperation"), "true");
       try {
         DeleteEntity(capture, context, this.Parameters, false);

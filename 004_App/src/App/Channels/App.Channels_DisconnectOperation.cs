@@ -8,7 +8,7 @@ namespace App.Channels {
     public void Execute(OperationContext context) {
       this.Context = context;
 
-      XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(Context, Context.Rj());
+      XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(Context, Context.GetInput());
       try {
         try {
           Disconnect(capture);

@@ -61,7 +61,7 @@ namespace App.Channels {
         target = ToBase64;
       }
 
-      DataRecord record = this.Context.Rj();
+      DataRecord record = this.Context.GetInput();
       XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(this.Context, record);
       string url;
       url = baseUrl + txnType + "/" + txnId + "/pdf";

@@ -12,13 +12,13 @@ namespace App.Channels {
       bool fromRecordCounter;
       fromRecordCounter = ValueHelper.ToBool(Context.GetValue("FROMRECORDCOUNTER"), false);
       if (!fromRecordCounter) {
-        Context.RunInline(new RecordCounterHandler(this), Context.Rj());
+        Context.RunInline(new RecordCounterHandler(this), Context.GetInput());
         return;
       }
 
       this.Parameters = context.CreateRecord();
-      ValueHelper.vU(context.Rj(), this.Parameters, false);
-      XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(Context, Context.Rj());
+      ValueHelper.vU(context.GetInput(), this.Parameters, false);
+      XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(Context, Context.GetInput());
       this.isBatchOperation = ValueHelper.EqualsIgnoreCase(Parameters.Get("isBatchOperation"), "true");
       try {
         ProcessResponse(capture);

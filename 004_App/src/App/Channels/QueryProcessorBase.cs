@@ -28,7 +28,7 @@ internal class QueryProcessorBase {
 	protected internal void Initialize(OperationContext outputRow) {
 		Request=outputRow;
 		Parameters=outputRow.CreateRecord();
-		ValueHelper.vU(outputRow.Rj(), Parameters, false);
+		ValueHelper.vU(outputRow.GetInput(), Parameters, false);
 		ValueHelper.K(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths, FaultPaths.ErrorMessagePaths, FaultPaths.ThrottleErrorCodes, "CONTAINS");
 		Connection=(IConnection)outputRow.Get("connection");
 		OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, Connection);

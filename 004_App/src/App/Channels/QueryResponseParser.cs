@@ -111,7 +111,7 @@ namespace App.Channels
     }
     
     public void BeginParse(String root, String row, String xml) {
-      isBatch = ValueHelper.ToBool(base.Context.Rj().Get("isBatchOperation"), false);
+      isBatch = ValueHelper.ToBool(base.Context.GetInput().Get("isBatchOperation"), false);
       this.StartParsing(root, row);
       this.SetXmlInput(xml);
       bool skip = !isBatch;

@@ -16,7 +16,7 @@ namespace App.Channels
 		{
 			Context = context;
 			isCustomerBalanceDetail = ValueHelper.EqualsIgnoreCase(Context.GetValue("reporttype"), "CustomerBalancedetail");
-			XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(Context, Context.Rj());
+			XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(Context, Context.GetInput());
 			try
 			{
 				RetrieveReport(capture);

@@ -369,7 +369,7 @@ namespace App.Channels
 			string text = context.GetValue("operationname");
 			Parameters = context.CreateRecord();
 			ValueHelper.SetFaultPaths(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
-			ValueHelper.vU(context.Rj(), Parameters, false);
+			ValueHelper.vU(context.GetInput(), Parameters, false);
 			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, (IConnection)context.Get("connection"));
 			// If no scope is given, the accounting scope is used.
 			if (ValueHelper.IsNullOrEmpty(Parameters.Get("scope")))
@@ -682,7 +682,7 @@ namespace App.Channels
 			Request = context;
 			Parameters = context.CreateRecord();
 			ValueHelper.SetFaultPaths(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
-			ValueHelper.vU(context.Rj(), Parameters, false);
+			ValueHelper.vU(context.GetInput(), Parameters, false);
 			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, (IConnection)context.Get("connection"));
 			string text = context.GetValue("operationname");
 			Items.Clear();

@@ -16,7 +16,7 @@
 //   context.Run(operation);                                    // operation.Execute(context)
 //   List<DataRecord> rows = context.GetOutputRows();           // every row the operation emitted
 //
-// An operation reads its inputs with GetValue (the input record: Rj/GetParameters), its objects
+// An operation reads its inputs with GetValue (the input record: GetInput/GetParameters), its objects
 // with Get, fills the current output row (GetCurrentRow, SetAttribute) and emits it with CommitRow;
 // after each emit the current row starts empty again (no names, no values). One operation runs another through the
 // BatchSink members: ExecuteNext (the other's rows go to an IBatchContext, one ProcessRecord call a
@@ -120,8 +120,6 @@ namespace App.Channels {
     public DataRecord GetParameters() { return input; }
 
     public DataRecord GetInput() { return input; }
-
-    public DataRecord Rj() { return input; }
 
     /// <summary>An input value (the first when it has several), or null.</summary>
     public string GetValue(string name) { return input.Get(name); }

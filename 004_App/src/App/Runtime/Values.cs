@@ -428,7 +428,7 @@ namespace App.Channels
 		/// <summary>Writes the context's input values to the debug trace.</summary>
 		public static void wL(OperationContext context, string label)
 		{
-			DataRecord input = context == null ? null : context.Rj();
+			DataRecord input = context == null ? null : context.GetInput();
 			StringBuilder sb = new StringBuilder(label ?? "input");
 			if (input != null) {
 				foreach (string name in input.GetNames()) {
