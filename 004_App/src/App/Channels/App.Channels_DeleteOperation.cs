@@ -10,7 +10,7 @@ namespace App.Channels {
       bool fromRecordCounter;
       fromRecordCounter = ValueHelper.ToBool(context.GetValue("FROMRECORDCOUNTER"), false);
       if (!fromRecordCounter) {
-        context.xH(new RecordCounterHandler(this));
+        context.RunInlineOnOwnInput(new RecordCounterHandler(this));
         return;
       }
 

@@ -20,7 +20,7 @@
 // with Get, fills the current output row (GetCurrentRow, SetAttribute) and emits it with CommitRow;
 // after each emit the current row starts empty again (no names, no values). One operation runs another through the
 // BatchSink members: ExecuteNext (the other's rows go to an IBatchContext, one ProcessRecord call a
-// row, while it runs), ExecuteDirect/xH (its rows are emitted as this operation's own) and
+// row, while it runs), ExecuteDirect/RunInlineOnOwnInput (its rows are emitted as this operation's own) and
 // ExecuteSubquery (its rows are returned). A sub-operation sees the objects and properties of the
 // context it was started from, and the given record as its input. Complete ends an operation with
 // a message (GetMessages on the outermost context) and emits the outputs set before it.
@@ -188,7 +188,7 @@ namespace App.Channels {
     public DataRecord[] ExecuteSubquery(IExecutable operation, DataRecord parameters) { return RunAndCollect(operation, parameters); }
 
     /// <summary>Runs the operation with this context's own input; its rows are emitted as this context's.</summary>
-    public void xH(IExecutable operation) { RunInline(operation, input); }
+    public void RunInlineOnOwnInput(IExecutable operation) { RunInline(operation, input); }
   }
 
   /// <summary>
