@@ -53,7 +53,7 @@ namespace App.Channels {
       DataRecord record = this.Context.GetInput();
       XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(this.Context, record);
       string query;
-      query = ValueHelper.vi("SELECT * FROM Attachable WHERE Id = '" + (attachmentId ?? "").Replace("\\", "\\\\").Replace("'", "\\'") + "'").Replace("*", "%2A").Replace("%3d", "%3D");
+      query = ValueHelper.UrlEncode("SELECT * FROM Attachable WHERE Id = '" + (attachmentId ?? "").Replace("\\", "\\\\").Replace("'", "\\'") + "'").Replace("*", "%2A").Replace("%3d", "%3D");
       string url;
       url = baseUrl + "/query?query=" + query;
 
@@ -79,7 +79,7 @@ namespace App.Channels {
         if (ValueHelper.IsNullOrEmpty(this.note)) {
           throw new LoggingException("404", "Note not found in AttachmentId: " + attachmentId);
         }
-        data = ValueHelper.UY(this.note);
+        data = ValueHelper.GetUtf8Bytes(this.note);
         fileName = attachmentId + "_Note.txt";
 
         if (target == ToStream) {
@@ -114,7 +114,7 @@ namespace App.Channels {
         }
         ReportFileWriter.N(this.Context, data, filePath, 2);
       } else if (target == ToBase64) {
-        this.Context.SetAttribute("Base64EncodedData", ValueHelper.Ug(data));
+        this.Context.SetAttribute("Base64EncodedData", ValueHelper.ToBase64(data));
       }
 
       this.Context.SetAttribute("FileName", this.fileName);

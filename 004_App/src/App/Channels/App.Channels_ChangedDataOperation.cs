@@ -21,7 +21,7 @@ namespace App.Channels {
           url = "https://sandbox-quickbooks.api.intuit.com";
         }
       }
-      url = url + "/v3/company/" + ValueHelper.vi(this.Context.GetValue("realmId")) + "/cdc?entities=" + entityName + "&changedSince=" + ValueHelper.vi(lookBackTime).ToUpper();
+      url = url + "/v3/company/" + ValueHelper.UrlEncode(this.Context.GetValue("realmId")) + "/cdc?entities=" + entityName + "&changedSince=" + ValueHelper.UrlEncode(lookBackTime).ToUpper();
       XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(this.Context, context.GetInput());
       try {
         string response;

@@ -57,7 +57,7 @@ namespace App.Channels {
                 // failed write is swallowed so the remaining records are still emitted.
                 if (!ValueHelper.IsNullOrEmpty(context.GetValue("logfile")) && (ValueHelper.ToInt(context.GetValue("verbosity"), 1) >= 3)) {
                     try {
-                        ValueHelper.k(context, ValueHelper.UY(builder.ToString()), context.GetValue("logfile"), false, true);
+                        ValueHelper.k(context, ValueHelper.GetUtf8Bytes(builder.ToString()), context.GetValue("logfile"), false, true);
                     } catch (Exception) { }
                 }
 
@@ -201,7 +201,7 @@ namespace App.Channels {
     					
     			baseApiURI = ValueHelper.IsNullOrEmpty( Context.GetValue("CustomBaseURL") ) ? baseApiURI : Context.GetValue("CustomBaseURL");
     					
-    			baseApiURI+=ValueHelper.yZ(
+    			baseApiURI+=ValueHelper.FormatInvariant(
     					"/v3/company/{0}/invoice/{1}/send",
     					Context.GetValue("realmid"),Context.GetValue("InvoiceId"));
     					
@@ -295,18 +295,18 @@ namespace App.Channels {
     			baseApiUri="https://sandbox-quickbooks.api.intuit.com";
     		}
     				
-    		String entityName=ValueHelper.wJ(
+    		String entityName=ValueHelper.RequireValue(
     				Context.GetValue("entityname"),
     				"EntityName is required for this operation.");
     				
-    		String entityId=ValueHelper.wJ(
+    		String entityId=ValueHelper.RequireValue(
     				Context.GetValue("id"),
     				"Id is required for this operation.");
     				
     		String uri=baseApiUri+"/v3/company/"+
-    				ValueHelper.vi(Context.GetValue("realmid"))+"/"+
+    				ValueHelper.UrlEncode(Context.GetValue("realmid"))+"/"+
     				entityName.ToLower()+"/"+
-    				ValueHelper.vf(entityId);
+    				ValueHelper.EscapeXml(entityId);
     		// If the caller gives no minorversion, "8" is sent. The same table is reused for the
     		// POST below.
     		qoParams.M("minorversion",
@@ -320,7 +320,7 @@ namespace App.Channels {
     					"",
     					TokenRequired);
     		} catch (Exception cx) {
-    			throw new OperationNotFoundException (ValueHelper.Uw(cx));
+    			throw new OperationNotFoundException (ValueHelper.GetMessage(cx));
     		}
     		InvoiceResponseParser rdr=new InvoiceResponseParser (Context);
     		rdr.Parse("/IntuitResponse",entityName,result);
@@ -338,7 +338,7 @@ namespace App.Channels {
     		
     		// For these entity types, an inactive record is rejected unless the caller also sets
     		// the property Active to "true" (see IsInactive).
-    		if(ValueHelper.Ci(accountPropertiesAry,entityName) && IsInactive(
+    		if(ValueHelper.InArrayIgnoreCase(accountPropertiesAry,entityName) && IsInactive(
     				rdr.GetEntities(),entityName)) {
     			throw ErrorMessages.CreateError ("400",
     					"Inactive {0} can be updated when Active property set to true along with other properties.",
@@ -346,7 +346,7 @@ namespace App.Channels {
     		}
     		
     		uri=baseApiUri+"/v3/company/"+
-    				ValueHelper.vi(Context.GetValue("realmid"))+"/"+
+    				ValueHelper.UrlEncode(Context.GetValue("realmid"))+"/"+
     				entityName.ToLower();
     		
     		String postData="";    		
@@ -398,17 +398,17 @@ namespace App.Channels {
     			qbUri="https://sandbox-quickbooks.api.intuit.com";
     		}
     				
-    		String entityName=ValueHelper.wJ(
+    		String entityName=ValueHelper.RequireValue(
     				Parameters.Get("entityname"),
     				"EntityName is required for this operation.");
     				
     		
     		requestUri=qbUri+"/v3/company/"+
-    				ValueHelper.vi(Parameters.Get("realmid"))+"/query";
+    				ValueHelper.UrlEncode(Parameters.Get("realmid"))+"/query";
     		
 			// The query text is passed to the service as the "query" parameter of the /query
 			// endpoint.
-			String qoQueryStr=ValueHelper.vB(Parameters.Get("query"));
+			String qoQueryStr=ValueHelper.EscapeDataString(Parameters.Get("query"));
 
     		qoParams.M("query",qoQueryStr);
     		qoParams.M("minorversion",
@@ -428,7 +428,7 @@ namespace App.Channels {
     			}
     		} catch (Exception cd) {
     			if(!batchOperation) {
-    				throw new OperationNotFoundException (ValueHelper.Uw(cd));
+    				throw new OperationNotFoundException (ValueHelper.GetMessage(cd));
     			}
     		}
     		
@@ -438,7 +438,7 @@ namespace App.Channels {
     		rdr.Parse("/IntuitResponse","QueryResponse",result);
     		
     		requestUri=qbUri+"/v3/company/"+
-    				ValueHelper.vi(Parameters.Get("realmid"))+"/"+
+    				ValueHelper.UrlEncode(Parameters.Get("realmid"))+"/"+
     				entityName.ToLower();
     		
     		postData="";
@@ -596,7 +596,7 @@ namespace App.Channels {
     		// The content can come from a stream set on the context, a FilePath, or FileData.
     		StreamTarget attachment=(StreamTarget)p.Get("stream:content");
     		String realmId=Context.GetValue("realmid");
-    		String uploadUri=ValueHelper.yZ("{0}/v3/company/{1}/upload",baseApiURI,realmId);
+    		String uploadUri=ValueHelper.FormatInvariant("{0}/v3/company/{1}/upload",baseApiURI,realmId);
     		String filePath=Context.GetValue("FilePath");
     		String fileName=Context.GetValue("FileName");
     		
@@ -621,7 +621,7 @@ namespace App.Channels {
 					try {
 						fileName=ValueHelper.k(filePath);
 					} catch(IOException ioex) {
-						throw new LoggingException ("500", ValueHelper.Uw(ioex));
+						throw new LoggingException ("500", ValueHelper.GetMessage(ioex));
 					}
     			}
     		} else if(attachment != null) {
@@ -634,8 +634,8 @@ namespace App.Channels {
     		
     		// When the connection property HTTPTestFile is set, the fixed boundary is used so the
     		// request body is repeatable. Otherwise a new one is generated.
-    		String Boundary=ValueHelper.wa("{0}:N",ValueHelper.IsNullOrEmpty(httpProcessor.GetConnectionProperty("HTTPTestFile"))?
-    				ValueHelper.SC() : "WUlKV_AtI1-uGU0dtt-ebGl0zL9pZudYnaI8t2g");
+    		String Boundary=ValueHelper.FormatInvariant("{0}:N",ValueHelper.IsNullOrEmpty(httpProcessor.GetConnectionProperty("HTTPTestFile"))?
+    				ValueHelper.NewToken() : "WUlKV_AtI1-uGU0dtt-ebGl0zL9pZudYnaI8t2g");
     				
     		String Content_Type="multipart/form-data; boundary=" + Boundary;
     		
@@ -661,7 +661,7 @@ namespace App.Channels {
     		pref.v("form-data");
     		pref.g("file_metadata_0");
     		pref.i("application/xml; charset=UTF-8");
-    		pref.l(ValueHelper.UY(qoQueryData.ToString()));
+    		pref.l(ValueHelper.GetUtf8Bytes(qoQueryData.ToString()));
     		pref.D(3);
     
     		sR filePart=new sR ();
@@ -857,7 +857,7 @@ namespace App.Channels {
     			if(exception is LoggingException) {
     				throw (LoggingException)exception;
     			} else {
-    				throw new LoggingException ("xml",ValueHelper.Uw(exception));
+    				throw new LoggingException ("xml",ValueHelper.GetMessage(exception));
     			}
     		}
     	}

@@ -50,12 +50,12 @@ namespace App.Channels {
         }
       }
 
-      string entityName = ValueHelper.wJ(this.Parameters.Get("entityname"), "EntityName is required for this operation.");
-      string id = ValueHelper.wJ(this.Parameters.Get("id"), "Id is required for this operation.");
+      string entityName = ValueHelper.RequireValue(this.Parameters.Get("entityname"), "EntityName is required for this operation.");
+      string id = ValueHelper.RequireValue(this.Parameters.Get("id"), "Id is required for this operation.");
 
       // build url
       string url;
-      url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Get("realmid")) + "/" + entityName.ToLower() + "/" + ValueHelper.vf(id);
+      url = baseUrl + "/v3/company/" + ValueHelper.UrlEncode(this.Parameters.Get("realmid")) + "/" + entityName.ToLower() + "/" + ValueHelper.EscapeXml(id);
 
       query.M("minorversion", ValueHelper.Coalesce(this.Parameters.Get("minorversion"), "8"));
 
@@ -87,14 +87,14 @@ namespace App.Channels {
           }
         } catch (Exception ex) {
           if (bodyOnly) {
-            return ValueHelper.Uw(ex) + " ErrorBatchDelete";
+            return ValueHelper.GetMessage(ex) + " ErrorBatchDelete";
           }
-          throw new OperationNotFoundException(ValueHelper.Uw(ex));
+          throw new OperationNotFoundException(ValueHelper.GetMessage(ex));
         }
       } else if (!this.isBatchOperation) {
         requestBody = "<" + entityName + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n" +
-          "  <Id>" + ValueHelper.vf(id) + "</Id>\r\n" +
-          "  <SyncToken>" + ValueHelper.vf(Parameters.Get("synctoken")) + "</SyncToken>\r\n" +
+          "  <Id>" + ValueHelper.EscapeXml(id) + "</Id>\r\n" +
+          "  <SyncToken>" + ValueHelper.EscapeXml(Parameters.Get("synctoken")) + "</SyncToken>\r\n" +
           "</" + entityName + ">\r\n";
         if (bodyOnly) {
           return requestBody;
@@ -103,7 +103,7 @@ namespace App.Channels {
 
       query.M("operation", "delete");
 
-      url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Get("realmid")) + "/" + entityName.ToLower();
+      url = baseUrl + "/v3/company/" + ValueHelper.UrlEncode(this.Parameters.Get("realmid")) + "/" + entityName.ToLower();
 
       capture.Stream.wv("application/xml");
       Sender.gf("application/xml");

@@ -13,7 +13,7 @@ namespace App.Channels {
         try {
           Disconnect(capture);
         } catch (Exception ex) {
-          if (ValueHelper.Uw(ex).Contains("400")) { // For disconnect operation only
+          if (ValueHelper.GetMessage(ex).Contains("400")) { // For disconnect operation only
             ILogger logger = ((IConnection)Context.Get("connection")).GetLogger();
             if (logger != null) {
               logger.LogException(2, "300", ex);
@@ -21,7 +21,7 @@ namespace App.Channels {
             Context.SetAttribute("success", "false");
             Context.CommitRow();
           } else {
-            throw new OperationNotFoundException(ValueHelper.Uw(ex));
+            throw new OperationNotFoundException(ValueHelper.GetMessage(ex));
           }
         }
       } finally {
@@ -53,7 +53,7 @@ namespace App.Channels {
             throw new OperationNotFoundException(errorResponse.b());
           }
         } catch (Exception ex) {
-          if (!ValueHelper.Uw(ex).Contains("OAuth Token rejected")) {
+          if (!ValueHelper.GetMessage(ex).Contains("OAuth Token rejected")) {
             throw new OperationNotFoundException(ex);
           }
         }

@@ -87,7 +87,7 @@ namespace App.Channels {
         ReportFileWriter.N(this.Context, capture.GetBytes(), filePath, 2);
         this.Context.SetAttribute("pdffile", filePath);
       } else if (target == ToBase64) {
-        this.Context.SetAttribute("Base64EncodedData", ValueHelper.Ug(capture.GetBytes()));
+        this.Context.SetAttribute("Base64EncodedData", ValueHelper.ToBase64(capture.GetBytes()));
       }
 
       this.Context.SetAttribute("result", "Success");

@@ -20,7 +20,7 @@ namespace App.Channels {
 
       AttributeTable parameters = new AttributeTable();
 
-      string entityName = ValueHelper.wJ(this.Context.GetValue("entityname"), "EntityName is required for this operation.");
+      string entityName = ValueHelper.RequireValue(this.Context.GetValue("entityname"), "EntityName is required for this operation.");
 
       string format = "xml";
 
@@ -46,7 +46,7 @@ namespace App.Channels {
           rowXPath = "/EntitlementsResponse/Thresholds/threshold";
         }
 
-        url = "https://qbo.sbfinance.intuit.com/manage/entitlements/v3/" + ValueHelper.vi(this.Context.GetValue("realmid"));
+        url = "https://qbo.sbfinance.intuit.com/manage/entitlements/v3/" + ValueHelper.UrlEncode(this.Context.GetValue("realmid"));
         if (!ValueHelper.IsNullOrEmpty(this.Context.GetValue("usesandbox"))) {
           bool useSandbox;
           useSandbox = ValueHelper.ToBool(this.Context.GetValue("usesandbox"), false);
@@ -64,8 +64,8 @@ namespace App.Channels {
           }
         }
 
-        url = url + "/v3/company/" + ValueHelper.vi(this.Context.GetValue("realmid")) + "/query";
-        query = ValueHelper.vB(this.Context.GetValue("query"));
+        url = url + "/v3/company/" + ValueHelper.UrlEncode(this.Context.GetValue("realmid")) + "/query";
+        query = ValueHelper.EscapeDataString(this.Context.GetValue("query"));
 
         parameters.M("query", query);
         string minorVersion = ValueHelper.Coalesce(this.Context.GetValue("minorversion"), "8");

@@ -41,7 +41,7 @@ namespace App.Channels {
 
       // build url
       string url;
-      url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Get("realmid")) + "/taxservice/taxcode";
+      url = baseUrl + "/v3/company/" + ValueHelper.UrlEncode(this.Parameters.Get("realmid")) + "/taxservice/taxcode";
       query.M("minorversion", ValueHelper.Coalesce(this.Parameters.Get("minorversion"), "8"));
       string result;
       result = ExecuteWithContentType(capture, "POST", url, query, this.Parameters.Get("qbedition"), BuildBody(), true, "application/json");

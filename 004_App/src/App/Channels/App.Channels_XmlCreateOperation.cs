@@ -67,7 +67,7 @@ namespace App.Channels {
 
       // build url
       string url;
-      url = baseUrl + "/v3/company/" + ValueHelper.vi(this.Parameters.Get("realmid")) + "/" + this.Parameters.Get("entityname").ToLower();
+      url = baseUrl + "/v3/company/" + ValueHelper.UrlEncode(this.Parameters.Get("realmid")) + "/" + this.Parameters.Get("entityname").ToLower();
       query.M("minorversion", ValueHelper.Coalesce(this.Context.GetValue("minorversion"), "8"));
 
       if (this.isBatchOperation) { // batch operation

@@ -43,7 +43,7 @@ namespace App.Channels {
         
         public virtual void SetModuleFilter(string path) {
             // Kept locally for IsEnabled and forwarded to the target as the raw string.
-            this.ModuleFilter = App.Channels.ValueHelper.kA(path, true, ';');
+            this.ModuleFilter = App.Channels.ValueHelper.SplitParts(path, true, ';');
             if ((this.Target != null)) {
                 this.Target.M(path);
             }
@@ -71,7 +71,7 @@ namespace App.Channels {
             if ((((this.ModuleFilter != null) 
                         && (this.ModuleFilter.Length > 0)) 
                         && (module != null))) {
-                if ((App.Channels.ValueHelper.Ci(this.ModuleFilter, module.Name()) == false)) {
+                if ((App.Channels.ValueHelper.InArrayIgnoreCase(this.ModuleFilter, module.Name()) == false)) {
                     return false;
                 }
             }
@@ -188,9 +188,9 @@ namespace App.Channels {
             }
             try {
                 exceptionname = ex.GetType().FullName;
-                // Layout: the ValueHelper.Uw text, the exception's full type name, then the stack
+                // Layout: the ValueHelper.GetMessage text, the exception's full type name, then the stack
                 // traces.
-                this.Log(level, module, (App.Channels.ValueHelper.Uw(ex) + ("\r\n" 
+                this.Log(level, module, (App.Channels.ValueHelper.GetMessage(ex) + ("\r\n" 
                                 + (exceptionname + ("\r\n" + this.GetExceptionText(ex))))));
             }
             catch(System.Exception ex1) {

@@ -377,7 +377,7 @@ internal class QueryProcessorBase {
 				}
 				
 			}catch(Exception e){
-				throw new LoggingException("500", ValueHelper.Uw(e));
+				throw new LoggingException("500", ValueHelper.GetMessage(e));
 			}
 		}
 

@@ -136,7 +136,7 @@ namespace App.Channels
         if (!skip) {
           throw (LoggingException)error;
         }
-        throw new LoggingException("xml", ValueHelper.Uw(error));
+        throw new LoggingException("xml", ValueHelper.GetMessage(error));
       }
       skip = rowWritten || (rowCount >= this.limit && this.limit >= 1 || maxResults != chunkSize);
       if (!skip) {

@@ -26,7 +26,7 @@ namespace App.Channels
       if (!ValueHelper.IsNullOrEmpty(scope)) {
         authParams.M("scope", scope);
       }
-      authParams.M("state", ValueHelper.Coalesce(Settings.Get("state"), ValueHelper.SC()));
+      authParams.M("state", ValueHelper.Coalesce(Settings.Get("state"), ValueHelper.NewToken()));
       this.gt(authParams);
       if (!ValueHelper.IsNullOrEmpty(Settings.Get("auth_url"))) {
         this.i(Settings.Get("auth_url"));
@@ -63,7 +63,7 @@ namespace App.Channels
       if (!ValueHelper.IsNullOrEmpty(scope)) {
         authParams.M("scope", scope);
       }
-      authParams.M("state", ValueHelper.Coalesce(context.GetValue("state"), ValueHelper.SC()));
+      authParams.M("state", ValueHelper.Coalesce(context.GetValue("state"), ValueHelper.NewToken()));
       this.gt(authParams);
       if (!ValueHelper.IsNullOrEmpty(context.GetValue("auth_url"))) {
         this.i(context.GetValue("auth_url"));

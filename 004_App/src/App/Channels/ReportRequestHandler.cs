@@ -50,185 +50,185 @@ namespace App.Channels
 			int index;
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Account")))
 			{
-				parameters.M("account", ValueHelper.vB(Context.GetValue("Account")));
+				parameters.M("account", ValueHelper.EscapeDataString(Context.GetValue("Account")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("AccountType")))
 			{
-				parameters.M("account_type", ValueHelper.vB(Context.GetValue("AccountType")));
+				parameters.M("account_type", ValueHelper.EscapeDataString(Context.GetValue("AccountType")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("AccountingMethod")))
 			{
-				parameters.M("accounting_method", ValueHelper.vB(Context.GetValue("AccountingMethod")));
+				parameters.M("accounting_method", ValueHelper.EscapeDataString(Context.GetValue("AccountingMethod")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("AgingMethod")))
 			{
-				parameters.M("aging_method", ValueHelper.vB(Context.GetValue("AgingMethod")));
+				parameters.M("aging_method", ValueHelper.EscapeDataString(Context.GetValue("AgingMethod")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("AgingPeriod")))
 			{
-				parameters.M("aging_period", ValueHelper.vB(Context.GetValue("AgingPeriod")));
+				parameters.M("aging_period", ValueHelper.EscapeDataString(Context.GetValue("AgingPeriod")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("APPaid")))
 			{
-				parameters.M("appaid", ValueHelper.vB(Context.GetValue("APPaid")));
+				parameters.M("appaid", ValueHelper.EscapeDataString(Context.GetValue("APPaid")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("ARPaid")))
 			{
-				parameters.M("arpaid", ValueHelper.vB(Context.GetValue("ARPaid")));
+				parameters.M("arpaid", ValueHelper.EscapeDataString(Context.GetValue("ARPaid")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("BothAmount")))
 			{
-				parameters.M("bothamount", ValueHelper.vB(Context.GetValue("BothAmount")));
+				parameters.M("bothamount", ValueHelper.EscapeDataString(Context.GetValue("BothAmount")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Class")))
 			{
-				parameters.M("class", ValueHelper.vB(Context.GetValue("Class")));
+				parameters.M("class", ValueHelper.EscapeDataString(Context.GetValue("Class")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Cleared")))
 			{
-				parameters.M("cleared", ValueHelper.vB(Context.GetValue("Cleared")));
+				parameters.M("cleared", ValueHelper.EscapeDataString(Context.GetValue("Cleared")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Columns")))
 			{
-				parameters.M("columns", ValueHelper.vB(Context.GetValue("Columns")));
+				parameters.M("columns", ValueHelper.EscapeDataString(Context.GetValue("Columns")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("CreateDateMacro")))
 			{
-				parameters.M("createdate_macro", ValueHelper.vB(Context.GetValue("CreateDateMacro")));
+				parameters.M("createdate_macro", ValueHelper.EscapeDataString(Context.GetValue("CreateDateMacro")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Customer")))
 			{
-				parameters.M("customer", ValueHelper.vB(Context.GetValue("Customer")));
+				parameters.M("customer", ValueHelper.EscapeDataString(Context.GetValue("Customer")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("DateMacro")))
 			{
-				parameters.M("date_macro", ValueHelper.vB(Context.GetValue("DateMacro")));
+				parameters.M("date_macro", ValueHelper.EscapeDataString(Context.GetValue("DateMacro")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Department")))
 			{
-				parameters.M("department", ValueHelper.vB(Context.GetValue("Department")));
+				parameters.M("department", ValueHelper.EscapeDataString(Context.GetValue("Department")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("DocNum")))
 			{
-				parameters.M("docnum", ValueHelper.vB(Context.GetValue("DocNum")));
+				parameters.M("docnum", ValueHelper.EscapeDataString(Context.GetValue("DocNum")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("DueDateMacro")))
 			{
-				parameters.M("duedate_macro", ValueHelper.vB(Context.GetValue("DueDateMacro")));
+				parameters.M("duedate_macro", ValueHelper.EscapeDataString(Context.GetValue("DueDateMacro")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Employee")))
 			{
-				parameters.M("employee", ValueHelper.vB(Context.GetValue("Employee")));
+				parameters.M("employee", ValueHelper.EscapeDataString(Context.GetValue("Employee")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("EndCreateDate")))
 			{
-				parameters.M("end_createdate", ValueHelper.vB(Context.GetValue("EndCreateDate")));
+				parameters.M("end_createdate", ValueHelper.EscapeDataString(Context.GetValue("EndCreateDate")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("EndDate")))
 			{
 				// Start and end dates are normalised to yyyy-MM-dd. The other date-like inputs are
 				// passed through unchanged.
-				parameters.M("end_date", ValueHelper.vB(DateFormatter.F(Context.GetValue("EndDate"), false, true).An("yyyy-MM-dd")));
+				parameters.M("end_date", ValueHelper.EscapeDataString(DateFormatter.F(Context.GetValue("EndDate"), false, true).An("yyyy-MM-dd")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("EndDueDate")))
 			{
-				parameters.M("end_duedate", ValueHelper.vB(Context.GetValue("EndDueDate")));
+				parameters.M("end_duedate", ValueHelper.EscapeDataString(Context.GetValue("EndDueDate")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("EndModDate")))
 			{
-				parameters.M("end_moddate", ValueHelper.vB(Context.GetValue("EndModDate")));
+				parameters.M("end_moddate", ValueHelper.EscapeDataString(Context.GetValue("EndModDate")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("GroupBy")))
 			{
-				parameters.M("group_by", ValueHelper.vB(Context.GetValue("GroupBy")));
+				parameters.M("group_by", ValueHelper.EscapeDataString(Context.GetValue("GroupBy")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Item")))
 			{
-				parameters.M("item", ValueHelper.vB(Context.GetValue("Item")));
+				parameters.M("item", ValueHelper.EscapeDataString(Context.GetValue("Item")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Memo")))
 			{
-				parameters.M("memo", ValueHelper.vB(Context.GetValue("Memo")));
+				parameters.M("memo", ValueHelper.EscapeDataString(Context.GetValue("Memo")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("ModDateMacro")))
 			{
-				parameters.M("moddate_macro", ValueHelper.vB(Context.GetValue("ModDateMacro")));
+				parameters.M("moddate_macro", ValueHelper.EscapeDataString(Context.GetValue("ModDateMacro")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("NumPeriods")))
 			{
-				parameters.M("num_periods", ValueHelper.vB(Context.GetValue("NumPeriods")));
+				parameters.M("num_periods", ValueHelper.EscapeDataString(Context.GetValue("NumPeriods")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("PastDue")))
 			{
-				parameters.M("past_due", ValueHelper.vB(Context.GetValue("PastDue")));
+				parameters.M("past_due", ValueHelper.EscapeDataString(Context.GetValue("PastDue")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("PaymentMethod")))
 			{
-				parameters.M("payment_method", ValueHelper.vB(Context.GetValue("PaymentMethod")));
+				parameters.M("payment_method", ValueHelper.EscapeDataString(Context.GetValue("PaymentMethod")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Printed")))
 			{
-				parameters.M("printed", ValueHelper.vB(Context.GetValue("Printed")));
+				parameters.M("printed", ValueHelper.EscapeDataString(Context.GetValue("Printed")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("ReportDate")))
 			{
-				parameters.M("report_date", ValueHelper.vB(Context.GetValue("ReportDate")));
+				parameters.M("report_date", ValueHelper.EscapeDataString(Context.GetValue("ReportDate")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("ShipVia")))
 			{
-				parameters.M("shipvia", ValueHelper.vB(Context.GetValue("ShipVia")));
+				parameters.M("shipvia", ValueHelper.EscapeDataString(Context.GetValue("ShipVia")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("SortBy")))
 			{
-				parameters.M("sort_by", ValueHelper.vB(Context.GetValue("SortBy")));
+				parameters.M("sort_by", ValueHelper.EscapeDataString(Context.GetValue("SortBy")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("SortOrder")))
 			{
-				parameters.M("sort_order", ValueHelper.vB(Context.GetValue("SortOrder")));
+				parameters.M("sort_order", ValueHelper.EscapeDataString(Context.GetValue("SortOrder")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("SourceAccount")))
 			{
-				parameters.M("source_account", ValueHelper.vB(Context.GetValue("SourceAccount")));
+				parameters.M("source_account", ValueHelper.EscapeDataString(Context.GetValue("SourceAccount")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("SourceAccountType")))
 			{
-				parameters.M("source_account_type", ValueHelper.vB(Context.GetValue("SourceAccountType")));
+				parameters.M("source_account_type", ValueHelper.EscapeDataString(Context.GetValue("SourceAccountType")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("StartCreateDate")))
 			{
-				parameters.M("start_createdate", ValueHelper.vB(Context.GetValue("StartCreateDate")));
+				parameters.M("start_createdate", ValueHelper.EscapeDataString(Context.GetValue("StartCreateDate")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("StartDate")))
 			{
-				parameters.M("start_date", ValueHelper.vB(DateFormatter.F(Context.GetValue("StartDate"), false, true).An("yyyy-MM-dd")));
+				parameters.M("start_date", ValueHelper.EscapeDataString(DateFormatter.F(Context.GetValue("StartDate"), false, true).An("yyyy-MM-dd")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("StartDueDate")))
 			{
-				parameters.M("start_duedate", ValueHelper.vB(Context.GetValue("StartDueDate")));
+				parameters.M("start_duedate", ValueHelper.EscapeDataString(Context.GetValue("StartDueDate")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("StartModDate")))
 			{
-				parameters.M("start_moddate", ValueHelper.vB(Context.GetValue("StartModDate")));
+				parameters.M("start_moddate", ValueHelper.EscapeDataString(Context.GetValue("StartModDate")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("SummarizeColumnsBy")))
 			{
-				parameters.M("summarize_column_by", ValueHelper.vB(Context.GetValue("SummarizeColumnsBy")));
+				parameters.M("summarize_column_by", ValueHelper.EscapeDataString(Context.GetValue("SummarizeColumnsBy")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Term")))
 			{
-				parameters.M("term", ValueHelper.vB(Context.GetValue("Term")));
+				parameters.M("term", ValueHelper.EscapeDataString(Context.GetValue("Term")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("TransactionType")))
 			{
-				parameters.M("transaction_type", ValueHelper.vB(Context.GetValue("TransactionType")));
+				parameters.M("transaction_type", ValueHelper.EscapeDataString(Context.GetValue("TransactionType")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Vendor")))
 			{
-				parameters.M("vendor", ValueHelper.vB(Context.GetValue("Vendor")));
+				parameters.M("vendor", ValueHelper.EscapeDataString(Context.GetValue("Vendor")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("JournalCode")))
 			{
-				parameters.M("journal_code", ValueHelper.vB(Context.GetValue("JournalCode")));
+				parameters.M("journal_code", ValueHelper.EscapeDataString(Context.GetValue("JournalCode")));
 			}
 			// A non-empty "usesandbox" that parses as true overrides even a custom base URL.
 			baseUrl = (!ValueHelper.IsNullOrEmpty(Context.GetValue("CustomBaseURL"))) ? Context.GetValue("CustomBaseURL") : "https://quickbooks.api.intuit.com";
@@ -246,7 +246,7 @@ namespace App.Channels
 			}
 			// A FR locale is appended directly to the report name, so the FR report endpoint is
 			// requested. Any other locale is dropped.
-			url = baseUrl + "/v3/company/" + ValueHelper.vi(Context.GetValue("realmid")) + "/reports/" + ValueHelper.vi(Context.GetValue("reporttype")) + locale;
+			url = baseUrl + "/v3/company/" + ValueHelper.UrlEncode(Context.GetValue("realmid")) + "/reports/" + ValueHelper.UrlEncode(Context.GetValue("reporttype")) + locale;
 			// The default minorversion depends on the endpoint: 8 for the standard reports and 4
 			// for FR. A caller-supplied "minorversion" overrides either default.
 			if ("".Equals(locale))

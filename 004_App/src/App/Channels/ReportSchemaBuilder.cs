@@ -657,7 +657,7 @@ namespace App.Channels {
         location = "";
         if (fileStream != null) {
           try {
-            fileStream.WriteAll(ValueHelper.UY(schema.ToString()));
+            fileStream.WriteAll(ValueHelper.GetUtf8Bytes(schema.ToString()));
           }
           catch (System.IO.IOException ex) {
             throw new OperationNotFoundException(ex);
@@ -719,7 +719,7 @@ namespace App.Channels {
     private string FormatInput(string format, string value) {
       string result;
       if (!ValueHelper.IsNullOrEmpty(value)) {
-          format = string.Format(format, "default=\"" + ValueHelper.vf(value) + "\"");
+          format = string.Format(format, "default=\"" + ValueHelper.EscapeXml(value) + "\"");
       } else {
         format = string.Format(format, "");
       }
@@ -733,7 +733,7 @@ namespace App.Channels {
         data = value;
       }
       else {
-        value = ValueHelper.vf(ValueHelper.vf(value));
+        value = ValueHelper.EscapeXml(ValueHelper.EscapeXml(value));
         if (escapeBrackets) {
           value = value.Replace("\\", "\\\\").Replace("[", "\\[")
           .Replace("]", "\\]");

@@ -104,7 +104,7 @@ namespace App.Channels
 								// With a SyncToken the delete body is built here; without one,
 								// DeleteOne builds it, and its result may be an error text instead
 								// of XML.
-								text4 = "<" + Parameters.Get("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n  <Id>" + ValueHelper.vf(Parameters.Get("id")) + "</Id>\r\n  <SyncToken>" + ValueHelper.vf(Parameters.Get("synctoken")) + "</SyncToken>\r\n</" + Parameters.Get("entityname") + ">\r\n";
+								text4 = "<" + Parameters.Get("entityname") + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n  <Id>" + ValueHelper.EscapeXml(Parameters.Get("id")) + "</Id>\r\n  <SyncToken>" + ValueHelper.EscapeXml(Parameters.Get("synctoken")) + "</SyncToken>\r\n</" + Parameters.Get("entityname") + ">\r\n";
 							}
 							else
 							{
@@ -188,7 +188,7 @@ namespace App.Channels
 				{
 					// An exception is written to the console and then thrown again, so the
 					// caller learns that the batch delete did not finish.
-					Console.Out.WriteLine(ValueHelper.Uw(ex));
+					Console.Out.WriteLine(ValueHelper.GetMessage(ex));
 					throw;
 				}
 			}
@@ -353,7 +353,7 @@ namespace App.Channels
 			}
 			catch (LoggingException value)
 			{
-				Console.Out.WriteLine(ValueHelper.Uw(value));
+				Console.Out.WriteLine(ValueHelper.GetMessage(value));
 			}
 			// Only the listed exception is caught and treated as equal; a value that is not a
 			// number makes int.Parse throw FormatException, which is not caught here.
@@ -662,7 +662,7 @@ namespace App.Channels
 				// Bank,OtherCurrentAsset,OtherAsset without Bank becomes
 				// OtherCurrentAsset,OtherAsset.
 				text = ((!text.StartsWith(accountType)) ? ValueHelper.Replace(text, "," + accountType, "") : ValueHelper.Replace(text, accountType + ",", ""));
-				text = ValueHelper.vi(text);
+				text = ValueHelper.UrlEncode(text);
 				return text;
 			}
 			return accountType;

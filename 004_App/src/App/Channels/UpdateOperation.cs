@@ -29,7 +29,7 @@ namespace App.Channels
 			// host. realmId is then appended, so the final URL has the form ".../v3/company/{realmId}/batch".
 			batchUrl = !ValueHelper.IsNullOrEmpty(Parameters.Get("CustomBaseURL")) ? Parameters.Get("CustomBaseURL") + "/v3/company/" : (ValueHelper.EqualsIgnoreCase(Parameters.Get("UseSandbox"), "true")) ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/";
 			batchUrl += Parameters.Get("realmId") + "/batch";
-			requestedEntity = ValueHelper.wJ(Parameters.Get("entityname"), "EntityName is required for this operation.");
+			requestedEntity = ValueHelper.RequireValue(Parameters.Get("entityname"), "EntityName is required for this operation.");
 			if (isSelectUpdate)
 			{
 				lineFlags = new SafeDictionary<int, bool>();
@@ -111,9 +111,9 @@ namespace App.Channels
 					{
 						// Errors in the batch loop are written to the console and then rethrown, so
 						// the caller learns that the statement did not finish.
-						if (!ValueHelper.EqualsIgnoreCase(ValueHelper.Uw(ex), "null"))
+						if (!ValueHelper.EqualsIgnoreCase(ValueHelper.GetMessage(ex), "null"))
 						{
-							Console.Out.WriteLine(ValueHelper.Uw(ex));
+							Console.Out.WriteLine(ValueHelper.GetMessage(ex));
 						}
 						throw;
 					}
@@ -176,9 +176,9 @@ namespace App.Channels
 					}
 					catch (Exception ex)
 					{
-						if (!ValueHelper.EqualsIgnoreCase(ValueHelper.Uw(ex), "null"))
+						if (!ValueHelper.EqualsIgnoreCase(ValueHelper.GetMessage(ex), "null"))
 						{
-							Console.Out.WriteLine(ValueHelper.Uw(ex));
+							Console.Out.WriteLine(ValueHelper.GetMessage(ex));
 						}
 						throw;
 					}
@@ -300,7 +300,7 @@ namespace App.Channels
 				{
 					// A line counts as a match only if its Lineid is among the ids recorded for
 					// its parent entity in Execute.
-					matches = ValueHelper.Ci(lineIdsById.k(record.Get(EntityName + "id")), record.Get("Lineid"));
+					matches = ValueHelper.InArrayIgnoreCase(lineIdsById.k(record.Get(EntityName + "id")), record.Get("Lineid"));
 					if (!(ValueHelper.IsNullOrEmpty(record.Get(LineKey)) || !matches))
 					{
 						record.Set("Success", "true");
@@ -323,7 +323,7 @@ namespace App.Channels
 					if (AttributeFormatter.GetSharedValue(AttributeFormatter.GetSharedValues(Request), "inactiveids") !=  null)
 					{
 						ItemList<string> inactiveIds = (ItemList<string>)AttributeFormatter.GetSharedValue(AttributeFormatter.GetSharedValues(Request), "inactiveids");
-						if (ValueHelper.CG(inactiveIds, record.Get("id")))
+						if (ValueHelper.ListContains(inactiveIds, record.Get("id")))
 						{
 							DataRecord failure = ReportFactory.w();
 							failure.Set("id", record.Get("id"));
@@ -395,7 +395,7 @@ namespace App.Channels
 			// For these tables the lookup also asks for inactive records, so that updated rows
 			// whose Active flag is false are found as well.
 			string[] activeTables = new string[] {"Accounts", "Customers", "items", "Employees", "Departments", "Class", "PaymentMethods"};
-			bool flag = ValueHelper.Ci(activeTables, tableName);
+			bool flag = ValueHelper.InArrayIgnoreCase(activeTables, tableName);
 			if (flag)
 			{
 				idQuery += " AND Active IN (true, false)";

@@ -333,7 +333,7 @@ namespace App.Channels {
           // and Row tags become <C>.
           if (property.IndexOf("Aggregate") > 0) {
             property = StringUtil.v(property, 0, property.IndexOf("Aggregate"));
-            var parts = ValueHelper.kA(property, true, '_');
+            var parts = ValueHelper.SplitParts(property, true, '_');
             for (int l = parts.Length - 1; l > -1; l--) {
               if (l != parts.Length - 1) {
                 propertyvalue = "<" + parts[l] + ">" + propertyvalue + "</" + parts[l] + ">";
@@ -443,7 +443,7 @@ namespace App.Channels {
     protected internal string RemoveMatchingRows(InvoiceResponseParser parser, string value, string path) {
       RequestBuilder sb = new RequestBuilder();
       ColumnList<TreeNode> entities = parser.GetEntities();
-      var parts = ValueHelper.kr(path, true, "_");
+      var parts = ValueHelper.SplitParts(path, true, "_");
       for (int i = 0; i < entities.Q(); i++) {
         if (this.MatchesPath(entities.M(i), parts, 0, value)) {
           entities.X(i);
@@ -535,7 +535,7 @@ namespace App.Channels {
               property = StringUtil.v(property, 0, property.IndexOf("Aggregate"));
 
             var origProp = property;
-            var parts = ValueHelper.kA(property, true, '_');
+            var parts = ValueHelper.SplitParts(property, true, '_');
             for (int l = parts.Length - 1; l > -1; l--) {
               if (l != parts.Length - 1) {
                 propertyvalue = "<" + parts[l] + ">" + propertyvalue + "</" + parts[l] + ">";
@@ -600,12 +600,12 @@ namespace App.Channels {
           element.RB(indent + "<" + node.Name);
           for (int j = 0; j < node.Attributes.Q(); j++) {
             TreeNode attribute = node.Attributes.w(j);
-            element.RB(" " + attribute.Name + "=\"" + ValueHelper.vf(attribute.Value) + "\"");
+            element.RB(" " + attribute.Name + "=\"" + ValueHelper.EscapeXml(attribute.Value) + "\"");
           }
           element.RB(">");
         }
         if (!ValueHelper.IsNullOrEmpty(node.Value))
-          element.RB(ValueHelper.vf(node.Value));
+          element.RB(ValueHelper.EscapeXml(node.Value));
         else {
           string output = WriteXml(node.ChildNodes, indent + "  ");
           if (!ValueHelper.IsNullOrEmpty(output))
@@ -730,9 +730,9 @@ namespace App.Channels {
         bool match = false;
 
         for (int i = 0; i < column.Q(); i++) {
-          if (ValueHelper.CJ(column.M(i).Name, "Line")) {
+          if (ValueHelper.EqualsOrdinal(column.M(i).Name, "Line")) {
             ColumnList<TreeNode> existingLine = column.M(i).ChildNodes;
-            if (ValueHelper.CJ(lineId, this.FindId(existingLine))) {
+            if (ValueHelper.EqualsOrdinal(lineId, this.FindId(existingLine))) {
               match = true;
               this.CopyValues(existingLine, lineNodes);
               column.M(i).ChildNodes = existingLine;
@@ -767,9 +767,9 @@ namespace App.Channels {
     private void CopyValues(ColumnList<TreeNode> existing, ColumnList<TreeNode> updates) {
       foreach (TreeNode cursor in existing) {
         foreach (TreeNode update in updates) {
-          if (cursor.ChildNodes.Q() > 0 && update.ChildNodes.Q() > 0 && ValueHelper.CJ(cursor.Name, update.Name))
+          if (cursor.ChildNodes.Q() > 0 && update.ChildNodes.Q() > 0 && ValueHelper.EqualsOrdinal(cursor.Name, update.Name))
             this.CopyValues(cursor.ChildNodes, update.ChildNodes);
-          else if (ValueHelper.CJ(cursor.Name, update.Name) && !ValueHelper.InArray(new String[] { "Id", "TxnId" }, cursor.Name, false))
+          else if (ValueHelper.EqualsOrdinal(cursor.Name, update.Name) && !ValueHelper.InArray(new String[] { "Id", "TxnId" }, cursor.Name, false))
             cursor.Value = update.Value;
         }
       }

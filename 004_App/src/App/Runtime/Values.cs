@@ -33,7 +33,7 @@ namespace App.Channels
 		}
 
 		/// <summary>Compares two strings exactly; two nulls are equal.</summary>
-		public static bool CJ(string left, string right)
+		public static bool EqualsOrdinal(string left, string right)
 		{
 			return string.Equals(left, right, StringComparison.Ordinal);
 		}
@@ -97,7 +97,7 @@ namespace App.Channels
 		}
 
 		/// <summary>Splits on a separator; with <paramref name="dropEmpty"/> the parts are trimmed and empty ones left out.</summary>
-		public static string[] kr(string value, bool dropEmpty, string separator)
+		public static string[] SplitParts(string value, bool dropEmpty, string separator)
 		{
 			string[] parts = Split(value, separator);
 			if (!dropEmpty) {
@@ -106,9 +106,9 @@ namespace App.Channels
 			return parts.Select(p => p.Trim()).Where(p => p.Length > 0).ToArray();
 		}
 
-		public static string[] kA(string value, bool dropEmpty, char separator)
+		public static string[] SplitParts(string value, bool dropEmpty, char separator)
 		{
-			return kr(value, dropEmpty, separator.ToString());
+			return SplitParts(value, dropEmpty, separator.ToString());
 		}
 
 		/// <summary>True when the array holds the value.</summary>
@@ -136,25 +136,20 @@ namespace App.Channels
 			return InArray(values, value, ignoreCase);
 		}
 
-		public static bool Ci(string[] values, string value)
+		public static bool InArrayIgnoreCase(string[] values, string value)
 		{
 			return InArray(values, value, true);
 		}
 
 		/// <summary>True when the list holds the value (exact comparison).</summary>
-		public static bool CG(IEnumerable<string> values, string value)
+		public static bool ListContains(IEnumerable<string> values, string value)
 		{
 			return values != null && values.Contains(value);
 		}
 
-		public static string yZ(string format, params object[] args)
+		public static string FormatInvariant(string format, params object[] args)
 		{
 			return string.Format(CultureInfo.InvariantCulture, format, args);
-		}
-
-		public static string wa(string format, params object[] args)
-		{
-			return yZ(format, args);
 		}
 
 		/// <summary>Substitutes the arguments into a message; a message that is no valid format is kept as it is.</summary>
@@ -171,7 +166,7 @@ namespace App.Channels
 		}
 
 		/// <summary>A new random token (32 hex digits).</summary>
-		public static string SC()
+		public static string NewToken()
 		{
 			return Guid.NewGuid().ToString("N");
 		}
@@ -253,13 +248,13 @@ namespace App.Channels
 		// ---- encodings ----
 
 		/// <summary>Encodes a path segment or a form value (spaces as "+").</summary>
-		public static string vi(string value)
+		public static string UrlEncode(string value)
 		{
 			return WebUtility.UrlEncode(value ?? "");
 		}
 
 		/// <summary>Encodes a query-string parameter value (RFC 3986, spaces as "%20").</summary>
-		public static string vB(string value)
+		public static string EscapeDataString(string value)
 		{
 			string v = value ?? "";
 			StringBuilder sb = new StringBuilder();
@@ -283,7 +278,7 @@ namespace App.Channels
 		}
 
 		/// <summary>Escapes text for an XML element or attribute value.</summary>
-		public static string vf(string value)
+		public static string EscapeXml(string value)
 		{
 			if (value == null) {
 				return "";
@@ -303,13 +298,13 @@ namespace App.Channels
 		}
 
 		/// <summary>UTF-8 bytes of a text.</summary>
-		public static byte[] UY(string value)
+		public static byte[] GetUtf8Bytes(string value)
 		{
 			return Encoding.UTF8.GetBytes(value ?? "");
 		}
 
 		/// <summary>Base64 of bytes.</summary>
-		public static string Ug(byte[] data)
+		public static string ToBase64(byte[] data)
 		{
 			return Convert.ToBase64String(data ?? new byte[0]);
 		}
@@ -317,7 +312,7 @@ namespace App.Channels
 		/// <summary>Base64 of a text's UTF-8 bytes.</summary>
 		public static string vz(string value)
 		{
-			return Ug(UY(value));
+			return ToBase64(GetUtf8Bytes(value));
 		}
 
 		/// <summary>Bytes of a base64 text.</summary>
@@ -329,7 +324,7 @@ namespace App.Channels
 		// ---- exceptions ----
 
 		/// <summary>The message of an exception.</summary>
-		public static string Uw(Exception ex)
+		public static string GetMessage(Exception ex)
 		{
 			if (ex == null) {
 				return "";
@@ -338,7 +333,7 @@ namespace App.Channels
 		}
 
 		/// <summary>Returns the value, or throws the message when the value is null or empty.</summary>
-		public static string wJ(string value, string message)
+		public static string RequireValue(string value, string message)
 		{
 			if (IsNullOrEmpty(value)) {
 				throw new OperationNotFoundException(message);
@@ -412,7 +407,7 @@ namespace App.Channels
 				return (byte[])source;
 			}
 			if (source is string) {
-				return UY((string)source);
+				return GetUtf8Bytes((string)source);
 			}
 			throw new LoggingException("500", "The content stream can not be read.");
 		}
@@ -1218,7 +1213,7 @@ namespace App.Channels
 		{
 		}
 
-		public OperationNotFoundException(Exception inner) : base(inner is LoggingException ? ((LoggingException)inner).GetCode() : "500", ValueHelper.Uw(inner), inner)
+		public OperationNotFoundException(Exception inner) : base(inner is LoggingException ? ((LoggingException)inner).GetCode() : "500", ValueHelper.GetMessage(inner), inner)
 		{
 		}
 	}
@@ -1634,9 +1629,9 @@ namespace App.Channels
 		{
 			sb.Append('<').Append(n.Name);
 			foreach (KeyValuePair<string, string> a in n.Attributes) {
-				sb.Append(' ').Append(a.Key).Append("=\"").Append(ValueHelper.vf(a.Value)).Append('"');
+				sb.Append(' ').Append(a.Key).Append("=\"").Append(ValueHelper.EscapeXml(a.Value)).Append('"');
 			}
-			sb.Append('>').Append(ValueHelper.vf(n.Text));
+			sb.Append('>').Append(ValueHelper.EscapeXml(n.Text));
 			foreach (Node c in n.Children) {
 				Write(sb, c);
 			}
