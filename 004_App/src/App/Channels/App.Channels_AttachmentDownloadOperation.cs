@@ -108,7 +108,7 @@ namespace App.Channels {
       this.Context.GetCurrentRow().SetAttributes(new AttributeTable());
 
       if (target == ToFolder) {
-        string filePath = ValueHelper.h(downloadFolder, this.fileName);
+        string filePath = ValueHelper.CombinePath(downloadFolder, this.fileName);
         if (!IsInsideFolder(downloadFolder, filePath)) {
           throw new LoggingException("400", "Invalid file name in AttachmentId: " + attachmentId);
         }

@@ -16,7 +16,7 @@ namespace App.Channels {
         public void Execute(OperationContext context) { 
             DataRecord record = ReportFactory.w();
 
-            ValueHelper.vU(context.GetInput(), record, false);
+            ValueHelper.CopyValues(context.GetInput(), record, false);
 
             // Setting this flag makes the inner UpdateEntityCommand do the update itself on the
             // second call, rather than wrapping itself in another RecordCounterHandler.
@@ -57,7 +57,7 @@ namespace App.Channels {
                 // failed write is swallowed so the remaining records are still emitted.
                 if (!ValueHelper.IsNullOrEmpty(context.GetValue("logfile")) && (ValueHelper.ToInt(context.GetValue("verbosity"), 1) >= 3)) {
                     try {
-                        ValueHelper.k(context, ValueHelper.GetUtf8Bytes(builder.ToString()), context.GetValue("logfile"), false, true);
+                        ValueHelper.WriteFile(context, ValueHelper.GetUtf8Bytes(builder.ToString()), context.GetValue("logfile"), false, true);
                     } catch (Exception) { }
                 }
 
@@ -531,10 +531,10 @@ namespace App.Channels {
     	private void AppendBatchItem(bool f) {
     		bool last=f;
     		if(!last) {
-    			batchRequest.RB("<BatchItemRequest bId=\"bid").RB(ValueHelper.vg(counter)).RB("\" operation=\"update\">\n").RB(postData).RB("</BatchItemRequest>\n");
+    			batchRequest.RB("<BatchItemRequest bId=\"bid").RB(ValueHelper.ToInvariantString(counter)).RB("\" operation=\"update\">\n").RB(postData).RB("</BatchItemRequest>\n");
     		}
     		if(last) {
-    			batchRequest.RB("<BatchItemRequest bId=\"bid").RB(ValueHelper.vg(counter)).RB("\" operation=\"update\">\n").RB(postData).RB("</BatchItemRequest>\n");
+    			batchRequest.RB("<BatchItemRequest bId=\"bid").RB(ValueHelper.ToInvariantString(counter)).RB("\" operation=\"update\">\n").RB(postData).RB("</BatchItemRequest>\n");
     			batchRequest.RB("</IntuitBatchRequest>");
     		}
     		// postData is cleared so the next entity starts from an empty body.
@@ -612,25 +612,25 @@ namespace App.Channels {
     		// Precedence is FileData first, then FilePath, then the stream. When a path is used
     		// without a FileName, the name is taken from the path.
     		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("FileData"))) {
-    			fileContent=ValueHelper.UU(Context.GetValue("FileData"));
+    			fileContent=ValueHelper.FromBase64(Context.GetValue("FileData"));
     		}
     		else if(!ValueHelper.IsNullOrEmpty(filePath)) {
     			httpProcessor.D(ConnectionSetting.V,"UploadAttachment");
     			fileContent=ReportFileWriter.J(Context,filePath,2);
     			if(ValueHelper.IsNullOrEmpty(fileName)) {
 					try {
-						fileName=ValueHelper.k(filePath);
+						fileName=ValueHelper.GetFileName(filePath);
 					} catch(IOException ioex) {
 						throw new LoggingException ("500", ValueHelper.GetMessage(ioex));
 					}
     			}
     		} else if(attachment != null) {
-    			fileContent=ValueHelper.l(attachment);
+    			fileContent=ValueHelper.ReadAllBytes(attachment);
     		}
     		
     		// An explicit ContentType wins; otherwise it is derived from the file name's
     		// extension.
-    		String contentType=ValueHelper.Coalesce(Context.GetValue("ContentType"),ValueHelper.X(ValueHelper.N(fileName)));
+    		String contentType=ValueHelper.Coalesce(Context.GetValue("ContentType"),ValueHelper.GetContentType(ValueHelper.GetExtension(fileName)));
     		
     		// When the connection property HTTPTestFile is set, the fixed boundary is used so the
     		// request body is repeatable. Otherwise a new one is generated.
@@ -872,7 +872,7 @@ namespace App.Channels {
     			if(currentText != null) {
     				currentText+=text;
     				if(nodes.Q() > 0) {
-    					SetValue(nodes,path+"/"+name,ValueHelper.vl(
+    					SetValue(nodes,path+"/"+name,ValueHelper.EmptyIfNull(
     						currentText));
     				}
     			}

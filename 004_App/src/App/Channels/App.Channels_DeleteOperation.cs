@@ -16,7 +16,7 @@ namespace App.Channels {
 
       this.Context = context;
       this.Parameters = context.CreateRecord();
-      ValueHelper.vU(context.GetInput(), this.Parameters, false);
+      ValueHelper.CopyValues(context.GetInput(), this.Parameters, false);
       XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(this.Context, this.Context.GetInput());
       this.isBatchOperation = ValueHelper.EqualsIgnoreCase(Parameters.Get("isBatchOperation"), "true");
       try {

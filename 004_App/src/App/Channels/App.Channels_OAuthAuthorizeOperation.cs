@@ -12,8 +12,8 @@ namespace App.Channels {
     }
 
     public void Execute(OperationContext context) {
-      if (ValueHelper.Sd()) {
-        ValueHelper.wL(context, null);
+      if (ValueHelper.IsDebuggerAttached()) {
+        ValueHelper.TraceInput(context, null);
       }
 
       if (ValueHelper.IsNullOrEmpty(context.GetValue("client_id")) || ValueHelper.IsNullOrEmpty(context.GetValue("client_secret"))) {
@@ -45,14 +45,14 @@ namespace App.Channels {
         throw;
       }
 
-      context.SetAttribute("expiresin", ValueHelper.vg(oauth.JE()));
+      context.SetAttribute("expiresin", ValueHelper.ToInvariantString(oauth.JE()));
       context.SetAttribute("oauthaccesstoken", oauth.g());
       context.SetAttribute("oauthrefreshtoken", oauth.JQ());
 
       if (oauth.wr().ContainsKey("realmId")) {
         string companyId = (string)oauth.wr().c("realmId");
         if ("https://oauth.example/oauth/".Equals(oauth.l())) {
-          companyId = ValueHelper.Uv(companyId);
+          companyId = ValueHelper.UrlDecode(companyId);
         }
         context.SetAttribute("companyid", companyId);
       } else {

@@ -7,7 +7,7 @@ namespace App.Channels {
     public void Execute(OperationContext context) {
       this.Context = context;
       this.Parameters = context.CreateRecord();
-      ValueHelper.vU(context.GetInput(), this.Parameters, false);
+      ValueHelper.CopyValues(context.GetInput(), this.Parameters, false);
       XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(Context, this.Parameters);
       try {
         ProcessResponse(capture);

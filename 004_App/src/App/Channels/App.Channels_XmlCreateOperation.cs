@@ -17,7 +17,7 @@ namespace App.Channels {
       }
 
       this.Parameters = context.CreateRecord();
-      ValueHelper.vU(context.GetInput(), this.Parameters, false);
+      ValueHelper.CopyValues(context.GetInput(), this.Parameters, false);
       XmlRequestBuilder.ResponseCapture capture = new XmlRequestBuilder.ResponseCapture(Context, Context.GetInput());
       this.isBatchOperation = ValueHelper.EqualsIgnoreCase(Parameters.Get("isBatchOperation"), "true");
       try {

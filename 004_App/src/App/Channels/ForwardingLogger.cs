@@ -112,7 +112,7 @@ namespace App.Channels {
                 if (hasArgs) {
                     // Arguments are only substituted when present, so a message without arguments
                     // is appended unchanged.
-                    sb.Append(App.Channels.ValueHelper.kX(msg, true, args));
+                    sb.Append(App.Channels.ValueHelper.FormatMessage(msg, true, args));
                 }
                 else {
                     sb.Append(msg);

@@ -28,8 +28,8 @@ internal class QueryProcessorBase {
 	protected internal void Initialize(OperationContext outputRow) {
 		Request=outputRow;
 		Parameters=outputRow.CreateRecord();
-		ValueHelper.vU(outputRow.GetInput(), Parameters, false);
-		ValueHelper.K(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths, FaultPaths.ErrorMessagePaths, FaultPaths.ThrottleErrorCodes, "CONTAINS");
+		ValueHelper.CopyValues(outputRow.GetInput(), Parameters, false);
+		ValueHelper.SetErrorPaths(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths, FaultPaths.ErrorMessagePaths, FaultPaths.ThrottleErrorCodes, "CONTAINS");
 		Connection=(IConnection)outputRow.Get("connection");
 		OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, Connection);
 		BatchSize=ValueHelper.ToInt(Connection.GetConnectionProperty("batchsize"), 0);
@@ -251,13 +251,13 @@ internal class QueryProcessorBase {
 			if (ValueHelper.EqualsIgnoreCase(value, prevTokenId)) {
 				itemCount++;
 			} else {
-				outputRow.Set("itemindexcount", ValueHelper.vg(itemCount + 1));
+				outputRow.Set("itemindexcount", ValueHelper.ToInvariantString(itemCount + 1));
 				groupByRowHash.g(prevTokenId, outputRow);
 				outputRow=doq.CreateRecord();
 				itemCount=1;
 				prevTokenId=value;
 				if (groupByRowHash.ContainsKey(value)) {
-					ValueHelper.vU(groupByRowHash.k(value), outputRow, false);
+					ValueHelper.CopyValues(groupByRowHash.k(value), outputRow, false);
 					itemCount=ValueHelper.ToInt(outputRow.Get("itemindexcount"), 1);
 				}
 				
@@ -269,7 +269,7 @@ internal class QueryProcessorBase {
 				int colNum=output.GetOrdinal(fieldName);
 				CData.Sql.ColumnInfo info=objectNameInfo.ColumnInfos[output.GetOrdinal(fieldName)];
 				if (ValueHelper.ToBool(info.GetExtraInfo("other:lineItemProperty"), false)) {
-					outputRow.Set(info.GetColumnName() + "#" + ValueHelper.vg(itemCount), output.GetString(colNum));
+					outputRow.Set(info.GetColumnName() + "#" + ValueHelper.ToInvariantString(itemCount), output.GetString(colNum));
 				} else {
 					outputRow.Set(info.GetColumnName(), output.GetString(colNum));
 				}
@@ -298,7 +298,7 @@ internal class QueryProcessorBase {
 			for (int j=0; j < outputRow.GetCount(name); j++) {
 				string n;
 				if (outputRow.GetCount(name) > 1) {
-					n=name + "#" + ValueHelper.vg(j + 1);
+					n=name + "#" + ValueHelper.ToInvariantString(j + 1);
 				} else {
 					n=name;
 				}

@@ -143,7 +143,7 @@ namespace App.Channels
         base.Context.SetAttribute("nextpageoverride", String.Concat(nextPage));
         skip = attributeCount >= attributes.s();
         if (!skip) {
-          ValueHelper.g(attributes);
+          ValueHelper.OnNamesAdded(attributes);
           attributeCount = attributes.s();
         }
         base.Context.CommitRow();
@@ -316,7 +316,7 @@ namespace App.Channels
                   }
                 }
               }
-              fields.Add(new TreeNode("BatchNumberOfLineItems", ValueHelper.vg(lineCount), "", ""));
+              fields.Add(new TreeNode("BatchNumberOfLineItems", ValueHelper.ToInvariantString(lineCount), "", ""));
               for (int i = 0; i < lineItems.J(); i++) {
                 for (int j = 0; j < fields.Q(); j++) {
                   TreeNode field = fields.w(j);
@@ -531,7 +531,7 @@ namespace App.Channels
         if (!skip) {
           skip = inAggregate || name.EndsWith("Aggregate");
           if (!skip) {
-            value = ValueHelper.vl(value);
+            value = ValueHelper.EmptyIfNull(value);
           }
           base.Context.SetAttribute(name, value);
         }
@@ -629,7 +629,7 @@ namespace App.Channels
                   }
                   skip = attributeCount >= attributes.s();
                   if (!skip) {
-                    ValueHelper.g(attributes);
+                    ValueHelper.OnNamesAdded(attributes);
                     attributeCount = attributes.s();
                   }
                   base.Context.CommitRow();
@@ -670,7 +670,7 @@ namespace App.Channels
               }
               skip = attributeCount >= attributes.s();
               if (!skip) {
-                ValueHelper.g(attributes);
+                ValueHelper.OnNamesAdded(attributes);
                 attributeCount = attributes.s();
               }
               base.Context.CommitRow();

@@ -418,7 +418,7 @@ namespace App.Channels
 										text.RB("  ");
 									}
 								}
-								text.RB(ValueHelper.vl(child.Attributes.w(attributeIndex).Value));
+								text.RB(ValueHelper.EmptyIfNull(child.Attributes.w(attributeIndex).Value));
 								// For CustomerBalanceDetail, the first-column text of a header row
 								// is remembered and repeated as ColumnLabel on the rows that
 								// follow, including the header row itself.
@@ -610,13 +610,13 @@ namespace App.Channels
 						{
 							title += "_";
 						}
-						title += ValueHelper.vl(child.Value);
+						title += ValueHelper.EmptyIfNull(child.Value);
 					}
 					else
 					{
 						if (child.Name.Equals("ColType"))
 						{
-							type = ValueHelper.vl(child.Value);
+							type = ValueHelper.EmptyIfNull(child.Value);
 						}
 					}
 				}
@@ -641,7 +641,7 @@ namespace App.Channels
 				}
 				else
 				{
-					definition.ColumnName = ValueHelper.vO(title);
+					definition.ColumnName = ValueHelper.ToColumnName(title);
 				}
 				definitions.Add((object)definition);
 			}
@@ -660,7 +660,7 @@ namespace App.Channels
 		}
 		private void AddColumn(string title, string type)
 		{
-			columnRecord.SetAt("columnname", ValueHelper.vO(title), columnRecord.GetCount("columnname"));
+			columnRecord.SetAt("columnname", ValueHelper.ToColumnName(title), columnRecord.GetCount("columnname"));
 			columnRecord.SetAt("columntype", type, columnRecord.GetCount("columntype"));
 		}
 		private void PushRecord(AttributeTable attributes, IRowValues values)
@@ -1027,7 +1027,7 @@ namespace App.Channels
 			if (!(complete || ((this.rowCount >= limit || nextStart >= limit) && limit >= 1 || maxResults < chunkSize)))
 			{
 				provider = (IPageProvider)context.Get("PageProvider");
-				provider.AK(ValueHelper.vg(nextStart));
+				provider.AK(ValueHelper.ToInvariantString(nextStart));
 				complete = true;
 			}
 			target.CommitRow();

@@ -30,7 +30,7 @@ namespace App.Channels {
         }
         Connection.D(ConnectionSetting.V, Request.GetValue("OperationName"));
         string folder = location;
-        location = ValueHelper.h(location, reportName + ".rsd");
+        location = ValueHelper.CombinePath(location, reportName + ".rsd");
         if (!IsInsideFolder(folder, location)) {
           throw ErrorMessages.CreateError("Connection", "The report name '{0}' must name a file inside the folder given by the connection property '{1}'.", new object[] { reportName, "Location" });
         }
@@ -664,7 +664,7 @@ namespace App.Channels {
           }
         }
         else {
-          context.SetAttribute("filedata", ValueHelper.vz(schema.ToString()));
+          context.SetAttribute("filedata", ValueHelper.Utf8ToBase64(schema.ToString()));
         }
       }
 

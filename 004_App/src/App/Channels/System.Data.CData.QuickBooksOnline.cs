@@ -64,11 +64,11 @@ namespace App.Channels
 					DataRecord baseParameters = context.CreateRecord();
 					// Keeps a copy of the starting parameters so each row starts from the same
 					// base values and none carry over from the previous row.
-					ValueHelper.vU(Parameters, baseParameters, false);
+					ValueHelper.CopyValues(Parameters, baseParameters, false);
 					while (reader.Read())
 					{
 						Parameters.Rj(null);
-						ValueHelper.vU(baseParameters, Parameters, false);
+						ValueHelper.CopyValues(baseParameters, Parameters, false);
 						string text5 = "";
 						string[] array = reader.GetColumnNames();
 						foreach (string text6 in array)
@@ -88,7 +88,7 @@ namespace App.Channels
 							DataRecord dpf3 = context.CreateRecord();
 							dpf3.Set(Parameters.Get("entityname") + "id", Parameters.Get("id"));
 							dpf3.Set(lineKeyColumn, Parameters.Get(lineKeyColumn));
-							dpf3.Set("BatchNumber", ValueHelper.vg(nextBatchNumber++));
+							dpf3.Set("BatchNumber", ValueHelper.ToInvariantString(nextBatchNumber++));
 							dpf3.Set("Success", "true");
 							dpf3.Set("ErrorStatusCode", null);
 							dpf3.Set("ErrorMessage", null);
@@ -141,7 +141,7 @@ namespace App.Channels
 								dpf4.Set("AffectedRows", "0");
 								// The error row takes the current row's position, so sorting by
 								// BatchNumber later puts it back among the successful rows.
-								dpf4.Set("BatchNumber", ValueHelper.vg(currentBatchNumber));
+								dpf4.Set("BatchNumber", ValueHelper.ToInvariantString(currentBatchNumber));
 								failedBatches.g(currentBatchNumber, true);
 								Items.Add(dpf4);
 							}
@@ -283,7 +283,7 @@ namespace App.Channels
 		{
 			if (!closeBatch)
 			{
-				batchXml.RB("<BatchItemRequest bId=\"bid").RB(ValueHelper.vg(itemNumber)).RB("\" operation=\"delete\">\n")
+				batchXml.RB("<BatchItemRequest bId=\"bid").RB(ValueHelper.ToInvariantString(itemNumber)).RB("\" operation=\"delete\">\n")
 					.RB(itemXml)
 					.RB("</BatchItemRequest>\n");
 			}
@@ -322,7 +322,7 @@ namespace App.Channels
 				{
 					nextBatchNumber++;
 				}
-				row.Set("BatchNumber", ValueHelper.vg(nextBatchNumber++));
+				row.Set("BatchNumber", ValueHelper.ToInvariantString(nextBatchNumber++));
 				row.Set("AffectedRows", "1");
 				Items.Add(row);
 			}
@@ -369,7 +369,7 @@ namespace App.Channels
 			string text = context.GetValue("operationname");
 			Parameters = context.CreateRecord();
 			ValueHelper.SetFaultPaths(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
-			ValueHelper.vU(context.GetInput(), Parameters, false);
+			ValueHelper.CopyValues(context.GetInput(), Parameters, false);
 			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, (IConnection)context.Get("connection"));
 			// If no scope is given, the accounting scope is used.
 			if (ValueHelper.IsNullOrEmpty(Parameters.Get("scope")))
@@ -682,7 +682,7 @@ namespace App.Channels
 			Request = context;
 			Parameters = context.CreateRecord();
 			ValueHelper.SetFaultPaths(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
-			ValueHelper.vU(context.GetInput(), Parameters, false);
+			ValueHelper.CopyValues(context.GetInput(), Parameters, false);
 			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, (IConnection)context.Get("connection"));
 			string text = context.GetValue("operationname");
 			Items.Clear();

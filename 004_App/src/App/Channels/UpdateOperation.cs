@@ -92,7 +92,7 @@ namespace App.Channels
 							// Stores this entity's line ids under its id, so ProcessRecord can
 							// check whether a returned line was one that was asked for.
 							lineIdsById.g(Parameters.Get("id"), lineValues);
-							ValueHelper.vU(Parameters, batchRecord, false);
+							ValueHelper.CopyValues(Parameters, batchRecord, false);
 							batchRecords.Add(batchRecord);
 							// When count reaches BatchSize the batch is sent and counting starts
 							// over; rows left at the end go out in the final flush.
@@ -126,7 +126,7 @@ namespace App.Channels
 						// A snapshot of the starting parameters; every row starts again from it so
 						// values from one row never carry into the next.
 						DataRecord baseParameters = context.CreateRecord();
-						ValueHelper.vU(Parameters, baseParameters, false);
+						ValueHelper.CopyValues(Parameters, baseParameters, false);
 						idQuery = "Select * from " + requestedEntity.ToLower() + " Where Id IN (";
 						int count = 0;
 						while (reader.Read())
@@ -135,7 +135,7 @@ namespace App.Channels
 							// Passing null clears every parameter before the snapshot is copied
 							// back in.
 							Parameters.Rj(null);
-							ValueHelper.vU(baseParameters, Parameters, false);
+							ValueHelper.CopyValues(baseParameters, Parameters, false);
 							string value = "";
 							foreach (string columnName in reader.GetColumnNames())
 							{
@@ -161,7 +161,7 @@ namespace App.Channels
 							translator = new SqlQueryTranslator();
 							translator.SetTableInfo(TableInfo);
 							PrepareRequest();
-							ValueHelper.vU(Parameters, batchRecord, false);
+							ValueHelper.CopyValues(Parameters, batchRecord, false);
 							batchRecords.Add(batchRecord);
 							if (count == BatchSize)
 							{

@@ -153,7 +153,7 @@ namespace App.Channels
 		}
 
 		/// <summary>Substitutes the arguments into a message; a message that is no valid format is kept as it is.</summary>
-		public static string kX(string message, bool invariant, params object[] args)
+		public static string FormatMessage(string message, bool invariant, params object[] args)
 		{
 			if (message == null || args == null || args.Length == 0) {
 				return message;
@@ -172,7 +172,7 @@ namespace App.Channels
 		}
 
 		/// <summary>Turns a report column title into a column name: characters other than letters, digits and "_" become "_".</summary>
-		public static string vO(string title)
+		public static string ToColumnName(string title)
 		{
 			if (title == null) {
 				return "";
@@ -185,7 +185,7 @@ namespace App.Channels
 		}
 
 		/// <summary>Text read from a response: null becomes empty.</summary>
-		public static string vl(string value)
+		public static string EmptyIfNull(string value)
 		{
 			return value ?? "";
 		}
@@ -240,7 +240,7 @@ namespace App.Channels
 			return ToInt(value, 0);
 		}
 
-		public static string vg(long value)
+		public static string ToInvariantString(long value)
 		{
 			return value.ToString(CultureInfo.InvariantCulture);
 		}
@@ -272,7 +272,7 @@ namespace App.Channels
 		}
 
 		/// <summary>Decodes a URL-encoded value.</summary>
-		public static string Uv(string value)
+		public static string UrlDecode(string value)
 		{
 			return value == null ? null : Uri.UnescapeDataString(value.Replace('+', ' '));
 		}
@@ -310,13 +310,13 @@ namespace App.Channels
 		}
 
 		/// <summary>Base64 of a text's UTF-8 bytes.</summary>
-		public static string vz(string value)
+		public static string Utf8ToBase64(string value)
 		{
 			return ToBase64(GetUtf8Bytes(value));
 		}
 
 		/// <summary>Bytes of a base64 text.</summary>
-		public static byte[] UU(string value)
+		public static byte[] FromBase64(string value)
 		{
 			return Convert.FromBase64String(value ?? "");
 		}
@@ -344,7 +344,7 @@ namespace App.Channels
 		// ---- files ----
 
 		/// <summary>The file name of a path.</summary>
-		public static string k(string path)
+		public static string GetFileName(string path)
 		{
 			if (IsNullOrEmpty(path)) {
 				throw new IOException("No file path given.");
@@ -353,7 +353,7 @@ namespace App.Channels
 		}
 
 		/// <summary>Writes bytes to a file, replacing it or appending to it; the folder is made when asked.</summary>
-		public static void k(OperationContext context, byte[] data, string path, bool replace, bool createFolder)
+		public static void WriteFile(OperationContext context, byte[] data, string path, bool replace, bool createFolder)
 		{
 			string dir = Path.GetDirectoryName(Path.GetFullPath(path));
 			if (createFolder && !string.IsNullOrEmpty(dir) && !Directory.Exists(dir)) {
@@ -364,13 +364,13 @@ namespace App.Channels
 			}
 		}
 
-		public static string h(string folder, string fileName)
+		public static string CombinePath(string folder, string fileName)
 		{
 			return Path.Combine(folder ?? "", fileName ?? "");
 		}
 
 		/// <summary>The extension of a file name, without the dot.</summary>
-		public static string N(string fileName)
+		public static string GetExtension(string fileName)
 		{
 			string ext = Path.GetExtension(fileName ?? "");
 			return ext.StartsWith(".") ? ext.Substring(1) : ext;
@@ -387,14 +387,14 @@ namespace App.Channels
 		};
 
 		/// <summary>The content type of a file extension.</summary>
-		public static string X(string extension)
+		public static string GetContentType(string extension)
 		{
 			string t;
 			return mimeTypes.TryGetValue(extension ?? "", out t) ? t : "application/octet-stream";
 		}
 
 		/// <summary>All bytes of a stream, bytes or text.</summary>
-		public static byte[] l(object source)
+		public static byte[] ReadAllBytes(object source)
 		{
 			Stream s = source as Stream;
 			if (s != null) {
@@ -415,13 +415,13 @@ namespace App.Channels
 		// ---- tracing ----
 
 		/// <summary>True when a debugger is attached; the operations then trace their input.</summary>
-		public static bool Sd()
+		public static bool IsDebuggerAttached()
 		{
 			return System.Diagnostics.Debugger.IsAttached;
 		}
 
 		/// <summary>Writes the context's input values to the debug trace.</summary>
-		public static void wL(OperationContext context, string label)
+		public static void TraceInput(OperationContext context, string label)
 		{
 			DataRecord input = context == null ? null : context.GetInput();
 			StringBuilder sb = new StringBuilder(label ?? "input");
@@ -439,7 +439,7 @@ namespace App.Channels
 		/// Copies every value of one record into another, position by position. With
 		/// <paramref name="append"/> the values are added after those the target holds already.
 		/// </summary>
-		public static void vU(DataRecord source, DataRecord target, bool append)
+		public static void CopyValues(DataRecord source, DataRecord target, bool append)
 		{
 			if (source == null || target == null) {
 				return;
@@ -464,7 +464,7 @@ namespace App.Channels
 		/// multi-valued "faultdetailpaths", "errorcodepaths", "errormessagepaths" and
 		/// "throttleerrorcodes", with the way codes are matched in "throttlematch".
 		/// </summary>
-		public static void K(DataRecord parameters, string[] faultDetailPaths, string[] errorCodePaths, string[] errorMessagePaths, string[] throttleCodes, string throttleMatch)
+		public static void SetErrorPaths(DataRecord parameters, string[] faultDetailPaths, string[] errorCodePaths, string[] errorMessagePaths, string[] throttleCodes, string throttleMatch)
 		{
 			PutAll(parameters, "faultdetailpaths", faultDetailPaths);
 			PutAll(parameters, "errorcodepaths", errorCodePaths);
@@ -477,7 +477,7 @@ namespace App.Channels
 
 		public static void SetFaultPaths(DataRecord parameters, string[] faultDetailPaths, string[] errorCodePaths)
 		{
-			K(parameters, faultDetailPaths, errorCodePaths, null, null, null);
+			SetErrorPaths(parameters, faultDetailPaths, errorCodePaths, null, null, null);
 		}
 
 		static void PutAll(DataRecord record, string name, string[] values)
@@ -494,7 +494,7 @@ namespace App.Channels
 		/// Called when names were added to a row's attribute table; the table keeps its names in
 		/// order already, so nothing needs rebuilding.
 		/// </summary>
-		public static void g(AttributeTable attributes)
+		public static void OnNamesAdded(AttributeTable attributes)
 		{
 		}
 
@@ -1181,7 +1181,7 @@ namespace App.Channels
 		/// <summary>Substitutes the arguments into a message.</summary>
 		public string FormatMessage(string message, object[] args)
 		{
-			return ValueHelper.kX(message, true, args);
+			return ValueHelper.FormatMessage(message, true, args);
 		}
 	}
 
