@@ -65,13 +65,13 @@ namespace App.Channels {
       capture.Stream.r("application/json");
       capture.Stream.TS(url);
       RowWriter writer = new RowWriter(context);
-      writer.Y(this);
-      writer.D(false);
-      writer.v(capture.Parser.N());
-      writer.X("json");
+      writer.SetSink(this);
+      writer.SetLowerCaseNames(false);
+      writer.SetResponseSource(capture.Parser.N());
+      writer.SetRootName("json");
       capture.Parser.Get();
 
-      writer.e(capture.GetText(), "/json/QueryResponse/Attachable");
+      writer.Read(capture.GetText(), "/json/QueryResponse/Attachable");
 
       byte[] data = new byte[0];
 

@@ -27,14 +27,14 @@ namespace App.Channels {
         string response;
         response = ExecuteWithContentType(capture, "GET", url, null, null, null, TokenRequired, "application/json");
         RowWriter writer = new RowWriter(context);
-        writer.k(true);
+        writer.SetPushToContext(true);
         writer.SetIndexArrays(false);
-        writer.D(false);
-        writer.Y(this);
-        writer.v(capture.Parser.N());
-        writer.w(5000);
-        writer.X("json");
-        writer.e(response, context.GetValue("getDeletedXPath"));
+        writer.SetLowerCaseNames(false);
+        writer.SetSink(this);
+        writer.SetResponseSource(capture.Parser.N());
+        writer.SetBatchSize(5000);
+        writer.SetRootName("json");
+        writer.Read(response, context.GetValue("getDeletedXPath"));
       } finally {
         capture.Complete();
       }

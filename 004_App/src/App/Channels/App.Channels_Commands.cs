@@ -703,11 +703,11 @@ namespace App.Channels {
     		String result=users.GetText();
     				
     		RowWriter rdr=new RowWriter (p);
-    		rdr.Y(this);
-    		rdr.k(true);
-    		rdr.v(users.Parser.N());
+    		rdr.SetSink(this);
+    		rdr.SetPushToContext(true);
+    		rdr.SetResponseSource(users.Parser.N());
     		
-    		rdr.e(result,
+    		rdr.Read(result,
     				"/json/AttachableResponse/Attachable");
     	}
     	

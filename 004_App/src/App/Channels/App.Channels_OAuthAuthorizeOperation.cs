@@ -70,8 +70,8 @@ namespace App.Channels {
 
       if (contentType.Contains("application/json")) {
         RowWriter writer = new RowWriter(context);
-        writer.e(responseBody, "/json");
-        records = writer.s();
+        writer.Read(responseBody, "/json");
+        records = writer.GetRecords();
       } else if (contentType.Contains("text/plain")) {
         throw new LoggingException("", responseBody);
       } else {

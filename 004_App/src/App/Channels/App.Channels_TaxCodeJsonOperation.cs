@@ -20,9 +20,9 @@ namespace App.Channels {
       string response = SendRequest(capture);
 
       RowWriter writer = new RowWriter(Context);
-      writer.k(true);
-      writer.e(response, "/json/");
-      writer.F();
+      writer.SetPushToContext(true);
+      writer.Read(response, "/json/");
+      writer.Finish();
     }
 
     private string SendRequest(XmlRequestBuilder.ResponseCapture capture) {

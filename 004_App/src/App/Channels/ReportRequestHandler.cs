@@ -272,12 +272,12 @@ namespace App.Channels
 				columnRecord = ReportFactory.w();
 				columnRecord.SetDetached(true);
 				writer = new RowWriter(Context);
-				writer.k(true);
+				writer.SetPushToContext(true);
 				writer.SetIndexArrays(true);
 				if (!pushRows)
 				{
-					writer.Y((IReportSink)this);
-					writer.e(response, "/json/Columns/Column");
+					writer.SetSink((IReportSink)this);
+					writer.Read(response, "/json/Columns/Column");
 					// The JSON metadata output adds the same synthetic row columns the row output
 					// writes, so that both stay aligned.
 					AddColumn("RowType", "RowType");
@@ -288,9 +288,9 @@ namespace App.Channels
 				else
 				{
 					writer.SetCollectOnly(true);
-					writer.g((AttributeTable)null, "/json/Rows/Row", true);
-					writer.g(response);
-					records = writer.s();
+					writer.Start((AttributeTable)null, "/json/Rows/Row", true);
+					writer.Receive(response);
+					records = writer.GetRecords();
 					if (!(records.Wd() <= 0))
 					{
 						// Only the first record's attribute table is renamed. Every record is then
@@ -739,18 +739,18 @@ namespace App.Channels
 				if (format.Equals("json"))
 				{
 					rowWriter = new RowWriter(context);
-					rowWriter.k(true);
+					rowWriter.SetPushToContext(true);
 					rowWriter.SetIndexArrays(false);
 					rowWriter.SetIncludeNulls(false);
-					rowWriter.X(RowWriter.aei);
-					rowWriter.e(typeTable);
-					rowWriter.v(capture.Parser.N());
-					rowWriter.Y((IReportSink)this);
+					rowWriter.SetRootName(RowWriter.aei);
+					rowWriter.SetAggregates(typeTable);
+					rowWriter.SetResponseSource(capture.Parser.N());
+					rowWriter.SetSink((IReportSink)this);
 					if (!ValueHelper.IsNullOrEmpty(context.GetValue("pushonaggregate")))
 					{
-						rowWriter.l(path + "/" + context.GetValue("pushonaggregate"));
+						rowWriter.AddPushPath(path + "/" + context.GetValue("pushonaggregate"));
 					}
-					rowWriter.g(columnTable, path, true);
+					rowWriter.Start(columnTable, path, true);
 				}
 				else
 				{
@@ -816,7 +816,7 @@ namespace App.Channels
 		{
 			if (!(rowWriter == null))
 			{
-				rowWriter.F();
+				rowWriter.Finish();
 			}
 			else
 			{
@@ -894,7 +894,7 @@ namespace App.Channels
 					totalCount = buffer.X();
 					if (!(rowWriter == null))
 					{
-						rowWriter.g(buffer.P());
+						rowWriter.Receive(buffer.P());
 					}
 					else
 					{

@@ -186,20 +186,6 @@ namespace App.Channels {
       }
       return result;
     }
-
-    public void k(bool value) { SetPushToContext(value); }
-    public void D(bool value) { SetLowerCaseNames(value); }
-    public void X(string rootName) { SetRootName(rootName); }
-    public void Y(IReportSink sink) { SetSink(sink); }
-    public void v(object source) { SetResponseSource(source); }
-    public void w(int size) { SetBatchSize(size); }
-    public void l(string path) { AddPushPath(path); }
-    public void e(AttributeTable aggregates) { SetAggregates(aggregates); }
-    public void e(string text, string path) { Read(text, path); }
-    public void g(AttributeTable rowColumns, string path, bool push) { Start(rowColumns, path, push); }
-    public void g(string textSoFar) { Receive(textSoFar); }
-    public void F() { Finish(); }
-    public ItemList<DataRecord> s() { return GetRecords(); }
   }
 
   /// <summary>A literal JSON token kept as written: a number, true or false.</summary>
