@@ -755,13 +755,13 @@ namespace App.Channels
 				else
 				{
 					lineReader = new LineItemReader(context);
-					lineReader.k(true);
-					lineReader.M(false);
-					lineReader.J(LineItemReader.alq);
-					lineReader.l(typeTable);
-					lineReader.Y(false);
-					lineReader.w(this);
-					lineReader.v(capture.Parser.N());
+					lineReader.SetPushToContext(true);
+					lineReader.SetSkipEmptyElements(false);
+					lineReader.SetFormat(LineItemReader.alq);
+					lineReader.SetAggregates(typeTable);
+					lineReader.SetIncludeRowAttributes(false);
+					lineReader.SetSink(this);
+					lineReader.SetResponseSource(capture.Parser.N());
 					if (!ValueHelper.IsNullOrEmpty(context.GetValue("pushonaggregate")))
 					{
 						ItemList<string> aggregates = new ItemList<string>();
@@ -769,7 +769,7 @@ namespace App.Channels
 						// Both the aggregate element and its nested GroupLineDetail lines are
 						// pushed, so grouped lines come through as rows of their own.
 						aggregates.Add(path + "/" + context.GetValue("pushonaggregate") + "/GroupLineDetail/Line");
-						lineReader.D(aggregates);
+						lineReader.SetPushPaths(aggregates);
 					}
 					lineReader.Start(columnTable, path, true);
 				}
@@ -822,7 +822,7 @@ namespace App.Channels
 			{
 				if (!(lineReader == null))
 				{
-					lineReader.F();
+					lineReader.Finish();
 				}
 				else
 				{
@@ -900,7 +900,7 @@ namespace App.Channels
 					{
 						if (!(lineReader == null))
 						{
-							lineReader.g(buffer.P());
+							lineReader.Receive(buffer.P());
 						}
 						else
 						{

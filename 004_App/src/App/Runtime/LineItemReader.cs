@@ -205,16 +205,5 @@ namespace App.Channels {
     private static bool Same(string a, string b) {
       return string.Equals(a, b, StringComparison.OrdinalIgnoreCase);
     }
-
-    public void k(bool value) { SetPushToContext(value); }
-    public void M(bool value) { SetSkipEmptyElements(value); }
-    public void J(string value) { SetFormat(value); }
-    public void Y(bool value) { SetIncludeRowAttributes(value); }
-    public void l(AttributeTable aggregates) { SetAggregates(aggregates); }
-    public void w(IReportSink sink) { SetSink(sink); }
-    public void v(object source) { SetResponseSource(source); }
-    public void D(ItemList<string> paths) { SetPushPaths(paths); }
-    public void g(string textSoFar) { Receive(textSoFar); }
-    public void F() { Finish(); }
   }
 }
