@@ -112,7 +112,7 @@ namespace App.Channels {
         if (!IsInsideFolder(downloadFolder, filePath)) {
           throw new LoggingException("400", "Invalid file name in AttachmentId: " + attachmentId);
         }
-        ReportFileWriter.N(this.Context, data, filePath, 2);
+        ReportFileWriter.WriteBytes(this.Context, data, filePath, 2);
       } else if (target == ToBase64) {
         this.Context.SetAttribute("Base64EncodedData", ValueHelper.ToBase64(data));
       }

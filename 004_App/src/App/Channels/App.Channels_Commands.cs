@@ -14,7 +14,7 @@ namespace App.Channels {
           , IBatchContext
         {
         public void Execute(OperationContext context) { 
-            DataRecord record = ReportFactory.w();
+            DataRecord record = ReportFactory.CreateRecord();
 
             ValueHelper.CopyValues(context.GetInput(), record, false);
 
@@ -616,7 +616,7 @@ namespace App.Channels {
     		}
     		else if(!ValueHelper.IsNullOrEmpty(filePath)) {
     			httpProcessor.D(ConnectionSetting.V,"UploadAttachment");
-    			fileContent=ReportFileWriter.J(Context,filePath,2);
+    			fileContent=ReportFileWriter.ReadBytes(Context,filePath,2);
     			if(ValueHelper.IsNullOrEmpty(fileName)) {
 					try {
 						fileName=ValueHelper.GetFileName(filePath);

@@ -84,7 +84,7 @@ namespace App.Channels {
       this.Context.GetCurrentRow().SetAttributes(new AttributeTable());
 
       if (target == ToFolder) {
-        ReportFileWriter.N(this.Context, capture.GetBytes(), filePath, 2);
+        ReportFileWriter.WriteBytes(this.Context, capture.GetBytes(), filePath, 2);
         this.Context.SetAttribute("pdffile", filePath);
       } else if (target == ToBase64) {
         this.Context.SetAttribute("Base64EncodedData", ValueHelper.ToBase64(capture.GetBytes()));

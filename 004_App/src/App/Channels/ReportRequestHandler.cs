@@ -269,7 +269,7 @@ namespace App.Channels
 			response = ExecuteWithContentType(capture, "GET", url, parameters, Context.GetValue("qbedition"), "", TokenRequired, contentType);
 			if (useJson)
 			{
-				columnRecord = ReportFactory.w();
+				columnRecord = ReportFactory.CreateRecord();
 				columnRecord.SetDetached(true);
 				writer = new RowWriter(Context);
 				writer.SetPushToContext(true);

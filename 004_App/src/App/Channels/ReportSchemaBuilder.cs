@@ -650,7 +650,7 @@ namespace App.Channels {
       schema.RB("</api:script>");
 
       if (writeToFile) {
-        ReportFileWriter.X(context, schema.ToString(), location, 2, false);
+        ReportFileWriter.WriteText(context, schema.ToString(), location, 2, false);
         context.SetAttribute("schemafile", location);
       }
       else {

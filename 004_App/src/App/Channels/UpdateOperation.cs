@@ -325,7 +325,7 @@ namespace App.Channels
 						ItemList<string> inactiveIds = (ItemList<string>)AttributeFormatter.GetSharedValue(AttributeFormatter.GetSharedValues(Request), "inactiveids");
 						if (ValueHelper.ListContains(inactiveIds, record.Get("id")))
 						{
-							DataRecord failure = ReportFactory.w();
+							DataRecord failure = ReportFactory.CreateRecord();
 							failure.Set("id", record.Get("id"));
 							failure.Set("success", "false");
 							failure.Set("ErrorMessage", "Inactive entitiy cannot be updated.");

@@ -39,8 +39,6 @@ namespace App.Channels {
     public static DataRecord CreateRecord() {
       return new DataRecord();
     }
-
-    public static DataRecord w() { return CreateRecord(); }
   }
 
   /// <summary>A forward-only reader over the rows of a table (a temp table the statement filled).</summary>
@@ -176,10 +174,6 @@ namespace App.Channels {
         Directory.CreateDirectory(folder);
       }
     }
-
-    public static void X(OperationContext context, string text, string path, int mode, bool append) { WriteText(context, text, path, mode, append); }
-    public static void N(OperationContext context, byte[] data, string path, int mode) { WriteBytes(context, data, path, mode); }
-    public static byte[] J(OperationContext context, string path, int mode) { return ReadBytes(context, path, mode); }
   }
 
   /// <summary>A stream handed to an operation under "stream:..." (a download's destination or an
