@@ -791,16 +791,16 @@ namespace App.Channels {
     			capture.Stream.wv("application/json");
     			Configure(true);
     			JsonWriter jsonHolder=new JsonWriter ();
-    			jsonHolder.F("JSON/SyncToken",
+    			jsonHolder.Write("JSON/SyncToken",
     					Context.GetValue("SyncToken"),
     					ColumnTypes<ColumnType>.ahp);
     					
-    			jsonHolder.F("JSON/Id",
+    			jsonHolder.Write("JSON/Id",
     					Context.GetValue("InvoiceId"),
     					ColumnTypes<ColumnType>.ahp);
     					
     			if(!ValueHelper.IsNullOrEmpty( Context.GetValue("BillEmail") )) {
-    				jsonHolder.F("JSON/BillEmail",
+    				jsonHolder.Write("JSON/BillEmail",
     					Context.GetValue("BillEmail"),
     					ColumnTypes<ColumnType>.ahp);
     			}

@@ -80,9 +80,9 @@ namespace App.Channels {
         }
 
         if (!ValueHelper.IsNullOrEmpty(column.GetExtraInfo("other:parentarray"))) {
-          writer.F("JSON/" + column.GetExtraInfo("other:parentarray") + "[0]/" + column.GetExtraInfo("other:insertname"), this.Parameters.GetAt("propertyvalue", index), valueType);
+          writer.Write("JSON/" + column.GetExtraInfo("other:parentarray") + "[0]/" + column.GetExtraInfo("other:insertname"), this.Parameters.GetAt("propertyvalue", index), valueType);
         } else {
-          writer.F("JSON/" + column.GetExtraInfo("other:insertname"), this.Parameters.GetAt("propertyvalue", index), valueType);
+          writer.Write("JSON/" + column.GetExtraInfo("other:insertname"), this.Parameters.GetAt("propertyvalue", index), valueType);
         }
 
         index++;

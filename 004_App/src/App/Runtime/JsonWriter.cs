@@ -72,8 +72,6 @@ namespace App.Channels {
       }
     }
 
-    public void F(string path, string value, int type) { Write(path, value, type); }
-
     public override string ToString() {
       return JsonText.Serialize(root);
     }
