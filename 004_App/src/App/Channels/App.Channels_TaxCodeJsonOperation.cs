@@ -70,7 +70,7 @@ namespace App.Channels {
       index = 0;
       while (index < properties.Length) {
         ColumnInfo column;
-        column = schema.N(properties[index]);
+        column = schema.GetColumn(properties[index]);
 
         int valueType;
         if (ValueHelper.ToBool(column.GetExtraInfo("other:aggregate"), false)) {

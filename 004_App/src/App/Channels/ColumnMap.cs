@@ -7,8 +7,8 @@ internal class ColumnMap {
 	public int[] ColumnIndexes;
 	private static CData.Sql.SqlCollection<CData.Sql.SqlColumn> BuildColumns(CData.Sql.SqlTable table, TableSchema tableDef) {
 		CData.Sql.SqlCollection<CData.Sql.SqlColumn> returnVar = new CData.Sql.SqlCollection<CData.Sql.SqlColumn>();
-		for(int count=0 ; count < tableDef.D() ; count++){
-			returnVar.Add((CData.Sql.SqlColumn)new CData.Sql.SqlGeneralColumn(table, tableDef.F(count)));
+		for(int count=0 ; count < tableDef.GetColumnCount() ; count++){
+			returnVar.Add((CData.Sql.SqlColumn)new CData.Sql.SqlGeneralColumn(table, tableDef.GetColumnNameAt(count)));
 		}
 		return returnVar;
 	}
@@ -31,7 +31,7 @@ internal class ColumnMap {
 			ColumnIndexes[i]=nativeTable.GetOrdinal(ColumnNames[i].ToLower());
 			LowerNames[i]=outputColumns.Get(i).GetColumnName().ToLower();
 			if (tableDef != null) {
-				ColumnInfos[i]=tableDef.N(StripIndex(LowerNames[i]));
+				ColumnInfos[i]=tableDef.GetColumn(StripIndex(LowerNames[i]));
 			}
 		}
 		

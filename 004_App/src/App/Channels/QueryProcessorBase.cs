@@ -222,8 +222,8 @@ internal class QueryProcessorBase {
 		ItemList<CData.Sql.ColumnInfo> pseudoColumns=new ItemList<CData.Sql.ColumnInfo>();
 		pseudoColumns.Add(new CData.Sql.ColumnInfo("BatchNumber", "BatchNumber"));
 		pseudoColumns.Add(new CData.Sql.ColumnInfo("ErrorStatusElement", "ErrorStatusElement"));
-		for (int i=0; i < outputTableDefine.D(); i++) {
-			CData.Sql.ColumnInfo column=outputTableDefine.w(i);
+		for (int i=0; i < outputTableDefine.GetColumnCount(); i++) {
+			CData.Sql.ColumnInfo column=outputTableDefine.GetColumnAt(i);
 			if (column.GetIsKey()) {
 				pseudoColumns.Add(column);
 			}

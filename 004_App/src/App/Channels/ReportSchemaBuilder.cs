@@ -296,14 +296,14 @@ namespace App.Channels {
         if (columnType.Equals("RowId")) {
           type = "integer";
         }
-        int typeCode = ColumnTypeResolver.P(type);
+        int typeCode = ColumnTypeResolver.GetDataType(type);
         int[] typeInfo = ColumnTypeResolver.H(Connection, typeCode, null, null, false);
         schema.RB(indent).RB("<attr name=\"").RB(EscapeValue(columnName, true)).RB("\" xs:type=\"").RB(type).RB("\"").RB(AttributeFormatter.FormatSizeAttributes(typeCode, typeInfo[0], typeInfo[1], typeInfo[2])).RB(" readonly=\"true\" desc=\"A column for ").RB(EscapeValue(columnName, true)).RB(" containing ").RB(columnType).RB(" data.\"  ").RB("other:isNotAFilter").RB("=\"true\" />\r\n");
 
         // if column can be an id, add it to our metadata.
         if (ValueHelper.EqualsIgnoreCase(columnName, "Transaction_Type") || ValueHelper.EqualsIgnoreCase(columnName, "Name") || ValueHelper.EqualsIgnoreCase(columnName, "Product_Service") || ValueHelper.EqualsIgnoreCase(columnName, "CustomerName") || ValueHelper.EqualsIgnoreCase(columnName, "Account")) {
           hasId = true;
-          typeCode = ColumnTypeResolver.P("integer");
+          typeCode = ColumnTypeResolver.GetDataType("integer");
           typeInfo = ColumnTypeResolver.H(Connection, typeCode, null, null, false);
           schema.RB(indent).RB("<attr name=\"").RB(EscapeValue(GetIdBaseName(columnName) + "_Id", true)).RB("\" xs:type=\"").RB("integer").RB("\"").RB(AttributeFormatter.FormatSizeAttributes(typeCode, typeInfo[0], typeInfo[1], typeInfo[2])).RB(" readonly=\"true\" desc=\"A column for ").RB(EscapeValue(columnName + "_Id", true)).RB(" containing ").RB(columnType).RB(" data.\"  ").RB("other:isNotAFilter").RB("=\"true\" />\r\n");
         }

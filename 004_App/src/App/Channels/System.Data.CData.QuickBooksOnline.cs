@@ -643,7 +643,7 @@ namespace App.Channels
 
 		private bool IsFilterColumn(string columnName)
 		{
-			bool result = !ValueHelper.ToBool(schema.N(columnName).GetExtraInfo("other:isNotAFilter"), false);
+			bool result = !ValueHelper.ToBool(schema.GetColumn(columnName).GetExtraInfo("other:isNotAFilter"), false);
 			return result;
 		}
 

@@ -207,10 +207,7 @@ namespace App.Channels {
     public int GetColumnCount() { return columns.Count; }
     public ColumnInfo GetColumnAt(int index) { return columns[index]; }
 
-    public int D() { return GetColumnCount(); }
-    public string F(int index) { return GetColumnAt(index).GetColumnName(); }
-    public ColumnInfo w(int index) { return GetColumnAt(index); }
-    public ColumnInfo N(string name) { return GetColumn(name); }
+    public string GetColumnNameAt(int index) { return GetColumnAt(index).GetColumnName(); }
 
     /// <summary>The operation for a statement of that kind (GET, POST, MERGE, DELETE, EXECUTE), or null.</summary>
     public SchemaOperation GetOperation(string method) {
@@ -571,8 +568,6 @@ namespace App.Channels {
         default: return new[] { 0, 0, 0 };
       }
     }
-
-    public static int P(string typeName) { return GetDataType(typeName); }
 
     /// <summary>Column size, precision and scale of a code (the type names and flag are not needed here).</summary>
     public static int[] H(IConnection connection, int dataType, string typeName, string nativeTypeName, bool unsigned) {
