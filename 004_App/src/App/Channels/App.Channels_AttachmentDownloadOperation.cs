@@ -60,10 +60,10 @@ namespace App.Channels {
       if (signRequest) {
         string authorization;
         authorization = UrlBuilder.r(this.Sender, "GET", url);
-        capture.Stream.N("Authorization", authorization);
+        capture.Stream.AddHeader("Authorization", authorization);
       }
-      capture.Stream.r("application/json");
-      capture.Stream.TS(url);
+      capture.Stream.SetAccept("application/json");
+      capture.Stream.SetUrl(url);
       RowWriter writer = new RowWriter(context);
       writer.SetSink(this);
       writer.SetLowerCaseNames(false);
@@ -95,10 +95,10 @@ namespace App.Channels {
         }
 
         capture = new XmlRequestBuilder.ResponseCapture(this.Context, record);
-        capture.Stream.TS(this.downloadUri);
+        capture.Stream.SetUrl(this.downloadUri);
 
         if (target == ToStream) {
-          capture.Stream.cl(stream);
+          capture.Stream.SetOutput(stream);
         }
         capture.Parser.Get();
         data = capture.GetBytes();

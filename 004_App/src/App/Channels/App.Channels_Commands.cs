@@ -356,11 +356,11 @@ namespace App.Channels {
     		// instead.
     		if(ValueHelper.IsNullOrEmpty(Context.GetValue("deleteelement")) || ValueHelper.IsNullOrEmpty(Context.GetValue("lineid"))) {
 			    postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+BuildUpdateXml(rdr,null,false)+"</"+entityName+">\r\n";
-    			capture.Stream.wv("application/xml");
+    			capture.Stream.SetContentType("application/xml");
     			Sender.gf("application/xml");
     		} else {
     			postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+RemoveMatchingRows(rdr,Context.GetValue("lineid"),Context.GetValue("linekey"))+"</"+entityName+">\r\n";
-    			capture.Stream.wv("application/xml");
+    			capture.Stream.SetContentType("application/xml");
     			Sender.gf("application/xml");
     		}
     		// The capture still holds the GET response. It is cleared so the POST reply is parsed
@@ -484,7 +484,7 @@ namespace App.Channels {
     			requestUri=Parameters.Get("batchUrl");
     			postData=Parameters.Get("postDataBatch");
     		}
-    		capture.Stream.wv("application/xml");
+    		capture.Stream.SetContentType("application/xml");
     		Sender.gf("application/xml");
     		capture.Reset();
     		
@@ -681,8 +681,8 @@ namespace App.Channels {
     			"multipart/form-data",Boundary);
     			
     		ResponseCapture users=new ResponseCapture (Context,Context.GetInput());
-    		users.Stream.TS(uploadUri);
-    		users.Stream.wv( Content_Type );
+    		users.Stream.SetUrl(uploadUri);
+    		users.Stream.SetContentType( Content_Type );
     		users.Parser.Y(strContentBuilder.s());
     	
     		// The Authorization header is signed over the same POST method and upload URI that the
@@ -692,12 +692,12 @@ namespace App.Channels {
     					"POST",
     					uploadUri);
     					
-    			users.Stream.N("Authorization",
+    			users.Stream.AddHeader("Authorization",
     					headerOAuth);
     					
     		}
     		
-    		users.Stream.r("application/json");
+    		users.Stream.SetAccept("application/json");
     		users.Parser.M();
     		
     		String result=users.GetText();
@@ -788,7 +788,7 @@ namespace App.Channels {
     					
     			// The void request is a JSON body with SyncToken and Id, plus BillEmail only when
     			// one is given.
-    			capture.Stream.wv("application/json");
+    			capture.Stream.SetContentType("application/json");
     			Configure(true);
     			JsonWriter jsonHolder=new JsonWriter ();
     			jsonHolder.Write("JSON/SyncToken",

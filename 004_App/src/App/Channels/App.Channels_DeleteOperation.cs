@@ -105,7 +105,7 @@ namespace App.Channels {
 
       url = baseUrl + "/v3/company/" + ValueHelper.UrlEncode(this.Parameters.Get("realmid")) + "/" + entityName.ToLower();
 
-      capture.Stream.wv("application/xml");
+      capture.Stream.SetContentType("application/xml");
       Sender.gf("application/xml");
 
       if (this.isBatchOperation) { // batch operation

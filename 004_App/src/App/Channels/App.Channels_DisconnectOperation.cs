@@ -62,9 +62,9 @@ namespace App.Channels {
         string url = null;
         url = ValueHelper.IsNullOrEmpty(this.Context.GetValue("CustomBaseURL")) ? "https://developer.api.intuit.com/v2/oauth2/tokens/revoke" : this.Context.GetValue("CustomBaseURL") + "/oauth2/v1/tokens/revoke";
 
-        capture.Stream.ww("Basic " + ValueHelper.Utf8ToBase64(this.Context.GetValue("client_id") + ":" + this.Context.GetValue("client_secret")));
-        capture.Stream.wv("application/json");
-        capture.Stream.TS(url);
+        capture.Stream.SetAuthorization("Basic " + ValueHelper.Utf8ToBase64(this.Context.GetValue("client_id") + ":" + this.Context.GetValue("client_secret")));
+        capture.Stream.SetContentType("application/json");
+        capture.Stream.SetUrl(url);
         capture.Parser.r("{ \"token\": \"" + Context.GetValue("token") + "\" }");
         capture.Parser.M();
       }

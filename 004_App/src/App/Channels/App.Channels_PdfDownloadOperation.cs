@@ -69,14 +69,14 @@ namespace App.Channels {
       if (signRequest) {
         string authorization;
         authorization = UrlBuilder.r(this.Sender, "GET", url);
-        capture.Stream.N("Authorization", authorization);
+        capture.Stream.AddHeader("Authorization", authorization);
       }
 
-      capture.Stream.r("application/pdf");
-      capture.Stream.TS(url);
+      capture.Stream.SetAccept("application/pdf");
+      capture.Stream.SetUrl(url);
 
       if (target == ToStream) {
-        capture.Stream.cl(stream);
+        capture.Stream.SetOutput(stream);
       }
       capture.Parser.Get();
 

@@ -37,7 +37,7 @@ namespace App.Channels {
       if (!production) {
         baseUrl = "https://sandbox-quickbooks.api.intuit.com";
       }
-      capture.Stream.wv("application/json");
+      capture.Stream.SetContentType("application/json");
 
       // build url
       string url;

@@ -75,7 +75,7 @@ namespace App.Channels {
         body = this.Parameters.Get("postDataBatch");
       }
 
-      capture.Stream.wv("application/xml");
+      capture.Stream.SetContentType("application/xml");
       Sender.gf("application/xml");
       response = Execute(capture, "POST", url, query, this.Parameters.Get("qbedition"), body, TokenRequired);
 

@@ -100,7 +100,7 @@ namespace App.Channels
 
     public void PrepareRequest(XmlRequestBuilder.ResponseCapture capture, String method, String url, AttributeTable parameters, String data, String content, bool authorize, String headers) {
       capture.Stream.Configure("UserAgent=EvdeFen Data Provider Engine - www.dataprovider.example - Accepts: gzip");
-      capture.Stream.r(headers);
+      capture.Stream.SetAccept(headers);
       String query = "";
       RequestBuilder builder;
       System.Collections.DictionaryEntry entry;
@@ -128,9 +128,9 @@ namespace App.Channels
       }
       method = method.ToUpper();
       if (authorize) {
-        capture.Stream.ww(UrlBuilder.r(this, method, url));
+        capture.Stream.SetAuthorization(UrlBuilder.r(this, method, url));
       }
-      capture.Stream.TS(url);
+      capture.Stream.SetUrl(url);
     }
 
     public String SendRequest(XmlRequestBuilder.ResponseCapture capture, String method, String url, AttributeTable parameters, String data, String content, bool authorize, String headers) {

@@ -808,7 +808,7 @@ namespace App.Channels {
     }
 
     protected internal string ExecuteWithTimeout(ResponseCapture capture, string action, string resource, AttributeTable attributes, string payload, string options, bool flag, string contentType, int timeout) {
-      capture.Stream.TH(timeout);
+      capture.Stream.SetTimeout(timeout);
       string response = Sender.SendRequest(capture, action, resource, attributes, payload, options, flag, contentType);
 			return response;
     }
@@ -910,7 +910,7 @@ namespace App.Channels {
             // When the next chunk would go past the stream limit (with -1 meaning no limit),
             // data.Length bytes are removed from the front, so the buffer keeps the most recent
             // bytes.
-            if (buffer.X() + data.Length > Stream.GG() && Stream.GG() != -1) {
+            if (buffer.X() + data.Length > Stream.GetResponseLimit() && Stream.GetResponseLimit() != -1) {
               buffer.F(0, data.Length);
             }
             buffer.h(data);

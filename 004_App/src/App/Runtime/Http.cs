@@ -86,15 +86,15 @@ namespace App.Channels {
       if (name.Trim().Equals("UserAgent", StringComparison.OrdinalIgnoreCase)) UserAgent = value;
     }
 
-    public void r(string accept) { Accept = accept; }
-    public void wv(string contentType) { ContentType = contentType; }
-    public void ww(string authorization) { Authorization = authorization; }
-    public void TS(string url) { Url = url; }
+    public void SetAccept(string accept) { Accept = accept; }
+    public void SetContentType(string contentType) { ContentType = contentType; }
+    public void SetAuthorization(string authorization) { Authorization = authorization; }
+    public void SetUrl(string url) { Url = url; }
     /// <summary>A timeout in seconds for this exchange; -1 (or 0) keeps the connection's.</summary>
-    public void TH(int seconds) { if (seconds > 0) Timeout = seconds; }
-    public void N(string name, string value) { Headers.Add(new KeyValuePair<string, string>(name, value)); }
-    public void cl(StreamTarget output) { Output = output; }
-    public int GG() { return ResponseLimit; }
+    public void SetTimeout(int seconds) { if (seconds > 0) Timeout = seconds; }
+    public void AddHeader(string name, string value) { Headers.Add(new KeyValuePair<string, string>(name, value)); }
+    public void SetOutput(StreamTarget output) { Output = output; }
+    public int GetResponseLimit() { return ResponseLimit; }
   }
 
   /// <summary>
