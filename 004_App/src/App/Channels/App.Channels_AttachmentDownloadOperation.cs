@@ -59,7 +59,7 @@ namespace App.Channels {
 
       if (signRequest) {
         string authorization;
-        authorization = UrlBuilder.r(this.Sender, "GET", url);
+        authorization = UrlBuilder.AuthorizationHeader(this.Sender, "GET", url);
         capture.Stream.AddHeader("Authorization", authorization);
       }
       capture.Stream.SetAccept("application/json");
@@ -67,7 +67,7 @@ namespace App.Channels {
       RowWriter writer = new RowWriter(context);
       writer.SetSink(this);
       writer.SetLowerCaseNames(false);
-      writer.SetResponseSource(capture.Parser.N());
+      writer.SetResponseSource(capture.Parser.GetLogger());
       writer.SetRootName("json");
       capture.Parser.Get();
 

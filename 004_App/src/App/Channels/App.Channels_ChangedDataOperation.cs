@@ -31,7 +31,7 @@ namespace App.Channels {
         writer.SetIndexArrays(false);
         writer.SetLowerCaseNames(false);
         writer.SetSink(this);
-        writer.SetResponseSource(capture.Parser.N());
+        writer.SetResponseSource(capture.Parser.GetLogger());
         writer.SetBatchSize(5000);
         writer.SetRootName("json");
         writer.Read(response, context.GetValue("getDeletedXPath"));

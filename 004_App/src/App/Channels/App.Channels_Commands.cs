@@ -683,12 +683,12 @@ namespace App.Channels {
     		ResponseCapture users=new ResponseCapture (Context,Context.GetInput());
     		users.Stream.SetUrl(uploadUri);
     		users.Stream.SetContentType( Content_Type );
-    		users.Parser.Y(strContentBuilder.s());
+    		users.Parser.SetBody(strContentBuilder.s());
     	
     		// The Authorization header is signed over the same POST method and upload URI that the
     		// request uses.
     		if(TokenRequired) {
-    			String headerOAuth=UrlBuilder.r(Sender,
+    			String headerOAuth=UrlBuilder.AuthorizationHeader(Sender,
     					"POST",
     					uploadUri);
     					
@@ -698,14 +698,14 @@ namespace App.Channels {
     		}
     		
     		users.Stream.SetAccept("application/json");
-    		users.Parser.M();
+    		users.Parser.Post();
     		
     		String result=users.GetText();
     				
     		RowWriter rdr=new RowWriter (p);
     		rdr.SetSink(this);
     		rdr.SetPushToContext(true);
-    		rdr.SetResponseSource(users.Parser.N());
+    		rdr.SetResponseSource(users.Parser.GetLogger());
     		
     		rdr.Read(result,
     				"/json/AttachableResponse/Attachable");

@@ -65,8 +65,8 @@ namespace App.Channels {
         capture.Stream.SetAuthorization("Basic " + ValueHelper.Utf8ToBase64(this.Context.GetValue("client_id") + ":" + this.Context.GetValue("client_secret")));
         capture.Stream.SetContentType("application/json");
         capture.Stream.SetUrl(url);
-        capture.Parser.r("{ \"token\": \"" + Context.GetValue("token") + "\" }");
-        capture.Parser.M();
+        capture.Parser.SetBody("{ \"token\": \"" + Context.GetValue("token") + "\" }");
+        capture.Parser.Post();
       }
 
       Context.SetAttribute("success", "true");

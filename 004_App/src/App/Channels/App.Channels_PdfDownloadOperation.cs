@@ -68,7 +68,7 @@ namespace App.Channels {
 
       if (signRequest) {
         string authorization;
-        authorization = UrlBuilder.r(this.Sender, "GET", url);
+        authorization = UrlBuilder.AuthorizationHeader(this.Sender, "GET", url);
         capture.Stream.AddHeader("Authorization", authorization);
       }
 

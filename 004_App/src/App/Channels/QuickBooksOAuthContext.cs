@@ -124,11 +124,11 @@ namespace App.Channels
       }
       url += query.Length > 0 ? "?" + query : "";
       if (!ValueHelper.IsNullOrEmpty(content)) {
-        capture.Parser.r(content);
+        capture.Parser.SetBody(content);
       }
       method = method.ToUpper();
       if (authorize) {
-        capture.Stream.SetAuthorization(UrlBuilder.r(this, method, url));
+        capture.Stream.SetAuthorization(UrlBuilder.AuthorizationHeader(this, method, url));
       }
       capture.Stream.SetUrl(url);
     }
@@ -145,21 +145,21 @@ namespace App.Channels
         }
         else {
           if (method.Equals("POST")) {
-            capture.Parser.M();
+            capture.Parser.Post();
           }
         }
       } catch (LoggingException ex) {
         responseText = capture.GetText();
-        if (capture.Parser.T() == 429) {
+        if (capture.Parser.GetStatusCode() == 429) {
           rateLimit = new RateLimitException("429", "Retry this request");
-          retryAfter = ValueHelper.ToInt((String)capture.Parser.l().c((Object)"retry-after"), 60) * 1000;
+          retryAfter = ValueHelper.ToInt((String)capture.Parser.GetResponseHeaders().c((Object)"retry-after"), 60) * 1000;
           rateLimit.u(retryAfter);
           throw rateLimit;
         }
-        if (!((capture.Parser.T() != 500) || ValueHelper.IsNullOrEmpty(responseText))) {
+        if (!((capture.Parser.GetStatusCode() != 500) || ValueHelper.IsNullOrEmpty(responseText))) {
           throw new LoggingException("QuickBooksOAuthContext", ex.GetMessage() + ": " + responseText);
         }
-        if (!(((capture.Parser.T() != 403) || !ValueHelper.Contains(responseText, "ApplicationAuthorizationFailed", true)) && ((capture.Parser.T() != 401) || (!ValueHelper.Contains(responseText, "Token expired", true) && !ValueHelper.Contains(responseText, "AuthenticationFailed", true))))) {
+        if (!(((capture.Parser.GetStatusCode() != 403) || !ValueHelper.Contains(responseText, "ApplicationAuthorizationFailed", true)) && ((capture.Parser.GetStatusCode() != 401) || (!ValueHelper.Contains(responseText, "Token expired", true) && !ValueHelper.Contains(responseText, "AuthenticationFailed", true))))) {
           throw new AuthException("QuickBooksOAuthContext", ex.GetMessage() + ": " + responseText);
         }
         throw;

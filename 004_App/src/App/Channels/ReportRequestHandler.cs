@@ -744,7 +744,7 @@ namespace App.Channels
 					rowWriter.SetIncludeNulls(false);
 					rowWriter.SetRootName(RowWriter.aei);
 					rowWriter.SetAggregates(typeTable);
-					rowWriter.SetResponseSource(capture.Parser.N());
+					rowWriter.SetResponseSource(capture.Parser.GetLogger());
 					rowWriter.SetSink((IReportSink)this);
 					if (!ValueHelper.IsNullOrEmpty(context.GetValue("pushonaggregate")))
 					{
@@ -761,7 +761,7 @@ namespace App.Channels
 					lineReader.SetAggregates(typeTable);
 					lineReader.SetIncludeRowAttributes(false);
 					lineReader.SetSink(this);
-					lineReader.SetResponseSource(capture.Parser.N());
+					lineReader.SetResponseSource(capture.Parser.GetLogger());
 					if (!ValueHelper.IsNullOrEmpty(context.GetValue("pushonaggregate")))
 					{
 						ItemList<string> aggregates = new ItemList<string>();

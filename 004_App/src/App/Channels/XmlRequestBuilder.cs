@@ -838,7 +838,7 @@ namespace App.Channels {
       public ResponseCapture(OperationContext context, DataRecord record, IAuthHandler handler) {
         Stream = new HttpRequest(record, AttributeFormatter.GetRequestConnection(context));
         Parser = new RequestExecutor(Stream);
-        Parser.b(this);
+        Parser.SetHandler(this);
         this.listener = handler;
       }
 
@@ -928,7 +928,7 @@ namespace App.Channels {
         error = null;
         buffer = new ChunkBuffer();
         Parser = new RequestExecutor(Stream);
-        Parser.b(this);
+        Parser.SetHandler(this);
       }
       #endregion
     }

@@ -191,14 +191,10 @@ namespace App.Channels {
       if (request.Logger != null) request.Logger.Log(level, "HTTP", message);
     }
 
-    public void b(IAuthHandler handler) { SetHandler(handler); }
-    public void r(string text) { SetBody(text); }
-    public void Y(byte[] data) { SetBody(data); }
-    public void M() { Post(); }
-    public int T() { return StatusCode; }
-    public AttributeTable l() { return ResponseHeaders; }
+    public int GetStatusCode() { return StatusCode; }
+    public AttributeTable GetResponseHeaders() { return ResponseHeaders; }
     /// <summary>The logger the readers of the response write to.</summary>
-    public CData.Sql.ILogger N() { return request.Logger; }
+    public CData.Sql.ILogger GetLogger() { return request.Logger; }
   }
 
   /// <summary>
@@ -415,7 +411,6 @@ namespace App.Channels {
       return "Bearer " + auth.AccessToken;
     }
 
-    public static string r(AuthContextBase auth, string method, string url) { return AuthorizationHeader(auth, method, url); }
     public static void Ax(AuthContextBase auth, OperationContext context, bool encode, int mode) { auth.Hk(context); auth.Authorize(encode, mode); }
     public static string h(AuthContextBase auth, OperationContext context, bool encode) { auth.Hk(context); return auth.BuildAuthorizationUrl(encode); }
   }
