@@ -357,11 +357,11 @@ namespace App.Channels {
     		if(ValueHelper.IsNullOrEmpty(Context.GetValue("deleteelement")) || ValueHelper.IsNullOrEmpty(Context.GetValue("lineid"))) {
 			    postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+BuildUpdateXml(rdr,null,false)+"</"+entityName+">\r\n";
     			capture.Stream.SetContentType("application/xml");
-    			Sender.gf("application/xml");
+    			Sender.SetRequestContentType("application/xml");
     		} else {
     			postData="<"+entityName+" xmlns=\"http://schema.intuit.com/finance/v3\""+">\r\n"+RemoveMatchingRows(rdr,Context.GetValue("lineid"),Context.GetValue("linekey"))+"</"+entityName+">\r\n";
     			capture.Stream.SetContentType("application/xml");
-    			Sender.gf("application/xml");
+    			Sender.SetRequestContentType("application/xml");
     		}
     		// The capture still holds the GET response. It is cleared so the POST reply is parsed
     		// on its own.
@@ -485,7 +485,7 @@ namespace App.Channels {
     			postData=Parameters.Get("postDataBatch");
     		}
     		capture.Stream.SetContentType("application/xml");
-    		Sender.gf("application/xml");
+    		Sender.SetRequestContentType("application/xml");
     		capture.Reset();
     		
     		result=Execute(capture,

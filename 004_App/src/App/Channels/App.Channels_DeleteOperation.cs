@@ -106,7 +106,7 @@ namespace App.Channels {
       url = baseUrl + "/v3/company/" + ValueHelper.UrlEncode(this.Parameters.Get("realmid")) + "/" + entityName.ToLower();
 
       capture.Stream.SetContentType("application/xml");
-      Sender.gf("application/xml");
+      Sender.SetRequestContentType("application/xml");
 
       if (this.isBatchOperation) { // batch operation
         url = this.Parameters.Get("batchUrl");

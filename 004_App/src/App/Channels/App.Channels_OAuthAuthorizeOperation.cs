@@ -24,8 +24,8 @@ namespace App.Channels {
       string authMode;
       authMode = ValueHelper.Coalesce(context.GetValue("authmode"), "Web").ToUpper();
 
-      oauth.gz("QuickBooks Authorization Successful!");
-      oauth.HC("QuickBooks Authorization Failed!");
+      oauth.SetSuccessPage("QuickBooks Authorization Successful!");
+      oauth.SetFailurePage("QuickBooks Authorization Failed!");
 
       string responseBody, contentType;
       try {
@@ -35,8 +35,8 @@ namespace App.Channels {
           UrlBuilder.Ax(oauth, context, true, 0);
         }
       } catch (LoggingException) {
-        responseBody = oauth.wv();
-        contentType = oauth.wH();
+        responseBody = oauth.GetResponseBody();
+        contentType = oauth.GetResponseContentType();
 
         if (!ValueHelper.IsNullOrEmpty(responseBody) && !ValueHelper.IsNullOrEmpty(contentType)) {
           ThrowResponseError(context, responseBody, contentType);
@@ -45,13 +45,13 @@ namespace App.Channels {
         throw;
       }
 
-      context.SetAttribute("expiresin", ValueHelper.ToInvariantString(oauth.JE()));
-      context.SetAttribute("oauthaccesstoken", oauth.g());
-      context.SetAttribute("oauthrefreshtoken", oauth.JQ());
+      context.SetAttribute("expiresin", ValueHelper.ToInvariantString(oauth.GetExpiresIn()));
+      context.SetAttribute("oauthaccesstoken", oauth.GetAccessToken());
+      context.SetAttribute("oauthrefreshtoken", oauth.GetRefreshToken());
 
-      if (oauth.wr().ContainsKey("realmId")) {
-        string companyId = (string)oauth.wr().c("realmId");
-        if ("https://oauth.example/oauth/".Equals(oauth.l())) {
+      if (oauth.GetResponseParams().ContainsKey("realmId")) {
+        string companyId = (string)oauth.GetResponseParams().c("realmId");
+        if ("https://oauth.example/oauth/".Equals(oauth.GetCallbackUrl())) {
           companyId = ValueHelper.UrlDecode(companyId);
         }
         context.SetAttribute("companyid", companyId);

@@ -76,7 +76,7 @@ namespace App.Channels {
       }
 
       capture.Stream.SetContentType("application/xml");
-      Sender.gf("application/xml");
+      Sender.SetRequestContentType("application/xml");
       response = Execute(capture, "POST", url, query, this.Parameters.Get("qbedition"), body, TokenRequired);
 
       return response;

@@ -14,88 +14,88 @@ namespace App.Channels
       Settings = settings;
       AttributeTable authParams = new AttributeTable();
 
-      this.Hk(context);
-      this.t("2.0");
-      this.M(Settings.Get("client_id"));
-      this.o(Settings.Get("client_secret"));
-      this.g(ValueHelper.IsNullOrEmpty(context.GetValue("CustomBaseURL")) ? "https://oauth.platform.intuit.com/oauth2/v1/tokens/bearer" : context.GetValue("CustomBaseURL") + "/oauth2/v1/tokens/bearer");
-      this.gH(ValueHelper.Coalesce(Settings.Get("grant_type"), "code"));
-      this.Hp(ValueHelper.ToBool(context.GetValue("iscdataapp"), false));
+      this.SetContext(context);
+      this.SetVersion("2.0");
+      this.SetClientId(Settings.Get("client_id"));
+      this.SetClientSecret(Settings.Get("client_secret"));
+      this.SetTokenUrl(ValueHelper.IsNullOrEmpty(context.GetValue("CustomBaseURL")) ? "https://oauth.platform.intuit.com/oauth2/v1/tokens/bearer" : context.GetValue("CustomBaseURL") + "/oauth2/v1/tokens/bearer");
+      this.SetGrantType(ValueHelper.Coalesce(Settings.Get("grant_type"), "code"));
+      this.SetEmbeddedApp(ValueHelper.ToBool(context.GetValue("iscdataapp"), false));
       String scope = Settings.Get("scope");
       String authMode;
       if (!ValueHelper.IsNullOrEmpty(scope)) {
         authParams.M("scope", scope);
       }
       authParams.M("state", ValueHelper.Coalesce(Settings.Get("state"), ValueHelper.NewToken()));
-      this.gt(authParams);
+      this.SetAuthorizeParams(authParams);
       if (!ValueHelper.IsNullOrEmpty(Settings.Get("auth_url"))) {
-        this.i(Settings.Get("auth_url"));
+        this.SetAuthorizeUrl(Settings.Get("auth_url"));
       }
       else {
-        this.i(ValueHelper.IsNullOrEmpty(context.GetValue("CustomBaseURL")) ? "https://appcenter.intuit.com/connect/oauth2" : context.GetValue("CustomBaseURL") + "/connect/oauth2");
+        this.SetAuthorizeUrl(ValueHelper.IsNullOrEmpty(context.GetValue("CustomBaseURL")) ? "https://appcenter.intuit.com/connect/oauth2" : context.GetValue("CustomBaseURL") + "/connect/oauth2");
       }
       if (!ValueHelper.IsNullOrEmpty(Settings.Get("callback_url"))) {
-        this.a(Settings.Get("callback_url"));
+        this.SetCallbackUrl(Settings.Get("callback_url"));
       }
       authMode = ValueHelper.Coalesce(Settings.Get("authmode"), "Web").ToUpper();
       if (!authMode.Equals("APP")) {
-        this.e(Settings.Get("token"));
-        this.HH(Settings.Get("refresh_token"));
-        this.J(Settings.Get("verifier"));
+        this.SetAccessToken(Settings.Get("token"));
+        this.SetRefreshToken(Settings.Get("refresh_token"));
+        this.SetVerifier(Settings.Get("verifier"));
       }
-      this.Hi(Settings.Get("logfile"));
-      this.HJ(Settings.Get("verbosity"));
+      this.SetLogFile(Settings.Get("logfile"));
+      this.SetVerbosity(Settings.Get("verbosity"));
     }
 
     internal QuickBooksOAuthContext(OperationContext context) {
       Connection = context;
       AttributeTable authParams = new AttributeTable();
 
-      this.Hk(context);
-      this.t("2.0");
-      this.M(context.GetValue("client_id"));
-      this.o(context.GetValue("client_secret"));
-      this.g(ValueHelper.IsNullOrEmpty(context.GetValue("CustomBaseURL")) ? "https://oauth.platform.intuit.com/oauth2/v1/tokens/bearer" : context.GetValue("CustomBaseURL") + "/oauth2/v1/tokens/bearer");
-      this.gH(ValueHelper.Coalesce(context.GetValue("grant_type"), "code"));
-      this.Hp(ValueHelper.ToBool(context.GetValue("iscdataapp"), false));
+      this.SetContext(context);
+      this.SetVersion("2.0");
+      this.SetClientId(context.GetValue("client_id"));
+      this.SetClientSecret(context.GetValue("client_secret"));
+      this.SetTokenUrl(ValueHelper.IsNullOrEmpty(context.GetValue("CustomBaseURL")) ? "https://oauth.platform.intuit.com/oauth2/v1/tokens/bearer" : context.GetValue("CustomBaseURL") + "/oauth2/v1/tokens/bearer");
+      this.SetGrantType(ValueHelper.Coalesce(context.GetValue("grant_type"), "code"));
+      this.SetEmbeddedApp(ValueHelper.ToBool(context.GetValue("iscdataapp"), false));
       String scope = context.GetValue("scope");
       String authMode;
       if (!ValueHelper.IsNullOrEmpty(scope)) {
         authParams.M("scope", scope);
       }
       authParams.M("state", ValueHelper.Coalesce(context.GetValue("state"), ValueHelper.NewToken()));
-      this.gt(authParams);
+      this.SetAuthorizeParams(authParams);
       if (!ValueHelper.IsNullOrEmpty(context.GetValue("auth_url"))) {
-        this.i(context.GetValue("auth_url"));
+        this.SetAuthorizeUrl(context.GetValue("auth_url"));
       }
       else {
-        this.i(ValueHelper.IsNullOrEmpty(context.GetValue("CustomBaseURL")) ? "https://appcenter.intuit.com/connect/oauth2" : context.GetValue("CustomBaseURL") + "/connect/oauth2");
+        this.SetAuthorizeUrl(ValueHelper.IsNullOrEmpty(context.GetValue("CustomBaseURL")) ? "https://appcenter.intuit.com/connect/oauth2" : context.GetValue("CustomBaseURL") + "/connect/oauth2");
       }
       if (!ValueHelper.IsNullOrEmpty(context.GetValue("callback_url"))) {
-        this.a(context.GetValue("callback_url"));
+        this.SetCallbackUrl(context.GetValue("callback_url"));
       }
       authMode = ValueHelper.Coalesce(context.GetValue("authmode"), "Web").ToUpper();
       if (!authMode.Equals("APP")) {
-        this.e(context.GetValue("token"));
-        this.HH(context.GetValue("refresh_token"));
-        this.J(context.GetValue("verifier"));
+        this.SetAccessToken(context.GetValue("token"));
+        this.SetRefreshToken(context.GetValue("refresh_token"));
+        this.SetVerifier(context.GetValue("verifier"));
       }
-      this.Hi(context.GetValue("logfile"));
-      this.HJ(context.GetValue("verbosity"));
-      this.HY(ValueHelper.ToInt(context.GetValue("webservertimeout"), 120));
-      this.Hl(context.GetValue("SSLCert"));
-      this.Hx(context.GetValue("firewall_server"));
-      this.Hf(context.GetValue("firewall_type"));
-      this.Hu(context.GetValue("firewall_user"));
-      this.Hq(context.GetValue("firewall_password"));
-      this.Hn(context.GetValue("firewall_port"));
-      this.HW(context.GetValue("proxy_auto"));
-      this.HM(context.GetValue(""));
-      this.Ho(context.GetValue("proxy_ssltype"));
-      this.HD(context.GetValue("proxy_server"));
-      this.Ha(context.GetValue("proxy_user"));
-      this.Hs(context.GetValue("proxy_password"));
-      this.HR(context.GetValue("proxy_port"));
+      this.SetLogFile(context.GetValue("logfile"));
+      this.SetVerbosity(context.GetValue("verbosity"));
+      this.SetWebServerTimeout(ValueHelper.ToInt(context.GetValue("webservertimeout"), 120));
+      this.SetSslCert(context.GetValue("SSLCert"));
+      this.SetFirewallServer(context.GetValue("firewall_server"));
+      this.SetFirewallType(context.GetValue("firewall_type"));
+      this.SetFirewallUser(context.GetValue("firewall_user"));
+      this.SetFirewallPassword(context.GetValue("firewall_password"));
+      this.SetFirewallPort(context.GetValue("firewall_port"));
+      this.SetProxyAuto(context.GetValue("proxy_auto"));
+      this.SetProxyAuthScheme(context.GetValue(""));
+      this.SetProxySslType(context.GetValue("proxy_ssltype"));
+      this.SetProxyServer(context.GetValue("proxy_server"));
+      this.SetProxyUser(context.GetValue("proxy_user"));
+      this.SetProxyPassword(context.GetValue("proxy_password"));
+      this.SetProxyPort(context.GetValue("proxy_port"));
     }
 
     public void PrepareRequest(XmlRequestBuilder.ResponseCapture capture, String method, String url, AttributeTable parameters, String data, String content, bool authorize, String headers) {

@@ -364,45 +364,45 @@ namespace App.Channels {
       if (!string.IsNullOrEmpty(LogFile)) File.AppendAllText(LogFile, DateTime.Now.ToString("s") + " " + line + Environment.NewLine);
     }
 
-    public void Hk(OperationContext context) { Context = context; }
-    public void t(string version) { Version = version; }
-    public void M(string clientId) { ClientId = clientId; }
-    public void o(string clientSecret) { ClientSecret = clientSecret; }
-    public void g(string tokenUrl) { TokenUrl = tokenUrl; }
-    public string g() { return AccessToken; }
-    public void gH(string grantType) { GrantType = grantType; }
-    public void Hp(bool embeddedApp) { EmbeddedApp = embeddedApp; }
-    public void gt(AttributeTable authorizeParams) { AuthorizeParams = authorizeParams; }
-    public void i(string authorizeUrl) { AuthorizeUrl = authorizeUrl; }
-    public void a(string callbackUrl) { CallbackUrl = callbackUrl; }
-    public string l() { return CallbackUrl; }
-    public void e(string accessToken) { AccessToken = accessToken; }
-    public void HH(string refreshToken) { RefreshToken = refreshToken; }
-    public string JQ() { return RefreshToken; }
-    public void J(string verifier) { Verifier = verifier; }
-    public int JE() { return ExpiresIn; }
-    public void Hi(string logFile) { LogFile = logFile; }
-    public void HJ(string verbosity) { Verbosity = verbosity; }
-    public void HY(int seconds) { WebServerTimeout = seconds; }
-    public void Hl(string sslCert) { SslCert = sslCert; }
-    public void Hx(string server) { FirewallServer = server; }
-    public void Hf(string type) { FirewallType = type; }
-    public void Hu(string user) { FirewallUser = user; }
-    public void Hq(string password) { FirewallPassword = password; }
-    public void Hn(string port) { FirewallPort = port; }
-    public void HW(string auto) { ProxyAuto = auto; }
-    public void HM(string scheme) { ProxyAuthScheme = scheme; }
-    public void Ho(string sslType) { ProxySslType = sslType; }
-    public void HD(string server) { ProxyServer = server; }
-    public void Ha(string user) { ProxyUser = user; }
-    public void Hs(string password) { ProxyPassword = password; }
-    public void HR(string port) { ProxyPort = port; }
-    public void gz(string page) { SuccessPage = page; }
-    public void HC(string page) { FailurePage = page; }
-    public string wv() { return ResponseBody; }
-    public string wH() { return ResponseContentType; }
-    public AttributeTable wr() { return ResponseParams; }
-    public void gf(string contentType) { RequestContentType = contentType; }
+    public void SetContext(OperationContext context) { Context = context; }
+    public void SetVersion(string version) { Version = version; }
+    public void SetClientId(string clientId) { ClientId = clientId; }
+    public void SetClientSecret(string clientSecret) { ClientSecret = clientSecret; }
+    public void SetTokenUrl(string tokenUrl) { TokenUrl = tokenUrl; }
+    public string GetAccessToken() { return AccessToken; }
+    public void SetGrantType(string grantType) { GrantType = grantType; }
+    public void SetEmbeddedApp(bool embeddedApp) { EmbeddedApp = embeddedApp; }
+    public void SetAuthorizeParams(AttributeTable authorizeParams) { AuthorizeParams = authorizeParams; }
+    public void SetAuthorizeUrl(string authorizeUrl) { AuthorizeUrl = authorizeUrl; }
+    public void SetCallbackUrl(string callbackUrl) { CallbackUrl = callbackUrl; }
+    public string GetCallbackUrl() { return CallbackUrl; }
+    public void SetAccessToken(string accessToken) { AccessToken = accessToken; }
+    public void SetRefreshToken(string refreshToken) { RefreshToken = refreshToken; }
+    public string GetRefreshToken() { return RefreshToken; }
+    public void SetVerifier(string verifier) { Verifier = verifier; }
+    public int GetExpiresIn() { return ExpiresIn; }
+    public void SetLogFile(string logFile) { LogFile = logFile; }
+    public void SetVerbosity(string verbosity) { Verbosity = verbosity; }
+    public void SetWebServerTimeout(int seconds) { WebServerTimeout = seconds; }
+    public void SetSslCert(string sslCert) { SslCert = sslCert; }
+    public void SetFirewallServer(string server) { FirewallServer = server; }
+    public void SetFirewallType(string type) { FirewallType = type; }
+    public void SetFirewallUser(string user) { FirewallUser = user; }
+    public void SetFirewallPassword(string password) { FirewallPassword = password; }
+    public void SetFirewallPort(string port) { FirewallPort = port; }
+    public void SetProxyAuto(string auto) { ProxyAuto = auto; }
+    public void SetProxyAuthScheme(string scheme) { ProxyAuthScheme = scheme; }
+    public void SetProxySslType(string sslType) { ProxySslType = sslType; }
+    public void SetProxyServer(string server) { ProxyServer = server; }
+    public void SetProxyUser(string user) { ProxyUser = user; }
+    public void SetProxyPassword(string password) { ProxyPassword = password; }
+    public void SetProxyPort(string port) { ProxyPort = port; }
+    public void SetSuccessPage(string page) { SuccessPage = page; }
+    public void SetFailurePage(string page) { FailurePage = page; }
+    public string GetResponseBody() { return ResponseBody; }
+    public string GetResponseContentType() { return ResponseContentType; }
+    public AttributeTable GetResponseParams() { return ResponseParams; }
+    public void SetRequestContentType(string contentType) { RequestContentType = contentType; }
   }
 
   internal static partial class UrlBuilder {
@@ -411,8 +411,8 @@ namespace App.Channels {
       return "Bearer " + auth.AccessToken;
     }
 
-    public static void Ax(AuthContextBase auth, OperationContext context, bool encode, int mode) { auth.Hk(context); auth.Authorize(encode, mode); }
-    public static string h(AuthContextBase auth, OperationContext context, bool encode) { auth.Hk(context); return auth.BuildAuthorizationUrl(encode); }
+    public static void Ax(AuthContextBase auth, OperationContext context, bool encode, int mode) { auth.SetContext(context); auth.Authorize(encode, mode); }
+    public static string h(AuthContextBase auth, OperationContext context, bool encode) { auth.SetContext(context); return auth.BuildAuthorizationUrl(encode); }
   }
 
   /// <summary>
