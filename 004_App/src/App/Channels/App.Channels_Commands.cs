@@ -29,7 +29,7 @@ namespace App.Channels {
                 if (ValueHelper.IsNullOrEmpty(d.Get("success")))
                     continue;
 
-                context.GetCurrentRow().Rj(null);
+                context.GetCurrentRow().Remove(null);
                 context.GetCurrentRow().SetDetached(d.IsDetached());
 
                 foreach (string s in d.GetNames())

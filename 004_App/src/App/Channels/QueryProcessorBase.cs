@@ -284,7 +284,7 @@ internal class QueryProcessorBase {
 		while (keys.CK()) {
 			string key=(string)keys.Cy();
 			returnCollection[po]=groupByRowHash.k(key);
-			returnCollection[po].Rj("itemindexcount");
+			returnCollection[po].Remove("itemindexcount");
 			po++;
 		}
 		

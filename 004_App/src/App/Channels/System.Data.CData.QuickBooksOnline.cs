@@ -67,7 +67,7 @@ namespace App.Channels
 					ValueHelper.CopyValues(Parameters, baseParameters, false);
 					while (reader.Read())
 					{
-						Parameters.Rj(null);
+						Parameters.Remove(null);
 						ValueHelper.CopyValues(baseParameters, Parameters, false);
 						string text5 = "";
 						string[] array = reader.GetColumnNames();

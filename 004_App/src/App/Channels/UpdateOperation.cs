@@ -134,7 +134,7 @@ namespace App.Channels
 							DataRecord batchRecord = context.CreateRecord();
 							// Passing null clears every parameter before the snapshot is copied
 							// back in.
-							Parameters.Rj(null);
+							Parameters.Remove(null);
 							ValueHelper.CopyValues(baseParameters, Parameters, false);
 							string value = "";
 							foreach (string columnName in reader.GetColumnNames())
@@ -267,9 +267,9 @@ namespace App.Channels
 		{
 			// Leftover property values from an earlier row are removed before the translator fills
 			// in the new ones.
-			Parameters.Rj("propertyvalue");
-			Parameters.Rj("propertytype");
-			Parameters.Rj("property");
+			Parameters.Remove("propertyvalue");
+			Parameters.Remove("propertytype");
+			Parameters.Remove("property");
 			translator.SetSchema(QueryProcessorBase.GetTable(Request, tableName));
 			translator.SetCountryCode(Connection.GetConnectionProperty("CountryCode"));
 			translator.SetTableInfo(TableInfo);

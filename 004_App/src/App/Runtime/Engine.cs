@@ -334,8 +334,6 @@ namespace App.Channels {
       SetSlot(index, null);
     }
 
-    public void Rj(string name) { Remove(name); }
-
     int Allocate(string name) {
       int index = IndexOf(name);
       if (index >= 0) return index;
