@@ -303,12 +303,12 @@ namespace App.Channels
           hasBatchDetail = false;
           hasBatchMessage = false;
           try {
-            hasLines = lineItems.J() > 0;
+            hasLines = lineItems.Count() > 0;
             skip = !hasLines;
             if (!skip) {
               lineCount = 0;
-              for (int i = 0; i < lineItems.J(); i++) {
-                TreeNode line = (TreeNode)lineItems.u(i);
+              for (int i = 0; i < lineItems.Count(); i++) {
+                TreeNode line = (TreeNode)lineItems.Get(i);
                 for (int j = 0; j < line.ChildNodes.Q(); j++) {
                   skip = !line.ChildNodes.w(j).Name.Equals(idElement);
                   if (!skip) {
@@ -317,7 +317,7 @@ namespace App.Channels
                 }
               }
               fields.Add(new TreeNode("BatchNumberOfLineItems", ValueHelper.ToInvariantString(lineCount), "", ""));
-              for (int i = 0; i < lineItems.J(); i++) {
+              for (int i = 0; i < lineItems.Count(); i++) {
                 for (int j = 0; j < fields.Q(); j++) {
                   TreeNode field = fields.w(j);
                   skip = (!field.Name.Equals("Id") || ValueHelper.IsNullOrEmpty(lineElement));
@@ -340,7 +340,7 @@ namespace App.Channels
                     }
                   }
                 }
-                TreeNode line = (TreeNode)lineItems.u(i);
+                TreeNode line = (TreeNode)lineItems.Get(i);
                 for (int j = 0; j < line.ChildNodes.Q(); j++) {
                   TreeNode child = line.ChildNodes.w(j);
                   skip = !child.Name.Equals(idElement);
@@ -459,7 +459,7 @@ namespace App.Channels
           skip = true;
         }
         if (!skip) {
-          TreeNode lastLine = (TreeNode)lineItems.h();
+          TreeNode lastLine = (TreeNode)lineItems.Last();
           lastLine.ChildNodes.Add(new TreeNode(this.QualifyName(element), text, attrName, attrType));
         }
         else {
@@ -548,12 +548,12 @@ namespace App.Channels
           if (!skip) {
             rowCount++;
             int lineNumber = 1;
-            for (int i = 0; i < lineItems.J(); i++) {
+            for (int i = 0; i < lineItems.Count(); i++) {
               String id = "";
               bool matches = true;
               bool hasLineId = false;
               String lineType = "Line";
-              TreeNode line = (TreeNode)lineItems.u(i);
+              TreeNode line = (TreeNode)lineItems.Get(i);
               for (int j = 0; j < fields.Q(); j++) {
                 TreeNode field = fields.w(j);
                 skip = !field.Name.Equals("Id");

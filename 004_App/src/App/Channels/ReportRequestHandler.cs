@@ -1012,12 +1012,12 @@ namespace App.Channels
 			if (!(lineReader == null || !target.GetCurrentRow().IsDetached()))
 			{
 				values = (IRowValues)target.GetCurrentRow().GetValues();
-				for (index = 0; index < values.J(); index++)
+				for (index = 0; index < values.Count(); index++)
 				{
-					if (!(values.b(index) == null || !values.b(index).Equals((object)"null")))
+					if (!(values.Get(index) == null || !values.Get(index).Equals((object)"null")))
 					{
-						values.Y(index);
-						values.b(index, (object)null);
+						values.RemoveAt(index);
+						values.Insert(index, (object)null);
 					}
 				}
 			}

@@ -380,28 +380,16 @@ namespace App.Channels {
 
     public int Count() { return items.Count; }
 
-    public int J() { return Count(); }
-
     public object Get(int index) { return items[index]; }
-
-    public object b(int index) { return Get(index); }
-
-    public object u(int index) { return Get(index); }
 
     public void Set(object value, int index) { items[index] = value; }
 
     public void Insert(int index, object value) { items.Insert(index, value); }
 
-    public void b(int index, object value) { Insert(index, value); }
-
     public void RemoveAt(int index) { items.RemoveAt(index); }
-
-    public void Y(int index) { RemoveAt(index); }
 
     /// <summary>The last value, or null.</summary>
     public object Last() { return items.Count == 0 ? null : items[items.Count - 1]; }
-
-    public object h() { return Last(); }
 
     public IEnumerator GetEnumerator() { return items.GetEnumerator(); }
   }
