@@ -24,20 +24,20 @@ namespace App.Channels {
                 this.Target = logger;
                 // MaxLevel is read once here, so later level changes on the target are not seen by
                 // this logger.
-                this.MaxLevel = logger.J();
+                this.MaxLevel = logger.GetVerbosity();
             }
             this.objectId = objId;
         }
         
         public virtual void Attach(LogSink sink) {
             if ((this.Target != null)) {
-                this.Target.h(sink);
+                this.Target.AddSink(sink);
             }
         }
         
         public virtual void ApplyFilter(LogFilter filter) {
             if ((this.Target != null)) {
-                this.Target.D(filter);
+                this.Target.SetFilter(filter);
             }
         }
         
@@ -45,19 +45,19 @@ namespace App.Channels {
             // Kept locally for IsEnabled and forwarded to the target as the raw string.
             this.ModuleFilter = App.Channels.ValueHelper.SplitParts(path, true, ';');
             if ((this.Target != null)) {
-                this.Target.M(path);
+                this.Target.SetModules(path);
             }
         }
         
         public virtual void SetSourceName(string pathname) {
             if ((this.Target != null)) {
-                this.Target.N(pathname);
+                this.Target.SetSource(pathname);
             }
         }
         
         public virtual void SetTitle(string connStr) {
             if ((this.Target != null)) {
-                this.Target.X(connStr);
+                this.Target.SetTitle(connStr);
             }
         }
         
@@ -117,7 +117,7 @@ namespace App.Channels {
                 else {
                     sb.Append(msg);
                 }
-                this.Target.i(level, sb.ToString());
+                this.Target.Write(level, sb.ToString());
             }
             catch(System.Exception ex) {
             }
@@ -203,7 +203,7 @@ namespace App.Channels {
         /// </summary>
         public virtual void Reset() {
             if ((this.Target != null)) {
-                LogTarget.r(this.Target.w());
+                LogTarget.Release(this.Target.GetId());
                 this.Target = null;
             }
             this.ModuleFilter = null;

@@ -477,24 +477,18 @@ namespace App.Channels {
 
     /// <summary>The highest level written.</summary>
     public int GetVerbosity() { return verbosity; }
-    public int J() { return GetVerbosity(); }
 
     public void AddSink(LogSink sink) { if (sink != null) sinks.Add(sink); }
-    public void h(LogSink sink) { AddSink(sink); }
 
     public void SetFilter(LogFilter value) { filter = value; }
-    public void D(LogFilter value) { SetFilter(value); }
 
     /// <summary>The modules written, ";"-separated (empty: all).</summary>
     public void SetModules(string value) { modules = value ?? ""; }
-    public void M(string value) { SetModules(value); }
     public string GetModules() { return modules; }
 
     public void SetSource(string value) { source = value ?? ""; }
-    public void N(string value) { SetSource(value); }
 
     public void SetTitle(string value) { title = value ?? ""; }
-    public void X(string value) { SetTitle(value); }
 
     /// <summary>Writes a line at a level.</summary>
     public void Write(int level, string text) {
@@ -505,10 +499,8 @@ namespace App.Channels {
       }
       foreach (LogSink sink in sinks) sink.Write(line);
     }
-    public void i(int level, string text) { Write(level, text); }
 
     public int GetId() { return id; }
-    public int w() { return GetId(); }
 
     /// <summary>Releases a target by its id: nothing more is written to its sinks.</summary>
     public static void Release(int targetId) {
@@ -519,7 +511,6 @@ namespace App.Channels {
       }
       t.sinks.Clear();
     }
-    public static void r(int targetId) { Release(targetId); }
   }
 
   /// <summary>A log line's module: its name, a title and the id of the object that logs.</summary>
