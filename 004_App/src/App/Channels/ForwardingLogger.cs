@@ -102,9 +102,9 @@ namespace App.Channels {
                 if (hasModule) {
                     if ((module is LogModuleInfo)) {
                         info = ((LogModuleInfo)(module));
-                        if (((info.c() == null) 
+                        if (((info.GetObjectId() == null) 
                                     && hasId)) {
-                            module = info.k(this.objectId);
+                            module = info.WithObjectId(this.objectId);
                         }
                     }
                     module.Build(sb);
@@ -166,7 +166,7 @@ namespace App.Channels {
                     if ((first 
                                 && (module != null))) {
                         info = ((LogModuleInfo)(module));
-                        info.t(info.r() + " (Continued)");
+                        info.SetTitle(info.GetTitle() + " (Continued)");
                     }
                     first = false;
                 }

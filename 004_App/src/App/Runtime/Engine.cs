@@ -530,16 +530,12 @@ namespace App.Channels {
     public string Name() { return name; }
 
     public string GetObjectId() { return objectId; }
-    public string c() { return GetObjectId(); }
 
     /// <summary>The same module stamped with an object id.</summary>
     public ILogModule WithObjectId(string id) { return new LogModuleInfo(name, title, id); }
-    public ILogModule k(string id) { return WithObjectId(id); }
 
     public string GetTitle() { return title; }
-    public string r() { return GetTitle(); }
     public void SetTitle(string value) { title = value; }
-    public void t(string value) { SetTitle(value); }
 
     /// <summary>"[name] [id] title: " before the message.</summary>
     public void Build(StringBuilder sb) {
