@@ -919,7 +919,7 @@ namespace App.Channels {
     			TreeNode node=new TreeNode (elementName,"",refName,refType);
     			node.IsRequired=IsKnownEntity(elementName);
     			int prefixLength=(path+"/"+name+"/").Length;
-    			node.Prefix=ValueHelper.Replace(StringUtil.h(curPath,prefixLength),"/","_");
+    			node.Prefix=ValueHelper.Replace(StringUtil.SubstringFrom(curPath,prefixLength),"/","_");
     			for(int ix=0;ix < reader.J();ix++) {
     				TreeNode attribute=new TreeNode ();
     				attribute.Name=reader.h(ix);
@@ -938,7 +938,7 @@ namespace App.Channels {
     	}
     	public void OnEndElement(string uri,string localName,string qualifiedName,bool isEmpty) {
     		if(curPath.Length > 0 && curPath.LastIndexOf("/")>-1) {
-    			curPath=StringUtil.v(curPath,0,curPath.LastIndexOf("/"));
+    			curPath=StringUtil.SubstringRange(curPath,0,curPath.LastIndexOf("/"));
     		}
     		// An ErrorDesc element inside /RestResponse/Error becomes a "500" error carrying its
     		// text.
@@ -991,7 +991,7 @@ namespace App.Channels {
     	private string StripPrefix(string qualifiedName) {
     		string localName;
     		if(qualifiedName.IndexOf(":")!=-1)
-    			localName=StringUtil.h(qualifiedName,qualifiedName.IndexOf(":")+1);
+    			localName=StringUtil.SubstringFrom(qualifiedName,qualifiedName.IndexOf(":")+1);
     		else
     			localName=qualifiedName;
     		return localName;

@@ -76,11 +76,11 @@ namespace App.Channels {
             start = entityXml.IndexOf("<" + entityName + ">");
           }
 
-          start = StringUtil.h(entityXml, (start + 1)).IndexOf(">") + start + 2;
+          start = StringUtil.SubstringFrom(entityXml, (start + 1)).IndexOf(">") + start + 2;
           int end;
           end = entityXml.IndexOf("</" + entityName + ">");
           string content;
-          content = StringUtil.v(entityXml, start, end);
+          content = StringUtil.SubstringRange(entityXml, start, end);
           requestBody = "<" + entityName + " xmlns=\"http://schema.intuit.com/finance/v3\">\r\n" + content + "</" + entityName + ">\r\n";
           if (bodyOnly) {
             return requestBody;

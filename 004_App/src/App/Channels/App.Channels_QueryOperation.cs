@@ -93,14 +93,14 @@ namespace App.Channels {
         if (format.Equals("json")) {
           pageAttributes.M("/json/QueryResponse/maxResults", "maxResults");
           pageAttributes.M("/json/QueryResponse/startPosition", "startPosition");
-          if (StringUtil.N(entityName, "journalcode")) {
+          if (StringUtil.EqualsIgnoreCase(entityName, "journalcode")) {
             pageAttributes.M("/IntuitResponse/QueryResponse/JournalCode/domain", "domain");
             pageAttributes.M("/IntuitResponse/QueryResponse/JournalCode/sparse", "sparse");
           }
         } else {
           pageAttributes.M("/IntuitResponse/QueryResponse@maxResults", "maxResults");
           pageAttributes.M("/IntuitResponse/QueryResponse@startPosition", "startPosition");
-          if (StringUtil.N(entityName, "journalcode")) {
+          if (StringUtil.EqualsIgnoreCase(entityName, "journalcode")) {
             pageAttributes.M("/IntuitResponse/QueryResponse/JournalCode@domain", "domain");
             pageAttributes.M("/IntuitResponse/QueryResponse/JournalCode@sparse", "sparse");
           }

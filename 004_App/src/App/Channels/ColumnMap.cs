@@ -41,7 +41,7 @@ internal class ColumnMap {
 	private string StripIndex(string s) {
 		string returnVar;
 		if (ValueHelper.Contains(s, "#", true)) {
-			s=StringUtil.v(s, 0, s.IndexOf("#"));
+			s=StringUtil.SubstringRange(s, 0, s.IndexOf("#"));
 		}
 		
 		returnVar=s.ToLower();

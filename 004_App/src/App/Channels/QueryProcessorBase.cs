@@ -87,8 +87,8 @@ internal class QueryProcessorBase {
 				cell=info.GetColumnName();
 				string dataSourceDataType=info.GetExtraInfo("other:datasourcedatatype");
 				if (dataSourceDataType.Equals("attr")) {
-					string prefix=StringUtil.v(cell, 0, cell.LastIndexOf("_"));
-					string body=StringUtil.v(cell, cell.LastIndexOf("_") + 1, cell.Length);
+					string prefix=StringUtil.SubstringRange(cell, 0, cell.LastIndexOf("_"));
+					string body=StringUtil.SubstringRange(cell, cell.LastIndexOf("_") + 1, cell.Length);
 					cell=prefix + "." + body;
 				} else if (info.GetColumnName().Equals(CollectionIdName) && !arrayFields.Contains(LineKey.ToLower())) {
 					arrayFields.Add(LineKey.ToLower());
@@ -317,7 +317,7 @@ internal class QueryProcessorBase {
 						} else {
 							int index=n.LastIndexOf("#");
 							if (index != -1) {
-								n=StringUtil.v(n, 0, index) + "_" + StringUtil.h(n, index + 1);
+								n=StringUtil.SubstringRange(n, 0, index) + "_" + StringUtil.SubstringFrom(n, index + 1);
 							}
 							
 							indexes=ValueHelper.Split(n, "_");

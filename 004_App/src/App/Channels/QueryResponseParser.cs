@@ -289,7 +289,7 @@ namespace App.Channels
           hasBatchDetail = true;
           batchErrorDetail = text;
         }
-        skip = !ValueHelper.EqualsIgnoreCase(StringUtil.v(currentPath, 0, currentPath.LastIndexOf("/")), rootPath);
+        skip = !ValueHelper.EqualsIgnoreCase(StringUtil.SubstringRange(currentPath, 0, currentPath.LastIndexOf("/")), rootPath);
         if (!skip) {
           skip = !hasBatchMessage || !hasBatchDetail;
           if (!skip) {
@@ -398,7 +398,7 @@ namespace App.Channels
             faultDetail = text;
             hasFaultDetail = true;
           }
-          skip = !ValueHelper.EqualsIgnoreCase(StringUtil.v(currentPath, 0, currentPath.LastIndexOf("/")), rootPath);
+          skip = !ValueHelper.EqualsIgnoreCase(StringUtil.SubstringRange(currentPath, 0, currentPath.LastIndexOf("/")), rootPath);
           if (!skip) {
             skip = !hasFaultMessage || !hasFaultDetail;
             if (!skip) {
@@ -420,7 +420,7 @@ namespace App.Channels
           error = ex;
         }
       }
-      currentPath = StringUtil.v(currentPath, 0, currentPath.LastIndexOf("/"));
+      currentPath = StringUtil.SubstringRange(currentPath, 0, currentPath.LastIndexOf("/"));
       depth--;
       skip = !currentPath.Equals("/RestResponse/Error") || !element.Equals("ErrorDesc");
       if (!skip) {
@@ -515,7 +515,7 @@ namespace App.Channels
       }
       skip = path.Length <= (rootPath + "/" + rowElement).Length;
       if (!skip) {
-        result = ValueHelper.Replace(StringUtil.h(path, (rootPath + "/" + rowElement).Length + 1), "/", "_") + "_" + result;
+        result = ValueHelper.Replace(StringUtil.SubstringFrom(path, (rootPath + "/" + rowElement).Length + 1), "/", "_") + "_" + result;
       }
       column = result;
       return column;
@@ -594,7 +594,7 @@ namespace App.Channels
                     lineType = child.Value;
                     skip = !lineType.EndsWith("Detail");
                     if (!skip) {
-                      lineType = StringUtil.v(lineType, 0, lineType.IndexOf("Detail"));
+                      lineType = StringUtil.SubstringRange(lineType, 0, lineType.IndexOf("Detail"));
                     }
                   }
                 }
@@ -755,7 +755,7 @@ namespace App.Channels
       String result;
       bool skip = name.IndexOf(":") == -1;
       if (!skip) {
-        result = StringUtil.h(name, name.IndexOf(":") + 1);
+        result = StringUtil.SubstringFrom(name, name.IndexOf(":") + 1);
       }
       else {
         result = name;

@@ -120,7 +120,7 @@ namespace App.Channels
             disposable.Dispose();
           }
         }
-        query = StringUtil.c(builder, 0, builder.w() - 1);
+        query = StringUtil.SubstringRange(builder, 0, builder.w() - 1);
       }
       url += query.Length > 0 ? "?" + query : "";
       if (!ValueHelper.IsNullOrEmpty(content)) {

@@ -544,7 +544,7 @@ namespace App.Channels
 			// holds only the outermost group.
 			if (!ValueHelper.IsNullOrEmpty(groupText.ToString()))
 			{
-				target.SetAttribute("RowGroup", StringUtil.c(groupText, 0, groupText.i("|")));
+				target.SetAttribute("RowGroup", StringUtil.SubstringRange(groupText, 0, groupText.i("|")));
 			}
 			// When a Summary closes a section, the depth drops by one and inner groups are popped
 			// until the path length equals the new depth. Index 0, the top-level group, is never

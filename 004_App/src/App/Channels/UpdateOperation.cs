@@ -390,7 +390,7 @@ namespace App.Channels
 		private void FlushBatch(OperationContext context, bool isLast)
 		{
 			// Removes the leading comma: ",'1','2'" becomes "'1','2'".
-			idList = StringUtil.v(idList, 1, idList.Length);
+			idList = StringUtil.SubstringRange(idList, 1, idList.Length);
 			idQuery = idQuery + idList + ")";
 			// For these tables the lookup also asks for inactive records, so that updated rows
 			// whose Active flag is false are found as well.

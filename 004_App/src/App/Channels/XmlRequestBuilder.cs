@@ -51,10 +51,10 @@ namespace App.Channels {
     /// comparison is case sensitive.
     /// </summary>
     protected internal bool IsKnownEntity(string name) {
-      if (name.IndexOf("#") > 0) name = StringUtil.v(name, 0, name.IndexOf("#"));
+      if (name.IndexOf("#") > 0) name = StringUtil.SubstringRange(name, 0, name.IndexOf("#"));
 
       bool found = false;
-      var names = StringUtil.X(KnownEntityNames, ",");
+      var names = StringUtil.Split(KnownEntityNames, ",");
 
       for (int i = 0; i < names.Length; i++) {
         if (name.Equals(names[i])) { found = true; break;
@@ -229,7 +229,7 @@ namespace App.Channels {
         StripIndices(aNode.ChildNodes);
         if (aNode.Name.IndexOf("#") > 0) {
           string s = aNode.Name;
-          aNode.Name = StringUtil.v(s, 0, s.IndexOf("#"));
+          aNode.Name = StringUtil.SubstringRange(s, 0, s.IndexOf("#"));
         }
       }
     }
@@ -286,11 +286,11 @@ namespace App.Channels {
       for (int i = 0; i < columns.Length; i++) {
         if (columns[i].EndsWith("Aggregate")) {
           string template = columns[i];
-          template = StringUtil.v(template, 0, columns[i].IndexOf("Aggregate"));
+          template = StringUtil.SubstringRange(template, 0, columns[i].IndexOf("Aggregate"));
           string subEntityPrefix = "";
           if (template.IndexOf("_") > 0) {
-            subEntityPrefix = StringUtil.v(template, 0, template.LastIndexOf("_") + 1);
-            template = StringUtil.v(template, template.LastIndexOf("_") + 1, template.Length);
+            subEntityPrefix = StringUtil.SubstringRange(template, 0, template.LastIndexOf("_") + 1);
+            template = StringUtil.SubstringRange(template, template.LastIndexOf("_") + 1, template.Length);
           }
           columns[i] = BuildColumnList(Context.GetValue("entityname"), template, subEntityPrefix);
         }
@@ -332,7 +332,7 @@ namespace App.Channels {
           // value, innermost last. Example: "A_B_CAggregate" wraps the value in <B> and then <A>,
           // and Row tags become <C>.
           if (property.IndexOf("Aggregate") > 0) {
-            property = StringUtil.v(property, 0, property.IndexOf("Aggregate"));
+            property = StringUtil.SubstringRange(property, 0, property.IndexOf("Aggregate"));
             var parts = ValueHelper.SplitParts(property, true, '_');
             for (int l = parts.Length - 1; l > -1; l--) {
               if (l != parts.Length - 1) {
@@ -376,7 +376,7 @@ namespace App.Channels {
         }
 
         if (property.IndexOf("#") > 0) {
-          var parts = ValueHelper.Split(StringUtil.v(property, 0, property.IndexOf("#")), "_");
+          var parts = ValueHelper.Split(StringUtil.SubstringRange(property, 0, property.IndexOf("#")), "_");
           string modProperty = "";
           for (int i = 0; i < parts.Length; i++) {
             if (i > 0)
@@ -389,11 +389,11 @@ namespace App.Channels {
               // MergeAggregate uses to jump to the n-th matching row. Other updates keep "#n" in
               // the path so each index builds its own group until StripIndices runs.
               if (!useEntities && !ValueHelper.ToBool(Parameters.Get("isnormalupdate"), false))
-                modProperty += StringUtil.h(property, property.IndexOf("#"));
+                modProperty += StringUtil.SubstringFrom(property, property.IndexOf("#"));
               else
-                lineIndex = ValueHelper.ToInt(StringUtil.h(property, property.IndexOf("#") + 1), 0);
+                lineIndex = ValueHelper.ToInt(StringUtil.SubstringFrom(property, property.IndexOf("#") + 1), 0);
               
-              AddPath(aggregate, StringUtil.X(modProperty, "_"), "", "aggregate");
+              AddPath(aggregate, StringUtil.Split(modProperty, "_"), "", "aggregate");
             }
           }
           property = modProperty;
@@ -404,7 +404,7 @@ namespace App.Channels {
           // and not into the property tree.
           if (useEntities && ValueHelper.StartsWith(property, "Line", true)) { //this is a line item
             ColumnList<TreeNode> lineItem = new ColumnList<TreeNode>();
-            AddPath(lineItem, StringUtil.X(property, "_"), propertyvalue, propertytype);
+            AddPath(lineItem, StringUtil.Split(property, "_"), propertyvalue, propertytype);
             MergeAggregate(column, lineItem, property);
           }
           else {
@@ -412,11 +412,11 @@ namespace App.Channels {
               // On a normal update, properties for the same line index are collected into one tree
               // and matched later by their Id in MergeLineItem.
               ColumnList<TreeNode> lineItem = lineitems.ContainsKey(lineIndex) ? lineitems.k(lineIndex) : new ColumnList<TreeNode>();
-              AddPath(lineItem, StringUtil.X(property, "_"), propertyvalue, propertytype);
+              AddPath(lineItem, StringUtil.Split(property, "_"), propertyvalue, propertytype);
               lineitems.g(lineIndex, lineItem);
             }
             else
-              AddPath(aggregate, StringUtil.X(property, "_"), propertyvalue, propertytype);
+              AddPath(aggregate, StringUtil.Split(property, "_"), propertyvalue, propertytype);
           }
         }
       }
@@ -487,11 +487,11 @@ namespace App.Channels {
       for (int i = 0; i < columns.Length; i++) {
         if (columns[i].EndsWith("Aggregate")) {
           string template = columns[i];
-          template = StringUtil.v(template, 0, columns[i].IndexOf("Aggregate"));
+          template = StringUtil.SubstringRange(template, 0, columns[i].IndexOf("Aggregate"));
           string subEntityPrefix = "";
           if (template.IndexOf("_") > 0) {
-            subEntityPrefix = StringUtil.v(template, 0, template.LastIndexOf("_") + 1);
-            template = StringUtil.v(template, template.LastIndexOf("_") + 1, template.Length);
+            subEntityPrefix = StringUtil.SubstringRange(template, 0, template.LastIndexOf("_") + 1);
+            template = StringUtil.SubstringRange(template, template.LastIndexOf("_") + 1, template.Length);
           }
           columns[i] = BuildColumnList(Parameters.Get("entityname"), template, subEntityPrefix);
         }
@@ -525,14 +525,14 @@ namespace App.Channels {
             // For GUID properties only the text before the first "|" is sent, unless the "|" is
             // the last character.
             if (propertyvalue.IndexOf("|") > 0 && !propertyvalue.EndsWith("|")) {
-              propertyvalue = StringUtil.v(propertyvalue, 0, propertyvalue.IndexOf("|"));
+              propertyvalue = StringUtil.SubstringRange(propertyvalue, 0, propertyvalue.IndexOf("|"));
             }
           }
           else if (propertytype.ToUpper().Equals("AGGREGATE"))//parse for an aggregate type
           {
             //For a generic aggregate parse property and readjust value to inlcude inner tags
             if (property.IndexOf("Aggregate") > 0)
-              property = StringUtil.v(property, 0, property.IndexOf("Aggregate"));
+              property = StringUtil.SubstringRange(property, 0, property.IndexOf("Aggregate"));
 
             var origProp = property;
             var parts = ValueHelper.SplitParts(property, true, '_');
@@ -557,7 +557,7 @@ namespace App.Channels {
           }
 
           if (property.IndexOf("#") > 0) {
-            var parts = ValueHelper.Split(StringUtil.v(property, 0, property.IndexOf("#")), "_");
+            var parts = ValueHelper.Split(StringUtil.SubstringRange(property, 0, property.IndexOf("#")), "_");
             string modProperty = "";
             for (int i = 0; i < parts.Length; i++) {
               if (i > 0)
@@ -566,14 +566,14 @@ namespace App.Channels {
               modProperty += parts[i];
 
               if (IsKnownEntity(parts[i])) {
-                modProperty += StringUtil.h(property, property.IndexOf("#"));
-                AddPath(aggregate, StringUtil.X(modProperty, "_"), "", "aggregate");
+                modProperty += StringUtil.SubstringFrom(property, property.IndexOf("#"));
+                AddPath(aggregate, StringUtil.Split(modProperty, "_"), "", "aggregate");
               }
             }
             property = modProperty;
           }
           if (!propertytype.ToUpper().Equals("AGGREGATE")) {
-            AddPath(aggregate, StringUtil.X(property, "_"), propertyvalue, propertytype);
+            AddPath(aggregate, StringUtil.Split(property, "_"), propertyvalue, propertytype);
           }
         }
       }
@@ -629,8 +629,8 @@ namespace App.Channels {
       ColumnList<TreeNode> m = null;
       string property = path;
       if (path.IndexOf("_") > 0) {
-        property = StringUtil.v(path, 0, path.IndexOf("_"));
-        path = StringUtil.v(path, path.IndexOf("_") + 1, path.Length);
+        property = StringUtil.SubstringRange(path, 0, path.IndexOf("_"));
+        path = StringUtil.SubstringRange(path, path.IndexOf("_") + 1, path.Length);
       }
       else {
         property = path;

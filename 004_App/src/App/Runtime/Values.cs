@@ -545,20 +545,10 @@ namespace App.Channels
 			return ValueHelper.EqualsIgnoreCase(left, right);
 		}
 
-		public static bool N(string left, string right)
-		{
-			return EqualsIgnoreCase(left, right);
-		}
-
 		/// <summary>The text from <paramref name="start"/> up to, not including, <paramref name="end"/>.</summary>
 		public static string SubstringRange(string value, int start, int end)
 		{
 			return value.Substring(start, end - start);
-		}
-
-		public static string v(string value, int start, int end)
-		{
-			return SubstringRange(value, start, end);
 		}
 
 		/// <summary>The text from <paramref name="start"/> to the end.</summary>
@@ -567,17 +557,12 @@ namespace App.Channels
 			return value.Substring(start);
 		}
 
-		public static string h(string value, int start)
-		{
-			return SubstringFrom(value, start);
-		}
-
-		public static string[] X(string value, string separator)
+		public static string[] Split(string value, string separator)
 		{
 			return ValueHelper.Split(value, separator);
 		}
 
-		public static string c(RequestBuilder builder, int start, int end)
+		public static string SubstringRange(RequestBuilder builder, int start, int end)
 		{
 			return SubstringRange(builder.ToString(), start, end);
 		}
