@@ -51,7 +51,7 @@ internal class ChangeDataHandler : QueryProcessorBase, IExecutable, IBatchContex
 		} else {
 			ParseCriteria(Parser.GetStatement().GetCriteria());
 			if (ValueHelper.EqualsIgnoreCase(lookBackTime, "2000-01-01")) {
-				lookBackTime=DateFormatter.w(lookBackTime).An("");
+				lookBackTime=DateFormatter.ParseLocal(lookBackTime).Format("");
 			}
 			
 			Parameters.Set("lookBackTime", lookBackTime);
@@ -104,11 +104,11 @@ internal class ChangeDataHandler : QueryProcessorBase, IExecutable, IBatchContex
 			AttributeFormatter.TryParseComparison(criteria, leftPair, rightPair, QueryProcessorBase.GetTable(Request, Parser.GetStatement().GetTableName()), opType, null);
 			if (ValueHelper.EqualsIgnoreCase(leftPair.k, "MetaData_LastUpdatedTime")) {
 				if (opType == CData.Sql.ComparisonType.BIGGER_EQUAL) {
-					DateFormatter metaData=DateFormatter.w(rightPair.k);
-					metaData.a(-1);
-					lookBackTime=metaData.An("");
+					DateFormatter metaData=DateFormatter.ParseLocal(rightPair.k);
+					metaData.AddSeconds(-1);
+					lookBackTime=metaData.Format("");
 				} else if (opType == CData.Sql.ComparisonType.BIGGER) {
-					lookBackTime=DateFormatter.w(rightPair.k).An("");
+					lookBackTime=DateFormatter.ParseLocal(rightPair.k).Format("");
 				}
 				
 			}

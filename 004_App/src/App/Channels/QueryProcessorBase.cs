@@ -176,13 +176,13 @@ internal class QueryProcessorBase {
 
 	protected internal static string FormatDate(string value) {
 		string returnVar;
-		returnVar=DateFormatter.a(value, false).An("yyyy-MM-dd");
+		returnVar=DateFormatter.Parse(value, false).Format("yyyy-MM-dd");
 		return returnVar;
 	}
 
 	protected internal static string FormatDateTime(string value) {
 		string returnVar;
-		returnVar=DateFormatter.a(value, false).An("");
+		returnVar=DateFormatter.Parse(value, false).Format("");
 		return returnVar;
 	}
 

@@ -128,7 +128,7 @@ namespace App.Channels
 			{
 				// Start and end dates are normalised to yyyy-MM-dd. The other date-like inputs are
 				// passed through unchanged.
-				parameters.M("end_date", ValueHelper.EscapeDataString(DateFormatter.F(Context.GetValue("EndDate"), false, true).An("yyyy-MM-dd")));
+				parameters.M("end_date", ValueHelper.EscapeDataString(DateFormatter.ParseDate(Context.GetValue("EndDate"), false, true).Format("yyyy-MM-dd")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("EndDueDate")))
 			{
@@ -200,7 +200,7 @@ namespace App.Channels
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("StartDate")))
 			{
-				parameters.M("start_date", ValueHelper.EscapeDataString(DateFormatter.F(Context.GetValue("StartDate"), false, true).An("yyyy-MM-dd")));
+				parameters.M("start_date", ValueHelper.EscapeDataString(DateFormatter.ParseDate(Context.GetValue("StartDate"), false, true).Format("yyyy-MM-dd")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("StartDueDate")))
 			{

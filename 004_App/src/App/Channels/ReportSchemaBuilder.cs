@@ -87,37 +87,37 @@ namespace App.Channels {
 
       // Datetime defaults
       if (!ValueHelper.IsNullOrEmpty(endCreateDate)) {
-        endCreateDate = DateFormatter.F(endCreateDate, false, true).An("yyyy-MM-dd");
+        endCreateDate = DateFormatter.ParseDate(endCreateDate, false, true).Format("yyyy-MM-dd");
       }
       if (!ValueHelper.IsNullOrEmpty(endDate)) {
-        endDate = DateFormatter.F(endDate, false, true).An("yyyy-MM-dd");
+        endDate = DateFormatter.ParseDate(endDate, false, true).Format("yyyy-MM-dd");
       }
       else if (ValueHelper.IsNullOrEmpty(dateMacro)) {
-        endDate = DateFormatter.Y().An("yyyy-MM-dd");
+        endDate = DateFormatter.Now().Format("yyyy-MM-dd");
       }
       if (!ValueHelper.IsNullOrEmpty(endDueDate)) {
-        endDueDate = DateFormatter.F(endDueDate, false, true).An("yyyy-MM-dd");
+        endDueDate = DateFormatter.ParseDate(endDueDate, false, true).Format("yyyy-MM-dd");
       }
       if (!ValueHelper.IsNullOrEmpty(endModDate)) {
-        endModDate = DateFormatter.F(endModDate, false, true).An("yyyy-MM-dd");
+        endModDate = DateFormatter.ParseDate(endModDate, false, true).Format("yyyy-MM-dd");
       }
       if (!ValueHelper.IsNullOrEmpty(startCreateDate)) {
-        startCreateDate = DateFormatter.F(startCreateDate, false, true).An("yyyy-MM-dd");
+        startCreateDate = DateFormatter.ParseDate(startCreateDate, false, true).Format("yyyy-MM-dd");
       }
       if (!ValueHelper.IsNullOrEmpty(startDate)) {
-        startDate = DateFormatter.F(startDate, false, true).An("yyyy-MM-dd");
+        startDate = DateFormatter.ParseDate(startDate, false, true).Format("yyyy-MM-dd");
       }
       else if (ValueHelper.IsNullOrEmpty(dateMacro)) {
-        startDate = DateFormatter.F("01-01-1970", false, true).An("yyyy-MM-dd");
+        startDate = DateFormatter.ParseDate("01-01-1970", false, true).Format("yyyy-MM-dd");
       }
       if (!ValueHelper.IsNullOrEmpty(startDueDate)) {
-        startDueDate = DateFormatter.F(startDueDate, false, true).An("yyyy-MM-dd");
+        startDueDate = DateFormatter.ParseDate(startDueDate, false, true).Format("yyyy-MM-dd");
       }
       if (!ValueHelper.IsNullOrEmpty(startModDate)) {
-        startModDate = DateFormatter.F(startModDate, false, true).An("yyyy-MM-dd");
+        startModDate = DateFormatter.ParseDate(startModDate, false, true).Format("yyyy-MM-dd");
       }
       if (!ValueHelper.IsNullOrEmpty(reportDate)) {
-        reportDate = DateFormatter.F(reportDate, false, true).An("yyyy-MM-dd");
+        reportDate = DateFormatter.ParseDate(reportDate, false, true).Format("yyyy-MM-dd");
       }
 
       if (!ValueHelper.IsNullOrEmpty(account)) {

@@ -500,39 +500,39 @@ namespace App.Channels
 			}
 			if (!ValueHelper.IsNullOrEmpty(text2))
 			{
-				Parameters.Set("EndCreateDate", DateFormatter.F(text2, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("EndCreateDate", DateFormatter.ParseDate(text2, false, true).Format("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(text3) && !useDateMacro)
 			{
-				Parameters.Set("EndDate", DateFormatter.F(text3, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("EndDate", DateFormatter.ParseDate(text3, false, true).Format("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(endDueDate))
 			{
-				Parameters.Set("EndDueDate", DateFormatter.F(endDueDate, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("EndDueDate", DateFormatter.ParseDate(endDueDate, false, true).Format("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(text6))
 			{
-				Parameters.Set("EndModDate", DateFormatter.F(text6, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("EndModDate", DateFormatter.ParseDate(text6, false, true).Format("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(text))
 			{
-				Parameters.Set("StartCreateDate", DateFormatter.F(text, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("StartCreateDate", DateFormatter.ParseDate(text, false, true).Format("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(text4) && !useDateMacro)
 			{
-				Parameters.Set("StartDate", DateFormatter.F(text4, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("StartDate", DateFormatter.ParseDate(text4, false, true).Format("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(startDueDate))
 			{
-				Parameters.Set("StartDueDate", DateFormatter.F(startDueDate, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("StartDueDate", DateFormatter.ParseDate(startDueDate, false, true).Format("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(text5))
 			{
-				Parameters.Set("StartModDate", DateFormatter.F(text5, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("StartModDate", DateFormatter.ParseDate(text5, false, true).Format("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(reportDate))
 			{
-				Parameters.Set("ReportDate", DateFormatter.F(reportDate, false, true).An("yyyy-MM-dd"));
+				Parameters.Set("ReportDate", DateFormatter.ParseDate(reportDate, false, true).Format("yyyy-MM-dd"));
 			}
 			if (!ValueHelper.IsNullOrEmpty(context.GetValue("Indentation")))
 			{
@@ -553,7 +553,7 @@ namespace App.Channels
 			// A start date with no end date gets an end date of today.
 			if (!ValueHelper.IsNullOrEmpty(Parameters.Get("startdate")) && ValueHelper.IsNullOrEmpty(Parameters.Get("enddate")))
 			{
-				Parameters.Set("enddate", DateFormatter.Y().An("yyyy-MM-dd"));
+				Parameters.Set("enddate", DateFormatter.Now().Format("yyyy-MM-dd"));
 			}
 			context.RunInline(new ReportRequestHandler(), Parameters);
 		}

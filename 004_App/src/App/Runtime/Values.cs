@@ -619,29 +619,19 @@ namespace App.Channels
 			return ParseDate(text, utc, true);
 		}
 
-		public static DateFormatter F(string text, bool utc, bool lenient)
-		{
-			return ParseDate(text, utc, lenient);
-		}
-
-		public static DateFormatter a(string text, bool utc)
-		{
-			return Parse(text, utc);
-		}
-
-		public static DateFormatter w(string text)
+		public static DateFormatter ParseLocal(string text)
 		{
 			return Parse(text, false);
 		}
 
 		/// <summary>Now.</summary>
-		public static DateFormatter Y()
+		public static DateFormatter Now()
 		{
 			return new DateFormatter(DateTimeOffset.Now);
 		}
 
 		/// <summary>Moves the time by a number of seconds.</summary>
-		public void a(int seconds)
+		public void AddSeconds(int seconds)
 		{
 			value = value.AddSeconds(seconds);
 		}
@@ -655,11 +645,6 @@ namespace App.Channels
 		public string Format(string pattern)
 		{
 			return value.ToString(string.IsNullOrEmpty(pattern) ? DefaultFormat : pattern, CultureInfo.InvariantCulture);
-		}
-
-		public string An(string pattern)
-		{
-			return Format(pattern);
 		}
 
 		public override string ToString()
