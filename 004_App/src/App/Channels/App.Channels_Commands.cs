@@ -42,15 +42,15 @@ namespace App.Channels {
                     // The affected-row count is set to 1 only for records the service reported as
                     // successful.
                     context.GetCurrentRow().Set("@affectedrows", "1");
-                    builder.RB("status: true [id = ").RB(d.Get("id")).RB("]").RB("\n");
+                    builder.Append("status: true [id = ").Append(d.Get("id")).Append("]").Append("\n");
                 } else if (ValueHelper.EqualsIgnoreCase(d.Get("success"), "false")) 
                 {
-                    builder.RB("status: ")
-                        .RB(d.Get("success"))
-                        .RB(" [").RB(d.Get("errorstatuscode")).RB("] [")
-                        .RB(d.Get("errorstatuselement")).RB("] ")
-                        .RB(d.Get("errormessage")).RB(". ")
-                        .RB(d.Get("errordescription")).RB("\n");
+                    builder.Append("status: ")
+                        .Append(d.Get("success"))
+                        .Append(" [").Append(d.Get("errorstatuscode")).Append("] [")
+                        .Append(d.Get("errorstatuselement")).Append("] ")
+                        .Append(d.Get("errormessage")).Append(". ")
+                        .Append(d.Get("errordescription")).Append("\n");
                 }
 
                 // A log line is written only when a logfile is set and verbosity is 3 or more. A
@@ -531,11 +531,11 @@ namespace App.Channels {
     	private void AppendBatchItem(bool f) {
     		bool last=f;
     		if(!last) {
-    			batchRequest.RB("<BatchItemRequest bId=\"bid").RB(ValueHelper.ToInvariantString(counter)).RB("\" operation=\"update\">\n").RB(postData).RB("</BatchItemRequest>\n");
+    			batchRequest.Append("<BatchItemRequest bId=\"bid").Append(ValueHelper.ToInvariantString(counter)).Append("\" operation=\"update\">\n").Append(postData).Append("</BatchItemRequest>\n");
     		}
     		if(last) {
-    			batchRequest.RB("<BatchItemRequest bId=\"bid").RB(ValueHelper.ToInvariantString(counter)).RB("\" operation=\"update\">\n").RB(postData).RB("</BatchItemRequest>\n");
-    			batchRequest.RB("</IntuitBatchRequest>");
+    			batchRequest.Append("<BatchItemRequest bId=\"bid").Append(ValueHelper.ToInvariantString(counter)).Append("\" operation=\"update\">\n").Append(postData).Append("</BatchItemRequest>\n");
+    			batchRequest.Append("</IntuitBatchRequest>");
     		}
     		// postData is cleared so the next entity starts from an empty body.
     		postData="";

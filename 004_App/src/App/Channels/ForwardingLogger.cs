@@ -215,7 +215,7 @@ namespace App.Channels {
             while ((ex != null)) {
                 // Each trace is inserted at the front, so the innermost exception's trace comes
                 // first and the outermost last.
-                sb.jV(0, ((sb.w() == 0) 
+                sb.Insert(0, ((sb.Length() == 0) 
                                 ? ex.StackTrace : (ex.StackTrace + "\r\n")));
                 ex = ex.InnerException;
             }

@@ -99,10 +99,10 @@ internal class QueryProcessorBase {
 			}
 			
 			if (!cell.Equals("")) {
-				if (line.w() == 0) {
-					line.RB(cell);
+				if (line.Length() == 0) {
+					line.Append(cell);
 				} else {
-					line.RB("," + cell);
+					line.Append("," + cell);
 				}
 				
 			}
@@ -120,8 +120,8 @@ internal class QueryProcessorBase {
 				if (index > -1) {
 					string childTable="";
 					childTable=BuildTableSelectList(doq, inputRow, supportChildTable[counter]);
-					line.F(index + 1, index + 1 + offset[counter].Length);
-					line.jV(index + 1, childTable);
+					line.Remove(index + 1, index + 1 + offset[counter].Length);
+					line.Insert(index + 1, childTable);
 				}
 				
 			}
@@ -148,10 +148,10 @@ internal class QueryProcessorBase {
 			}
 			
 			if (!cell.Equals("")) {
-				if (line.w() == 0) {
-					line.RB(cell);
+				if (line.Length() == 0) {
+					line.Append(cell);
 				} else {
-					line.RB("," + cell);
+					line.Append("," + cell);
 				}
 				
 			}

@@ -729,22 +729,22 @@ namespace App.Channels
           if (!skip) {
             tag = tag + " type=\"" + node.Path + "\"";
           }
-          builder.RB(indent + "<" + tag + ">");
+          builder.Append(indent + "<" + tag + ">");
         }
         skip = ValueHelper.IsNullOrEmpty(node.Value);
         if (!skip) {
-          builder.RB(node.Value);
+          builder.Append(node.Value);
         }
         else {
           String inner = this.SerializeNodes(node.ChildNodes, indent + "  ");
           skip = ValueHelper.IsNullOrEmpty(inner);
           if (!skip) {
-            builder.RB("\r\n" + inner + indent);
+            builder.Append("\r\n" + inner + indent);
           }
         }
         skip = ValueHelper.IsNullOrEmpty(node.Name);
         if (!skip) {
-          builder.RB("</" + node.Name + ">\r\n");
+          builder.Append("</" + node.Name + ">\r\n");
         }
       }
       String result = builder.ToString();

@@ -110,9 +110,9 @@ namespace App.Channels
         try {
           while (enumerator.MoveNext()) {
             entry = (System.Collections.DictionaryEntry)enumerator.Current;
-            builder.RB(entry.Key.ToString() + "=");
-            builder.RB(entry.Value.ToString());
-            builder.RB("&");
+            builder.Append(entry.Key.ToString() + "=");
+            builder.Append(entry.Value.ToString());
+            builder.Append("&");
           }
         } finally {
           System.IDisposable disposable = enumerator as System.IDisposable;
@@ -120,7 +120,7 @@ namespace App.Channels
             disposable.Dispose();
           }
         }
-        query = StringUtil.SubstringRange(builder, 0, builder.w() - 1);
+        query = StringUtil.SubstringRange(builder, 0, builder.Length() - 1);
       }
       url += query.Length > 0 ? "?" + query : "";
       if (!ValueHelper.IsNullOrEmpty(content)) {

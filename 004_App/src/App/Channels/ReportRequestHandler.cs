@@ -415,10 +415,10 @@ namespace App.Channels
 									string[] parts = ValueHelper.Split(prefix, "Row_");
 									for (int level = 2; level < parts.Length; level++)
 									{
-										text.RB("  ");
+										text.Append("  ");
 									}
 								}
-								text.RB(ValueHelper.EmptyIfNull(child.Attributes.w(attributeIndex).Value));
+								text.Append(ValueHelper.EmptyIfNull(child.Attributes.w(attributeIndex).Value));
 								// For CustomerBalanceDetail, the first-column text of a header row
 								// is remembered and repeated as ColumnLabel on the rows that
 								// follow, including the header row itself.
@@ -530,7 +530,7 @@ namespace App.Channels
 				while (enumerator.MoveNext())
 				{
 					string group = enumerator.Current;
-					groupText.RB(group).RB("|");
+					groupText.Append(group).Append("|");
 				}
 			}
 			finally
@@ -544,7 +544,7 @@ namespace App.Channels
 			// holds only the outermost group.
 			if (!ValueHelper.IsNullOrEmpty(groupText.ToString()))
 			{
-				target.SetAttribute("RowGroup", StringUtil.SubstringRange(groupText, 0, groupText.i("|")));
+				target.SetAttribute("RowGroup", StringUtil.SubstringRange(groupText, 0, groupText.IndexOf("|")));
 			}
 			// When a Summary closes a section, the depth drops by one and inner groups are popped
 			// until the path length equals the new depth. Index 0, the top-level group, is never

@@ -272,9 +272,9 @@ namespace App.Channels {
 
       // build our schema
       RequestBuilder schema = new RequestBuilder();
-      schema.RB("<api:script xmlns:api=\"http://apiscript.com/ns?v1\">\r\n");
-      schema.RB("\r\n");
-      schema.RB("  <api:info title=\"").RB(EscapeValue(reportName, true)).RB("\" description=\"").RB(EscapeValue(reportDescription, true)).RB(".\" other:version=\"").RB("20").RB("\" other:CountSupportedServerside=\"False\">\r\n");
+      schema.Append("<api:script xmlns:api=\"http://apiscript.com/ns?v1\">\r\n");
+      schema.Append("\r\n");
+      schema.Append("  <api:info title=\"").Append(EscapeValue(reportName, true)).Append("\" description=\"").Append(EscapeValue(reportDescription, true)).Append(".\" other:version=\"").Append("20").Append("\" other:CountSupportedServerside=\"False\">\r\n");
       string indent = "    ";
 
       // list to store the column names already in the schema
@@ -298,20 +298,20 @@ namespace App.Channels {
         }
         int typeCode = ColumnTypeResolver.GetDataType(type);
         int[] typeInfo = ColumnTypeResolver.H(Connection, typeCode, null, null, false);
-        schema.RB(indent).RB("<attr name=\"").RB(EscapeValue(columnName, true)).RB("\" xs:type=\"").RB(type).RB("\"").RB(AttributeFormatter.FormatSizeAttributes(typeCode, typeInfo[0], typeInfo[1], typeInfo[2])).RB(" readonly=\"true\" desc=\"A column for ").RB(EscapeValue(columnName, true)).RB(" containing ").RB(columnType).RB(" data.\"  ").RB("other:isNotAFilter").RB("=\"true\" />\r\n");
+        schema.Append(indent).Append("<attr name=\"").Append(EscapeValue(columnName, true)).Append("\" xs:type=\"").Append(type).Append("\"").Append(AttributeFormatter.FormatSizeAttributes(typeCode, typeInfo[0], typeInfo[1], typeInfo[2])).Append(" readonly=\"true\" desc=\"A column for ").Append(EscapeValue(columnName, true)).Append(" containing ").Append(columnType).Append(" data.\"  ").Append("other:isNotAFilter").Append("=\"true\" />\r\n");
 
         // if column can be an id, add it to our metadata.
         if (ValueHelper.EqualsIgnoreCase(columnName, "Transaction_Type") || ValueHelper.EqualsIgnoreCase(columnName, "Name") || ValueHelper.EqualsIgnoreCase(columnName, "Product_Service") || ValueHelper.EqualsIgnoreCase(columnName, "CustomerName") || ValueHelper.EqualsIgnoreCase(columnName, "Account")) {
           hasId = true;
           typeCode = ColumnTypeResolver.GetDataType("integer");
           typeInfo = ColumnTypeResolver.H(Connection, typeCode, null, null, false);
-          schema.RB(indent).RB("<attr name=\"").RB(EscapeValue(GetIdBaseName(columnName) + "_Id", true)).RB("\" xs:type=\"").RB("integer").RB("\"").RB(AttributeFormatter.FormatSizeAttributes(typeCode, typeInfo[0], typeInfo[1], typeInfo[2])).RB(" readonly=\"true\" desc=\"A column for ").RB(EscapeValue(columnName + "_Id", true)).RB(" containing ").RB(columnType).RB(" data.\"  ").RB("other:isNotAFilter").RB("=\"true\" />\r\n");
+          schema.Append(indent).Append("<attr name=\"").Append(EscapeValue(GetIdBaseName(columnName) + "_Id", true)).Append("\" xs:type=\"").Append("integer").Append("\"").Append(AttributeFormatter.FormatSizeAttributes(typeCode, typeInfo[0], typeInfo[1], typeInfo[2])).Append(" readonly=\"true\" desc=\"A column for ").Append(EscapeValue(columnName + "_Id", true)).Append(" containing ").Append(columnType).Append(" data.\"  ").Append("other:isNotAFilter").Append("=\"true\" />\r\n");
         }
       }
 
       // add all available inputs
       // all inputs can be used for all report types, but only inputs we document as input for a given report will be supported
-      schema.RB("\r\n");
+      schema.Append("\r\n");
 
       if (reportType.Equals("AgedPayables") ||
           reportType.Equals("AgedReceivables") ||
@@ -330,7 +330,7 @@ namespace App.Channels {
           reportType.Equals("VendorExpenses") ) {
         // handle summary reports
 
-        schema.RB(FormatInput(indent + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
+        schema.Append(FormatInput(indent + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
         if (reportType.Equals("BalanceSheet") ||
             reportType.Equals("CashFlow") ||
             reportType.Equals("ClassSales") ||
@@ -341,15 +341,15 @@ namespace App.Channels {
             reportType.Equals("ProfitAndLoss") ||
             reportType.Equals("TrialBalance") ||
             reportType.Equals("VendorExpenses") ) {
-          schema.RB(FormatInput(indent + "<input name=\"StartDate\"                  desc=\"The startdate of the report. StartDate must be less than EndDate.\" {0}/>\r\n", startDate));
-          schema.RB(FormatInput(indent + "<input name=\"EndDate\"                    desc=\"The enddate of the report. EndDate must be greater than StartDate.\" {0}/>\r\n", endDate));
+          schema.Append(FormatInput(indent + "<input name=\"StartDate\"                  desc=\"The startdate of the report. StartDate must be less than EndDate.\" {0}/>\r\n", startDate));
+          schema.Append(FormatInput(indent + "<input name=\"EndDate\"                    desc=\"The enddate of the report. EndDate must be greater than StartDate.\" {0}/>\r\n", endDate));
         }
         if (reportType.Equals("AgedPayables") ||
             reportType.Equals("AgedReceivables") ||
             reportType.Equals("CustomerBalance") ||
             reportType.Equals("InventoryValuationSummary") ||
             reportType.Equals("VendorBalance") ) {
-          schema.RB(FormatInput(indent + "<input name=\"ReportDate\"                 desc=\"Start date to use for the report.\" {0}/>\r\n", reportDate));
+          schema.Append(FormatInput(indent + "<input name=\"ReportDate\"                 desc=\"Start date to use for the report.\" {0}/>\r\n", reportDate));
         }
         if (reportType.Equals("BalanceSheet") ||
             reportType.Equals("ClassSales") ||
@@ -361,7 +361,7 @@ namespace App.Channels {
             reportType.Equals("ProfitAndLoss") ||
             reportType.Equals("TrialBalance") ||
             reportType.Equals("VendorBalance") ) {
-          schema.RB(FormatInput(indent + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
+          schema.Append(FormatInput(indent + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
         }
         if (reportType.Equals("AgedPayables") ||
             reportType.Equals("AgedReceivables") ||
@@ -373,8 +373,8 @@ namespace App.Channels {
             reportType.Equals("ItemSales") ||
             reportType.Equals("ProfitAndLoss") ||
             reportType.Equals("VendorExpenses") ) {
-          schema.RB(FormatInput(indent + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list (spaces omitted after/before separating comma) of one or more Customer IDs.\" {0}/>\r\n", customer));
-          schema.RB(FormatInput(indent + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list (spaces omitted after/before separating comma) of one or more Department IDs.\" {0}/>\r\n", department));
+          schema.Append(FormatInput(indent + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list (spaces omitted after/before separating comma) of one or more Customer IDs.\" {0}/>\r\n", customer));
+          schema.Append(FormatInput(indent + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list (spaces omitted after/before separating comma) of one or more Department IDs.\" {0}/>\r\n", department));
         }
         if (reportType.Equals("AgedPayables") ||
             reportType.Equals("BalanceSheet") ||
@@ -384,7 +384,7 @@ namespace App.Channels {
             reportType.Equals("ProfitAndLoss") ||
             reportType.Equals("VendorBalance") ||
             reportType.Equals("VendorExpenses") ) {
-          schema.RB(FormatInput(indent + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list (spaces omitted after/before separating comma) of one or more Vendor IDs.\" {0}/>\r\n", vendor));
+          schema.Append(FormatInput(indent + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list (spaces omitted after/before separating comma) of one or more Vendor IDs.\" {0}/>\r\n", vendor));
         }
         if (reportType.Equals("BalanceSheet") ||
             reportType.Equals("CashFlow") ||
@@ -394,7 +394,7 @@ namespace App.Channels {
             reportType.Equals("ItemSales") ||
             reportType.Equals("ProfitAndLoss") ||
             reportType.Equals("VendorExpenses") ) {
-          schema.RB(FormatInput(indent + "<input name=\"Class\"                      desc=\"Filters report contents to include information for specified classes if so configured in the company file. This is a comma separated list (spaces omitted after/before separating comma) of one or more Class IDs.\" {0}/>\r\n", classFilter));
+          schema.Append(FormatInput(indent + "<input name=\"Class\"                      desc=\"Filters report contents to include information for specified classes if so configured in the company file. This is a comma separated list (spaces omitted after/before separating comma) of one or more Class IDs.\" {0}/>\r\n", classFilter));
         }
         if (reportType.Equals("AgedPayables") ||
             reportType.Equals("BalanceSheet") ||
@@ -406,10 +406,10 @@ namespace App.Channels {
             reportType.Equals("ItemSales") ||
             reportType.Equals("InventoryValuationSummary") ||
             reportType.Equals("ProfitAndLoss") ) {
-          schema.RB(FormatInput(indent + "<input name=\"Item\"                       desc=\"Filters report contents to include information for specified items. This is a comma separated list (spaces omitted after/before separating comma) of one or more Item IDs.\" {0}/>\r\n", item));
+          schema.Append(FormatInput(indent + "<input name=\"Item\"                       desc=\"Filters report contents to include information for specified items. This is a comma separated list (spaces omitted after/before separating comma) of one or more Item IDs.\" {0}/>\r\n", item));
         }
         if (reportType.Equals("CustomerIncome")) {
-          schema.RB(FormatInput(indent + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list (spaces omitted after/before separating comma) of one or more Term IDs.\" {0}/>\r\n", term));
+          schema.Append(FormatInput(indent + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list (spaces omitted after/before separating comma) of one or more Term IDs.\" {0}/>\r\n", term));
         }
         if (reportType.Equals("CustomerIncome") ||
             reportType.Equals("CustomerBalance") ||
@@ -424,22 +424,22 @@ namespace App.Channels {
             reportType.Equals("TrialBalance") ||
             reportType.Equals("VendorBalance") ||
             reportType.Equals("AgedPayables") ) {
-          schema.RB(FormatInput(indent + "<input name=\"SummarizeColumnsBy\"         desc=\"The criteria by which to group the report results.\" values=\"Total,Month,Week,Days,Quarter,Year,Customers,Vendors,Classes,Departments,Employees,ProductsAndServices\" {0}/>\r\n", summarizeColumnsBy));
+          schema.Append(FormatInput(indent + "<input name=\"SummarizeColumnsBy\"         desc=\"The criteria by which to group the report results.\" values=\"Total,Month,Week,Days,Quarter,Year,Customers,Vendors,Classes,Departments,Employees,ProductsAndServices\" {0}/>\r\n", summarizeColumnsBy));
         }
         if (reportType.Equals("ItemSales")) {
-          schema.RB(FormatInput(indent + "<input name=\"StartDueDate\"               desc=\"The startdate of which receivables are due. StartDueDate must be less than EndDueDate.\" {0}/>\r\n", startDueDate));
-          schema.RB(FormatInput(indent + "<input name=\"EndDueDate\"                 desc=\"The enddate in which receivables are due. EndDueDate must be greater than StartDueDate.\" {0}/>\r\n", endDueDate));
+          schema.Append(FormatInput(indent + "<input name=\"StartDueDate\"               desc=\"The startdate of which receivables are due. StartDueDate must be less than EndDueDate.\" {0}/>\r\n", startDueDate));
+          schema.Append(FormatInput(indent + "<input name=\"EndDueDate\"                 desc=\"The enddate in which receivables are due. EndDueDate must be greater than StartDueDate.\" {0}/>\r\n", endDueDate));
         }
         if (reportType.Equals("AgedPayables") ||
             reportType.Equals("AgedReceivables") ) {
-          schema.RB(FormatInput(indent + "<input name=\"AgingMethod\"                desc=\"The date upon which aging is determined.\" values=\"Report_Date,Current\" {0}/>\r\n", agingMethod));
-          schema.RB(FormatInput(indent + "<input name=\"NumPeriods\"                 desc=\"The number of periods to be shown in the report.\" {0}/>\r\n", numPeriods));
+          schema.Append(FormatInput(indent + "<input name=\"AgingMethod\"                desc=\"The date upon which aging is determined.\" values=\"Report_Date,Current\" {0}/>\r\n", agingMethod));
+          schema.Append(FormatInput(indent + "<input name=\"NumPeriods\"                 desc=\"The number of periods to be shown in the report.\" {0}/>\r\n", numPeriods));
         }
         if (reportType.Equals("CustomerBalance")) {
-          schema.RB(FormatInput(indent + "<input name=\"ARPaid\"                     desc=\"The accounts receivable paid status.\" values=\"All,Paid,Unpaid\" {0}/>\r\n", arPaid));
+          schema.Append(FormatInput(indent + "<input name=\"ARPaid\"                     desc=\"The accounts receivable paid status.\" values=\"All,Paid,Unpaid\" {0}/>\r\n", arPaid));
         }
         if (reportType.Equals("VendorBalance")) {
-          schema.RB(FormatInput(indent + "<input name=\"APPaid\"                     desc=\"The status of the balance.\" values=\"Paid,Unpaid,All\"  {0}/>\r\n", apPaid));
+          schema.Append(FormatInput(indent + "<input name=\"APPaid\"                     desc=\"The status of the balance.\" values=\"Paid,Unpaid,All\"  {0}/>\r\n", apPaid));
         }
       }
       else {
@@ -450,126 +450,126 @@ namespace App.Channels {
             reportType.Equals("AgedReceivableDetail") ||
             reportType.Equals("VendorBalanceDetail") ||
             reportType.Equals("CustomerBalanceDetail") ) {
-          schema.RB(FormatInput(indent + "<input name=\"StartDueDate\"               desc=\"The startdate of which receivables are due. StartDueDate must be less than EndDueDate.\" {0}/>\r\n", startDueDate));
-          schema.RB(FormatInput(indent + "<input name=\"EndDueDate\"                 desc=\"The enddate in which receivables are due. EndDueDate must be greater than StartDueDate.\" {0}/>\r\n", endDueDate));
-          schema.RB(FormatInput(indent + "<input name=\"ReportDate\"                 desc=\"Start date to use for the report.\" {0}/>\r\n", reportDate));
+          schema.Append(FormatInput(indent + "<input name=\"StartDueDate\"               desc=\"The startdate of which receivables are due. StartDueDate must be less than EndDueDate.\" {0}/>\r\n", startDueDate));
+          schema.Append(FormatInput(indent + "<input name=\"EndDueDate\"                 desc=\"The enddate in which receivables are due. EndDueDate must be greater than StartDueDate.\" {0}/>\r\n", endDueDate));
+          schema.Append(FormatInput(indent + "<input name=\"ReportDate\"                 desc=\"Start date to use for the report.\" {0}/>\r\n", reportDate));
 
           if (reportType.Equals("VendorBalanceDetail") ) {
-            schema.RB(FormatInput(indent + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
-            schema.RB(FormatInput(indent + "<input name=\"APPaid\"                     desc=\"The status of the balance.\" values=\"Paid,Unpaid,All\"  {0}/>\r\n", apPaid));
-            schema.RB(FormatInput(indent + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
-            schema.RB(FormatInput(indent + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list (spaces omitted after/before separating comma) of one or more Department IDs.\" {0}/>\r\n", department));
-            schema.RB(FormatInput(indent + "<input name=\"DueDateMacro\"               desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dueDateMacro));
-            schema.RB(FormatInput(indent + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
-            schema.RB(FormatInput(indent + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
-            schema.RB(FormatInput(indent + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list (spaces omitted after/before separating comma) of one or more Term IDs.\" {0}/>\r\n", term));
-            schema.RB(FormatInput(indent + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list (spaces omitted after/before separating comma) of one or more Vendor IDs.\" {0}/>\r\n", vendor));
+            schema.Append(FormatInput(indent + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
+            schema.Append(FormatInput(indent + "<input name=\"APPaid\"                     desc=\"The status of the balance.\" values=\"Paid,Unpaid,All\"  {0}/>\r\n", apPaid));
+            schema.Append(FormatInput(indent + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
+            schema.Append(FormatInput(indent + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list (spaces omitted after/before separating comma) of one or more Department IDs.\" {0}/>\r\n", department));
+            schema.Append(FormatInput(indent + "<input name=\"DueDateMacro\"               desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dueDateMacro));
+            schema.Append(FormatInput(indent + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
+            schema.Append(FormatInput(indent + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
+            schema.Append(FormatInput(indent + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list (spaces omitted after/before separating comma) of one or more Term IDs.\" {0}/>\r\n", term));
+            schema.Append(FormatInput(indent + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list (spaces omitted after/before separating comma) of one or more Vendor IDs.\" {0}/>\r\n", vendor));
           }
           else if (reportType.Equals("CustomerBalanceDetail") ) {
-            schema.RB(FormatInput(indent + "<input name=\"AgingMethod\"                desc=\"The date upon which aging is determined.\" values=\"Report_Date,Current\" {0}/>\r\n", agingMethod));
-            schema.RB(FormatInput(indent + "<input name=\"ARPaid\"                     desc=\"The accounts receivable paid status.\" values=\"All,Paid,Unpaid\" {0}/>\r\n", arPaid));
-            schema.RB(FormatInput(indent + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list (spaces omitted after/before separating comma) of one or more Customer IDs.\" {0}/>\r\n", customer));
-            schema.RB(FormatInput(indent + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list (spaces omitted after/before separating comma) of one or more Department IDs.\" {0}/>\r\n", department));
-            schema.RB(FormatInput(indent + "<input name=\"ShipVia\"                    desc=\"Filter by the shipping method as specified in Invoice's ShipMethodRef. This is the name of the shipping method.\" {0}/>\r\n", shipVia));
-            schema.RB(FormatInput(indent + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
-            schema.RB(FormatInput(indent + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
-            schema.RB(FormatInput(indent + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list (spaces omitted after/before separating comma) of one or more Term IDs.\" {0}/>\r\n", term));
+            schema.Append(FormatInput(indent + "<input name=\"AgingMethod\"                desc=\"The date upon which aging is determined.\" values=\"Report_Date,Current\" {0}/>\r\n", agingMethod));
+            schema.Append(FormatInput(indent + "<input name=\"ARPaid\"                     desc=\"The accounts receivable paid status.\" values=\"All,Paid,Unpaid\" {0}/>\r\n", arPaid));
+            schema.Append(FormatInput(indent + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list (spaces omitted after/before separating comma) of one or more Customer IDs.\" {0}/>\r\n", customer));
+            schema.Append(FormatInput(indent + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list (spaces omitted after/before separating comma) of one or more Department IDs.\" {0}/>\r\n", department));
+            schema.Append(FormatInput(indent + "<input name=\"ShipVia\"                    desc=\"Filter by the shipping method as specified in Invoice's ShipMethodRef. This is the name of the shipping method.\" {0}/>\r\n", shipVia));
+            schema.Append(FormatInput(indent + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
+            schema.Append(FormatInput(indent + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
+            schema.Append(FormatInput(indent + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list (spaces omitted after/before separating comma) of one or more Term IDs.\" {0}/>\r\n", term));
           }
           else if (reportType.Equals("AgedReceivableDetail") ) {
-            schema.RB(FormatInput(indent + "<input name=\"AgingPeriod\"                desc=\"The number of days in the aging period.\" {0}/>\r\n", agingPeriod));
-            schema.RB(FormatInput(indent + "<input name=\"AgingMethod\"                desc=\"The date upon which aging is determined.\" values=\"Report_Date,Current\" {0}/>\r\n", agingMethod));
-            schema.RB(FormatInput(indent + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list (spaces omitted after/before separating comma) of one or more Customer IDs.\" {0}/>\r\n", customer));
-            schema.RB(FormatInput(indent + "<input name=\"NumPeriods\"                 desc=\"The number of periods to be shown in the report.\" {0}/>\r\n", numPeriods));
-            schema.RB(FormatInput(indent + "<input name=\"PastDue\"                    desc=\"Filters report contents based on minimum days past due.\" {0}/>\r\n", pastDue));
-            schema.RB(FormatInput(indent + "<input name=\"ShipVia\"                    desc=\"Filter by the shipping method as specified in Invoice's ShipMethodRef. This is the name of the shipping method.\" {0}/>\r\n", shipVia));
-            schema.RB(FormatInput(indent + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list (spaces omitted after/before separating comma) of one or more Term IDs.\" {0}/>\r\n", term));
+            schema.Append(FormatInput(indent + "<input name=\"AgingPeriod\"                desc=\"The number of days in the aging period.\" {0}/>\r\n", agingPeriod));
+            schema.Append(FormatInput(indent + "<input name=\"AgingMethod\"                desc=\"The date upon which aging is determined.\" values=\"Report_Date,Current\" {0}/>\r\n", agingMethod));
+            schema.Append(FormatInput(indent + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list (spaces omitted after/before separating comma) of one or more Customer IDs.\" {0}/>\r\n", customer));
+            schema.Append(FormatInput(indent + "<input name=\"NumPeriods\"                 desc=\"The number of periods to be shown in the report.\" {0}/>\r\n", numPeriods));
+            schema.Append(FormatInput(indent + "<input name=\"PastDue\"                    desc=\"Filters report contents based on minimum days past due.\" {0}/>\r\n", pastDue));
+            schema.Append(FormatInput(indent + "<input name=\"ShipVia\"                    desc=\"Filter by the shipping method as specified in Invoice's ShipMethodRef. This is the name of the shipping method.\" {0}/>\r\n", shipVia));
+            schema.Append(FormatInput(indent + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list (spaces omitted after/before separating comma) of one or more Term IDs.\" {0}/>\r\n", term));
           }
           else if (reportType.Equals("AgedPayableDetail") ) {
-            schema.RB(FormatInput(indent + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
-            schema.RB(FormatInput(indent + "<input name=\"AgingPeriod\"                desc=\"The number of days in the aging period.\" {0}/>\r\n", agingPeriod));
-            schema.RB(FormatInput(indent + "<input name=\"NumPeriods\"                 desc=\"The number of periods to be shown in the report.\" {0}/>\r\n", numPeriods));
-            schema.RB(FormatInput(indent + "<input name=\"PastDue\"                    desc=\"Filters report contents based on minimum days past due.\" {0}/>\r\n", pastDue));
-            schema.RB(FormatInput(indent + "<input name=\"ShipVia\"                    desc=\"Filter by the shipping method as specified in Invoice's ShipMethodRef. This is the name of the shipping method.\" {0}/>\r\n", shipVia));
-            schema.RB(FormatInput(indent + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list (spaces omitted after/before separating comma) of one or more Term IDs.\" {0}/>\r\n", term));
-            schema.RB(FormatInput(indent + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list (spaces omitted after/before separating comma) of one or more Vendor IDs.\" {0}/>\r\n", vendor));
+            schema.Append(FormatInput(indent + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
+            schema.Append(FormatInput(indent + "<input name=\"AgingPeriod\"                desc=\"The number of days in the aging period.\" {0}/>\r\n", agingPeriod));
+            schema.Append(FormatInput(indent + "<input name=\"NumPeriods\"                 desc=\"The number of periods to be shown in the report.\" {0}/>\r\n", numPeriods));
+            schema.Append(FormatInput(indent + "<input name=\"PastDue\"                    desc=\"Filters report contents based on minimum days past due.\" {0}/>\r\n", pastDue));
+            schema.Append(FormatInput(indent + "<input name=\"ShipVia\"                    desc=\"Filter by the shipping method as specified in Invoice's ShipMethodRef. This is the name of the shipping method.\" {0}/>\r\n", shipVia));
+            schema.Append(FormatInput(indent + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list (spaces omitted after/before separating comma) of one or more Term IDs.\" {0}/>\r\n", term));
+            schema.Append(FormatInput(indent + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list (spaces omitted after/before separating comma) of one or more Vendor IDs.\" {0}/>\r\n", vendor));
           }
         }
         // some reports use startdate and enddate
         else if (reportType.Equals("ProfitAndLossDetail") ||
                  reportType.Equals("GeneralLedger") ||
                  reportType.Equals("TransactionList") ) {
-          schema.RB(FormatInput(indent + "<input name=\"StartDate\"                  desc=\"The startdate of the report. StartDate must be less than EndDate.\" {0}/>\r\n", startDate));
-          schema.RB(FormatInput(indent + "<input name=\"EndDate\"                    desc=\"The enddate of the report. EndDate must be greater than StartDate.\" {0}/>\r\n", endDate));
-          schema.RB(FormatInput(indent + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
-          schema.RB(FormatInput(indent + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
-          schema.RB(FormatInput(indent + "<input name=\"SourceAccountType\"          desc=\"Account type from which transactions are included in the report. This is a comma separated list (spaces omitted after/before separating comma) and may include: Bank,AccountsReceivable,OtherCurrentAsset,FixedAsset,OtherAsset,AccountsPayable,CreditCard,OtherCurrentLiability,LongTermLiability,Equity,Income,CostOfGoodsSold,Expense,OtherIncome,OtherExpense,NonPosting.\" {0}/>\r\n", sourceAccountType));
-          schema.RB(FormatInput(indent + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
-          schema.RB(FormatInput(indent + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
-          schema.RB(FormatInput(indent + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list (spaces omitted after/before separating comma) of one or more Customer IDs.\" {0}/>\r\n", customer));
-          schema.RB(FormatInput(indent + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list (spaces omitted after/before separating comma) of one or more Vendor IDs.\" {0}/>\r\n", vendor));
-          schema.RB(FormatInput(indent + "<input name=\"Class\"                      desc=\"Filters report contents to include information for specified classes if so configured in the company file. This is a comma separated list (spaces omitted after/before separating comma) of one or more Class IDs.\" {0}/>\r\n", classFilter));
-          schema.RB(FormatInput(indent + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list (spaces omitted after/before separating comma) of one or more Department IDs.\" {0}/>\r\n", department));
+          schema.Append(FormatInput(indent + "<input name=\"StartDate\"                  desc=\"The startdate of the report. StartDate must be less than EndDate.\" {0}/>\r\n", startDate));
+          schema.Append(FormatInput(indent + "<input name=\"EndDate\"                    desc=\"The enddate of the report. EndDate must be greater than StartDate.\" {0}/>\r\n", endDate));
+          schema.Append(FormatInput(indent + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
+          schema.Append(FormatInput(indent + "<input name=\"AccountingMethod\"           desc=\"The accounting method used in the report.\" values=\"Cash,Accrual\" {0}/>\r\n", accountingMethod));
+          schema.Append(FormatInput(indent + "<input name=\"SourceAccountType\"          desc=\"Account type from which transactions are included in the report. This is a comma separated list (spaces omitted after/before separating comma) and may include: Bank,AccountsReceivable,OtherCurrentAsset,FixedAsset,OtherAsset,AccountsPayable,CreditCard,OtherCurrentLiability,LongTermLiability,Equity,Income,CostOfGoodsSold,Expense,OtherIncome,OtherExpense,NonPosting.\" {0}/>\r\n", sourceAccountType));
+          schema.Append(FormatInput(indent + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
+          schema.Append(FormatInput(indent + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
+          schema.Append(FormatInput(indent + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list (spaces omitted after/before separating comma) of one or more Customer IDs.\" {0}/>\r\n", customer));
+          schema.Append(FormatInput(indent + "<input name=\"Vendor\"                     desc=\"Filters report contents to include information for specified vendors. This is a comma separated list (spaces omitted after/before separating comma) of one or more Vendor IDs.\" {0}/>\r\n", vendor));
+          schema.Append(FormatInput(indent + "<input name=\"Class\"                      desc=\"Filters report contents to include information for specified classes if so configured in the company file. This is a comma separated list (spaces omitted after/before separating comma) of one or more Class IDs.\" {0}/>\r\n", classFilter));
+          schema.Append(FormatInput(indent + "<input name=\"Department\"                 desc=\"Filters report contents to include information for specified departments if so configured in the company file. This is a comma separated list (spaces omitted after/before separating comma) of one or more Department IDs.\" {0}/>\r\n", department));
 
           if (reportType.Equals("ProfitAndLossDetail")) {
-            schema.RB(FormatInput(indent + "<input name=\"Account\"                    desc=\"Filters report contents to include information for specified accounts. This is a comma separated list (spaces omitted after/before separating comma) of one or more Item IDs.\" {0}/>\r\n", account));
-            schema.RB(FormatInput(indent + "<input name=\"AccountType\"                desc=\"Account type from which transactions are included in the report. This is a comma separated list (spaces omitted after/before separating comma) including: Bank, AccountsReceivable, OtherCurrentAsset, FixedAsset, OtherAsset, AccountsPayable, CreditCard, OtherCurrentLiability, LongTermLiability, Equity, Income, CostOfGoodsSold, Expense, OtherIncome, OtherExpense, NonPosting.\" {0}/>\r\n", accountType));
-            schema.RB(FormatInput(indent + "<input name=\"Employee\"                   desc=\"Filters report contents to include information for specified employees. This is a comma separated list (spaces omitted after/before separating comma) of one or more Item IDs.\" {0}/>\r\n", employee));
-            schema.RB(FormatInput(indent + "<input name=\"PaymentMethod\"              desc=\"Filter report contents based on payment method. This is a comma separated list (spaces omitted after/before separating comma) including: Cash, Check, Dinners Club, AmericanExpress, Discover, MasterCard, Visa.\" {0}/>\r\n", paymentMethod));
+            schema.Append(FormatInput(indent + "<input name=\"Account\"                    desc=\"Filters report contents to include information for specified accounts. This is a comma separated list (spaces omitted after/before separating comma) of one or more Item IDs.\" {0}/>\r\n", account));
+            schema.Append(FormatInput(indent + "<input name=\"AccountType\"                desc=\"Account type from which transactions are included in the report. This is a comma separated list (spaces omitted after/before separating comma) including: Bank, AccountsReceivable, OtherCurrentAsset, FixedAsset, OtherAsset, AccountsPayable, CreditCard, OtherCurrentLiability, LongTermLiability, Equity, Income, CostOfGoodsSold, Expense, OtherIncome, OtherExpense, NonPosting.\" {0}/>\r\n", accountType));
+            schema.Append(FormatInput(indent + "<input name=\"Employee\"                   desc=\"Filters report contents to include information for specified employees. This is a comma separated list (spaces omitted after/before separating comma) of one or more Item IDs.\" {0}/>\r\n", employee));
+            schema.Append(FormatInput(indent + "<input name=\"PaymentMethod\"              desc=\"Filter report contents based on payment method. This is a comma separated list (spaces omitted after/before separating comma) including: Cash, Check, Dinners Club, AmericanExpress, Discover, MasterCard, Visa.\" {0}/>\r\n", paymentMethod));
           }
           else if (reportType.Equals("GeneralLedger")) {
-            schema.RB(FormatInput(indent + "<input name=\"Account\"                    desc=\"Filters report contents to include information for specified accounts. This is a comma separated list (spaces omitted after/before separating comma) of one or more Item IDs.\" {0}/>\r\n", account));
-            schema.RB(FormatInput(indent + "<input name=\"AccountType\"                desc=\"Account type from which transactions are included in the report. This is a comma separated list (spaces omitted after/before separating comma) including: Bank, AccountsReceivable, OtherCurrentAsset, FixedAsset, OtherAsset, AccountsPayable, CreditCard, OtherCurrentLiability, LongTermLiability, Equity, Income, CostOfGoodsSold, Expense, OtherIncome, OtherExpense, NonPosting.\" {0}/>\r\n", accountType));
-            schema.RB(FormatInput(indent + "<input name=\"SourceAccount\"              desc=\"Filters report contents to include information for specified accounts. This is a comma separated list (spaces omitted after/before separating comma) of one or more Account IDs.\" {0}/>\r\n", sourceAccount));
+            schema.Append(FormatInput(indent + "<input name=\"Account\"                    desc=\"Filters report contents to include information for specified accounts. This is a comma separated list (spaces omitted after/before separating comma) of one or more Item IDs.\" {0}/>\r\n", account));
+            schema.Append(FormatInput(indent + "<input name=\"AccountType\"                desc=\"Account type from which transactions are included in the report. This is a comma separated list (spaces omitted after/before separating comma) including: Bank, AccountsReceivable, OtherCurrentAsset, FixedAsset, OtherAsset, AccountsPayable, CreditCard, OtherCurrentLiability, LongTermLiability, Equity, Income, CostOfGoodsSold, Expense, OtherIncome, OtherExpense, NonPosting.\" {0}/>\r\n", accountType));
+            schema.Append(FormatInput(indent + "<input name=\"SourceAccount\"              desc=\"Filters report contents to include information for specified accounts. This is a comma separated list (spaces omitted after/before separating comma) of one or more Account IDs.\" {0}/>\r\n", sourceAccount));
           }
           else if (reportType.Equals("TransactionList")) {
-            schema.RB(FormatInput(indent + "<input name=\"APPaid\"                     desc=\"The status of the balance.\" values=\"Paid,Unpaid,All\"  {0}/>\r\n", apPaid));
-            schema.RB(FormatInput(indent + "<input name=\"ARPaid\"                     desc=\"The accounts receivable paid status.\" values=\"All,Paid,Unpaid\" {0}/>\r\n", arPaid));
-            schema.RB(FormatInput(indent + "<input name=\"BothAmount\"                 desc=\"Filters report contents to include information for specified transaction amount.\" {0}/>\r\n", bothAmount));
-            schema.RB(FormatInput(indent + "<input name=\"Cleared\"                    desc=\"Filters report contents to include information for specified check status.\" values=\"Cleared,Uncleared,Reconciled,Deposited\" {0}/>\r\n", cleared));
-            schema.RB(FormatInput(indent + "<input name=\"CreateDateMacro\"            desc=\"A predefined account create date range. Use this if you want the report to cover a standard date range when accounts were created. Otherwise, use the StartCreateDate and EndCreateDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", createDateMacro));
-            schema.RB(FormatInput(indent + "<input name=\"DocNum\"                     desc=\"Filters report contents to include information for specified transaction number, as found in the docnum parameter of the transaction object\" {0}/>\r\n", docNum));
-            schema.RB(FormatInput(indent + "<input name=\"DueDateMacro\"               desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dueDateMacro));
-            schema.RB(FormatInput(indent + "<input name=\"GroupBy\"                    desc=\"The field in the transaction by which to group results.\" values=\"Name, Account, Transaction Type, Customer, Vendor, Employee, Location, Payment Method, Day, Week, Month, Quarter, Year, None\" {0}/>\r\n", groupBy));
-            schema.RB(FormatInput(indent + "<input name=\"Item\"                       desc=\"Filters report contents to include information for specified items. This is a comma separated list (spaces omitted after/before separating comma) of one or more Item IDs.\" {0}/>\r\n", item));
-            schema.RB(FormatInput(indent + "<input name=\"Memo\"                       desc=\"Filters report contents to include information for specified memo. One or more comma separated memo IDs\" {0}/>\r\n", memo));
-            schema.RB(FormatInput(indent + "<input name=\"ModDateMacro\"               desc=\"A predefined report account modification date range. Use if you want the report to cover a standard report date range when accounts were modified; otherwise, use the StartModDate and EndModDate to cover an explicit report date range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", modDateMacro));
-            schema.RB(FormatInput(indent + "<input name=\"PaymentMethod\"              desc=\"Filter report contents based on payment method. This is a comma separated list (spaces omitted after/before separating comma) including: Cash, Check, Dinners Club, AmericanExpress, Discover, MasterCard, Visa.\" {0}/>\r\n", paymentMethod));
-            schema.RB(FormatInput(indent + "<input name=\"Printed\"                    desc=\"Filters report contents based on whether checks are printed or not.\" values=\"All,Printed,To_be_printed\" {0}/>\r\n", printed));
-            schema.RB(FormatInput(indent + "<input name=\"StartCreateDate\"            desc=\"The startcreatedate of account creation to include in the report. StartCreateDate must be less than EndCreateDate.\" {0}/>\r\n", startCreateDate));
-            schema.RB(FormatInput(indent + "<input name=\"EndCreateDate\"              desc=\"The endcreatedate account creation to include in the report. EndCreateDate must be greater than StartCreateDate.\" {0}/>\r\n", endCreateDate));
-            schema.RB(FormatInput(indent + "<input name=\"StartDueDate\"               desc=\"The startdate of which receivables are due. StartDueDate must be less than EndDueDate.\" {0}/>\r\n", startDueDate));
-            schema.RB(FormatInput(indent + "<input name=\"EndDueDate\"                 desc=\"The enddate in which receivables are due. EndDueDate must be greater than StartDueDate.\" {0}/>\r\n", endDueDate));
-            schema.RB(FormatInput(indent + "<input name=\"StartModDate\"               desc=\"The startdate of which accounts were modified. StartModDate must be less than EndModDate.\" {0}/>\r\n", startModDate));
-            schema.RB(FormatInput(indent + "<input name=\"EndModDate\"                 desc=\"The enddate of which accounts were modified. EndModDate must be greater than StartModDate.\" {0}/>\r\n", endModDate));
-            schema.RB(FormatInput(indent + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list (spaces omitted after/before separating comma) of one or more Term IDs.\" {0}/>\r\n", term));
-            schema.RB(FormatInput(indent + "<input name=\"TransactionType\"            desc=\"Filters report based on transaction type.\" values=\"CreditCardCharge,Check,Invoice,ReceivePayment,JournalEntry,Bill,CreditCardCredit,VendorCredit,Credit,BillPaymentCheck,BillPaymentCreditCard,Charge,Transfer,Deposit,Statement,BillableCharge,TimeActivity,CashPurchase,SalesReceipt,CreditMemo,CreditRefund,Estimate,InventoryQuantityAdjustment,PurchaseOrder,GlobalTaxPayment,GlobalTaxAdjustment,Service Tax Refund,Service Tax Gross Adjustment,Service Tax Reversal,Service Tax Defer,Service Tax Partial Utilisation\" {0}/>\r\n", transactionType));
+            schema.Append(FormatInput(indent + "<input name=\"APPaid\"                     desc=\"The status of the balance.\" values=\"Paid,Unpaid,All\"  {0}/>\r\n", apPaid));
+            schema.Append(FormatInput(indent + "<input name=\"ARPaid\"                     desc=\"The accounts receivable paid status.\" values=\"All,Paid,Unpaid\" {0}/>\r\n", arPaid));
+            schema.Append(FormatInput(indent + "<input name=\"BothAmount\"                 desc=\"Filters report contents to include information for specified transaction amount.\" {0}/>\r\n", bothAmount));
+            schema.Append(FormatInput(indent + "<input name=\"Cleared\"                    desc=\"Filters report contents to include information for specified check status.\" values=\"Cleared,Uncleared,Reconciled,Deposited\" {0}/>\r\n", cleared));
+            schema.Append(FormatInput(indent + "<input name=\"CreateDateMacro\"            desc=\"A predefined account create date range. Use this if you want the report to cover a standard date range when accounts were created. Otherwise, use the StartCreateDate and EndCreateDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", createDateMacro));
+            schema.Append(FormatInput(indent + "<input name=\"DocNum\"                     desc=\"Filters report contents to include information for specified transaction number, as found in the docnum parameter of the transaction object\" {0}/>\r\n", docNum));
+            schema.Append(FormatInput(indent + "<input name=\"DueDateMacro\"               desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dueDateMacro));
+            schema.Append(FormatInput(indent + "<input name=\"GroupBy\"                    desc=\"The field in the transaction by which to group results.\" values=\"Name, Account, Transaction Type, Customer, Vendor, Employee, Location, Payment Method, Day, Week, Month, Quarter, Year, None\" {0}/>\r\n", groupBy));
+            schema.Append(FormatInput(indent + "<input name=\"Item\"                       desc=\"Filters report contents to include information for specified items. This is a comma separated list (spaces omitted after/before separating comma) of one or more Item IDs.\" {0}/>\r\n", item));
+            schema.Append(FormatInput(indent + "<input name=\"Memo\"                       desc=\"Filters report contents to include information for specified memo. One or more comma separated memo IDs\" {0}/>\r\n", memo));
+            schema.Append(FormatInput(indent + "<input name=\"ModDateMacro\"               desc=\"A predefined report account modification date range. Use if you want the report to cover a standard report date range when accounts were modified; otherwise, use the StartModDate and EndModDate to cover an explicit report date range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", modDateMacro));
+            schema.Append(FormatInput(indent + "<input name=\"PaymentMethod\"              desc=\"Filter report contents based on payment method. This is a comma separated list (spaces omitted after/before separating comma) including: Cash, Check, Dinners Club, AmericanExpress, Discover, MasterCard, Visa.\" {0}/>\r\n", paymentMethod));
+            schema.Append(FormatInput(indent + "<input name=\"Printed\"                    desc=\"Filters report contents based on whether checks are printed or not.\" values=\"All,Printed,To_be_printed\" {0}/>\r\n", printed));
+            schema.Append(FormatInput(indent + "<input name=\"StartCreateDate\"            desc=\"The startcreatedate of account creation to include in the report. StartCreateDate must be less than EndCreateDate.\" {0}/>\r\n", startCreateDate));
+            schema.Append(FormatInput(indent + "<input name=\"EndCreateDate\"              desc=\"The endcreatedate account creation to include in the report. EndCreateDate must be greater than StartCreateDate.\" {0}/>\r\n", endCreateDate));
+            schema.Append(FormatInput(indent + "<input name=\"StartDueDate\"               desc=\"The startdate of which receivables are due. StartDueDate must be less than EndDueDate.\" {0}/>\r\n", startDueDate));
+            schema.Append(FormatInput(indent + "<input name=\"EndDueDate\"                 desc=\"The enddate in which receivables are due. EndDueDate must be greater than StartDueDate.\" {0}/>\r\n", endDueDate));
+            schema.Append(FormatInput(indent + "<input name=\"StartModDate\"               desc=\"The startdate of which accounts were modified. StartModDate must be less than EndModDate.\" {0}/>\r\n", startModDate));
+            schema.Append(FormatInput(indent + "<input name=\"EndModDate\"                 desc=\"The enddate of which accounts were modified. EndModDate must be greater than StartModDate.\" {0}/>\r\n", endModDate));
+            schema.Append(FormatInput(indent + "<input name=\"Term\"                       desc=\"Filters report contents to include information for specified term or terms supplied. This is a comma separated list (spaces omitted after/before separating comma) of one or more Term IDs.\" {0}/>\r\n", term));
+            schema.Append(FormatInput(indent + "<input name=\"TransactionType\"            desc=\"Filters report based on transaction type.\" values=\"CreditCardCharge,Check,Invoice,ReceivePayment,JournalEntry,Bill,CreditCardCredit,VendorCredit,Credit,BillPaymentCheck,BillPaymentCreditCard,Charge,Transfer,Deposit,Statement,BillableCharge,TimeActivity,CashPurchase,SalesReceipt,CreditMemo,CreditRefund,Estimate,InventoryQuantityAdjustment,PurchaseOrder,GlobalTaxPayment,GlobalTaxAdjustment,Service Tax Refund,Service Tax Gross Adjustment,Service Tax Reversal,Service Tax Defer,Service Tax Partial Utilisation\" {0}/>\r\n", transactionType));
           }
         }
         else if (reportType.Equals("JournalReport")) {
-          schema.RB(FormatInput(indent + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
-          schema.RB(FormatInput(indent + "<input name=\"JournalCode\"                desc=\"One or more comma separated journal codes. For example AN, BQ1, VT, and so on. Default is to include data for all journal codes.\" {0}/>\r\n", journalCode));
-          schema.RB(FormatInput(indent + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
-          schema.RB(FormatInput(indent + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
-          schema.RB(FormatInput(indent + "<input name=\"StartDate\"                  desc=\"The startdate of the report. StartDate must be less than EndDate.\" {0}/>\r\n", startDate));
-          schema.RB(FormatInput(indent + "<input name=\"EndDate\"                    desc=\"The enddate of the report. EndDate must be greater than StartDate.\" {0}/>\r\n", endDate));
+          schema.Append(FormatInput(indent + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
+          schema.Append(FormatInput(indent + "<input name=\"JournalCode\"                desc=\"One or more comma separated journal codes. For example AN, BQ1, VT, and so on. Default is to include data for all journal codes.\" {0}/>\r\n", journalCode));
+          schema.Append(FormatInput(indent + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
+          schema.Append(FormatInput(indent + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
+          schema.Append(FormatInput(indent + "<input name=\"StartDate\"                  desc=\"The startdate of the report. StartDate must be less than EndDate.\" {0}/>\r\n", startDate));
+          schema.Append(FormatInput(indent + "<input name=\"EndDate\"                    desc=\"The enddate of the report. EndDate must be greater than StartDate.\" {0}/>\r\n", endDate));
         }
       }
       if (reportType.Equals("TransactionListWithSplits")) {
-        schema.RB(FormatInput(indent + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
-        schema.RB(FormatInput(indent + "<input name=\"StartDate\"                  desc=\"The startdate of the report. StartDate must be less than EndDate.\" {0}/>\r\n", startDate));
-        schema.RB(FormatInput(indent + "<input name=\"EndDate\"                    desc=\"The enddate of the report. EndDate must be greater than StartDate.\" {0}/>\r\n", endDate));
-        schema.RB(FormatInput(indent + "<input name=\"SourceAccountType\"          desc=\"Account type from which transactions are included in the report. This is a comma separated list (spaces omitted after/before separating comma) and may include: Bank,AccountsReceivable,OtherCurrentAsset,FixedAsset,OtherAsset,AccountsPayable,CreditCard,OtherCurrentLiability,LongTermLiability,Equity,Income,CostOfGoodsSold,Expense,OtherIncome,OtherExpense,NonPosting.\" {0}/>\r\n", sourceAccountType));
-        schema.RB(FormatInput(indent + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
-        schema.RB(FormatInput(indent + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
-        schema.RB(FormatInput(indent + "<input name=\"DocNum\"                     desc=\"Filters report contents to include information for specified transaction number, as found in the docnum parameter of the transaction object\" {0}/>\r\n", docNum));
-        schema.RB(FormatInput(indent + "<input name=\"PaymentMethod\"              desc=\"Filter report contents based on payment method. This is a comma separated list (spaces omitted after/before separating comma) including: Cash, Check, Dinners Club, AmericanExpress, Discover, MasterCard, Visa.\" {0}/>\r\n", paymentMethod));
-        schema.RB(FormatInput(indent + "<input name=\"TransactionType\"            desc=\"Filters report based on transaction type.\" values=\"CreditCardCharge,Check,Invoice,ReceivePayment,JournalEntry,Bill,CreditCardCredit,VendorCredit,Credit,BillPaymentCheck,BillPaymentCreditCard,Charge,Transfer,Deposit,Statement,BillableCharge,TimeActivity,CashPurchase,SalesReceipt,CreditMemo,CreditRefund,Estimate,InventoryQuantityAdjustment,PurchaseOrder,GlobalTaxPayment,GlobalTaxAdjustment,Service Tax Refund,Service Tax Gross Adjustment,Service Tax Reversal,Service Tax Defer,Service Tax Partial Utilisation\" {0}/>\r\n", transactionType));
+        schema.Append(FormatInput(indent + "<input name=\"DateMacro\"                  desc=\"A predefined date range. Use this if you want the report to cover a standard report date range. Otherwise, use the StartDate and EndDate to cover an explicit range.\"  values=\"Today,Yesterday,This Week,This Week-to-date,Last Week,Last Week-to-date,Next Week,Next 4 Weeks,This Month,This Month-to-date,Last Month,Last Month-to-date,Next Month,This Fiscal Quarter,This Fiscal Year,This Fiscal Year-to-date,Last Fiscal Year,Last Fiscal Year-to-date,Next Fiscal Year\" {0}/>\r\n", dateMacro));
+        schema.Append(FormatInput(indent + "<input name=\"StartDate\"                  desc=\"The startdate of the report. StartDate must be less than EndDate.\" {0}/>\r\n", startDate));
+        schema.Append(FormatInput(indent + "<input name=\"EndDate\"                    desc=\"The enddate of the report. EndDate must be greater than StartDate.\" {0}/>\r\n", endDate));
+        schema.Append(FormatInput(indent + "<input name=\"SourceAccountType\"          desc=\"Account type from which transactions are included in the report. This is a comma separated list (spaces omitted after/before separating comma) and may include: Bank,AccountsReceivable,OtherCurrentAsset,FixedAsset,OtherAsset,AccountsPayable,CreditCard,OtherCurrentLiability,LongTermLiability,Equity,Income,CostOfGoodsSold,Expense,OtherIncome,OtherExpense,NonPosting.\" {0}/>\r\n", sourceAccountType));
+        schema.Append(FormatInput(indent + "<input name=\"SortBy\"                     desc=\"The column type used in sorting report rows. Specify one of the Columns from the Columns input.\" {0}/>\r\n", sortBy));
+        schema.Append(FormatInput(indent + "<input name=\"SortOrder\"                  desc=\"The sort ordering.\" values=\"ascend,descend\" {0}/>\r\n", sortOrder));
+        schema.Append(FormatInput(indent + "<input name=\"DocNum\"                     desc=\"Filters report contents to include information for specified transaction number, as found in the docnum parameter of the transaction object\" {0}/>\r\n", docNum));
+        schema.Append(FormatInput(indent + "<input name=\"PaymentMethod\"              desc=\"Filter report contents based on payment method. This is a comma separated list (spaces omitted after/before separating comma) including: Cash, Check, Dinners Club, AmericanExpress, Discover, MasterCard, Visa.\" {0}/>\r\n", paymentMethod));
+        schema.Append(FormatInput(indent + "<input name=\"TransactionType\"            desc=\"Filters report based on transaction type.\" values=\"CreditCardCharge,Check,Invoice,ReceivePayment,JournalEntry,Bill,CreditCardCredit,VendorCredit,Credit,BillPaymentCheck,BillPaymentCreditCard,Charge,Transfer,Deposit,Statement,BillableCharge,TimeActivity,CashPurchase,SalesReceipt,CreditMemo,CreditRefund,Estimate,InventoryQuantityAdjustment,PurchaseOrder,GlobalTaxPayment,GlobalTaxAdjustment,Service Tax Refund,Service Tax Gross Adjustment,Service Tax Reversal,Service Tax Defer,Service Tax Partial Utilisation\" {0}/>\r\n", transactionType));
       }
 
       if (reportType.Equals("GeneralLedger") ||
           reportType.Equals("TrialBalance") ||
             reportType.Equals("JournalReport") ) {
-        schema.RB(FormatInput(indent + "<input name=\"Locale\"                     desc=\"Specify the Locale of the QBOnline Company you are running this report for. This is generally needed when calling GeneralLedger and TrailBalance reports for a French company. In that case, specify the locale as FR.\" {0}/>\r\n", locale));
+        schema.Append(FormatInput(indent + "<input name=\"Locale\"                     desc=\"Specify the Locale of the QBOnline Company you are running this report for. This is generally needed when calling GeneralLedger and TrailBalance reports for a French company. In that case, specify the locale as FR.\" {0}/>\r\n", locale));
       }
 
       if (reportType.Equals("BalanceSheet") ||
@@ -588,38 +588,38 @@ namespace App.Channels {
           reportType.Equals("ProfitAndLossDetail") ||
           reportType.Equals("ProfitAndLoss") ||
           reportType.Equals("AgedPayableDetail") ) {
-        schema.RB(FormatInput(indent + "<input name=\"Indentation\"                desc=\"Add spaces at the start of values to visually identify totals and group values.\" {0}/>\r\n", indentation));
+        schema.Append(FormatInput(indent + "<input name=\"Indentation\"                desc=\"Add spaces at the start of values to visually identify totals and group values.\" {0}/>\r\n", indentation));
       }
 
         if (this.hasCustomerColumn) {
-                schema.RB(FormatInput(indent + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list (spaces omitted after/before separating comma) of one or more Customer IDs.\" {0}/>\r\n", customer));
+                schema.Append(FormatInput(indent + "<input name=\"Customer\"                   desc=\"Filters report contents to include information for specified customers. This is a comma separated list (spaces omitted after/before separating comma) of one or more Customer IDs.\" {0}/>\r\n", customer));
         }
 
-      schema.RB("\r\n");
-      schema.RB("  </api:info>\r\n");
-      schema.RB("\r\n");
+      schema.Append("\r\n");
+      schema.Append("  </api:info>\r\n");
+      schema.Append("\r\n");
 
-      schema.RB("  <!-- Table specific information -->\r\n");
-      schema.RB("  <api:set attr=\"reporttype\" value=\"").RB(EscapeValue(reportType, true)).RB("\"/>\r\n");
+      schema.Append("  <!-- Table specific information -->\r\n");
+      schema.Append("  <api:set attr=\"reporttype\" value=\"").Append(EscapeValue(reportType, true)).Append("\"/>\r\n");
       if (useJson) {
-        schema.RB("  <api:set attr=\"useJson\" value=\"true\" />\r\n");
+        schema.Append("  <api:set attr=\"useJson\" value=\"true\" />\r\n");
       }
       if (hasId) {
-        schema.RB("  <api:set attr=\"hasId\" value=\"true\" />\r\n");
+        schema.Append("  <api:set attr=\"hasId\" value=\"true\" />\r\n");
       }
-      schema.RB("\r\n");
+      schema.Append("\r\n");
 
-      schema.RB("<!-- Operation definitions -->\r\n");
-      schema.RB("<api:script method=\"GET\">\r\n");
-      schema.RB("\r\n");
+      schema.Append("<!-- Operation definitions -->\r\n");
+      schema.Append("<api:script method=\"GET\">\r\n");
+      schema.Append("\r\n");
       if (!ValueHelper.IsNullOrEmpty(columns)) {
-        schema.RB("  <api:set attr=\"_input.Columns\" value=\"").RB(EscapeValue(columns, true)).RB("\"/>\r\n");
+        schema.Append("  <api:set attr=\"_input.Columns\" value=\"").Append(EscapeValue(columns, true)).Append("\"/>\r\n");
       }
       if (!ValueHelper.IsNullOrEmpty(summarizeColumnsBy)) {
-        schema.RB("  <api:set attr=\"_input.SummarizeColumnsBy\" value=\"").RB(EscapeValue(summarizeColumnsBy, true)).RB("\"/>\r\n");
+        schema.Append("  <api:set attr=\"_input.SummarizeColumnsBy\" value=\"").Append(EscapeValue(summarizeColumnsBy, true)).Append("\"/>\r\n");
       }
 
-      schema.RB("  <api:call op=\"quickbooksonlineadoOnlineExecuteReport\">\r\n");
+      schema.Append("  <api:call op=\"quickbooksonlineadoOnlineExecuteReport\">\r\n");
 
       usedNames = new ColumnList<string>();
       for (int i = 0; i < metadata[0].GetCount("columnname"); i++) {
@@ -627,27 +627,27 @@ namespace App.Channels {
         columnName = GetUniqueName(usedNames, columnName);
         usedNames.Add(columnName.ToLower());
         if (ValueHelper.EqualsIgnoreCase(columnName, "rowgroup") || ValueHelper.EqualsIgnoreCase(columnName, "rowtype")) {
-          schema.RB("    <api:set attr=\"").RB(EscapeValue(columnName, true)).RB("\" value=\"[").RB(EscapeValue(columnName, true)).RB(" | def()]\" />\r\n");
+          schema.Append("    <api:set attr=\"").Append(EscapeValue(columnName, true)).Append("\" value=\"[").Append(EscapeValue(columnName, true)).Append(" | def()]\" />\r\n");
         }
         else if (ValueHelper.EqualsIgnoreCase(columnName, "rowid")) {
-          schema.RB("    <api:set attr=\"").RB(EscapeValue(columnName, true)).RB("\" value=\"[").RB(EscapeValue(columnName, true)).RB(" | allownull()]\" />\r\n");
+          schema.Append("    <api:set attr=\"").Append(EscapeValue(columnName, true)).Append("\" value=\"[").Append(EscapeValue(columnName, true)).Append(" | allownull()]\" />\r\n");
         }
         else {
-          schema.RB("    <api:set attr=\"").RB(EscapeValue(columnName, true)).RB("\" value=\"[ColumnValue").RB(i + 1).RB(" | def()]\" />\r\n");
+          schema.Append("    <api:set attr=\"").Append(EscapeValue(columnName, true)).Append("\" value=\"[ColumnValue").Append(i + 1).Append(" | def()]\" />\r\n");
         }
 
         // if column can be an id, add it to our metadata.
         if (ValueHelper.EqualsIgnoreCase(columnName, "Transaction_Type") || ValueHelper.EqualsIgnoreCase(columnName, "Name") || ValueHelper.EqualsIgnoreCase(columnName, "Product_Service") || ValueHelper.EqualsIgnoreCase(columnName, "CustomerName") || ValueHelper.EqualsIgnoreCase(columnName, "Account")) {
-          schema.RB("    <api:set attr=\"").RB(EscapeValue(GetIdBaseName(columnName) + "_Id", true)).RB("\" value=\"[ColumnId").RB(i + 1).RB(" | def()]\" />\r\n");
+          schema.Append("    <api:set attr=\"").Append(EscapeValue(GetIdBaseName(columnName) + "_Id", true)).Append("\" value=\"[ColumnId").Append(i + 1).Append(" | def()]\" />\r\n");
         }
       }
       // calling push otherwise op doesnt execute
-      schema.RB("    <api:push />\r\n");
+      schema.Append("    <api:push />\r\n");
 
-      schema.RB("  </api:call>\r\n");
-      schema.RB("</api:script>\r\n");
-      schema.RB("\r\n");
-      schema.RB("</api:script>");
+      schema.Append("  </api:call>\r\n");
+      schema.Append("</api:script>\r\n");
+      schema.Append("\r\n");
+      schema.Append("</api:script>");
 
       if (writeToFile) {
         ReportFileWriter.WriteText(context, schema.ToString(), location, 2, false);

@@ -283,13 +283,13 @@ namespace App.Channels
 		{
 			if (!closeBatch)
 			{
-				batchXml.RB("<BatchItemRequest bId=\"bid").RB(ValueHelper.ToInvariantString(itemNumber)).RB("\" operation=\"delete\">\n")
-					.RB(itemXml)
-					.RB("</BatchItemRequest>\n");
+				batchXml.Append("<BatchItemRequest bId=\"bid").Append(ValueHelper.ToInvariantString(itemNumber)).Append("\" operation=\"delete\">\n")
+					.Append(itemXml)
+					.Append("</BatchItemRequest>\n");
 			}
 			if (closeBatch)
 			{
-				batchXml.RB("</IntuitBatchRequest>");
+				batchXml.Append("</IntuitBatchRequest>");
 			}
 		}
 

@@ -294,11 +294,11 @@ namespace App.Channels {
           }
           columns[i] = BuildColumnList(Context.GetValue("entityname"), template, subEntityPrefix);
         }
-        sb.RB(columns[i] + ",");
+        sb.Append(columns[i] + ",");
       }
       // Drops the trailing comma left by the loop so the split below gives no empty last column.
       if (ValueHelper.EndsWith(sb.ToString(), ",", true)) {
-        sb.g(sb.w() - 1);
+        sb.SetLength(sb.Length() - 1);
       }
 
       columns = ValueHelper.Split(sb.ToString(), ",");
@@ -430,7 +430,7 @@ namespace App.Channels {
       MergeNodes(column, aggregate, 1);
       /*******************************PropBagBuilding END****************************/
       /******************************XML Output START********************************/
-      output.RB(WriteXml(column, "    "));
+      output.Append(WriteXml(column, "    "));
       /******************************XML Output END***********************************/
       return output.ToString();
     }
@@ -450,7 +450,7 @@ namespace App.Channels {
           break;
         }
       }
-      sb.RB(WriteXml(entities, "    "));
+      sb.Append(WriteXml(entities, "    "));
       String result = sb.ToString();
       return result;
     }
@@ -495,7 +495,7 @@ namespace App.Channels {
           }
           columns[i] = BuildColumnList(Parameters.Get("entityname"), template, subEntityPrefix);
         }
-        sb.RB(columns[i] + ",");
+        sb.Append(columns[i] + ",");
       }
 
       columns = ValueHelper.Split(sb.ToString(), ",");
@@ -581,7 +581,7 @@ namespace App.Channels {
       MergeNodes(column, aggregate, 0);
       /*******************************PropBagBuilding END****************************/
       /******************************XML Output START********************************/
-      xml.RB(WriteXml(column, "    "));
+      xml.Append(WriteXml(column, "    "));
       /******************************XML Output END***********************************/
       String result = xml.ToString();
       return result;
@@ -597,23 +597,23 @@ namespace App.Channels {
         RequestBuilder element = new RequestBuilder();
         TreeNode node = nodes.w(i);
         if (!ValueHelper.IsNullOrEmpty(node.Name)) {
-          element.RB(indent + "<" + node.Name);
+          element.Append(indent + "<" + node.Name);
           for (int j = 0; j < node.Attributes.Q(); j++) {
             TreeNode attribute = node.Attributes.w(j);
-            element.RB(" " + attribute.Name + "=\"" + ValueHelper.EscapeXml(attribute.Value) + "\"");
+            element.Append(" " + attribute.Name + "=\"" + ValueHelper.EscapeXml(attribute.Value) + "\"");
           }
-          element.RB(">");
+          element.Append(">");
         }
         if (!ValueHelper.IsNullOrEmpty(node.Value))
-          element.RB(ValueHelper.EscapeXml(node.Value));
+          element.Append(ValueHelper.EscapeXml(node.Value));
         else {
           string output = WriteXml(node.ChildNodes, indent + "  ");
           if (!ValueHelper.IsNullOrEmpty(output))
-            element.RB("\r\n" + output + indent);
+            element.Append("\r\n" + output + indent);
           else element = new RequestBuilder();
         }
-        if (!(ValueHelper.IsNullOrEmpty(node.Name) || element.w() <= 0)) element.RB("</" + node.Name + ">\r\n");
-        xml.RB(element);
+        if (!(ValueHelper.IsNullOrEmpty(node.Name) || element.Length() <= 0)) element.Append("</" + node.Name + ">\r\n");
+        xml.Append(element);
       }
       String result = xml.ToString();
       return result;

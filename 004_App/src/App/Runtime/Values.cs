@@ -674,19 +674,9 @@ namespace App.Channels
 			return this;
 		}
 
-		public RequestBuilder RB(object value)
-		{
-			return Append(value);
-		}
-
 		public int Length()
 		{
 			return text.Length;
-		}
-
-		public int w()
-		{
-			return Length();
 		}
 
 		public void SetLength(int length)
@@ -694,25 +684,20 @@ namespace App.Channels
 			text.Length = length;
 		}
 
-		public void g(int length)
-		{
-			SetLength(length);
-		}
-
 		/// <summary>Removes the text from <paramref name="start"/> up to, not including, <paramref name="end"/>.</summary>
-		public RequestBuilder F(int start, int end)
+		public RequestBuilder Remove(int start, int end)
 		{
 			text.Remove(start, Math.Min(end, text.Length) - start);
 			return this;
 		}
 
-		public RequestBuilder jV(int index, string value)
+		public RequestBuilder Insert(int index, string value)
 		{
 			text.Insert(index, value);
 			return this;
 		}
 
-		public int i(string value)
+		public int IndexOf(string value)
 		{
 			return text.ToString().IndexOf(value, StringComparison.Ordinal);
 		}
