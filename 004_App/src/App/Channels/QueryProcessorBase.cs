@@ -281,8 +281,8 @@ internal class QueryProcessorBase {
 		DataRecord[] returnCollection=new DataRecord[groupByRowHash.Q()];
 		int po=0;
 		KeyEnumerator keys=groupByRowHash.c();
-		while (keys.CK()) {
-			string key=(string)keys.Cy();
+		while (keys.MoveNext()) {
+			string key=(string)keys.GetCurrent();
 			returnCollection[po]=groupByRowHash.k(key);
 			returnCollection[po].Remove("itemindexcount");
 			po++;

@@ -424,7 +424,7 @@ namespace App.Channels {
       // Line items are merged before StripIndices and the mode-1 merge, so updates by Id land on
       // existing rows before the remaining properties are added.
       KeyEnumerator keys = lineitems.c();
-      while (keys.CK()) MergeLineItem(column, lineitems.k((int)keys.Cy()));
+      while (keys.MoveNext()) MergeLineItem(column, lineitems.k((int)keys.GetCurrent()));
 
       StripIndices(aggregate);
       MergeNodes(column, aggregate, 1);

@@ -429,8 +429,8 @@ namespace App.Channels {
     /// <summary>The type ConnectorSetup.OperationTypes holds under an operation's key (any case), or null.</summary>
     internal static Type FindOperationType(string key) {
       KeyEnumerator keys = ConnectorSetup.OperationTypes.c();
-      while (keys.CK()) {
-        string k = (string)keys.Cy();
+      while (keys.MoveNext()) {
+        string k = (string)keys.GetCurrent();
         if (string.Equals(k, key, StringComparison.OrdinalIgnoreCase)) return ConnectorSetup.OperationTypes.k(k);
       }
       return null;

@@ -727,22 +727,12 @@ namespace App.Channels
 			return position < keys.Length;
 		}
 
-		public bool CK()
-		{
-			return MoveNext();
-		}
-
 		public object GetCurrent()
 		{
 			return keys[position];
 		}
 
 		public object Current()
-		{
-			return GetCurrent();
-		}
-
-		public object Cy()
 		{
 			return GetCurrent();
 		}
