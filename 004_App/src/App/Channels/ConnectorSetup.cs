@@ -65,20 +65,20 @@ namespace App.Channels
 			OptionBuilder.Config(DbOptions.SuppressColumns, new string[] {"SupportGetDeleted=SupportGetDeleted"});
 			OptionBuilder.Config(DbOptions.CustomizedCapabilities, typeof(BulkCapabilities));
 			// Keys are upper-case names, each mapped to the type that runs that operation.
-			OperationTypes.g("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEADD", typeof(QuickBooksBatchWriter));
-			OperationTypes.g("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEJSONADD", typeof(InsertCommand));
-			OperationTypes.g("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINECREATEREPORTSCHEMA", typeof(ReportSchemaBuilder));
-			OperationTypes.g("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEDELETE", typeof(BatchRequestCommand));
-			OperationTypes.g("MELMETRO.QUICKBOOKSONLINEADOOPS.GETDELETED", typeof(ChangeDataHandler));
-			OperationTypes.g("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEEXECUTEREPORT", typeof(ReportCommand));
-			OperationTypes.g("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINESEARCH", typeof(QboQueryExecutor));
-			OperationTypes.g("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINETESTCONNECTION", typeof(QboCompanyInfoQuery));
-			OperationTypes.g("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEUPDATE", typeof(UpdateOperation));
-			OperationTypes.g("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEEXECUTESTOREDPROCEDURE", typeof(PassThroughCommand));
-			OperationTypes.g("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEEXECUTEOAUTHOP", typeof(ScopedRequestCommand));
-			OperationTypes.g("MELMETRO.QUICKBOOKSONLINEADOOPS.GETDELETEDASVIEW", typeof(EntityChangeHandler));
-			OperationTypes.g("MELMETRO.QUICKBOOKSONLINEADOOPS.LISTTABLES", typeof(QuickBooksTableRegistry));
-			OperationTypes.g("MELMETRO.QUICKBOOKSONLINEADOOPS.LISTCOLUMNS", typeof(EntitySchemaLoader));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEADD", typeof(QuickBooksBatchWriter));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEJSONADD", typeof(InsertCommand));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINECREATEREPORTSCHEMA", typeof(ReportSchemaBuilder));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEDELETE", typeof(BatchRequestCommand));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.GETDELETED", typeof(ChangeDataHandler));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEEXECUTEREPORT", typeof(ReportCommand));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINESEARCH", typeof(QboQueryExecutor));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINETESTCONNECTION", typeof(QboCompanyInfoQuery));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEUPDATE", typeof(UpdateOperation));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEEXECUTESTOREDPROCEDURE", typeof(PassThroughCommand));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.ONLINEEXECUTEOAUTHOP", typeof(ScopedRequestCommand));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.GETDELETEDASVIEW", typeof(EntityChangeHandler));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.LISTTABLES", typeof(QuickBooksTableRegistry));
+			OperationTypes.Put("MELMETRO.QUICKBOOKSONLINEADOOPS.LISTCOLUMNS", typeof(EntitySchemaLoader));
 		}
 	}
 }

@@ -252,12 +252,12 @@ internal class QueryProcessorBase {
 				itemCount++;
 			} else {
 				outputRow.Set("itemindexcount", ValueHelper.ToInvariantString(itemCount + 1));
-				groupByRowHash.g(prevTokenId, outputRow);
+				groupByRowHash.Put(prevTokenId, outputRow);
 				outputRow=doq.CreateRecord();
 				itemCount=1;
 				prevTokenId=value;
 				if (groupByRowHash.ContainsKey(value)) {
-					ValueHelper.CopyValues(groupByRowHash.k(value), outputRow, false);
+					ValueHelper.CopyValues(groupByRowHash.Get(value), outputRow, false);
 					itemCount=ValueHelper.ToInt(outputRow.Get("itemindexcount"), 1);
 				}
 				
@@ -277,13 +277,13 @@ internal class QueryProcessorBase {
 			}
 			
 		}
-		groupByRowHash.g(prevTokenId, outputRow);
-		DataRecord[] returnCollection=new DataRecord[groupByRowHash.Q()];
+		groupByRowHash.Put(prevTokenId, outputRow);
+		DataRecord[] returnCollection=new DataRecord[groupByRowHash.Count()];
 		int po=0;
-		KeyEnumerator keys=groupByRowHash.c();
+		KeyEnumerator keys=groupByRowHash.Keys();
 		while (keys.MoveNext()) {
 			string key=(string)keys.GetCurrent();
-			returnCollection[po]=groupByRowHash.k(key);
+			returnCollection[po]=groupByRowHash.Get(key);
 			returnCollection[po].Remove("itemindexcount");
 			po++;
 		}

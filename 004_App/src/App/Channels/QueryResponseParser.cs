@@ -22,7 +22,7 @@ namespace App.Channels
       String localized, value;
       bool skip = !language.Equals(ErrorBuilder.S);
       if (!skip) {
-        localized = messages.k(message);
+        localized = messages.Get(message);
         skip = ValueHelper.IsNullOrEmpty(localized);
         if (!skip) {
           result = localized;

@@ -142,7 +142,7 @@ namespace App.Channels
 								// The error row takes the current row's position, so sorting by
 								// BatchNumber later puts it back among the successful rows.
 								dpf4.Set("BatchNumber", ValueHelper.ToInvariantString(currentBatchNumber));
-								failedBatches.g(currentBatchNumber, true);
+								failedBatches.Put(currentBatchNumber, true);
 								Items.Add(dpf4);
 							}
 							else if (num == BatchSize)
@@ -318,7 +318,7 @@ namespace App.Channels
 			{
 				// Skips numbers already given to failed rows. For example, if row 2 failed, the
 				// results are numbered 1, 3, 4 and so on.
-				while (failedBatches.ContainsKey(nextBatchNumber) && failedBatches.k(nextBatchNumber))
+				while (failedBatches.ContainsKey(nextBatchNumber) && failedBatches.Get(nextBatchNumber))
 				{
 					nextBatchNumber++;
 				}
@@ -570,7 +570,7 @@ namespace App.Channels
 				string text2 = context.GetValue(text);
 				if (filterValues.ContainsKey(text.ToLower()))
 				{
-					text2 = filterValues.k(text.ToLower());
+					text2 = filterValues.Get(text.ToLower());
 				}
 				Parameters.Set(text, text2);
 			}
@@ -602,30 +602,30 @@ namespace App.Channels
 				{
 					if (ValueHelper.EqualsIgnoreCase(column.k, "AccountType"))
 					{
-						filterValues.g(column.k.ToLower(), GetAccountTypeFilter(value.nO(), @operator));
+						filterValues.Put(column.k.ToLower(), GetAccountTypeFilter(value.nO(), @operator));
 					}
 					else
 					{
-						filterValues.g(column.k.ToLower(), value.nO());
+						filterValues.Put(column.k.ToLower(), value.nO());
 					}
 				}
 				else if ((@operator == ComparisonType.BIGGER || @operator == ComparisonType.BIGGER_EQUAL) && ValueHelper.EqualsIgnoreCase(column.k, "duedate"))
 				{
 					// For DueDate and ReportDate only a flag is stored; the date itself goes into
 					// a field and is formatted in Execute.
-					filterValues.g("startduedate", "true");
+					filterValues.Put("startduedate", "true");
 					startDueDate = value.k;
 				}
 				else if (@operator == ComparisonType.SMALLER_EQUAL || @operator == ComparisonType.SMALLER)
 				{
 					if (ValueHelper.EqualsIgnoreCase(column.k, "duedate"))
 					{
-						filterValues.g("endduedate", "true");
+						filterValues.Put("endduedate", "true");
 						endDueDate = value.k;
 					}
 					else if (ValueHelper.EqualsIgnoreCase(column.k, "reportdate"))
 					{
-						filterValues.g("reportdate", "true");
+						filterValues.Put("reportdate", "true");
 						reportDate = value.k;
 					}
 				}

@@ -91,7 +91,7 @@ namespace App.Channels
 							}
 							// Stores this entity's line ids under its id, so ProcessRecord can
 							// check whether a returned line was one that was asked for.
-							lineIdsById.g(Parameters.Get("id"), lineValues);
+							lineIdsById.Put(Parameters.Get("id"), lineValues);
 							ValueHelper.CopyValues(Parameters, batchRecord, false);
 							batchRecords.Add(batchRecord);
 							// When count reaches BatchSize the batch is sent and counting starts
@@ -300,7 +300,7 @@ namespace App.Channels
 				{
 					// A line counts as a match only if its Lineid is among the ids recorded for
 					// its parent entity in Execute.
-					matches = ValueHelper.InArrayIgnoreCase(lineIdsById.k(record.Get(EntityName + "id")), record.Get("Lineid"));
+					matches = ValueHelper.InArrayIgnoreCase(lineIdsById.Get(record.Get(EntityName + "id")), record.Get("Lineid"));
 					if (!(ValueHelper.IsNullOrEmpty(record.Get(LineKey)) || !matches))
 					{
 						record.Set("Success", "true");

@@ -411,9 +411,9 @@ namespace App.Channels {
             if (ValueHelper.ToBool(Parameters.Get("isnormalupdate"), false) && ValueHelper.StartsWith(property, "Line", true)) {
               // On a normal update, properties for the same line index are collected into one tree
               // and matched later by their Id in MergeLineItem.
-              ColumnList<TreeNode> lineItem = lineitems.ContainsKey(lineIndex) ? lineitems.k(lineIndex) : new ColumnList<TreeNode>();
+              ColumnList<TreeNode> lineItem = lineitems.ContainsKey(lineIndex) ? lineitems.Get(lineIndex) : new ColumnList<TreeNode>();
               AddPath(lineItem, StringUtil.Split(property, "_"), propertyvalue, propertytype);
-              lineitems.g(lineIndex, lineItem);
+              lineitems.Put(lineIndex, lineItem);
             }
             else
               AddPath(aggregate, StringUtil.Split(property, "_"), propertyvalue, propertytype);
@@ -423,8 +423,8 @@ namespace App.Channels {
 
       // Line items are merged before StripIndices and the mode-1 merge, so updates by Id land on
       // existing rows before the remaining properties are added.
-      KeyEnumerator keys = lineitems.c();
-      while (keys.MoveNext()) MergeLineItem(column, lineitems.k((int)keys.GetCurrent()));
+      KeyEnumerator keys = lineitems.Keys();
+      while (keys.MoveNext()) MergeLineItem(column, lineitems.Get((int)keys.GetCurrent()));
 
       StripIndices(aggregate);
       MergeNodes(column, aggregate, 1);

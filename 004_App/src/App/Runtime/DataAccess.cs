@@ -428,10 +428,10 @@ namespace App.Channels {
 
     /// <summary>The type ConnectorSetup.OperationTypes holds under an operation's key (any case), or null.</summary>
     internal static Type FindOperationType(string key) {
-      KeyEnumerator keys = ConnectorSetup.OperationTypes.c();
+      KeyEnumerator keys = ConnectorSetup.OperationTypes.Keys();
       while (keys.MoveNext()) {
         string k = (string)keys.GetCurrent();
-        if (string.Equals(k, key, StringComparison.OrdinalIgnoreCase)) return ConnectorSetup.OperationTypes.k(k);
+        if (string.Equals(k, key, StringComparison.OrdinalIgnoreCase)) return ConnectorSetup.OperationTypes.Get(k);
       }
       return null;
     }

@@ -752,20 +752,10 @@ namespace App.Channels
 			values[key] = value;
 		}
 
-		public void g(K key, V value)
-		{
-			Put(key, value);
-		}
-
 		public V Get(K key)
 		{
 			V v;
 			return key != null && values.TryGetValue(key, out v) ? v : default(V);
-		}
-
-		public V k(K key)
-		{
-			return Get(key);
 		}
 
 		public bool ContainsKey(K key)
@@ -785,19 +775,9 @@ namespace App.Channels
 			return order.Count;
 		}
 
-		public int Q()
-		{
-			return Count();
-		}
-
 		public KeyEnumerator Keys()
 		{
 			return new KeyEnumerator(order);
-		}
-
-		public KeyEnumerator c()
-		{
-			return Keys();
 		}
 	}
 
