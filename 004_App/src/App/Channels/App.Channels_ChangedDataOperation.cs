@@ -43,13 +43,13 @@ namespace App.Channels {
     public void ProcessResults(ItemList<DataRecord> records) {
       bool hasMore = false;
       string nextValue = null;
-      if (records.Wd() >= 1000) {
+      if (records.Count() >= 1000) {
         hasMore = true;
-        nextValue = records.Kn(records.Wd() - 1).Get("MetaData_LastUpdatedTime");
+        nextValue = records.Get(records.Count() - 1).Get("MetaData_LastUpdatedTime");
       }
-      if (records.Wd() > 0) {
+      if (records.Count() > 0) {
         Context.GetCurrentRow().SetDetached(true);
-        Context.GetCurrentRow().SetAttributes(records.Kn(0).GetAttributes());
+        Context.GetCurrentRow().SetAttributes(records.Get(0).GetAttributes());
       }
 
       foreach (DataRecord record in records.e()) {

@@ -78,8 +78,8 @@ namespace App.Channels {
         parsed = false;
       }
 
-      if (parsed && records != null && records.Wd() > 0) {
-        DataRecord record = records.Kn(0);
+      if (parsed && records != null && records.Count() > 0) {
+        DataRecord record = records.Get(0);
         string message = "";
         if (record.Get("error") != null) {
           message += record.Get("error");

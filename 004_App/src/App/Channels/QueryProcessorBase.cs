@@ -372,8 +372,8 @@ internal class QueryProcessorBase {
 				TokenFetcher fetcher=new TokenFetcher(connection, this);
 				fetcher.Run();
 				ItemList<RateLimitException> errors=fetcher.Y();
-				if (errors.Wd() > 0) {
-					throw errors.Kn(errors.Wd() - 1);
+				if (errors.Count() > 0) {
+					throw errors.Get(errors.Count() - 1);
 				}
 				
 			}catch(Exception e){

@@ -291,12 +291,12 @@ namespace App.Channels
 					writer.Start((AttributeTable)null, "/json/Rows/Row", true);
 					writer.Receive(response);
 					records = writer.GetRecords();
-					if (!(records.Wd() <= 0))
+					if (!(records.Count() <= 0))
 					{
 						// Only the first record's attribute table is renamed. Every record is then
 						// pushed with that same table, so all rows share the first row's column
 						// names.
-						columns = (AttributeTable)records.Kn(0).GetAttributes();
+						columns = (AttributeTable)records.Get(0).GetAttributes();
 						valueCount = 0;
 						// Renames the zero-based coldata_N_value keys to the one-based
 						// columnvalueN+1 keys, stopping at the first gap. For example,
@@ -491,7 +491,7 @@ namespace App.Channels
 									}
 									else
 									{
-										if (!(rowGroups.Wd() == ValueHelper.Split(child.Prefix, "_").Length - 2))
+										if (!(rowGroups.Count() == ValueHelper.Split(child.Prefix, "_").Length - 2))
 										{
 											rowGroups.Add(group);
 										}
@@ -552,14 +552,14 @@ namespace App.Channels
 			if (inSummary)
 			{
 				sectionDepth--;
-				int groupIndex = rowGroups.Wd() - 1;
+				int groupIndex = rowGroups.Count() - 1;
 				while (groupIndex > 0)
 				{
-					if (rowGroups.Wd() == sectionDepth)
+					if (rowGroups.Count() == sectionDepth)
 					{
 						break;
 					}
-					rowGroups.Remove(rowGroups.Kn(groupIndex));
+					rowGroups.Remove(rowGroups.Get(groupIndex));
 					groupIndex--;
 				}
 				inSummary = false;
@@ -568,7 +568,7 @@ namespace App.Channels
 			{
 				if (!groupsSettled)
 				{
-					rowGroups.Remove(rowGroups.Kn(rowGroups.Wd() - 1));
+					rowGroups.Remove(rowGroups.Get(rowGroups.Count() - 1));
 					groupsSettled = true;
 				}
 			}

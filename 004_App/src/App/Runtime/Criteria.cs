@@ -140,7 +140,7 @@ namespace App.Channels {
 		/// <summary>Sets each COUNT column of the row to the count the service returned.</summary>
 		public static void SetCountValues(ItemList<string> countColumns, string count, DataRecord row) {
 			if (countColumns == null || count == null) return;
-			for (int i = 0; i < countColumns.Wd(); i++) row.Set(countColumns.Kn(i), count);
+			for (int i = 0; i < countColumns.Count(); i++) row.Set(countColumns.Get(i), count);
 		}
 
 		/// <summary>The size attributes of a schema column: columnsize, precision and scale where given (above 0).</summary>

@@ -29,8 +29,8 @@ namespace App.Channels {
 
     public void SetPushPaths(ItemList<string> paths) {
       pushPaths.Clear();
-      for (int i = 0; paths != null && i < paths.Wd(); i++) {
-        AddPushPath(paths.Kn(i));
+      for (int i = 0; paths != null && i < paths.Count(); i++) {
+        AddPushPath(paths.Get(i));
       }
     }
 

@@ -90,7 +90,7 @@ namespace App.Channels {
     /// <summary>Reads what was received by chunks and hands on the last rows of a batch.</summary>
     public void Finish() {
       ReadPending();
-      if (sink != null && batch.Wd() > 0) {
+      if (sink != null && batch.Count() > 0) {
         ItemList<DataRecord> done = batch;
         batch = new ItemList<DataRecord>();
         sink.ProcessResults(done);
@@ -150,7 +150,7 @@ namespace App.Channels {
       if (sink != null) {
         if (batchSize > 0) {
           batch.Add(NewRecord(values));
-          if (batch.Wd() >= batchSize) {
+          if (batch.Count() >= batchSize) {
             ItemList<DataRecord> done = batch;
             batch = new ItemList<DataRecord>();
             sink.ProcessResults(done);

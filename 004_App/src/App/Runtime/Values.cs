@@ -855,12 +855,12 @@ namespace App.Channels
 			return items.Remove(item);
 		}
 
-		public T Kn(int index)
+		public T Get(int index)
 		{
 			return items[index];
 		}
 
-		public int Wd()
+		public int Count()
 		{
 			return items.Count;
 		}
