@@ -326,7 +326,7 @@ namespace App.Channels {
     		rdr.Parse("/IntuitResponse",entityName,result);
     		// The entity is read back first so the update body can be built from its current
     		// fields. An empty read-back stops the operation here.
-    		if(rdr.GetEntities().Q() < 1) {
+    		if(rdr.GetEntities().Count() < 1) {
     			throw new OperationNotFoundException ("Unable to locate a match for the specified "+entityName+" Id.");
     		}
     		
@@ -445,12 +445,12 @@ namespace App.Channels {
     		
     		// In non-batch mode each matched entity becomes one BatchItemRequest. When the counter
     		// reaches size, the finished batch document is returned instead of being posted here.
-    		int size=rdr.GetEntities().Q();
+    		int size=rdr.GetEntities().Count();
     		foreach(TreeNode entity in rdr.GetEntities()) {
     			// Parameters becomes the record whose Id equals the entity's first child value. If
     			// no record matches, the previous Parameters stay in effect for this entity.
     			if(records != null) foreach(DataRecord record in records) {
-    			   if(ValueHelper.EqualsIgnoreCase(entity.ChildNodes.M(0).Value,record.Get("Id"))) {
+    			   if(ValueHelper.EqualsIgnoreCase(entity.ChildNodes.Get(0).Value,record.Get("Id"))) {
     			   	Parameters=record;
     			   	break;
     			   }
@@ -871,7 +871,7 @@ namespace App.Channels {
     			// to the deepest open node when at least one entity node exists.
     			if(currentText != null) {
     				currentText+=text;
-    				if(nodes.Q() > 0) {
+    				if(nodes.Count() > 0) {
     					SetValue(nodes,path+"/"+name,ValueHelper.EmptyIfNull(
     						currentText));
     				}
@@ -959,8 +959,8 @@ namespace App.Channels {
     	/// last node becomes its sibling, and a deeper one descends into it.
     	/// </summary>
     	private void AddNode(ColumnList<TreeNode> list,string parentPath, TreeNode child) {
-    		if(list.Q()>0) {
-    			TreeNode last=list.w();
+    		if(list.Count()>0) {
+    			TreeNode last=list.Last();
     			if(curPath.LastIndexOf("/")==(parentPath+"/"+last.Name).LastIndexOf("/")) {
     				list.Add(child);
     			} else if(curPath.StartsWith(parentPath+"/"+last.Name)) {
@@ -977,7 +977,7 @@ namespace App.Channels {
     	/// must be non-empty at each level.
     	/// </summary>
     	private void SetValue(ColumnList<TreeNode> list,string parentPath, string data) {
-    		TreeNode last=list.w();
+    		TreeNode last=list.Last();
     		parentPath=parentPath+"/"+last.Name;
     		if(curPath.Equals(parentPath)) {
     			last.Value = data;

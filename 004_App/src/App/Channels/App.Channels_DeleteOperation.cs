@@ -68,7 +68,7 @@ namespace App.Channels {
           entityXml = this.Execute(capture, "GET", url, query, this.Parameters.Get("qbedition"), "", this.TokenRequired);
           InvoiceResponseParser entityParser = new InvoiceResponseParser(this.Context);
           entityParser.Parse("/IntuitResponse", entityName, entityXml);
-          if (entityParser.GetEntities().Q() < 1) {
+          if (entityParser.GetEntities().Count() < 1) {
             throw new OperationNotFoundException("Unable to locate a match for the specified " + entityName + " Id.");
           }
           int start = entityXml.IndexOf("<" + entityName + " ");

@@ -193,8 +193,8 @@ internal class QueryProcessorBase {
 			crit=AttributeFormatter.GetExtraInfoValues("count", queryParser.GetStatement());
 		}
 		
-		for (int i=0; i < Items.Q(); i++) {
-			RunCountRequest(batch, Items.M(i), crit);
+		for (int i=0; i < Items.Count(); i++) {
+			RunCountRequest(batch, Items.Get(i), crit);
 		}
 		
 	}

@@ -309,8 +309,8 @@ namespace App.Channels
               lineCount = 0;
               for (int i = 0; i < lineItems.Count(); i++) {
                 TreeNode line = (TreeNode)lineItems.Get(i);
-                for (int j = 0; j < line.ChildNodes.Q(); j++) {
-                  skip = !line.ChildNodes.w(j).Name.Equals(idElement);
+                for (int j = 0; j < line.ChildNodes.Count(); j++) {
+                  skip = !line.ChildNodes.Get(j).Name.Equals(idElement);
                   if (!skip) {
                     lineCount++;
                   }
@@ -318,8 +318,8 @@ namespace App.Channels
               }
               fields.Add(new TreeNode("BatchNumberOfLineItems", ValueHelper.ToInvariantString(lineCount), "", ""));
               for (int i = 0; i < lineItems.Count(); i++) {
-                for (int j = 0; j < fields.Q(); j++) {
-                  TreeNode field = fields.w(j);
+                for (int j = 0; j < fields.Count(); j++) {
+                  TreeNode field = fields.Get(j);
                   skip = (!field.Name.Equals("Id") || ValueHelper.IsNullOrEmpty(lineElement));
                   if (!skip) {
                     String id = field.Value;
@@ -341,8 +341,8 @@ namespace App.Channels
                   }
                 }
                 TreeNode line = (TreeNode)lineItems.Get(i);
-                for (int j = 0; j < line.ChildNodes.Q(); j++) {
-                  TreeNode child = line.ChildNodes.w(j);
+                for (int j = 0; j < line.ChildNodes.Count(); j++) {
+                  TreeNode child = line.ChildNodes.Get(j);
                   skip = !child.Name.Equals(idElement);
                   if (!skip) {
                     this.WriteValue(collectionIdName, child.Value, false);
@@ -352,8 +352,8 @@ namespace App.Channels
               }
             }
             else {
-              for (int j = 0; j < fields.Q(); j++) {
-                TreeNode field = fields.w(j);
+              for (int j = 0; j < fields.Count(); j++) {
+                TreeNode field = fields.Get(j);
                 skip = !field.Name.Equals("Id") || ValueHelper.IsNullOrEmpty(lineElement);
                 if (!skip) {
                   String id = field.Value;
@@ -409,8 +409,8 @@ namespace App.Channels
             else {
               fields.Add(new TreeNode("Success", "true", attrName, attrType));
             }
-            for (int j = 0; j < fields.Q(); j++) {
-              TreeNode field = fields.w(j);
+            for (int j = 0; j < fields.Count(); j++) {
+              TreeNode field = fields.Get(j);
               this.SetColumn(field.Name, field.Value);
             }
             base.Context.CommitRow();
@@ -433,11 +433,11 @@ namespace App.Channels
           this.PopNode("Row");
         }
         else {
-          TreeNode node = aggregateNodes.w();
+          TreeNode node = aggregateNodes.Last();
           skip = this.nodeLevel == 0;
           if (!skip) {
             for (int j = 0; j < this.nodeLevel - 1; j++) {
-              node = node.ChildNodes.w();
+              node = node.ChildNodes.Last();
             }
           }
           node.Value = text;
@@ -492,7 +492,7 @@ namespace App.Channels
         inAggregate = false;
         aggregateName = "";
       }
-      skip = (!currentPath.Equals(rootPath) || rowPending || (fields.Q() <= 0));
+      skip = (!currentPath.Equals(rootPath) || rowPending || (fields.Count() <= 0));
       if (!skip) {
         fields.Clear();
       }
@@ -554,8 +554,8 @@ namespace App.Channels
               bool hasLineId = false;
               String lineType = "Line";
               TreeNode line = (TreeNode)lineItems.Get(i);
-              for (int j = 0; j < fields.Q(); j++) {
-                TreeNode field = fields.w(j);
+              for (int j = 0; j < fields.Count(); j++) {
+                TreeNode field = fields.Get(j);
                 skip = !field.Name.Equals("Id");
                 if (!skip) {
                   id = field.Value;
@@ -574,8 +574,8 @@ namespace App.Channels
                   }
                 }
               }
-              for (int j = 0; j < line.ChildNodes.Q(); j++) {
-                TreeNode child = line.ChildNodes.w(j);
+              for (int j = 0; j < line.ChildNodes.Count(); j++) {
+                TreeNode child = line.ChildNodes.Get(j);
                 skip = !child.Name.Equals(idElement);
                 if (!skip) {
                   skip = ValueHelper.IsNullOrEmpty(lineFilter) || child.Value.Equals(lineFilter);
@@ -646,8 +646,8 @@ namespace App.Channels
             }
           }
           else {
-            for (int j = 0; j < fields.Q(); j++) {
-              TreeNode field = fields.w(j);
+            for (int j = 0; j < fields.Count(); j++) {
+              TreeNode field = fields.Get(j);
               SetColumn(field.Name, field.Value);
               skip = !field.Name.EndsWith("Ref");
               if (!skip) {
@@ -697,9 +697,9 @@ namespace App.Channels
         aggregateNodes.Add(new TreeNode(name));
       }
       else {
-        parent = aggregateNodes.w();
+        parent = aggregateNodes.Last();
         for (int i = 0; i < this.nodeLevel - 1; i++) {
-          parent = parent.ChildNodes.w();
+          parent = parent.ChildNodes.Last();
         }
         parent.ChildNodes.Add(new TreeNode(name));
       }
@@ -712,9 +712,9 @@ namespace App.Channels
 
     private String SerializeNodes(ColumnList<TreeNode> nodes, String indent) {
       RequestBuilder builder = new RequestBuilder();
-      for (int i = 0; i < nodes.Q(); i++) {
-        TreeNode node = nodes.w(i);
-        bool skip = ValueHelper.IsNullOrEmpty(node.Name) || !node.Name.Equals("Row") || node.ChildNodes.Q() != 0;
+      for (int i = 0; i < nodes.Count(); i++) {
+        TreeNode node = nodes.Get(i);
+        bool skip = ValueHelper.IsNullOrEmpty(node.Name) || !node.Name.Equals("Row") || node.ChildNodes.Count() != 0;
         if (!skip) {
           break;
         }

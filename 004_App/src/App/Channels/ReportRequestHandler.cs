@@ -344,24 +344,24 @@ namespace App.Channels
 				// The XML branch expects at least three top-level entities. Index 1 holds the
 				// column definitions and index 2 holds the rows; with fewer, the report is treated
 				// as missing.
-				if (!(parser.GetEntities() == null || !(parser.GetEntities().Q() > 2)))
+				if (!(parser.GetEntities() == null || !(parser.GetEntities().Count() > 2)))
 				{
 					indentation = ValueHelper.ToBool(Context.GetValue("Indentation"), false);
 					if (pushRows)
 					{
-						PushRows(parser.GetEntities().w(2), Context);
+						PushRows(parser.GetEntities().Get(2), Context);
 					}
 					else
 					{
 						definitions = new ColumnList<ColumnDefinition>();
-						for (childIndex = 0; childIndex < parser.GetEntities().w(1).ChildNodes.Q(); childIndex++)
+						for (childIndex = 0; childIndex < parser.GetEntities().Get(1).ChildNodes.Count(); childIndex++)
 						{
-							CollectColumns(parser.GetEntities().w(1).ChildNodes.w(childIndex), definitions, "");
+							CollectColumns(parser.GetEntities().Get(1).ChildNodes.Get(childIndex), definitions, "");
 						}
-						for (index = 0; index < definitions.Q(); index++)
+						for (index = 0; index < definitions.Count(); index++)
 						{
-							Context.SetAttribute("columnname#", definitions.M(index).ColumnName);
-							Context.SetAttribute("columntype#", definitions.M(index).ColumnType);
+							Context.SetAttribute("columnname#", definitions.Get(index).ColumnName);
+							Context.SetAttribute("columntype#", definitions.Get(index).ColumnType);
 						}
 						Context.SetAttribute("columnname#", "RowType");
 						Context.SetAttribute("columntype#", "RowType");
@@ -393,17 +393,17 @@ namespace App.Channels
 		{
 			bool hasValue = false;
 			int columnIndex = 0;
-			for (int childIndex = 0; childIndex < node.ChildNodes.Q(); childIndex++)
+			for (int childIndex = 0; childIndex < node.ChildNodes.Count(); childIndex++)
 			{
-				TreeNode child = node.ChildNodes.w(childIndex);
+				TreeNode child = node.ChildNodes.Get(childIndex);
 				if (child.Name.Equals("ColData"))
 				{
 					columnIndex++;
-					for (int attributeIndex = 0; attributeIndex < child.Attributes.Q(); attributeIndex++)
+					for (int attributeIndex = 0; attributeIndex < child.Attributes.Count(); attributeIndex++)
 					{
-						if (child.Attributes.w(attributeIndex).Name.Equals("value"))
+						if (child.Attributes.Get(attributeIndex).Name.Equals("value"))
 						{
-							if (!ValueHelper.IsNullOrEmpty(child.Attributes.w(attributeIndex).Value))
+							if (!ValueHelper.IsNullOrEmpty(child.Attributes.Get(attributeIndex).Value))
 							{
 								RequestBuilder text = new RequestBuilder();
 								string prefix = child.Prefix;
@@ -418,7 +418,7 @@ namespace App.Channels
 										text.Append("  ");
 									}
 								}
-								text.Append(ValueHelper.EmptyIfNull(child.Attributes.w(attributeIndex).Value));
+								text.Append(ValueHelper.EmptyIfNull(child.Attributes.Get(attributeIndex).Value));
 								// For CustomerBalanceDetail, the first-column text of a header row
 								// is remembered and repeated as ColumnLabel on the rows that
 								// follow, including the header row itself.
@@ -443,18 +443,18 @@ namespace App.Channels
 						}
 						else
 						{
-							if (child.Attributes.w(attributeIndex).Name.Equals("id"))
+							if (child.Attributes.Get(attributeIndex).Name.Equals("id"))
 							{
 								// Unless "hasid" is set, every id attribute is written to the same
 								// RowId field, so a later column's id overwrites an earlier one's.
 								// With "hasid" set, each id goes to its own ColumnId field.
 								if (!ValueHelper.ToBool(Context.GetValue("hasid"), false))
 								{
-									target.SetAttribute("RowId", child.Attributes.M(attributeIndex).Value);
+									target.SetAttribute("RowId", child.Attributes.Get(attributeIndex).Value);
 								}
 								else
 								{
-									target.SetAttribute("ColumnId" + columnIndex, child.Attributes.M(attributeIndex).Value);
+									target.SetAttribute("ColumnId" + columnIndex, child.Attributes.Get(attributeIndex).Value);
 								}
 							}
 						}
@@ -464,17 +464,17 @@ namespace App.Channels
 				{
 					if (child.Name.Equals("Row"))
 					{
-						for (int attributeIndex = 0; attributeIndex < child.Attributes.Q(); attributeIndex++)
+						for (int attributeIndex = 0; attributeIndex < child.Attributes.Count(); attributeIndex++)
 						{
-							if (!(child.Attributes.M(attributeIndex) == null || !ValueHelper.EqualsIgnoreCase(child.Attributes.M(attributeIndex).Name, "type")))
+							if (!(child.Attributes.Get(attributeIndex) == null || !ValueHelper.EqualsIgnoreCase(child.Attributes.Get(attributeIndex).Name, "type")))
 							{
-								rowType = child.Attributes.M(attributeIndex).Value;
+								rowType = child.Attributes.Get(attributeIndex).Value;
 							}
 							else
 							{
-								if (!(child.Attributes.M(attributeIndex) == null || !ValueHelper.EqualsIgnoreCase(child.Attributes.M(attributeIndex).Name, "group")))
+								if (!(child.Attributes.Get(attributeIndex) == null || !ValueHelper.EqualsIgnoreCase(child.Attributes.Get(attributeIndex).Name, "group")))
 								{
-									string group = child.Attributes.M(attributeIndex).Value;
+									string group = child.Attributes.Get(attributeIndex).Value;
 									if (!(!ValueHelper.EqualsIgnoreCase(rowType, "data") || rowGroups.Contains(group)))
 									{
 										groupsSettled = false;
@@ -595,9 +595,9 @@ namespace App.Channels
 		{
 			TreeNode columnsNode = null;
 			string type = "";
-			for (int index = 0; index < node.ChildNodes.Q(); index++)
+			for (int index = 0; index < node.ChildNodes.Count(); index++)
 			{
-				TreeNode child = node.ChildNodes.w(index);
+				TreeNode child = node.ChildNodes.Get(index);
 				if (child.Name.Equals("Columns"))
 				{
 					columnsNode = child;
@@ -623,11 +623,11 @@ namespace App.Channels
 			}
 			if (!(columnsNode == null))
 			{
-				for (int index = 0; index < columnsNode.ChildNodes.Q(); index++)
+				for (int index = 0; index < columnsNode.ChildNodes.Count(); index++)
 				{
-					if (columnsNode.ChildNodes.w(index).Name.Equals("Column"))
+					if (columnsNode.ChildNodes.Get(index).Name.Equals("Column"))
 					{
-						CollectColumns(columnsNode.ChildNodes.w(index), definitions, title);
+						CollectColumns(columnsNode.ChildNodes.Get(index), definitions, title);
 					}
 				}
 			}

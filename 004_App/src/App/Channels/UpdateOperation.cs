@@ -224,16 +224,16 @@ namespace App.Channels
 			if (!ValueHelper.IsNullOrEmpty(LineKey))
 			{
 				LineKey = LineKey.ToLower();
-				for (int index = 0; index < Items.Q(); index++)
+				for (int index = 0; index < Items.Count(); index++)
 				{
-					DataRecord item = Items.w(index);
+					DataRecord item = Items.Get(index);
 					if (!ValueHelper.IsNullOrEmpty(item.Get(LineKey)))
 					{
 						if (!lineIds.Contains(item.Get(LineKey)))
 						{
 							if (index > 0)
 							{
-								Items.F(index);
+								Items.RemoveAt(index);
 								// Stepping back one keeps the loop from skipping the item that
 								// moves into the removed slot.
 								index--;
@@ -244,7 +244,7 @@ namespace App.Channels
 					{
 						if (index > 0)
 						{
-							Items.F(index);
+							Items.RemoveAt(index);
 							index--;
 						}
 					}

@@ -117,8 +117,8 @@ namespace App.Channels {
     private TreeNode CloneNode(TreeNode source) {
       var aggregate = new TreeNode(source.Name, source.Value, source.Type, source.Path);
       aggregate.IsRequired = source.IsRequired;
-      for (int i = 0; i < source.ChildNodes.Q(); i++) {
-        aggregate.ChildNodes.Add(CloneNode(source.ChildNodes.w(i)));
+      for (int i = 0; i < source.ChildNodes.Count(); i++) {
+        aggregate.ChildNodes.Add(CloneNode(source.ChildNodes.Get(i)));
       }
       return aggregate;
     }
@@ -129,17 +129,17 @@ namespace App.Channels {
     /// first child, which is used for line items on update.
     /// </summary>
     private void MergeNodes(ColumnList<TreeNode> target, ColumnList<TreeNode> source, int mode) {
-      for (int i = 0; i < source.Q(); i++) {
+      for (int i = 0; i < source.Count(); i++) {
         bool match = false;
-        for (int j = 0; j < target.Q(); j++) {
-          TreeNode lNode = source.w(i);
-          TreeNode aNode = target.w(j);
+        for (int j = 0; j < target.Count(); j++) {
+          TreeNode lNode = source.Get(i);
+          TreeNode aNode = target.Get(j);
           if (lNode.Name.Equals(aNode.Name)) {
             match = true;
             // A source node with children or attributes that is not required is merged recursively
             // into the matching target node. Leaf nodes and required nodes go to the branches
             // below.
-            if (!((lNode.ChildNodes.Q() <= 0 && lNode.Attributes.Q() <= 0) || lNode.IsRequired)) {
+            if (!((lNode.ChildNodes.Count() <= 0 && lNode.Attributes.Count() <= 0) || lNode.IsRequired)) {
               MergeNodes(aNode.ChildNodes, lNode.ChildNodes, mode);
               MergeNodes(aNode.Attributes, lNode.Attributes, mode);
               // Nodes marked "reference" carry their value onto the container node, since a
@@ -153,7 +153,7 @@ namespace App.Channels {
               }
               break;
             }
-            else if (lNode.ChildNodes.Q() > 0 && lNode.IsRequired) {
+            else if (lNode.ChildNodes.Count() > 0 && lNode.IsRequired) {
               if (mode == 0) {
                 // While the next source node has the same name as this target node, each source
                 // row gets its own clone of the target template, inserted in order, so repeated
@@ -164,12 +164,12 @@ namespace App.Channels {
                   target.c(j++, aggregate);
                   // Consumes the following source nodes inside this loop; when the source runs
                   // out, j is pushed to the end so the outer target loop also stops.
-                  if (i + 1 < source.Q()) {
+                  if (i + 1 < source.Count()) {
                     i++;
-                    lNode = source.w(i);
+                    lNode = source.Get(i);
                   }
                   else {
-                    j = target.Q();
+                    j = target.Count();
                     break;
                   }
                 }
@@ -178,19 +178,19 @@ namespace App.Channels {
                 // In mode 1 the first child of a required source node is taken as its identifying
                 // element, and it is compared by name and value with the first child of each
                 // target node of the same name.
-                TreeNode lNodeLineWithId = lNode.ChildNodes.M(0);
+                TreeNode lNodeLineWithId = lNode.ChildNodes.Get(0);
                 bool match2 = false;
                 while (lNode.Name.Equals(aNode.Name)) {
-                  TreeNode aNodeLineWithId = aNode.ChildNodes.M(0);
+                  TreeNode aNodeLineWithId = aNode.ChildNodes.Get(0);
                   // Matching by existing Id is skipped when the context marks an insert, so in
                   // that case every row falls through to the next-target or exception branch.
                   if (!ValueHelper.ToBool(Context.GetValue("IsInsert"), false) && lNodeLineWithId.Name.Equals(aNodeLineWithId.Name) && lNodeLineWithId.Value.Equals(aNodeLineWithId.Value)) {
                     MergeNodes(aNode.ChildNodes, lNode.ChildNodes, mode);
-                    j = target.Q();
+                    j = target.Count();
                     match2 = true;
                     break;
                   }
-                  else if (j + 1 < target.Q()) {
+                  else if (j + 1 < target.Count()) {
                     j++;
                   }
                   else {
@@ -198,7 +198,7 @@ namespace App.Channels {
                     // first child value is not among the existing rows fails the whole request.
                     throw new LoggingException("500", "Unable to match Id " + lNodeLineWithId.Value + " with an existing Id in QuickBooks!");
                   }
-                  aNode = target.w(j);
+                  aNode = target.Get(j);
                 }
                 // This point is reached only when the loop leaves because the target name changed;
                 // the unmatched source node is then inserted at that position.
@@ -214,7 +214,7 @@ namespace App.Channels {
         }
         // Source nodes with no name match in the target are appended at the end, so new columns
         // keep their source order after the existing ones.
-        if (!match) target.Add(source.w(i));
+        if (!match) target.Add(source.Get(i));
       }
     }
     #endregion UpdateMerge
@@ -224,8 +224,8 @@ namespace App.Channels {
     /// keep repeated groups apart. Example: "Line#2" becomes "Line".
     /// </summary>
     private void StripIndices(ColumnList<TreeNode> nodes) {
-      for (int j = 0; j < nodes.Q(); j++) {
-        TreeNode aNode = nodes.w(j);
+      for (int j = 0; j < nodes.Count(); j++) {
+        TreeNode aNode = nodes.Get(j);
         StripIndices(aNode.ChildNodes);
         if (aNode.Name.IndexOf("#") > 0) {
           string s = aNode.Name;
@@ -245,9 +245,9 @@ namespace App.Channels {
         f = new TreeNode();
         // When several siblings share the name, the last one wins, so new segments attach under
         // the most recently added group.
-        for (int j = 0; j < nodes.Q(); j++) {
-          if (path[i].Equals(nodes.w(j).Name)) {
-            f = nodes.w(j);
+        for (int j = 0; j < nodes.Count(); j++) {
+          if (path[i].Equals(nodes.Get(j).Name)) {
+            f = nodes.Get(j);
           }
         }
         if (ValueHelper.IsNullOrEmpty(f.Name)) {
@@ -350,11 +350,11 @@ namespace App.Channels {
           // removed, and i is moved back one step to make up for the shift.
           int lowestDepthIndex = -1;
 
-          for (int i = 0; i < column.Q(); i++) {
-            TreeNode colNode = column.w(i);
+          for (int i = 0; i < column.Count(); i++) {
+            TreeNode colNode = column.Get(i);
             if (colNode.Name.Equals(property)) {
               if (lowestDepthIndex > -1) {
-                column.F(lowestDepthIndex);
+                column.RemoveAt(lowestDepthIndex);
                 i--;
               }
 
@@ -363,7 +363,7 @@ namespace App.Channels {
           }
 
           if (lowestDepthIndex > -1) {
-            TreeNode foundNode = column.w(lowestDepthIndex);
+            TreeNode foundNode = column.Get(lowestDepthIndex);
             foundNode.ChildNodes.Clear();
             foundNode.Value = "";
           }
@@ -444,9 +444,9 @@ namespace App.Channels {
       RequestBuilder sb = new RequestBuilder();
       ColumnList<TreeNode> entities = parser.GetEntities();
       var parts = ValueHelper.SplitParts(path, true, "_");
-      for (int i = 0; i < entities.Q(); i++) {
-        if (this.MatchesPath(entities.M(i), parts, 0, value)) {
-          entities.X(i);
+      for (int i = 0; i < entities.Count(); i++) {
+        if (this.MatchesPath(entities.Get(i), parts, 0, value)) {
+          entities.RemoveAt(i);
           break;
         }
       }
@@ -466,8 +466,8 @@ namespace App.Channels {
           if (value.Equals(node.Value)) m = true;
         }
         else {
-          for (int i = 0; i < node.ChildNodes.Q() && !m; i++) {
-            m = this.MatchesPath(node.ChildNodes.M(i), path, depth + 1, value);
+          for (int i = 0; i < node.ChildNodes.Count() && !m; i++) {
+            m = this.MatchesPath(node.ChildNodes.Get(i), path, depth + 1, value);
           }
         }
       }
@@ -551,7 +551,7 @@ namespace App.Channels {
             aggReader.Parse("", "Root", propertyvalue);
 
             ColumnList<TreeNode> agg = aggReader.GetEntities();
-            if (agg.Q() > 0) {
+            if (agg.Count() > 0) {
               MergeAggregate(column, agg, property);
             }
           }
@@ -593,13 +593,13 @@ namespace App.Channels {
     /// </summary>
     private string WriteXml(ColumnList<TreeNode> nodes, string indent) {
       RequestBuilder xml = new RequestBuilder();
-      for (int i = 0; i < nodes.Q(); i++) {
+      for (int i = 0; i < nodes.Count(); i++) {
         RequestBuilder element = new RequestBuilder();
-        TreeNode node = nodes.w(i);
+        TreeNode node = nodes.Get(i);
         if (!ValueHelper.IsNullOrEmpty(node.Name)) {
           element.Append(indent + "<" + node.Name);
-          for (int j = 0; j < node.Attributes.Q(); j++) {
-            TreeNode attribute = node.Attributes.w(j);
+          for (int j = 0; j < node.Attributes.Count(); j++) {
+            TreeNode attribute = node.Attributes.Get(j);
             element.Append(" " + attribute.Name + "=\"" + ValueHelper.EscapeXml(attribute.Value) + "\"");
           }
           element.Append(">");
@@ -636,24 +636,24 @@ namespace App.Channels {
         property = path;
         path = "";
       }
-      for (int j = 0; j < target.Q(); j++) {
+      for (int j = 0; j < target.Count(); j++) {
         // A positive lineIndex skips ahead to the n-th node of that name once, then is set to -1
         // so later calls do not skip again.
-        if (lineIndex > 0 && property.Equals(target.w(j).Name)) {
+        if (lineIndex > 0 && property.Equals(target.Get(j).Name)) {
           j += lineIndex - 1;
           lineIndex = -1;//Adjust for consecutive lines that don't respect indices
         }
 
-          TreeNode aNode = target.w(j);
+          TreeNode aNode = target.Get(j);
         if (property.Equals(aNode.Name)) {
           if (path.Equals("")) {
             if (property.Equals("TaxLine")) {
               ReplaceTaxLines(target, source, j);
             }
             else {
-              target.F(j);
-              for (int i = 0; i < source.Q(); i++) {
-                target.c(j++, source.w(i));
+              target.RemoveAt(j);
+              for (int i = 0; i < source.Count(); i++) {
+                target.c(j++, source.Get(i));
               }
             }
           }
@@ -673,8 +673,8 @@ namespace App.Channels {
 
       if (!path.Equals("") && match) {
         match = false;
-        for (int i = 0; i < source.Q(); i++) {
-          TreeNode bNode = source.w(i);
+        for (int i = 0; i < source.Count(); i++) {
+          TreeNode bNode = source.Get(i);
           if (property.Equals(bNode.Name)) {
             m = bNode.ChildNodes;
           }
@@ -697,24 +697,24 @@ namespace App.Channels {
     /// </summary>
     private void ReplaceTaxLines(ColumnList<TreeNode> target, ColumnList<TreeNode> source, int start) {
       bool hasTaxline = false;
-      for (int i = 0; i < source.Q(); i++) {
-        if (ValueHelper.EqualsIgnoreCase(source.w(i).Name, "TaxLine")) {
+      for (int i = 0; i < source.Count(); i++) {
+        if (ValueHelper.EqualsIgnoreCase(source.Get(i).Name, "TaxLine")) {
           hasTaxline = true;
           break;
         }
       }
 
       if (hasTaxline) {
-        for (int i = start; i < target.Q();) {
-          if (ValueHelper.EqualsIgnoreCase(target.w(i).Name, "Taxline"))
-            target.F(i);
+        for (int i = start; i < target.Count();) {
+          if (ValueHelper.EqualsIgnoreCase(target.Get(i).Name, "Taxline"))
+            target.RemoveAt(i);
           else
             i += 1;
         }
 
-        for (int i = 0; i < source.Q(); i++) {
-          if (ValueHelper.EqualsIgnoreCase(source.w(i).Name, "TaxLine"))
-            target.Add(source.w(i));
+        for (int i = 0; i < source.Count(); i++) {
+          if (ValueHelper.EqualsIgnoreCase(source.Get(i).Name, "TaxLine"))
+            target.Add(source.Get(i));
         }
       }
     }
@@ -724,18 +724,18 @@ namespace App.Channels {
     /// copies the new values onto it. A missing match throws. A line item with no id is ignored.
     /// </summary>
     private void MergeLineItem(ColumnList<TreeNode> column, ColumnList<TreeNode> lineItem) {
-      ColumnList<TreeNode> lineNodes = lineItem.M(0).ChildNodes;
+      ColumnList<TreeNode> lineNodes = lineItem.Get(0).ChildNodes;
       string lineId = this.FindId(lineNodes);
       if (!ValueHelper.IsNullOrEmpty(lineId)) {
         bool match = false;
 
-        for (int i = 0; i < column.Q(); i++) {
-          if (ValueHelper.EqualsOrdinal(column.M(i).Name, "Line")) {
-            ColumnList<TreeNode> existingLine = column.M(i).ChildNodes;
+        for (int i = 0; i < column.Count(); i++) {
+          if (ValueHelper.EqualsOrdinal(column.Get(i).Name, "Line")) {
+            ColumnList<TreeNode> existingLine = column.Get(i).ChildNodes;
             if (ValueHelper.EqualsOrdinal(lineId, this.FindId(existingLine))) {
               match = true;
               this.CopyValues(existingLine, lineNodes);
-              column.M(i).ChildNodes = existingLine;
+              column.Get(i).ChildNodes = existingLine;
               break;
             }
         }
@@ -747,13 +747,13 @@ namespace App.Channels {
 
     private string FindId(ColumnList<TreeNode> nodes) {
       string s = null;
-      for (int i = 0; i < nodes.Q(); i++) {
-        if (nodes.M(i).Name.Equals("Id") || nodes.M(i).Name.Equals("TxnId")) {
-          s = nodes.M(i).Value;
+      for (int i = 0; i < nodes.Count(); i++) {
+        if (nodes.Get(i).Name.Equals("Id") || nodes.Get(i).Name.Equals("TxnId")) {
+          s = nodes.Get(i).Value;
           break;
       }
-        else if (nodes.M(i).ChildNodes.Q() > 0) {
-          s = this.FindId(nodes.M(i).ChildNodes);
+        else if (nodes.Get(i).ChildNodes.Count() > 0) {
+          s = this.FindId(nodes.Get(i).ChildNodes);
           if (s != null) break;
       }
       }
@@ -767,7 +767,7 @@ namespace App.Channels {
     private void CopyValues(ColumnList<TreeNode> existing, ColumnList<TreeNode> updates) {
       foreach (TreeNode cursor in existing) {
         foreach (TreeNode update in updates) {
-          if (cursor.ChildNodes.Q() > 0 && update.ChildNodes.Q() > 0 && ValueHelper.EqualsOrdinal(cursor.Name, update.Name))
+          if (cursor.ChildNodes.Count() > 0 && update.ChildNodes.Count() > 0 && ValueHelper.EqualsOrdinal(cursor.Name, update.Name))
             this.CopyValues(cursor.ChildNodes, update.ChildNodes);
           else if (ValueHelper.EqualsOrdinal(cursor.Name, update.Name) && !ValueHelper.InArray(new String[] { "Id", "TxnId" }, cursor.Name, false))
             cursor.Value = update.Value;

@@ -922,40 +922,20 @@ namespace App.Channels
 			return items.Count;
 		}
 
-		public int Q()
-		{
-			return Count();
-		}
-
 		public T Get(int index)
 		{
 			return items[index];
 		}
 
-		public T M(int index)
-		{
-			return Get(index);
-		}
-
-		public T w(int index)
-		{
-			return Get(index);
-		}
-
 		/// <summary>The last item.</summary>
-		public T w()
+		public T Last()
 		{
 			return items[items.Count - 1];
 		}
 
-		public void F(int index)
+		public void RemoveAt(int index)
 		{
 			items.RemoveAt(index);
-		}
-
-		public void X(int index)
-		{
-			F(index);
 		}
 
 		public void P(T item, int index)
