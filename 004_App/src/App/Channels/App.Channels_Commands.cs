@@ -309,7 +309,7 @@ namespace App.Channels {
     				ValueHelper.EscapeXml(entityId);
     		// If the caller gives no minorversion, "8" is sent. The same table is reused for the
     		// POST below.
-    		qoParams.M("minorversion",
+    		qoParams.Put("minorversion",
     				ValueHelper.Coalesce(Context.GetValue("minorversion"),"8"));
     		try {
     			result=Execute(capture,
@@ -410,8 +410,8 @@ namespace App.Channels {
 			// endpoint.
 			String qoQueryStr=ValueHelper.EscapeDataString(Parameters.Get("query"));
 
-    		qoParams.M("query",qoQueryStr);
-    		qoParams.M("minorversion",
+    		qoParams.Put("query",qoQueryStr);
+    		qoParams.Put("minorversion",
     				ValueHelper.Coalesce(Parameters.Get("minorversion"),"8"));
     				
     		try {

@@ -57,7 +57,7 @@ namespace App.Channels {
       string url;
       url = baseUrl + "/v3/company/" + ValueHelper.UrlEncode(this.Parameters.Get("realmid")) + "/" + entityName.ToLower() + "/" + ValueHelper.EscapeXml(id);
 
-      query.M("minorversion", ValueHelper.Coalesce(this.Parameters.Get("minorversion"), "8"));
+      query.Put("minorversion", ValueHelper.Coalesce(this.Parameters.Get("minorversion"), "8"));
 
       string requestBody = "";
       string syncToken = this.Parameters.Get("synctoken");
@@ -101,7 +101,7 @@ namespace App.Channels {
         }
       }
 
-      query.M("operation", "delete");
+      query.Put("operation", "delete");
 
       url = baseUrl + "/v3/company/" + ValueHelper.UrlEncode(this.Parameters.Get("realmid")) + "/" + entityName.ToLower();
 

@@ -50,7 +50,7 @@ namespace App.Channels {
       context.SetAttribute("oauthrefreshtoken", oauth.GetRefreshToken());
 
       if (oauth.GetResponseParams().ContainsKey("realmId")) {
-        string companyId = (string)oauth.GetResponseParams().c("realmId");
+        string companyId = (string)oauth.GetResponseParams().Get("realmId");
         if ("https://oauth.example/oauth/".Equals(oauth.GetCallbackUrl())) {
           companyId = ValueHelper.UrlDecode(companyId);
         }

@@ -67,12 +67,12 @@ namespace App.Channels {
         url = url + "/v3/company/" + ValueHelper.UrlEncode(this.Context.GetValue("realmid")) + "/query";
         query = ValueHelper.EscapeDataString(this.Context.GetValue("query"));
 
-        parameters.M("query", query);
+        parameters.Put("query", query);
         string minorVersion = ValueHelper.Coalesce(this.Context.GetValue("minorversion"), "8");
-        parameters.M("minorversion", minorVersion);
+        parameters.Put("minorversion", minorVersion);
 
         if (ValueHelper.EqualsIgnoreCase(this.Context.GetValue("tablename"), "invoices")) {
-          parameters.M("include", "invoiceLink");
+          parameters.Put("include", "invoiceLink");
         }
       }
 
@@ -84,30 +84,30 @@ namespace App.Channels {
       if (query.ToLower().Contains("count%28")) {
         if (format.Equals("json")) {
           xpath = "/json/QueryResponse";
-          pageAttributes.M("/json/QueryResponse/totalCount", "count");
+          pageAttributes.Put("/json/QueryResponse/totalCount", "count");
         } else {
           xpath = "/IntuitResponse/QueryResponse";
-          pageAttributes.M("/IntuitResponse/QueryResponse@totalCount", "count");
+          pageAttributes.Put("/IntuitResponse/QueryResponse@totalCount", "count");
         }
       } else {
         if (format.Equals("json")) {
-          pageAttributes.M("/json/QueryResponse/maxResults", "maxResults");
-          pageAttributes.M("/json/QueryResponse/startPosition", "startPosition");
+          pageAttributes.Put("/json/QueryResponse/maxResults", "maxResults");
+          pageAttributes.Put("/json/QueryResponse/startPosition", "startPosition");
           if (StringUtil.EqualsIgnoreCase(entityName, "journalcode")) {
-            pageAttributes.M("/IntuitResponse/QueryResponse/JournalCode/domain", "domain");
-            pageAttributes.M("/IntuitResponse/QueryResponse/JournalCode/sparse", "sparse");
+            pageAttributes.Put("/IntuitResponse/QueryResponse/JournalCode/domain", "domain");
+            pageAttributes.Put("/IntuitResponse/QueryResponse/JournalCode/sparse", "sparse");
           }
         } else {
-          pageAttributes.M("/IntuitResponse/QueryResponse@maxResults", "maxResults");
-          pageAttributes.M("/IntuitResponse/QueryResponse@startPosition", "startPosition");
+          pageAttributes.Put("/IntuitResponse/QueryResponse@maxResults", "maxResults");
+          pageAttributes.Put("/IntuitResponse/QueryResponse@startPosition", "startPosition");
           if (StringUtil.EqualsIgnoreCase(entityName, "journalcode")) {
-            pageAttributes.M("/IntuitResponse/QueryResponse/JournalCode@domain", "domain");
-            pageAttributes.M("/IntuitResponse/QueryResponse/JournalCode@sparse", "sparse");
+            pageAttributes.Put("/IntuitResponse/QueryResponse/JournalCode@domain", "domain");
+            pageAttributes.Put("/IntuitResponse/QueryResponse/JournalCode@sparse", "sparse");
           }
         }
 
         for (int i = 0; i < this.Context.GetValueCount("aggregatename"); i++) {
-          aggregates.M(xpath + "/" + this.Context.GetValueAt("aggregatexpath", i), this.Context.GetValueAt("aggregatename", i));
+          aggregates.Put(xpath + "/" + this.Context.GetValueAt("aggregatexpath", i), this.Context.GetValueAt("aggregatename", i));
         }
       }
 

@@ -42,7 +42,7 @@ namespace App.Channels {
       // build url
       string url;
       url = baseUrl + "/v3/company/" + ValueHelper.UrlEncode(this.Parameters.Get("realmid")) + "/taxservice/taxcode";
-      query.M("minorversion", ValueHelper.Coalesce(this.Parameters.Get("minorversion"), "8"));
+      query.Put("minorversion", ValueHelper.Coalesce(this.Parameters.Get("minorversion"), "8"));
       string result;
       result = ExecuteWithContentType(capture, "POST", url, query, this.Parameters.Get("qbedition"), BuildBody(), true, "application/json");
 

@@ -68,7 +68,7 @@ namespace App.Channels {
       // build url
       string url;
       url = baseUrl + "/v3/company/" + ValueHelper.UrlEncode(this.Parameters.Get("realmid")) + "/" + this.Parameters.Get("entityname").ToLower();
-      query.M("minorversion", ValueHelper.Coalesce(this.Context.GetValue("minorversion"), "8"));
+      query.Put("minorversion", ValueHelper.Coalesce(this.Context.GetValue("minorversion"), "8"));
 
       if (this.isBatchOperation) { // batch operation
         url = this.Parameters.Get("batchUrl");

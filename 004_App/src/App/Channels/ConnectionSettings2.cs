@@ -1430,201 +1430,201 @@ namespace App.Channels
             if (!e.ContainsKey(ValueHelper.ToLower("ArchiveMode"))) {
                 // A bool field is written through bool.ToString, which gives "True" or "False".
                 // Convert.ToBoolean in TrySetSetting reads those back.
-                e.M(ValueHelper.ToLower("ArchiveMode"), this.E.ToString());
+                e.Put(ValueHelper.ToLower("ArchiveMode"), this.E.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("AutoCache"))) {
-                e.M(ValueHelper.ToLower("AutoCache"), Y.ToString());
+                e.Put(ValueHelper.ToLower("AutoCache"), Y.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("BatchSize"))) {
                 // An integer field is written through Int32.ToString with the current culture. The
                 // -1 defaults of Max Log File Count and Max Rows are written as "-1".
-                e.M(ValueHelper.ToLower("BatchSize"), this.f.ToString());
+                e.Put(ValueHelper.ToLower("BatchSize"), this.f.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("BrowsableSchemas"))) {
                 // ToString on a string field throws NullReferenceException if the field is null.
                 // ResetDefaults and TrySetSetting never store null, so every string field must be
                 // given a value by one of them first.
-                e.M(ValueHelper.ToLower("BrowsableSchemas"), this.s.ToString());
+                e.Put(ValueHelper.ToLower("BrowsableSchemas"), this.s.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("CacheConnection"))) {
-                e.M(ValueHelper.ToLower("CacheConnection"), d.ToString());
+                e.Put(ValueHelper.ToLower("CacheConnection"), d.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("CacheLocation"))) {
-                e.M(ValueHelper.ToLower("CacheLocation"), this.u.ToString());
+                e.Put(ValueHelper.ToLower("CacheLocation"), this.u.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("CacheMetadata"))) {
-                e.M(ValueHelper.ToLower("CacheMetadata"), this.D.ToString());
+                e.Put(ValueHelper.ToLower("CacheMetadata"), this.D.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("CacheProvider"))) {
-                e.M(ValueHelper.ToLower("CacheProvider"), o.ToString());
+                e.Put(ValueHelper.ToLower("CacheProvider"), o.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("CacheTolerance"))) {
-                e.M(ValueHelper.ToLower("CacheTolerance"), I.ToString());
+                e.Put(ValueHelper.ToLower("CacheTolerance"), I.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("CallbackURL"))) {
-                e.M(ValueHelper.ToLower("CallbackURL"), jwp.ToString());
+                e.Put(ValueHelper.ToLower("CallbackURL"), jwp.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("CompanyId"))) {
-                e.M(ValueHelper.ToLower("CompanyId"), m.ToString());
+                e.Put(ValueHelper.ToLower("CompanyId"), m.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("ConnectionLifeTime"))) {
-                e.M(ValueHelper.ToLower("ConnectionLifeTime"), this.x.ToString());
+                e.Put(ValueHelper.ToLower("ConnectionLifeTime"), this.x.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("CountryCode"))) {
-                e.M(ValueHelper.ToLower("CountryCode"), P.ToString());
+                e.Put(ValueHelper.ToLower("CountryCode"), P.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("FirewallPassword"))) {
-                e.M(ValueHelper.ToLower("FirewallPassword"), jwq.ToString());
+                e.Put(ValueHelper.ToLower("FirewallPassword"), jwq.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("FirewallPort"))) {
-                e.M(ValueHelper.ToLower("FirewallPort"), v.ToString());
+                e.Put(ValueHelper.ToLower("FirewallPort"), v.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("FirewallServer"))) {
-                e.M(ValueHelper.ToLower("FirewallServer"), a.ToString());
+                e.Put(ValueHelper.ToLower("FirewallServer"), a.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("FirewallType"))) {
-                e.M(ValueHelper.ToLower("FirewallType"), H.ToString());
+                e.Put(ValueHelper.ToLower("FirewallType"), H.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("FirewallUser"))) {
-                e.M(ValueHelper.ToLower("FirewallUser"), jwr.ToString());
+                e.Put(ValueHelper.ToLower("FirewallUser"), jwr.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("HideLineTotals"))) {
-                e.M(ValueHelper.ToLower("HideLineTotals"), K.ToString());
+                e.Put(ValueHelper.ToLower("HideLineTotals"), K.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("IncludeCustomFields"))) {
-                e.M(ValueHelper.ToLower("IncludeCustomFields"), S.ToString());
+                e.Put(ValueHelper.ToLower("IncludeCustomFields"), S.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("InitiateOAuth"))) {
-                e.M(ValueHelper.ToLower("InitiateOAuth"), l.ToString());
+                e.Put(ValueHelper.ToLower("InitiateOAuth"), l.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("Location"))) {
                 // The key uses the run-together form, not the spaced display name returned by
                 // GetSettingNames. For single-word names like this one, the two forms are the
                 // same.
-                e.M(ValueHelper.ToLower("Location"), this.c.ToString());
+                e.Put(ValueHelper.ToLower("Location"), this.c.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("Logfile"))) {
-                e.M(ValueHelper.ToLower("Logfile"), b.ToString());
+                e.Put(ValueHelper.ToLower("Logfile"), b.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("LogModules"))) {
-                e.M(ValueHelper.ToLower("LogModules"), V.ToString());
+                e.Put(ValueHelper.ToLower("LogModules"), V.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("MaxLogFileCount"))) {
-                e.M(ValueHelper.ToLower("MaxLogFileCount"), jws.ToString());
+                e.Put(ValueHelper.ToLower("MaxLogFileCount"), jws.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("MaxLogFileSize"))) {
-                e.M(ValueHelper.ToLower("MaxLogFileSize"), this.R.ToString());
+                e.Put(ValueHelper.ToLower("MaxLogFileSize"), this.R.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("MaxRows"))) {
-                e.M(ValueHelper.ToLower("MaxRows"), jwt.ToString());
+                e.Put(ValueHelper.ToLower("MaxRows"), jwt.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("MinorVersion"))) {
-                e.M(ValueHelper.ToLower("MinorVersion"), N.ToString());
+                e.Put(ValueHelper.ToLower("MinorVersion"), N.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("OAuthAccessToken"))) {
-                e.M(ValueHelper.ToLower("OAuthAccessToken"), T.ToString());
+                e.Put(ValueHelper.ToLower("OAuthAccessToken"), T.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("OAuthClientId"))) {
-                e.M(ValueHelper.ToLower("OAuthClientId"), G.ToString());
+                e.Put(ValueHelper.ToLower("OAuthClientId"), G.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("OAuthClientSecret"))) {
-                e.M(ValueHelper.ToLower("OAuthClientSecret"), X.ToString());
+                e.Put(ValueHelper.ToLower("OAuthClientSecret"), X.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("OAuthExpiresIn"))) {
-                e.M(ValueHelper.ToLower("OAuthExpiresIn"), this.k.ToString());
+                e.Put(ValueHelper.ToLower("OAuthExpiresIn"), this.k.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("OAuthRefreshToken"))) {
-                e.M(ValueHelper.ToLower("OAuthRefreshToken"), w.ToString());
+                e.Put(ValueHelper.ToLower("OAuthRefreshToken"), w.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("OAuthSettingsLocation"))) {
-                e.M(ValueHelper.ToLower("OAuthSettingsLocation"), Q.ToString());
+                e.Put(ValueHelper.ToLower("OAuthSettingsLocation"), Q.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("OAuthTokenTimestamp"))) {
-                e.M(ValueHelper.ToLower("OAuthTokenTimestamp"), jwu.ToString());
+                e.Put(ValueHelper.ToLower("OAuthTokenTimestamp"), jwu.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("OAuthVerifier"))) {
-                e.M(ValueHelper.ToLower("OAuthVerifier"), this.j.ToString());
+                e.Put(ValueHelper.ToLower("OAuthVerifier"), this.j.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("Offline"))) {
-                e.M(ValueHelper.ToLower("Offline"), q.ToString());
+                e.Put(ValueHelper.ToLower("Offline"), q.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("Other"))) {
-                e.M(ValueHelper.ToLower("Other"), z.ToString());
+                e.Put(ValueHelper.ToLower("Other"), z.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("Pagesize"))) {
-                e.M(ValueHelper.ToLower("Pagesize"), jwv.ToString());
+                e.Put(ValueHelper.ToLower("Pagesize"), jwv.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("PoolIdleTimeout"))) {
-                e.M(ValueHelper.ToLower("PoolIdleTimeout"), this.O.ToString());
+                e.Put(ValueHelper.ToLower("PoolIdleTimeout"), this.O.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("PoolMaxSize"))) {
-                e.M(ValueHelper.ToLower("PoolMaxSize"), jww.ToString());
+                e.Put(ValueHelper.ToLower("PoolMaxSize"), jww.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("PoolMinSize"))) {
-                e.M(ValueHelper.ToLower("PoolMinSize"), jwx.ToString());
+                e.Put(ValueHelper.ToLower("PoolMinSize"), jwx.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("PoolWaitTime"))) {
-                e.M(ValueHelper.ToLower("PoolWaitTime"), L.ToString());
+                e.Put(ValueHelper.ToLower("PoolWaitTime"), L.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("ProxyAuthScheme"))) {
-                e.M(ValueHelper.ToLower("ProxyAuthScheme"), ds.ToString());
+                e.Put(ValueHelper.ToLower("ProxyAuthScheme"), ds.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("ProxyAutoDetect"))) {
-                e.M(ValueHelper.ToLower("ProxyAutoDetect"), this.p.ToString());
+                e.Put(ValueHelper.ToLower("ProxyAutoDetect"), this.p.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("ProxyExceptions"))) {
-                e.M(ValueHelper.ToLower("ProxyExceptions"), dd.ToString());
+                e.Put(ValueHelper.ToLower("ProxyExceptions"), dd.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("ProxyPassword"))) {
-                e.M(ValueHelper.ToLower("ProxyPassword"), du.ToString());
+                e.Put(ValueHelper.ToLower("ProxyPassword"), du.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("ProxyPort"))) {
-                e.M(ValueHelper.ToLower("ProxyPort"), jwy.ToString());
+                e.Put(ValueHelper.ToLower("ProxyPort"), jwy.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("ProxyServer"))) {
-                e.M(ValueHelper.ToLower("ProxyServer"), @do.ToString());
+                e.Put(ValueHelper.ToLower("ProxyServer"), @do.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("ProxySSLType"))) {
-                e.M(ValueHelper.ToLower("ProxySSLType"), df.ToString());
+                e.Put(ValueHelper.ToLower("ProxySSLType"), df.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("ProxyUser"))) {
-                e.M(ValueHelper.ToLower("ProxyUser"), dm.ToString());
+                e.Put(ValueHelper.ToLower("ProxyUser"), dm.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("PseudoColumns"))) {
-                e.M(ValueHelper.ToLower("PseudoColumns"), dP.ToString());
+                e.Put(ValueHelper.ToLower("PseudoColumns"), dP.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("Readonly"))) {
-                e.M(ValueHelper.ToLower("Readonly"), g.ToString());
+                e.Put(ValueHelper.ToLower("Readonly"), g.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("RTK"))) {
-                e.M(ValueHelper.ToLower("RTK"), dI.ToString());
+                e.Put(ValueHelper.ToLower("RTK"), dI.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("Scope"))) {
-                e.M(ValueHelper.ToLower("Scope"), da.ToString());
+                e.Put(ValueHelper.ToLower("Scope"), da.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("SSLServerCert"))) {
-                e.M(ValueHelper.ToLower("SSLServerCert"), dH.ToString());
+                e.Put(ValueHelper.ToLower("SSLServerCert"), dH.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("Tables"))) {
-                e.M(ValueHelper.ToLower("Tables"), dY.ToString());
+                e.Put(ValueHelper.ToLower("Tables"), dY.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("Timeout"))) {
-                e.M(ValueHelper.ToLower("Timeout"), jwz.ToString());
+                e.Put(ValueHelper.ToLower("Timeout"), jwz.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("UseConnectionPooling"))) {
-                e.M(ValueHelper.ToLower("UseConnectionPooling"), C.ToString());
+                e.Put(ValueHelper.ToLower("UseConnectionPooling"), C.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("UserDefinedViews"))) {
-                e.M(ValueHelper.ToLower("UserDefinedViews"), dl.ToString());
+                e.Put(ValueHelper.ToLower("UserDefinedViews"), dl.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("UseSandbox"))) {
-                e.M(ValueHelper.ToLower("UseSandbox"), jxa.ToString());
+                e.Put(ValueHelper.ToLower("UseSandbox"), jxa.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("Verbosity"))) {
-                e.M(ValueHelper.ToLower("Verbosity"), dc.ToString());
+                e.Put(ValueHelper.ToLower("Verbosity"), dc.ToString());
             }
             if (!e.ContainsKey(ValueHelper.ToLower("Views"))) {
-                e.M(ValueHelper.ToLower("Views"), db.ToString());
+                e.Put(ValueHelper.ToLower("Views"), db.ToString());
             }
         }
     }

@@ -141,10 +141,10 @@ namespace App.Channels
       skip = rowWritten || (rowCount >= this.limit && this.limit >= 1 || maxResults != chunkSize);
       if (!skip) {
         base.Context.SetAttribute("nextpageoverride", String.Concat(nextPage));
-        skip = attributeCount >= attributes.s();
+        skip = attributeCount >= attributes.Count();
         if (!skip) {
           ValueHelper.OnNamesAdded(attributes);
-          attributeCount = attributes.s();
+          attributeCount = attributes.Count();
         }
         base.Context.CommitRow();
         base.Context.GetCurrentRow().SetAttributes(attributes);
@@ -627,10 +627,10 @@ namespace App.Channels
                   if (!skip) {
                     base.Context.SetAttribute("rows@next", String.Concat(nextPage));
                   }
-                  skip = attributeCount >= attributes.s();
+                  skip = attributeCount >= attributes.Count();
                   if (!skip) {
                     ValueHelper.OnNamesAdded(attributes);
-                    attributeCount = attributes.s();
+                    attributeCount = attributes.Count();
                   }
                   base.Context.CommitRow();
                   base.Context.GetCurrentRow().SetAttributes(attributes);
@@ -668,10 +668,10 @@ namespace App.Channels
               if (!skip) {
                 base.Context.SetAttribute("rows@next", String.Concat(nextPage));
               }
-              skip = attributeCount >= attributes.s();
+              skip = attributeCount >= attributes.Count();
               if (!skip) {
                 ValueHelper.OnNamesAdded(attributes);
-                attributeCount = attributes.s();
+                attributeCount = attributes.Count();
               }
               base.Context.CommitRow();
               base.Context.GetCurrentRow().SetAttributes(attributes);

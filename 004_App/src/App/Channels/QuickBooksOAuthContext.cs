@@ -24,9 +24,9 @@ namespace App.Channels
       String scope = Settings.Get("scope");
       String authMode;
       if (!ValueHelper.IsNullOrEmpty(scope)) {
-        authParams.M("scope", scope);
+        authParams.Put("scope", scope);
       }
-      authParams.M("state", ValueHelper.Coalesce(Settings.Get("state"), ValueHelper.NewToken()));
+      authParams.Put("state", ValueHelper.Coalesce(Settings.Get("state"), ValueHelper.NewToken()));
       this.SetAuthorizeParams(authParams);
       if (!ValueHelper.IsNullOrEmpty(Settings.Get("auth_url"))) {
         this.SetAuthorizeUrl(Settings.Get("auth_url"));
@@ -61,9 +61,9 @@ namespace App.Channels
       String scope = context.GetValue("scope");
       String authMode;
       if (!ValueHelper.IsNullOrEmpty(scope)) {
-        authParams.M("scope", scope);
+        authParams.Put("scope", scope);
       }
-      authParams.M("state", ValueHelper.Coalesce(context.GetValue("state"), ValueHelper.NewToken()));
+      authParams.Put("state", ValueHelper.Coalesce(context.GetValue("state"), ValueHelper.NewToken()));
       this.SetAuthorizeParams(authParams);
       if (!ValueHelper.IsNullOrEmpty(context.GetValue("auth_url"))) {
         this.SetAuthorizeUrl(context.GetValue("auth_url"));
@@ -104,7 +104,7 @@ namespace App.Channels
       String query = "";
       RequestBuilder builder;
       System.Collections.DictionaryEntry entry;
-      if (!(parameters == null || parameters.s() == 0)) {
+      if (!(parameters == null || parameters.Count() == 0)) {
         builder = new RequestBuilder();
         System.Collections.IDictionaryEnumerator enumerator = parameters.GetEnumerator();
         try {
@@ -152,7 +152,7 @@ namespace App.Channels
         responseText = capture.GetText();
         if (capture.Parser.GetStatusCode() == 429) {
           rateLimit = new RateLimitException("429", "Retry this request");
-          retryAfter = ValueHelper.ToInt((String)capture.Parser.GetResponseHeaders().c((Object)"retry-after"), 60) * 1000;
+          retryAfter = ValueHelper.ToInt((String)capture.Parser.GetResponseHeaders().Get((Object)"retry-after"), 60) * 1000;
           rateLimit.u(retryAfter);
           throw rateLimit;
         }

@@ -50,185 +50,185 @@ namespace App.Channels
 			int index;
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Account")))
 			{
-				parameters.M("account", ValueHelper.EscapeDataString(Context.GetValue("Account")));
+				parameters.Put("account", ValueHelper.EscapeDataString(Context.GetValue("Account")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("AccountType")))
 			{
-				parameters.M("account_type", ValueHelper.EscapeDataString(Context.GetValue("AccountType")));
+				parameters.Put("account_type", ValueHelper.EscapeDataString(Context.GetValue("AccountType")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("AccountingMethod")))
 			{
-				parameters.M("accounting_method", ValueHelper.EscapeDataString(Context.GetValue("AccountingMethod")));
+				parameters.Put("accounting_method", ValueHelper.EscapeDataString(Context.GetValue("AccountingMethod")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("AgingMethod")))
 			{
-				parameters.M("aging_method", ValueHelper.EscapeDataString(Context.GetValue("AgingMethod")));
+				parameters.Put("aging_method", ValueHelper.EscapeDataString(Context.GetValue("AgingMethod")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("AgingPeriod")))
 			{
-				parameters.M("aging_period", ValueHelper.EscapeDataString(Context.GetValue("AgingPeriod")));
+				parameters.Put("aging_period", ValueHelper.EscapeDataString(Context.GetValue("AgingPeriod")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("APPaid")))
 			{
-				parameters.M("appaid", ValueHelper.EscapeDataString(Context.GetValue("APPaid")));
+				parameters.Put("appaid", ValueHelper.EscapeDataString(Context.GetValue("APPaid")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("ARPaid")))
 			{
-				parameters.M("arpaid", ValueHelper.EscapeDataString(Context.GetValue("ARPaid")));
+				parameters.Put("arpaid", ValueHelper.EscapeDataString(Context.GetValue("ARPaid")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("BothAmount")))
 			{
-				parameters.M("bothamount", ValueHelper.EscapeDataString(Context.GetValue("BothAmount")));
+				parameters.Put("bothamount", ValueHelper.EscapeDataString(Context.GetValue("BothAmount")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Class")))
 			{
-				parameters.M("class", ValueHelper.EscapeDataString(Context.GetValue("Class")));
+				parameters.Put("class", ValueHelper.EscapeDataString(Context.GetValue("Class")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Cleared")))
 			{
-				parameters.M("cleared", ValueHelper.EscapeDataString(Context.GetValue("Cleared")));
+				parameters.Put("cleared", ValueHelper.EscapeDataString(Context.GetValue("Cleared")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Columns")))
 			{
-				parameters.M("columns", ValueHelper.EscapeDataString(Context.GetValue("Columns")));
+				parameters.Put("columns", ValueHelper.EscapeDataString(Context.GetValue("Columns")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("CreateDateMacro")))
 			{
-				parameters.M("createdate_macro", ValueHelper.EscapeDataString(Context.GetValue("CreateDateMacro")));
+				parameters.Put("createdate_macro", ValueHelper.EscapeDataString(Context.GetValue("CreateDateMacro")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Customer")))
 			{
-				parameters.M("customer", ValueHelper.EscapeDataString(Context.GetValue("Customer")));
+				parameters.Put("customer", ValueHelper.EscapeDataString(Context.GetValue("Customer")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("DateMacro")))
 			{
-				parameters.M("date_macro", ValueHelper.EscapeDataString(Context.GetValue("DateMacro")));
+				parameters.Put("date_macro", ValueHelper.EscapeDataString(Context.GetValue("DateMacro")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Department")))
 			{
-				parameters.M("department", ValueHelper.EscapeDataString(Context.GetValue("Department")));
+				parameters.Put("department", ValueHelper.EscapeDataString(Context.GetValue("Department")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("DocNum")))
 			{
-				parameters.M("docnum", ValueHelper.EscapeDataString(Context.GetValue("DocNum")));
+				parameters.Put("docnum", ValueHelper.EscapeDataString(Context.GetValue("DocNum")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("DueDateMacro")))
 			{
-				parameters.M("duedate_macro", ValueHelper.EscapeDataString(Context.GetValue("DueDateMacro")));
+				parameters.Put("duedate_macro", ValueHelper.EscapeDataString(Context.GetValue("DueDateMacro")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Employee")))
 			{
-				parameters.M("employee", ValueHelper.EscapeDataString(Context.GetValue("Employee")));
+				parameters.Put("employee", ValueHelper.EscapeDataString(Context.GetValue("Employee")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("EndCreateDate")))
 			{
-				parameters.M("end_createdate", ValueHelper.EscapeDataString(Context.GetValue("EndCreateDate")));
+				parameters.Put("end_createdate", ValueHelper.EscapeDataString(Context.GetValue("EndCreateDate")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("EndDate")))
 			{
 				// Start and end dates are normalised to yyyy-MM-dd. The other date-like inputs are
 				// passed through unchanged.
-				parameters.M("end_date", ValueHelper.EscapeDataString(DateFormatter.ParseDate(Context.GetValue("EndDate"), false, true).Format("yyyy-MM-dd")));
+				parameters.Put("end_date", ValueHelper.EscapeDataString(DateFormatter.ParseDate(Context.GetValue("EndDate"), false, true).Format("yyyy-MM-dd")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("EndDueDate")))
 			{
-				parameters.M("end_duedate", ValueHelper.EscapeDataString(Context.GetValue("EndDueDate")));
+				parameters.Put("end_duedate", ValueHelper.EscapeDataString(Context.GetValue("EndDueDate")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("EndModDate")))
 			{
-				parameters.M("end_moddate", ValueHelper.EscapeDataString(Context.GetValue("EndModDate")));
+				parameters.Put("end_moddate", ValueHelper.EscapeDataString(Context.GetValue("EndModDate")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("GroupBy")))
 			{
-				parameters.M("group_by", ValueHelper.EscapeDataString(Context.GetValue("GroupBy")));
+				parameters.Put("group_by", ValueHelper.EscapeDataString(Context.GetValue("GroupBy")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Item")))
 			{
-				parameters.M("item", ValueHelper.EscapeDataString(Context.GetValue("Item")));
+				parameters.Put("item", ValueHelper.EscapeDataString(Context.GetValue("Item")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Memo")))
 			{
-				parameters.M("memo", ValueHelper.EscapeDataString(Context.GetValue("Memo")));
+				parameters.Put("memo", ValueHelper.EscapeDataString(Context.GetValue("Memo")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("ModDateMacro")))
 			{
-				parameters.M("moddate_macro", ValueHelper.EscapeDataString(Context.GetValue("ModDateMacro")));
+				parameters.Put("moddate_macro", ValueHelper.EscapeDataString(Context.GetValue("ModDateMacro")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("NumPeriods")))
 			{
-				parameters.M("num_periods", ValueHelper.EscapeDataString(Context.GetValue("NumPeriods")));
+				parameters.Put("num_periods", ValueHelper.EscapeDataString(Context.GetValue("NumPeriods")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("PastDue")))
 			{
-				parameters.M("past_due", ValueHelper.EscapeDataString(Context.GetValue("PastDue")));
+				parameters.Put("past_due", ValueHelper.EscapeDataString(Context.GetValue("PastDue")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("PaymentMethod")))
 			{
-				parameters.M("payment_method", ValueHelper.EscapeDataString(Context.GetValue("PaymentMethod")));
+				parameters.Put("payment_method", ValueHelper.EscapeDataString(Context.GetValue("PaymentMethod")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Printed")))
 			{
-				parameters.M("printed", ValueHelper.EscapeDataString(Context.GetValue("Printed")));
+				parameters.Put("printed", ValueHelper.EscapeDataString(Context.GetValue("Printed")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("ReportDate")))
 			{
-				parameters.M("report_date", ValueHelper.EscapeDataString(Context.GetValue("ReportDate")));
+				parameters.Put("report_date", ValueHelper.EscapeDataString(Context.GetValue("ReportDate")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("ShipVia")))
 			{
-				parameters.M("shipvia", ValueHelper.EscapeDataString(Context.GetValue("ShipVia")));
+				parameters.Put("shipvia", ValueHelper.EscapeDataString(Context.GetValue("ShipVia")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("SortBy")))
 			{
-				parameters.M("sort_by", ValueHelper.EscapeDataString(Context.GetValue("SortBy")));
+				parameters.Put("sort_by", ValueHelper.EscapeDataString(Context.GetValue("SortBy")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("SortOrder")))
 			{
-				parameters.M("sort_order", ValueHelper.EscapeDataString(Context.GetValue("SortOrder")));
+				parameters.Put("sort_order", ValueHelper.EscapeDataString(Context.GetValue("SortOrder")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("SourceAccount")))
 			{
-				parameters.M("source_account", ValueHelper.EscapeDataString(Context.GetValue("SourceAccount")));
+				parameters.Put("source_account", ValueHelper.EscapeDataString(Context.GetValue("SourceAccount")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("SourceAccountType")))
 			{
-				parameters.M("source_account_type", ValueHelper.EscapeDataString(Context.GetValue("SourceAccountType")));
+				parameters.Put("source_account_type", ValueHelper.EscapeDataString(Context.GetValue("SourceAccountType")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("StartCreateDate")))
 			{
-				parameters.M("start_createdate", ValueHelper.EscapeDataString(Context.GetValue("StartCreateDate")));
+				parameters.Put("start_createdate", ValueHelper.EscapeDataString(Context.GetValue("StartCreateDate")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("StartDate")))
 			{
-				parameters.M("start_date", ValueHelper.EscapeDataString(DateFormatter.ParseDate(Context.GetValue("StartDate"), false, true).Format("yyyy-MM-dd")));
+				parameters.Put("start_date", ValueHelper.EscapeDataString(DateFormatter.ParseDate(Context.GetValue("StartDate"), false, true).Format("yyyy-MM-dd")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("StartDueDate")))
 			{
-				parameters.M("start_duedate", ValueHelper.EscapeDataString(Context.GetValue("StartDueDate")));
+				parameters.Put("start_duedate", ValueHelper.EscapeDataString(Context.GetValue("StartDueDate")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("StartModDate")))
 			{
-				parameters.M("start_moddate", ValueHelper.EscapeDataString(Context.GetValue("StartModDate")));
+				parameters.Put("start_moddate", ValueHelper.EscapeDataString(Context.GetValue("StartModDate")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("SummarizeColumnsBy")))
 			{
-				parameters.M("summarize_column_by", ValueHelper.EscapeDataString(Context.GetValue("SummarizeColumnsBy")));
+				parameters.Put("summarize_column_by", ValueHelper.EscapeDataString(Context.GetValue("SummarizeColumnsBy")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Term")))
 			{
-				parameters.M("term", ValueHelper.EscapeDataString(Context.GetValue("Term")));
+				parameters.Put("term", ValueHelper.EscapeDataString(Context.GetValue("Term")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("TransactionType")))
 			{
-				parameters.M("transaction_type", ValueHelper.EscapeDataString(Context.GetValue("TransactionType")));
+				parameters.Put("transaction_type", ValueHelper.EscapeDataString(Context.GetValue("TransactionType")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("Vendor")))
 			{
-				parameters.M("vendor", ValueHelper.EscapeDataString(Context.GetValue("Vendor")));
+				parameters.Put("vendor", ValueHelper.EscapeDataString(Context.GetValue("Vendor")));
 			}
 			if (!ValueHelper.IsNullOrEmpty(Context.GetValue("JournalCode")))
 			{
-				parameters.M("journal_code", ValueHelper.EscapeDataString(Context.GetValue("JournalCode")));
+				parameters.Put("journal_code", ValueHelper.EscapeDataString(Context.GetValue("JournalCode")));
 			}
 			// A non-empty "usesandbox" that parses as true overrides even a custom base URL.
 			baseUrl = (!ValueHelper.IsNullOrEmpty(Context.GetValue("CustomBaseURL"))) ? Context.GetValue("CustomBaseURL") : "https://quickbooks.api.intuit.com";
@@ -251,11 +251,11 @@ namespace App.Channels
 			// for FR. A caller-supplied "minorversion" overrides either default.
 			if ("".Equals(locale))
 			{
-				parameters.M("minorversion", ValueHelper.Coalesce(Context.GetValue("minorversion"), "8"));
+				parameters.Put("minorversion", ValueHelper.Coalesce(Context.GetValue("minorversion"), "8"));
 			}
 			else
 			{
-				parameters.M("minorversion", ValueHelper.Coalesce(Context.GetValue("minorversion"), "4"));
+				parameters.Put("minorversion", ValueHelper.Coalesce(Context.GetValue("minorversion"), "4"));
 			}
 			// Rows are pushed by default. Only a PushType of "columns", in any case, switches the
 			// output to column metadata.
@@ -304,7 +304,7 @@ namespace App.Channels
 						// columnvalue2.
 						while (columns.ContainsKey((object)("coldata_" + valueCount + "_value")))
 						{
-							columns.M("columnvalue" + (valueCount + 1), columns.c((object)("coldata_" + valueCount + "_value")));
+							columns.Put("columnvalue" + (valueCount + 1), columns.Get((object)("coldata_" + valueCount + "_value")));
 							columns.Remove("coldata_" + valueCount + "_value");
 							valueCount++;
 						}
@@ -314,7 +314,7 @@ namespace App.Channels
 						{
 							if (columns.ContainsKey((object)("coldata_" + idIndex + "_id")))
 							{
-								columns.M("columnid" + (idIndex + 1), columns.c((object)("coldata_" + idIndex + "_id")));
+								columns.Put("columnid" + (idIndex + 1), columns.Get((object)("coldata_" + idIndex + "_id")));
 								columns.Remove("coldata_" + idIndex + "_id");
 							}
 						}

@@ -169,7 +169,7 @@ namespace App.Channels {
       ResponseHeaders = new AttributeTable();
       if (handler != null) handler.OnStartElement("HTTP/" + response.ProtocolVersion, StatusCode, StatusDescription);
       foreach (string name in response.Headers.AllKeys) {
-        ResponseHeaders.M(name.ToLowerInvariant(), response.Headers[name]);
+        ResponseHeaders.Put(name.ToLowerInvariant(), response.Headers[name]);
         if (handler != null) handler.OnEntityRef(name, response.Headers[name]);
       }
       var chunks = handler as IBinaryChunkHandler;
@@ -266,8 +266,8 @@ namespace App.Channels {
     /// the page is opened in the browser and the callback is awaited for WebServerTimeout seconds.
     /// </summary>
     public string SignIn(bool encode) {
-      if (!AuthorizeParams.ContainsKey("state")) AuthorizeParams.M("state", Guid.NewGuid().ToString("N"));
-      string state = Convert.ToString(AuthorizeParams.c("state"));
+      if (!AuthorizeParams.ContainsKey("state")) AuthorizeParams.Put("state", Guid.NewGuid().ToString("N"));
+      string state = Convert.ToString(AuthorizeParams.Get("state"));
       string url = BuildAuthorizationUrl(encode);
       var web = (HttpWebRequest)WebRequest.Create(url);
       web.AllowAutoRedirect = false;
@@ -307,7 +307,7 @@ namespace App.Channels {
     /// <summary>The code of a callback query, its other values kept in ResponseParams.</summary>
     string CodeFrom(string query, string state) {
       var q = HttpUtility.ParseQueryString(query);
-      foreach (string k in q.AllKeys) if (k != null) ResponseParams.M(k, q[k]);
+      foreach (string k in q.AllKeys) if (k != null) ResponseParams.Put(k, q[k]);
       if (q["error"] != null) throw new LoggingException("401", "The sign-in was refused: " + q["error"]);
       if (q["state"] != state) throw new LoggingException("401", "The sign-in answer does not carry the state that was sent.");
       if (string.IsNullOrEmpty(q["code"])) throw new LoggingException("401", "The sign-in answer carries no code.");
@@ -351,7 +351,7 @@ namespace App.Channels {
           case "access_token": AccessToken = v; break;
           case "refresh_token": RefreshToken = v; break;
           case "expires_in": int.TryParse(v, out ExpiresIn); break;
-          default: ResponseParams.M(e.Name.LocalName, v); break;
+          default: ResponseParams.Put(e.Name.LocalName, v); break;
         }
       }
       if (string.IsNullOrEmpty(AccessToken)) throw new LoggingException("500", "The token answer carries no access_token.");

@@ -182,7 +182,7 @@ namespace App.Channels {
     /// <summary>The value index of a column name in the shared table, added at the end when new.</summary>
     private int IndexOf(string name) {
       if (columns.ContainsKey((object)name)) {
-        object index = columns.c((object)name);
+        object index = columns.Get((object)name);
         if (index is int) {
           return (int)index;
         }
@@ -195,7 +195,7 @@ namespace App.Channels {
           nextIndex = (int)index + 1;
         }
       }
-      columns.M(name, (object)nextIndex);
+      columns.Put(name, (object)nextIndex);
       return nextIndex++;
     }
 

@@ -1027,19 +1027,9 @@ namespace App.Channels
 			values[name] = value;
 		}
 
-		public void M(object name, object value)
-		{
-			Put(name, value);
-		}
-
 		public object Get(object name)
 		{
 			return name == null ? null : values[name];
-		}
-
-		public object c(object name)
-		{
-			return Get(name);
 		}
 
 		public bool ContainsKey(object name)
@@ -1054,7 +1044,7 @@ namespace App.Channels
 			}
 		}
 
-		public int s()
+		public int Count()
 		{
 			return values.Count;
 		}

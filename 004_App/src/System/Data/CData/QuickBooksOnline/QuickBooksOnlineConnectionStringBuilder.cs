@@ -1044,7 +1044,7 @@ namespace System.Data.CData.QuickBooksOnline {
             // stays null. The typed value is kept only in the property manager.
             base[key] = (value == null ? null : Convert.ToString(value));
 			string cleansedKey = regex.Replace(key, string.Empty).ToLowerInvariant();
-			UserInputProperties.M(cleansedKey, value);
+			UserInputProperties.Put(cleansedKey, value);
 		}
 
 		/// <summary>
