@@ -890,21 +890,21 @@ namespace App.Channels
 			{
 				try
 				{
-					buffer.h(data);
-					totalCount = buffer.X();
+					buffer.Append(data);
+					totalCount = buffer.Length();
 					if (!(rowWriter == null))
 					{
-						rowWriter.Receive(buffer.P());
+						rowWriter.Receive(buffer.GetText());
 					}
 					else
 					{
 						if (!(lineReader == null))
 						{
-							lineReader.Receive(buffer.P());
+							lineReader.Receive(buffer.GetText());
 						}
 						else
 						{
-							queryParser.SetXmlInput(buffer.P());
+							queryParser.SetXmlInput(buffer.GetText());
 						}
 					}
 				}

@@ -855,16 +855,16 @@ namespace App.Channels {
         if (error != null) {
           throw error;
         }
-        buffer.M(0);
+        buffer.SetLength(0);
       }
 
       public string GetText() {
-        string s = buffer.P();
+        string s = buffer.GetText();
         return s;
       }
 
       public byte[] GetBytes() {
-        byte[] bytes = buffer.J();
+        byte[] bytes = buffer.GetBytes();
         return bytes;
       }
 
@@ -910,10 +910,10 @@ namespace App.Channels {
             // When the next chunk would go past the stream limit (with -1 meaning no limit),
             // data.Length bytes are removed from the front, so the buffer keeps the most recent
             // bytes.
-            if (buffer.X() + data.Length > Stream.GetResponseLimit() && Stream.GetResponseLimit() != -1) {
-              buffer.F(0, data.Length);
+            if (buffer.Length() + data.Length > Stream.GetResponseLimit() && Stream.GetResponseLimit() != -1) {
+              buffer.Remove(0, data.Length);
             }
-            buffer.h(data);
+            buffer.Append(data);
           } catch (LoggingException q) {
             error = q;
           }

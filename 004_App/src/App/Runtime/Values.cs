@@ -974,20 +974,20 @@ namespace App.Channels
 		readonly MemoryStream data = new MemoryStream();
 
 		/// <summary>Adds bytes at the end.</summary>
-		public void h(byte[] bytes)
+		public void Append(byte[] bytes)
 		{
 			data.Seek(0, SeekOrigin.End);
 			data.Write(bytes, 0, bytes.Length);
 		}
 
 		/// <summary>The number of bytes held.</summary>
-		public int X()
+		public int Length()
 		{
 			return (int)data.Length;
 		}
 
 		/// <summary>Removes <paramref name="count"/> bytes from <paramref name="start"/>.</summary>
-		public void F(int start, int count)
+		public void Remove(int start, int count)
 		{
 			byte[] all = data.ToArray();
 			count = Math.Max(0, Math.Min(count, all.Length - start));
@@ -997,20 +997,20 @@ namespace App.Channels
 		}
 
 		/// <summary>Keeps only the first <paramref name="length"/> bytes.</summary>
-		public void M(int length)
+		public void SetLength(int length)
 		{
 			data.SetLength(length);
 		}
 
 		/// <summary>The bytes as UTF-8 text (a leading byte-order mark left out).</summary>
-		public string P()
+		public string GetText()
 		{
 			byte[] all = data.ToArray();
 			int skip = all.Length >= 3 && all[0] == 0xEF && all[1] == 0xBB && all[2] == 0xBF ? 3 : 0;
 			return Encoding.UTF8.GetString(all, skip, all.Length - skip);
 		}
 
-		public byte[] J()
+		public byte[] GetBytes()
 		{
 			return data.ToArray();
 		}
