@@ -133,13 +133,13 @@ namespace App.Channels {
     
     		ErrorResponse reader=new ErrorResponse ();
     		try {
-    			reader.Ag(response);
+    			reader.Read(response);
     
-    			reader.AX("/ReconnectResponse/OAuthToken");
-    			Context.SetAttribute("oauthaccesstoken",reader.b());
+    			reader.MoveTo("/ReconnectResponse/OAuthToken");
+    			Context.SetAttribute("oauthaccesstoken",reader.GetText());
     
-    			reader.AX("/ReconnectResponse/OAuthTokenSecret");
-    			Context.SetAttribute("oauthaccesstokensecret",reader.b());
+    			reader.MoveTo("/ReconnectResponse/OAuthTokenSecret");
+    			Context.SetAttribute("oauthaccesstokensecret",reader.GetText());
     
     			// Only reached when both the token and the secret were read. Any failure above
     			// moves to the error branch.
@@ -150,13 +150,13 @@ namespace App.Channels {
     			// one from ReconnectResponse. If neither yields text, the raw response is used as
     			// the message.
     			try {
-    				reader.AX("/ReconnectResponse/ErrorMessage/");
-    				errorMessage=reader.b();
+    				reader.MoveTo("/ReconnectResponse/ErrorMessage/");
+    				errorMessage=reader.GetText();
     			} catch (Exception) {
     			}
     			try {
-    				reader.AX("/PlatformResponse/ErrorMessage/");
-    				errorMessage=reader.b();
+    				reader.MoveTo("/PlatformResponse/ErrorMessage/");
+    				errorMessage=reader.GetText();
     			} catch (Exception) {
     			}
     			if (ValueHelper.IsNullOrEmpty(errorMessage)) {
@@ -849,10 +849,10 @@ namespace App.Channels {
     	public void Parse(string p,string type,string result) {
     		path=p;
     		name=type;
-    		reader.s(this);
-    		reader.F(false);
-    		reader.P(true);
-    		reader.Ag(result);
+    		reader.SetHandler(this);
+    		reader.SetReportWhitespace(false);
+    		reader.SetKeepDocument(true);
+    		reader.Read(result);
     		if(exception != null) {
     			if(exception is LoggingException) {
     				throw (LoggingException)exception;
@@ -909,8 +909,8 @@ namespace App.Channels {
     	}
     	public void OnStartElement(string uri,string localName,string qualifiedName,bool isEmpty) {
     		curPath=curPath+"/"+StripPrefix(qualifiedName);
-    		String refName=reader.Ab("refName"); 
-    		String refType=reader.Ab("refType"); 
+    		String refName=reader.GetAttribute("refName"); 
+    		String refType=reader.GetAttribute("refType"); 
     		elementName=qualifiedName;
     		// Only elements below path/name are kept. Prefix is the path below that point with "/"
     		// replaced by "_"; for example, "/IntuitResponse/Invoice/Line/Amount" with
@@ -920,10 +920,10 @@ namespace App.Channels {
     			node.IsRequired=IsKnownEntity(elementName);
     			int prefixLength=(path+"/"+name+"/").Length;
     			node.Prefix=ValueHelper.Replace(StringUtil.SubstringFrom(curPath,prefixLength),"/","_");
-    			for(int ix=0;ix < reader.J();ix++) {
+    			for(int ix=0;ix < reader.GetAttributeCount();ix++) {
     				TreeNode attribute=new TreeNode ();
-    				attribute.Name=reader.h(ix);
-    				attribute.Value=reader.Y(ix);
+    				attribute.Name=reader.GetAttributeName(ix);
+    				attribute.Value=reader.GetAttributeValue(ix);
     				node.Attributes.Add(attribute);
     			}
     			// Direct children of the entity go in the top-level list. Deeper elements are

@@ -46,11 +46,11 @@ namespace App.Channels {
         // parse response
         ErrorResponse errorResponse = new ErrorResponse();
         try {
-          errorResponse.Ag(response);
-          errorResponse.AX("/PlatformResponse/ErrorCode");
-          if (!"0".Equals(errorResponse.b())) {
-            errorResponse.AX("/PlatformResponse/ErrorMessage");
-            throw new OperationNotFoundException(errorResponse.b());
+          errorResponse.Read(response);
+          errorResponse.MoveTo("/PlatformResponse/ErrorCode");
+          if (!"0".Equals(errorResponse.GetText())) {
+            errorResponse.MoveTo("/PlatformResponse/ErrorMessage");
+            throw new OperationNotFoundException(errorResponse.GetText());
           }
         } catch (Exception ex) {
           if (!ValueHelper.GetMessage(ex).Contains("OAuth Token rejected")) {

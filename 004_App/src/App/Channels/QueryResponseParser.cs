@@ -105,9 +105,9 @@ namespace App.Channels
     public void StartParsing(String root, String row) {
       rootPath = root;
       rowElement = row;
-      this.Reader.s(this);
-      this.Reader.F(false);
-      this.Reader.P(false);
+      this.Reader.SetHandler(this);
+      this.Reader.SetReportWhitespace(false);
+      this.Reader.SetKeepDocument(false);
     }
     
     public void BeginParse(String root, String row, String xml) {
@@ -122,7 +122,7 @@ namespace App.Channels
     }
 
     public void SetXmlInput(String xml) {
-      this.Reader.Ag(xml);
+      this.Reader.Read(xml);
     }
     
     public void CheckPage() {
@@ -186,8 +186,8 @@ namespace App.Channels
     public void OnEntityReference(String name, String value) {}
 
     public void HandleElementStart(String namespaceUri, String name, String element, bool isEmpty) {
-      String code = this.Reader.Ab("code");
-      String errorElement = this.Reader.Ab("element");
+      String code = this.Reader.GetAttribute("code");
+      String errorElement = this.Reader.GetAttribute("element");
       bool skip = ValueHelper.IsNullOrEmpty(code);
       if (!skip) {
         fields.Add(new TreeNode("ErrorStatusCode", code, attrName, attrType));
@@ -198,8 +198,8 @@ namespace App.Channels
       }
       currentPath = currentPath + "/" + this.StripPrefix(element);
       text = "";
-      attrName = this.Reader.Ab("name");
-      attrType = this.Reader.Ab("type");
+      attrName = this.Reader.GetAttribute("name");
+      attrType = this.Reader.GetAttribute("type");
       skip = !currentPath.Equals(rootPath + "/" + rowElement);
       if (!skip) {
         skip = !rowPending || isBatch;
@@ -212,20 +212,20 @@ namespace App.Channels
       skip = !element.Equals("QueryResponse");
       if (!skip) {
         try {
-          for (int i = 0; i < this.Reader.J(); i++) {
-            skip = !this.Reader.h(i).Equals("startPosition");
+          for (int i = 0; i < this.Reader.GetAttributeCount(); i++) {
+            skip = !this.Reader.GetAttributeName(i).Equals("startPosition");
             if (!skip) {
-              startPosition = ValueHelper.ParseInt(this.Reader.Y(i));
+              startPosition = ValueHelper.ParseInt(this.Reader.GetAttributeValue(i));
             }
             else {
-              skip = !this.Reader.h(i).Equals("totalCount");
+              skip = !this.Reader.GetAttributeName(i).Equals("totalCount");
               if (!skip) {
-                totalCount = ValueHelper.ParseInt(this.Reader.Y(i));
+                totalCount = ValueHelper.ParseInt(this.Reader.GetAttributeValue(i));
               }
               else {
-                skip = !this.Reader.h(i).Equals("maxResults");
+                skip = !this.Reader.GetAttributeName(i).Equals("maxResults");
                 if (!skip) {
-                  maxResults = ValueHelper.ParseInt(this.Reader.Y(i));
+                  maxResults = ValueHelper.ParseInt(this.Reader.GetAttributeValue(i));
                 }
               }
             }

@@ -1147,7 +1147,7 @@ namespace App.Channels
 	/// <summary>
 	/// Reads an XML response: either as events handed to a response handler (element start and
 	/// end, text, the current element's attributes), or as a document the caller moves through
-	/// by path (AX) and reads (b).
+	/// by path (MoveTo) and reads (GetText).
 	/// </summary>
 	internal partial class ErrorResponse
 	{
@@ -1159,25 +1159,25 @@ namespace App.Channels
 		readonly List<KeyValuePair<string, string>> attributes = new List<KeyValuePair<string, string>>();
 
 		/// <summary>Sets the handler that gets the events.</summary>
-		public void s(IResponseHandler handler)
+		public void SetHandler(IResponseHandler handler)
 		{
 			this.handler = handler;
 		}
 
 		/// <summary>Whether text made only of white space is handed on.</summary>
-		public void F(bool value)
+		public void SetReportWhitespace(bool value)
 		{
 			reportWhitespace = value;
 		}
 
-		/// <summary>Whether the document is also kept for AX while events are handed on.</summary>
-		public void P(bool value)
+		/// <summary>Whether the document is also kept for MoveTo while events are handed on.</summary>
+		public void SetKeepDocument(bool value)
 		{
 			keepDocument = value;
 		}
 
 		/// <summary>Reads the XML text.</summary>
-		public void Ag(string xml)
+		public void Read(string xml)
 		{
 			document = null;
 			current = null;
@@ -1276,7 +1276,7 @@ namespace App.Channels
 		}
 
 		/// <summary>The value of the current element's attribute, empty when it has none.</summary>
-		public string Ab(string name)
+		public string GetAttribute(string name)
 		{
 			foreach (KeyValuePair<string, string> a in attributes) {
 				if (a.Key == name) {
@@ -1287,17 +1287,17 @@ namespace App.Channels
 		}
 
 		/// <summary>The number of attributes of the current element.</summary>
-		public int J()
+		public int GetAttributeCount()
 		{
 			return attributes.Count;
 		}
 
-		public string h(int index)
+		public string GetAttributeName(int index)
 		{
 			return attributes[index].Key;
 		}
 
-		public string Y(int index)
+		public string GetAttributeValue(int index)
 		{
 			return attributes[index].Value;
 		}
@@ -1307,7 +1307,7 @@ namespace App.Channels
 		/// n-th (1-based) element of that name, "@name" an attribute, names compared without
 		/// their namespace. A path that leads nowhere throws.
 		/// </summary>
-		public void AX(string path)
+		public void MoveTo(string path)
 		{
 			if (document == null) {
 				throw new LoggingException("xml", "No XML document has been read.");
@@ -1351,8 +1351,8 @@ namespace App.Channels
 			current = node;
 		}
 
-		/// <summary>The text of the node AX moved to.</summary>
-		public string b()
+		/// <summary>The text of the node MoveTo moved to.</summary>
+		public string GetText()
 		{
 			if (current == null) {
 				return "";
