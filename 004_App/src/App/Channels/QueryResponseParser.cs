@@ -13,7 +13,7 @@ namespace App.Channels
     }
 
     public static LoggingException CreateError(String code, String message, params Object[] args) {
-      LoggingException error = ErrorBuilder.F(Instance, code, message, args);
+      LoggingException error = ErrorBuilder.CreateError(Instance, code, message, args);
       return error;
     }
 

@@ -1086,7 +1086,7 @@ namespace App.Channels
 		/// <summary>The language messages are written in; messages for it are looked up in the table.</summary>
 		public static string S = "en";
 
-		public static LoggingException F(ErrorBase messages, string code, string message, params object[] args)
+		public static LoggingException CreateError(ErrorBase messages, string code, string message, params object[] args)
 		{
 			string text = message;
 			ErrorMessages table = messages as ErrorMessages;
