@@ -153,7 +153,7 @@ namespace App.Channels
         if (capture.Parser.GetStatusCode() == 429) {
           rateLimit = new RateLimitException("429", "Retry this request");
           retryAfter = ValueHelper.ToInt((String)capture.Parser.GetResponseHeaders().Get((Object)"retry-after"), 60) * 1000;
-          rateLimit.u(retryAfter);
+          rateLimit.SetRetryAfter(retryAfter);
           throw rateLimit;
         }
         if (!((capture.Parser.GetStatusCode() != 500) || ValueHelper.IsNullOrEmpty(responseText))) {

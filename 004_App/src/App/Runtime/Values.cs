@@ -1124,7 +1124,7 @@ namespace App.Channels
 		}
 
 		/// <summary>Sets the delay before a retry, in milliseconds.</summary>
-		public void u(int milliseconds)
+		public void SetRetryAfter(int milliseconds)
 		{
 			retryAfter = milliseconds;
 		}
