@@ -658,17 +658,17 @@ namespace App.Channels {
     		}
     		
     		sR pref=new sR (); 
-    		pref.v("form-data");
-    		pref.g("file_metadata_0");
-    		pref.i("application/xml; charset=UTF-8");
-    		pref.l(ValueHelper.GetUtf8Bytes(qoQueryData.ToString()));
-    		pref.D(3);
+    		pref.SetDispositionType("form-data");
+    		pref.SetName("file_metadata_0");
+    		pref.SetContentType("application/xml; charset=UTF-8");
+    		pref.SetContent(ValueHelper.GetUtf8Bytes(qoQueryData.ToString()));
+    		pref.SetEncoding(3);
     
     		sR filePart=new sR ();
-    		filePart.r("Content-Disposition: form-data; name=\"file_content_0\"; filename=\""+fileName+"\"; \r\nContent-Type: "+contentType);
-    		filePart.k(fileName);
-    		filePart.l(fileContent);
-    		filePart.D(-1);
+    		filePart.SetHeaders("Content-Disposition: form-data; name=\"file_content_0\"; filename=\""+fileName+"\"; \r\nContent-Type: "+contentType);
+    		filePart.SetFileName(fileName);
+    		filePart.SetContent(fileContent);
+    		filePart.SetEncoding(-1);
     
     		// The file part is placed before the metadata part in the multipart body.
     		sR[] spref= { 

@@ -1373,25 +1373,25 @@ namespace App.Channels
 		int encoding = -1;
 
 		/// <summary>The disposition type ("form-data").</summary>
-		public void v(string value) { dispositionType = value; }
+		public void SetDispositionType(string value) { dispositionType = value; }
 
 		/// <summary>The part's field name.</summary>
-		public void g(string value) { name = value; }
+		public void SetName(string value) { name = value; }
 
 		/// <summary>The part's content type.</summary>
-		public void i(string value) { contentType = value; }
+		public void SetContentType(string value) { contentType = value; }
 
 		/// <summary>The part's file name.</summary>
-		public void k(string value) { fileName = value; }
+		public void SetFileName(string value) { fileName = value; }
 
 		/// <summary>Header lines written as given instead of the ones made from the fields.</summary>
-		public void r(string value) { headers = value; }
+		public void SetHeaders(string value) { headers = value; }
 
 		/// <summary>The part's bytes.</summary>
-		public void l(byte[] value) { content = value ?? new byte[0]; }
+		public void SetContent(byte[] value) { content = value ?? new byte[0]; }
 
 		/// <summary>The part's encoding kind (3 for the XML metadata text, -1 for the raw file bytes); the bytes are written as given either way.</summary>
-		public void D(int value) { encoding = value; }
+		public void SetEncoding(int value) { encoding = value; }
 
 		public int GetEncoding() { return encoding; }
 
