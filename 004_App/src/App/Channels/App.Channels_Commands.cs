@@ -640,21 +640,21 @@ namespace App.Channels {
     		String Content_Type="multipart/form-data; boundary=" + Boundary;
     		
     		Aw qoQueryData=new Aw ();
-    		qoQueryData.F("/Attachable@xmlns","http://schema.intuit.com/finance/v3");
-    		qoQueryData.F("/Attachable/FileName",fileName);
-    		qoQueryData.F("/Attachable/Size",fileContent.Length+"");
-    		qoQueryData.F("/Attachable/","");
+    		qoQueryData.SetValue("/Attachable@xmlns","http://schema.intuit.com/finance/v3");
+    		qoQueryData.SetValue("/Attachable/FileName",fileName);
+    		qoQueryData.SetValue("/Attachable/Size",fileContent.Length+"");
+    		qoQueryData.SetValue("/Attachable/","");
     		
-    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("ContentType"))) {qoQueryData.F("/Attachable/ContentType",Context.GetValue("ContentType"));}
-    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("Category"))) {qoQueryData.F("/Attachable/Category",Context.GetValue("Category"));}
-    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("lat"))) {qoQueryData.F("/Attachable/Lat",Context.GetValue("lat"));}
-    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("long"))) {qoQueryData.F("/Attachable/Long",Context.GetValue("long"));}
-    		if(!ValueHelper.IsNullOrEmpty(p.GetValue("PlaceName"))) {qoQueryData.F("/Attachable/PlaceName",p.GetValue("PlaceName"));}
-    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("Note"))) {qoQueryData.F("/Attachable/Note",Context.GetValue("Note"));}
-    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("Tag"))) {qoQueryData.F("/Attachable/Tag",Context.GetValue("Tag"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("ContentType"))) {qoQueryData.SetValue("/Attachable/ContentType",Context.GetValue("ContentType"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("Category"))) {qoQueryData.SetValue("/Attachable/Category",Context.GetValue("Category"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("lat"))) {qoQueryData.SetValue("/Attachable/Lat",Context.GetValue("lat"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("long"))) {qoQueryData.SetValue("/Attachable/Long",Context.GetValue("long"));}
+    		if(!ValueHelper.IsNullOrEmpty(p.GetValue("PlaceName"))) {qoQueryData.SetValue("/Attachable/PlaceName",p.GetValue("PlaceName"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("Note"))) {qoQueryData.SetValue("/Attachable/Note",Context.GetValue("Note"));}
+    		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("Tag"))) {qoQueryData.SetValue("/Attachable/Tag",Context.GetValue("Tag"));}
     		if(!ValueHelper.IsNullOrEmpty(Context.GetValue("AttachableRef_EntityRef_Value")) && !ValueHelper.IsNullOrEmpty(Context.GetValue("AttachableRef_EntityRef_Type"))) {
-    			qoQueryData.F("/Attachable/AttachableRef/EntityRef@type",Context.GetValue("AttachableRef_EntityRef_Type"));
-    			qoQueryData.F("/Attachable/AttachableRef/EntityRef",Context.GetValue("AttachableRef_EntityRef_Value"));
+    			qoQueryData.SetValue("/Attachable/AttachableRef/EntityRef@type",Context.GetValue("AttachableRef_EntityRef_Type"));
+    			qoQueryData.SetValue("/Attachable/AttachableRef/EntityRef",Context.GetValue("AttachableRef_EntityRef_Value"));
     		}
     		
     		sR pref=new sR (); 
@@ -676,14 +676,14 @@ namespace App.Channels {
     		   pref 
     		};
     
-    		sc strContentBuilder = sf.Q(spref,
+    		sc strContentBuilder = sf.BuildBody(spref,
     			false,
     			"multipart/form-data",Boundary);
     			
     		ResponseCapture users=new ResponseCapture (Context,Context.GetInput());
     		users.Stream.SetUrl(uploadUri);
     		users.Stream.SetContentType( Content_Type );
-    		users.Parser.SetBody(strContentBuilder.s());
+    		users.Parser.SetBody(strContentBuilder.GetBody());
     	
     		// The Authorization header is signed over the same POST method and upload URI that the
     		// request uses.

@@ -1432,7 +1432,7 @@ namespace App.Channels
 		}
 
 		/// <summary>The body bytes.</summary>
-		public byte[] s()
+		public byte[] GetBody()
 		{
 			return body;
 		}
@@ -1447,7 +1447,7 @@ namespace App.Channels
 	internal static class sf
 	{
 		/// <summary>Joins the parts with the boundary; with <paramref name="preamble"/> the content-type line leads the body.</summary>
-		public static sc Q(sR[] parts, bool preamble, string mimeType, string boundary)
+		public static sc BuildBody(sR[] parts, bool preamble, string mimeType, string boundary)
 		{
 			string type = mimeType + "; boundary=" + boundary;
 			using (MemoryStream ms = new MemoryStream()) {
@@ -1481,7 +1481,7 @@ namespace App.Channels
 		readonly List<Node> roots = new List<Node>();
 
 		/// <summary>Sets a value; missing elements on the path are made, an existing last one of the same name is reused.</summary>
-		public void F(string path, string value)
+		public void SetValue(string path, string value)
 		{
 			string p = path ?? "";
 			string attribute = null;
