@@ -102,13 +102,13 @@ internal class ChangeDataHandler : QueryProcessorBase, IExecutable, IBatchContex
 			Bound leftPair=new Bound();
 			Bound rightPair=new Bound();
 			AttributeFormatter.TryParseComparison(criteria, leftPair, rightPair, QueryProcessorBase.GetTable(Request, Parser.GetStatement().GetTableName()), opType, null);
-			if (ValueHelper.EqualsIgnoreCase(leftPair.k, "MetaData_LastUpdatedTime")) {
+			if (ValueHelper.EqualsIgnoreCase(leftPair.Value, "MetaData_LastUpdatedTime")) {
 				if (opType == CData.Sql.ComparisonType.BIGGER_EQUAL) {
-					DateFormatter metaData=DateFormatter.ParseLocal(rightPair.k);
+					DateFormatter metaData=DateFormatter.ParseLocal(rightPair.Value);
 					metaData.AddSeconds(-1);
 					lookBackTime=metaData.Format("");
 				} else if (opType == CData.Sql.ComparisonType.BIGGER) {
-					lookBackTime=DateFormatter.ParseLocal(rightPair.k).Format("");
+					lookBackTime=DateFormatter.ParseLocal(rightPair.Value).Format("");
 				}
 				
 			}

@@ -592,41 +592,41 @@ namespace App.Channels
 				Bound column = new Bound();
 				Bound value = new Bound();
 				AttributeFormatter.TryParseComparison(sqlCriteria, column, value, schema, @operator, null);
-				if (!IsFilterColumn(column.k))
+				if (!IsFilterColumn(column.Value))
 				{
 					return;
 				}
 				// AccountType is the only column that allows not-equal; it is turned into the list
 				// of all other account types.
-				if (@operator == ComparisonType.EQUAL || (@operator == ComparisonType.NOT_EQUAL && ValueHelper.EqualsIgnoreCase(column.k, "AccountType")))
+				if (@operator == ComparisonType.EQUAL || (@operator == ComparisonType.NOT_EQUAL && ValueHelper.EqualsIgnoreCase(column.Value, "AccountType")))
 				{
-					if (ValueHelper.EqualsIgnoreCase(column.k, "AccountType"))
+					if (ValueHelper.EqualsIgnoreCase(column.Value, "AccountType"))
 					{
-						filterValues.Put(column.k.ToLower(), GetAccountTypeFilter(value.nO(), @operator));
+						filterValues.Put(column.Value.ToLower(), GetAccountTypeFilter(value.Value, @operator));
 					}
 					else
 					{
-						filterValues.Put(column.k.ToLower(), value.nO());
+						filterValues.Put(column.Value.ToLower(), value.Value);
 					}
 				}
-				else if ((@operator == ComparisonType.BIGGER || @operator == ComparisonType.BIGGER_EQUAL) && ValueHelper.EqualsIgnoreCase(column.k, "duedate"))
+				else if ((@operator == ComparisonType.BIGGER || @operator == ComparisonType.BIGGER_EQUAL) && ValueHelper.EqualsIgnoreCase(column.Value, "duedate"))
 				{
 					// For DueDate and ReportDate only a flag is stored; the date itself goes into
 					// a field and is formatted in Execute.
 					filterValues.Put("startduedate", "true");
-					startDueDate = value.k;
+					startDueDate = value.Value;
 				}
 				else if (@operator == ComparisonType.SMALLER_EQUAL || @operator == ComparisonType.SMALLER)
 				{
-					if (ValueHelper.EqualsIgnoreCase(column.k, "duedate"))
+					if (ValueHelper.EqualsIgnoreCase(column.Value, "duedate"))
 					{
 						filterValues.Put("endduedate", "true");
-						endDueDate = value.k;
+						endDueDate = value.Value;
 					}
-					else if (ValueHelper.EqualsIgnoreCase(column.k, "reportdate"))
+					else if (ValueHelper.EqualsIgnoreCase(column.Value, "reportdate"))
 					{
 						filterValues.Put("reportdate", "true");
-						reportDate = value.k;
+						reportDate = value.Value;
 					}
 				}
 				else if (!Connection.AE("SupportEnhancedSQL", false))
@@ -634,7 +634,7 @@ namespace App.Channels
 					throw ErrorMessages.CreateError("", "The {0} operator is not supported for the column {1} of {2} table.", new object[3]
 					{
 						sqlCriteria.GetOperatorAsString(),
-						column.k,
+						column.Value,
 						tableName
 					});
 				}

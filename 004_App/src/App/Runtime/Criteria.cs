@@ -21,10 +21,7 @@ namespace App.Channels {
 
 		/// <summary>The schema column of a bound column side.</summary>
 		public ColumnInfo Property { get { return Column; } set { Column = value; } }
-		/// <summary>The column's name (column side) or the value's text (value side).</summary>
-		public string k { get { return Value; } set { Value = value; } }
 		public ColumnInfo GetColumn() { return Column; }
-		public string nO() { return Value; }
 	}
 
 	internal static partial class AttributeFormatter {
