@@ -54,7 +54,7 @@ namespace App.Channels {
         target = ToFolder;
         IConnection connection;
         connection = (IConnection)context.Get("connection");
-        connection.D(ConnectionSetting.V, "DownloadPDF");
+        connection.DemandPermission(ConnectionSetting.V, "DownloadPDF");
       } else if (stream != null) {
         target = ToStream;
       } else {

@@ -37,7 +37,7 @@ internal class QueryProcessorBase {
 			BatchSize=30;
 		}
 		
-		IncludeCustomFields=Connection.AE("IncludeCustomFields", false);
+		IncludeCustomFields=Connection.GetBoolProperty("IncludeCustomFields", false);
 		Parser=(CData.Sql.SqlParser)outputRow.Get("query");
 		if (Parser != null && Parser.GetStatementType() != CData.Sql.StatementType.EXEC) {
 			string t=Parser.GetStatement().GetTableName();

@@ -54,7 +54,7 @@ namespace App.Channels
 			}
 			if (isSubqueryDelete)
 			{
-				ErrorSink = Connection.Gz();
+				ErrorSink = Connection.GetTempTables();
 				failedBatches = new SafeDictionary<int, bool>();
 				try
 				{
@@ -629,7 +629,7 @@ namespace App.Channels
 						reportDate = value.Value;
 					}
 				}
-				else if (!Connection.AE("SupportEnhancedSQL", false))
+				else if (!Connection.GetBoolProperty("SupportEnhancedSQL", false))
 				{
 					throw ErrorMessages.CreateError("", "The {0} operator is not supported for the column {1} of {2} table.", new object[3]
 					{
@@ -706,7 +706,7 @@ namespace App.Channels
 			{
 				string tableName = Parser.GetStatement().GetTableName();
 				string operationName = BuildInsertOperation(context, Parser, tableName);
-				ErrorSink = Connection.Gz();
+				ErrorSink = Connection.GetTempTables();
 				if (ValueHelper.IsNullOrEmpty(operationName))
 				{
 					throw ErrorMessages.CreateError("500", "The ObjectType must be IPPTransaction, IPPEntity, or IPPLineItem", new object[0]);
@@ -731,7 +731,7 @@ namespace App.Channels
 			string text = "qbippAddJsonObject";
 			if (ObjectType.Equals("IPPEntity"))
 			{
-				translator.SetContext(Connection.Gz());
+				translator.SetContext(Connection.GetTempTables());
 			}
 			translator.ExecuteStatement(parser, Parameters, context, false);
 			return text;

@@ -24,7 +24,7 @@ namespace App.Channels
 			tableName = base.Parser.GetStatement().GetTableName();
 			isSelectUpdate = base.Parser.GetUpdate().GetSelect() !=  null;
 			sourceTableName = (isSelectUpdate) ? base.Parser.GetUpdate().GetSelect().GetTableName() : "";
-			ErrorSink = Connection.Gz();
+			ErrorSink = Connection.GetTempTables();
 			// CustomBaseURL, when given, is the host; otherwise the UseSandbox flag picks the sandbox
 			// host. realmId is then appended, so the final URL has the form ".../v3/company/{realmId}/batch".
 			batchUrl = !ValueHelper.IsNullOrEmpty(Parameters.Get("CustomBaseURL")) ? Parameters.Get("CustomBaseURL") + "/v3/company/" : (ValueHelper.EqualsIgnoreCase(Parameters.Get("UseSandbox"), "true")) ? "https://sandbox-quickbooks.api.intuit.com/v3/company/" : "https://quickbooks.api.intuit.com/v3/company/";

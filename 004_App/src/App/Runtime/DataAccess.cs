@@ -15,12 +15,11 @@ namespace App.Channels {
   /// </summary>
   internal partial interface IConnection : IDataConnection {
     /// <summary>A connection property read as a boolean; defaultValue when it is empty or unreadable.</summary>
-    bool AE(string name, bool defaultValue);
     bool GetBoolProperty(string name, bool defaultValue);
     /// <summary>Demands a permission for the named operation; throws when the connection refuses it.</summary>
-    void D(ConnectionSetting permission, string operation);
+    void DemandPermission(ConnectionSetting permission, string operation);
     /// <summary>The connection's temp tables for batch rows, or null when it keeps none.</summary>
-    ErrorHandler2 Gz();
+    ErrorHandler2 GetTempTables();
   }
 
   internal enum DataAccessOptions { Default, EnhancedQuery }
@@ -50,10 +49,6 @@ namespace App.Channels {
       if (value == null) properties.Remove(name); else properties[name] = value;
     }
 
-    public bool AE(string name, bool defaultValue) {
-      return GetBoolProperty(name, defaultValue);
-    }
-
     public bool GetBoolProperty(string name, bool defaultValue) {
       string value = GetConnectionProperty(name);
       if (string.IsNullOrEmpty(value)) return defaultValue;
@@ -70,14 +65,14 @@ namespace App.Channels {
     /// Demands the permission an operation needs before it runs (reading or writing a file on this
     /// machine, or running an operation) from the code calling the provider.
     /// </summary>
-    public void D(ConnectionSetting permission, string operation) {
+    public void DemandPermission(ConnectionSetting permission, string operation) {
       System.Security.IPermission demanded = permission == ConnectionSetting.FileAccess
         ? (System.Security.IPermission)new System.Security.Permissions.FileIOPermission(System.Security.Permissions.PermissionState.Unrestricted)
         : new System.Security.Permissions.SecurityPermission(System.Security.Permissions.SecurityPermissionFlag.Execution);
       demanded.Demand();
     }
 
-    public ErrorHandler2 Gz() { return tempTables; }
+    public ErrorHandler2 GetTempTables() { return tempTables; }
 
     public global::rno220L.YaZ<string> ListConnectionPropertyNames() {
       var names = new global::rno220L.YaZ<string>();

@@ -560,7 +560,7 @@ namespace App.Channels {
       translator.SetTableInfo(TableInfo);
       translator.SetSchema(GetTable(context, tableName));
       translator.SetCountryCode(Connection.GetConnectionProperty("CountryCode"));
-      ErrorSink = Connection.Gz();
+      ErrorSink = Connection.GetTempTables();
       if (ObjectType.Equals("IPPEntity")) {
         translator.SetContext(ErrorSink);
       }
