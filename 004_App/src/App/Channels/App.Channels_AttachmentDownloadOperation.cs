@@ -43,7 +43,7 @@ namespace App.Channels {
         target = ToFolder;
         IConnection connection;
         connection = (IConnection)context.Get("connection");
-        connection.DemandPermission(ConnectionSetting.V, "DownloadAttachment");
+        connection.DemandPermission(ConnectionSetting.FileAccess, "DownloadAttachment");
       } else if (stream != null) {
         target = ToStream;
       } else {

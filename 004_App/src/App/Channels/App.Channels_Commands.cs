@@ -615,7 +615,7 @@ namespace App.Channels {
     			fileContent=ValueHelper.FromBase64(Context.GetValue("FileData"));
     		}
     		else if(!ValueHelper.IsNullOrEmpty(filePath)) {
-    			httpProcessor.DemandPermission(ConnectionSetting.V,"UploadAttachment");
+    			httpProcessor.DemandPermission(ConnectionSetting.FileAccess,"UploadAttachment");
     			fileContent=ReportFileWriter.ReadBytes(Context,filePath,2);
     			if(ValueHelper.IsNullOrEmpty(fileName)) {
 					try {

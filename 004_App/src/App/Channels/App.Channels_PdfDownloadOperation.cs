@@ -54,7 +54,7 @@ namespace App.Channels {
         target = ToFolder;
         IConnection connection;
         connection = (IConnection)context.Get("connection");
-        connection.DemandPermission(ConnectionSetting.V, "DownloadPDF");
+        connection.DemandPermission(ConnectionSetting.FileAccess, "DownloadPDF");
       } else if (stream != null) {
         target = ToStream;
       } else {

@@ -8,7 +8,7 @@ namespace App.Channels {
       Request = context;
       ValueHelper.SetFaultPaths(Parameters, FaultPaths.FaultDetailPaths, FaultPaths.ErrorCodePaths);
       Connection = (IConnection)context.Get("connection");
-      Connection.DemandPermission(ConnectionSetting.c, "CreateReport");
+      Connection.DemandPermission(ConnectionSetting.Execute, "CreateReport");
       OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, Connection);
       string reportName = context.GetValue("ReportName");
       string reportDescription = context.GetValue("ReportDescription");
@@ -28,7 +28,7 @@ namespace App.Channels {
         if ((ValueHelper.IsNullOrEmpty(location))) {
           throw ErrorMessages.CreateError("Connection", "The connection property '{0}' must be specified.", new object[] { "Location" });
         }
-        Connection.DemandPermission(ConnectionSetting.V, Request.GetValue("OperationName"));
+        Connection.DemandPermission(ConnectionSetting.FileAccess, Request.GetValue("OperationName"));
         string folder = location;
         location = ValueHelper.CombinePath(location, reportName + ".rsd");
         if (!IsInsideFolder(folder, location)) {

@@ -575,14 +575,12 @@ namespace App.Channels {
     }
   }
 
-  /// <summary>The permissions the operations demand of the connection (IConnection.D) before doing something.</summary>
+  /// <summary>The permissions the operations demand of the connection (IConnection.DemandPermission) before doing something.</summary>
   internal sealed partial class ConnectionSetting {
     /// <summary>Running an operation that makes a schema or sends a request (e.g. "CreateReport").</summary>
     public static readonly ConnectionSetting Execute = new ConnectionSetting("Execute");
     /// <summary>Reading or writing a file on this machine.</summary>
     public static readonly ConnectionSetting FileAccess = new ConnectionSetting("FileAccess");
-    public static readonly ConnectionSetting c = Execute;
-    public static readonly ConnectionSetting V = FileAccess;
 
     private readonly string name;
     private ConnectionSetting(string name) { this.name = name; }
