@@ -84,7 +84,7 @@ namespace App.Channels
 						{
 							Parameters.Set("isDelete", "true");
 							isLineItemDelete = true;
-							context.RunWith(Cache.g(text), Parameters, this);
+							context.RunWith(Cache.Get(text), Parameters, this);
 							DataRecord dpf3 = context.CreateRecord();
 							dpf3.Set(Parameters.Get("entityname") + "id", Parameters.Get("id"));
 							dpf3.Set(lineKeyColumn, Parameters.Get(lineKeyColumn));
@@ -212,7 +212,7 @@ namespace App.Channels
 					Parameters.Set("Id", text8);
 				}
 				Parameters.Set("isDelete", "true");
-				context.RunWith(Cache.g(text), Parameters, this);
+				context.RunWith(Cache.Get(text), Parameters, this);
 				// One delete gives a single result row with one affected row and the deleted key.
 				// A line item result holds the parent id and the line key instead of id.
 				context.SetAttribute("@affectedrows", "1");
@@ -378,7 +378,7 @@ namespace App.Channels
 			}
 			Items.Clear();
 			MarkClientSecretSensitive();
-			context.RunInline(Cache.g(text), Parameters);
+			context.RunInline(Cache.Get(text), Parameters);
 		}
 
 		/// <summary>
@@ -686,7 +686,7 @@ namespace App.Channels
 			OAuthSettingsBuilder.ApplyConnectionSettings(Parameters, (IConnection)context.Get("connection"));
 			string text = context.GetValue("operationname");
 			Items.Clear();
-			context.RunInline(Cache.g(text), Parameters);
+			context.RunInline(Cache.Get(text), Parameters);
 		}
 
 		public string GetFormatName()
@@ -713,7 +713,7 @@ namespace App.Channels
 				}
 				Parameters.Set("isInsert", "true");
 				Items.Clear();
-				context.RunWith(Cache.g(operationName), Parameters, this);
+				context.RunWith(Cache.Get(operationName), Parameters, this);
 				ProcessCounts(false);
 				return;
 			}

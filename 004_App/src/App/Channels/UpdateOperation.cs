@@ -217,7 +217,7 @@ namespace App.Channels
 				// Results collected earlier are cleared so Items holds only this request's output.
 				Items.Clear();
 				Parameters.Set("isNormalUpdate", "true");
-				context.RunWith(QueryProcessorBase.Cache.g(operationName), Parameters, this);
+				context.RunWith(QueryProcessorBase.Cache.Get(operationName), Parameters, this);
 			}
 			// When LineKey is set, lines whose key is blank or not in lineIds are removed; the
 			// first item, at index 0, is always kept.

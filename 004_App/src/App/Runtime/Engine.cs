@@ -567,7 +567,7 @@ namespace App.Channels {
       translator.ExecuteStatement(Parser, Parameters, context, false);
       Parameters.Set("isInsert", "true");
       Items.Clear();
-      context.RunWith(Cache.g("qbippAddObject"), Parameters, this);
+      context.RunWith(Cache.Get("qbippAddObject"), Parameters, this);
       ProcessCounts(false);
     }
 

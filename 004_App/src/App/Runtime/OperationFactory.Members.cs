@@ -5,9 +5,5 @@ namespace App.Channels {
 		public IExecutable Get(string operationName) {
 			return ResolveOperation(operationName);
 		}
-
-		public IExecutable g(string operationName) {
-			return ResolveOperation(operationName);
-		}
 	}
 }
