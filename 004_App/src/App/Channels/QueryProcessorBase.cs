@@ -371,7 +371,7 @@ internal class QueryProcessorBase {
 			try{
 				TokenFetcher fetcher=new TokenFetcher(connection, this);
 				fetcher.Run();
-				ItemList<RateLimitException> errors=fetcher.Y();
+				ItemList<RateLimitException> errors=fetcher.GetErrors();
 				if (errors.Count() > 0) {
 					throw errors.Get(errors.Count() - 1);
 				}

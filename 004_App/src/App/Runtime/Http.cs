@@ -468,6 +468,6 @@ namespace App.Channels {
       return true;
     }
 
-    public ItemList<RateLimitException> Y() { return errors; }
+    public ItemList<RateLimitException> GetErrors() { return errors; }
   }
 }
