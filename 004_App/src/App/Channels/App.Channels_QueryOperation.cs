@@ -126,7 +126,7 @@ namespace App.Channels {
       if (ValueHelper.EqualsIgnoreCase(this.Context.GetValue("tablename"), "AttachableRefs")) {
         if (!reader.IsComplete() && reader.GetTotalCount() > 4096) {
           IPageProvider pageProvider = (IPageProvider)this.Context.Get("PageProvider");
-          pageProvider.AK(ValueHelper.ToInvariantString(ValueHelper.ToInt(this.Context.GetValue("page"), 0) + ValueHelper.ToInt(this.Context.GetValue("pagesize"), 0)));
+          pageProvider.SetNextStart(ValueHelper.ToInvariantString(ValueHelper.ToInt(this.Context.GetValue("page"), 0) + ValueHelper.ToInt(this.Context.GetValue("pagesize"), 0)));
         }
       }
     }

@@ -1027,7 +1027,7 @@ namespace App.Channels
 			if (!(complete || ((this.rowCount >= limit || nextStart >= limit) && limit >= 1 || maxResults < chunkSize)))
 			{
 				provider = (IPageProvider)context.Get("PageProvider");
-				provider.AK(ValueHelper.ToInvariantString(nextStart));
+				provider.SetNextStart(ValueHelper.ToInvariantString(nextStart));
 				complete = true;
 			}
 			target.CommitRow();

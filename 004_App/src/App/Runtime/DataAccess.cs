@@ -504,7 +504,7 @@ namespace App.Channels {
     public override void SetStartPage(int page) { startPage = page < 1 ? 1 : page; configured = true; }
     public override void SetLimit(int value) { }
     public void SetOrder(string order) { configured = true; }
-    public void AK(string token) { next = token; }
+    public void SetNextStart(string token) { next = token; }
 
     /// <summary>The first page's token when the operation handed its paging here, else null.</summary>
     public string StartToken() {

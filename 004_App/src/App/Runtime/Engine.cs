@@ -394,10 +394,10 @@ namespace App.Channels {
     public IEnumerator GetEnumerator() { return items.GetEnumerator(); }
   }
 
-  /// <summary>What a paging operation hands on: the next start position (AK) and that it pages in order.</summary>
+  /// <summary>What a paging operation hands on: the next start position (SetNextStart) and that it pages in order.</summary>
   internal partial interface IPageProvider {
     /// <summary>Asks for the page starting at this position next.</summary>
-    void AK(string nextStart);
+    void SetNextStart(string nextStart);
     void SetOrder(string order);
   }
 
