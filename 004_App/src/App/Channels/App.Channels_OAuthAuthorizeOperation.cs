@@ -30,9 +30,9 @@ namespace App.Channels {
       string responseBody, contentType;
       try {
         if (authMode.Equals("APP")) {
-          UrlBuilder.Ax(oauth, context, true, 1);
+          UrlBuilder.Authorize(oauth, context, true, 1);
         } else {
-          UrlBuilder.Ax(oauth, context, true, 0);
+          UrlBuilder.Authorize(oauth, context, true, 0);
         }
       } catch (LoggingException) {
         responseBody = oauth.GetResponseBody();

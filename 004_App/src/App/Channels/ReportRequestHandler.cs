@@ -701,7 +701,7 @@ namespace App.Channels
 			else
 			{
 				QuickBooksOAuthContext authContext = new QuickBooksOAuthContext(context);
-				string url = UrlBuilder.h(authContext, context, true);
+				string url = UrlBuilder.BuildAuthorizationUrl(authContext, context, true);
 				context.SetAttribute("url", url);
 				context.CommitRow();
 			}

@@ -411,8 +411,8 @@ namespace App.Channels {
       return "Bearer " + auth.AccessToken;
     }
 
-    public static void Ax(AuthContextBase auth, OperationContext context, bool encode, int mode) { auth.SetContext(context); auth.Authorize(encode, mode); }
-    public static string h(AuthContextBase auth, OperationContext context, bool encode) { auth.SetContext(context); return auth.BuildAuthorizationUrl(encode); }
+    public static void Authorize(AuthContextBase auth, OperationContext context, bool encode, int mode) { auth.SetContext(context); auth.Authorize(encode, mode); }
+    public static string BuildAuthorizationUrl(AuthContextBase auth, OperationContext context, bool encode) { auth.SetContext(context); return auth.BuildAuthorizationUrl(encode); }
   }
 
   /// <summary>
