@@ -351,7 +351,7 @@ namespace App.Channels {
 		}
 
 		static EvaluationSource Typed(EvaluationSource s) {
-			return new EvaluationSource(s.Names, s.DataTypes, s.Rows.Select(r => r.Select((v, i) => ToTyped(v, i < s.DataTypes.Length ? s.DataTypes[i] : 16)).ToArray()));
+			return new EvaluationSource(s.Names, s.DataTypes, s.Rows.Select(r => r.Select((v, i) => ToTyped(v, i < s.DataTypes.Length ? s.DataTypes[i] : ColumnTypeResolver.STRING)).ToArray()));
 		}
 
 		/// <summary>The rows of the second table once each (chunked queries may return a row twice).</summary>
@@ -465,7 +465,7 @@ namespace App.Channels {
 						throw ErrorMessages.CreateError("500", "The column {0} can't be selected with COUNT.", new object[] { c.ToString() });
 					SqlExpression arg = f.GetParameters().Size() == 0 ? null : f.GetParameters().Get(0);
 					int count = arg == null || arg is SqlWildcardColumn ? rows.Count : rows.Count(r => Value(arg, r) != null);
-					add(f.GetAlias() ?? "COUNT", 11, r => count);
+					add(f.GetAlias() ?? "COUNT", ColumnTypeResolver.INT, r => count);
 				}
 				return new EvaluationResult(names.ToArray(), types.ToArray(), new List<object[]> { picks.Select(p => p(null)).ToArray() });
 			}
@@ -482,7 +482,7 @@ namespace App.Channels {
 					}
 				} else if (c is SqlGeneralColumn) {
 					KeyValuePair<int, int> at = Resolve((SqlGeneralColumn)c);
-					if (at.Value < 0) add(c.GetAlias() ?? c.GetName(), 16, r => null);
+					if (at.Value < 0) add(c.GetAlias() ?? c.GetName(), ColumnTypeResolver.STRING, r => null);
 					else add(c.GetAlias() ?? sources[at.Key].Names[at.Value], sources[at.Key].DataTypes[at.Value], r => r[at.Key] == null ? null : r[at.Key][at.Value]);
 				} else {
 					throw ErrorMessages.CreateError("500", "The column {0} can't be selected with other columns.", new object[] { c.ToString() });
@@ -497,14 +497,14 @@ namespace App.Channels {
 
 		internal static Type ClrType(int dataType) {
 			switch (dataType) {
-				case 3: return typeof(bool);
-				case 5: case 6: return typeof(DateTime);
-				case 7: case 21: return typeof(decimal);
-				case 8: return typeof(double);
-				case 15: return typeof(float);
-				case 10: return typeof(short);
-				case 11: return typeof(int);
-				case 12: return typeof(long);
+				case ColumnTypeResolver.BOOLEAN: return typeof(bool);
+				case ColumnTypeResolver.DATE: case ColumnTypeResolver.DATETIME: return typeof(DateTime);
+				case ColumnTypeResolver.DECIMAL: case 21: return typeof(decimal);
+				case ColumnTypeResolver.DOUBLE: return typeof(double);
+				case ColumnTypeResolver.FLOAT: return typeof(float);
+				case ColumnTypeResolver.SMALLINT: return typeof(short);
+				case ColumnTypeResolver.INT: return typeof(int);
+				case ColumnTypeResolver.LONG: return typeof(long);
 				default: return typeof(string);
 			}
 		}
@@ -518,7 +518,7 @@ namespace App.Channels {
 			if (type == typeof(string)) return s;
 			if (s.Trim().Length == 0) return null;
 			try {
-				if (type == typeof(DateTime)) { DateTime d = ToDate(s); return dataType == 5 ? d.Date : d; }
+				if (type == typeof(DateTime)) { DateTime d = ToDate(s); return dataType == ColumnTypeResolver.DATE ? d.Date : d; }
 				if (type == typeof(bool)) return ToBool(s);
 				return Convert.ChangeType(decimal.Parse(s, NumberStyles.Any, CultureInfo.InvariantCulture), type, CultureInfo.InvariantCulture);
 			} catch (Exception ex) when (ex is FormatException || ex is OverflowException) {
