@@ -365,7 +365,7 @@ namespace App.Channels
 
 		private int GetDataType(Bound left, Bound right)
 		{
-			int dataType = 16;
+			int dataType = ColumnTypeResolver.STRING;
 			bool flag = right.Kind == AttributeFormatter.BoundKind.NULL;
 			int result;
 			if (flag)
@@ -722,7 +722,7 @@ namespace App.Channels
 						}
 						else
 						{
-							if (lineItem.DataType == 3)
+							if (lineItem.DataType == ColumnTypeResolver.BOOLEAN)
 							{
 								record.SetAt("propertyvalue", lineItem.Value.ToLower(), index);
 							}
@@ -842,14 +842,14 @@ namespace App.Channels
 							}
 							string value = array[i].Get(name);
 							int dataType = childColumn.GetDataType();
-							bool flag4 = dataType == 5;
+							bool flag4 = dataType == ColumnTypeResolver.DATE;
 							if (flag4)
 							{
 								value = DateFormatter.Parse(value, false).Format("yyyy-MM-dd");
 							}
 							else
 							{
-								if (dataType == 6)
+								if (dataType == ColumnTypeResolver.DATETIME)
 								{
 									value = DateFormatter.Parse(value, false).Format("");
 								}
@@ -871,28 +871,28 @@ namespace App.Channels
 
 		private string FormatValue(string value, int dataType)
 		{
-			bool flag = dataType == 3;
+			bool flag = dataType == ColumnTypeResolver.BOOLEAN;
 			if (flag)
 			{
 				value = (ValueHelper.ToBool(value, false) ? "true" : "false");
 			}
 			else
 			{
-				bool flag2 = dataType == 7 || dataType == 8 || dataType == 11;
+				bool flag2 = dataType == ColumnTypeResolver.DECIMAL || dataType == ColumnTypeResolver.DOUBLE || dataType == ColumnTypeResolver.INT;
 				if (flag2)
 				{
 					value = "'" + (value ?? "").Replace("\\", "\\\\").Replace("'", "\\'") + "'";
 				}
 				else
 				{
-					if (dataType == 5)
+					if (dataType == ColumnTypeResolver.DATE)
 					{
 						DateFormatter date = DateFormatter.ParseDate(value, false, true);
 						value = "'" + date.Format("yyyy-MM-dd") + "'";
 					}
 					else
 					{
-						bool flag4 = dataType == 6;
+						bool flag4 = dataType == ColumnTypeResolver.DATETIME;
 						if (flag4)
 						{
 							string format = "yyyy-MM-dd'T'HH:mm:ss";
