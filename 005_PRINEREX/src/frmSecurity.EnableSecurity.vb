@@ -96,7 +96,7 @@ Partial Public Class frmSecurity
 3308:                   cmdGetGroupNumberBRD.Connection = cnnhomebrd
 3310:                   cmdGetGroupNumberBRD.CommandText = "Select Max(fldgroupnumber) from tbldisablefeature"
                         Dim objMaxGroup As Object = cmdGetGroupNumberBRD.ExecuteScalar
-3312:                   Dim lngGroupNumber As Long = If(IsDBNull(objMaxGroup), 0, objMaxGroup)
+3312:                   Dim lngGroupNumber As Long = If(IsDBNull(objMaxGroup), 0, CLng(objMaxGroup))
 3314:                   cmdturnonsecurityBRD.CommandText = "Insert into tbldisablefeature (fldgroupname, fldgroupnumber) VALUES ('Users', " & lngGroupNumber + 1 & ")"
 3316:                   cmdturnonsecurityBRD.ExecuteNonQuery()
 3318:
@@ -292,7 +292,7 @@ Partial Public Class frmSecurity
 3556:                       cmdGetGroupNumber.CommandText = "Select Max(fldgroupnumber) from tbldisablefeature"
 3558:                       cmdGetGroupNumber.Connection = cnnhome
                             Dim objMaxGroup As Object = cmdGetGroupNumber.ExecuteScalar
-3560:                       Dim lngGroupNumber As Long = If(IsDBNull(objMaxGroup), 0, objMaxGroup)
+3560:                       Dim lngGroupNumber As Long = If(IsDBNull(objMaxGroup), 0, CLng(objMaxGroup))
 3562:                       cmdturnonsecurity.CommandText = "Insert into tbldisablefeature (fldgroupname, fldgroupnumber) VALUES ('Users'," & lngGroupNumber + 1 & ")"
 3564:                       cmdturnonsecurity.ExecuteNonQuery()
 3566:

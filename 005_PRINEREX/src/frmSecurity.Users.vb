@@ -308,11 +308,7 @@ Partial Public Class frmSecurity
                 ' The new group number is one past the highest, e.g. a maximum of 4 gives 5. On an
                 ' empty table Max returns NULL, which is taken as 0 so the first group gets 1.
                 Dim objMaxGroup As Object = cmdGetGroupNumber.ExecuteScalar
-                If objMaxGroup Is Nothing OrElse IsDBNull(objMaxGroup) Then
-                    lngGroupNumber = 0
-                Else
-                    lngGroupNumber = CType(objMaxGroup, Long)
-                End If
+                lngGroupNumber = If(IsDBNull(objMaxGroup), 0, CLng(objMaxGroup))
 
                 cmdturnonsecurity.CommandText = "Insert into tbldisablefeature (fldgroupname, fldgroupnumber) VALUES ('Users'," & lngGroupNumber + 1 & ")"
                 cmdturnonsecurity.ExecuteNonQuery()
