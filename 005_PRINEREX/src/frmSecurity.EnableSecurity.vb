@@ -112,7 +112,7 @@ Partial Public Class frmSecurity
                             ' no fldAdministrator value.
                             Dim AdminUser As String
 3326:                       AdminUser = Environment.UserName
-3328:                       cmdturnonsecurityBRD.CommandText = "Insert into ztblppSampleData (fldUser, fldPassword, fldRole, fldGroup) VALUES ('" & AdminUser.Replace("'", "''") & "', '" & "Ced4502jEw" & "', '" & "Admin" & "', '" & "1" & "')"
+3328:                       cmdturnonsecurityBRD.CommandText = "Insert into ztblppSampleData (fldUser, fldPassword, fldRole, fldGroup) VALUES ('" & AdminUser.Replace("'", "''") & "', '" & Guid.NewGuid().ToString("N") & "', '" & "Admin" & "', '" & "1" & "')"
 3330:                       cmdturnonsecurityBRD.ExecuteNonQuery()
 3332:
                         End If
@@ -307,7 +307,7 @@ Partial Public Class frmSecurity
                                 ' lookup above.
                                 Dim AdminUser As String
 3574:                           AdminUser = Environment.UserName
-3576:                           cmdturnonsecurity.CommandText = "Insert into ztblppSampleData (fldUser, fldPassword, fldRole, fldGroup, fldAdministrator) VALUES ('" & AdminUser.Replace("'", "''") & "', '" & "Ced4502jEw" & "', '" & "Admin" & "', '" & "1" & "', 1)"
+3576:                           cmdturnonsecurity.CommandText = "Insert into ztblppSampleData (fldUser, fldPassword, fldRole, fldGroup, fldAdministrator) VALUES ('" & AdminUser.Replace("'", "''") & "', '" & Guid.NewGuid().ToString("N") & "', '" & "Admin" & "', '" & "1" & "', 1)"
 3578:                           cmdturnonsecurity.ExecuteNonQuery()
 3580:
                             End If

@@ -325,7 +325,10 @@ Partial Public Class frmSecurity
             cmdturnonsecurity.Parameters.AddWithValue("@fldUser", Environment.UserName)
 
             If cmdturnonsecurity.ExecuteScalar() Is Nothing Then
-                cmdturnonsecurity.CommandText = "Insert into ztblppSampleData (fldUser, fldPassword, fldRole, fldGroup, fldAdministrator) VALUES (@fldUser, 'password', 'Admin', '1', 1)"
+                cmdturnonsecurity.CommandText = "Insert into ztblppSampleData (fldUser, fldPassword, fldRole, fldGroup, fldAdministrator) VALUES (@fldUser, @fldPassword, 'Admin', '1', 1)"
+                ' Integrated mode signs this user in by the Windows name, so the password is a
+                ' random one that nobody knows until an administrator sets it.
+                cmdturnonsecurity.Parameters.AddWithValue("@fldPassword", Guid.NewGuid().ToString("N"))
                 cmdturnonsecurity.ExecuteNonQuery()
 
             End If

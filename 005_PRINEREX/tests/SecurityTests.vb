@@ -124,4 +124,19 @@ Public Class SecurityTests
             Assert.Contains("You do not have security enabled for this account.", Ui.Messages)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub IntegratedModeGivesTheWindowsUserAnAdminAccountWithoutAKnownPassword()
+        Dim settings = "fldRequireDesktopLogin, fldDisableRecordDeletions, fldAllowDomainIDandPassword, fldPers2bool26, fldPers2Text49"
+        Dim saved = settings.Split(","c).Select(Function(column) db.Scalar("SELECT " & column & " FROM tblPersistent2")).ToArray()
+        Using p = Host.Start(db)
+            Ui.Run(Sub() Call New Global.PRINEREX.frmSecurity().CmdAddCurrentUserAsAdminIntegratedQBO())
+            Ui.AssertNoError()
+        End Using
+        Dim password = CStr(db.Scalar("SELECT fldPassword FROM ztblPPSampleData WHERE fldUser = @p0 AND fldRole = 'Admin'", Environment.UserName))
+        db.Execute("DELETE FROM ztblPPSampleData WHERE fldUser = @p0", Environment.UserName)
+        db.Execute("UPDATE tblPersistent2 SET fldRequireDesktopLogin = @p0, fldDisableRecordDeletions = @p1, fldAllowDomainIDandPassword = @p2, fldPers2bool26 = @p3, fldPers2Text49 = @p4", saved)
+        Assert.False(String.IsNullOrEmpty(password))
+        Assert.NotEqual("password", password)
+    End Sub
 End Class
