@@ -79,6 +79,20 @@ namespace IxraRa.Tests
 		}
 
 		[Fact]
+		public void EditingACopiedLineLeavesTheOriginal()
+		{
+			IxraRa.ZenviRio.InvoiceItem line = new IxraRa.ZenviRio.InvoiceItem();
+			line.Description = "freight";
+			line.Amount = "10.00";
+			IxraRa.ZenviRio.InvoiceItem copy = (IxraRa.ZenviRio.InvoiceItem)line.Clone();
+			copy.Description = "handling";
+			copy.Amount = "12.50";
+			Assert.Equal("freight", line.Description);
+			Assert.Equal("10.00", line.Amount);
+			Assert.Equal("handling", copy.Description);
+		}
+
+		[Fact]
 		public void WithoutTheRequestProcessorTheConnectionFails()
 		{
 			// A session with the older request processor, which no program here provides.
