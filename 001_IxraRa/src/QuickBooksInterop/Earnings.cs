@@ -23,7 +23,13 @@ namespace QuickBooksInterop
 		}
 		public object Clone()
 		{
-			return this.MemberwiseClone();
+			// The copy gets its own fields and Children, filled from this line's values, so editing it
+			// leaves this line unchanged.
+			Earnings copy = (Earnings)this.MemberwiseClone();
+			copy.OnInitialize();
+			copy.AddItem(this.GetValue());
+			for (int i = 0; i < ChildCount; i++) copy.Children[i].SetAssignEvenIfUsed(Children[i].IsSet);
+			return copy;
 		}
 		public override  string GetElementName()
 		{
