@@ -579,8 +579,8 @@ public override void jA( CRP context, EL error ) {
         tableOpen = true;
     }
     output.AR( "<tr><td>Error Code</td><td>Error Description</td></tr>" + "\n" );
-    output.AR( "<tr><td>" + Cad.G( error.k(  ) ) + "</td>" );
-    output.AR( "<td>" + Cad.G( message ) + "</td></tr>" );
+    output.AR( "<tr><td>" + System.Net.WebUtility.HtmlEncode( Cad.G( error.k(  ) ) ) + "</td>" );
+    output.AR( "<td>" + System.Net.WebUtility.HtmlEncode( Cad.G( message ) ) + "</td></tr>" );
     f( context );
 }
 
