@@ -4,6 +4,7 @@ internal class ChangeDataHandler : QueryProcessorBase, IExecutable, IBatchContex
 	private string nextPage;
 	public virtual void Execute(OperationContext rs) {
 		Initialize(rs);
+		queriedEntity=EntityName;
 		Parameters.Set("EntityName", EntityName);
 		isLineItem=ValueHelper.EqualsIgnoreCase(Parameters.Get("objecttype"), "IPPLineItem");
 		SetLookBackTime();
