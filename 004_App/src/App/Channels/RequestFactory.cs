@@ -160,7 +160,14 @@ internal sealed class RequestFactory
         }
         return records;
     }
-    public static void AddRecord(DataRecord record, int index) { records.Put(index, record); }
+    public static void AddRecord(DataRecord record, int index)
+    {
+        DataRecord[] old = GetRecords(index);
+        DataRecord[] added = new DataRecord[old.Length + 1];
+        old.CopyTo(added, 0);
+        added[old.Length] = record;
+        availableRecords.Put(index, added);
+    }
     public static bool SharedFlag = false;
     public static string SharedText1 = "";
     public static string SharedText2 = "";
