@@ -23,13 +23,13 @@ internal class ColumnMap {
 		}
 		
 		ColumnNames=new string[queryColumns.Size()];
-		ColumnInfos=new CData.Sql.ColumnInfo[outputColumns.Size()];
-		LowerNames=new string[outputColumns.Size()];
-		ColumnIndexes=new int[outputColumns.Size()];
+		ColumnInfos=new CData.Sql.ColumnInfo[queryColumns.Size()];
+		LowerNames=new string[queryColumns.Size()];
+		ColumnIndexes=new int[queryColumns.Size()];
 		for (int i=0; i < queryColumns.Size(); i++) {
 			ColumnNames[i]=queryColumns.Get(i).GetColumnName();
 			ColumnIndexes[i]=nativeTable.GetOrdinal(ColumnNames[i].ToLower());
-			LowerNames[i]=outputColumns.Get(i).GetColumnName().ToLower();
+			LowerNames[i]=(i < outputColumns.Size() ? outputColumns.Get(i) : queryColumns.Get(i)).GetColumnName().ToLower();
 			if (tableDef != null) {
 				ColumnInfos[i]=tableDef.GetColumn(StripIndex(LowerNames[i]));
 			}
