@@ -46,6 +46,7 @@ public void Seek(long count, SeekMode from) {
 				Source.Seek(count, System.IO.SeekOrigin.End);
 				break;
 		}
+		Position = Source.Position;
 	}else{
 		throw new System.IO.IOException("Seek/reset is not supported.");
 	}
