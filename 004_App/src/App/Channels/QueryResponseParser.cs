@@ -99,7 +99,10 @@ namespace App.Channels
       if (!skip) {
         hideLineTotals = ValueHelper.ToBool(base.Context.GetValue("hidelinetotals"), false);
       }
-      collectionIdName = base.Context.GetValue("collectionidname");
+      skip = ValueHelper.IsNullOrEmpty(base.Context.GetValue("collectionidname"));
+      if (!skip) {
+        collectionIdName = base.Context.GetValue("collectionidname");
+      }
     }
     
     public void StartParsing(String root, String row) {
