@@ -102,19 +102,20 @@ namespace rno220L
                     continue;
                 }
                 
+                string text = Q().EB(false).Ns(value.Ij());
+                
+                // Text that formats to null adds neither a literal nor a separator.
+                if (text == null) 
+                {
+                    continue;
+                }
+                
                 if (hasValues) 
                 {
                     sql.AR(", ");
                 }
                 
-                string text = Q().EB(false).Ns(value.Ij());
-                
-                // Text that formats to null adds no literal, but a separator has already been
-                // written before it.
-                if (text != null) 
-                {
-                    sql.AR("'").AR(text.Replace("'", "''")).AR("'");
-                }
+                sql.AR("'").AR(text.Replace("'", "''")).AR("'");
                 
                 hasValues = true;
             }
