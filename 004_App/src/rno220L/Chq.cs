@@ -167,8 +167,9 @@ namespace rno220L
         }
         
         /// <summary>
-        /// Maps the hash of a row's key values to the group of rows with those values. Groups are
-        /// looked up by hash alone, so two different key tuples with equal hashes share one group.
+        /// Maps the hash of a row's key values to the group of rows with those values. A hash already
+        /// taken by a group with other key values moves on to the next free hash, so two different
+        /// key tuples with equal hashes keep their own groups.
         /// </summary>
         private sealed class KeyIndex : CYK<int, CEq>, Chj
         {
@@ -356,12 +357,38 @@ namespace rno220L
             }
             
             /// <summary>
+            /// Whether two groups hold the same key values, compared value by value.
+            /// </summary>
+            private bool SameKeys(CEq group, CEq other) 
+            {
+                if (group.Count != other.Count) 
+                {
+                    return false;
+                }
+                
+                for (int position = 0; position < group.Count; position++) 
+                {
+                    if (group.jh(position).sV(other.jh(position), keyMap.M()) != 0) 
+                    {
+                        return false;
+                    }
+                }
+                
+                return true;
+            }
+            
+            /// <summary>
             /// Files the row under the group for its key values, creating the group on first sight.
             /// </summary>
             public void ET(CFj row) 
             {
                 CEq group = GetKeyValues(row);
                 int hash = group.GetHashCode();
+                
+                while (ContainsKey(hash) && !SameKeys(w(hash), group)) 
+                {
+                    hash++;
+                }
                 
                 if (!ContainsKey(hash)) 
                 {
@@ -389,6 +416,11 @@ namespace rno220L
                 
                 CEq group = GetBoundaryValues(row);
                 int hash = group.GetHashCode();
+                
+                while (ContainsKey(hash) && !SameKeys(w(hash), group)) 
+                {
+                    hash++;
+                }
                 
                 if (ContainsKey(hash)) 
                 {
