@@ -68,7 +68,7 @@ namespace rno220L {
             }
 
             sbQueryString.Append("SEQUENCE#, ");
-            sbQueryString.Append("TO_UTC_TIMESTAMP_TZ(TO_CHAR(COMMIT_TIMESTAMP,'yyyy-mm-dd\"T\"HH:MI:SS')) AS _cdatasync_start").Append(", ");
+            sbQueryString.Append("TO_UTC_TIMESTAMP_TZ(TO_CHAR(COMMIT_TIMESTAMP,'yyyy-mm-dd\"T\"HH24:MI:SS')) AS _cdatasync_start").Append(", ");
 
             for (int i = 0; i < columns.Size(); i++)
             {
