@@ -23,13 +23,7 @@ namespace QuickBooksInterop
 		}
 		public object Clone()
 		{
-			// The copy gets its own fields and Children, filled from this line's values, so editing it
-			// leaves this line unchanged.
-			Earnings copy = (Earnings)this.MemberwiseClone();
-			copy.OnInitialize();
-			copy.AddItem(this.GetValue());
-			for (int i = 0; i < ChildCount; i++) copy.Children[i].SetAssignEvenIfUsed(Children[i].IsSet);
-			return copy;
+			return CopyWithOwnFields();
 		}
 		public override  string GetElementName()
 		{

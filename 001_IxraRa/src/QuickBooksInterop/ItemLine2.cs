@@ -29,13 +29,7 @@ AddItem(value);
 FallbackValue = value;
 }
 public object Clone() {
-// The copy gets its own fields and Children, filled from this line's values, so editing it
-// leaves this line unchanged.
-ItemLine2 copy = (ItemLine2)this.MemberwiseClone();
-copy.OnInitialize();
-copy.AddItem(this.GetValue());
-for (int i = 0; i < ChildCount; i++) copy.Children[i].SetAssignEvenIfUsed(Children[i].IsSet);
-return copy;
+return CopyWithOwnFields();
 }
 protected internal override void OnInitialize() {
 #region Component Initalization

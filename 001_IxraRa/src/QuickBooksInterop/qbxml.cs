@@ -1893,6 +1893,17 @@ namespace QuickBooksInterop
             return this.baseTagName;
         }
 
+        // A copy with its own fields and Children, filled from this line's values, so editing it
+        // leaves this line unchanged.
+        protected internal object CopyWithOwnFields()
+        {
+            AddModAggregate copy = (AddModAggregate)this.MemberwiseClone();
+            copy.OnInitialize();
+            copy.AddItem(this.GetValue());
+            for (int i = 0; i < ChildCount; i++) copy.Children[i].SetAssignEvenIfUsed(Children[i].IsSet);
+            return copy;
+        }
+
         public virtual string GetElementName()
         {
             return this.elementName;
