@@ -183,7 +183,6 @@ internal sealed class RequestFactory
     private static AttributeTable registry = new AttributeTable();
     private static IRowValues providers = new IRowValues();
     private static IRowValues availableRecords = new IRowValues();
-    private static IRowValues records = new IRowValues();
 }
 internal sealed class AttributeItem
 {
