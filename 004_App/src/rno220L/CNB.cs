@@ -15,7 +15,7 @@ namespace rno220L {
 		private IResultSet			bottomResults;
 		private SqlQueryStatement	topQuery;
 		private SqlQueryStatement	bottomQuery;
-		private HashSet<int>		seenRows;
+		private Dictionary<int, CFj>	seenRows;
 		private ColumnInfo[]		topMetadata;
 		private ColumnInfo[]		bottomMetadata;
 		private bool				bottomPositioned = false;
@@ -42,7 +42,7 @@ namespace rno220L {
 			// Only plain UNION gets a seen-row set for removing duplicates. Any other accepted
 			// union type streams every row from both sides.
 			if (unionType == UnionType.UNION) {
-				seenRows = new HashSet<int>();
+				seenRows = new Dictionary<int, CFj>();
 			}
 
 			if (statement is CNC) {
@@ -323,11 +323,29 @@ namespace rno220L {
 				}
 
 				hash = HashRow(found);
+				// A hash already taken by a row with other values moves on to the next one, so two
+				// distinct rows with equal hashes are both kept.
+				while (seenRows.ContainsKey(hash) && !SameValues(seenRows[hash], found)) {
+					hash++;
+				}
 			}
-			while (seenRows.Contains(hash));
+			while (seenRows.ContainsKey(hash));
 
-			seenRows.Add(hash);
+			seenRows.Add(hash, found.pE());
 			return found;
+		}
+
+		/// <summary>
+		/// Whether two rows hold the same values, compared value by value.
+		/// </summary>
+		private bool SameValues(CFj row, CFj other) {
+			for (int i = 0; i < topMetadata.Length; i++) {
+				if (row.jh(i).sV(other.jh(i), queryContext.pR()) != 0) {
+					return false;
+				}
+			}
+
+			return true;
 		}
 
 		private object ConvertValue(int index, object value) {
