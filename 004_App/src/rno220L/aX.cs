@@ -506,7 +506,7 @@ namespace rno220L {
                 QueryParameterCollection parms = new QueryParameterCollection();
                 parms.Add(new QueryParameter("@1", scn));
 
-                string sqlQuery = "SELECT MIN(FIRST_CHANGE#) FROM V$ARCHIVED_LOG WHERE STATUS = 'A' and NEXT_CHANGE# > ? order by SEQUENCE#";
+                string sqlQuery = "SELECT MIN(FIRST_CHANGE#) FROM V$ARCHIVED_LOG WHERE STATUS = 'A' and NEXT_CHANGE# > ?";
                 statement = connection.CreateStatement(new SQLQuery(SqlParser.Parse(sqlQuery)));
                 resultSet = connection.ExecuteQuery(statement, parms, 0);
                 if (resultSet.Next())
