@@ -195,7 +195,6 @@ namespace rno220L {
 				this.b.gn("isDelete", "true");
 				a.WE(uuZ.l.f(d), this.b, this);
 				a.jm("@affectedrows", "1");
-				a.AO();
 				flag = hi.MH(d, "qbippUpdateObject");
 				if (flag) {
 					a.jm(this.b.Al("entityname") + "id", this.b.Al("id"));
