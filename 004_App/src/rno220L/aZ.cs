@@ -72,7 +72,7 @@ namespace rno220L {
 
             for (int i = 0; i < columns.Size(); i++)
             {
-                string columnName = columns.Get(i).GetColumnName();
+                string columnName = columns.Get(i).GetColumnName().ToUpper();
                 ColumnInfo info = G(columnInfoRS, columnName);
                 string literalColumnName = columnName.Replace("'", "''");
 
