@@ -726,17 +726,17 @@ namespace App.Channels
           String tag = node.Name;
           skip = ValueHelper.IsNullOrEmpty(node.Type);
           if (!skip) {
-            tag = tag + " name=\"" + node.Type + "\"";
+            tag = tag + " name=\"" + ValueHelper.EscapeXml(node.Type) + "\"";
           }
           skip = ValueHelper.IsNullOrEmpty(node.Path);
           if (!skip) {
-            tag = tag + " type=\"" + node.Path + "\"";
+            tag = tag + " type=\"" + ValueHelper.EscapeXml(node.Path) + "\"";
           }
           builder.Append(indent + "<" + tag + ">");
         }
         skip = ValueHelper.IsNullOrEmpty(node.Value);
         if (!skip) {
-          builder.Append(node.Value);
+          builder.Append(ValueHelper.EscapeXml(node.Value));
         }
         else {
           String inner = this.SerializeNodes(node.ChildNodes, indent + "  ");
