@@ -20,6 +20,7 @@ namespace rno220L {
 
     public virtual void sj(CwN context) {
       P(context);
+      entityName = base.G;
 
       b.gn("EntityName", base.G);
 
