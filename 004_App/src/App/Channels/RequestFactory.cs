@@ -206,6 +206,7 @@ internal sealed class AttributeItem
                 IRowValues values = new IRowValues((ICollection)(IRowValues)source.attributes.Get(name));
                 copy.ReplaceAttrValues(name, values);
             }
+            if (source.prefixes != null) { foreach (object prefix in source.prefixes) { copy.GetPrefixes().Add(prefix); } }
         }
         return copy;
     }
@@ -503,6 +504,7 @@ internal sealed class IndexedRsbItem
         {
             copyValues.Set(source.values.ItemAt(i), i);
         }
+        if (source.prefixes != null) { foreach (object prefix in source.prefixes) { copy.prefixes.Add(prefix); } }
         return copy;
     }
     //copies the attributes of another item
