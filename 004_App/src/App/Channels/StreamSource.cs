@@ -23,13 +23,13 @@ public bool CanWrite() {
 
 public bool HasLength() {
 	bool returnVar;
-	returnVar = true;
+	returnVar = Source.CanSeek;
 	return returnVar;
 }
 
 public bool CanReset() {
 	bool returnVar;
-	returnVar = true;
+	returnVar = Source.CanSeek;
 	return returnVar;
 }
 
