@@ -216,7 +216,6 @@ namespace App.Channels
 				// One delete gives a single result row with one affected row and the deleted key.
 				// A line item result holds the parent id and the line key instead of id.
 				context.SetAttribute("@affectedrows", "1");
-				context.CommitRow();
 				if (ValueHelper.EqualsIgnoreCase(text, "qbippUpdateObject"))
 				{
 					context.SetAttribute(Parameters.Get("entityname") + "id", Parameters.Get("id"));
