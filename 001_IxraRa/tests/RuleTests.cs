@@ -1,3 +1,5 @@
+using System;
+using System.Security.Cryptography.X509Certificates;
 using System.Xml.Linq;
 using QuickBooksInterop;
 using Xunit;
@@ -99,6 +101,35 @@ namespace IxraRa.Tests
 			CheckTransaction check = new CheckTransaction(null, new object());
 			check.SetQbXmlVersion("2.0");
 			Assert.Throws<QbStatusException>(() => check.Connect());
+		}
+
+		/// <summary>A self-signed certificate for localhost (its public part).</summary>
+		private const string LocalhostCertificate = "MIIBfzCCASWgAwIBAgIURfLszBUr77pxqmiL0pGcFXU6sWUwCgYIKoZIzj0EAwIwFDESMBAGA1UEAwwJbG9jYWxob3N0MCAXDTI2MTIxNzEzMjcxMVoYDzIxMjYxMTIzMTMyNzExWjAUMRIwEAYDVQQDDAlsb2NhbGhvc3QwWTATBgcqhkjOPQIBBggqhkjOPQMBBwNCAASVbNe81V0avLHk+vdQ+yj4EWXLxEEn205B1oWb+MJuee9ibmvQDKBTHj+ciKIG2LWXIHYXPM4h6/48K2WqBfKHo1MwUTAdBgNVHQ4EFgQUCb1lnftTASdO5jyGRLjsG0K52wIwHwYDVR0jBBgwFoAUCb1lnftTASdO5jyGRLjsG0K52wIwDwYDVR0TAQH/BAUwAwEB/zAKBggqhkjOPQQDAgNIADBFAiEAtF+wx/dbffK8FYBslXSan4+blZDJAqWM5wbr8m0cHzACIC5NPmPy3JlgovyfzkkxS59IjpPe71o+ufLlxfAzsW/L";
+
+		[Fact]
+		public void ConnectorServerUsesSslOnlyWhenEnabled()
+		{
+			using (CompanyFile file = new CompanyFile(Check("C-1", "1")))
+			{
+				QuickBooksServer server = new QuickBooksServer(null, new object());
+				server.SetLocalHost("127.0.0.1");
+				server.SetLocalPort(0);
+				server.AddConnection("clerk", "secret", file.ConnectionString, 0);
+				server.SetSSLCert(new CertificateData(new X509Certificate2(Convert.FromBase64String(LocalhostCertificate))));
+				server.SetListening(true);
+				try
+				{
+					CheckTransaction check = new CheckTransaction(null, new object());
+					check.SetConnectionString("URL=\"http://127.0.0.1:" + server.GetLocalPort() + "\" User=\"clerk\" Password=\"secret\"");
+					check.SetQbXmlVersion("13.0");
+					server.SetSSLEnabled(true);                                // EnableSSL = True: a plain request is refused
+					Assert.ThrowsAny<EngineException>(() => check.GetById("C-1"));
+					server.SetSSLEnabled(false);                               // EnableSSL = False: it is answered
+					check.GetById("C-1");
+					Assert.Equal("1.00", check.ExportOverWeb());
+				}
+				finally { server.SetListening(false); }
+			}
 		}
 	}
 }

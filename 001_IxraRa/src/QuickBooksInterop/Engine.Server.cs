@@ -201,7 +201,8 @@ namespace QuickBooksInterop
 		{
 			try
 			{
-				if (sslCert != null && sslCert.Certificate != null)
+				// Server state 1 is the SSL mode that QuickBooksServer.SetSSLEnabled switches on.
+				if (serverState == 1 && sslCert != null && sslCert.Certificate != null)
 				{
 					System.Net.Security.SslStream ssl = new System.Net.Security.SslStream(c.Stream, false);
 					ssl.AuthenticateAsServer(sslCert.Certificate, sslAuthenticateClients, System.Security.Authentication.SslProtocols.Tls12, false);

@@ -54,9 +54,9 @@ namespace QuickBooksInterop {
 		public int GetConnectionCount() {
 			return ConnectionCount();
 		}
-		/// <summary>Returns true if the server state is ready.</summary>
-		/// <value>Returns true if the server state is ready.</value>
-		public bool IsReady() {
+		/// <summary>Returns true if the server accepts connections in SSL mode.</summary>
+		/// <value>Returns true if the server accepts connections in SSL mode.</value>
+		public bool IsSSLEnabled() {
 			return (GetServerState() == 1 ? true : false);
 		}
 		/// <summary>Gets the allowed clients.</summary>
@@ -97,9 +97,9 @@ namespace QuickBooksInterop {
 				throw new EngineException(105, "Invalid timeout. All connections must be synchronous.");
 			base.SetConnectionTimeout(newValue);
 		}
-		/// <summary>Sets the persistent connection setting.</summary>
-		/// <value>Set to true to enable the persistent connection.</value>
-		public void SetPersistentConnection(bool newValue) {
+		/// <summary>Sets the SSL mode of the connections the server accepts.</summary>
+		/// <value>Set to true to accept connections in SSL mode.</value>
+		public void SetSSLEnabled(bool newValue) {
 			if (newValue) {
 				SetServerState(1);
 			} else {

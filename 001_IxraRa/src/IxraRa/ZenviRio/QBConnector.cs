@@ -1283,7 +1283,7 @@ namespace IxraRa.ZenviRio
             {
                 try
                 {
-                    return obj.IsReady();
+                    return obj.IsSSLEnabled();
                 }
                 catch (QuickBooksInterop.EngineException ex)
                 {
@@ -1294,7 +1294,7 @@ namespace IxraRa.ZenviRio
             {
                 try
                 {
-                    obj.SetPersistentConnection(value);
+                    obj.SetSSLEnabled(value);
                 }
                 catch (QuickBooksInterop.EngineException ex)
                 {
