@@ -95,6 +95,16 @@ namespace IxraRa.Tests
 		}
 
 		[Fact]
+		public void InvoiceKeepsEveryLinkedTransactionIdAdded()
+		{
+			Invoice2 invoice = new Invoice2(null, new object());
+			invoice.Config("LinkToTxnID=<LinkToTxnID>T-1</LinkToTxnID>");
+			invoice.Config("LinkToTxnID=<LinkToTxnID>T-2</LinkToTxnID>");
+			Assert.Equal("2", invoice.Config("LinkToTxnIdCount"));
+			Assert.Equal("<LinkToTxnID>T-1</LinkToTxnID><LinkToTxnID>T-2</LinkToTxnID>", invoice.Config("LinkToTxnID"));
+		}
+
+		[Fact]
 		public void WithoutTheRequestProcessorTheConnectionFails()
 		{
 			// A session with the older request processor, which no program here provides.

@@ -342,7 +342,8 @@ namespace QuickBooksInterop
 
 		public override void CreateItem(string val)
 		{
-			this.Items = new ItemList();
+			if (this.Items == null)
+				this.Items = new ItemList();
 			StringField linkto = new StringField(IsAssembly(), "", "LinkToTxnID", "LinkToTxnID", GetLine3(), this.GetLine2(), GetDefaultValue()); 
 			string start = "<" + linkto.GetXmlName() + ">";
 			string finish = "</" + linkto.GetXmlName() + ">";
