@@ -311,6 +311,11 @@ Public Class frmAddEditRoles
                             aRow("fldGroupNumber") = 0
 
 184:
+                            ' The disable flags are NOT NULL: the new role starts with none set, as
+                            ' the table's default does.
+                            For Each col As DataColumn In dsrecordsbrd.Tables("table").Columns
+                                If Not col.AllowDBNull And Not col.AutoIncrement Then aRow(col) = False
+                            Next
 
                             dsrecordsbrd.Tables("table").Rows.Add(aRow)
 
@@ -328,6 +333,9 @@ Public Class frmAddEditRoles
                             aRow("fldGroupNumber") = 0
 
 194:
+                            For Each col As DataColumn In ds2.Tables("table").Columns
+                                If Not col.AllowDBNull And Not col.AutoIncrement Then aRow(col) = False
+                            Next
 
                             ds2.Tables("table").Rows.Add(aRow)
 
