@@ -306,9 +306,11 @@ Public Class frmAddEditRoles
                             aRow("fldGroupName") = txtRole.Text
 
 182:
-                            ' New roles on this path are stored with group number 0; only the
-                            ' other branch assigns the maximum plus one.
-                            aRow("fldGroupNumber") = 0
+                            ' A new role takes the next group number, as in the other branch (1 in an
+                            ' empty table).
+                            cmdGetMaxGroupNumberBRD.Connection = cnnhomebrd
+                            cmdGetMaxGroupNumberBRD.CommandText = "Select Max(fldgroupnumber) as maxgroupnumber from tbldisablefeature"
+                            aRow("fldGroupNumber") = Val(cmdGetMaxGroupNumberBRD.ExecuteScalar & "") + 1
 
 184:
                             ' The disable flags are NOT NULL: the new role starts with none set, as
@@ -330,7 +332,9 @@ Public Class frmAddEditRoles
                             aRow("fldGroupName") = txtRole.Text
 
 192:
-                            aRow("fldGroupNumber") = 0
+                            cmdGetMaxGroupNumber.Connection = cnnhome
+                            cmdGetMaxGroupNumber.CommandText = "Select Max(fldgroupnumber) as maxgroupnumber from tbldisablefeature"
+                            aRow("fldGroupNumber") = Val(cmdGetMaxGroupNumber.ExecuteScalar & "") + 1
 
 194:
                             For Each col As DataColumn In ds2.Tables("table").Columns

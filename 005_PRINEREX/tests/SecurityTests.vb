@@ -78,6 +78,23 @@ Public Class SecurityTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SecurityRolesReportAddsEachNewRoleUnderItsOwnGroupNumber()
+        Using p = Host.Start(db)
+            Ui.Run(Sub() p.RunReport("Security - Roles"))
+            For Each role In {"Tellers", "Auditors"}
+                Ui.OnShown("frmAddEditRoles", Sub(f)
+                                                  Member(f, "txtRole").Text = role
+                                                  Press(Member(f, "cmdSave"))
+                                              End Sub)
+                Ui.Run(Sub() Invoke(p.Reports, "btnAddNew_Click", Nothing, EventArgs.Empty))
+            Next
+            Ui.AssertNoError()
+            Assert.Equal(2, db.Count("SELECT COUNT(*) FROM tblDisableFeature WHERE fldGroupName IN ('Tellers', 'Auditors')"))
+            Assert.Equal(db.Count("SELECT COUNT(*) FROM tblDisableFeature"), db.Count("SELECT COUNT(DISTINCT fldGroupNumber) FROM tblDisableFeature"))
+        End Using
+    End Sub
+
     Private Shared Sub ChangePassword(existing As String, newPassword As String, confirm As String)
         Ui.OnShown("frmChangePassword", Sub(f)
                                             Member(f, "txtTSExistingPWD").Text = existing
