@@ -78,9 +78,9 @@ Partial Public Class frmRecurring
                     Else
                         dtRecurringDate = dtTransDate.AddDays(intnumdays)
                     End If
-                Case 6 ' Friday always add 2
-                    ' For example, Friday plus 1 day lands on Monday (+3).
-                    dtRecurringDate = dtTransDate.AddDays(intnumdays + 2)
+                Case 6 ' Friday - add 2 from one day on
+                    ' For example, Friday plus 1 day lands on Monday (+3); the same day stays Friday.
+                    dtRecurringDate = dtTransDate.AddDays(intnumdays + If(intnumdays > 0, 2, 0))
 
                 Case Else
                     'do nothing

@@ -53,6 +53,16 @@ Public Class RecurringTests
     End Sub
 
     <Fact>
+    Public Sub SameDayFromAFridayIsThatFriday()
+        Dim d = Ui.Run(Function()
+                           Using f As New Global.PRINEREX.frmRecurring()
+                               Return CDate(f.CalcBusinessDays(0, #12/18/2026#))
+                           End Using
+                       End Function)
+        Assert.Equal(#12/18/2026#, d)
+    End Sub
+
+    <Fact>
     Public Sub RecurringGroup2ItemOfTheReportGridTakesTheGroup2AmountAndItsDayCount()
         db.Execute("INSERT INTO tblACHCEV (Description, ACH_Routing_ABA, ACH_Account, fldActive, Account4, fldInternalStatus, fldtaxformat, fldCEV_type, ACH_CheckingorSavings, ACH_PersonalorCorporate, fldRecurringAmount, fldCEVCurrency2, fldCEVCurrency3, fldCEVCurrency4, fldCEVCurrency5) " &
                    "VALUES ('Lawn Care', '021000021', '112233', 1, '2233', 0, 0, 3, '0', '22', 0, 99, 0, 0, 45.5)")
