@@ -53,6 +53,25 @@ Public Class RecurringTests
     End Sub
 
     <Fact>
+    Public Sub RecurringEntryWithoutCTXPrintingTakesNoCTXTextsFromTheRowBefore()
+        db.Execute("INSERT INTO tblACHCEV (Description, ACH_Routing_ABA, ACH_Account, fldActive, Account4, fldInternalStatus, fldtaxformat, fldCEV_type, ACH_CheckingorSavings, ACH_PersonalorCorporate, fldRecurringAmount, fldCTX_Print_4, fldCTX_Data_4, fldCTX_Data_5, fldCEVBool5, fldCEVText6, fldCEVText7) " &
+                   "VALUES ('Invoice Payer', '021000021', '334455', 1, '4455', 0, 0, 3, '0', '3', 120.5, 1, 'INV [AMOUNT]', 'yyMMdd', 1, 'REF6', 'REF7'), ('Plain Payee', '021000021', '667788', 1, '7788', 0, 0, 3, '0', '1', -80, 0, NULL, NULL, 0, NULL, NULL)")
+        Using p = Host.Start(db, ach:=True)
+            Ui.OnShown("frmRecurring", Sub(f)
+                                           Member(f, "cmbEffectiveDate").SelectedItem = "2 Days"
+                                           Host.SelectRows(Member(f, "ugRecurring"), "Description", "Invoice Payer")
+                                           Host.SelectRows(Member(f, "ugRecurring"), "Description", "Plain Payee")
+                                           Press(Member(f, "cmdCreateRecurringEntries"))
+                                           f.Close()
+                                       End Sub)
+            Ui.Run(Sub() p.Tool("Recurring"))
+            Ui.AssertNoError()
+            Assert.Equal("REF7REF6", CStr(db.Scalar("SELECT Text15 + Text16 FROM tblMasterBoth WHERE Description = 'Invoice Payer'")))
+            Assert.Equal(1, db.Count("SELECT COUNT(*) FROM tblMasterBoth WHERE Description = 'Plain Payee' AND ISNULL(Text15, '') = '' AND ISNULL(Text16, '') = '' AND CurrentEntryNeeded = 0"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SameDayFromAFridayIsThatFriday()
         Dim d = Ui.Run(Function()
                            Using f As New Global.PRINEREX.frmRecurring()
