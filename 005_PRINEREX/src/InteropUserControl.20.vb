@@ -137,10 +137,9 @@ errorlabel:
             Exit Sub
         End If
 
-        ' The period and flag come from the active row, which may differ from the highlighted row
-        ' counted above.
-        lngSelectedPeriod = UltraGrid1.ActiveRow.Cells("Period").Value
-        bolReconciled = UltraGrid1.ActiveRow.Cells("Reconciled").Value
+        ' The period and flag come from the highlighted row counted above.
+        lngSelectedPeriod = UltraGrid1.Selected.Rows(0).Cells("Period").Value
+        bolReconciled = UltraGrid1.Selected.Rows(0).Cells("Reconciled").Value
 
         ' Only a period already marked Reconciled can be unmarked.
         If bolReconciled = False Then

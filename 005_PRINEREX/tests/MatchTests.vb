@@ -188,4 +188,23 @@ Public Class PeriodTests
             Assert.Equal(stored, CInt(db.Scalar("SELECT fldlngperiod FROM tbllngperiod")))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub UnmarkReconciledClearsTheHighlightedPeriodNotTheActiveRow()
+        db.Execute("UPDATE tblPeriods SET Reconciled = 1 WHERE Period = 3")
+        Try
+            Using p = Host.Start(db)
+                Ui.Run(Sub()
+                           p.RunReport("Unmark Reconciled Periods")
+                           ' The active row stays on period 1; period 3 is the one highlighted.
+                           Host.SelectRows(p.Reports.UltraGrid1, "Period", 3)
+                           Press(Member(p.Reports, "command1"))
+                       End Sub)
+                Ui.AssertNoError()
+                Assert.Equal(0, db.Count("SELECT COUNT(*) FROM tblPeriods WHERE Reconciled = 1"))
+            End Using
+        Finally
+            db.Execute("UPDATE tblPeriods SET Reconciled = 0")
+        End Try
+    End Sub
 End Class
