@@ -93,7 +93,7 @@ Partial Public Class InteropUserControl
 
                     Else
 
-                        If Curr_row.Cells("sourceseq").Value = False Then
+                        If Curr_row.Cells("fldActive").Value = False Then
 
                             MessageBox.Show("Only the current / active record can be used (not the archived records)." & vbNewLine & vbNewLine & "Please select the record listed at the top, with a checkmark in the active field.")
                             Exit Sub
