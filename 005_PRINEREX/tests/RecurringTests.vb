@@ -15,8 +15,8 @@ Public Class RecurringTests
 
     <Fact>
     Public Sub RecurringEntriesOfTheWindowCarryTheProfilesAmountsAndTheChosenEffectiveDate()
-        db.Execute("INSERT INTO tblACHCEV (Description, ACH_Routing_ABA, ACH_Account, fldActive, Account4, fldInternalStatus, fldtaxformat, fldCEV_type, ACH_CheckingorSavings, ACH_PersonalorCorporate, fldRecurringAmount) " &
-                   "VALUES ('Office Rent', '021000021', '556677', 1, '6677', 0, 0, 3, '0', '22', 2250.75), ('Cleaning', '021000021', '889900', 1, '9900', 0, 0, 3, '0', '22', -310)")
+        db.Execute("INSERT INTO tblACHCEV (Description, ACH_Routing_ABA, ACH_Account, fldActive, Account4, fldInternalStatus, fldtaxformat, fldCEV_type, ACH_CheckingorSavings, ACH_PersonalorCorporate, fldRecurringAmount, fldCTX_Print_4, fldCTX_Data_4, fldCTX_Data_5, fldCEVBool5, fldCEVText6, fldCEVText7) " &
+                   "VALUES ('Office Rent', '021000021', '556677', 1, '6677', 0, 0, 3, '0', '22', 2250.75, 0, NULL, NULL, 0, NULL, NULL), ('Cleaning', '021000021', '889900', 1, '9900', 0, 0, 3, '0', '3', -310, 1, 'INV [AMOUNT]', 'yyMMdd', 1, 'REF6', 'REF7')")
         Using p = Host.Start(db, ach:=True)
             Ui.OnShown("frmRecurring", Sub(f)
                                            Member(f, "cmbEffectiveDate").SelectedItem = "3 Days"
@@ -31,6 +31,9 @@ Public Class RecurringTests
             Assert.Equal(2250.75D, CDec(db.Scalar("SELECT Amount FROM tblMasterBoth WHERE Description = 'Office Rent' AND ACH_Status = 1")))
             Assert.Equal(-310D, CDec(db.Scalar("SELECT Amount FROM tblMasterBoth WHERE Description = 'Cleaning' AND ACH_Status = 1")))
             Assert.Equal(BusinessDays(3), CDate(db.Scalar("SELECT [Date] FROM tblMasterBoth WHERE Description = 'Office Rent'")).Date)
+            ' Only the row with CTX printing (Cleaning, made first) carries CTX texts; the later row takes none from it.
+            Assert.Equal("REF7REF6", CStr(db.Scalar("SELECT Text15 + Text16 FROM tblMasterBoth WHERE Description = 'Cleaning'")))
+            Assert.Equal(1, db.Count("SELECT COUNT(*) FROM tblMasterBoth WHERE Description = 'Office Rent' AND ISNULL(Text15, '') = '' AND ISNULL(Text16, '') = '' AND CurrentEntryNeeded = 0"))
         End Using
     End Sub
 
@@ -49,25 +52,6 @@ Public Class RecurringTests
             Ui.AssertNoError()
             Assert.Equal(BusinessDays(20), CDate(db.Scalar("SELECT [Date] FROM tblMasterBoth WHERE Description = 'Overseas Rent'")).Date)
             Assert.Equal("SAV", CStr(db.Scalar("SELECT CHK_SAV FROM tblMasterBoth WHERE Description = 'Overseas Rent'")))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub RecurringEntryWithoutCTXPrintingTakesNoCTXTextsFromTheRowBefore()
-        db.Execute("INSERT INTO tblACHCEV (Description, ACH_Routing_ABA, ACH_Account, fldActive, Account4, fldInternalStatus, fldtaxformat, fldCEV_type, ACH_CheckingorSavings, ACH_PersonalorCorporate, fldRecurringAmount, fldCTX_Print_4, fldCTX_Data_4, fldCTX_Data_5, fldCEVBool5, fldCEVText6, fldCEVText7) " &
-                   "VALUES ('Invoice Payer', '021000021', '334455', 1, '4455', 0, 0, 3, '0', '3', 120.5, 1, 'INV [AMOUNT]', 'yyMMdd', 1, 'REF6', 'REF7'), ('Plain Payee', '021000021', '667788', 1, '7788', 0, 0, 3, '0', '1', -80, 0, NULL, NULL, 0, NULL, NULL)")
-        Using p = Host.Start(db, ach:=True)
-            Ui.OnShown("frmRecurring", Sub(f)
-                                           Member(f, "cmbEffectiveDate").SelectedItem = "2 Days"
-                                           Host.SelectRows(Member(f, "ugRecurring"), "Description", "Invoice Payer")
-                                           Host.SelectRows(Member(f, "ugRecurring"), "Description", "Plain Payee")
-                                           Press(Member(f, "cmdCreateRecurringEntries"))
-                                           f.Close()
-                                       End Sub)
-            Ui.Run(Sub() p.Tool("Recurring"))
-            Ui.AssertNoError()
-            Assert.Equal("REF7REF6", CStr(db.Scalar("SELECT Text15 + Text16 FROM tblMasterBoth WHERE Description = 'Invoice Payer'")))
-            Assert.Equal(1, db.Count("SELECT COUNT(*) FROM tblMasterBoth WHERE Description = 'Plain Payee' AND ISNULL(Text15, '') = '' AND ISNULL(Text16, '') = '' AND CurrentEntryNeeded = 0"))
         End Using
     End Sub
 
