@@ -298,8 +298,8 @@ errorlabel:
         Dim usernotes As String
         usernotes = InputBox("Enter the notes for the record", "Follow up Notes", userdesc)
         ' Notes longer than 256 characters are dropped without any message. An empty result, which
-        ' is also what Cancel returns, passes this check and is written over the existing notes.
-        If Len(usernotes) > 256 Then
+        ' is also what Cancel returns, leaves the existing notes as they are.
+        If Len(usernotes) > 256 Or usernotes = "" Then
         Else
             'Change any single quotes to nothing because they cause sql problems
             If InStr(usernotes, "'") Then

@@ -29,6 +29,22 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub CancelledFollowUpNotesKeepTheRecordsNotes()
+        db.Execute("UPDATE tblMasterBoth SET userdesc = 'call the bank' WHERE Description = 'Customer receipt'")
+        Using p = Host.Start(db)
+            Ui.Run(Sub()
+                       p.RunReport("Unmatched Items thru current")
+                       Host.SelectRows(p.Reports.UltraGrid1, "Description", "Customer receipt")
+                       ' Cancel gives the empty answer, as an emptied box does.
+                       Ui.AnswerInputBox("Follow up Notes", "")
+                       Press(Member(p.Reports, "AddNotesToolStripMenuItem"))
+                   End Sub)
+            Ui.AssertNoError()
+            Assert.Equal("call the bank", CStr(db.Scalar("SELECT userdesc FROM tblMasterBoth WHERE Description = 'Customer receipt'")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ExportWritesTheGridToARealXlsxAndPdf()
         Using p = Host.Start(db)
             Dim reports = Path.Combine(db.DataDir, "Reports")
