@@ -141,5 +141,30 @@ namespace IxraRa.Tests
 				finally { server.SetListening(false); }
 			}
 		}
+
+		/// <summary>Interrupts the component's request while the request processor is being posted to.</summary>
+		private sealed class Interrupter : IConnectionComponent2
+		{
+			public CheckTransaction Check;
+			public void FireStatus(string message) { if (message == "Posting data to QuickBooks request processor.") Check.SetConnectionString("interrupt"); }
+			public void FireError(int errorCode, string description) { }
+			public void FireSSLStatus(string message) { }
+			public void FireSSLServerAuthentication(byte[] certEncoded, string certSubject, string certIssuer, string status, bool[] accept) { }
+			public void FireWarning(int code, string description) { }
+		}
+
+		[Fact]
+		public void InterruptedRequestFailsAsInterrupted()
+		{
+			using (CompanyFile file = new CompanyFile(Check("C-1", "1")))
+			{
+				Interrupter interrupter = new Interrupter();
+				CheckTransaction check = interrupter.Check = new CheckTransaction(interrupter, new object());
+				check.SetConnectionString(file.ConnectionString);
+				check.SetQbXmlVersion("13.0");
+				QbStatusException error = Assert.Throws<QbStatusException>(() => check.GetById("C-1"));
+				Assert.Equal(880, error.GetCode());
+			}
+		}
 	}
 }

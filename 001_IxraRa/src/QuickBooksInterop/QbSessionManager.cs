@@ -259,10 +259,10 @@ namespace QuickBooksInterop
 			StartWorker();
 			pendingOperation = 5;
 
-			WaitForCompletion();
+			string result = WaitForCompletion();
 
 			workerRunning = false;
-			return responseText;
+			return result;
 		}
 
 		public string SendRemoteRequest(string url, int ticketMode, string aid, string applicationName, string companyFile, int ownerID, string timeCreated, string timeModified, string protocol, int mode, int connectionMode, string qbXMLVersion, byte[] serverCert, bool acceptAnyCert)
@@ -285,9 +285,9 @@ namespace QuickBooksInterop
 
 			StartWorker();
 			pendingOperation = 2;
-			WaitForCompletion();
+			string result = WaitForCompletion();
 			workerRunning = false;
-			return responseText;
+			return result;
 		}
 
 		public string SendQbRequest(string url, int ticketMode, string aid, string applicationName, string companyFile, int ownerID, bool closeConnection, int connectionMode, string qbXMLVersion)
@@ -319,11 +319,11 @@ namespace QuickBooksInterop
 			else
 				pendingOperation = 1;
 
-			WaitForCompletion();
+			string result = WaitForCompletion();
 
 			if (sessionTicket.Equals(""))
 				workerRunning = false;
-			return responseText;
+			return result;
 		}
 		
 		/// <summary>
@@ -368,7 +368,9 @@ namespace QuickBooksInterop
 						pendingOperation = 0;
 					}
 					ThreadWaiter.Pulse(syncRoot);
-					ThreadWaiter.Wait(syncRoot, 100);
+					// A cancel interrupts this thread; the interrupt ends this wait, not the thread.
+					try { ThreadWaiter.Wait(syncRoot, 100); }
+					catch (ThreadInterruptedException) { }
 				}
 			}
 		}
